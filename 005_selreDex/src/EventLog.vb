@@ -1,0 +1,121 @@
+Imports sylavoZwInfo
+
+
+Public Class EventLog
+    Const vers As String = "#1#"
+
+    Private err As sylavoAllgError.sylavoAllgError
+    Private EventCon As New sylavoDBCon.sylavoDBConNET
+    Private EventData As DataTable
+
+#Region "Enums"
+    Public Enum EventTypes
+        Open = 1
+        Close
+    End Enum
+#End Region
+
+#Region "Sub New"
+    Public Sub New(ByVal info As sylavoZwInfo.sylavoZwInfo)
+        Try
+
+            EventCon.pfad = info.HvDbPfadMand
+            err = info.AllgError
+            err.ProgrammName = "selreDex"
+
+        Catch ex As Exception
+            err.ProgrammName = "EventLog.vb, in New"
+        End Try
+    End Sub
+#End Region
+
+#Region "Mehtoden"
+    Public Sub startLogging()
+        Try
+            ' Loads every logged event; the three event methods need this table set before they
+            ' add a row.
+            EventData = EventCon.abfrageAusführen("SELECT * FROM EventLog").Tables(0)
+
+        Catch ex As Exception
+            err.ProgrammName = "EventLog.vb, in startLogging"
+        End Try
+    End Sub
+
+    Public Sub updateEvent(ByVal userNr As Integer, ByVal userName As String, ByVal progName As String)
+        Try
+            ' Reloads the whole table so the count below and the new row reflect the current
+            ' database contents.
+            startLogging()
+            ' The timestamp is stored as text, not as a date value.
+            Dim time As String = Format(Now, "dd.MM.yyyy - HH:mm:ss")
+            ' Numbers follow the row count of the freshly loaded table: an empty table gives
+            ' EventNr 0, and five existing rows give EventNr 5.
+            Dim EventNr As Integer = EventData.Rows.Count
+            Dim newEvent As DataRow = EventData.NewRow()
+
+            newEvent("EventNr") = EventNr
+            newEvent("EventUserNr") = userNr
+            newEvent("EventUserName") = userName
+            newEvent("EventProgramm") = progName
+            newEvent("EventDatum") = time
+            newEvent("EventType") = "Update"
+
+            EventData.Rows.Add(newEvent)
+            ' The added row exists only in memory until this call writes it back.
+            EventCon.update()
+        Catch ex As Exception
+            ' Failures are not rethrown; only the location is recorded, so the caller carries on
+            ' as if the event were logged.
+            err.ProgrammName = "EventLog.vb, in updateEvent"
+        End Try
+
+    End Sub
+
+    Public Sub addEvent(ByVal userNr As Integer, ByVal userName As String, ByVal progName As String)
+        Try
+            startLogging()
+            Dim time As String = Format(Now, "dd.MM.yyyy - HH:mm:ss")
+            Dim EventNr As Integer = EventData.Rows.Count
+            Dim newEvent As DataRow = EventData.NewRow()
+
+            newEvent("EventNr") = EventNr
+            newEvent("EventUserNr") = userNr
+            newEvent("EventUserName") = userName
+            newEvent("EventProgramm") = progName
+            newEvent("EventDatum") = time
+            ' Opening is recorded as "Öffnen"; removeEvent writes "Schließen", updateEvent
+            ' "Update".
+            newEvent("EventType") = "Öffnen"
+
+            EventData.Rows.Add(newEvent)
+            EventCon.update()
+        Catch ex As Exception
+            err.ProgrammName = "EventLog.vb, in addEvent"
+        End Try
+
+    End Sub
+
+    Public Sub removeEvent(ByVal userNr As Integer, ByVal userName As String, ByVal progName As String)
+        Try
+            startLogging()
+            Dim time As String = Format(Now, "dd.MM.yyyy - HH:mm:ss")
+            Dim EventNr As Integer = EventData.Rows.Count
+            Dim newEvent As DataRow = EventData.NewRow()
+
+            newEvent("EventNr") = EventNr
+            newEvent("EventUserNr") = userNr
+            newEvent("EventUserName") = userName
+            newEvent("EventProgramm") = progName
+            newEvent("EventDatum") = time
+            newEvent("EventType") = "Schließen"
+
+            EventData.Rows.Add(newEvent)
+            EventCon.update()
+        Catch ex As Exception
+            err.ProgrammName = "EventLog.vb, in removeEvent"
+        End Try
+
+    End Sub
+#End Region
+
+End Class

@@ -1,0 +1,10 @@
+Partial Class frmZahlscheinDruck
+    Inherits quariRa.sylavoStandardForm
+
+    Public Enum ZahlscheinArt
+        Standard = 0
+        Monatsset = 1
+        Quartalsset = 2
+        Verständigung = 3
+    End Enum
+End Class

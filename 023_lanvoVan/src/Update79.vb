@@ -1,0 +1,54 @@
+Imports hvwZwInfo
+
+''' <summary>
+''' Schema step 79 adds two time columns and fills empty ones with '00:00:00', which is exactly
+''' eight characters.
+''' </summary>
+Public Class Update79
+
+    Inherits Update
+
+    Public Overrides Sub init(ByVal nf As hvwZwInfo.hvwZwInfo)
+        info = nf
+    End Sub
+
+    Public Sub New()
+        version = 79
+    End Sub
+
+    Public Overrides Sub update()
+        version = 79
+
+        DBMand.pfad = info.HvDbPfadMand
+
+        DBMand.verbinden()
+
+        Try
+            DBMand.abfrageAusführen("ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbDurchfZeit TEXT(8)")
+            ' This shares the Try with the ALTER, so the back-fill is skipped when the column
+            ' already exists.
+            DBMand.abfrageAusführen("UPDATE ObjDaten SET ObjLtztMonÜbVerarbDurchfZeit='00:00:00' WHERE ObjLtztMonÜbVerarbDurchfZeit IS NULL")
+
+        Catch ex As Exception
+            If Me.ErrorValid(ex.Message) = True Then Report = Report & vbNewLine & "Fehler: " & ex.Message & "" & vbNewLine & vbNewLine
+        End Try
+
+        Try
+            DBMand.abfrageAusführen("ALTER TABLE BhJahresDaten ADD COLUMN BhJournalZeit TEXT(8)")
+            DBMand.abfrageAusführen("UPDATE BhJahresDaten SET BhJournalZeit='00:00:00' WHERE BhJournalZeit IS NULL")
+
+        Catch ex As Exception
+            If Me.ErrorValid(ex.Message) = True Then Report = Report & vbNewLine & "Fehler: " & ex.Message & "" & vbNewLine & vbNewLine
+        End Try
+
+        If Report = "" Then
+            Report = vbNewLine & "Keine Fehler bei der Durchführung."
+        End If
+
+        Report = "Update 79:" & Report
+
+        DBMand.schließen()
+
+    End Sub
+
+End Class

@@ -1,0 +1,50 @@
+Partial Class frmÜberweis
+    Inherits quariRa.hvwStandardForm
+
+    Friend WithEvents grpUeberwTeil As System.Windows.Forms.GroupBox
+    Friend WithEvents grpEmpfaenger As System.Windows.Forms.GroupBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents inpUeEmpfIBAN As InputFeld.InputField
+    Friend WithEvents inpUeEmpfBIC As InputFeld.InputField
+    Friend WithEvents inpUeEmpfName As InputFeld.InputField
+    Friend WithEvents lblEmpfName As System.Windows.Forms.Label
+    Friend WithEvents lblEmpfBankltz As System.Windows.Forms.Label
+    Friend WithEvents inpUeEmpfBankKonrBez As InputFeld.InputField
+    Friend WithEvents inpUeEmpfBankkonr As InputFeld.InputField
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents inpUeEmpfBankltz As InputFeld.InputField
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents inpUeEmpfKreditNr As InputFeld.InputField
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents grpHausBank As System.Windows.Forms.GroupBox
+    Friend WithEvents inpUeZpflIBAN As InputFeld.InputField
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents inpUeZpflBIC As InputFeld.InputField
+    Friend WithEvents lblZpflBankltz As System.Windows.Forms.Label
+    Friend WithEvents lblZpflBankkonrBez As System.Windows.Forms.Label
+    Friend WithEvents inpUeZpflBankKonr As InputFeld.InputField
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents inpUeZpflBankltz As InputFeld.InputField
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents lblAnzTextsätze As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents grpUeErfasssen As System.Windows.Forms.GroupBox
+    Friend WithEvents inpUeDatum As System.Windows.Forms.DateTimePicker
+    Friend WithEvents lblÜberweisBetrag As System.Windows.Forms.Label
+    Friend WithEvents lblNettoText As System.Windows.Forms.Label
+    Friend WithEvents inpUeKundendaten As InputFeld.InputField
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents inpUeKurzText As InputFeld.InputField
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents inpUeSktoProz As InputFeld.InputField
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents inpUeRechnugsBetr As InputFeld.InputField
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents lblUeDatumText As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents lblHausObjAnschr As System.Windows.Forms.Label
+    Friend WithEvents cmbObjNummern As System.Windows.Forms.ComboBox
+    Friend WithEvents grpBuchungsTeil As System.Windows.Forms.GroupBox
+    Friend WithEvents lblKreditKtoNrBezeich As System.Windows.Forms.Label
+    Friend WithEvents inpUeKreditKtoNr As InputFeld.InputField
+End Class

@@ -1,0 +1,67 @@
+Partial Class frmBeStamm
+    Inherits quariRa.hvwStandardForm
+    Implements System.Windows.Forms.IMessageFilter
+
+    Friend WithEvents Label51 As Label
+    Friend WithEvents inpBnKautionBetrag As InputFeld.InputField
+    Friend WithEvents Label53 As Label
+    Friend WithEvents inpBnKautionDatum As InputFeld.InputField
+    Friend WithEvents Label52 As Label
+    Friend WithEvents cmbBnKautionErlagKz As ComboBox
+    Friend WithEvents inpBnBuergeName As InputFeld.InputField
+    Friend WithEvents Label55 As Label
+    Friend WithEvents inpBnBefristungsDatum As InputFeld.InputField
+    Friend WithEvents Label54 As Label
+    Friend WithEvents Label57 As Label
+    Friend WithEvents inpBnFVText As InputFeld.InputField
+    Friend WithEvents inpBnFVBLZ As InputFeld.InputField
+    Friend WithEvents Label56 As Label
+    Friend WithEvents Label66 As Label
+    Friend WithEvents cmbVersandAnrede As ComboBox
+    Friend WithEvents inpVersandName2 As InputFeld.InputField
+    Friend WithEvents inpVersandName As InputFeld.InputField
+    Friend WithEvents Label67 As Label
+    Friend WithEvents inpVersandOrt As InputFeld.InputField
+    Friend WithEvents Label58 As Label
+    Friend WithEvents inpVersandNationalitätSymb As InputFeld.InputField
+    Friend WithEvents Label59 As Label
+    Friend WithEvents inpVersandPlz As InputFeld.InputField
+    Friend WithEvents Label60 As Label
+    Friend WithEvents inpVersandTuerNr As InputFeld.InputField
+    Friend WithEvents Label61 As Label
+    Friend WithEvents inpVersandStock As InputFeld.InputField
+    Friend WithEvents Label62 As Label
+    Friend WithEvents inpVersandStiege As InputFeld.InputField
+    Friend WithEvents Label63 As Label
+    Friend WithEvents inpVersandBlock As InputFeld.InputField
+    Friend WithEvents Label64 As Label
+    Friend WithEvents inpVersandStrasse As InputFeld.InputField
+    Friend WithEvents Label65 As Label
+    Friend WithEvents tsBankverbindung As MenuStrip
+    Friend WithEvents mnuBankverbAnlegen As ToolStripMenuItem
+    Friend WithEvents mnuBankverbLöschen As ToolStripMenuItem
+    Friend WithEvents Label74 As Label
+    Friend WithEvents inpEzIBAN As InputFeld.InputField
+    Friend WithEvents Label73 As Label
+    Friend WithEvents inpEzBankKontoNr As InputFeld.InputField
+    Friend WithEvents Label72 As Label
+    Friend WithEvents inpEzBIC As InputFeld.InputField
+    Friend WithEvents Label71 As Label
+    Friend WithEvents inpEzBankltz As InputFeld.InputField
+    Friend WithEvents Label70 As Label
+    Friend WithEvents inpEzName As InputFeld.InputField
+    Friend WithEvents Label69 As Label
+    Friend WithEvents inpEzBelegNr As InputFeld.InputField
+    Friend WithEvents Label68 As Label
+    Friend WithEvents lblBankName As Label
+    Friend WithEvents cmbEzEinzugKz As ComboBox
+    Friend WithEvents grdBeSchl As DataGridView
+    Friend WithEvents grdVorschr As DataGridView
+    Friend WithEvents tsVorschreibung As MenuStrip
+    Friend WithEvents mnuVoTeilen As ToolStripMenuItem
+    Friend WithEvents mnuTeilungAufheben As ToolStripMenuItem
+    Friend WithEvents mnuVonBis1 As ToolStripMenuItem
+    Friend WithEvents mnuVonBis2 As ToolStripMenuItem
+    Friend WithEvents lblVoVonBis As Label
+    Friend WithEvents Label75 As Label
+End Class

@@ -1,0 +1,57 @@
+Partial Class frmObjStamm
+    Inherits quariRa.hvwStandardForm
+
+    Friend WithEvents inpObjBuKonto29 As InputFeld.InputField
+    Friend WithEvents Label85 As System.Windows.Forms.Label
+    Friend WithEvents lblHBSachbDienstwNetto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto25 As InputFeld.InputField
+    Friend WithEvents Label83 As System.Windows.Forms.Label
+    Friend WithEvents lblHBSachbDienstwBrutto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto24 As InputFeld.InputField
+    Friend WithEvents Label81 As System.Windows.Forms.Label
+    Friend WithEvents lblHeHonObjAufwKonto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto19 As InputFeld.InputField
+    Friend WithEvents Label79 As System.Windows.Forms.Label
+    Friend WithEvents lblHeHonKanzleiKonto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto18 As InputFeld.InputField
+    Friend WithEvents Label77 As System.Windows.Forms.Label
+    Friend WithEvents lblBkHonObjAufwKonto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto21 As InputFeld.InputField
+    Friend WithEvents Label75 As System.Windows.Forms.Label
+    Friend WithEvents lblBkHonKanzleikonto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto20 As InputFeld.InputField
+    Friend WithEvents Label73 As System.Windows.Forms.Label
+    Friend WithEvents lblKrSammelkonto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto5 As InputFeld.InputField
+    Friend WithEvents Label71 As System.Windows.Forms.Label
+    Friend WithEvents lblDeSammelkonto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto4 As InputFeld.InputField
+    Friend WithEvents Label69 As System.Windows.Forms.Label
+    Friend WithEvents lblHeSammelkonto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto3 As InputFeld.InputField
+    Friend WithEvents Label67 As System.Windows.Forms.Label
+    Friend WithEvents lblBankSammelkonto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto2 As InputFeld.InputField
+    Friend WithEvents Label65 As System.Windows.Forms.Label
+    Friend WithEvents lblBnSammelkonto As System.Windows.Forms.Label
+    Friend WithEvents inpObjBuKonto1 As InputFeld.InputField
+    Friend WithEvents Label62 As System.Windows.Forms.Label
+    Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
+    Friend WithEvents tsBkKonten As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsBkPostenHinzu As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBkPostenEntf As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBkKontenAuswahl As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBkKontenÜbernahme As System.Windows.Forms.ToolStripButton
+    Friend WithEvents grdBkKonten As System.Windows.Forms.DataGridView
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents grpHonorarHe As System.Windows.Forms.GroupBox
+    Friend WithEvents lblBruttoBetragWert As System.Windows.Forms.Label
+    Friend WithEvents lblHeHonorarErgebnis As System.Windows.Forms.Label
+    Friend WithEvents inpObjHeHonorarBttoBetr As InputFeld.InputField
+    Friend WithEvents lblBruttoBetrag As System.Windows.Forms.Label
+    Friend WithEvents inpObjHeHonorarProz As InputFeld.InputField
+    Friend WithEvents lblProzSatz As System.Windows.Forms.Label
+    Friend WithEvents lblHeHonorarKeineDef As System.Windows.Forms.Label
+    Friend WithEvents inpObjHeHonorarBetr As InputFeld.InputField
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+End Class

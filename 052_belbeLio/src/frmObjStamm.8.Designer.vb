@@ -1,0 +1,64 @@
+Partial Class frmObjStamm
+    Inherits quariRa.hvwStandardForm
+
+    Friend WithEvents cmbObjHeHonorarArt As System.Windows.Forms.ComboBox
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents gprHonorarBk As System.Windows.Forms.GroupBox
+    Friend WithEvents inpObjBKHonorarBetr As InputFeld.InputField
+    Friend WithEvents lblHonorarBkText As System.Windows.Forms.Label
+    Friend WithEvents cmbObjBkHonorarArt As System.Windows.Forms.ComboBox
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents grpZinslistenÜberschriften As System.Windows.Forms.GroupBox
+    Friend WithEvents Label78 As System.Windows.Forms.Label
+    Friend WithEvents inpObjZinslTextWEG As InputFeld.InputField
+    Friend WithEvents inpObjZinslTextMRG As InputFeld.InputField
+    Friend WithEvents Label76 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents inpObjFrei10 As InputFeld.InputField
+    Friend WithEvents cmdFreieVerw As System.Windows.Forms.Button
+    Friend WithEvents inpObjFrei9 As InputFeld.InputField
+    Friend WithEvents inpObjFrei8 As InputFeld.InputField
+    Friend WithEvents inpObjFrei7 As InputFeld.InputField
+    Friend WithEvents inpObjFrei6 As InputFeld.InputField
+    Friend WithEvents inpObjFrei5 As InputFeld.InputField
+    Friend WithEvents inpObjFrei4 As InputFeld.InputField
+    Friend WithEvents inpObjFrei3 As InputFeld.InputField
+    Friend WithEvents inpObjFrei2 As InputFeld.InputField
+    Friend WithEvents inpObjFrei1 As InputFeld.InputField
+    Friend WithEvents grpDiverses As System.Windows.Forms.GroupBox
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents Label60 As System.Windows.Forms.Label
+    Friend WithEvents inpObjGueltigBisDatum As InputFeld.InputField
+    Friend WithEvents inpObjGueltigAbDatum As InputFeld.InputField
+    Friend WithEvents Label59 As System.Windows.Forms.Label
+    Friend WithEvents cmbObjMonÜbKz As System.Windows.Forms.ComboBox
+    Friend WithEvents inpObjHvStatusDatum As InputFeld.InputField
+    Friend WithEvents Label58 As System.Windows.Forms.Label
+    Friend WithEvents miniToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsRollung As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsVoNeuKalkDD As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents KalkulationOHNEEndeDatumToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents KalkulationMITEndeDatumToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RollungToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsVoNeuKalkAbbr As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TabPage9 As System.Windows.Forms.TabPage
+    Friend WithEvents tsHeizkosten As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsNeuerHeizlieferant As System.Windows.Forms.ToolStripButton
+    Friend WithEvents grdHeizlieferanten As System.Windows.Forms.DataGridView
+    Friend WithEvents colObjNr As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colFirmenname As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents colBeginnDatum As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colEndeDatum As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colErstAnlage As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents grpFinanzamt As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdRechAnschrift As System.Windows.Forms.Button
+    Friend WithEvents grpDiverse As System.Windows.Forms.GroupBox
+    Friend WithEvents grpGrundbuch As System.Windows.Forms.GroupBox
+    Friend WithEvents grpEinheitswert As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdTestAdressAenderung As System.Windows.Forms.Button
+
+End Class
