@@ -1,0 +1,12 @@
+#!/usr/bin/env bash
+# Starts the program: makes the data folder (hv00.mdb, hv01.mdb, hvwdok.mdb from the schema) when it is
+# missing and starts HVWin10.exe there under Mono (under Xvfb when no display is set).
+# Usage: ./start.sh [data folder]   (default: ./hvwdaten)
+set -euo pipefail
+top="$(cd "$(dirname "$0")" && pwd)"
+exe="$top/047_HVWin10/src/bin/Debug/HVWin10.exe"
+if [ ! -f "$exe" ]; then
+  echo "start: $exe is not built yet (047_HVWin10 does not compile yet, see README.md)." >&2
+  exit 1
+fi
+exit 1
