@@ -7,8 +7,6 @@ export MONO_IOMAP=all
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 mkdir -p tests/results
 rc=0
-xvfb-run -a mono "$runner" tests/bin/Debug/HVW.Tests.dll -noappdomain -xml tests/results/results.xml || rc=$?
-total=$(grep -o '<assembly [^>]*' tests/results/results.xml | grep -o ' total="[0-9]*"' | grep -o '[0-9]*' || echo 0)
-passed=$(grep -o '<assembly [^>]*' tests/results/results.xml | grep -o ' passed="[0-9]*"' | grep -o '[0-9]*' || echo 0)
-echo "$passed passed, $((total - passed)) failed"
+xvfb-run -a mono "$runner" tests/*.Tests/bin/Debug/*.Tests.dll -noappdomain -xml tests/results/results.xml || rc=$?
+grep -o '<assembly [^>]*' tests/results/results.xml | awk '{ match($0, / total="[0-9]+"/); t += substr($0, RSTART + 8, RLENGTH - 9); match($0, / passed="[0-9]+"/); p += substr($0, RSTART + 9, RLENGTH - 10) } END { print p + 0 " passed, " t - p " failed" }'
 exit $rc
