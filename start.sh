@@ -9,4 +9,12 @@ if [ ! -f "$exe" ]; then
   echo "start: $exe is not built yet (047_HVWin10 does not compile yet, see README.md)." >&2
   exit 1
 fi
-exit 1
+daten="${1:-hvwdaten}"
+mkdir -p "$daten"
+for datei in hv00:hv00 hv01:hvMandant hvwdok:hvwdok; do
+  [ -f "$daten/${datei%%:*}.mdb" ] || sqlite3 "$daten/${datei%%:*}.mdb" < "$top/047_HVWin10/src/Datenbank/${datei#*:}.sql"
+done
+cd "$daten"
+export MONO_IOMAP=all
+if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a mono "$exe"; fi
+exec mono "$exe"

@@ -79,7 +79,7 @@ Public Class frmBaStamm
             ' Shows the first row. On an empty table Rows(0) throws, and the error goes to
             ' err.VbStandardFehler.
             DatensatzGeändert()
-            If Info.Zugriffsrecht.BLZStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.gesperrt Then
+            If Info.Zugriffsrecht.BLZStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then
                 funktionen.nurLesen(Me)
 
             End If

@@ -77,7 +77,7 @@ Public Class frmKontoDatenStamm
             DataBindingsSetzen()
             DatensatzGeändert()
 
-            If userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesen Then
+            If userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
         Catch h As Exception
@@ -107,7 +107,7 @@ Public Class frmKontoDatenStamm
         Try
             ' With no rows, the method exits before reading the row at DataPosition. The inputs
             ' stay disabled in read-only mode.
-            If BkData.Rows.Count = 0 Or userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesen Then
+            If BkData.Rows.Count = 0 Or userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 For Each ctrl As Control In Controls
                     If TypeOf ctrl Is TextBox And ctrl.Name.StartsWith("inp") Then
                         ctrl.Enabled = False

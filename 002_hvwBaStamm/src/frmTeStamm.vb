@@ -85,7 +85,7 @@ Public Class frmTeStamm
             DatenSatzÄndern()
             ' Read-only rights are applied after loading, so the data is still shown but cannot be
             ' changed.
-            If Info.Zugriffsrecht.BuTexteStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen Then
+            If Info.Zugriffsrecht.BuTexteStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
         Catch ex As Exception

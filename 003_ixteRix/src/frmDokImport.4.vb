@@ -7,7 +7,7 @@ Imports hvwAuswahlhilfen.CbnInfos
 Imports hvwDBCon
 Imports quariRa.funktionen
 Imports hvwAuswahlhilfen.frmBase
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports quariRa.RootClosing
 Imports dataTableUtility
 Imports quariRa.hvwFormate

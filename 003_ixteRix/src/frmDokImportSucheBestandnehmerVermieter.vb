@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Partial Public Class frmDokImport
     Inherits quariRa.sylavoStandardForm
 

@@ -4,8 +4,8 @@ Imports sylavoZwInfo
 Public Class EventLog
     Const vers As String = "#1#"
 
-    Private err As sylavoAllgError.sylavoAllgError
-    Private EventCon As New sylavoDBCon.sylavoDBConNET
+    Private err As hvwAllgError.hvwAllgError
+    Private EventCon As New hvwDBCon.hvwDBConNET
     Private EventData As DataTable
 
 #Region "Enums"
@@ -16,7 +16,7 @@ Public Class EventLog
 #End Region
 
 #Region "Sub New"
-    Public Sub New(ByVal info As sylavoZwInfo.sylavoZwInfo)
+    Public Sub New(ByVal info As hvwZwInfo.hvwZwInfo)
         Try
 
             EventCon.pfad = info.HvDbPfadMand
@@ -27,6 +27,11 @@ Public Class EventLog
             err.ProgrammName = "EventLog.vb, in New"
         End Try
     End Sub
+
+    Public Sub New(ByVal pfad As String, ByVal _err As hvwAllgError.hvwAllgError)
+        EventCon.pfad = pfad
+        err = _err
+    End Sub
 #End Region
 
 #Region "Mehtoden"
@@ -34,7 +39,7 @@ Public Class EventLog
         Try
             ' Loads every logged event; the three event methods need this table set before they
             ' add a row.
-            EventData = EventCon.abfrageAusführen("SELECT * FROM EventLog").Tables(0)
+            EventData = EventCon.abfrageAusführen("SELECT * FROM EventLog")
 
         Catch ex As Exception
             err.ProgrammName = "EventLog.vb, in startLogging"
@@ -71,7 +76,7 @@ Public Class EventLog
 
     End Sub
 
-    Public Sub addEvent(ByVal userNr As Integer, ByVal userName As String, ByVal progName As String)
+    Public Sub addEvent(ByVal userNr As Integer, ByVal userName As String, ByVal progName As String, Optional ByVal mandNr As Integer = 0)
         Try
             startLogging()
             Dim time As String = Format(Now, "dd.MM.yyyy - HH:mm:ss")
@@ -86,6 +91,7 @@ Public Class EventLog
             ' Opening is recorded as "Öffnen"; removeEvent writes "Schließen", updateEvent
             ' "Update".
             newEvent("EventType") = "Öffnen"
+            newEvent("EventMandNr") = mandNr
 
             EventData.Rows.Add(newEvent)
             EventCon.update()
@@ -95,7 +101,7 @@ Public Class EventLog
 
     End Sub
 
-    Public Sub removeEvent(ByVal userNr As Integer, ByVal userName As String, ByVal progName As String)
+    Public Sub removeEvent(ByVal userNr As Integer, ByVal userName As String, ByVal progName As String, Optional ByVal mandNr As Integer = 0)
         Try
             startLogging()
             Dim time As String = Format(Now, "dd.MM.yyyy - HH:mm:ss")
@@ -108,6 +114,7 @@ Public Class EventLog
             newEvent("EventProgramm") = progName
             newEvent("EventDatum") = time
             newEvent("EventType") = "Schließen"
+            newEvent("EventMandNr") = mandNr
 
             EventData.Rows.Add(newEvent)
             EventCon.update()
@@ -115,6 +122,31 @@ Public Class EventLog
             err.ProgrammName = "EventLog.vb, in removeEvent"
         End Try
 
+    End Sub
+
+    ' Protokolliert eine Änderung der Vorschreibungen; EventVoDatum und EventVoUpdateID
+    ' verbinden den Eintrag mit VoPoLogDatum und VoPoÄndArt der geänderten Zeilen.
+    Public Sub addVoEvent(ByVal userNr As Integer, ByVal userName As String, ByVal voArtBezeichnung As String, ByVal mandNr As Integer, ByVal voArt As Integer)
+        Try
+            startLogging()
+            Dim jetzt As Date = Now
+            Dim newEvent As DataRow = EventData.NewRow()
+
+            newEvent("EventNr") = EventData.Rows.Count
+            newEvent("EventUserNr") = userNr
+            newEvent("EventUserName") = userName
+            newEvent("EventProgramm") = voArtBezeichnung
+            newEvent("EventDatum") = Format(jetzt, "dd.MM.yyyy - HH:mm:ss")
+            newEvent("EventType") = "Update"
+            newEvent("EventMandNr") = mandNr
+            newEvent("EventVoUpdateID") = voArt
+            newEvent("EventVoDatum") = jetzt.AddTicks(-(jetzt.Ticks Mod TimeSpan.TicksPerSecond))
+
+            EventData.Rows.Add(newEvent)
+            EventCon.update()
+        Catch ex As Exception
+            err.ProgrammName = "EventLog.vb, in addVoEvent"
+        End Try
     End Sub
 #End Region
 

@@ -122,7 +122,7 @@ Partial Public Class welvoVik
             If Not Info.Fremdwährung Then tabFremdwährung.Hide()
             ' Read-only users get every control switched off through funktionen.nurLesen. The
             ' bindings above still show the data.
-            If Info.Zugriffsrecht.MandantenStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen Then
+            If Info.Zugriffsrecht.MandantenStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
 

@@ -168,7 +168,7 @@ Public Class hvwBenutzerStamm
             SelUserNr.Text = Trim(UserDatenData.Rows(DataPosition).Item("UserNr"))
             datenSatzGeändert()
 
-            If Info.Zugriffsrecht.BenutzerStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.kein_Zugriff Then
+            If Info.Zugriffsrecht.BenutzerStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then
                 funktionen.nurLesen(Me)
                 inpPasswort.PasswordChar = "*"
                 optVollzugriff.Enabled = False

@@ -236,7 +236,7 @@ Public Class frmHauptMzResStamm
             DatenSatzÄndern()
 
             'Wenn Nur Leserechte
-            If Info.Zugriffsrecht.HauptMietzinsRes = hvwZwInfo.Zugriffsrechte.Berechtigung.LeseRecht Then
+            If Info.Zugriffsrecht.HauptMietzinsRes = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 quariRa.funktionen.nurLesen(Me)
                 MenuBar.Items("mnuLetztesHmzAuswahl").Enabled = False
             End If

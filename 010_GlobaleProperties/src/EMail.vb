@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Net.Mail
 Imports System.Xml.Serialization
 

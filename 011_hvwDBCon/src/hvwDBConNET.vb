@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.IO
 Imports System.Reflection
 Imports System.Text.RegularExpressions
@@ -727,7 +727,7 @@ fail:
         Try
             If isSHCheck Then Return dtBackup
             Dim field As String = ""
-            For Each tab In GlobaleProperties.HvwProperties.hvwProperties.TabelleFeldname.Keys
+            For Each tab As String In GlobaleProperties.HvwProperties.hvwProperties.TabelleFeldname.Keys
                 ' A table name counts when it stands between spaces, at the end, after "(" or
                 ' before ")". The first matching key wins. A "Sub" entry is used only when the
                 ' query names the Sub table.

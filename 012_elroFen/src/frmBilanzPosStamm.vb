@@ -75,7 +75,7 @@ Public Class frmBilanzPosStamm
 
             ' Besides nurLesen, the four code fields are disabled by name; cmbBilPosAktPass is not
             ' in this list.
-            If Info.Zugriffsrecht.BilanzGuV = Zugriffsrechte.Berechtigung.lesen Then
+            If Info.Zugriffsrecht.BilanzGuV = Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
                 SelBilPosAbc.Enabled = False
                 SelBilPosABCklein.Enabled = False
@@ -135,7 +135,7 @@ Public Class frmBilanzPosStamm
         Try
             ' Read-only users get no prompt. The table stays empty, and the display and search
             ' routines return early on zero rows.
-            If Info.Zugriffsrecht.BilanzGuV = Zugriffsrechte.Berechtigung.lesen Then Exit Sub
+            If Info.Zugriffsrecht.BilanzGuV = Zugriffsrechte.Berechtigung.Lesezugriff Then Exit Sub
 
             ' This is reached only from PosSelect with an empty table. "Yes" deletes all BilanzPos
             ' rows in the database and writes the default set; "No" leaves everything unchanged.

@@ -68,7 +68,7 @@ Public Class frmÖNORMPosStamm
             PosSelect()
             DatenSatzÄndern()
 
-            If Info.Zugriffsrecht.ÖNORMPosStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.lesend Then
+            If Info.Zugriffsrecht.ÖNORMPosStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
 
@@ -343,7 +343,7 @@ Public Class frmÖNORMPosStamm
             If TabControl IsNot Nothing Then
 
                 ' Without any rights for the account master, an error is shown and nothing opens.
-                If Info.Zugriffsrecht.SachkontenStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.keinRecht Then funktionen.BenutzerRechteFehler("Sachkontenstamm", TabControl) : Exit Sub
+                If Info.Zugriffsrecht.SachkontenStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then funktionen.BenutzerRechteFehler("Sachkontenstamm", TabControl) : Exit Sub
 
                 frmSachKontenStamm = New hvwKontenStamm.frmKontenStamm
                 funktionen.FormÖffnen(Info, TabControl, frmSachKontenStamm, "Sachkontenstamm", 11)

@@ -471,7 +471,7 @@ Public Class clsPermissionFactory
             Return hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
         ElseIf Trim(zugriff) = "Nur Lesen" Then
             ' The text must be "Nur Lesen" with one space between the words to map to NurLesen.
-            Return hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen
+            Return hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff
         ElseIf Trim(zugriff) = "Kein Zugriff" Then
             Return hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff
         End If

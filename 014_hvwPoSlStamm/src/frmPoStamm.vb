@@ -94,7 +94,7 @@ Public Class frmPoStamm
             setMenu(False)
 
             DBVerbinden()
-            If Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.lesen Then
+            If Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
 
@@ -495,7 +495,7 @@ Public Class frmPoStamm
                 If cmbPoVarKz.SelectedIndex > 1 Then
                     cmbPoVarKz.Enabled = False
                 Else
-                    cmbPoVarKz.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.schreiben)
+                    cmbPoVarKz.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.Vollzugriff)
                 End If
             Else
                 PoData.Rows(DataPositionPo)("PoVarKz") = cmbPoVarKz.SelectedIndex
@@ -672,11 +672,11 @@ Public Class frmPoStamm
                 ' inpPoBezeichnung serves as the marker.
                 If Not inpPoBezeichnung.Enabled Then
                     For Each ctrl In TabPage1.Controls
-                        ctrl.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.schreiben)
+                        ctrl.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.Vollzugriff)
                     Next
                 End If
-                tscmdLoeschen.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.schreiben)
-                tscmdSpeichern.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.schreiben)
+                tscmdLoeschen.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.Vollzugriff)
+                tscmdSpeichern.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.Vollzugriff)
             End If
 
         Catch ex As Exception
@@ -1550,7 +1550,7 @@ Public Class frmPoStamm
                 cmbPoVarKz.Enabled = False
             End If
         Else
-            cmbPoVarKz.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.schreiben)
+            cmbPoVarKz.Enabled = (Info.Zugriffsrecht.Postenstamm = Zugriffsrechte.Berechtigung.Vollzugriff)
         End If
     End Sub
 

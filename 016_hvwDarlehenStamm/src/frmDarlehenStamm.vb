@@ -119,7 +119,7 @@ Public Class frmDarlehenStamm
             DarlCon.pfad = Info.HvDbPfadMand
             OoCon.pfad = Info.HvDbPfadMand
 
-            If ((Info.Zugriffsrecht.Darlehenstamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesen)) Then
+            If ((Info.Zugriffsrecht.Darlehenstamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff)) Then
                 funktionen.nurLesen(Me)
             End If
 
@@ -439,7 +439,7 @@ Public Class frmDarlehenStamm
             Dim reg As TabControl = TryCast(Me.Parent.Parent, TabControl)
 
             If reg IsNot Nothing Then
-                If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Nichts Then
+                If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then
                     funktionen.BenutzerRechteFehler("Objektstamm", reg)
                 Else
                     frmObjStamm = New frmObjStamm

@@ -58,7 +58,7 @@ Public Class hvwFirmenStamm
             SetDbConnections()
             LadeDaten()
             ' Read-only mode is applied after the data is loaded and bound.
-            If Info.Zugriffsrecht.FirmenStamm = Zugriffsrechte.Berechtigung.Nur_lesen Then funktionen.nurLesen(Me)
+            If Info.Zugriffsrecht.FirmenStamm = Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me)
             GetHvwDokPfad()
         Catch ex As Exception
             err.ProgrammName = "hvwFirmenStamm, in Form_Load"
@@ -677,7 +677,7 @@ Public Class hvwFirmenStamm
             If KAT_Data.Rows.Count <= 1 Then Return False
             If tabStammdaten.SelectedIndex <> 1 Then Return False
             ' Read-only users never get the delete button enabled for Kat rows.
-            If Info.Zugriffsrecht.FirmenStamm = Zugriffsrechte.Berechtigung.Nur_lesen Then Return False
+            If Info.Zugriffsrecht.FirmenStamm = Zugriffsrechte.Berechtigung.Lesezugriff Then Return False
 
             Dim aktuellePosition As Integer = BindingContext(KAT_Data).Position
 

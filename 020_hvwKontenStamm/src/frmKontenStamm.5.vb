@@ -495,7 +495,7 @@ Partial Public Class frmKontenStamm
         ' SachkontenStamm right equals A02AngezeigteKontanforderungsliste leave the handler
         ' before anything is enabled.
         If TabControl1.SelectedIndex = (TabControl1.TabCount - 1) Then
-            If Info.Zugriffsrecht.SachkontenStamm = Zugriffsrechte.Berechtigung.A02AngezeigteKontanforderungsliste Then Exit Sub
+            If Info.Zugriffsrecht.SachkontenStamm = Zugriffsrechte.Berechtigung.Lesezugriff Then Exit Sub
 
             MenuBar.Items("mnuBilHV7Auswahl").Enabled = True
             MenuBar.Items("mnuBilAuswahl").Enabled = True

@@ -140,7 +140,7 @@ Partial Class frmKontenStamm
             lblBuchungsjahr.Text = "Buchungsjahr: " & Info.Buchungsjahr.ToString
 
             DBVerbinden()
-            If Info.Zugriffsrecht.SachkontenStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesend Then funktionen.nurLesen(Me)
+            If Info.Zugriffsrecht.SachkontenStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me)
             SelKtoNr.AutoCompleteMode = AutoCompleteMode.SuggestAppend
 
             KntoSelect()

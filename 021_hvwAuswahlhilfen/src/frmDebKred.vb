@@ -1,7 +1,7 @@
 Imports MultiSelectGrid
 Imports hvwDBCon
 Imports hvwAllgError
-Imports System.Data.OleDb
+Imports JetOleDb
 ''' <summary>
 ''' Pick list over AdDaten joined to AdressStamm. The mode decides the columns, the filters and
 ''' which AdArtCode rows are listed.

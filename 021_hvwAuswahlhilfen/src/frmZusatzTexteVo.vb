@@ -1,6 +1,6 @@
 Imports hvwDBCon
 Imports hvwAllgError
-Imports System.Data.OleDb
+Imports JetOleDb
 Public Class frmZusatzTexteVo
     Public ausgewählteNummer As Integer = -1
     Public ausgewText1 As String = String.Empty

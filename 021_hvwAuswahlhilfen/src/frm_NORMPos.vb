@@ -1,7 +1,7 @@
 Imports MultiSelectGrid.MultiSelectGrid
 Imports hvwDBCon
 Imports hvwAllgError
-Imports System.Data.OleDb
+Imports JetOleDb
 Public Class frmÖNORMPos
     ''' <summary>
     ''' Both fields start at 0 and cancel sets -1, so 0 means the dialog was neither confirmed nor

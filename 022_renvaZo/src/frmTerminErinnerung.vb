@@ -1,14 +1,14 @@
-Imports sylavoAllgError.err
-Imports sylavoDBCon
+Imports hvwAllgError.err
+Imports hvwDBCon
 
 Public Class frmTerminErinnerung
 	Inherits quariRa.sylavoStandardForm
-	Dim TerminCon As New sylavoDBConNET
+	Dim TerminCon As New hvwDBConNET
 	Dim TerminData As DataTable
 	Dim UserData As DataTable
-	Dim UserCon As New sylavoDBConNET
+	Dim UserCon As New hvwDBConNET
 	Dim DokData As DataTable
-	Dim DokCon As New sylavoDBConNET
+	Dim DokCon As New hvwDBConNET
 	Dim ÜbergabeTabelle As DataTable
 	Public periodenFilter As String = ""
 

@@ -1,6 +1,6 @@
 Imports System.IO.Compression
 Imports quariRa
-Imports sylavoDBCon
+Imports hvwDBCon
 Imports sylavoAllgError
 
 Partial Public Class Update41
@@ -9,7 +9,7 @@ Partial Public Class Update41
     ''' <summary>
     ''' Only stores the given info object here; no schema change runs during init.
     ''' </summary>
-    Public Overrides Sub init(ByVal nf As sylavoZwInfo.sylavoZwInfo)
+    Public Overrides Sub init(ByVal nf As hvwZwInfo.hvwZwInfo)
         Info = nf
     End Sub
     ''' <summary>

@@ -2,7 +2,7 @@ Imports hvwDBCon.hvwDBConNET
 Imports hvwZwInfo.hvwZwInfo
 Imports quariRa.quariRa
 Imports hvwAllgError.AllgError
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports lanvoVan.Update
 Imports ADODB
 

@@ -1,7 +1,7 @@
 Partial Public Class Update65
     Inherits Update
 
-    Public Overrides Sub init(ByVal nf As sylavoZwInfo.sylavoZwInfo)
+    Public Overrides Sub init(ByVal nf As hvwZwInfo.hvwZwInfo)
         Info = nf
     End Sub
 

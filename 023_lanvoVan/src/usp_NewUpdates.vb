@@ -158,7 +158,7 @@ Public Class Update58
         Try
             ' The restriction array is catalog, schema, table and column. Only the table name is
             ' set, so every column of that table is returned.
-            schemaColumns = DBMand.OLEconnection.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, dtTableName, Nothing})
+            schemaColumns = DBMand.OLEconnection.GetOleDbSchemaTable(JetOleDb.OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, dtTableName, Nothing})
             For i As Integer = 0 To schemaColumns.Rows.Count - 1
                 ' The first schema row whose name matches exactly gives the width.
                 If schemaColumns.Rows(i)("COLUMN_NAME").ToString = dtColumnName Then

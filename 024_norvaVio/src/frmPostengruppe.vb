@@ -1,4 +1,4 @@
-Imports sylavoDBCon
+Imports hvwDBCon
 Imports quariRa
 Imports sylavoZwInfo
 
@@ -8,8 +8,8 @@ Public Class frmPostengruppe
     ''' PoGrCon holds the group table that DatenSpeichern writes back; PoCon only reads the item
     ''' list.
     ''' </summary>
-    Private PoGrCon As New sylavoDBConNET
-    Private PoCon As New sylavoDBConNET
+    Private PoGrCon As New hvwDBConNET
+    Private PoCon As New hvwDBConNET
     Private PoGrData As DataTable
     Private PoData As DataTable
     Private DataPosition As Integer
@@ -34,7 +34,7 @@ Public Class frmPostengruppe
     Public Overrides Sub tscmdSpeichern_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         DatenSpeichern()
     End Sub
-    Public Overloads Overrides Sub init(ByVal nf As sylavoZwInfo.sylavoZwInfo)
+    Public Overloads Overrides Sub init(ByVal nf As hvwZwInfo.hvwZwInfo)
         Try
             MyBase.init(nf)
 
@@ -73,7 +73,7 @@ Public Class frmPostengruppe
 
             DataView = Nothing
 
-            If Info.Zugriffsrecht.Postengruppe = Zugriffsrechte.Berechtigung.nurLesen Then funktionen.nurLesen(Me)
+            If Info.Zugriffsrecht.Postengruppe = Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me)
 
         Catch ex As Exception
             err.ProgrammName = "frmPostengruppe, in DatensatzSuchen"

@@ -67,7 +67,7 @@ Partial Public Class TEST_frmKurzfassung_NEU
 
             ' With read-only rights, nurLesen locks the form, and printing is switched off as
             ' well.
-            If Info.Zugriffsrecht.ÖNORMAbr = Zugriffsrechte.Berechtigung.nurlesen Then
+            If Info.Zugriffsrecht.ÖNORMAbr = Zugriffsrechte.Berechtigung.Lesezugriff Then
                 nurLesen(Me)
                 Me.DruckStarten.Enabled = False
             End If

@@ -62,7 +62,7 @@ Public Class frmBkAbrVorschr
             MenuBar.Visible = False
             ToolBar.Visible = False
             ' Read-only access goes through nurLesen for the whole form.
-            If (Info.Zugriffsrecht.ÖNORMAbr = Zugriffsrechte.Berechtigung.nurLesen) Then
+            If (Info.Zugriffsrecht.ÖNORMAbr = Zugriffsrechte.Berechtigung.Lesezugriff) Then
                 nurLesen(Me)
             End If
         Catch ex As Exception

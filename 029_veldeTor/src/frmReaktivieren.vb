@@ -33,7 +33,7 @@ Public Class frmReaktivieren
 
             cmbBefüllen()
 
-            If Info.Zugriffsrecht.ÜberwReaktivieren = hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesend Then funktionen.nurLesen(Me)
+            If Info.Zugriffsrecht.ÜberwReaktivieren = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me)
         Catch ex As Exception
             err.ProgrammName = "frmReaktivieren, in FormLoad"
             err.VbStandardFehler(ex)

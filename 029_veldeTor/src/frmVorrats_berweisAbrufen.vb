@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwDBCon
 Imports hvwZwInfo
 
@@ -58,7 +58,7 @@ Public Class frmVorratsÜberweisAbrufen
             inpÜberwDatum.Text = Format(Now(), "dd.MM.yyyy")
 
             ' With read-only rights the form is switched to read-only via funktionen.nurLesen.
-            If Info.Zugriffsrecht.VorratsüberwAbrufen = Zugriffsrechte.Berechtigung.Leserecht Then
+            If Info.Zugriffsrecht.VorratsüberwAbrufen = Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
 

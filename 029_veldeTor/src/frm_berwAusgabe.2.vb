@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.IO
 Imports hvwDBCon.DBTools
 Imports System.Environment

@@ -1,7 +1,7 @@
 Imports quariRa.Allg
 Imports prileVex.BuchenFunktionen
 Imports hvwDBCon
-Imports System.Data.OleDb
+Imports JetOleDb
 
 Partial Public Class frmÜberwAusgabe
     Inherits quariRa.hvwStandardForm

@@ -235,7 +235,7 @@ Public Class frmÜberwBuchen
             cmbBefüllen()
             ' The posting date defaults to today.
             inpVerbuchungsDatum.Text = Format(Now, "dd.MM.yyyy")
-            If Info.Zugriffsrecht.ÜberwBuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen Then
+            If Info.Zugriffsrecht.ÜberwBuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
         Catch ex As Exception

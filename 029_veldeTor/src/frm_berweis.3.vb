@@ -86,7 +86,7 @@ Partial Public Class frmÜberweis
             inpUeEmpfName.Visible = IsNumeric(inpUeEmpfBankkonr.Text) AndAlso CDec(inpUeEmpfKreditNr.Text) = 0
 
             'Bei nur Leserecht Felder sperren
-            If Info.Zugriffsrecht.ÜberwErfassen = hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen Then
+            If Info.Zugriffsrecht.ÜberwErfassen = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 'Einstellungen an Buttons und Menüpunkten
                 funktionen.nurLesen(Me)
                 For Each ctr As Control In grpOptionen.Controls

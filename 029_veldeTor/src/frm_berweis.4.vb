@@ -1,5 +1,5 @@
 Imports System.Data
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Security.Permissions
 Imports quariRa.allgDB
 Imports quariRa

@@ -226,7 +226,7 @@ Public Class frmAdressStamm
             DBVerbinden()
 
             ' Read-only users get all inputs disabled.
-            If Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.NurLesen Then
+            If Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
 
@@ -356,14 +356,14 @@ Public Class frmAdressStamm
                 If Not Trim(strStrasse).ToUpper.Equals(Trim(inpADRStrasse.Text.ToUpper)) Or _
                 Not Trim(strOrt).ToUpper.Equals(Trim(inpADROrt.Text.ToUpper)) Or _
                 Not intPlz = CDbl(inpADRPlz.Text) Then
-                    inpADRStrasse.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                    inpADRNation.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                    inpADRPlz.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                    inpADROrt.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                    inpADRTuerNr.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                    inpADRStock.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                    inpADRBlock.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                    inpADRStiege.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
+                    inpADRStrasse.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                    inpADRNation.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                    inpADRPlz.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                    inpADROrt.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                    inpADRTuerNr.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                    inpADRStock.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                    inpADRBlock.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                    inpADRStiege.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
                     cmdDisableBnLock.Text = "Anschrift mit Bestandseinheit abgleichen"
                     cmdDisableBnLock.Visible = True
 
@@ -378,10 +378,10 @@ Public Class frmAdressStamm
         inpADROrt.Enabled = bEnabled
 
         If bEnabled Then
-            inpADRStrasse.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-            inpADRNation.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-            inpADRPlz.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-            inpADROrt.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
+            inpADRStrasse.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+            inpADRNation.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+            inpADRPlz.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+            inpADROrt.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
         End If
         If bNeueBestandsEinheit Then
             inpADRTuerNr.Enabled = True
@@ -394,10 +394,10 @@ Public Class frmAdressStamm
             inpADRBlock.Enabled = bEnabled
             inpADRStiege.Enabled = bEnabled
             If bEnabled Then
-                inpADRTuerNr.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                inpADRStock.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                inpADRBlock.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
-                inpADRStiege.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Schreibenerlaubt
+                inpADRTuerNr.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                inpADRStock.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                inpADRBlock.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
+                inpADRStiege.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
             End If
         End If
 

@@ -7,7 +7,7 @@ Imports System.Text
 Imports System.Runtime.InteropServices
 Imports System.Net
 Imports System.Net.Mail
-Imports sylavoDBCon
+Imports hvwDBCon
 Imports System.Linq
 Imports System.Data.SqlClient
 Imports System.Net.Security

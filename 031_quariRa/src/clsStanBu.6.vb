@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.IO
-Imports System.Data.OleDb
+Imports JetOleDb
 
 Partial Public Class clsStanBu
 

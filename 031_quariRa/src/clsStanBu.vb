@@ -4,7 +4,7 @@ Imports hvwAllgError.hvwAllgError
 Imports hvwZwInfo.hvwZwInfo
 Imports RegReader.RegReader
 Imports combit.ListLabel24
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports InputFeld.InputFeld
 Imports hvwAuswahlhilfen.hvwAuswahlhilfen
 Imports hvwEventLogging.hvwEventLogging

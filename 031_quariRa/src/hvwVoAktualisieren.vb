@@ -125,7 +125,7 @@ Public Class hvwVoAktualisieren
     ''' </summary>
     Public updatedVoRow As DataRow
 
-    Private _eventLogger As hvwEventLogging.EventLog
+    Private _eventLogger As selreDex.EventLog
 
     Private Sub Init()
         err.DllName = "hvwVoAktualisieren"
@@ -170,7 +170,7 @@ Public Class hvwVoAktualisieren
         bObjKalk = _bObjKalk
         bKeepConAlive = _bKeepConAlive
         bWertsicherung = _bWertsicherung
-        _eventLogger = New hvwEventLogging.EventLog(Info.HvDbPfadMand, Info.AllgError)
+        _eventLogger = New selreDex.EventLog(Info.HvDbPfadMand, Info.AllgError)
     End Sub
 
     ''' <summary>
@@ -2122,13 +2122,13 @@ Public Class hvwVoAktualisieren
         ' The round trip through the format drops fractions of a second.
         AenderungsDatum = CDate(_aenderungsDatum.ToString(dateFormat))
         Dim voArtText As String = GetVoArtBezeichnung(voArt, objNr, beNr, poNr, bnNr)
-        If _eventLogger Is Nothing Then _eventLogger = New hvwEventLogging.EventLog(Info.HvDbPfadMand, Info.AllgError)
+        If _eventLogger Is Nothing Then _eventLogger = New selreDex.EventLog(Info.HvDbPfadMand, Info.AllgError)
         LogVoEvent(voArtText, voArt)
     End Sub
 
     Private Sub LogVoEvent(ByVal voArtBezeichnung As String, ByVal voArt As Integer)
         ' CloseDb sets the logger to Nothing, so it is recreated on demand.
-        If _eventLogger Is Nothing Then _eventLogger = New hvwEventLogging.EventLog(Info.HvDbPfadMand, Info.AllgError)
+        If _eventLogger Is Nothing Then _eventLogger = New selreDex.EventLog(Info.HvDbPfadMand, Info.AllgError)
         _eventLogger.addVoEvent(Info.UserNr, System.Environment.MachineName.ToString() & "/" & System.Environment.UserName.ToString(), voArtBezeichnung, Info.MandantNummer, voArt)
     End Sub
 

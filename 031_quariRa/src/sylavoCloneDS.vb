@@ -6,10 +6,10 @@ Imports sylavoZwInfo.sylavoZwInfo
 ''' </summary>
 Public Class sylavoCloneDS
     Dim InputString As String  ' welcher String im Forumlar ausgefüllt wurde
-    Dim info As sylavoZwInfo.sylavoZwInfo
-    Dim VergleichsCon As New sylavoDBCon.sylavoDBConNET()  'bei Bedarf ist erlaubt das immer wieder neu aufzuziehen. Siehe disposed-procedure
+    Dim info As hvwZwInfo.hvwZwInfo
+    Dim VergleichsCon As New hvwDBCon.hvwDBConNET()  'bei Bedarf ist erlaubt das immer wieder neu aufzuziehen. Siehe disposed-procedure
     Dim Vergleichsdata As DataTable
-    Dim err As New sylavoAllgError.sylavoAllgError()
+    Dim err As New hvwAllgError.hvwAllgError()
     Dim buJahr As Integer
     ''' <summary>
     ''' Must be called before the dialog is shown. info supplies the database path, booking year and

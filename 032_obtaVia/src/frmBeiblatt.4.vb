@@ -1,6 +1,6 @@
 Imports quariRa
 Imports hvwDBCon
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports eAuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt
 
 Partial Public Class frmBeiblatt

@@ -1,4 +1,4 @@
-Imports quariRa.modErr
+Imports hvwAllgError.err
 Imports quariRa.dbImageFunktionen
 Imports quariRa.funktionenFormatierung
 Imports quariRa.funktionenDatenKonvert

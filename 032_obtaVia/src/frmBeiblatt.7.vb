@@ -1,4 +1,4 @@
-Imports sylavoDBCon
+Imports hvwDBCon
 
 Partial Public Class frmBeiblatt
     Inherits quariRa.sylavoStandardForm
@@ -200,7 +200,7 @@ Partial Public Class frmBeiblatt
     ''' error. As a side effect it fills tblAdressObjNummern.
     ''' </summary>
     Private Function GetObjekteProHeAdresse() As List(Of Integer)
-        Dim theCon As New sylavoDBConNET
+        Dim theCon As New hvwDBConNET
         theCon.pfad = Info.HvDbPfadMand
         Dim theData As DataTable
 

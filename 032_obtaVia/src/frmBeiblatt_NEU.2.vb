@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports Microsoft.VisualBasic.FileIO.FileSystem
 Imports hvwAllgError.err
 Imports Microsoft.VisualBasic

@@ -180,7 +180,7 @@ Public Class frmNamensliste
             ' levels up; otherwise nothing happens. A new form instance is made on each call.
             Dim tb = TryCast(Me.Parent.Parent, TabControl)
             If Not tb Is Nothing Then
-                If Info.Zugriffsrecht.Textestamm = Zugriffsrechte.Berechtigung.Kein Then
+                If Info.Zugriffsrecht.Textestamm = Zugriffsrechte.Berechtigung.KeinZugriff Then
                     BenutzerRechteFehler("Textestamm Namenslisten", tb)
                     Return
                 End If

@@ -186,7 +186,7 @@ Partial Public Class frmBeStamm
 
     Private Sub grdWertsicherung_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles grdWertsicherung.CellEnter
         If InWertsichGridSelect = True Then Exit Sub
-        If Info.Zugriffsrecht.BeBnStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen Then Exit Sub
+        If Info.Zugriffsrecht.BeBnStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then Exit Sub
 
         Dim colInd As Integer
         colInd = grdWertsicherung.CurrentCell.ColumnIndex

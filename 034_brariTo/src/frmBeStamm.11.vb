@@ -6,7 +6,7 @@ Imports InputFeld
 Imports System.Math
 Imports GlobaleProperties
 Imports System.Linq
-Imports System.Data.OleDb
+Imports JetOleDb
 
 Partial Public Class frmBeStamm
     Inherits hvwStandardForm

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports quariRa.funktionen
 Imports hvwAllgError.err
 Imports System.Globalization

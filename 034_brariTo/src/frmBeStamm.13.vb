@@ -202,7 +202,7 @@ Partial Public Class frmBeStamm
             ' always stays False.
             If aktiv Then
                 'Bb im Input-Modus
-                aktiv = (Info.Zugriffsrecht.BeBnStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Input)
+                aktiv = (Info.Zugriffsrecht.BeBnStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff)
             End If
 
             Dim liste As New List(Of Control)

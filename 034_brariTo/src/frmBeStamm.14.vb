@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Math
 Imports Microsoft.VisualBasic.FileIO
 

@@ -40,7 +40,7 @@ Partial Class frmBeStamm
         ' during period selection.
         If Me.InWertsichGridSelect Then Exit Sub
         If e.RowIndex < 0 Then Exit Sub
-        If Me.Info.Zugriffsrecht.BeBnStamm = Berechtigung.NurLesen Then Exit Sub
+        If Me.Info.Zugriffsrecht.BeBnStamm = Berechtigung.Lesezugriff Then Exit Sub
         If Me.InaktiveBE Then Exit Sub
         If Me.InPeriodenAuswahl Then Exit Sub
 

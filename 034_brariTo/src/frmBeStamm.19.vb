@@ -203,7 +203,7 @@ Partial Public Class frmBeStamm
     Private Sub EnableControlsGroupRV(aktiv As Boolean, istRzAktiviert As Boolean)
 
         If aktiv Then
-            aktiv = Info.Zugriffsrecht.BeBnStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.AllesDarf
+            aktiv = Info.Zugriffsrecht.BeBnStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
         End If
 
         'Ist Datum durch Ultima-Ratio außer Kraft getreten?

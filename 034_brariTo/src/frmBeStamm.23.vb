@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports combit.ListLabel24
 Imports AdressLabel
 Imports quariRa

@@ -3,7 +3,7 @@ Imports hvwAllgError
 Imports quariRa
 Imports hvwZwInfo
 Imports hvwAdressStamm
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Math
 Imports hvwAuswahlhilfen
 Imports System.Data.SqlClient
@@ -323,7 +323,7 @@ Partial Public Class frmBeStamm
             ' nurLesen disables the whole form. The address labels are re-enabled so addresses
             ' stay viewable; their change buttons were already disabled above for anyone without
             ' full access.
-            If Info.Zugriffsrecht.BeBnStamm = Zugriffsrechte.Berechtigung.Lesend Then
+            If Info.Zugriffsrecht.BeBnStamm = Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
                 Me.lblAdressenObjekt.Enabled = True
                 Me.lblVersAdressenObjekt.Enabled = True
@@ -394,7 +394,7 @@ Partial Public Class frmBeStamm
         If dt.Rows.Count = 0 Then
             Me.tscmdAnrufliste.DropDownItems(1).Enabled = False
         Else
-            If Info.Zugriffsrecht.BeBnStamm <> Zugriffsrechte.Berechtigung.Lesend Then
+            If Info.Zugriffsrecht.BeBnStamm <> Zugriffsrechte.Berechtigung.Lesezugriff Then
                 Me.tscmdAnrufliste.DropDownItems(1).Enabled = True
             End If
         End If

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.ComponentModel.ComponentResourceManager
 Imports System.Globalization.DateTimeFormatInfo
 Imports hvwDBCon.hvwDBConNET
@@ -381,7 +381,7 @@ Partial Public Class frmBeStamm
     ''' </summary>
     Private Sub InaktivSetzen(ByVal aktiv As Boolean)
         lblAdressenObjekt.Enabled = aktiv
-        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.nurLesen Then
+        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.Lesezugriff Then
             aktiv = False
         End If
 
@@ -403,7 +403,7 @@ Partial Public Class frmBeStamm
             mnuLeerstand.Enabled = aktiv
         End If
 
-        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.nurLesen Then
+        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.Lesezugriff Then
             mnuLeerstand.Enabled = False
         End If
 
@@ -418,19 +418,19 @@ Partial Public Class frmBeStamm
             mnuHeizkosten.Enabled = aktiv
         End If
 
-        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.nurLesen Then
+        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.Lesezugriff Then
             mnuHeizkosten.Enabled = False
         End If
 
         'SAP
 
-        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.nurLesen Then
+        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.Lesezugriff Then
             ' mnuSAP and tsRatenbriefTexte are only ever disabled here, never enabled.
             mnuSAP.Enabled = False
         End If
 
 
-        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.nurLesen Then
+        If Info.Zugriffsrecht.BeBnStamm = Berechtigung.Lesezugriff Then
             tsRatenbriefTexte.Enabled = False
         End If
 
@@ -508,7 +508,7 @@ Partial Public Class frmBeStamm
         Next
 
         ' These three items ignore aktiv and depend only on period selection and access rights.
-        If InPeriodenAuswahl Or Info.Zugriffsrecht.BeBnStamm = Berechtigung.nurLesen Then
+        If InPeriodenAuswahl Or Info.Zugriffsrecht.BeBnStamm = Berechtigung.Lesezugriff Then
             cmbBeArt.Enabled = False
             tsVersandAdr.Enabled = False
             tsBankverbindung.Enabled = False

@@ -403,7 +403,7 @@ Partial Public Class frmBeStamm
         If InWertsichGridSelect Then Exit Sub
         ' Without BeBnStamm rights grdInEditMode stays False. The edit itself is not cancelled
         ' here.
-        If Info.Zugriffsrecht.BeBnStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.BerechtKeine Then Exit Sub
+        If Info.Zugriffsrecht.BeBnStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then Exit Sub
         grdInEditMode = True
     End Sub
 

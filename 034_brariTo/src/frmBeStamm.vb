@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Threading
 Imports combit.ListLabel24
 

@@ -1,6 +1,6 @@
 Imports System
 Imports System.Data
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports combit.ListLabel24
 Imports hvwAllgError.err
 Imports hvwDatumFunktionen.dat

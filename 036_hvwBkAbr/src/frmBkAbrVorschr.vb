@@ -83,7 +83,7 @@ Public Class frmBkAbrVorschr
             chkNegativInstInVOueb.Enabled = False
             inpMonstat.Text = Info.Monatsstatus
             'Zugriffsrechte prüfen
-            If Info.Zugriffsrecht.BkAbr = Zugriffsrechte.Berechtigung.NurLesen Then nurLesen(Me)
+            If Info.Zugriffsrecht.BkAbr = Zugriffsrechte.Berechtigung.Lesezugriff Then nurLesen(Me)
             ' The Design button shows only for user number 0.
             Designer.Visible = Info.UserNr = 0
         Catch ex As Exception

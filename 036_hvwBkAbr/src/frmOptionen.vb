@@ -1,7 +1,7 @@
 Imports quariRa.hvwfunktionen
 Imports quariRa.hvwErrorclass
 Imports quariRa.hvwStandardForm
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Data
 
 ''' <summary>
@@ -42,7 +42,7 @@ Public Class frmOptionen
 
             ' nurLesen locks the whole form. Cancel is enabled again so a read-only user can still
             ' close it, and the VAT summary option stays locked.
-            If Info.Zugriffsrecht.BkAbr = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesen Then
+            If Info.Zugriffsrecht.BkAbr = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
 
                 cmdAbbrechen.Enabled = True

@@ -2,7 +2,7 @@ Public Module DbHandlerFürKonten
 
 
     Public Function GetSaldenZeile(mandantenDbPfad As String, saldoAbfrage As String) As Decimal
-        Using datenbank As New sylavoDBCon.sylavoDBConNET
+        Using datenbank As New hvwDBCon.hvwDBConNET
             datenbank.pfad = mandantenDbPfad
             Dim infoTabelle As DataTable = datenbank.abfrageAusführen(saldoAbfrage)
             ' No row and a null Saldo both yield 0, so callers cannot tell a missing account from
@@ -23,7 +23,7 @@ Public Module DbHandlerFürKonten
         End Using
     End Function
     Public Function GeneriereNeueBuchungsNummer(mandantenDbPfad As String, abfrage As String) As Integer
-        Using datenbank As New sylavoDBCon.sylavoDBConNET
+        Using datenbank As New hvwDBCon.hvwDBConNET
             datenbank.pfad = mandantenDbPfad
             Dim resultTable As DataTable = datenbank.abfrageAusführen(abfrage)
             If resultTable.Rows.Count = 0 Then

@@ -4,7 +4,7 @@ Option Explicit On
 Imports hvwDBCon.DbSelectProvider
 Imports quariRa.quariRa
 Imports hvwAuswahlhilfen
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwDbAccessor
 Imports InputFeld
 

@@ -180,11 +180,11 @@ Partial Public Class frmDirektbuchen
 
             ' Controls are disabled when any single one of the five posting rights is Kein, not
             ' only when all of them are.
-            If Info.Zugriffsrecht.HeDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.Kein Or
-               Info.Zugriffsrecht.BeBnDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.Kein Or
-               Info.Zugriffsrecht.DebDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.Kein Or
-               Info.Zugriffsrecht.KredDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.Kein Or
-               Info.Zugriffsrecht.ObjDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.Kein Then
+            If Info.Zugriffsrecht.HeDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Or
+               Info.Zugriffsrecht.BeBnDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Or
+               Info.Zugriffsrecht.DebDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Or
+               Info.Zugriffsrecht.KredDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Or
+               Info.Zugriffsrecht.ObjDirektbuchen = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then
                 ' Only top-level controls are walked. Disabling a container also disables every
                 ' control inside it.
                 For Each ctrl As Control In MyBase.Controls

@@ -1,8 +1,8 @@
 Imports sylavoDbAccessor
 Imports quariRa
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports sylavoAllgError
-Imports sylavoAllgError.err
+Imports hvwAllgError.err
 Imports quariRa.DbModelller
 
 Partial Public Class frmDirektbuchen

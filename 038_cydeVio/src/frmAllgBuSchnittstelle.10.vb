@@ -1519,8 +1519,8 @@ Partial Public Class frmAllgBuSchnittstelle
 
                 ' Two more connections on the work-table path. One holds the table that is written
                 ' out, the other the table that is netted.
-                Dim myPvaCon As New DatabaseConnections.hvwDBConNET
-                Dim mySubPvaCon As New DatabaseConnections.hvwDBConNET
+                Dim myPvaCon As New hvwDBCon.hvwDBConNET
+                Dim mySubPvaCon As New hvwDBCon.hvwDBConNET
                 Dim myDTable As DataTable, mySubDTable As DataTable
 
                 mySubPvaCon.pfad = SapConnection.pfad

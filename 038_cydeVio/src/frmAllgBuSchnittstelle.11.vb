@@ -7,7 +7,7 @@ Imports quariRa.allgError
 Imports quariRa.allgemeineFunktionen
 Imports quariRa.formFunktionen
 Imports combit.ListLabel24
-Imports DatabaseConnections
+Imports hvwDBCon
 Imports hvwAllgError
 Imports hvwZwInfo
 Imports quariRa

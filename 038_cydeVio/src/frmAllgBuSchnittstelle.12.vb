@@ -2,7 +2,7 @@ Option Explicit On
 
 #Region "Imports"
 
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports Microsoft.VisualBasic.FileIO
 Imports InputFeld
 
@@ -40,7 +40,7 @@ Partial Public Class frmAllgBuSchnittstelle
             Dim PmDateInTemp As DateTime
             Dim AusgangMonatDateVon As Date
             Dim AusgangMonatDateBis As Date
-            Dim SAPforHRcn As New DatabaseConnections.hvwDBConNET
+            Dim SAPforHRcn As New hvwDBCon.hvwDBConNET
             SAPforHRcn.pfad = PfadTemp
 
             WrkTabLöschenEröffnenVorm()

@@ -1,11 +1,11 @@
 Imports System.Data.SqlClient
-Imports System.Data.OleDb
+Imports JetOleDb
 
 Imports quariRa
 Imports GlobaleProperties
 Imports sylavoAllgError
 Imports prileVex
-Imports DatabaseConnections
+Imports hvwDBCon
 
 Imports combit.ListLabel24
 Imports System.Security
@@ -22,15 +22,15 @@ Partial Public Class frmAllgBuSchnittstelle
     ''' </summary>
     Private Sub SAPSumVergleich()
         Try
-            Dim HRDBConSAP As New sylavoDBConNET
+            Dim HRDBConSAP As New hvwDBConNET
             Dim HRDBConSAPtabGes As Data.DataTable
 
-            Dim HRDBConSAPtemp As New sylavoDBConNET
+            Dim HRDBConSAPtemp As New hvwDBConNET
             Dim HRDBConSAPVergleichtabGes As Data.DataTable
 
-            Dim HRDBConSAPVorm As New sylavoDBConNET
+            Dim HRDBConSAPVorm As New hvwDBConNET
             Dim HRDBConSAPVormtabGes As Data.DataTable
-            Dim HRDBConSAPTest As New sylavoDBConNET
+            Dim HRDBConSAPTest As New hvwDBConNET
             Dim HRDBConSAPtabTest As Data.DataTable
             HRDBConSAPtemp.pfad = PfadTemp
             HRDBConSAPVorm.pfad = PfadTemp

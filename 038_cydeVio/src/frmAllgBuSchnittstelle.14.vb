@@ -17,7 +17,7 @@ Partial Public Class frmAllgBuSchnittstelle
             Dim cVon As Date
             Dim cBis As Date
 
-            Dim SAPMcon As New DatabaseConnections.hvwDBConNET
+            Dim SAPMcon As New hvwDBCon.hvwDBConNET
             SAPMcon.pfad = PfadTemp
             Dim SAPMdata As DataTable = SAPMcon.abfrageAusführen("SELECT * FROM SAPforHRGes")
 

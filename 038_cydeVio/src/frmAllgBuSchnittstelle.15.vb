@@ -1,5 +1,5 @@
 Imports quariRa.funktionen
-Imports DatabaseConnections
+Imports hvwDBCon
 Imports GlobaleProperties.Info
 Imports prileVex
 Imports hvwZwInfo
@@ -21,10 +21,10 @@ Partial Public Class frmAllgBuSchnittstelle
     ''' </summary>
     Private Sub SAPNachVerCheck()
 
-        Dim rs2 As DatabaseConnections.hvwDBConNET
-        Dim rs3 As DatabaseConnections.hvwDBConNET
-        Dim rs4 As DatabaseConnections.hvwDBConNET
-        Dim rsSAPCon As DatabaseConnections.hvwDBConNET
+        Dim rs2 As hvwDBCon.hvwDBConNET
+        Dim rs3 As hvwDBCon.hvwDBConNET
+        Dim rs4 As hvwDBCon.hvwDBConNET
+        Dim rsSAPCon As hvwDBCon.hvwDBConNET
         Dim rsPers As DataTable
         Dim rsVor As DataTable
         Dim rsSAP As DataTable
@@ -51,13 +51,13 @@ Partial Public Class frmAllgBuSchnittstelle
 
             fehler = False
 
-            rs2 = New DatabaseConnections.hvwDBConNET
-            rs3 = New DatabaseConnections.hvwDBConNET
+            rs2 = New hvwDBCon.hvwDBConNET
+            rs3 = New hvwDBCon.hvwDBConNET
             rs2.pfad = Info.HvDbPfadMand
             rs3.pfad = Info.HvDbPfadMand
-            rs4 = New DatabaseConnections.hvwDBConNET
+            rs4 = New hvwDBCon.hvwDBConNET
             rs4.pfad = PfadTemp
-            rsSAPCon = New DatabaseConnections.hvwDBConNET
+            rsSAPCon = New hvwDBCon.hvwDBConNET
             rsSAPCon.pfad = PfadTemp
 
             '************************

@@ -4,7 +4,7 @@ Imports quariRa.funktionen
 Imports quariRa.strFunktionen
 Imports cydeVio.modBuSchnittstelle
 Imports prileVex.BuVorschreibungen
-Imports DatabaseConnections
+Imports hvwDBCon
 Imports sylavoZwInfo.clsZwInfo
 Imports sylavoAllgError.err
 Imports quariRa.geld
@@ -20,10 +20,10 @@ Partial Public Class frmAllgBuSchnittstelle
             Dim DritteZiffer As Integer
 
             Dim SAPNeuDaten, SAPForHR As DataTable
-            Dim dbSAPNeuCon, dbHRCon As sylavoDBConNET
+            Dim dbSAPNeuCon, dbHRCon As hvwDBConNET
 
-            dbSAPNeuCon = New sylavoDBConNET
-            dbHRCon = New sylavoDBConNET
+            dbSAPNeuCon = New hvwDBConNET
+            dbHRCon = New hvwDBConNET
 
             dbSAPNeuCon.Pfad = PfadTemp
             dbHRCon.Pfad = PfadTemp
@@ -264,7 +264,7 @@ Partial Public Class frmAllgBuSchnittstelle
         Catch ex As Exception
             ' Any exception ends the whole run and is reported under this program name. Rows
             ' already passed to update() are not rolled back here.
-            With sylavoAllgError.err
+            With err
                 .ProgrammName = "frmAllgBuSchnittst, in SAPAuszugCheck"
                 .VbStandardFehler(ex)
             End With

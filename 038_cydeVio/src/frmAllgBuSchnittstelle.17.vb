@@ -1,6 +1,6 @@
 Imports System.IO
 Imports hvwAllgError.hvwAllgError
-Imports DatabaseConnections
+Imports hvwDBCon
 Imports IntermediateInfo
 Imports quariRa
 Imports InputFeld

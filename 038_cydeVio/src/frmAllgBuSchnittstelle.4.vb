@@ -1,7 +1,7 @@
 Imports combit.ListLabel24
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports quariRa
-Imports DatabaseConnections
+Imports hvwDBCon
 Imports System.Windows.Forms
 
 

@@ -1,4 +1,4 @@
-Imports DatabaseConnections
+Imports hvwDBCon
 Imports hvwAllgError
 Imports quariRa
 Imports hvwZwInfo

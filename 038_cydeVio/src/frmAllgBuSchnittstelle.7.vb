@@ -20,7 +20,7 @@ Partial Public Class frmAllgBuSchnittstelle
         Dim dtDaten As DataTable
         SHCheck = 0
         Try
-            Using DBverbindung As DatabaseConnections.hvwDBConNET = New DatabaseConnections.hvwDBConNET
+            Using DBverbindung As hvwDBCon.hvwDBConNET = New hvwDBCon.hvwDBConNET
                 DBverbindung.isSHCheck = True
                 ' Each booking year has its own table, named ObjKanzleiBuchungen followed by the
                 ' booking year; signed amounts sum to the journal balance.

@@ -1,7 +1,7 @@
 Imports System
 Imports Microsoft.VisualBasic.DateAndTime
 Imports Microsoft.VisualBasic.Strings
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports combit.ListLabel24
 Imports combit.ListLabel24.DataSources
 Imports System.Xml.Serialization

@@ -60,42 +60,42 @@ Partial Public Class frmAllgBuSchnittstelle
     ''' Each DataTable has its own connection object. These initializers run when the form is
     ''' constructed, before the constructor body calls InitializeComponent.
     ''' </summary>
-    Dim _bookingConnection As New DatabaseConnections.hvwDBConNET
+    Dim _bookingConnection As New hvwDBCon.hvwDBConNET
     Dim AeData As DataTable
-    Dim _settingsConnection As New DatabaseConnections.hvwDBConNET
+    Dim _settingsConnection As New hvwDBCon.hvwDBConNET
     Dim KkData As DataTable
-    Dim _accountConnection As New DatabaseConnections.hvwDBConNET
+    Dim _accountConnection As New hvwDBCon.hvwDBConNET
     Dim SsData As DataTable
-    Dim _subledgerConnection As New DatabaseConnections.hvwDBConNET
+    Dim _subledgerConnection As New hvwDBCon.hvwDBConNET
     Dim OoData As DataTable
-    Dim ObjectConnection As New DatabaseConnections.hvwDBConNET
+    Dim ObjectConnection As New hvwDBCon.hvwDBConNET
     Dim BhData As DataTable
-    Dim _journalConnection As New DatabaseConnections.hvwDBConNET
+    Dim _journalConnection As New hvwDBCon.hvwDBConNET
     Dim BuChkData As DataTable
-    Dim BuChkCon As New DatabaseConnections.hvwDBConNET
-    Dim SchlCon As New DatabaseConnections.hvwDBConNET
+    Dim BuChkCon As New hvwDBCon.hvwDBConNET
+    Dim SchlCon As New hvwDBCon.hvwDBConNET
     Dim SchlData As DataTable
     Dim MaData As DataTable
     Dim BeData As DataTable
-    Dim UnitConnection As New DatabaseConnections.hvwDBConNET
+    Dim UnitConnection As New hvwDBCon.hvwDBConNET
     Dim UmBuObjData As DataTable
-    Dim UmBuObjCon As New DatabaseConnections.hvwDBConNET
+    Dim UmBuObjCon As New hvwDBCon.hvwDBConNET
     Dim UmBuKtoData As DataTable
-    Dim UmBuKtoCon As New DatabaseConnections.hvwDBConNET
+    Dim UmBuKtoCon As New hvwDBCon.hvwDBConNET
     Dim OoDataHlp As DataTable
-    Dim ObjectConnection2 As New DatabaseConnections.hvwDBConNET
+    Dim ObjectConnection2 As New hvwDBCon.hvwDBConNET
     Dim BuDataHlp As DataTable
-    Dim PostingConnection As New DatabaseConnections.hvwDBConNET
+    Dim PostingConnection As New hvwDBCon.hvwDBConNET
     Dim CostPostRows As DataTable
-    Dim CostPostConnection As New DatabaseConnections.hvwDBConNET
+    Dim CostPostConnection As New hvwDBCon.hvwDBConNET
     Dim PVAImportData As DataTable
-    Dim PVAImportCon As New DatabaseConnections.hvwDBConNET
+    Dim PVAImportCon As New hvwDBCon.hvwDBConNET
     Dim PVAExportData As DataTable
-    Dim PVAExportCon As New DatabaseConnections.hvwDBConNET
+    Dim PVAExportCon As New hvwDBCon.hvwDBConNET
     Dim ExistingSapRows As DataTable
-    Dim SapConnection As New DatabaseConnections.hvwDBConNET
+    Dim SapConnection As New hvwDBCon.hvwDBConNET
     Dim SAPData As DataTable
-    Dim SAPCon As New DatabaseConnections.hvwDBConNET
+    Dim SAPCon As New hvwDBCon.hvwDBConNET
     '===========================================IMP
 
     Dim VerarbAbgebrochen As Boolean

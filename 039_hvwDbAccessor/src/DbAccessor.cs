@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.OleDb;
+using JetOleDb;
 using System.Diagnostics;
 using System.Linq;
 using System.Reflection;
@@ -106,11 +106,10 @@ namespace hvwDbAccessor
                 {
                     var tableName = SetTableName(selectQuery);
                     var dataTable = new DataTable(tableName);
-                    // The filter gets the table before Load, so it works on the rows present at
-                    // that point and returns either the same table or one with matching rows
-                    // deleted and accepted.
-                    dataTable = CreateTableOhneGesperrteObjekte(selectQuery, dataTable);
+                    // The filter works on the loaded rows and returns either the same table or
+                    // one with matching rows deleted and accepted.
                     dataTable.Load(odr);
+                    dataTable = CreateTableOhneGesperrteObjekte(selectQuery, dataTable);
                     return dataTable;
                 }
             }

@@ -1,4 +1,4 @@
-Imports sylavoDBCon
+Imports hvwDBCon
 Imports sylavoAllgError
 Imports quariRa
 Imports combit.ListLabel24
@@ -89,21 +89,21 @@ Partial Public Class frmNORVARELDruck
 
 
     Private BEData As DataTable
-    Private BECon As New sylavoDBConNET
+    Private BECon As New hvwDBConNET
 
 
     Private BeData2 As DataTable
-    Private BeCon2 As New sylavoDBConNET
+    Private BeCon2 As New hvwDBConNET
 
 
     Private AeData As DataTable
-    Private AeCon As New sylavoDBConNET
+    Private AeCon As New hvwDBConNET
 
     Private SchlData As DataTable
-    Private SchlCon As New sylavoDBConNET
+    Private SchlCon As New hvwDBConNET
 
     Private OOData As DataTable ' #### Bestandnehmerdaten OberObjekt
-    Private OOCon As New sylavoDBConNET
+    Private OOCon As New hvwDBConNET
 
 
     Private istObjektGültig As Boolean

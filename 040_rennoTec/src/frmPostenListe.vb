@@ -1,5 +1,5 @@
 Imports hvwAllgError.err
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Data.Odbc
 Imports System.Data.SqlClient
 Imports combit.ListLabel24

@@ -1,7 +1,7 @@
 Imports quariRa
 Imports hvwDBCon
 Imports hvwZwInfo
-Imports System.Data.OleDb
+Imports JetOleDb
 
 Partial Public Class frmExport
     Inherits quariRa.hvwStandardForm

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports quariRa.Funktion
 Imports hvwZwInfo
 
@@ -15,7 +15,7 @@ Public Class frmHeAbrOptionen
             AeSelect()
             Me.Font = New Font(Me.Font.FontFamily, Me.Font.Size * Info.ScaleFaktor)
             Me.AutoScaleMode = Windows.Forms.AutoScaleMode.Font
-            If Info.Zugriffsrecht.HeAbr = Zugriffsrechte.Berechtigung.nurLesen Then funktionen.nurLesen(Me)
+            If Info.Zugriffsrecht.HeAbr = Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me)
         Catch ex As Exception
             err.ProgrammName = "frmHeAbrOptionen, in FormLoad"
             err.VbStandardFehler(ex)
@@ -72,7 +72,7 @@ Public Class frmHeAbrOptionen
     Private Sub EinstellungenSpeichern()
         Try
             ' Read-only users leave without writing anything.
-            If Info.Zugriffsrecht.HeAbr = Zugriffsrechte.Berechtigung.nurLesen Then Exit Sub
+            If Info.Zugriffsrecht.HeAbr = Zugriffsrechte.Berechtigung.Lesezugriff Then Exit Sub
             Dim einstWert As String = "0"
             If chkHeKeinSVAbrVorm_ObjTeil.Checked Then einstWert = "1"
             UpdateAllgEinstellungen(129, einstWert)

@@ -1,6 +1,6 @@
 #Region "Imports"
 
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwAdressStamm
 
 #End Region
@@ -519,7 +519,7 @@ Partial Public Class frmHeStamm
 
             ' Read-only access also disables the call list button, and CheckAnruflisten does not
             ' re-enable its entries for read-only users.
-            If info.Zugriffsrecht.HeKontenstamm = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then funktionen.nurLesen(Me) : tscmdAnrufliste.Enabled = False
+            If info.Zugriffsrecht.HeKontenstamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me) : tscmdAnrufliste.Enabled = False
             lblAdressenObjekt.tscmdAendern.Enabled = info.Zugriffsrecht.HeKontenstamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
 
             CheckAnruflisten()
@@ -556,7 +556,7 @@ Partial Public Class frmHeStamm
         If Dat.Rows.Count = 0 Then
             tscmdAnrufliste.DropDownItems(1).Enabled = False
         Else
-            If Not info.Zugriffsrecht.HeKontenstamm = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then
+            If Not info.Zugriffsrecht.HeKontenstamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 tscmdAnrufliste.DropDownItems(1).Enabled = True
             End If
         End If

@@ -193,7 +193,7 @@ Public Class frmAdressenMerger
             lblAdresse.tscmdAendern.Visible = False
             ' Besides the form-wide read-only mode, the move and pick buttons are disabled
             ' explicitly so that nothing can be queued.
-            If Info.Zugriffsrecht.AdressenSync = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then
+            If Info.Zugriffsrecht.AdressenSync = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
                 btnAddAdresse.Enabled = False
                 btnAddAll.Enabled = False

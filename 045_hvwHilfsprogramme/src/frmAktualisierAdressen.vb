@@ -1,6 +1,6 @@
 Imports hvwDBCon
 Imports hvwAdressStamm
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Windows.Forms
 Imports combit.ListLabel24
 

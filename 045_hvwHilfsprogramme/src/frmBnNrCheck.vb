@@ -2,7 +2,7 @@ Option Explicit On
 
 Imports System.Collections.Generic
 Imports System.Data
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.IO
 Imports hvwDBCon.hvwDBConNET
 Imports GlobaleProperties

@@ -35,7 +35,7 @@ Public Class frmBuJournalLöschen
             BhSelect()
             grdJournale.DataSource = BhData
             If grdJournale.Rows.Count = 0 Then tscmdOK.Enabled = False
-            If Info.Zugriffsrecht.BuchungLöschen = hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen Then funktionen.nurLesen(Me)
+            If Info.Zugriffsrecht.BuchungLöschen = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me)
         Catch ex As Exception
             err.ProgrammName = "frmBuJournalLöschen, in Form_Load"
             err.VbStandardFehler(ex)

@@ -34,7 +34,7 @@ Public MustInherit Class frmDatenobjektWiederherstellen
             LadeGelöschtesDatenobjekt()
 
             SetBerechtigung()
-            If userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then Call nurLesen(Me)
+            If userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then Call nurLesen(Me)
 
             _dataExchanger = New DataExchanger(_tempDbPfad, Me.Info.HvDbPfadMand, err)
 
@@ -113,7 +113,7 @@ Public MustInherit Class frmDatenobjektWiederherstellen
         If Not Me.FormGeladen Or gridGeloeschteObjekte.Rows.Count = 0 Then Exit Sub
 
         ' Restoring needs both a usable selection and write rights.
-        Me.cmdStart.Enabled = IstWiederHerstellungMöglich() AndAlso userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.schreiben
+        Me.cmdStart.Enabled = IstWiederHerstellungMöglich() AndAlso userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
     End Sub
 
     Private Function IstWiederHerstellungMöglich() As Boolean

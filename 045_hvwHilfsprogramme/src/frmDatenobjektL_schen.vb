@@ -63,7 +63,7 @@ Public MustInherit Class frmDatenobjektLöschen
     Private Sub SetzeZugriffsrecht()
 
         Try
-            If Zugriffsrecht = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then
+            If Zugriffsrecht = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
         Catch ex As Exception

@@ -33,7 +33,7 @@ Public Class frmEinzelBnCheck
             BnSelect()
 
             ' Runs after BnSelect, so read-only users still see the list.
-            If Info.Zugriffsrecht.BnSätzePrüfen = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then
+            If Info.Zugriffsrecht.BnSätzePrüfen = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
 

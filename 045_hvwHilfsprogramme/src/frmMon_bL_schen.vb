@@ -78,7 +78,7 @@ Public Class frmMonÜbLöschen
                 Me.tscmdOK.Enabled = False
             End If
 
-            If Info.Zugriffsrecht.BuchungLöschen = hvwZwInfo.Zugriffsrechte.Berechtigung.Schreibgeschützt Then
+            If Info.Zugriffsrecht.BuchungLöschen = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 Call funktionen.nurLesen(Me)
             End If
         Catch ex As Exception

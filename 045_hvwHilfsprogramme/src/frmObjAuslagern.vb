@@ -78,7 +78,7 @@ Public Class frmObjAuslagern
             ' database compares its version against LocalMandVers.
             VersCheckCon.pfad = Info.HvDbPfadMand
             VersCheck()
-            If Info.Zugriffsrecht.ObjAuslagern = hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen Then
+            If Info.Zugriffsrecht.ObjAuslagern = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
                 cmdAuslagern.Enabled = False
                 cmdRueckspielen.Enabled = False

@@ -24,7 +24,7 @@ Public Class frmObjKontobezÄndern
             inpKontoBezNeu.Text = ""
 
             ' With read-only permission, the whole form is set to read-only.
-            If Info.Zugriffsrecht.ObjBankkontoBezÄndern = hvwZwInfo.Zugriffsrechte.Berechtigung.WeiterLesen Then
+            If Info.Zugriffsrecht.ObjBankkontoBezÄndern = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 Call funktionen.nurLesen(Me)
             End If
 

@@ -20,8 +20,8 @@ Public Class frmRepairDb
         lblMandantenDbPfad.Text = Info.HvDbPfadMand
 
         ' Lacking either right makes the form read-only and disables both buttons.
-        If Info.Zugriffsrecht.DBReperatur = Zugriffsrechte.Berechtigung.KeinRecht Or
-                Info.Zugriffsrecht.KomprRepairDb = Zugriffsrechte.Berechtigung.KeinRecht Then
+        If Info.Zugriffsrecht.DBReperatur = Zugriffsrechte.Berechtigung.KeinZugriff Or
+                Info.Zugriffsrecht.KomprRepairDb = Zugriffsrechte.Berechtigung.KeinZugriff Then
             nurLesen(Me)
             cmdAllgDbVerarb.Enabled = False
             cmdMandDbVerarb.Enabled = False

@@ -72,7 +72,7 @@ Public Class frmRollungLöschen
             OoCon.pfad = Info.HvDbPfadMand
 
             ' Users with read-only delete rights get the form in read-only mode.
-            If Info.Zugriffsrecht.BeLöschen = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then
+            If Info.Zugriffsrecht.BeLöschen = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 nurLesen(Me)
             End If
         Catch ex As Exception

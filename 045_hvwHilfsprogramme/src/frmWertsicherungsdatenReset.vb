@@ -142,7 +142,7 @@ Public Class frmWertsicherungsdatenReset
         MenuBar.Visible = False
         ToolBar.Visible = False
         ' Users without Wertsicherung rights get the form switched to read-only.
-        If Info.Zugriffsrecht.Wertsicherung = Zugriffsrechte.Berechtigung.Keiner Then
+        If Info.Zugriffsrecht.Wertsicherung = Zugriffsrechte.Berechtigung.KeinZugriff Then
             funktionen.nurLesen(Me)
         End If
     End Sub

@@ -86,7 +86,7 @@ Partial Public Class frmHKParameterStamm
             FillHkSatzArtAllData()
 
             'Nur Leserecht
-            If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Leserecht Then
+            If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
                 ' This loop reaches only buttons placed directly on the form, not buttons inside
                 ' group boxes or other containers.
@@ -270,8 +270,8 @@ Partial Public Class frmHKParameterStamm
                 KeineFelderVorhanden()
 
             Else
-                btnEditHkFeld.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Schreibrecht)
-                btnDeleteHkFeld.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Schreibrecht)
+                btnEditHkFeld.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff)
+                btnDeleteHkFeld.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff)
 
             End If
 
@@ -279,8 +279,8 @@ Partial Public Class frmHKParameterStamm
 
             ' These buttons depend on the access right, so read-only users keep them disabled
             ' whenever a record type is chosen.
-            btnEditHkSatzArt.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Schreibrecht)
-            btnDeleteHkSatzArt.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Schreibrecht)
+            btnEditHkSatzArt.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff)
+            btnDeleteHkSatzArt.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff)
 
         Catch ex As Exception
             err.ProgrammName = "frmHKParameterStamm, in cmbHKSatzart_SelectedIndexChanged"

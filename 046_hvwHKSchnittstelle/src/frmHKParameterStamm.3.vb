@@ -1,7 +1,7 @@
 Imports quariRa.Meldungen
 Imports quariRa.math
 Imports quariRa.strings
-Imports System.Data.OleDb
+Imports JetOleDb
 
 Partial Public Class frmHKParameterStamm
     Inherits quariRa.hvwStandardForm
@@ -397,7 +397,7 @@ Partial Public Class frmHKParameterStamm
 
         Me.cmbHKSDbTabellenname.Items.Clear()
 
-        Dim con As New System.Data.OleDb.OleDbConnection
+        Dim con As New JetOleDb.OleDbConnection
 
         Try
             Dim tables As DataTable = Nothing
@@ -436,7 +436,7 @@ Partial Public Class frmHKParameterStamm
 
     Private Sub GetColumnsHvwTabelle(conString As String)
         If conString.Length = 0 Then Exit Sub
-        Dim con As New System.Data.OleDb.OleDbConnection(conString)
+        Dim con As New JetOleDb.OleDbConnection(conString)
         Try
 
 

@@ -132,7 +132,7 @@ Public Class frmHKSchnittstelleExport
             inpPeriodeBis.Text = "31.12." & Now.Year
 
             ' With read-only rights, both the folder choice and the export are disabled.
-            If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.LeseRecht Then
+            If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 Call nurLesen(Me)
                 cmdFileDialog.Enabled = False
                 DruckStarten.Enabled = False

@@ -99,7 +99,7 @@ Public Class frmHKSchnittstelleImport
 
 
             '************ Wenn derzeit nur Leserechte vorhanden sind, alle Felder/ Panels auf .Enabled=False setzen
-            If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen Then
+            If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
                 cmdFileDialog.Enabled = False
                 DruckStarten.Enabled = False

@@ -26,7 +26,7 @@ Public Class frmHKUmschluesselTabellen
             inpHKUTBezeichnung.DataBindings.Add("Text", UmschlBezData, "HKUTBezeichnung")
             AddHandler inpHKUTBezeichnung.Leave, Sub() DatenSpeichernUmschlBez()
 
-            If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then
+            If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
 

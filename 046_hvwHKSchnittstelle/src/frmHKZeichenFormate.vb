@@ -41,7 +41,7 @@ Public Class frmHKZeichenFormate
         ' that type's formats.
         If lstDatentypen.Items.Count > 0 Then lstDatentypen.SetSelected(0, True)
         ' The read-only switch runs last so it also covers controls set up above.
-        If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then Call funktionen.nurLesen(Me)
+        If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then Call funktionen.nurLesen(Me)
 
 
     End Sub

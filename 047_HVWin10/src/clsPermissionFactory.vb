@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwZwInfo.Zugriffsrechte
 Imports hvwDBCon
 
@@ -360,16 +360,16 @@ Public Class clsPermissionFactory
     Private Function RechtZuweisungFactory(ByVal zugriff As String) As hvwZwInfo.Zugriffsrechte.Berechtigung
 
         If Trim(zugriff) = "Vollzugriff" Then
-            Return Berechtigung.ZugriffVoll
+            Return Berechtigung.Vollzugriff
         ElseIf Trim(zugriff) = "Nur Lesen" Then
-            Return Berechtigung.ZugriffNurLesen
+            Return Berechtigung.Lesezugriff
         ElseIf Trim(zugriff) = "Kein Zugriff" Then
-            Return Berechtigung.ZugriffKein
+            Return Berechtigung.KeinZugriff
         End If
 
         ' This is reached only for text that matches none of the three labels. It returns the same
         ' value as "Kein Zugriff".
-        Return Berechtigung.ZugriffKein
+        Return Berechtigung.KeinZugriff
 
     End Function
 

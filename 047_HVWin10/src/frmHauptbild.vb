@@ -46,7 +46,7 @@ Partial Public Class frmHauptbild
     Private Info As hvwZwInfo.hvwZwInfo
     Private aktivesForm As quariRa.hvwStandardForm
     Private updater As lanvoVan.frmUpdate
-    Private eventLog As hvwEventLogging.EventLog
+    Private eventLog As selreDex.EventLog
     ''' <summary>
     ''' A DateTime field starts at DateTime.MinValue, so before it is assigned it compares as
     ''' earlier than any real time.

@@ -125,7 +125,7 @@ Public Class frmWechsel
             End If
 
             If neuCon IsNot Nothing Then neuCon.schließen()  ' Verbindung nur versuchen und gleich wieder schließen
-            Dim evlGg As New hvwEventLogging.EventLog(Info.HvDbPfadMand, err)
+            Dim evlGg As New selreDex.EventLog(Info.HvDbPfadMand, err)
             evlGg.removeEvent(Info.UserNr, UserName, "Abmeldung", Info.MandantNummer)
             Info.HvDbPfadMand = sDbPfadMand
             Info.MandantNummer = Convert.ToInt32(inpNeueEinstellung.Text)
@@ -430,7 +430,7 @@ Public Class frmWechsel
         If Trim(zugriff) = "Vollzugriff" Then
             Return hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
         ElseIf Trim(zugriff) = "Nur Lesen" Then
-            Return hvwZwInfo.Zugriffsrechte.Berechtigung.NurLesen
+            Return hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff
         ElseIf Trim(zugriff) = "Kein Zugriff" Then
             Return hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff
         End If

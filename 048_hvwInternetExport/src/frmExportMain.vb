@@ -40,7 +40,7 @@ Public Class frmExportMain
 
             AdrGridSelect()
 
-            If Info.Zugriffsrecht.BnInternetExport = Zugriffsrechte.Berechtigung.nurlesen Then
+            If Info.Zugriffsrecht.BnInternetExport = Zugriffsrechte.Berechtigung.Lesezugriff Then
                 nurLesen(Me)
             End If
 

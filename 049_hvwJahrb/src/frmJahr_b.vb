@@ -56,7 +56,7 @@ Public Class frmJahrÜb
             inpBuJahr.Text = AltesBuJahr
             With Info.Zugriffsrecht
                 ' With read-only rights nurLesen is applied to the whole form.
-                If .Jahreswechsel = Zugriffsrechte.Berechtigung.NurLesen Then
+                If .Jahreswechsel = Zugriffsrechte.Berechtigung.Lesezugriff Then
                     funktionen.nurLesen(Me)
                 End If
             End With

@@ -1,5 +1,5 @@
 #Region "Imports"
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.IO.StringReader
 Imports hvwDbAccessor
 

@@ -82,7 +82,7 @@ Public Class frmFreieVerw
             End If
         Next
 
-        If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then
+        If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
 
             funktionen.nurLesen(Me)
 

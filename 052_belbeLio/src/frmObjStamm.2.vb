@@ -1,4 +1,4 @@
-Imports quariRa.err
+Imports hvwAllgError.err
 Imports quariRa
 Imports quariRa.Info
 Imports sylavoDBCon.DBcon

@@ -179,7 +179,7 @@ Partial Public Class frmObjStamm
     Private Sub grdObjSchlDaten_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdObjSchlDaten.CellClick
 
         ' Users with display rights only cannot change keys.
-        If Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Anzeigen Then Exit Sub
+        If Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Lesezugriff Then Exit Sub
         If InPeriodenAuswahl Then Exit Sub
 
         ' Outside recalculation mode (column 3 hidden) only the key column reacts.
@@ -199,7 +199,7 @@ Partial Public Class frmObjStamm
 
     Private Sub grdObjSchlDaten_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdObjSchlDaten.CellContentDoubleClick
 
-        If Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Anzeigen Then Exit Sub
+        If Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Lesezugriff Then Exit Sub
 
         If e.ColumnIndex = colSchlBezeichnung.Index Then
             SchluesselWechsel(e.RowIndex, e.ColumnIndex)
@@ -212,8 +212,8 @@ Partial Public Class frmObjStamm
 
     Private Sub cmdSchlBilden_Click(sender As Object, e As System.EventArgs) Handles tsSlNeubilden.Click
 
-        tsSlNeukalkAbbruch.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Bearbeiten)
-        tsSlNeukalk.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Bearbeiten)
+        tsSlNeukalkAbbruch.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Vollzugriff)
+        tsSlNeukalk.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Vollzugriff)
         colKalkArtSchl.Visible = True
         colVonSchl.Visible = True
         colNeuerSchlBetrag.Visible = True
@@ -411,12 +411,12 @@ Partial Public Class frmObjStamm
                 colKalkArtSchl.Visible = False
                 colVonSchl.Visible = False
                 colNeuerSchlBetrag.Visible = False
-                tsSlNeubilden.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Bearbeiten)
-                tsSlHinzu.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Bearbeiten)
-                tsSlEntf.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Bearbeiten)
+                tsSlNeubilden.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Vollzugriff)
+                tsSlHinzu.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Vollzugriff)
+                tsSlEntf.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Vollzugriff)
             Else
-                tsSlNeukalkAbbruch.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Bearbeiten)
-                tsSlNeukalk.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Bearbeiten)
+                tsSlNeukalkAbbruch.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Vollzugriff)
+                tsSlNeukalk.Enabled = (Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Vollzugriff)
                 tsSlNeubilden.Enabled = False
                 tsSlHinzu.Enabled = False
                 tsSlEntf.Enabled = False

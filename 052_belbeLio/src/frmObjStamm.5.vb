@@ -401,7 +401,7 @@ Partial Public Class frmObjStamm
 		Try
 			If InPeriodenAuswahl Then Exit Sub
 			
-			If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Nur_Anzeigen Then Exit Sub
+			If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then Exit Sub
 			If e.ColumnIndex = 4 Then
 				grdBkKonten.BeginEdit(True)
 				CType(grdBkKonten.EditingControl, DataGridViewComboBoxEditingControl).DroppedDown = True
@@ -468,7 +468,7 @@ Partial Public Class frmObjStamm
 		End Try
 	End Sub
 	Private Sub grdBkKonten_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdBkKonten.CellEnter
-		If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Nur_Anzeigen Then Exit Sub
+		If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then Exit Sub
 		
 		Select Case grdBkKonten.CurrentCell.ColumnIndex
 			Case 2, 3

@@ -452,7 +452,7 @@ Partial Public Class frmObjStamm
                 Me.tscmdPeriode.Enabled = Enabled
 
                 Me.ToolBar.Items(17).Enabled = Enabled
-                Me.tscmdNeu.Enabled = Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Ansicht
+                Me.tscmdNeu.Enabled = Info.Zugriffsrecht.ObjStamm = Zugriffsrechte.Berechtigung.Vollzugriff
 
 
 

@@ -38,7 +38,7 @@ Public Class frmReAnschrift
             End If
         Next
 
-        If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then
+        If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
             funktionen.nurLesen(Me)
         End If
 

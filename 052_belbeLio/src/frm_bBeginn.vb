@@ -1,6 +1,6 @@
 Option Explicit On
 
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Data.SqlClient
 Imports quariRa.Allgemein
 Imports quariRa

@@ -1,5 +1,5 @@
 Imports System.Windows.Forms
-Imports sylavoDBCon
+Imports hvwDBCon
 
 Partial Public Class frmAuftrag
     Inherits quariRa.sylavoStandardForm
@@ -8,20 +8,20 @@ Partial Public Class frmAuftrag
     Dim VerarbVariante As Integer
 
     Dim AfAllData As DataTable
-    Dim AfAllCon As sylavoDBConNET
+    Dim AfAllCon As hvwDBConNET
     Dim AfAllDataPosition As Long
 
     Dim AfChkData As DataTable
-    Dim AfChkCon As sylavoDBConNET
+    Dim AfChkCon As hvwDBConNET
 
     Dim AbStornoData As DataTable
-    Dim AbStornoCon As sylavoDBConNET
+    Dim AbStornoCon As hvwDBConNET
 
     Dim AbData As DataTable
     Dim AbDataPosition As Long
 
     Dim AbSaveData As DataTable
-    Dim AbSaveCon As sylavoDBConNET
+    Dim AbSaveCon As hvwDBConNET
 
     Dim StornoAdKeyNr As String
     Dim StornoLieferschNr As String

@@ -7,7 +7,7 @@ Imports combit.ListLabel24.CalcEngine
 Imports InputFeld
 
 Imports AdressLabel
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports Microsoft.VisualBasic
 Imports AuswahlObjBeBn
 Imports prileVex

@@ -1,6 +1,6 @@
 Imports sylavoAuswahlhilfen.AuftragsAuswahl
 Imports norsaRia.FakturaLieferschDruck
-Imports sylavoDBCon
+Imports hvwDBCon
 Imports combit.ListLabel24
 Imports combit.ListLabel24.Preview
 Imports quariRa
@@ -14,21 +14,21 @@ Public Class frmFakturenDruck
     Dim LetzteAfAuftrNr As Long
     Dim ungleichDebitor As Boolean
     Dim AfData As DataTable
-    Dim AfCon As New sylavoDBConNET
+    Dim AfCon As New hvwDBConNET
 
     Dim AfChkData As DataTable
-    Dim AfChkCon As New sylavoDBConNET
+    Dim AfChkCon As New hvwDBConNET
 
     Dim AdData As DataTable
-    Dim AdCon As New sylavoDBConNET
+    Dim AdCon As New hvwDBConNET
     Dim AbData As DataTable
-    Dim AbCon As New sylavoDBConNET
+    Dim AbCon As New hvwDBConNET
     Dim ArData As DataTable
-    Dim ArCon As New sylavoDBConNET
+    Dim ArCon As New hvwDBConNET
     Dim KntoData As DataTable
-    Dim KntoCon As New sylavoDBConNET
+    Dim KntoCon As New hvwDBConNET
     Dim VaData As DataTable
-    Dim VaCon As New sylavoDBConNET
+    Dim VaCon As New hvwDBConNET
 
     Dim DruckVariante As norsaRia.FakturaLieferschDruck.HrwDruckVariante
 
@@ -853,7 +853,7 @@ Public Class frmFakturenDruck
                     'Que bzw. Abschlusssätze bilden.
 
                     'Aufstellung dazu lesen
-                    Dim AbDaCon As New sylavoDBConNET
+                    Dim AbDaCon As New hvwDBConNET
                     AbDaCon.pfad = Info.HvDbPfadMand
                     ' Each order gets its own connection, which is closed right after the line
                     ' items are read.

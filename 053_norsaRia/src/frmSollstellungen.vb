@@ -1,7 +1,7 @@
 Option Explicit On
 
 
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwDBCon
 Imports quariRa
 Imports hvwAllgError

@@ -1,7 +1,7 @@
 Imports quariRa.allgFunk
 Imports hvwDBCon.dbKlaBibo
 Imports hvwAllgError.Err
-Imports System.Data.OleDb
+Imports JetOleDb
 
 Partial Public Class frmSteuer
     Inherits quariRa.hvwStandardForm

@@ -3,7 +3,7 @@ Imports combit.ListLabel24.DataProviders
 Imports System.IO
 Imports quariRa
 Imports quariRa.clsAllgDb
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports quariRa.clsAllgFunk
 
 Partial Public Class frmSteuer

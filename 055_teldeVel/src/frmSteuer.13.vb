@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports AuswahlObjBeBn
 Imports quariRa
 Imports hvwZwInfo

@@ -1,5 +1,5 @@
 Imports hvwDBCon
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports quariRa.modErrFunktionen
 Imports quariRa.modBefehleAllg
 

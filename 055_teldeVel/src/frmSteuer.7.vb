@@ -1,4 +1,4 @@
-Imports sylavoDBCon
+Imports hvwDBCon
 
 Partial Public Class frmSteuer
     Inherits quariRa.sylavoStandardForm

@@ -67,7 +67,7 @@ Public Class frmBuchungÜberleiten
             inpDatum.Text = Now()
 
             'Berechtigungen überprüfen
-            If Info.Zugriffsrecht.SubBestandnehmer = hvwZwInfo.Zugriffsrechte.Berechtigung.LV Then nurLesen(Me)
+            If Info.Zugriffsrecht.SubBestandnehmer = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then nurLesen(Me)
         Catch ex As Exception
             err.ProgrammName = "frmBuchungÜberleiten, in Form Load"
             err.VbStandardFehler(ex)

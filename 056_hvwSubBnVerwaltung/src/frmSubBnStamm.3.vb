@@ -346,18 +346,18 @@ Partial Public Class frmSubBnStamm
                 Me.tscmdLoeschen.Enabled = Enabled
                 ' Delete and save also need ReadWrite access when enabling.
                 If Enabled Then
-                    Me.tscmdLoeschen.Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.ReadWrite
+                    Me.tscmdLoeschen.Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.Vollzugriff
                 End If
                 Me.tscmdSpeichern.Enabled = Enabled
                 If Enabled Then
-                    Me.tscmdSpeichern.Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.ReadWrite
+                    Me.tscmdSpeichern.Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.Vollzugriff
                 End If
                 Me.tscmdPeriode.Enabled = Enabled
                 ' New depends only on the access right, not on the Enabled parameter.
-                Me.tscmdNeu.Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.ReadWrite
+                Me.tscmdNeu.Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.Vollzugriff
             Else
                 ctr.Enabled = Enabled
-                If Enabled Then Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.ReadWrite
+                If Enabled Then Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.Vollzugriff
             End If
         Next
     End Sub

@@ -247,7 +247,7 @@ Public Class cyriRa
                 ' box becomes 13 × 18 = 234 px.
                 .Height = (CInt(g.MeasureString("Text", .Font).Height * (maxZeilen + 1)))
             End With
-            If Info.Zugriffsrecht.Textestamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesen Then funktionen.nurLesen(Me)
+            If Info.Zugriffsrecht.Textestamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me)
         Catch ex As Exception
             ProgrammName = "cyriRa, in Form_Load (Block #4)"
             VbStandardFehler(ex)

@@ -50,7 +50,7 @@ Public Class frmRatenbriefTexte
     Private Sub EnableControls(enable As Boolean)
         ' Even when enabling is requested, fields stay locked unless the user has full access to
         ' instalment agreements.
-        If enable Then enable = Info.Zugriffsrecht.Ratenzahlung = hvwZwInfo.Zugriffsrechte.Berechtigung.VOLL_Zugriff
+        If enable Then enable = Info.Zugriffsrecht.Ratenzahlung = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
         For Each ctl As Control In Panel2.Controls
             ' The number combo stays enabled, so locked entries can still be browsed.
             If ctl.Name = SelTxtRzNr.Name Then

@@ -8,10 +8,10 @@ Public Class frmZusatzTexte
     Inherits quariRa.sylavoStandardForm
 
     Private zusatzTxtDaten As DataTable
-    Private zusatzTxtCon As New sylavoDBCon.sylavoDBConNET
+    Private zusatzTxtCon As New hvwDBCon.hvwDBConNET
 
 
-    Public Overrides Sub init(nf As sylavoZwInfo.sylavoZwInfo)
+    Public Overrides Sub init(nf As hvwZwInfo.hvwZwInfo)
 
         Try
 
@@ -41,7 +41,7 @@ Public Class frmZusatzTexte
             DataBindingSetzen()
             NavigiereDaten(0)
 
-            If Info.Zugriffsrecht.Textestamm = sylavoZwInfo.Zugriffsrechte.Berechtigung.nurLesen Then
+            If Info.Zugriffsrecht.Textestamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
             End If
 

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwDBCon.hvwDBConNET
 Imports hvwAllgError.allgemein.allgErrorhandling
 Imports hvwZwInfo.zwInfoDef

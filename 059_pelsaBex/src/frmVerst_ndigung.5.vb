@@ -111,7 +111,7 @@ Partial Public Class frmVerständigung
             dbMandant.ChangeDaten("UPDATE AllgEinstellungen  " &
                         "SET AllgEinstWert = ? " &
                       "WHERE AllgEinstNr = " & einstNr,
-                      New System.Data.OleDb.OleDbParameter() {New System.Data.OleDb.OleDbParameter("@AllgEinstWert", einstWert)})
+                      New JetOleDb.OleDbParameter() {New JetOleDb.OleDbParameter("@AllgEinstWert", einstWert)})
         Catch ex As Exception
             err.ProgrammName = "frmHeAbrOptionen, in UpdateAllgEinstellungen"
             err.VbStandardFehler(ex)

@@ -1,5 +1,5 @@
 Imports combit.ListLabel24
-Imports System.Data.OleDb
+Imports JetOleDb
 
 
 Partial Public Class frmWertsicherung

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports quariRa.hvwSharedConstants
 Imports hvwDbAccessor
 Imports hvwDbAccessor.DbAccessor

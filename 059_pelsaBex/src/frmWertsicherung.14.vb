@@ -1,5 +1,5 @@
 Imports quariRa
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwEventLogging
 Imports hvwAllgError
 Imports combit

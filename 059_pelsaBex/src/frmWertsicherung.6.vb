@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwAllgError.HvwErrorHandling
 Imports hvwDbAccessor
 Imports hvwZwInfo

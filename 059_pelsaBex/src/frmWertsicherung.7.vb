@@ -395,7 +395,7 @@ Partial Public Class frmWertsicherung
                          " WHERE IVObjNr = " & BeRow("BeObjNr") &
                          " And IVBeNr = " & BeRow("BeBeNr") &
                          " And IvPoNr = " & BeRow("BeWsPoNr")
-                Dim updateParameter As System.Data.OleDb.OleDbParameter() = {New System.Data.OleDb.OleDbParameter("@IvKategorie", BeRow("BeKategorie"))}
+                Dim updateParameter As JetOleDb.OleDbParameter() = {New JetOleDb.OleDbParameter("@IvKategorie", BeRow("BeKategorie"))}
                 dbMandant.ChangeDaten(sqlUpdate, updateParameter)
             End If
 

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports GlobaleProperties
 Imports InputFeld.sylavoTextBox
 Imports quariRa._sylavoAllgFunk

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports quariRa.funktionen
 Imports hvwError
 Imports hvwDbAccessor

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports combit.ListLabel24
 Imports quariRa
 Imports hvwDbAccessor

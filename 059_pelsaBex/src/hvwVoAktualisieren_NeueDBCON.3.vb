@@ -1,5 +1,5 @@
 #Region "Imports"
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwAllgError
 Imports quariRa
 Imports hvwDbAccessor

@@ -492,14 +492,14 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
         ' the VoPoLogDatum text exactly.
         AenderungsDatum = _aenderungsDatum.ToString(dateFormat)
         Dim vobezeichnung As String = GetVoArtBezeichnung(voArt, objNr, beNr, poNr, bnNr)
-        If _eventLogger Is Nothing Then _eventLogger = New hvwEventLogging.EventLog(Info.HvDbPfadMand(), Info.AllgError)
+        If _eventLogger Is Nothing Then _eventLogger = New selreDex.EventLog(Info.HvDbPfadMand(), Info.AllgError)
         LogVoEvent(vobezeichnung, voArt)
     End Sub
 
 
     Private Sub LogVoEvent(ByVal voArtBezeichnung As String, ByVal voArt As Integer)
         ' The logger is created on first use and reused for later events.
-        If _eventLogger Is Nothing Then _eventLogger = New hvwEventLogging.EventLog(Info.HvDbPfadMand(), Info.AllgError)
+        If _eventLogger Is Nothing Then _eventLogger = New selreDex.EventLog(Info.HvDbPfadMand(), Info.AllgError)
         _eventLogger.addVoEvent(Info.UserNr(),
                               System.Environment.MachineName().ToString & "/" & System.Environment.UserName.ToString(),
                               voArtBezeichnung, Info.MandantNummer(), voArt)

@@ -1,6 +1,6 @@
 Imports System.Data.Odbc
 Imports System.Data.SqlClient
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwDbAccessor.DbAccessor
 Imports pelsaBex.hvwVoAktualisieren_NeueDBCON.SonderAenderungsArt
 Imports pelsaBex.hvwSubBnAktualisieren_NeueDBCON.BNOverViewElements

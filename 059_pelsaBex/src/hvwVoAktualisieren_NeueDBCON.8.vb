@@ -1,5 +1,5 @@
 Imports System.Data.Common
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Windows.Forms
 
 Partial Public Class hvwVoAktualisieren_NeueDBCON

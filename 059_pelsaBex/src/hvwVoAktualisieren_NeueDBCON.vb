@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports System.Data.OleDb
+Imports JetOleDb
 
 Partial Public Class hvwVoAktualisieren_NeueDBCON
 
@@ -31,7 +31,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
     Public bSchlNeuKalk As Boolean = False
     Public updatedVoRow As DataRow
 
-    Private _eventLogger As hvwEventLogging.EventLog
+    Private _eventLogger As selreDex.EventLog
     Public ErrorString As String = String.Empty
     Private postenDictionary As New Dictionary(Of Integer, Integer)
     Public MwstAenderung As Boolean = False
@@ -59,7 +59,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
         bObjKalk = _bObjKalk
         bKeepConAlive = _bKeepConAlive
         bWertsicherung = _bWertsicherung
-        _eventLogger = New hvwEventLogging.EventLog(Info.HvDbPfadMand, Info.AllgError)
+        _eventLogger = New selreDex.EventLog(Info.HvDbPfadMand, Info.AllgError)
     End Sub
 
     Private Sub Init()

@@ -2,7 +2,7 @@ Imports hvwDbAccessor
 Imports hvwAllgError
 Imports hvwZwInfo
 Imports quariRa
-Imports System.Data.OleDb
+Imports JetOleDb
 
 
 Partial Public Class hvwVoAktualisieren_NeueDBCON

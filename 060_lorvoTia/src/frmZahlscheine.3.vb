@@ -4,7 +4,7 @@ Imports sylavoDbAccessor.DbAccessor
 Imports quariRa.CommonFunctions
 Imports quariRa.sylavoDBFunktions
 Imports sylavoZwInfo.Info
-Imports sylavoAllgError.err
+Imports hvwAllgError.err
 Imports quariRa.sylavoControlCollections
 Imports Microsoft.VisualBasic.FileIO
 

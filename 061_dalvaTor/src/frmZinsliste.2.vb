@@ -1,5 +1,5 @@
 #Region "Imports"
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports GlobaleProperties.HvwProperties.hvwProperties
 Imports quariRa
 Imports combit.ListLabel24

@@ -5,7 +5,7 @@ Imports combit.ListLabel24
 Imports hvwAuswahlhilfen
 Imports InputFeld
 Imports AuswahlObjBeBn
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports hvwZwInfo
 Imports GlobaleProperties
 

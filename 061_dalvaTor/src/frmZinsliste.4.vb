@@ -2,16 +2,16 @@ Imports GP = GlobaleProperties
 
 
 Imports quariRa.funktionen
-Imports quariRa.err
+Imports hvwAllgError.err
 Imports sylavo = quariRa
 Partial Public Class frmZinsliste
 	Inherits quariRa.sylavoStandardForm
 
 
     Private SchlData As DataTable
-    Private SchlCon As sylavoDBCon.sylavoDBConNET
+    Private SchlCon As hvwDBCon.hvwDBConNET
     Private HlpData As DataTable
-    Private HlpCon As sylavoDBCon.sylavoDBConNET
+    Private HlpCon As hvwDBCon.hvwDBConNET
     Private PoData As DataTable
 
     ''' <summary>

@@ -167,7 +167,7 @@ Partial Public Class frmZinsliste
 
             Info.ListLabel.Variables.Add("MandantZusatzAnschrift", strNationMandant & MaData.Rows(0)("MandPlz") & " " & MaData.Rows(0)("MandOrt"))
             Info.ListLabel.Variables.Add("PoNrAnzeige", chkPoNr.Checked)
-            Info.ListLabel.Variables.Add("ObjNummerFormat", GlobaleProperties.SylavoProperties.sylavoProperties.ObjNummerForListLabel)
+            Info.ListLabel.Variables.Add("ObjNummerFormat", GlobaleProperties.HvwProperties.hvwProperties.ObjNummerForListLabel)
             Info.ListLabel.Variables.Add("VermieterZinsliste", vermieterDruck)
 
             ' ToTable returns a new, sorted table that replaces the field. This must happen before

@@ -1,0 +1,2 @@
+-- hvwdok.mdb, the documents; written as hv00.sql (INTEGER PRIMARY KEY: SQLite numbers new rows, as Jet's COUNTER).
+CREATE TABLE DateiInfo (Dateinummer INTEGER PRIMARY KEY, Dateipfad TEXT(255), DateiName TEXT(255), DateiAdrNr INT);

@@ -1,0 +1,114 @@
+' Jet SQL to SQLite (part of the JetOleDb stand-in): the rules that the program's own statements need, SQLite
+' functions for Jet's DateValue and DatePart, and Jet's German error messages for SQLite's errors.
+Imports System.Globalization
+Imports System.Text.RegularExpressions
+Imports Mono.Data.Sqlite
+
+Friend Module Jet
+    ''' <summary>Dates are kept as text in this form, so that they compare and sort as dates.</summary>
+    Friend Const DatumFormat As String = "yyyy-MM-dd HH:mm:ss"
+    Private Const I As RegexOptions = RegexOptions.IgnoreCase
+
+    ' Jet types that SQLite (or Mono.Data.Sqlite's type names) reads otherwise: Jet's LONG and INTEGER are 32 bits.
+    Private ReadOnly Typen As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
+        {"LONG", "INT"}, {"INTEGER", "INT"}, {"BYTE", "TINYINT"}, {"SINGLE", "REAL"}}
+
+    ' Jet functions under SQLite's names; Year and Month become DatePart.
+    Private ReadOnly Funktionen As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
+        {"ucase", "upper("}, {"len", "length("}, {"mid", "substr("}, {"int", "floor("},
+        {"year", "datepart('yyyy',"}, {"month", "datepart('m',"}}
+
+    Private ReadOnly Meldungen As String(,) = {
+        {"no such table: (\S+)", "Das Microsoft Jet-Datenbankmodul findet die Eingangstabelle oder Abfrage '$1' nicht."},
+        {"syntax error|incomplete input", "Syntaxfehler in der SQL-Anweisung."},
+        {"table (\S+) already exists", "Tabelle '$1' ist bereits vorhanden."},
+        {"duplicate column name: (\S+)", "Das Feld '$1' ist bereits in der Tabelle vorhanden."},
+        {"index (\S+) already exists", "Die Tabelle hat bereits einen Index mit dem Namen '$1'."},
+        {"UNIQUE constraint failed", "Die Änderungen wurden nicht ausgeführt, da Index, Primärschlüssel oder Beziehung mehrfach vorkommende Werte enthalten würden."},
+        {"not a database", "Nicht erkennbares Datenbankformat '{0}'."},
+        {"unable to open", "Die Datei '{0}' wurde nicht gefunden."}}
+
+    Friend Function Übersetzen(sql As String, dateien As List(Of String)) As String
+        ' String literals ('…', or Jet's "…") are set aside, so that the rules see only the statement's own words.
+        Dim texte As New List(Of String)
+        sql = Regex.Replace(sql, "'(?:[^']|'')*'|""(?:[^""]|"""")*""",
+            Function(m)
+                texte.Add(If(m.Value.StartsWith("'"), m.Value, "'" & m.Value.Substring(1, m.Length - 2).Replace("""""", """").Replace("'", "''") & "'"))
+                Return ChrW(1) & (texte.Count - 1) & ChrW(2)
+            End Function)
+        Dim text As Func(Of Group, String) = Function(g) texte(CInt(g.Value))
+
+        ' LIKE: Jet's * is SQLite's %.
+        For Each m As Match In Regex.Matches(sql, "\bLIKE\s+\x01(\d+)\x02", I)
+            texte(CInt(m.Groups(1).Value)) = text(m.Groups(1)).Replace("*"c, "%"c)
+        Next
+        ' Table IN 'file': the table of another file, attached under its path.
+        sql = Regex.Replace(sql, "(\[[^\]]+\]|\w+)\s+IN\s+\x01(\d+)\x02",
+            Function(m)
+                Dim datei = Dateipfad(text(m.Groups(2)).Trim("'"c).Replace("''", "'"))
+                dateien.Add(datei)
+                Return "[" & datei & "]." & m.Groups(1).Value
+            End Function, I)
+        sql = Regex.Replace(sql, "^\s*SELECT\b(.*?)\bINTO\s+(\[[^\]]+\]\.\S+|\S+)\s+(?=FROM\b)", "CREATE TABLE $2 AS SELECT$1 ", I Or RegexOptions.Singleline)
+        sql = Regex.Replace(sql, "\bDELETE\s+\*\s+FROM\b", "DELETE FROM", I)
+        ' A SQLite file has no password, and its text columns no length to widen.
+        sql = Regex.Replace(sql, "^\s*ALTER\s+(DATABASE\s+PASSWORD|TABLE\s+\S+\s+ALTER\s+COLUMN)\b.*", ";", I Or RegexOptions.Singleline)
+        If Regex.IsMatch(sql, "^\s*(CREATE|ALTER)\s+TABLE\b", I) Then
+            sql = Regex.Replace(sql, "\b(LONG|INTEGER|BYTE|SINGLE)\b", Function(m) Typen(m.Value), I)
+        End If
+        ' #m/d/yyyy# and #hh:mm:ss# (a time alone is on Jet's day zero, 30.12.1899).
+        sql = Regex.Replace(sql, "#([^#]+)#", Function(m) "'" & JetDatum(m.Groups(1).Value).ToString(DatumFormat) & "'")
+        sql = Regex.Replace(sql, "\]!\[", "].[")
+        sql = Regex.Replace(sql, "\b(\w+)\s*\(", Function(m) If(Funktionen.ContainsKey(m.Groups(1).Value), Funktionen(m.Groups(1).Value), m.Value))
+        sql = Regex.Replace(sql, "\binstr\s*\(\s*1\s*,", "instr(", I)
+        sql = Regex.Replace(sql, "\bisnull\s*\(([^()]*)\)", "(($1) IS NULL)", I)
+        sql = Regex.Replace(sql, "\bnow\s*\(\s*\)", "datetime('now','localtime')", I)
+        Return Regex.Replace(sql, "\x01(\d+)\x02", Function(m) text(m.Groups(1)))
+    End Function
+
+    Private Function JetDatum(t As String) As Date
+        If Not Regex.IsMatch(t, "[/.-]") Then Return New Date(1899, 12, 30).Add(TimeSpan.Parse(t))
+        Return Date.Parse(t, If(t.Contains("/"), CultureInfo.InvariantCulture, CultureInfo.CurrentCulture))
+    End Function
+
+    ''' <summary>A stored date (yyyy-MM-dd …) or a date as the user's culture writes it.</summary>
+    Friend Function Datum(wert As Object) As Date
+        If TypeOf wert Is String AndAlso Not Regex.IsMatch(CStr(wert), "^\d{4}-") Then Return Date.Parse(CStr(wert), CultureInfo.CurrentCulture)
+        Return Convert.ToDateTime(wert, CultureInfo.InvariantCulture)
+    End Function
+
+    Friend Function Wert(v As Object) As Object
+        If TypeOf v Is Boolean Then Return If(CBool(v), -1, 0)
+        Return If(v, DBNull.Value)
+    End Function
+
+    Friend Function Dateipfad(pfad As String) As String
+        Return pfad.Trim().Replace("\"c, "/"c)
+    End Function
+
+    Friend Function Fehler(ex As SqliteException, Optional pfad As String = "") As OleDbException
+        For n = 0 To Meldungen.GetLength(0) - 1
+            Dim m = Regex.Match(ex.Message, Meldungen(n, 0), I)
+            If m.Success Then Return New OleDbException(String.Format(m.Result(Meldungen(n, 1)), pfad), ex)
+        Next
+        Return New OleDbException(ex.Message, ex)
+    End Function
+End Module
+
+<SqliteFunction(Name:="datevalue", Arguments:=1, FuncType:=FunctionType.Scalar)>
+Friend Class FnDateValue
+    Inherits SqliteFunction
+    Public Overrides Function Invoke(args() As Object) As Object
+        If IsDBNull(args(0)) Then Return args(0)
+        Return Datum(args(0)).Date.ToString(DatumFormat)
+    End Function
+End Class
+
+<SqliteFunction(Name:="datepart", Arguments:=2, FuncType:=FunctionType.Scalar)>
+Friend Class FnDatePart
+    Inherits SqliteFunction
+    Public Overrides Function Invoke(args() As Object) As Object
+        If IsDBNull(args(1)) Then Return args(1)
+        Return DateAndTime.DatePart(CStr(args(0)), Datum(args(1)))
+    End Function
+End Class
