@@ -11,7 +11,7 @@ Imports hvwAllgError
 Public Class frmBaStamm
 
 #Region "Deklarationen"
-    Private hvwMsgBox As New hvwMessageBox
+    Private hvwMsgBox As New sylavoMessageBox
     Private BACon As New hvwDBCon.hvwDBConNET
     Private BAData As DataTable
     Private DataPosition As Integer = 0

@@ -9,7 +9,7 @@ Public Class frmFaStamm
     Inherits hvwStandardForm
     Private FaCon As New hvwDBConNET
     Private FaData As DataTable
-    Private hvwMsgBox As New hvwMessageBox
+    Private hvwMsgBox As New sylavoMessageBox
     Private altFaNr As Integer
     Private DataPosition As Integer
     Dim frmAuswahlHilfe As frmFinanzamt

@@ -18,7 +18,7 @@ Public Class frmKontoDatenStamm
     Dim ObjAuswahl As hvwAuswahlhilfen.frmObjekte
     Dim BicAuswahl As hvwAuswahlhilfen.frmBIC
 
-    Dim hvwMsgBox As New quariRa.hvwMessageBox
+    Dim hvwMsgBox As New quariRa.sylavoMessageBox
     Dim altBkNr As String
     Dim DataPosition As Long
 

@@ -3,7 +3,7 @@ Imports hvwAuswahlhilfen
 Public Class frmTeStamm
     Inherits quariRa.hvwStandardForm
 
-    Private hvwMsgBox As New quariRa.hvwMessageBox
+    Private hvwMsgBox As New quariRa.sylavoMessageBox
     Private TECon As New hvwDBCon.hvwDBConNET
 
     Private TeData As DataTable

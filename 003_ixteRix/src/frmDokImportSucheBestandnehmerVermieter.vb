@@ -1,6 +1,6 @@
 Imports JetOleDb
 Partial Public Class frmDokImport
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     ''' <summary>
     ''' Applies the tenant picked in the combo box. With nothing selected, SelectedItem is Nothing

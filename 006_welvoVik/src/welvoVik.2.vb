@@ -7,7 +7,7 @@ Imports hvwZwInfo.hvwZwInfo
 Partial Public Class welvoVik
     Inherits quariRa.hvwStandardForm
 
-    Private ReadOnly hvwMsgBox As New quariRa.hvwMessageBox
+    Private ReadOnly hvwMsgBox As New quariRa.sylavoMessageBox
     ''' <summary>
     ''' MaCon and KkCon use the client database path, FaCon and WaCon the general path (set in
     ''' Load).

@@ -1,5 +1,5 @@
 Partial Class welvoVik
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Friend WithEvents lblGemeinde As System.Windows.Forms.Label
     Friend WithEvents inpMandKonto7 As InputFeld.InputField

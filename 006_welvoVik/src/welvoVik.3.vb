@@ -1,5 +1,5 @@
 Partial Public Class welvoVik
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     'Wird vom Windows Form-Designer benötigt.
 

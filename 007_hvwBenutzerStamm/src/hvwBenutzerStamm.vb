@@ -9,7 +9,7 @@ Public Class hvwBenutzerStamm
     Private UserDatenData As New DataTable
     Private CorrectData As DataTable
     Private CorrectCon As New hvwDBCon.hvwDBConNET
-    Private hvwMsgBox As New quariRa.hvwMessageBox
+    Private hvwMsgBox As New quariRa.sylavoMessageBox
     Private ObjData As DataTable
     Private userCon As New hvwDBCon.hvwDBConNET
     Private userData As DataTable
@@ -611,7 +611,7 @@ Public Class hvwBenutzerStamm
 
             Dim newIndex As Integer = UserDatenData.Compute("MAX(UserNr)", "") + 1
             If newIndex >= 10000 Then newIndex = 9999
-            hvwMsgBox = New quariRa.hvwMessageBox()
+            hvwMsgBox = New quariRa.sylavoMessageBox()
             Dim input As String = hvwMsgBox.inputMessage("Um einen neuen Benutzer zu eröffnen, geben Sie jetzt die neue User-Nummer ein (4stellig, nur Zahlen): ", vbOKOnly, 4, "neuen Benutzer anlegen", newIndex.ToString, True, True, "Benutzerstamm")
             If input = "" Then Exit Sub
 

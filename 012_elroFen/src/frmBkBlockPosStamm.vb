@@ -397,7 +397,7 @@ Public Class frmBkBlockPosStamm
 
     Public Overrides Sub tscmdNeu_Click(sender As Object, e As EventArgs)
         Try
-            Dim MldBox As New quariRa.hvwMessageBox
+            Dim MldBox As New quariRa.sylavoMessageBox
 
 
             Dim neueBlockPosNr As String = MldBox.inputMessage _

@@ -30,7 +30,7 @@ Public Class frmPoStamm
     Dim PoGrpData As DataTable
 
     Dim altPoNr As String
-    Private hvwMsgBox As New hvwMessageBox
+    Private hvwMsgBox As New sylavoMessageBox
 
     ''' <summary>
     ''' Index of the shown item in PoData.Rows, kept in step with BindingContext(PoData).Position.
@@ -796,7 +796,7 @@ Public Class frmPoStamm
         Dim NewDbs As DataRow
 
         Try
-            hvwMsgBox = New hvwMessageBox
+            hvwMsgBox = New sylavoMessageBox
             NewPoBez = hvwMsgBox.inputMessage("Um einen neuen Posten zu eröffnen, geben Sie jetzt die neue Posten-Nummer ein: ", 0, 3, "neuen Posten anlegen", "", True, True, "")
             If NewPoBez = "" Then
                 Return

@@ -6,7 +6,7 @@ Public Class frmSlStamm
     Private SlData As DataTable
     Private BSLCon As New hvwDBCon.hvwDBConNET
     Private BSLData As DataTable
-    Private hvwMsgBox As New quariRa.hvwMessageBox
+    Private hvwMsgBox As New quariRa.sylavoMessageBox
 
     Private DataPosition As Integer = -1 ' Aktueller Datenindex für alle Controls
     Dim inRepos As Boolean

@@ -19,7 +19,7 @@ Public Class frmDebKredStamm
    'Datenverbindung zur AllgemeineDaten-Tabelle
    Private BlzCon As New hvwDBCon.hvwDBConNET
    Private BlzData As DataTable
-   Private hvwMsgBox As New quariRa.hvwMessageBox
+   Private hvwMsgBox As New quariRa.sylavoMessageBox
    ''' <summary>
    ''' Index into Data.Rows for the shown record; kept equal to the binding position, and -1 when
    ''' the table is empty.

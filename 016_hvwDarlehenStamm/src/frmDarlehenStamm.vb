@@ -27,7 +27,7 @@ Public Class frmDarlehenStamm
     Dim frmAuswahlObj As frmObjekte
     Dim frmAuswahlDarl As frmDarlehen
 
-    Dim hvwInputBox As New hvwMessageBox
+    Dim hvwInputBox As New sylavoMessageBox
 
     ''' <summary>
     ''' Combo texts captured on Enter, so that a failed search can put the previous numbers back.

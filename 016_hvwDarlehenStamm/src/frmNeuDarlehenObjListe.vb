@@ -5,7 +5,7 @@ Public Class frmNeuDarlehenObjListe
     Private err As New hvwAllgError.hvwAllgError
 
     Private funktionen As New quariRa.quariRa
-    Private hvwMsgBox As New quariRa.hvwMessageBox
+    Private hvwMsgBox As New quariRa.sylavoMessageBox
 
     Private ObjCon As New hvwDBCon.hvwDBConNET
     Private ObjData As DataTable

@@ -92,6 +92,10 @@ Public Class frmBaseNeuAnlage
         Debitor
         Kreditor
         SubBn
+        Adresse
+        Versandadresse
+        BnStamm
+        Kunde
     End Enum
 
     Public WriteOnly Property StammKennz() As StammKz
@@ -252,7 +256,7 @@ Public Class frmBaseNeuAnlage
             ' Only the one field is used for customer or supplier numbers, so it is widened and
             ' moved over.
             inpObjNr.MaxWert = 12
-            inpObjNr.FeldType = InputFeld.InputField.EFeldType.IntFld
+            inpObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
             inpObjNr.Left += 40
             inpObjNr.Width = 124
             lblObjNrHeader.Visible = False

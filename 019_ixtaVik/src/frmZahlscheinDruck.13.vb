@@ -4,7 +4,7 @@ Imports quariRa.quariRa
 Imports combit.ListLabel24
 
 Partial Public Class frmZahlscheinDruck
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Private Sub Designer_Click(sender As Object, e As EventArgs) Handles Designer.Click
         Dim DrName As String

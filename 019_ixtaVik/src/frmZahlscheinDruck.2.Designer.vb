@@ -1,5 +1,5 @@
 Partial Class frmZahlscheinDruck
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Public Enum ZahlscheinArt
         Standard = 0

@@ -1,7 +1,7 @@
 Imports quariRa.ModAllgFunktionen
 
 Partial Public Class frmZahlscheinDruck
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
 #Region "Rechter Bereich Begleitende Maßnahmen"
     ''' <summary>

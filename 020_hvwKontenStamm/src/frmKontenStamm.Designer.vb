@@ -15,9 +15,9 @@ Partial Class frmKontenStamm
     Private modifizierteKonten As New List(Of String)
 
     'Declare Built-In Message Types
-    Friend hvwMsgBox As New quariRa.hvwMessageBox
+    Friend hvwMsgBox As New quariRa.sylavoMessageBox
 
-    Private hvwUebernahme As New quariRa.hvwCloneDS
+    Private hvwUebernahme As New quariRa.sylavoCloneDS
 
 
     Private MenuImageList As New ImageList

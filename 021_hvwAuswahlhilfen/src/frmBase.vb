@@ -629,7 +629,7 @@ Public Class frmBase
     ''' default-option lookup, the ADRName check and the date option read them. MandantDB points all
     ''' three connections at the client database. Otherwise only DbCon gets the general path.
     ''' </summary>
-    Public Sub init(Info As hvwZwInfo.hvwZwInfo, MandantDB As Boolean, Optional OptionsNrFilterAllg As Integer = 0, Optional OptionsNrDatumsFilter As Integer = 0)
+    Public Sub init(Info As hvwZwInfo.hvwZwInfo, Optional MandantDB As Boolean = True, Optional OptionsNrFilterAllg As Integer = 0, Optional OptionsNrDatumsFilter As Integer = 0)
         err.init(Info)
         Try
             If MandantDB Then

@@ -2,7 +2,7 @@ Imports hvwAllgError.err
 Imports hvwDBCon
 
 Public Class frmTerminErinnerung
-	Inherits quariRa.sylavoStandardForm
+	Inherits quariRa.hvwStandardForm
 	Dim TerminCon As New hvwDBConNET
 	Dim TerminData As DataTable
 	Dim UserData As DataTable

@@ -3,7 +3,7 @@ Imports quariRa
 Imports sylavoZwInfo
 
 Public Class frmPostengruppe
-    Inherits sylavoStandardForm
+    Inherits hvwStandardForm
     ''' <summary>
     ''' PoGrCon holds the group table that DatenSpeichern writes back; PoCon only reads the item
     ''' list.

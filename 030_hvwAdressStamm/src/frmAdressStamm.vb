@@ -45,7 +45,7 @@ Public Class frmAdressStamm
     ''' -1 means no address was chosen or created.
     ''' </summary>
     Public neueAdNr As Integer = -1
-    Dim hvwMsgBox As New quariRa.hvwMessageBox
+    Dim hvwMsgBox As New quariRa.sylavoMessageBox
     ''' <summary>
     ''' Holds "tscmdOK", "tscmdAbbruch" or stays empty, depending on how the form was closed.
     ''' </summary>

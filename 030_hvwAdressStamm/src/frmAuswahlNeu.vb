@@ -2,7 +2,7 @@ Imports hvwDBCon
 
 Public Class frmAuswahlNeu
     Inherits quariRa.hvwStandardForm
-    Dim hvwMsgBox As quariRa.hvwMessageBox = New quariRa.hvwMessageBox
+    Dim hvwMsgBox As quariRa.sylavoMessageBox = New quariRa.sylavoMessageBox
     Dim dataView As DataView
 
     Dim Adresse As hvwAdressObjekt

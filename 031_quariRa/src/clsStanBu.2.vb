@@ -403,7 +403,7 @@ Partial Public Class clsStanBu
                                 If Mid(strs02, 5, 2) = "PQ" Then
                                     ' Text is taken from position 8 with its length capped at 40,
                                     ' and Mid stops at the segment end.
-                                    aktRecord01.Text = Mid(strs02, 8, Switch(Len(strs02) < 41, Len(strs02), Len(strs02) > 40, 40))
+                                    aktRecord01.Text = Mid(strs02, 8, Interaction.Switch(Len(strs02) < 41, Len(strs02), Len(strs02) > 40, 40))
                                 End If
                             End If
                         Case "MOA"

@@ -588,7 +588,7 @@ Partial Public Class clsStanBu
                     Exit Sub
                 End If
 
-                MaData = MandSelect(Info) : BuSelect()
+                MaData = funktionen.MandSelect(Info) : BuSelect()
                 JournalNrEntnehmen()
             End If
 

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmAnruflisten
-    Inherits quariRa.hvwStandardForm
+    Inherits Global.quariRa.hvwStandardForm
 
     'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -118,7 +118,7 @@ Partial Class frmAnruflisten
         Me.inpAnrufBetreff.AnzDezimalzahlen = CType(0, Short)
         Me.inpAnrufBetreff.BearbNummer = 0
         Me.inpAnrufBetreff.Fehlermeldungen = False
-        Me.inpAnrufBetreff.FeldType = InputFeld.InputField.EFeldType.BEtextS
+        Me.inpAnrufBetreff.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAnrufBetreff.KeinMinus = False
         Me.inpAnrufBetreff.KeinTausendPkt = False
         Me.inpAnrufBetreff.Location = New System.Drawing.Point(119, 142)
@@ -136,7 +136,7 @@ Partial Class frmAnruflisten
         Me.inpAnrufDatum.AnzDezimalzahlen = CType(0, Short)
         Me.inpAnrufDatum.BearbNummer = 0
         Me.inpAnrufDatum.Fehlermeldungen = False
-        Me.inpAnrufDatum.FeldType = InputFeld.InputField.EFeldType.BEdatum
+        Me.inpAnrufDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpAnrufDatum.KeinMinus = False
         Me.inpAnrufDatum.KeinTausendPkt = False
         Me.inpAnrufDatum.Location = New System.Drawing.Point(119, 174)
@@ -154,7 +154,7 @@ Partial Class frmAnruflisten
         Me.inpAnrufBeginn.AnzDezimalzahlen = CType(0, Short)
         Me.inpAnrufBeginn.BearbNummer = 0
         Me.inpAnrufBeginn.Fehlermeldungen = False
-        Me.inpAnrufBeginn.FeldType = InputFeld.InputField.EFeldType.BEtextS
+        Me.inpAnrufBeginn.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAnrufBeginn.KeinMinus = False
         Me.inpAnrufBeginn.KeinTausendPkt = False
         Me.inpAnrufBeginn.Location = New System.Drawing.Point(119, 210)
@@ -172,7 +172,7 @@ Partial Class frmAnruflisten
         Me.inpAnrufEnde.AnzDezimalzahlen = CType(0, Short)
         Me.inpAnrufEnde.BearbNummer = 0
         Me.inpAnrufEnde.Fehlermeldungen = False
-        Me.inpAnrufEnde.FeldType = InputFeld.InputField.EFeldType.BEtextS
+        Me.inpAnrufEnde.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAnrufEnde.KeinMinus = False
         Me.inpAnrufEnde.KeinTausendPkt = False
         Me.inpAnrufEnde.Location = New System.Drawing.Point(119, 249)
@@ -190,7 +190,7 @@ Partial Class frmAnruflisten
         Me.inpAnrufBetreuer.AnzDezimalzahlen = CType(0, Short)
         Me.inpAnrufBetreuer.BearbNummer = 0
         Me.inpAnrufBetreuer.Fehlermeldungen = False
-        Me.inpAnrufBetreuer.FeldType = InputFeld.InputField.EFeldType.BEtextS
+        Me.inpAnrufBetreuer.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAnrufBetreuer.KeinMinus = False
         Me.inpAnrufBetreuer.KeinTausendPkt = False
         Me.inpAnrufBetreuer.Location = New System.Drawing.Point(119, 284)

@@ -201,7 +201,7 @@ Public Class frmSendMail
             ' set template pfad to tmp path like followed
             ' to avoid complicated conversions of these paths for later outlook use
             ' note! addPath must not begin with \ char, it an have more then one folder
-            EmailUtils.HVWDokPfad = CreateTmpPath("")
+            EmailUtils.SYLAVODokPfad = CreateTmpPath("")
 
             dtR = Nothing
             Return True

@@ -267,7 +267,7 @@ Public Class hvwStandardForm
 
 
         ' Read-only rights disable these buttons even when the list leaves them enabled.
-        If userRechteAufsForm = Berechtigung.[ReadOnly] Then
+        If userRechteAufsForm = Berechtigung.Lesezugriff Then
             If Not IsNothing(tscmdNeu) Then
                 tscmdNeu.Enabled = False
             End If

@@ -151,6 +151,24 @@ Partial Public Class quariRa
         Return slGetAnrede
     End Function
 
+    ' Anschrift, PLZ und Ort eines Objekts, auf Wunsch mit Objektnummer davor und mehrzeilig
+    Public Function getObjAdresse(ByVal Info As hvwZwInfo.hvwZwInfo, ByVal ObjNr As Integer, ByVal mitObjNr As Boolean, ByVal bNewline As Boolean) As String
+        AdrCon.pfad = Info.HvDbPfadMand
+        Dim objekt() As DataRow = AdrCon.abfrageAusführen("SELECT * FROM ObjDaten").Select("ObjNummer = " & ObjNr)
+        If objekt.Length = 0 Then Return "Adresse nicht gefunden"
+        Return If(mitObjNr, FormatierteObjNr(ObjNr) & " ", "") & RTrim(objekt(0)("ObjAnschrift").ToString) & If(bNewline, vbCrLf, ", ") &
+               RTrim(objekt(0)("ObjPlz").ToString) & " " & RTrim(objekt(0)("ObjOrt").ToString)
+    End Function
+
+    ' Anschrift einer Bestandseinheit (Straße und Tür, PLZ und Ort), auf Wunsch mit Objekt- und Einheitsnummer davor
+    Public Function getBeAdresse(ByVal Info As hvwZwInfo.hvwZwInfo, ByVal ObjNr As Integer, ByVal BeNr As Integer, ByVal mitNummer As Boolean, ByVal bNewline As Boolean) As String
+        AdrCon.pfad = Info.HvDbPfadMand
+        Dim be() As DataRow = AdrCon.abfrageAusführen("SELECT * FROM BestandseinheitsDaten").Select("BeObjNr = " & ObjNr & " AND BeBeNr = " & BeNr)
+        If be.Length = 0 Then Return "Adresse nicht gefunden"
+        Return If(mitNummer, FormatObjBeBn(ObjNr, BeNr) & " ", "") & RTrim(be(0)("BeStrasse").ToString & " " & be(0)("BeTuerNr").ToString) &
+               If(bNewline, vbCrLf, ", ") & RTrim(be(0)("BePlz").ToString) & " " & RTrim(be(0)("BeOrt").ToString)
+    End Function
+
     Public Function getAdresse(ByVal AdrNr As Integer,
                                ByVal Info As hvwZwInfo.hvwZwInfo,
               Optional zahlscheinFenster As Boolean = False,

@@ -413,6 +413,20 @@ Partial Public Class quariRa
         Return GetEinstellungJN(994, info.HvDbPfadMand)
     End Function
 
+    ' Firmenlogo andrucken (Einstellung 388)
+    Public Function DruckeMitFirmenLogo(ByVal info As hvwZwInfo.hvwZwInfo) As Boolean
+        Return GetEinstellungJN(388, info.HvDbPfadMand)
+    End Function
+
+    ' Ob für den Mandanten ein Firmenlogo hinterlegt ist, dessen Bilddatei es gibt
+    Public Function HatFirmenlogoDatei(ByVal info As hvwZwInfo.hvwZwInfo) As Boolean
+        Using dbcon As New hvwDBConNET With {.pfad = info.HvDbPfadMand}
+            Dim logos As DataTable = dbcon.abfrageAusführen("SELECT * FROM Firmenlogos")
+            If logos Is Nothing Then Return False
+            Return logos.Rows.Cast(Of DataRow).Any(Function(r) r("BriefKopfMandNr").Equals(info.MandantNummer) AndAlso IO.File.Exists(r("BriefKopfBildFullPfad").ToString))
+        End Using
+    End Function
+
     Private Function GetEinstellungJN(ByVal allgEinstNr As Integer, ByVal dbMandPfad As String) As Boolean
         Using dbcon As New hvwDBConNET
             dbcon.pfad = dbMandPfad

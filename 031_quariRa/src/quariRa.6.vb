@@ -14,7 +14,7 @@ Imports System.Drawing.Printing
 Partial Public Class quariRa
 
 #Region "Öffentliche Funktionen und Prozeduren"
-    Public Sub SetStandardDrucker(ByVal info As hvwZwInfo)
+    Public Sub SetStandardDrucker(ByVal info As hvwZwInfo.hvwZwInfo)
         Dim neuerStandard As String = Me.GetStandardDruckerFromUser(info)
         ' A blank or whitespace-only setting leaves the printer file unchanged.
         If Trim(neuerStandard).Length = 0 Then
@@ -34,7 +34,16 @@ Partial Public Class quariRa
         Next
     End Sub
 
-    Public Function QrCodeMitDrucken(ByVal info As hvwZwInfo) As Boolean
+    ' Der im Mandanten hinterlegte Standarddrucker (AllgMandDaten.StandardDrucker), sonst ""
+    Private Function GetStandardDruckerFromUser(ByVal info As hvwZwInfo.hvwZwInfo) As String
+        Using db As New hvwDBConNET With {.pfad = info.HvDbPfadMand}
+            Dim mandant As DataTable = db.abfrageAusführen("SELECT StandardDrucker FROM AllgMandDaten")
+            If mandant Is Nothing OrElse mandant.Rows.Count = 0 Then Return ""
+            Return mandant.Rows(0)("StandardDrucker").ToString
+        End Using
+    End Function
+
+    Public Function QrCodeMitDrucken(ByVal info As hvwZwInfo.hvwZwInfo) As Boolean
 
         Using db As New hvwDBConNET With {.pfad = info.HvDbPfadMand}
             Dim loginDs As DataTable = db.abfrageAusführen("SELECT * FROM AllgEinstellungen WHERE AllgEinstNr = 389;")
@@ -52,7 +61,7 @@ Partial Public Class quariRa
 
     End Function
 
-    Public Function GetPdfPfadAusDokuVerwaltung(ByVal info As hvwZwInfo, ByVal objNr As Integer, Optional ByVal beHeNr As Integer = 0, _
+    Public Function GetPdfPfadAusDokuVerwaltung(ByVal info As hvwZwInfo.hvwZwInfo, ByVal objNr As Integer, Optional ByVal beHeNr As Integer = 0, _
                                                 Optional ByVal bnNr As Integer = 0, Optional ByVal istEinHe As Boolean = False) As String
         Dim pfad As String = getDokPath()
         ' The segments are appended directly to getDokPath() with no separator added. For example,
@@ -503,7 +512,7 @@ Partial Public Class quariRa
     ''' <returns>Rückgabewert: True oder False</returns>
     ''' <remarks>verwendet AdressNummer oder Name (veraltet)
     ''' verwendet in: GetHistBeNameAusBNFiByAdrNr, bnNameFindenBeidenVermietern</remarks>
-    Public Function IstLeerstand(ByVal bnName As String, ByVal adrNr As Integer, ByVal info As hvwZwInfo) As Boolean
+    Public Function IstLeerstand(ByVal bnName As String, ByVal adrNr As Integer, ByVal info As hvwZwInfo.hvwZwInfo) As Boolean
         ' A name containing "LEER" in any case, or address number 0, counts as vacant without any
         ' database lookup.
         If InStr(UCase(bnName), "LEER") <> 0 Then Return True

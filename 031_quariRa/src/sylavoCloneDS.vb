@@ -78,7 +78,7 @@ Public Class sylavoCloneDS
 
     Private Sub cmdAuswHilfe_Click(sender As Object, e As EventArgs) Handles cmdAuswHilfe.Click
         Try
-            Dim AuswahlHilfe As New sylavoAuswahlhilfen.frmKonten(buJahr)
+            Dim AuswahlHilfe As New hvwAuswahlhilfen.frmKonten(buJahr)
 
             AuswahlHilfe.init(info, True, 1, 0) 'hier selbsversändlich den Parameter Form
             'immer mitgeben. Sinnvoll ist es, die Auswahloption auch immer ermö-

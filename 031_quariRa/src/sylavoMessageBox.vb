@@ -10,6 +10,10 @@ Public Class sylavoMessageBox
         Input = 2
 
     End Enum
+    ' Stil für Message: nur OK
+    Public Enum Buttons
+        OK = 0
+    End Enum
     Private YesNoChoice As Integer
     Private inputString As String
     Private msgBoxRes As Integer
@@ -88,9 +92,8 @@ Public Class sylavoMessageBox
         inpText.FeldType = feldType
         inpText.KeinTausendPkt = bKeinTausenderPkt
         inpText.KeinMinus = bKeinMinus
-        ' Time and date fields get fixed lengths that override the caller's inputMaxLen.
-        If feldType = InputFeld.InputField.EFeldType.Uhrzeit Then inputMaxLen = 7
-        If feldType = InputFeld.InputField.EFeldType.Datum Then inputMaxLen = 10
+        ' Date fields get a fixed length that overrides the caller's inputMaxLen.
+        If feldType = InputFeld.InputField.EFeldType.DatumTag Then inputMaxLen = 10
         inpText.MaxWert = inputMaxLen
         inpText.Text = strDefaultValue
         ShowDialog()

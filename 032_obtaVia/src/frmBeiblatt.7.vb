@@ -1,7 +1,7 @@
 Imports hvwDBCon
 
 Partial Public Class frmBeiblatt
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Dim MaData As DataTable
     Dim tblAdressObjNummern As DataTable
@@ -188,7 +188,7 @@ Partial Public Class frmBeiblatt
     Private Sub InitializePrintDialog(bInDoku As Boolean)
 
         'Drucker Initialisieren
-        sylavoPrinter = New quariRa.sylavoPrintDialog
+        sylavoPrinter = New quariRa.hvwPrintDialog
         sylavoPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
 
         sylavoPrinter.intArt = 5 'Beiblatt

@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Imports quariRa.hvwMessageBox
+Imports quariRa.sylavoMessageBox
 Imports hvwDBCon
 Imports AuswahlObjBeBn.Auswahl
 Imports quariRa

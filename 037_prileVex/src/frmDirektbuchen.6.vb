@@ -5,7 +5,7 @@ Imports sylavoBildkonten.clsBildkonten
 
 
 Partial Public Class frmDirektbuchen
-	Inherits quariRa.sylavoStandardForm
+	Inherits quariRa.hvwStandardForm
 
     Implements System.Windows.Forms.IMessageFilter
 

@@ -6,7 +6,7 @@ Imports hvwAllgError.err
 Imports quariRa.DbModelller
 
 Partial Public Class frmDirektbuchen
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
     Implements IMessageFilter
 
 #Region "<Eigenschaften>"

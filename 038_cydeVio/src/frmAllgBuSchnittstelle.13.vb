@@ -12,7 +12,7 @@ Imports System.Security
 Imports System.Security.Cryptography
 
 Partial Public Class frmAllgBuSchnittstelle
-    Inherits sylavoStandardForm
+    Inherits hvwStandardForm
 
     ''' <summary>
     ''' Builds the combined export in SAPforHRGes from two steps. First, current-month entries in

@@ -10,7 +10,7 @@ Imports sylavoAllgError.err
 Imports quariRa.geld
 
 Partial Public Class frmAllgBuSchnittstelle
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Private Sub SAPAuszugCheck()
         Try

@@ -5,7 +5,7 @@ Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 
 Partial Public Class frmNORVARELDruck
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
 
 #Region "ExportExcel Object in Liste"

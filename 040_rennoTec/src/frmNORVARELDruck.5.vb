@@ -4,7 +4,7 @@ Imports quariRa.funktionen
 Imports Excel = Microsoft.Office.Interop.Excel
 
 Partial Public Class frmNORVARELDruck
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
 
     ' Neuer Druckmandant für die BE mit einer Detailübersicht in A4 hoch

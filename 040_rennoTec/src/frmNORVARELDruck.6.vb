@@ -3,7 +3,7 @@ Imports Microsoft.VisualBasic.CallType
 Imports System.Runtime.InteropServices.Marshal
 
 Partial Public Class frmNORVARELDruck
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
 #Region "Variablen"
 

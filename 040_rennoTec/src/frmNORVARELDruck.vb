@@ -5,7 +5,7 @@ Imports combit.ListLabel24
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class frmNORVARELDruck
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
 
     '##### VARIABLEN DEKLARATION  #####

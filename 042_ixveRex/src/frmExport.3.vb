@@ -3,7 +3,7 @@ Imports quariRa.sylavoAllgemein
 Imports System.Windows.Forms
 
 Partial Public Class frmExport
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Private Sub AktualisiereZeitstempel(ExpDataRow As DataRow)
         ' Checked first because CDate throws on DBNull.

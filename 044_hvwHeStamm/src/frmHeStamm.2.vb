@@ -1,7 +1,7 @@
 Partial Public Class frmHeStamm
     Inherits quariRa.hvwStandardForm
 
-    Private hvwMsgBox As New quariRa.hvwMessageBox
+    Private hvwMsgBox As New quariRa.sylavoMessageBox
 
     Private HeCon As New hvwDBCon.hvwDBConNET                           ' mit Haupttabelle Hauseigentümer ODBC Connection aufbauen
     Private ObjCon As New hvwDBCon.hvwDBConNET                          ' Objekttabelle ODBC Connection erzeugen

@@ -13,7 +13,7 @@ Imports GlobaleProperties.MailOutlook
 Imports System.Drawing.Printing
 
 Partial Public Class frmObjStamm
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Private Sub DataBindingSetzen()
         ' If one Add fails, the Catch ends the whole method, so every group after the failing

@@ -56,7 +56,7 @@ Partial Public Class frmObjStamm
 
 #End Region
 
-   Private hvwMsg As New hvwMessageBox
+   Private hvwMsg As New sylavoMessageBox
 
    Private frmAuswahlHilfeObj As New frmObjekte
    Private BLZAuswahlHilfe As New frmBankleitzahlen

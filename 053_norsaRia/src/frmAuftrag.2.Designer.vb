@@ -1,5 +1,5 @@
 Partial Class frmAuftrag
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Friend WithEvents MenuStrip As MenuStrip
     Friend WithEvents FakturenpositionHinzufügenToolStripMenuItem As ToolStripMenuItem

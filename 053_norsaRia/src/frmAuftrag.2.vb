@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports hvwDBCon
 
 Partial Public Class frmAuftrag
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Dim LetzteAfAuftrNr As Integer
     Dim VerarbVariante As Integer

@@ -8,7 +8,7 @@ Imports quariRa.funktionen
 Imports sylavoAllgError
 
 Public Class frmFakturenDruck
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
     Public Lieferscheine As Boolean = False
     Public AuswertArt As Integer = 2
     Dim LetzteAfAuftrNr As Long
@@ -956,7 +956,7 @@ Public Class frmFakturenDruck
                 progBar.PerformStep()
 
                 lblProgress.Text = "Starte Druckvorgang..."
-                sylavoPrinter = New quariRa.sylavoPrintDialog
+                sylavoPrinter = New quariRa.hvwPrintDialog
                 sylavoPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
                 sylavoPrinter.ShowDialog()
 

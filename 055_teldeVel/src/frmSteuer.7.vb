@@ -1,7 +1,7 @@
 Imports hvwDBCon
 
 Partial Public Class frmSteuer
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     ''' <summary>
     ''' Adds exactly one row, keyed by Pr_ObjNr, to each of the four page tables. A firm return uses

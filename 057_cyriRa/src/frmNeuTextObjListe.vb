@@ -4,7 +4,7 @@ Public Class frmNeuTextObjListe
     Private Info As hvwZwInfo.hvwZwInfo
     Private err As New hvwAllgError.hvwAllgError
     Private funktionen As New quariRa.quariRa
-    Private hvwMsgBox As New quariRa.hvwMessageBox
+    Private hvwMsgBox As New quariRa.sylavoMessageBox
     Private ObjCon As New hvwDBCon.hvwDBConNET
     Private ObjData As DataTable
     Private dataView As DataView
@@ -30,7 +30,7 @@ Public Class frmNeuTextObjListe
                                               "FROM ObjDaten WHERE ObjNummer > 0 ORDER BY ObjNummer")
             ' An empty result only shows a notice; the form still opens with an empty grid.
             If ObjData.Rows.Count = 0 Then
-                hvwMsgBox.Message("Die Objektdaten sind komplett leer", quariRa.hvwMessageBox.Buttons.OK, "Hinweis auf leeren Datenbestand")
+                hvwMsgBox.Message("Die Objektdaten sind komplett leer", quariRa.sylavoMessageBox.Buttons.OK, "Hinweis auf leeren Datenbestand")
             End If
         Catch ex As Exception
             err.ProgrammName = "frmNeuTextObjListe, in ObjSelect"

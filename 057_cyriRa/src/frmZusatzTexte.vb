@@ -5,7 +5,7 @@ Option Explicit On
 ''' as a bound field loses focus.
 ''' </summary>
 Public Class frmZusatzTexte
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Private zusatzTxtDaten As DataTable
     Private zusatzTxtCon As New hvwDBCon.hvwDBConNET

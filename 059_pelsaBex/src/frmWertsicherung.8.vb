@@ -11,7 +11,7 @@ Imports quariRa._sylavoStrings
 Imports sylavoAllgError.MainErrModul
 
 Partial Public Class frmWertsicherung
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Friend WithEvents inpRWAlt As InputFeld.InputField
 

@@ -9,7 +9,7 @@ Imports quariRa.sylavoControlCollections
 Imports Microsoft.VisualBasic.FileIO
 
 Partial Public Class frmZahlscheine
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     ''' <summary>
     ''' Buchungsjahr must be numeric text, because CDbl fails on anything else and the function then

@@ -5,7 +5,7 @@ Imports quariRa.funktionen
 Imports hvwAllgError.err
 Imports sylavo = quariRa
 Partial Public Class frmZinsliste
-	Inherits quariRa.sylavoStandardForm
+	Inherits quariRa.hvwStandardForm
 
 
     Private SchlData As DataTable

@@ -6,7 +6,7 @@ Imports combit.ListLabel24
 Imports combit.ListLabel24.Scripting
 
 Partial Public Class frmZinsliste
-    Inherits quariRa.sylavoStandardForm
+    Inherits quariRa.hvwStandardForm
 
     Friend WithEvents lblProgress As System.Windows.Forms.Label
     Friend WithEvents progBar As System.Windows.Forms.ProgressBar

@@ -30,6 +30,7 @@ Namespace combit.ListLabel24
 
     Public Enum LlExportTarget
         Pdf
+        Xls
     End Enum
 
     Public Class ListLabelException

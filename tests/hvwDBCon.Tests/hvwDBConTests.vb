@@ -8,7 +8,9 @@ Imports Xunit
 ' statement taken from the program.
 Public Class hvwDBConTests
     Private ReadOnly ordner As String = Datenordner.Anlegen()
-    Private ReadOnly con As New hvwDBConNET With {.pfad = ordner & "\hv01.mdb"}
+    ' The SQL rules run on the document database, whose schema holds none of the tables they create.
+    Private ReadOnly con As New hvwDBConNET With {.pfad = ordner & "\hvwdok.mdb"}
+    Private ReadOnly mand As New hvwDBConNET With {.pfad = ordner & "\hv01.mdb"}
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
@@ -20,9 +22,9 @@ Public Class hvwDBConTests
 
     <Fact>
     Public Sub Mandant_LesenÄndernSpeichernUndWiederLesen()
-        Dim daten = con.abfrageAusführen("SELECT * FROM AllgMandDaten")
+        Dim daten = mand.abfrageAusführen("SELECT * FROM AllgMandDaten")
         daten.Rows(0)("MandName") = "Hausverwaltung Muster"
-        Assert.True(con.update())
+        Assert.True(mand.update())
         Dim neu As New hvwDBConNET With {.pfad = ordner & "\hv01.mdb"}
         Assert.Equal("Hausverwaltung Muster", neu.abfrageAusführen("SELECT MandName FROM AllgMandDaten WHERE MandNummer = 1").Rows(0)(0))
     End Sub
@@ -63,15 +65,15 @@ Public Class hvwDBConTests
 
     <Fact>
     Public Sub DeleteSternFrom()
-        con.abfrageAusführen("INSERT INTO AllgEinstellungen VALUES (690, '1', 'bleibt')")
-        con.abfrageAusführen("INSERT INTO AllgEinstellungen VALUES (500, '0', 'weg')")
-        con.abfrageAusführen("DELETE * FROM AllgEinstellungen WHERE AllgEinstNr <> 690")
-        Assert.Equal(690, Wert("SELECT AllgEinstNr FROM AllgEinstellungen"))
+        mand.abfrageAusführen("INSERT INTO AllgEinstellungen VALUES (690, '1', 'bleibt')")
+        mand.abfrageAusführen("INSERT INTO AllgEinstellungen VALUES (500, '0', 'weg')")
+        mand.abfrageAusführen("DELETE * FROM AllgEinstellungen WHERE AllgEinstNr <> 690")
+        Assert.Equal(690, mand.abfrageAusführen("SELECT AllgEinstNr FROM AllgEinstellungen").Rows(0)(0))
     End Sub
 
     <Fact>
     Public Sub SelectIntoUndInsertInEineAndereDatei()
-        Dim arbeit = ordner & "\hvwdok.mdb"
+        Dim arbeit = ordner & "\hv00.mdb"
         con.abfrageAusführen("CREATE TABLE AbrErgebnisse (AbrObjNr LONG, AbrHeBeNr LONG, AbrBnBnNr LONG, AbrMwstProz LONG, AbrErgBetrag CURRENCY)")
         con.abfrageAusführen("INSERT INTO AbrErgebnisse VALUES (1, 2, 3, 910, 10.5)")
         con.abfrageAusführen("INSERT INTO AbrErgebnisse VALUES (1, 2, 3, 10, 4)")

@@ -20,13 +20,13 @@ Public Class DbAccessorTests
         Dim zeile = mandant.GetDatenAsDataTable("SELECT * FROM AllgEinstellungen WHERE AllgEinstNr = 143").Rows(0)
         Assert.Equal("1", zeile("AllgEinstWert"))
         Assert.True(mandant.DoesTableExist("AllgEinstellungen"))
-        Assert.False(mandant.DoesTableExist("BestandnehmerBuchungen"))
+        Assert.False(mandant.DoesTableExist("ObjKanzleiBuchungen2024"))
     End Sub
 
     <Fact>
     Public Sub Buchung_MitDatumAlsTextUndJaNeinParameterLöschen()
-        mandant.ChangeDaten("CREATE TABLE BestandnehmerBuchungen (BbObjNr LONG, BbBeNr text(4), BbBnNr text(4), BbDatum date, BbJournalNr LONG, BbStorno BIT)")
-        mandant.ChangeDaten("INSERT INTO BestandnehmerBuchungen VALUES (?, ?, ?, ?, ?, ?)",
+        mandant.ChangeDaten("ALTER TABLE BestandnehmerBuchungen ADD COLUMN BbStorno BIT")
+        mandant.ChangeDaten("INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbJournalNr, BbStorno) VALUES (?, ?, ?, ?, ?, ?)",
                             {New OleDbParameter("@BbObjNr", 12), New OleDbParameter("@BbBeNr", "0001"), New OleDbParameter("@BbBnNr", "0002"),
                              New OleDbParameter("@BbDatum", #3/1/2024#), New OleDbParameter("@BbJournalNr", 7), New OleDbParameter("@BbStorno", True)})
         Assert.Equal(-1, CInt(mandant.GetDatenAsDataTable("SELECT CAST(BbStorno AS INT) FROM BestandnehmerBuchungen").Rows(0)(0)))

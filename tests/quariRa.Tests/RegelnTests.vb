@@ -1,0 +1,59 @@
+Imports System.Globalization
+Imports System.Threading
+Imports hvwDBCon
+Imports quariRa
+Imports Xunit
+
+' The date rules of VoKalkDatum, the check of a booking record (clsStanBu) and the IBAN structures, on a data folder
+' made from the schema.
+Public Class RegelnTests
+    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .MandantNummer = 1}
+    Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        mand.abfrageAusführen("INSERT INTO ObjDaten (ObjNummer, ObjGueltigAbDatum, ObjGueltigBisDatum) VALUES (12, #3/15/2024#, #11/20/2024#)")
+        mand.abfrageAusführen("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt, BeGueltigAbDatum) VALUES (12, 1, 1, #4/1/2024#)")
+        mand.abfrageAusführen("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt) VALUES (12, 2, 99)")
+        mand.abfrageAusführen("INSERT INTO ObjEntgPoDaten VALUES (12, 5, #1/1/2024#, #12/31/2024#)")
+    End Sub
+
+    <Fact>
+    Public Sub VoKalkDatum_EngtAufObjektEinheitUndObjektendeEin()
+        Dim kalk As New VoKalkDatum(Info, #1/1/2024#, #12/31/2024#)
+        Assert.True(kalk.KalkulationIstValid(12, 1, 5, False))
+        Assert.Equal(#4/1/2024#, kalk.StartDatum)
+        Assert.Equal(#11/30/2024#, kalk.EndeDatum)
+    End Sub
+
+    <Fact>
+    Public Sub VoKalkDatum_InaktiveEinheitUndBereichNachObjektendeSindUngueltig()
+        Assert.False(New VoKalkDatum(Info, #1/1/2024#, #12/31/2024#).KalkulationIstValid(12, 2, 5, False))
+        Assert.False(New VoKalkDatum(Info, #12/1/2024#, #12/31/2024#).KalkulationIstValid(12, 1, 5, False))
+    End Sub
+
+    <Fact>
+    Public Sub Buchungspruefung_LiestVorzeichenDatumUndLangtexteAusDemSatz()
+        mand.abfrageAusführen("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstKtoNr) VALUES (2024, '280000', 'Bank', 0, '0000')")
+        Dim satz As String = "00000" & "280000" & "240315" & "00001" & "00000012345" & "-S" & "00000000000" & "+00" & "001" & "@".PadRight(30) &
+                             "000000" & "00000" & Space(5) & "1 " & "Miete März".PadRight(80) & "Top 3"
+        Dim stanBu As New clsStanBu
+        stanBu.init(Info)
+        Assert.True(stanBu.BuchungsGesamtPrüfungen(satz, 2024))
+        Assert.Equal(-123.45D, stanBu.PrüfBuBetr)
+        Assert.Equal(#3/15/2024#, stanBu.PrüfBuDatum)
+        Assert.Equal({"S", "Miete März", "Top 3"}, {stanBu.PrüfBuSH, stanBu.PrüfBuText1_lang, stanBu.PrüfBuText2_lang})
+    End Sub
+
+    <Fact>
+    Public Sub IbanListe_JeLandNachKuerzelGeordnet()
+        Dim allg As New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
+        allg.abfrageAusführen("CREATE TABLE IBANStrukturen (IbanLand Text(255), IbanCode Text(2), IbanSepaJN BYTE, IbanLaenge BYTE, IbanBeispiel Text(50), CONSTRAINT PrimaerSchluessel PRIMARY KEY (IbanCode));")
+        allg.abfrageAusführen("INSERT INTO IBANStrukturen VALUES('Österreich','AT',1,20,'AT483200000012345864')")
+        allg.abfrageAusführen("INSERT INTO IBANStrukturen VALUES('Andorra','AD',0,24,'AD1400080001001234567890')")
+        Dim liste = IbanCreator.CreateIbanListe(Info.HvDbPfadAllg).ToList()
+        Assert.Equal({"AD", "AT"}, liste.Select(Function(i) i.Länderkürzel))
+        Assert.Equal({"Österreich", "20", "AT483200000012345864"}, {liste(1).LänderBezeichnung, liste(1).Stellen, liste(1).Beispiel})
+    End Sub
+End Class
