@@ -16,4 +16,9 @@ Public Module Datenordner
         Next
         Return ordner
     End Function
+
+    ' The print templates that ship with the program (Info.HvDbPfadTemplate; the .lst files lie in its Templates folder).
+    Public Function Vorlagen(<CallerFilePath> Optional hier As String = "") As String
+        Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(hier), "..", "..", "047_HVWin10", "src", "Vorlagen"))
+    End Function
 End Module
