@@ -76,7 +76,7 @@ Partial Class frmBaStamm
         Me.inpBaBezeich.AnzDezimalzahlen = 0
         Me.inpBaBezeich.BearbNummer = 0
         Me.inpBaBezeich.Fehlermeldungen = False
-        Me.inpBaBezeich.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpBaBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBaBezeich.KeinMinus = False
         Me.inpBaBezeich.KeinTausendPkt = False
         Me.inpBaBezeich.Location = New System.Drawing.Point(162, 59)
@@ -94,7 +94,7 @@ Partial Class frmBaStamm
         Me.inpBaKurzBezeich.AnzDezimalzahlen = 0
         Me.inpBaKurzBezeich.BearbNummer = 0
         Me.inpBaKurzBezeich.Fehlermeldungen = False
-        Me.inpBaKurzBezeich.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpBaKurzBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBaKurzBezeich.KeinMinus = False
         Me.inpBaKurzBezeich.KeinTausendPkt = False
         Me.inpBaKurzBezeich.Location = New System.Drawing.Point(162, 85)
@@ -112,7 +112,7 @@ Partial Class frmBaStamm
         Me.inpBaDateiKZ.AnzDezimalzahlen = 0
         Me.inpBaDateiKZ.BearbNummer = 0
         Me.inpBaDateiKZ.Fehlermeldungen = False
-        Me.inpBaDateiKZ.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpBaDateiKZ.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBaDateiKZ.KeinMinus = False
         Me.inpBaDateiKZ.KeinTausendPkt = False
         Me.inpBaDateiKZ.Location = New System.Drawing.Point(162, 136)
@@ -166,7 +166,7 @@ Partial Class frmBaStamm
         Me.inpBaBIC.AnzDezimalzahlen = 0
         Me.inpBaBIC.BearbNummer = 0
         Me.inpBaBIC.Fehlermeldungen = False
-        Me.inpBaBIC.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpBaBIC.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBaBIC.KeinMinus = False
         Me.inpBaBIC.KeinTausendPkt = False
         Me.inpBaBIC.Location = New System.Drawing.Point(162, 110)

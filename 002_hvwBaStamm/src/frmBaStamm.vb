@@ -79,7 +79,7 @@ Public Class frmBaStamm
             ' Shows the first row. On an empty table Rows(0) throws, and the error goes to
             ' err.VbStandardFehler.
             DatensatzGeändert()
-            If Info.Zugriffsrecht.BLZStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then
+            If Info.Zugriffsrecht.BLZStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
 
             End If
@@ -316,7 +316,7 @@ Public Class frmBaStamm
             altBLZ = Me.SelBLZ.Text
 
             Dim BLZ As Integer
-            Dim inputBLZ As String = hvwMsgBox.inputMessage("Bitte geben Sie die Bankleitzahl an, die Sie anlegen möchten.", CInputTyp.nurZahlen, 10, "Neue Bankleitzahl anlegen", "", True, True, "")
+            Dim inputBLZ As String = hvwMsgBox.inputMessage("Bitte geben Sie die Bankleitzahl an, die Sie anlegen möchten.", InputFeld.InputField.EFeldType.Betrag, 10, "Neue Bankleitzahl anlegen", "", True, True, "")
 
             ' Non-numeric or empty input leaves without creating a row.
             If IsNumeric(inputBLZ) Then
@@ -374,7 +374,7 @@ Public Class frmBaStamm
     Public Overrides Sub tscmdLoeschen_Click(sender As Object, e As System.EventArgs)
 
         Try
-            Dim answer As Integer = hvwMsgBox.Message("Wollen Sie diese Bankleitzahl wirklich löschen?", CButtons.YesNo, "Löschen?")
+            Dim answer As Integer = hvwMsgBox.Message("Wollen Sie diese Bankleitzahl wirklich löschen?", MsgBoxStyle.YesNo, "Löschen?")
 
             If answer = DialogResult.Yes Then
 
@@ -507,7 +507,10 @@ Public Class frmBaStamm
 
 
     Private Sub inpBaBIC_Leave(sender As Object, e As EventArgs) Handles inpBaBIC.Leave
-
+        ' Ein geänderter BIC geht in alle gespeicherten Bankverbindungen mit dieser Bankleitzahl.
+        If inpBaBIC.Text = altBIC Then Exit Sub
+        AktualisiereBankverbindungen(inpBaBIC.Text)
+        altBIC = inpBaBIC.Text
     End Sub
 
 End Class

@@ -113,7 +113,7 @@ Partial Class frmFaStamm
         Me.inpFaName.AnzDezimalzahlen = 0
         Me.inpFaName.BearbNummer = 0
         Me.inpFaName.Fehlermeldungen = False
-        Me.inpFaName.FeldType = InputFeld.InputField.EFeldType.Std
+        Me.inpFaName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFaName.KeinMinus = False
         Me.inpFaName.KeinTausendPkt = False
         Me.inpFaName.Location = New System.Drawing.Point(108, 106)
@@ -130,7 +130,7 @@ Partial Class frmFaStamm
         Me.inpFaAnschrift.AnzDezimalzahlen = 0
         Me.inpFaAnschrift.BearbNummer = 0
         Me.inpFaAnschrift.Fehlermeldungen = False
-        Me.inpFaAnschrift.FeldType = InputFeld.InputField.EFeldType.Std
+        Me.inpFaAnschrift.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFaAnschrift.KeinMinus = False
         Me.inpFaAnschrift.KeinTausendPkt = False
         Me.inpFaAnschrift.Location = New System.Drawing.Point(108, 129)
@@ -147,7 +147,7 @@ Partial Class frmFaStamm
         Me.inpFaPlz.AnzDezimalzahlen = 0
         Me.inpFaPlz.BearbNummer = 0
         Me.inpFaPlz.Fehlermeldungen = False
-        Me.inpFaPlz.FeldType = InputFeld.InputField.EFeldType.Long
+        Me.inpFaPlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpFaPlz.KeinMinus = True
         Me.inpFaPlz.KeinTausendPkt = True
         Me.inpFaPlz.Location = New System.Drawing.Point(108, 154)
@@ -164,7 +164,7 @@ Partial Class frmFaStamm
         Me.inpFaOrt.AnzDezimalzahlen = 0
         Me.inpFaOrt.BearbNummer = 0
         Me.inpFaOrt.Fehlermeldungen = False
-        Me.inpFaOrt.FeldType = InputFeld.InputField.EFeldType.Std
+        Me.inpFaOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFaOrt.KeinMinus = False
         Me.inpFaOrt.KeinTausendPkt = False
         Me.inpFaOrt.Location = New System.Drawing.Point(192, 154)

@@ -73,7 +73,7 @@ Partial Class frmKontoDatenStamm
         Me.inpBkBankBlz.AnzDezimalzahlen = 0
         Me.inpBkBankBlz.BearbNummer = 0
         Me.inpBkBankBlz.Fehlermeldungen = False
-        Me.inpBkBankBlz.FeldType = InputFeld.InputField.EFeldType.LongType
+        Me.inpBkBankBlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBkBankBlz.KeinMinus = True
         Me.inpBkBankBlz.KeinTausendPkt = True
         Me.inpBkBankBlz.Location = New System.Drawing.Point(164, 179)
@@ -117,7 +117,7 @@ Partial Class frmKontoDatenStamm
         Me.inpBkBezeich.AnzDezimalzahlen = 0
         Me.inpBkBezeich.BearbNummer = 0
         Me.inpBkBezeich.Fehlermeldungen = False
-        Me.inpBkBezeich.FeldType = InputFeld.InputField.EFeldType.StringType
+        Me.inpBkBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBkBezeich.KeinMinus = False
         Me.inpBkBezeich.KeinTausendPkt = False
         Me.inpBkBezeich.Location = New System.Drawing.Point(164, 101)
@@ -134,7 +134,7 @@ Partial Class frmKontoDatenStamm
         Me.inpBkKurzbezeich.AnzDezimalzahlen = 0
         Me.inpBkKurzbezeich.BearbNummer = 0
         Me.inpBkKurzbezeich.Fehlermeldungen = False
-        Me.inpBkKurzbezeich.FeldType = InputFeld.InputField.EFeldType.StringType
+        Me.inpBkKurzbezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBkKurzbezeich.KeinMinus = False
         Me.inpBkKurzbezeich.KeinTausendPkt = False
         Me.inpBkKurzbezeich.Location = New System.Drawing.Point(164, 127)
@@ -151,7 +151,7 @@ Partial Class frmKontoDatenStamm
         Me.inpBkKonr.AnzDezimalzahlen = 0
         Me.inpBkKonr.BearbNummer = 0
         Me.inpBkKonr.Fehlermeldungen = False
-        Me.inpBkKonr.FeldType = InputFeld.InputField.EFeldType.StringType
+        Me.inpBkKonr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBkKonr.KeinMinus = False
         Me.inpBkKonr.KeinTausendPkt = False
         Me.inpBkKonr.Location = New System.Drawing.Point(164, 243)
@@ -195,7 +195,7 @@ Partial Class frmKontoDatenStamm
         Me.inpBkObnr.AnzDezimalzahlen = 0
         Me.inpBkObnr.BearbNummer = 0
         Me.inpBkObnr.Fehlermeldungen = False
-        Me.inpBkObnr.FeldType = InputFeld.InputField.EFeldType.LongType
+        Me.inpBkObnr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBkObnr.KeinMinus = True
         Me.inpBkObnr.KeinTausendPkt = True
         Me.inpBkObnr.Location = New System.Drawing.Point(164, 269)
@@ -248,7 +248,7 @@ Partial Class frmKontoDatenStamm
         Me.inpBkIBAN.AnzDezimalzahlen = 0
         Me.inpBkIBAN.BearbNummer = 0
         Me.inpBkIBAN.Fehlermeldungen = False
-        Me.inpBkIBAN.FeldType = InputFeld.InputField.EFeldType.StringType
+        Me.inpBkIBAN.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBkIBAN.KeinMinus = False
         Me.inpBkIBAN.KeinTausendPkt = False
         Me.inpBkIBAN.Location = New System.Drawing.Point(164, 153)
@@ -274,7 +274,7 @@ Partial Class frmKontoDatenStamm
         Me.inpBkBIC.AnzDezimalzahlen = 0
         Me.inpBkBIC.BearbNummer = 0
         Me.inpBkBIC.Fehlermeldungen = False
-        Me.inpBkBIC.FeldType = InputFeld.InputField.EFeldType.StringType
+        Me.inpBkBIC.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBkBIC.KeinMinus = False
         Me.inpBkBIC.KeinTausendPkt = False
         Me.inpBkBIC.Location = New System.Drawing.Point(164, 205)

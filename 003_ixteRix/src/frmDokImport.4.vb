@@ -473,10 +473,10 @@ Partial Public Class frmDokImport
                     Me.BestandsNehmerLaden(BnAusw.ausgewählteObjNummer, BnAusw.ausgewählteBeNummer)
                 End If
                 ' The -1 is passed through as the last argument of getAdrNr.
-                Dim selBnNr As Integer = getAdrNr(Info.HvDbPfadMand, BnAusw.ausgewählteObjNummer, BnAusw.ausgewählteBeNummer, BnAusw.ausgewählteBnNummer, -1)
+                Dim selBnNr As Integer = funktionen.getAdrNr(Info.HvDbPfadMand, BnAusw.ausgewählteObjNummer, BnAusw.ausgewählteBeNummer, BnAusw.ausgewählteBnNummer, -1)
 
                 Me.BestandNehmerAnzeigen(selBnNr, BnAusw.ausgewählteObjNummer, BnAusw.ausgewählteBeNummer, BnAusw.ausgewählteBnNummer)
-                Dim dokpfad As String = getDokPath() + Me.Info.MandantNummer.ToString + "\" + BnAusw.ausgewählteObjNummer.ToString + "\" + BnAusw.ausgewählteBeNummer.ToString + "\" + BnAusw.ausgewählteBnNummer.ToString
+                Dim dokpfad As String = funktionen.getDokPath() + Me.Info.MandantNummer.ToString + "\" + BnAusw.ausgewählteObjNummer.ToString + "\" + BnAusw.ausgewählteBeNummer.ToString + "\" + BnAusw.ausgewählteBnNummer.ToString
                 ' NavigateTo is only needed when the folder is missing, because it creates the
                 ' folder.
                 If Directory.Exists(dokpfad) = False Then
@@ -517,7 +517,7 @@ Partial Public Class frmDokImport
                 Exit Sub
             End If
 
-            navigateDokPath = getDokPath()
+            navigateDokPath = funktionen.getDokPath()
             If Not navigateDokPath.EndsWith("\") Then
                 navigateDokPath += "\"
             End If

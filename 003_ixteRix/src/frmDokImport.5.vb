@@ -116,13 +116,13 @@ Partial Public Class frmDokImport
                 If IsNumeric(strObjNr) = False Or IsNumeric(strBeNr) = False Or IsNumeric(strBnNr) = False Then Return ""
 
                 ' nun ermittelte Nummern festhalten        
-                curAdrNr = getAdrNr(Info.HvDbPfadMand, strObjNr, strBeNr, strBnNr, -1)
+                curAdrNr = funktionen.getAdrNr(Info.HvDbPfadMand, strObjNr, strBeNr, strBnNr, -1)
                 ' A negative number counts as not found.
                 If curAdrNr >= 0 Then
                     If bSetInpNrText = True Then SetInpNummernText(strObjNr, strBeNr, strBnNr)
 
                     Dim strBnAdresse As String =
-                            getAdresse(curAdrNr, Info, False, False)
+                            funktionen.getAdresse(curAdrNr, Info, False, False)
                     Return strBnAdresse
                 Else
                     Return "Adresse nicht gefunden"
@@ -144,7 +144,7 @@ Partial Public Class frmDokImport
                     curAdrNr = -1
 
                     Dim strBeAdresse As String =
-                        getBeAdresse(Info, strObjNr, strBeNr, False, False)
+                        funktionen.getBeAdresse(Info, strObjNr, strBeNr, False, False)
                     Return strBeAdresse
                 Else
                     If curAdrNr <= 0 Then
@@ -153,7 +153,7 @@ Partial Public Class frmDokImport
                         If bSetInpNrText = True Then SetInpNummernText(strObjNr, strBeNr, strBnNr)
 
                         Dim strHeAdresse As String =
-                                getAdresse(curAdrNr, Info, False, False)
+                                funktionen.getAdresse(curAdrNr, Info, False, False)
                         Return strHeAdresse
                     End If
                 End If
@@ -168,7 +168,7 @@ Partial Public Class frmDokImport
                 curAdrNr = -1
 
                 Dim strOBAdresse As String =
-                        getObjAdresse(Info, strObjNr, False, False)
+                        funktionen.getObjAdresse(Info, strObjNr, False, False)
 
                 Return strOBAdresse
             Else
@@ -191,7 +191,7 @@ Partial Public Class frmDokImport
             ' Info.MandantNummer must already be set (ShowMandant does it). Example: root
             ' "D:\Dok\3" and a selected "D:\Dok\3\12\4\1\" leave "\12\4\1\", then "12\4\1\" after
             ' the leading backslash is dropped.
-            Dim sPfad = getDokPath() & Info.MandantNummer.ToString
+            Dim sPfad = funktionen.getDokPath() & Info.MandantNummer.ToString
             If Trim(sPfad).Length = 0 Then
                 Return ""
             End If
@@ -232,12 +232,12 @@ Partial Public Class frmDokImport
                 If IsNumeric(strObjNr) = False Or IsNumeric(strBeNr) = False Or IsNumeric(strBnNr) = False Then Return ""
 
                 ' nun ermittelte Nummern festhalten        
-                curAdrNr = getAdrNr(Info.HvDbPfadMand, strObjNr, strBeNr, strBnNr, -1)
+                curAdrNr = funktionen.getAdrNr(Info.HvDbPfadMand, strObjNr, strBeNr, strBnNr, -1)
                 If curAdrNr >= 0 Then
                     If bSetInpNrText = True Then SetInpNummernText(strObjNr, strBeNr, strBnNr)
 
                     Dim strBnAdresse As String =
-                            getAdresse(curAdrNr, Info, False, False)
+                            funktionen.getAdresse(curAdrNr, Info, False, False)
                     Return strBnAdresse
                 Else
                     Return "Adresse nicht gefunden"
@@ -254,7 +254,7 @@ Partial Public Class frmDokImport
                 curAdrNr = -1
 
                 Dim strBeAdresse As String =
-                        getBeAdresse(Info, strObjNr, strBeNr, False, False)
+                        funktionen.getBeAdresse(Info, strObjNr, strBeNr, False, False)
                 Return strBeAdresse
 
                 ' wenn die gewünschten Nummern nur Objekt eingestellt werden sollen, Objektadresse holen
@@ -266,7 +266,7 @@ Partial Public Class frmDokImport
                 curAdrNr = -1
 
                 Dim strOBAdresse As String =
-                        getObjAdresse(Info, strObjNr, False, False)
+                        funktionen.getObjAdresse(Info, strObjNr, False, False)
 
                 Return strOBAdresse
             Else
@@ -436,7 +436,7 @@ Partial Public Class frmDokImport
     Private Sub DokumenteSpeichern()
 
         Try
-            Dim strKopierPfadHome As String = getDokPath()
+            Dim strKopierPfadHome As String = funktionen.getDokPath()
 
             Dim strMandNr As String = cmbMandAusw.SelectedItem.ToString.Substring(0, cmbMandAusw.SelectedItem.ToString.IndexOf(" "))
             strMandNr = Trim(strMandNr)

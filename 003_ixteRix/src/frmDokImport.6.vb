@@ -69,11 +69,11 @@ Partial Public Class frmDokImport
                     Dim einBeNr As Integer = CInt(row("BnBeNr"))
                     ' Only units that have a subtenant within the tenancy period become landlord
                     ' rows. If none qualify, an empty table is returned, not Nothing.
-                    If HatSubBn(einObjNr, einBeNr, dStart, dEnde) = False Then Continue For
+                    If funktionen.HatSubBn(einObjNr, einBeNr, dStart, dEnde) = False Then Continue For
 
                     Dim newRow As DataRow = vermieterTable.NewRow
                     newRow("AdrNr") = row("AdrNr")
-                    newRow("AdrName") = getAdressName(CInt(row("AdrNr")), Info, False, True, False)
+                    newRow("AdrName") = funktionen.getAdressName(CInt(row("AdrNr")), Info, False, True, False)
                     '... dies ist nun SubBestandnehmer
                     newRow("SubBnObjNr") = einObjNr
                     newRow("SubBnBeNr") = einBeNr
@@ -129,14 +129,14 @@ Partial Public Class frmDokImport
             cmbSubmieterUndHEObjekte.Items.Add("")
             Using mydb As New hvwDBCon.hvwDBConNET
                 '... dann SubBestandnehmer
-                Dim unterTable As DataTable = GetSubBnsProVermieter(adressNr, "31.12.2099", "01.01.1900")
+                Dim unterTable As DataTable = funktionen.GetSubBnsProVermieter(adressNr, "31.12.2099", "01.01.1900")
                 If unterTable Is Nothing OrElse unterTable.Rows.Count = 0 Then Exit Sub
                 ' Created only once and kept across landlords. Rows are only added, so the table
                 ' collects the subtenants of every landlord shown so far.
                 If UnterMieterTable Is Nothing Then ErstelleUntermieterTable()
                 For Each row As DataRow In unterTable.Rows
                     Dim subadresNr As Integer = row("SubAdrNr")
-                    Dim subAdrName As String = getAdressName(subadresNr, Info, False, True, False)
+                    Dim subAdrName As String = funktionen.getAdressName(subadresNr, Info, False, True, False)
                     untermieterUndHeNamen.Add(subadresNr.ToString & " / " & subAdrName)
                     ' The column has no type and so holds strings, which is why the number is
                     ' compared as a quoted string.
@@ -183,7 +183,7 @@ Partial Public Class frmDokImport
             ' turns True.
             foundDokPath = False
             If adrNr < 0 Then Exit Sub
-            navigateDokPath = getDokPath()
+            navigateDokPath = funktionen.getDokPath()
             If Not navigateDokPath.EndsWith("\") Then navigateDokPath &= "\"
             navigateDokPath &= Info.MandantNummer.ToString & "\" & ebenenKz & "\" & adrNr.ToString & "\"
             If objNr.Length > 0 And beNr.Length > 0 And bnNr.Length > 0 Then
@@ -213,7 +213,7 @@ Partial Public Class frmDokImport
                 ' unit, tenant) and stops at the first level that is not found. This is skipped
                 ' while reloadedAfterViewSwitched is set.
                 If Not foundDokPath AndAlso Not reloadedAfterViewSwitched Then
-                    navigateDokPath = getDokPath()
+                    navigateDokPath = funktionen.getDokPath()
                     If Not navigateDokPath.EndsWith("\") Then navigateDokPath &= "\"
                     navigateDokPath &= Info.MandantNummer.ToString & "\" & ebenenKz & "\"
                     ' navigateDokPath still ends at the ebenenKz folder while LoadFolders runs.
@@ -264,18 +264,18 @@ Partial Public Class frmDokImport
                 If Not IsNumeric(objNr) Or Not IsNumeric(beNr) Or Not IsNumeric(bnNr) Then Return ""
                 If adrNr < 0 Then Return "Adresse nicht gefunden"
                 SetInpNummernText(objNr, beNr, bnNr)
-                Return getAdresse(adrNr, Info, False, False)
+                Return funktionen.getAdresse(adrNr, Info, False, False)
             ElseIf objNr.Length > 0 And beNr.Length > 0 Then
                 If Not IsNumeric(objNr) Or Not IsNumeric(beNr) Then Return ""
                 SetInpNummernText(objNr, beNr, "")
-                Return getBeAdresse(Info, CInt(objNr), CInt(beNr), False, False)
+                Return funktionen.getBeAdresse(Info, CInt(objNr), CInt(beNr), False, False)
             ElseIf objNr.Length > 0 Then
                 If Not IsNumeric(objNr) Then Return ""
                 SetInpNummernText(objNr, "", "")
-                Return getObjAdresse(Info, CInt(objNr), False, False)
+                Return funktionen.getObjAdresse(Info, CInt(objNr), False, False)
             End If
             SetInpNummernText("", "", "")
-            Return getAdresse(adrNr, Info, False, False)
+            Return funktionen.getAdresse(adrNr, Info, False, False)
         Catch ex As Exception
             err.ProgrammName = "frmDokImport, in AdressLabelAnzeigeVermieter"
             err.VbStandardFehler(ex)

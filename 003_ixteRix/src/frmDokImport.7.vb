@@ -44,7 +44,7 @@ Partial Public Class frmDokImport
                 For Each zeile As DataRow In HeTable.Rows
                     ' A NULL AdrNr cannot convert to Int32 and ends in the Catch below.
                     Dim adrNr As Int32 = zeile("AdrNr")
-                    Dim namen As String = getAdressName(adrNr, Info, False, True, False)
+                    Dim namen As String = funktionen.getAdressName(adrNr, Info, False, True, False)
                     listHesUndAdrNr.Add(adrNr.ToString & " / " & namen)
 
                     ''hier können wir bereits die Tabelle, aus der binNeDaten gelesen werden, füllen
@@ -73,8 +73,8 @@ Partial Public Class frmDokImport
             End Using
 
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in HauseigentümerLaden"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in HauseigentümerLaden"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
 
@@ -146,8 +146,8 @@ Partial Public Class frmDokImport
                 End If
             End If
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in LadeAlleHEsDesObjekts"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in LadeAlleHEsDesObjekts"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
 
@@ -172,7 +172,7 @@ Partial Public Class frmDokImport
                 If resHETable Is Nothing OrElse resHETable.Rows.Count = 0 Then Exit Sub
                 For Each zeile As DataRow In resHETable.Rows
                     If resHEAdrNrs.Contains(zeile("AdrNr")) Then Continue For
-                    Dim adrName As String = getAdressName(zeile("AdrNr"), Info, False, True, False)
+                    Dim adrName As String = funktionen.getAdressName(zeile("AdrNr"), Info, False, True, False)
                     resHEAdrNrs.Add(zeile("AdrNr"))
                     HENames.Add(zeile("AdrNr") & " / " & adrName)
                 Next
@@ -187,8 +187,8 @@ Partial Public Class frmDokImport
                 End If
             End If
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in LadeAlleHEsDesMandanten"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in LadeAlleHEsDesMandanten"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
 
@@ -202,8 +202,8 @@ Partial Public Class frmDokImport
                 Return resHETable
             End Using
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in GetObjektTable"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in GetObjektTable"
+            err.VbStandardFehler(ex)
             ' Callers test for Nothing and leave their combos unchanged.
             Return Nothing
         End Try
@@ -292,8 +292,8 @@ Partial Public Class frmDokImport
                 SendMessage(cmbSubmieterUndHEObjekte.Handle, CB_SETCUEBANNER, 0, "Objekt hier auswählen ...")
             End If
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in LadeAlleObjekteDesHEs"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in LadeAlleObjekteDesHEs"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
 
@@ -329,8 +329,8 @@ Partial Public Class frmDokImport
                 BestandsNehmerLaden(objNrs(0), 0)
             End If
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in LadeAlleBEsDesObjekts"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in LadeAlleBEsDesObjekts"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
 
@@ -361,8 +361,8 @@ Partial Public Class frmDokImport
             End Using
 
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in BesatndsEinheitenLaden"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in BesatndsEinheitenLaden"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
 
@@ -402,7 +402,7 @@ Partial Public Class frmDokImport
 
                 For Each zeile As DataRow In BnTable.Rows
                     Dim adrNr As Int32 = zeile("AdrNr")
-                    Dim bnName As String = getAdressName(adrNr, Info, False, True, False)
+                    Dim bnName As String = funktionen.getAdressName(adrNr, Info, False, True, False)
 
                     listBNs.Add(zeile("BnBeNr") & " / " & zeile("BnBnNr") & " / " & bnName)
                 Next
@@ -425,8 +425,8 @@ Partial Public Class frmDokImport
             inpVermieterUndHEAdrNr.Text = ""
             AdressLabelAnzeige(False)
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in BesatndsNehmerLaden"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in BesatndsNehmerLaden"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
 
@@ -473,7 +473,7 @@ Partial Public Class frmDokImport
             bnNr = bnNr.Substring(0, bnNr.IndexOf(" "))
 
             If Not IsNumeric(bnNr) Then Exit Sub
-            Dim ErgebnisAdrNr As Int32 = getAdrNr(Info.HvDbPfadMand, CInt(objNr), CInt(beNr), CInt(bnNr), -1)
+            Dim ErgebnisAdrNr As Int32 = funktionen.getAdrNr(Info.HvDbPfadMand, CInt(objNr), CInt(beNr), CInt(bnNr), -1)
 
             ' Hier zeigen wir den Bestandsnehmer an
             BestandNehmerAnzeigen(ErgebnisAdrNr, CInt(objNr), CInt(beNr), CInt(bnNr))
@@ -481,8 +481,8 @@ Partial Public Class frmDokImport
             ''jetzt noch die Dicts neu erstellen
             ErstelleBestandnehmerDict()
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in BestandNehmerWurdeAusgewählt"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in BestandNehmerWurdeAusgewählt"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
     ''' <summary>
@@ -528,8 +528,8 @@ Partial Public Class frmDokImport
             ''Daten anzeigen
             ObjOderHeAdrOderVermieterWurdeAusgewählt()
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in AdresseAnzeigenVermieterHEundObjekte"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in AdresseAnzeigenVermieterHEundObjekte"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
 
@@ -575,8 +575,8 @@ Partial Public Class frmDokImport
             BeOderHeObjOderSubmieterWurdeAusgewählt()
 
         Catch ex As Exception
-            ProgrammName = "frmDokImport, in AdresseAnzeigenSubmieterUndHEObjekte"
-            VbStandardFehler(ex)
+            err.ProgrammName = "frmDokImport, in AdresseAnzeigenSubmieterUndHEObjekte"
+            err.VbStandardFehler(ex)
         End Try
     End Sub
 

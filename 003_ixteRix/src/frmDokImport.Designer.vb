@@ -144,7 +144,7 @@ Partial Class frmDokImport
         Me.inpObjNr.BackColor = System.Drawing.Color.PaleGreen
         Me.inpObjNr.BearbNummer = 0
         Me.inpObjNr.Fehlermeldungen = False
-        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.eGanzzahl
+        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjNr.KeinMinus = True
         Me.inpObjNr.KeinTausendPkt = True
         Me.inpObjNr.Location = New System.Drawing.Point(16, 30)
@@ -189,7 +189,7 @@ Partial Class frmDokImport
         Me._unitNumberInput.BackColor = System.Drawing.Color.PaleGreen
         Me._unitNumberInput.BearbNummer = 0
         Me._unitNumberInput.Fehlermeldungen = False
-        Me._unitNumberInput.FeldType = InputFeld.InputField.EFeldType.eGanzzahl
+        Me._unitNumberInput.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me._unitNumberInput.KeinMinus = True
         Me._unitNumberInput.KeinTausendPkt = True
         Me._unitNumberInput.Location = New System.Drawing.Point(72, 30)
@@ -208,7 +208,7 @@ Partial Class frmDokImport
         Me._tenantNumberInput.BackColor = System.Drawing.Color.PaleGreen
         Me._tenantNumberInput.BearbNummer = 0
         Me._tenantNumberInput.Fehlermeldungen = False
-        Me._tenantNumberInput.FeldType = InputFeld.InputField.EFeldType.eGanzzahl
+        Me._tenantNumberInput.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me._tenantNumberInput.KeinMinus = True
         Me._tenantNumberInput.KeinTausendPkt = True
         Me._tenantNumberInput.Location = New System.Drawing.Point(119, 30)
@@ -399,7 +399,7 @@ Partial Class frmDokImport
         Me.inpVermieterUndHEAdrNr.BackColor = System.Drawing.Color.PaleGreen
         Me.inpVermieterUndHEAdrNr.BearbNummer = 0
         Me.inpVermieterUndHEAdrNr.Fehlermeldungen = False
-        Me.inpVermieterUndHEAdrNr.FeldType = InputFeld.InputField.EFeldType.eText
+        Me.inpVermieterUndHEAdrNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVermieterUndHEAdrNr.KeinMinus = True
         Me.inpVermieterUndHEAdrNr.KeinTausendPkt = True
         Me.inpVermieterUndHEAdrNr.Location = New System.Drawing.Point(120, 126)
@@ -477,7 +477,7 @@ Partial Class frmDokImport
         Me.inpSubmieterUndHEObjekte.BackColor = System.Drawing.Color.PaleGreen
         Me.inpSubmieterUndHEObjekte.BearbNummer = 0
         Me.inpSubmieterUndHEObjekte.Fehlermeldungen = False
-        Me.inpSubmieterUndHEObjekte.FeldType = InputFeld.InputField.EFeldType.eText
+        Me.inpSubmieterUndHEObjekte.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubmieterUndHEObjekte.KeinMinus = True
         Me.inpSubmieterUndHEObjekte.KeinTausendPkt = True
         Me.inpSubmieterUndHEObjekte.Location = New System.Drawing.Point(120, 188)
@@ -506,7 +506,7 @@ Partial Class frmDokImport
         Me.inpBestandnehmer.BackColor = System.Drawing.Color.PaleGreen
         Me.inpBestandnehmer.BearbNummer = 0
         Me.inpBestandnehmer.Fehlermeldungen = False
-        Me.inpBestandnehmer.FeldType = InputFeld.InputField.EFeldType.eText
+        Me.inpBestandnehmer.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBestandnehmer.KeinMinus = True
         Me.inpBestandnehmer.KeinTausendPkt = True
         Me.inpBestandnehmer.Location = New System.Drawing.Point(120, 245)

@@ -112,17 +112,6 @@ Partial Public Class frmDokImport
     Dim UnterbindeNavigation As Boolean = False
     Dim CloseBySaveOrCancel As Boolean
 
-    '2019.05.14
-    Private Declare Auto Function SendMessage Lib "user32.dll" (
-        ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As Integer, <MarshalAs(UnmanagedType.LPWStr)> ByVal lParam As String) As Int32
-
-    ''' <summary>
-    ''' This is the Win32 combo box message that sets the grey placeholder text shown while the box
-    ''' is empty. It only has an effect when visual styles are enabled.
-    ''' </summary>
-    Const CB_SETCUEBANNER As Int32 = &H1703
-    '/20190514
-
     Dim dictAddedKws As New Dictionary(Of Integer, String)
 
     ''' <summary>

@@ -181,7 +181,7 @@ Public Class AdressLabel : Inherits System.Windows.Forms.UserControl
     Public Overridable Sub tsSyncVon32_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsSyncVon32.Click
         If IsNothing(BnRow) Then Exit Sub
         Dim myAktualStamm As New hvwAdressStamm.hvwAktualisiereStamm(Info)
-        myAktualStamm.AktualStammDaten(-1, BnRow, hvwAdressStamm.hvwAktualisiereStamm.AdressenTyp.NameAdresse)
+        myAktualStamm.AktualStammDaten(-1, BnRow, hvwAdressStamm.hvwAktualisiereStamm.AdressenTyp.BN)
         AdressNummer = myAktualStamm.AdressNummer
         myAktualStamm.CloseDatabase()
         myAktualStamm = Nothing

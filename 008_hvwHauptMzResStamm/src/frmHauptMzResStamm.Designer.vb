@@ -67,7 +67,7 @@ Partial Class frmHauptMzResStamm
         Me.SelObjNr.AnzDezimalzahlen = 0
         Me.SelObjNr.BearbNummer = 0
         Me.SelObjNr.Fehlermeldungen = False
-        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.EGanzzahl
+        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelObjNr.KeinMinus = True
         Me.SelObjNr.KeinTausendPkt = True
         Me.SelObjNr.Location = New System.Drawing.Point(15, 26)
@@ -111,7 +111,7 @@ Partial Class frmHauptMzResStamm
         Me.inpObjLtztHmzresJahr.AnzDezimalzahlen = 0
         Me.inpObjLtztHmzresJahr.BearbNummer = 0
         Me.inpObjLtztHmzresJahr.Fehlermeldungen = False
-        Me.inpObjLtztHmzresJahr.FeldType = InputFeld.InputField.EFeldType.EGanzzahl
+        Me.inpObjLtztHmzresJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjLtztHmzresJahr.KeinMinus = True
         Me.inpObjLtztHmzresJahr.KeinTausendPkt = True
         Me.inpObjLtztHmzresJahr.Location = New System.Drawing.Point(113, 67)

@@ -108,6 +108,9 @@ Public Class frmHauptMzResStamm
             Else
                 'gefunden füllen grdHmzJahre
                 Position = 1
+                'Mono meldet CellValueChanged auch beim Füllen des Grids
+                Dim geladen As Boolean = FormGeladen
+                FormGeladen = False
                 grdHmzJahre.Rows.Clear()
                 For Each dRow As DataRow In HmzData.Rows
                     Jahr = dRow("HmzJahr")
@@ -126,6 +129,7 @@ Public Class frmHauptMzResStamm
                     grdHmzJahre.Rows.Add(ZeilenOhneEHB)
                     Position = Position + 1
                 Next
+                FormGeladen = geladen
                 SumHmzMitEHB = SumHmzOhneEHB + SumVereinnEHB
                 grdHmzJahre.FirstDisplayedScrollingRowIndex = grdHmzJahre.RowCount - 1
                 lblSummeMit.Text = Format(SumHmzMitEHB, "##,##0.00")
@@ -237,7 +241,7 @@ Public Class frmHauptMzResStamm
 
             'Wenn Nur Leserechte
             If Info.Zugriffsrecht.HauptMietzinsRes = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
-                quariRa.funktionen.nurLesen(Me)
+                funktionen.nurLesen(Me)
                 MenuBar.Items("mnuLetztesHmzAuswahl").Enabled = False
             End If
             FormGeladen = True

@@ -88,7 +88,7 @@ Partial Class frmBilanzPosNeu
         Me.SelBilPosABCklein.AnzDezimalzahlen = 0
         Me.SelBilPosABCklein.BearbNummer = 0
         Me.SelBilPosABCklein.Fehlermeldungen = False
-        Me.SelBilPosABCklein.FeldType = InputFeld.InputField.EFeldType.Integer
+        Me.SelBilPosABCklein.FeldType = InputFeld.InputField.EFeldType.Text
         Me.SelBilPosABCklein.KeinMinus = False
         Me.SelBilPosABCklein.KeinTausendPkt = False
         Me.SelBilPosABCklein.Location = New System.Drawing.Point(317, 65)
@@ -123,7 +123,7 @@ Partial Class frmBilanzPosNeu
         Me.SelBilPosArab.AnzDezimalzahlen = 0
         Me.SelBilPosArab.BearbNummer = 0
         Me.SelBilPosArab.Fehlermeldungen = False
-        Me.SelBilPosArab.FeldType = InputFeld.InputField.EFeldType.Integer
+        Me.SelBilPosArab.FeldType = InputFeld.InputField.EFeldType.Text
         Me.SelBilPosArab.KeinMinus = False
         Me.SelBilPosArab.KeinTausendPkt = False
         Me.SelBilPosArab.Location = New System.Drawing.Point(272, 66)
@@ -149,7 +149,7 @@ Partial Class frmBilanzPosNeu
         Me.SelBilPosRöm.AnzDezimalzahlen = 0
         Me.SelBilPosRöm.BearbNummer = 0
         Me.SelBilPosRöm.Fehlermeldungen = False
-        Me.SelBilPosRöm.FeldType = InputFeld.InputField.EFeldType.Integer
+        Me.SelBilPosRöm.FeldType = InputFeld.InputField.EFeldType.Text
         Me.SelBilPosRöm.KeinMinus = False
         Me.SelBilPosRöm.KeinTausendPkt = False
         Me.SelBilPosRöm.Location = New System.Drawing.Point(227, 66)
@@ -175,7 +175,7 @@ Partial Class frmBilanzPosNeu
         Me.SelBilPosAbc.AnzDezimalzahlen = 0
         Me.SelBilPosAbc.BearbNummer = 0
         Me.SelBilPosAbc.Fehlermeldungen = False
-        Me.SelBilPosAbc.FeldType = InputFeld.InputField.EFeldType.Integer
+        Me.SelBilPosAbc.FeldType = InputFeld.InputField.EFeldType.Text
         Me.SelBilPosAbc.KeinMinus = False
         Me.SelBilPosAbc.KeinTausendPkt = False
         Me.SelBilPosAbc.Location = New System.Drawing.Point(182, 66)

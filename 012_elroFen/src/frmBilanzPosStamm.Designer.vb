@@ -55,7 +55,7 @@ Partial Class frmBilanzPosStamm
         Me.inpBilPosText.AnzDezimalzahlen = 0
         Me.inpBilPosText.BearbNummer = 0
         Me.inpBilPosText.Fehlermeldungen = False
-        Me.inpBilPosText.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpBilPosText.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBilPosText.KeinMinus = False
         Me.inpBilPosText.KeinTausendPkt = False
         Me.inpBilPosText.Location = New System.Drawing.Point(258, 120)
@@ -99,7 +99,7 @@ Partial Class frmBilanzPosStamm
         Me.SelBilPosArab.AnzDezimalzahlen = 0
         Me.SelBilPosArab.BearbNummer = 0
         Me.SelBilPosArab.Fehlermeldungen = False
-        Me.SelBilPosArab.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.SelBilPosArab.FeldType = InputFeld.InputField.EFeldType.Text
         Me.SelBilPosArab.KeinMinus = False
         Me.SelBilPosArab.KeinTausendPkt = False
         Me.SelBilPosArab.Location = New System.Drawing.Point(165, 82)
@@ -125,7 +125,7 @@ Partial Class frmBilanzPosStamm
         Me.SelBilPosRöm.AnzDezimalzahlen = 0
         Me.SelBilPosRöm.BearbNummer = 0
         Me.SelBilPosRöm.Fehlermeldungen = False
-        Me.SelBilPosRöm.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.SelBilPosRöm.FeldType = InputFeld.InputField.EFeldType.Text
         Me.SelBilPosRöm.KeinMinus = False
         Me.SelBilPosRöm.KeinTausendPkt = False
         Me.SelBilPosRöm.Location = New System.Drawing.Point(120, 82)
@@ -151,7 +151,7 @@ Partial Class frmBilanzPosStamm
         Me.SelBilPosAbc.AnzDezimalzahlen = 0
         Me.SelBilPosAbc.BearbNummer = 0
         Me.SelBilPosAbc.Fehlermeldungen = False
-        Me.SelBilPosAbc.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.SelBilPosAbc.FeldType = InputFeld.InputField.EFeldType.Text
         Me.SelBilPosAbc.KeinMinus = False
         Me.SelBilPosAbc.KeinTausendPkt = False
         Me.SelBilPosAbc.Location = New System.Drawing.Point(75, 82)
@@ -186,7 +186,7 @@ Partial Class frmBilanzPosStamm
         Me.SelBilPosABCklein.AnzDezimalzahlen = 0
         Me.SelBilPosABCklein.BearbNummer = 0
         Me.SelBilPosABCklein.Fehlermeldungen = False
-        Me.SelBilPosABCklein.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.SelBilPosABCklein.FeldType = InputFeld.InputField.EFeldType.Text
         Me.SelBilPosABCklein.KeinMinus = False
         Me.SelBilPosABCklein.KeinTausendPkt = False
         Me.SelBilPosABCklein.Location = New System.Drawing.Point(210, 81)

@@ -169,7 +169,7 @@ Partial Class frmBkBlockPosStamm
         Me.inpBkBlockSchlPos.AnzDezimalzahlen = 0
         Me.inpBkBlockSchlPos.BearbNummer = 0
         Me.inpBkBlockSchlPos.Fehlermeldungen = False
-        Me.inpBkBlockSchlPos.FeldType = InputFeld.InputField.EFeldType.normal
+        Me.inpBkBlockSchlPos.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBkBlockSchlPos.KeinMinus = True
         Me.inpBkBlockSchlPos.KeinTausendPkt = True
         Me.inpBkBlockSchlPos.Location = New System.Drawing.Point(164, 164)

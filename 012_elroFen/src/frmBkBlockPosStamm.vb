@@ -306,10 +306,10 @@ Public Class frmBkBlockPosStamm
             frmTabControl = TryCast(Parent.Parent, TabControl)
             If frmTabControl IsNot Nothing Then
                 If Info.Zugriffsrecht.SachkontenStamm = 20 Then
-                    BenutzerRechteFehler("Sachkontenstamm", frmTabControl)
+                    funktionen.BenutzerRechteFehler("Sachkontenstamm", frmTabControl)
                 Else
                     frmSachKontenStamm = New hvwKontenStamm.frmKontenStamm
-                    FormÖffnen(Info, frmTabControl, frmSachKontenStamm, "Sachkontenstamm", 11)
+                    funktionen.FormÖffnen(Info, frmTabControl, frmSachKontenStamm, "Sachkontenstamm", 11)
                 End If
             End If
 
@@ -347,7 +347,7 @@ Public Class frmBkBlockPosStamm
         cmbPostenNrNachverrechFüllen()
         DataBindingSetzen()
         DatenSatzÄndern()
-        If Info.Zugriffsrecht.BkBlockPosStamm = 10 Then nurLesen(Me)
+        If Info.Zugriffsrecht.BkBlockPosStamm = 10 Then funktionen.nurLesen(Me)
     End Sub
 
     ''' <summary>

@@ -84,7 +84,7 @@ Public Class frmÖNORMPosStamm
                 ' A sub-number of 0 marks a Röm.Pos group header, and its text is the group's
                 ' name. Collection.Add throws on a duplicate key, which ends the loop at that row.
                 If row!AbrPosBkPos2 = 0 Then
-                    KategorieCollection.Add(row!AbrPosBkPosText, row!AbrPosBkPos1)
+                    KategorieCollection.Add(row!AbrPosBkPosText, Format(CLng(row!AbrPosBkPos1), "000"))
                     SelPos1.Items.Add(row!AbrPosBkPos1)
                 End If
             Next

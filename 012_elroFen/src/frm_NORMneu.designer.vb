@@ -38,7 +38,7 @@ Partial Class frmÖNORMneu
         Me.SelPos2.AnzDezimalzahlen = 0
         Me.SelPos2.BearbNummer = 0
         Me.SelPos2.Fehlermeldungen = False
-        Me.SelPos2.FeldType = InputFeld.InputField.EFeldType.Type_Integer
+        Me.SelPos2.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelPos2.KeinMinus = True
         Me.SelPos2.KeinTausendPkt = True
         Me.SelPos2.Location = New System.Drawing.Point(209, 161)
@@ -55,7 +55,7 @@ Partial Class frmÖNORMneu
         Me.SelPos1.AnzDezimalzahlen = 0
         Me.SelPos1.BearbNummer = 0
         Me.SelPos1.Fehlermeldungen = False
-        Me.SelPos1.FeldType = InputFeld.InputField.EFeldType.Type_Integer
+        Me.SelPos1.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelPos1.KeinMinus = True
         Me.SelPos1.KeinTausendPkt = True
         Me.SelPos1.Location = New System.Drawing.Point(144, 161)

@@ -1,5 +1,4 @@
 Imports InputFeld.InputField
-Imports System.Windows.Forms.DialogResult
 Imports quariRa
 Public Class frmÖNORMneu
     Inherits hvwStandardForm

@@ -207,7 +207,7 @@ Partial Class frmPoStamm
         Me.inpLohncode.AnzDezimalzahlen = 0
         Me.inpLohncode.BearbNummer = 0
         Me.inpLohncode.Fehlermeldungen = False
-        Me.inpLohncode.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpLohncode.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpLohncode.KeinMinus = False
         Me.inpLohncode.KeinTausendPkt = False
         Me.inpLohncode.Location = New System.Drawing.Point(70, 19)
@@ -280,7 +280,7 @@ Partial Class frmPoStamm
         Me.inpPoÜbKonto5.AnzDezimalzahlen = 0
         Me.inpPoÜbKonto5.BearbNummer = 0
         Me.inpPoÜbKonto5.Fehlermeldungen = False
-        Me.inpPoÜbKonto5.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpPoÜbKonto5.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoÜbKonto5.KeinMinus = False
         Me.inpPoÜbKonto5.KeinTausendPkt = False
         Me.inpPoÜbKonto5.Location = New System.Drawing.Point(414, 505)
@@ -298,7 +298,7 @@ Partial Class frmPoStamm
         Me.inpPoÜbKonto4.AnzDezimalzahlen = 0
         Me.inpPoÜbKonto4.BearbNummer = 0
         Me.inpPoÜbKonto4.Fehlermeldungen = False
-        Me.inpPoÜbKonto4.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpPoÜbKonto4.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoÜbKonto4.KeinMinus = False
         Me.inpPoÜbKonto4.KeinTausendPkt = False
         Me.inpPoÜbKonto4.Location = New System.Drawing.Point(414, 482)
@@ -316,7 +316,7 @@ Partial Class frmPoStamm
         Me.inpPoÜbKonto3.AnzDezimalzahlen = 0
         Me.inpPoÜbKonto3.BearbNummer = 0
         Me.inpPoÜbKonto3.Fehlermeldungen = False
-        Me.inpPoÜbKonto3.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpPoÜbKonto3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoÜbKonto3.KeinMinus = False
         Me.inpPoÜbKonto3.KeinTausendPkt = False
         Me.inpPoÜbKonto3.Location = New System.Drawing.Point(414, 456)
@@ -334,7 +334,7 @@ Partial Class frmPoStamm
         Me.inpPoÜbKonto2.AnzDezimalzahlen = 0
         Me.inpPoÜbKonto2.BearbNummer = 0
         Me.inpPoÜbKonto2.Fehlermeldungen = False
-        Me.inpPoÜbKonto2.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpPoÜbKonto2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoÜbKonto2.KeinMinus = False
         Me.inpPoÜbKonto2.KeinTausendPkt = False
         Me.inpPoÜbKonto2.Location = New System.Drawing.Point(52, 505)
@@ -352,7 +352,7 @@ Partial Class frmPoStamm
         Me.inpPoÜbKonto1.AnzDezimalzahlen = 0
         Me.inpPoÜbKonto1.BearbNummer = 0
         Me.inpPoÜbKonto1.Fehlermeldungen = False
-        Me.inpPoÜbKonto1.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpPoÜbKonto1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoÜbKonto1.KeinMinus = False
         Me.inpPoÜbKonto1.KeinTausendPkt = False
         Me.inpPoÜbKonto1.Location = New System.Drawing.Point(52, 479)
@@ -370,7 +370,7 @@ Partial Class frmPoStamm
         Me.inpPoÜbKonto0.AnzDezimalzahlen = 0
         Me.inpPoÜbKonto0.BearbNummer = 0
         Me.inpPoÜbKonto0.Fehlermeldungen = False
-        Me.inpPoÜbKonto0.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpPoÜbKonto0.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoÜbKonto0.KeinMinus = False
         Me.inpPoÜbKonto0.KeinTausendPkt = False
         Me.inpPoÜbKonto0.Location = New System.Drawing.Point(52, 452)
@@ -604,7 +604,7 @@ Partial Class frmPoStamm
         Me.inpPoKurzBezeich.AnzDezimalzahlen = 0
         Me.inpPoKurzBezeich.BearbNummer = 0
         Me.inpPoKurzBezeich.Fehlermeldungen = False
-        Me.inpPoKurzBezeich.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpPoKurzBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoKurzBezeich.KeinMinus = False
         Me.inpPoKurzBezeich.KeinTausendPkt = False
         Me.inpPoKurzBezeich.Location = New System.Drawing.Point(199, 76)
@@ -631,7 +631,7 @@ Partial Class frmPoStamm
         Me.inpPoBezeichnung2.AnzDezimalzahlen = 0
         Me.inpPoBezeichnung2.BearbNummer = 0
         Me.inpPoBezeichnung2.Fehlermeldungen = False
-        Me.inpPoBezeichnung2.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpPoBezeichnung2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoBezeichnung2.KeinMinus = False
         Me.inpPoBezeichnung2.KeinTausendPkt = False
         Me.inpPoBezeichnung2.Location = New System.Drawing.Point(199, 46)
@@ -667,7 +667,7 @@ Partial Class frmPoStamm
         Me.inpPoBezeichnung.AnzDezimalzahlen = 0
         Me.inpPoBezeichnung.BearbNummer = 0
         Me.inpPoBezeichnung.Fehlermeldungen = False
-        Me.inpPoBezeichnung.FeldType = InputFeld.InputField.EFeldType.customType
+        Me.inpPoBezeichnung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoBezeichnung.KeinMinus = False
         Me.inpPoBezeichnung.KeinTausendPkt = False
         Me.inpPoBezeichnung.Location = New System.Drawing.Point(199, 16)

@@ -55,7 +55,7 @@ Partial Class frmSlStamm
         Me.inpSchlLangBezeich.AnzDezimalzahlen = 0
         Me.inpSchlLangBezeich.BearbNummer = 0
         Me.inpSchlLangBezeich.Fehlermeldungen = False
-        Me.inpSchlLangBezeich.FeldType = InputFeld.InputField.EFeldType.tsle_CHAR
+        Me.inpSchlLangBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSchlLangBezeich.KeinMinus = False
         Me.inpSchlLangBezeich.KeinTausendPkt = False
         Me.inpSchlLangBezeich.Location = New System.Drawing.Point(221, 78)
@@ -72,7 +72,7 @@ Partial Class frmSlStamm
         Me.inpSchlKurzBezeich.AnzDezimalzahlen = 0
         Me.inpSchlKurzBezeich.BearbNummer = 0
         Me.inpSchlKurzBezeich.Fehlermeldungen = False
-        Me.inpSchlKurzBezeich.FeldType = InputFeld.InputField.EFeldType.tsle_CHAR
+        Me.inpSchlKurzBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSchlKurzBezeich.KeinMinus = False
         Me.inpSchlKurzBezeich.KeinTausendPkt = False
         Me.inpSchlKurzBezeich.Location = New System.Drawing.Point(221, 108)

@@ -406,7 +406,7 @@ Public Class frmSlStamm
                 ' Binding beenden sonst Fehlermeldung
                 Me.BindingContext(SlData).EndCurrentEdit()
                 SlCon.update()
-                SelSlNr.Items.Remove(SelSlNr.SelectedItem)
+                inRepos = True : SelSlNr.Items.Remove(SelSlNr.SelectedItem) : inRepos = False
                 Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Der Datensatz wurde erfolgreich gelöscht.", ToolTipIcon.Info)
                 ' After deletion the view moves to the previous entry, or stays at index 0 when
                 ' the first entry was removed.

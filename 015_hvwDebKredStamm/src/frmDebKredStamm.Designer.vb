@@ -354,7 +354,7 @@ Partial Class frmDebKredStamm
         Me.inpAdKontoNr.AnzDezimalzahlen = 0
         Me.inpAdKontoNr.BearbNummer = 0
         Me.inpAdKontoNr.Fehlermeldungen = False
-        Me.inpAdKontoNr.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdKontoNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdKontoNr.KeinMinus = True
         Me.inpAdKontoNr.KeinTausendPkt = True
         Me.inpAdKontoNr.Location = New System.Drawing.Point(103, 398)
@@ -429,7 +429,7 @@ Partial Class frmDebKredStamm
         Me.inpAdZustext9.AnzDezimalzahlen = 0
         Me.inpAdZustext9.BearbNummer = 0
         Me.inpAdZustext9.Fehlermeldungen = False
-        Me.inpAdZustext9.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdZustext9.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdZustext9.KeinMinus = False
         Me.inpAdZustext9.KeinTausendPkt = False
         Me.inpAdZustext9.Location = New System.Drawing.Point(103, 347)
@@ -447,7 +447,7 @@ Partial Class frmDebKredStamm
         Me.inpAdZustext8.AnzDezimalzahlen = 0
         Me.inpAdZustext8.BearbNummer = 0
         Me.inpAdZustext8.Fehlermeldungen = False
-        Me.inpAdZustext8.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdZustext8.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdZustext8.KeinMinus = False
         Me.inpAdZustext8.KeinTausendPkt = False
         Me.inpAdZustext8.Location = New System.Drawing.Point(103, 326)
@@ -465,7 +465,7 @@ Partial Class frmDebKredStamm
         Me.inpAdTelefaxNr2.AnzDezimalzahlen = 0
         Me.inpAdTelefaxNr2.BearbNummer = 0
         Me.inpAdTelefaxNr2.Fehlermeldungen = False
-        Me.inpAdTelefaxNr2.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdTelefaxNr2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdTelefaxNr2.KeinMinus = False
         Me.inpAdTelefaxNr2.KeinTausendPkt = False
         Me.inpAdTelefaxNr2.Location = New System.Drawing.Point(103, 305)
@@ -483,7 +483,7 @@ Partial Class frmDebKredStamm
         Me.inpAdTelefaxNr.AnzDezimalzahlen = 0
         Me.inpAdTelefaxNr.BearbNummer = 0
         Me.inpAdTelefaxNr.Fehlermeldungen = False
-        Me.inpAdTelefaxNr.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdTelefaxNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdTelefaxNr.KeinMinus = False
         Me.inpAdTelefaxNr.KeinTausendPkt = False
         Me.inpAdTelefaxNr.Location = New System.Drawing.Point(103, 284)
@@ -501,7 +501,7 @@ Partial Class frmDebKredStamm
         Me.inpAdTelefonNr5.AnzDezimalzahlen = 0
         Me.inpAdTelefonNr5.BearbNummer = 0
         Me.inpAdTelefonNr5.Fehlermeldungen = False
-        Me.inpAdTelefonNr5.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdTelefonNr5.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdTelefonNr5.KeinMinus = False
         Me.inpAdTelefonNr5.KeinTausendPkt = False
         Me.inpAdTelefonNr5.Location = New System.Drawing.Point(103, 263)
@@ -519,7 +519,7 @@ Partial Class frmDebKredStamm
         Me.inpAdTelefonNr4.AnzDezimalzahlen = 0
         Me.inpAdTelefonNr4.BearbNummer = 0
         Me.inpAdTelefonNr4.Fehlermeldungen = False
-        Me.inpAdTelefonNr4.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdTelefonNr4.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdTelefonNr4.KeinMinus = False
         Me.inpAdTelefonNr4.KeinTausendPkt = False
         Me.inpAdTelefonNr4.Location = New System.Drawing.Point(103, 237)
@@ -537,7 +537,7 @@ Partial Class frmDebKredStamm
         Me.inpAdTelefonNr3.AnzDezimalzahlen = 0
         Me.inpAdTelefonNr3.BearbNummer = 0
         Me.inpAdTelefonNr3.Fehlermeldungen = False
-        Me.inpAdTelefonNr3.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdTelefonNr3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdTelefonNr3.KeinMinus = False
         Me.inpAdTelefonNr3.KeinTausendPkt = False
         Me.inpAdTelefonNr3.Location = New System.Drawing.Point(103, 215)
@@ -555,7 +555,7 @@ Partial Class frmDebKredStamm
         Me.inpAdTelefonNr2.AnzDezimalzahlen = 0
         Me.inpAdTelefonNr2.BearbNummer = 0
         Me.inpAdTelefonNr2.Fehlermeldungen = False
-        Me.inpAdTelefonNr2.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdTelefonNr2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdTelefonNr2.KeinMinus = False
         Me.inpAdTelefonNr2.KeinTausendPkt = False
         Me.inpAdTelefonNr2.Location = New System.Drawing.Point(103, 193)
@@ -573,7 +573,7 @@ Partial Class frmDebKredStamm
         Me.inpAdTelefonNr.AnzDezimalzahlen = 0
         Me.inpAdTelefonNr.BearbNummer = 0
         Me.inpAdTelefonNr.Fehlermeldungen = False
-        Me.inpAdTelefonNr.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdTelefonNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdTelefonNr.KeinMinus = False
         Me.inpAdTelefonNr.KeinTausendPkt = False
         Me.inpAdTelefonNr.Location = New System.Drawing.Point(103, 171)
@@ -610,7 +610,7 @@ Partial Class frmDebKredStamm
         Me.inpAdVersandZa.AnzDezimalzahlen = 0
         Me.inpAdVersandZa.BearbNummer = 0
         Me.inpAdVersandZa.Fehlermeldungen = False
-        Me.inpAdVersandZa.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdVersandZa.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdVersandZa.KeinMinus = True
         Me.inpAdVersandZa.KeinTausendPkt = True
         Me.inpAdVersandZa.Location = New System.Drawing.Point(404, 145)
@@ -648,7 +648,7 @@ Partial Class frmDebKredStamm
         Me.inpAdPlz.AnzDezimalzahlen = 0
         Me.inpAdPlz.BearbNummer = 0
         Me.inpAdPlz.Fehlermeldungen = False
-        Me.inpAdPlz.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdPlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdPlz.KeinMinus = True
         Me.inpAdPlz.KeinTausendPkt = True
         Me.inpAdPlz.Location = New System.Drawing.Point(103, 118)
@@ -667,7 +667,7 @@ Partial Class frmDebKredStamm
         Me.inpAdOrt.AnzDezimalzahlen = 0
         Me.inpAdOrt.BearbNummer = 0
         Me.inpAdOrt.Fehlermeldungen = False
-        Me.inpAdOrt.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdOrt.KeinMinus = False
         Me.inpAdOrt.KeinTausendPkt = False
         Me.inpAdOrt.Location = New System.Drawing.Point(196, 118)
@@ -696,7 +696,7 @@ Partial Class frmDebKredStamm
         Me.inpAdAnschrift.AnzDezimalzahlen = 0
         Me.inpAdAnschrift.BearbNummer = 0
         Me.inpAdAnschrift.Fehlermeldungen = False
-        Me.inpAdAnschrift.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdAnschrift.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdAnschrift.KeinMinus = False
         Me.inpAdAnschrift.KeinTausendPkt = False
         Me.inpAdAnschrift.Location = New System.Drawing.Point(103, 92)
@@ -725,7 +725,7 @@ Partial Class frmDebKredStamm
         Me.inpAdName3.AnzDezimalzahlen = 0
         Me.inpAdName3.BearbNummer = 0
         Me.inpAdName3.Fehlermeldungen = False
-        Me.inpAdName3.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdName3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdName3.KeinMinus = False
         Me.inpAdName3.KeinTausendPkt = False
         Me.inpAdName3.Location = New System.Drawing.Point(103, 66)
@@ -744,7 +744,7 @@ Partial Class frmDebKredStamm
         Me.inpAdName2.AnzDezimalzahlen = 0
         Me.inpAdName2.BearbNummer = 0
         Me.inpAdName2.Fehlermeldungen = False
-        Me.inpAdName2.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdName2.KeinMinus = False
         Me.inpAdName2.KeinTausendPkt = False
         Me.inpAdName2.Location = New System.Drawing.Point(103, 44)
@@ -763,7 +763,7 @@ Partial Class frmDebKredStamm
         Me.inpAdName.AnzDezimalzahlen = 0
         Me.inpAdName.BearbNummer = 0
         Me.inpAdName.Fehlermeldungen = False
-        Me.inpAdName.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdName.KeinMinus = False
         Me.inpAdName.KeinTausendPkt = False
         Me.inpAdName.Location = New System.Drawing.Point(103, 22)
@@ -865,7 +865,7 @@ Partial Class frmDebKredStamm
         Me.inpAdLtztMahnSaldo.AnzDezimalzahlen = 2
         Me.inpAdLtztMahnSaldo.BearbNummer = 0
         Me.inpAdLtztMahnSaldo.Fehlermeldungen = False
-        Me.inpAdLtztMahnSaldo.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdLtztMahnSaldo.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdLtztMahnSaldo.KeinMinus = True
         Me.inpAdLtztMahnSaldo.KeinTausendPkt = False
         Me.inpAdLtztMahnSaldo.Location = New System.Drawing.Point(94, 120)
@@ -883,7 +883,7 @@ Partial Class frmDebKredStamm
         Me.inpAdLtztMahnBewegBisDatum.AnzDezimalzahlen = 0
         Me.inpAdLtztMahnBewegBisDatum.BearbNummer = 0
         Me.inpAdLtztMahnBewegBisDatum.Fehlermeldungen = False
-        Me.inpAdLtztMahnBewegBisDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpAdLtztMahnBewegBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpAdLtztMahnBewegBisDatum.KeinMinus = False
         Me.inpAdLtztMahnBewegBisDatum.KeinTausendPkt = False
         Me.inpAdLtztMahnBewegBisDatum.Location = New System.Drawing.Point(94, 94)
@@ -901,7 +901,7 @@ Partial Class frmDebKredStamm
         Me.inpAdLtztMahndatum.AnzDezimalzahlen = 0
         Me.inpAdLtztMahndatum.BearbNummer = 0
         Me.inpAdLtztMahndatum.Fehlermeldungen = False
-        Me.inpAdLtztMahndatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpAdLtztMahndatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpAdLtztMahndatum.KeinMinus = False
         Me.inpAdLtztMahndatum.KeinTausendPkt = False
         Me.inpAdLtztMahndatum.Location = New System.Drawing.Point(94, 68)
@@ -919,7 +919,7 @@ Partial Class frmDebKredStamm
         Me.inpAdMahnHäufigkt.AnzDezimalzahlen = 0
         Me.inpAdMahnHäufigkt.BearbNummer = 0
         Me.inpAdMahnHäufigkt.Fehlermeldungen = False
-        Me.inpAdMahnHäufigkt.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdMahnHäufigkt.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdMahnHäufigkt.KeinMinus = True
         Me.inpAdMahnHäufigkt.KeinTausendPkt = True
         Me.inpAdMahnHäufigkt.Location = New System.Drawing.Point(94, 42)
@@ -937,7 +937,7 @@ Partial Class frmDebKredStamm
         Me.inpAdMahnstufe.AnzDezimalzahlen = 0
         Me.inpAdMahnstufe.BearbNummer = 0
         Me.inpAdMahnstufe.Fehlermeldungen = False
-        Me.inpAdMahnstufe.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdMahnstufe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdMahnstufe.KeinMinus = True
         Me.inpAdMahnstufe.KeinTausendPkt = True
         Me.inpAdMahnstufe.Location = New System.Drawing.Point(94, 16)
@@ -1014,7 +1014,7 @@ Partial Class frmDebKredStamm
         Me.inpAdBankKtoBezeich.AnzDezimalzahlen = 0
         Me.inpAdBankKtoBezeich.BearbNummer = 0
         Me.inpAdBankKtoBezeich.Fehlermeldungen = False
-        Me.inpAdBankKtoBezeich.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdBankKtoBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdBankKtoBezeich.KeinMinus = False
         Me.inpAdBankKtoBezeich.KeinTausendPkt = False
         Me.inpAdBankKtoBezeich.Location = New System.Drawing.Point(113, 163)
@@ -1041,7 +1041,7 @@ Partial Class frmDebKredStamm
         Me.inpAdIBAN.AnzDezimalzahlen = 0
         Me.inpAdIBAN.BearbNummer = 0
         Me.inpAdIBAN.Fehlermeldungen = False
-        Me.inpAdIBAN.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdIBAN.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdIBAN.KeinMinus = False
         Me.inpAdIBAN.KeinTausendPkt = False
         Me.inpAdIBAN.Location = New System.Drawing.Point(86, 46)
@@ -1059,7 +1059,7 @@ Partial Class frmDebKredStamm
         Me.inpAdBIC.AnzDezimalzahlen = 0
         Me.inpAdBIC.BearbNummer = 0
         Me.inpAdBIC.Fehlermeldungen = False
-        Me.inpAdBIC.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdBIC.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdBIC.KeinMinus = False
         Me.inpAdBIC.KeinTausendPkt = False
         Me.inpAdBIC.Location = New System.Drawing.Point(86, 20)
@@ -1095,7 +1095,7 @@ Partial Class frmDebKredStamm
         Me.inpAdBankKto.AnzDezimalzahlen = 0
         Me.inpAdBankKto.BearbNummer = 0
         Me.inpAdBankKto.Fehlermeldungen = False
-        Me.inpAdBankKto.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdBankKto.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdBankKto.KeinMinus = True
         Me.inpAdBankKto.KeinTausendPkt = True
         Me.inpAdBankKto.Location = New System.Drawing.Point(87, 105)
@@ -1113,7 +1113,7 @@ Partial Class frmDebKredStamm
         Me.inpAdBlz.AnzDezimalzahlen = 0
         Me.inpAdBlz.BearbNummer = 0
         Me.inpAdBlz.Fehlermeldungen = False
-        Me.inpAdBlz.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdBlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdBlz.KeinMinus = True
         Me.inpAdBlz.KeinTausendPkt = True
         Me.inpAdBlz.Location = New System.Drawing.Point(87, 79)
@@ -1180,7 +1180,7 @@ Partial Class frmDebKredStamm
         Me.inpAdSoftwartAnmerkungHB.AnzDezimalzahlen = 0
         Me.inpAdSoftwartAnmerkungHB.BearbNummer = 0
         Me.inpAdSoftwartAnmerkungHB.Fehlermeldungen = False
-        Me.inpAdSoftwartAnmerkungHB.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdSoftwartAnmerkungHB.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdSoftwartAnmerkungHB.KeinMinus = False
         Me.inpAdSoftwartAnmerkungHB.KeinTausendPkt = False
         Me.inpAdSoftwartAnmerkungHB.Location = New System.Drawing.Point(80, 46)
@@ -1225,7 +1225,7 @@ Partial Class frmDebKredStamm
         Me.inpAdSoftwartMonBetrHB.AnzDezimalzahlen = 2
         Me.inpAdSoftwartMonBetrHB.BearbNummer = 0
         Me.inpAdSoftwartMonBetrHB.Fehlermeldungen = False
-        Me.inpAdSoftwartMonBetrHB.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdSoftwartMonBetrHB.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdSoftwartMonBetrHB.KeinMinus = True
         Me.inpAdSoftwartMonBetrHB.KeinTausendPkt = False
         Me.inpAdSoftwartMonBetrHB.Location = New System.Drawing.Point(250, 16)
@@ -1252,7 +1252,7 @@ Partial Class frmDebKredStamm
         Me.inpAdSoftwartBisDatumHB.AnzDezimalzahlen = 0
         Me.inpAdSoftwartBisDatumHB.BearbNummer = 0
         Me.inpAdSoftwartBisDatumHB.Fehlermeldungen = False
-        Me.inpAdSoftwartBisDatumHB.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpAdSoftwartBisDatumHB.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpAdSoftwartBisDatumHB.KeinMinus = False
         Me.inpAdSoftwartBisDatumHB.KeinTausendPkt = False
         Me.inpAdSoftwartBisDatumHB.Location = New System.Drawing.Point(135, 16)
@@ -1270,7 +1270,7 @@ Partial Class frmDebKredStamm
         Me.inpAdSoftwartVonDatumHB.AnzDezimalzahlen = 0
         Me.inpAdSoftwartVonDatumHB.BearbNummer = 0
         Me.inpAdSoftwartVonDatumHB.Fehlermeldungen = False
-        Me.inpAdSoftwartVonDatumHB.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpAdSoftwartVonDatumHB.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpAdSoftwartVonDatumHB.KeinMinus = False
         Me.inpAdSoftwartVonDatumHB.KeinTausendPkt = False
         Me.inpAdSoftwartVonDatumHB.Location = New System.Drawing.Point(43, 16)
@@ -1325,7 +1325,7 @@ Partial Class frmDebKredStamm
         Me.inpAdSoftwartAnmerkungHV.AnzDezimalzahlen = 0
         Me.inpAdSoftwartAnmerkungHV.BearbNummer = 0
         Me.inpAdSoftwartAnmerkungHV.Fehlermeldungen = False
-        Me.inpAdSoftwartAnmerkungHV.FeldType = InputFeld.InputField.EFeldType.FreierText
+        Me.inpAdSoftwartAnmerkungHV.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdSoftwartAnmerkungHV.KeinMinus = False
         Me.inpAdSoftwartAnmerkungHV.KeinTausendPkt = False
         Me.inpAdSoftwartAnmerkungHV.Location = New System.Drawing.Point(80, 46)
@@ -1370,7 +1370,7 @@ Partial Class frmDebKredStamm
         Me.inpAdSoftwartMonBetrHv.AnzDezimalzahlen = 2
         Me.inpAdSoftwartMonBetrHv.BearbNummer = 0
         Me.inpAdSoftwartMonBetrHv.Fehlermeldungen = False
-        Me.inpAdSoftwartMonBetrHv.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAdSoftwartMonBetrHv.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAdSoftwartMonBetrHv.KeinMinus = True
         Me.inpAdSoftwartMonBetrHv.KeinTausendPkt = False
         Me.inpAdSoftwartMonBetrHv.Location = New System.Drawing.Point(250, 16)
@@ -1397,7 +1397,7 @@ Partial Class frmDebKredStamm
         Me.inpadSoftwartBisDatumHv.AnzDezimalzahlen = 0
         Me.inpadSoftwartBisDatumHv.BearbNummer = 0
         Me.inpadSoftwartBisDatumHv.Fehlermeldungen = False
-        Me.inpadSoftwartBisDatumHv.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpadSoftwartBisDatumHv.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpadSoftwartBisDatumHv.KeinMinus = False
         Me.inpadSoftwartBisDatumHv.KeinTausendPkt = False
         Me.inpadSoftwartBisDatumHv.Location = New System.Drawing.Point(135, 16)
@@ -1415,7 +1415,7 @@ Partial Class frmDebKredStamm
         Me.inpadSoftwartVonDatumHv.AnzDezimalzahlen = 0
         Me.inpadSoftwartVonDatumHv.BearbNummer = 0
         Me.inpadSoftwartVonDatumHv.Fehlermeldungen = False
-        Me.inpadSoftwartVonDatumHv.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpadSoftwartVonDatumHv.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpadSoftwartVonDatumHv.KeinMinus = False
         Me.inpadSoftwartVonDatumHv.KeinTausendPkt = False
         Me.inpadSoftwartVonDatumHv.Location = New System.Drawing.Point(43, 16)

@@ -20,11 +20,21 @@ Public Module mdlInitNeu
         Return dtStammData.AsEnumerable().Any(Function(r) CDec(r("AdNr")) = KundenNr And CInt(r("AdArtCode")) = ArtCode)
     End Function
 
+    ' Der neue Kunde übernimmt Name und Anschrift seiner Adresse; seine Zahlenfelder beginnen mit 0, so zeigen die
+    ' Auswahlfelder des Stamms ihren ersten Eintrag.
     Public Function InitKunde(ByVal Data As DataTable, ByVal KundenNr As Decimal, ByVal ArtCode As Integer, ByVal AdrRow As DataRow) As DataRow
         Dim KundeRow As DataRow = Data.NewRow
+        For Each Spalte As DataColumn In Data.Columns
+            If Spalte.DataType IsNot GetType(String) And Spalte.DataType IsNot GetType(Date) Then KundeRow(Spalte) = 0
+        Next
         KundeRow("AdNr") = KundenNr
         KundeRow("AdArtCode") = ArtCode
         KundeRow("AdrNr") = AdrRow("ADRNummer")
+        KundeRow("AdName") = AdrRow("ADRName")
+        KundeRow("AdName2") = AdrRow("ADRName2")
+        KundeRow("AdAnschrift") = AdrRow("ADRStrasse")
+        KundeRow("AdPlz") = AdrRow("ADRPLZ")
+        KundeRow("AdOrt") = AdrRow("ADROrt")
         Return KundeRow
     End Function
 

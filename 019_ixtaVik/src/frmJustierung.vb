@@ -38,7 +38,7 @@ Public Class frmJustierung
             Me.ToolBar.Visible = False
             DllName = "hvwZahlscheinDruck"
 
-            getPrinters(cmbPrinters)
+            funktionen.getPrinters(cmbPrinters)
             ' If Printer is not in the list, the selection stays unchanged. The explicit call
             ' below still loads the fields, even when no SelectedIndexChanged was raised.
             If Printer <> "" Then
@@ -47,7 +47,7 @@ Public Class frmJustierung
             PrinterSelect()
             ' Scales the form font. For example, a factor of 1.25 turns an 8 pt font into 10 pt.
             ' AutoScaleMode is set afterwards so the controls scale with the new font.
-            Me.Font = New System.Drawing.Font(Font.FontFamily, Font.Size * Convert.ToSingle(GlobaleProperties.Info.ScaleFaktor))
+            Me.Font = New System.Drawing.Font(Font.FontFamily, Font.Size * Convert.ToSingle(Info.ScaleFaktor))
             Me.AutoScaleMode = AutoScaleMode.Font
         Catch ex As Exception
             ProgrammName = "frmJustierung, in FormLoad"
@@ -57,12 +57,12 @@ Public Class frmJustierung
 
     Private Sub PrinterSelect()
         Try
-            EinstData = dbDruckEinstellungen.EinstSelect(FORM_NAME, cmbPrinters.SelectedItem, HvDbPfadAllg)
+            EinstData = dbDruckEinstellungen.EinstSelect(FORM_NAME, cmbPrinters.SelectedItem, Info.HvDbPfadAllg)
 
             If EinstData.Rows.Count = 0 Then                                                                        'Wenn es diesen Rechner bzw. Drucker noch nicht gibt wird ein neuer Datensatz angelegt mit Einstellungen 0
                 ' The row is created as soon as a printer is selected, even if the dialog is then
                 ' closed without saving.
-                dbDruckEinstellungen.AddNewPrinter(FORM_NAME, cmbPrinters.SelectedItem, HvDbPfadAllg)
+                dbDruckEinstellungen.AddNewPrinter(FORM_NAME, cmbPrinters.SelectedItem, Info.HvDbPfadAllg)
                 inpObererRand.Text = 0
                 inpLinkerRand.Text = 0
                 inpOCRB.Text = 0
@@ -102,7 +102,7 @@ Public Class frmJustierung
                 ' must be kept. CDbl parses with the current culture, and empty or non-numeric
                 ' text lands in the catch.
                 Dim DGKeys As Double() = {CDbl(inpObererRand.Text), CDbl(inpLinkerRand.Text), CDbl(inpOCRB.Text)}
-                dbDruckEinstellungen.UpdatePrinterRow(FORM_NAME, cmbPrinters.SelectedItem, GlobaleProperties.Info.HvDbPfadAllg, DGKeys)
+                dbDruckEinstellungen.UpdatePrinterRow(FORM_NAME, cmbPrinters.SelectedItem, Info.HvDbPfadAllg, DGKeys)
 
             Catch ex As Exception
                 MsgBox("Es wurden falsche Werte übergeben, bitte versuchen Sie es erneut.", vbExclamation, "Speichern wurde abgebrochen")
@@ -287,7 +287,7 @@ Public Class frmJustierung
             End If
 
             If Art = frmZahlscheinDruck.ZahlscheinArt.Standard Then
-                ListLabel.SetDataBinding(Tabelle, "Tabelle")
+                Info.ListLabel.SetDataBinding(Tabelle, "Tabelle")
             Else
                 ' Both tables are built anew on each click. This matters because a DataTable can
                 ' belong to only one DataSet.
@@ -303,42 +303,42 @@ Public Class frmJustierung
                 If Art = frmZahlscheinDruck.ZahlscheinArt.Quartalsset Then
                     DS.Relations.Add("Verbindung2", Tabelle.Columns("ZahlscheinID"), PoTabelle.Columns("ZahlscheinID"), False)
                 End If
-                ListLabel.SetDataBinding(DS)
+                Info.ListLabel.SetDataBinding(DS)
             End If
 
             ' Uses the field contents as they are now, so edits can be previewed before saving.
             ' The variable names must match those used in the templates.
-            ListLabel.Variables.Add(Trim("Abstand_Oben"), CDbl(inpObererRand.Text))                  'Rand oben
-            ListLabel.Variables.Add(Trim("Abstand_Rechts"), CDbl(inpLinkerRand.Text))               'Rand rechts
-            ListLabel.Variables.Add(Trim("OCRB_ZS_Oben"), CDbl(inpOCRB.Text))
-            ListLabel.Variables.Add("KeineAnrede", False)
-            ListLabel.Variables.Add("Dauerverrechnung", True)
-            ListLabel.Variables.Add("KeineAdresse", False)
-            ListLabel.Variables.Add("MandantName1", "Mandant Name 1")
-            ListLabel.Variables.Add("MandantName2", "MandName2")
-            ListLabel.Variables.Add("MandantName3", "MandName3")
-            ListLabel.Variables.Add("MandantAnschrift", "MandAnschrift")
-            ListLabel.Variables.Add("TextVerkleinern", False)
+            Info.ListLabel.Variables.Add(Trim("Abstand_Oben"), CDbl(inpObererRand.Text))                  'Rand oben
+            Info.ListLabel.Variables.Add(Trim("Abstand_Rechts"), CDbl(inpLinkerRand.Text))               'Rand rechts
+            Info.ListLabel.Variables.Add(Trim("OCRB_ZS_Oben"), CDbl(inpOCRB.Text))
+            Info.ListLabel.Variables.Add("KeineAnrede", False)
+            Info.ListLabel.Variables.Add("Dauerverrechnung", True)
+            Info.ListLabel.Variables.Add("KeineAdresse", False)
+            Info.ListLabel.Variables.Add("MandantName1", "Mandant Name 1")
+            Info.ListLabel.Variables.Add("MandantName2", "MandName2")
+            Info.ListLabel.Variables.Add("MandantName3", "MandName3")
+            Info.ListLabel.Variables.Add("MandantAnschrift", "MandAnschrift")
+            Info.ListLabel.Variables.Add("TextVerkleinern", False)
 
             Select Case Art
                 Case frmZahlscheinDruck.ZahlscheinArt.Standard
                     ' If Art matches no case, AutoProjectFile keeps whatever value it had before.
-                    ListLabel.AutoProjectFile = HvDbPfadTemplate & "\Templates\Zahlscheine Standard.lst"
+                    Info.ListLabel.AutoProjectFile = Info.HvDbPfadTemplate & "\Templates\Zahlscheine Standard.lst"
                 Case frmZahlscheinDruck.ZahlscheinArt.Monatsset
-                    ListLabel.AutoProjectFile = HvDbPfadTemplate & "\Templates\Zahlschein Monatsset.lst"
+                    Info.ListLabel.AutoProjectFile = Info.HvDbPfadTemplate & "\Templates\Zahlschein Monatsset.lst"
                 Case frmZahlscheinDruck.ZahlscheinArt.Quartalsset
-                    ListLabel.AutoProjectFile = HvDbPfadTemplate & "\Templates\Zahlschein Quartalset.lst"
+                    Info.ListLabel.AutoProjectFile = Info.HvDbPfadTemplate & "\Templates\Zahlschein Quartalset.lst"
                 Case frmZahlscheinDruck.ZahlscheinArt.Verständigung
-                    ListLabel.AutoProjectFile = HvDbPfadTemplate & "\Templates\Verständigung Quer.lst"
+                    Info.ListLabel.AutoProjectFile = Info.HvDbPfadTemplate & "\Templates\Verständigung Quer.lst"
             End Select
 
-            ListLabel.AutoShowSelectFile = False
-            ListLabel.AutoDestination = LlPrintMode.Preview
-            ListLabel.AutoShowPrintOptions = False
+            Info.ListLabel.AutoShowSelectFile = False
+            Info.ListLabel.AutoDestination = LlPrintMode.Preview
+            Info.ListLabel.AutoShowPrintOptions = False
 
             ' The preview is produced for the printer picked in the list, the one whose offsets
             ' are being edited, and no file or print-options dialog is shown.
-            ListLabel.Print(cmbPrinters.SelectedItem)
+            Info.ListLabel.Print(cmbPrinters.SelectedItem)
 
         Catch ex As Exception
             ProgrammName = "frmJustierung, in cmdVorschauClick"

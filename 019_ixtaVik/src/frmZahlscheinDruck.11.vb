@@ -231,7 +231,7 @@ Partial Public Class frmZahlscheinDruck
 			' An unset end date, either the default or the zero date 30.12.1899, is replaced with
 			' a date derived from monstat.
 			If monstatbis = #12:00:00 AM# Or monstatbis = "30.12.1899" Then
-				monstatbis = dhLastDayinMonth(monstat)
+				monstatbis = funktionen.dhLastDayinMonth(monstat)
 			End If
 
 			whereparas = whereparasetzenSubBN(ObjNr, BeNr, SubBnNr, bBKNachV, True, monstat, monstatbis, retwert)

@@ -6,5 +6,8 @@ Partial Class frmZahlscheinDruck
         Monatsset = 1
         Quartalsset = 2
         Verständigung = 3
+        Einmalrechnungen = 4
+        Dauerbelastungen = 5
+        Objekt = 6
     End Enum
 End Class

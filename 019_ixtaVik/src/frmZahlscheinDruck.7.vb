@@ -176,7 +176,7 @@ Partial Public Class frmZahlscheinDruck
                 End If
                 aktPoNettobetrag = .Item("VoPoBetrag")
                 ' Zero counts as positive, so Vorz is only ever -1 or 1.
-                Vorz = Switch(aktPoNettobetrag < 0, -1,
+                Vorz = Interaction.Switch(aktPoNettobetrag < 0, -1,
                               Not (aktPoNettobetrag < 0), 1)
 
                 ' Commercial rounding on the magnitude, with the sign restored after, so credits

@@ -147,7 +147,7 @@ Partial Public Class frmZahlscheinDruck
                 PoBetrag = .Item("SubVoPoBetrag")
                 Dim  VZ As Integer  'Vorzeichen
                 ' A zero amount counts as positive, so VZ is never 0.
-                VZ = Switch(PoBetrag < 0,-1 , PoBetrag >= 0, 1)
+                VZ = Interaction.Switch(PoBetrag < 0,-1 , PoBetrag >= 0, 1)
                 ' Rounds the VAT on the amount's magnitude and reapplies the sign afterwards, so
                 ' credits and charges round the same way. Int floors, and the added 0.0051 makes
                 ' the cut-off 0.0049 rather than 0.005. For example, 123.45 at 20 gives 24.69 +

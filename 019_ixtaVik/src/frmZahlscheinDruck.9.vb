@@ -7,7 +7,6 @@ Imports hvwDBCon
 Imports ixtaVik.HilfsMod
 Imports ixtaVik.cTextJustify
 Imports ixtaVik.mdlWsBerechnen
-Imports System.Windows.Forms.MessageBoxButtons
 Imports quariRa.Checker
 Imports hvwAllgError
 Imports hvwZwInfo
@@ -79,7 +78,7 @@ Partial Public Class frmZahlscheinDruck
                                 ' For Verständigung the period becomes the whole month of the
                                 ' reference date.
                                 monstat = BeRow!BnBezugsDatum
-                                monstatbis = dhLastDayinMonth(monstat)
+                                monstatbis = funktionen.dhLastDayinMonth(monstat)
                                 BnNr = 0
                             End If
                         Else
@@ -205,7 +204,7 @@ Partial Public Class frmZahlscheinDruck
                             If Art = ZahlscheinArt.Verständigung Then
                                 SubBnNr += 1
                                 monstat = BeRow!SubBnBezugsDatum
-                                monstatbis = dhLastDayinMonth(monstat)
+                                monstatbis = funktionen.dhLastDayinMonth(monstat)
                                 SubBnNr = 0
                             End If
                         Else

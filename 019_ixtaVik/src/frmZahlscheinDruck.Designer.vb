@@ -312,7 +312,7 @@ Partial Class frmZahlscheinDruck
         Me.inpMonStatInd.BearbNummer = 0
         Me.inpMonStatInd.Enabled = False
         Me.inpMonStatInd.Fehlermeldungen = False
-        Me.inpMonStatInd.FeldType = InputFeld.InputField.EFeldType.MonatsstatusIndizierung
+        Me.inpMonStatInd.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpMonStatInd.KeinMinus = False
         Me.inpMonStatInd.KeinTausendPkt = False
         Me.inpMonStatInd.Location = New System.Drawing.Point(9, 170)
@@ -537,7 +537,7 @@ Partial Class frmZahlscheinDruck
         Me.inpAnzLeerZS.AnzDezimalzahlen = 0
         Me.inpAnzLeerZS.BearbNummer = 0
         Me.inpAnzLeerZS.Fehlermeldungen = False
-        Me.inpAnzLeerZS.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpAnzLeerZS.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAnzLeerZS.KeinMinus = True
         Me.inpAnzLeerZS.KeinTausendPkt = True
         Me.inpAnzLeerZS.Location = New System.Drawing.Point(165, 211)
@@ -564,7 +564,7 @@ Partial Class frmZahlscheinDruck
         Me.inpZSVerwendung.AnzDezimalzahlen = 0
         Me.inpZSVerwendung.BearbNummer = 0
         Me.inpZSVerwendung.Fehlermeldungen = False
-        Me.inpZSVerwendung.FeldType = InputFeld.InputField.EFeldType.Text80
+        Me.inpZSVerwendung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpZSVerwendung.KeinMinus = False
         Me.inpZSVerwendung.KeinTausendPkt = False
         Me.inpZSVerwendung.Location = New System.Drawing.Point(9, 170)
@@ -591,7 +591,7 @@ Partial Class frmZahlscheinDruck
         Me.inpZSKontobezeich.AnzDezimalzahlen = 0
         Me.inpZSKontobezeich.BearbNummer = 0
         Me.inpZSKontobezeich.Fehlermeldungen = False
-        Me.inpZSKontobezeich.FeldType = InputFeld.InputField.EFeldType.Text80
+        Me.inpZSKontobezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpZSKontobezeich.KeinMinus = False
         Me.inpZSKontobezeich.KeinTausendPkt = False
         Me.inpZSKontobezeich.Location = New System.Drawing.Point(9, 131)
@@ -618,7 +618,7 @@ Partial Class frmZahlscheinDruck
         Me.inpZSBIC.AnzDezimalzahlen = 0
         Me.inpZSBIC.BearbNummer = 0
         Me.inpZSBIC.Fehlermeldungen = False
-        Me.inpZSBIC.FeldType = InputFeld.InputField.EFeldType.Text80
+        Me.inpZSBIC.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpZSBIC.KeinMinus = False
         Me.inpZSBIC.KeinTausendPkt = False
         Me.inpZSBIC.Location = New System.Drawing.Point(76, 86)
@@ -645,7 +645,7 @@ Partial Class frmZahlscheinDruck
         Me.inpZSIBAN.AnzDezimalzahlen = 0
         Me.inpZSIBAN.BearbNummer = 0
         Me.inpZSIBAN.Fehlermeldungen = False
-        Me.inpZSIBAN.FeldType = InputFeld.InputField.EFeldType.Text80
+        Me.inpZSIBAN.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpZSIBAN.KeinMinus = False
         Me.inpZSIBAN.KeinTausendPkt = False
         Me.inpZSIBAN.Location = New System.Drawing.Point(76, 59)
@@ -672,7 +672,7 @@ Partial Class frmZahlscheinDruck
         Me.inpZSBetrag.AnzDezimalzahlen = 2
         Me.inpZSBetrag.BearbNummer = 2
         Me.inpZSBetrag.Fehlermeldungen = False
-        Me.inpZSBetrag.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpZSBetrag.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpZSBetrag.KeinMinus = False
         Me.inpZSBetrag.KeinTausendPkt = False
         Me.inpZSBetrag.Location = New System.Drawing.Point(76, 32)

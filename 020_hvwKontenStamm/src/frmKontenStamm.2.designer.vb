@@ -212,7 +212,7 @@ Partial Class frmKontenStamm
         Me.inpKontoBmdBuchungsSymbol.AnzDezimalzahlen = 0
         Me.inpKontoBmdBuchungsSymbol.BearbNummer = 0
         Me.inpKontoBmdBuchungsSymbol.Fehlermeldungen = False
-        Me.inpKontoBmdBuchungsSymbol.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoBmdBuchungsSymbol.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoBmdBuchungsSymbol.KeinMinus = False
         Me.inpKontoBmdBuchungsSymbol.KeinTausendPkt = False
         Me.inpKontoBmdBuchungsSymbol.Location = New System.Drawing.Point(185, 287)
@@ -272,7 +272,7 @@ Partial Class frmKontenStamm
         Me.inpKontoVerdichtKZ.AnzDezimalzahlen = 0
         Me.inpKontoVerdichtKZ.BearbNummer = 0
         Me.inpKontoVerdichtKZ.Fehlermeldungen = False
-        Me.inpKontoVerdichtKZ.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoVerdichtKZ.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoVerdichtKZ.KeinMinus = False
         Me.inpKontoVerdichtKZ.KeinTausendPkt = False
         Me.inpKontoVerdichtKZ.Location = New System.Drawing.Point(524, 31)
@@ -290,7 +290,7 @@ Partial Class frmKontenStamm
         Me.inpKontoHVSperre.AnzDezimalzahlen = 0
         Me.inpKontoHVSperre.BearbNummer = 0
         Me.inpKontoHVSperre.Fehlermeldungen = False
-        Me.inpKontoHVSperre.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoHVSperre.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoHVSperre.KeinMinus = False
         Me.inpKontoHVSperre.KeinTausendPkt = False
         Me.inpKontoHVSperre.Location = New System.Drawing.Point(422, 31)
@@ -308,7 +308,7 @@ Partial Class frmKontenStamm
         Me.inpKontoBuchArt.AnzDezimalzahlen = 0
         Me.inpKontoBuchArt.BearbNummer = 0
         Me.inpKontoBuchArt.Fehlermeldungen = False
-        Me.inpKontoBuchArt.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoBuchArt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoBuchArt.KeinMinus = False
         Me.inpKontoBuchArt.KeinTausendPkt = False
         Me.inpKontoBuchArt.Location = New System.Drawing.Point(327, 31)
@@ -326,7 +326,7 @@ Partial Class frmKontenStamm
         Me.inpKontoSachKTNr.AnzDezimalzahlen = 0
         Me.inpKontoSachKTNr.BearbNummer = 0
         Me.inpKontoSachKTNr.Fehlermeldungen = False
-        Me.inpKontoSachKTNr.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoSachKTNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoSachKTNr.KeinMinus = False
         Me.inpKontoSachKTNr.KeinTausendPkt = False
         Me.inpKontoSachKTNr.Location = New System.Drawing.Point(195, 31)
@@ -344,7 +344,7 @@ Partial Class frmKontenStamm
         Me.inpKontoSAPKtNr2.AnzDezimalzahlen = 0
         Me.inpKontoSAPKtNr2.BearbNummer = 0
         Me.inpKontoSAPKtNr2.Fehlermeldungen = False
-        Me.inpKontoSAPKtNr2.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoSAPKtNr2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoSAPKtNr2.KeinMinus = False
         Me.inpKontoSAPKtNr2.KeinTausendPkt = False
         Me.inpKontoSAPKtNr2.Location = New System.Drawing.Point(138, 31)
@@ -362,7 +362,7 @@ Partial Class frmKontenStamm
         Me.inpKontoSAPKtNr.AnzDezimalzahlen = 0
         Me.inpKontoSAPKtNr.BearbNummer = 0
         Me.inpKontoSAPKtNr.Fehlermeldungen = False
-        Me.inpKontoSAPKtNr.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoSAPKtNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoSAPKtNr.KeinMinus = False
         Me.inpKontoSAPKtNr.KeinTausendPkt = False
         Me.inpKontoSAPKtNr.Location = New System.Drawing.Point(81, 31)
@@ -444,7 +444,7 @@ Partial Class frmKontenStamm
         Me.inpKontoVSTKuerz.AnzDezimalzahlen = 0
         Me.inpKontoVSTKuerz.BearbNummer = 0
         Me.inpKontoVSTKuerz.Fehlermeldungen = False
-        Me.inpKontoVSTKuerz.FeldType = InputFeld.InputField.EFeldType.fGanzeZahl
+        Me.inpKontoVSTKuerz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKontoVSTKuerz.KeinMinus = True
         Me.inpKontoVSTKuerz.KeinTausendPkt = True
         Me.inpKontoVSTKuerz.Location = New System.Drawing.Point(185, 202)
@@ -533,7 +533,7 @@ Partial Class frmKontenStamm
         Me.inpKontoUstKtoNr.AnzDezimalzahlen = 0
         Me.inpKontoUstKtoNr.BearbNummer = 0
         Me.inpKontoUstKtoNr.Fehlermeldungen = False
-        Me.inpKontoUstKtoNr.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoUstKtoNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoUstKtoNr.KeinMinus = False
         Me.inpKontoUstKtoNr.KeinTausendPkt = False
         Me.inpKontoUstKtoNr.Location = New System.Drawing.Point(185, 179)
@@ -569,7 +569,7 @@ Partial Class frmKontenStamm
         Me.inpKontoAnmerkung2.AnzDezimalzahlen = 0
         Me.inpKontoAnmerkung2.BearbNummer = 0
         Me.inpKontoAnmerkung2.Fehlermeldungen = False
-        Me.inpKontoAnmerkung2.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoAnmerkung2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoAnmerkung2.KeinMinus = False
         Me.inpKontoAnmerkung2.KeinTausendPkt = False
         Me.inpKontoAnmerkung2.Location = New System.Drawing.Point(185, 70)
@@ -587,7 +587,7 @@ Partial Class frmKontenStamm
         Me.inpKontoAnmerkung1.AnzDezimalzahlen = 0
         Me.inpKontoAnmerkung1.BearbNummer = 0
         Me.inpKontoAnmerkung1.Fehlermeldungen = False
-        Me.inpKontoAnmerkung1.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoAnmerkung1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoAnmerkung1.KeinMinus = False
         Me.inpKontoAnmerkung1.KeinTausendPkt = False
         Me.inpKontoAnmerkung1.Location = New System.Drawing.Point(185, 49)
@@ -605,7 +605,7 @@ Partial Class frmKontenStamm
         Me.inpKontoBezeichnung.AnzDezimalzahlen = 0
         Me.inpKontoBezeichnung.BearbNummer = 0
         Me.inpKontoBezeichnung.Fehlermeldungen = False
-        Me.inpKontoBezeichnung.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoBezeichnung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoBezeichnung.KeinMinus = False
         Me.inpKontoBezeichnung.KeinTausendPkt = False
         Me.inpKontoBezeichnung.Location = New System.Drawing.Point(185, 23)
@@ -851,7 +851,7 @@ Partial Class frmKontenStamm
         Me.inpAbrSchlPos.AnzDezimalzahlen = 0
         Me.inpAbrSchlPos.BearbNummer = 0
         Me.inpAbrSchlPos.Fehlermeldungen = False
-        Me.inpAbrSchlPos.FeldType = InputFeld.InputField.EFeldType.fGanzeZahl
+        Me.inpAbrSchlPos.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAbrSchlPos.KeinMinus = True
         Me.inpAbrSchlPos.KeinTausendPkt = True
         Me.inpAbrSchlPos.Location = New System.Drawing.Point(171, 146)
@@ -1104,7 +1104,7 @@ Partial Class frmKontenStamm
         Me.inpKontoHmzResPos.AnzDezimalzahlen = 0
         Me.inpKontoHmzResPos.BearbNummer = 0
         Me.inpKontoHmzResPos.Fehlermeldungen = False
-        Me.inpKontoHmzResPos.FeldType = InputFeld.InputField.EFeldType.fGanzeZahl
+        Me.inpKontoHmzResPos.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKontoHmzResPos.KeinMinus = True
         Me.inpKontoHmzResPos.KeinTausendPkt = True
         Me.inpKontoHmzResPos.Location = New System.Drawing.Point(577, 47)
@@ -1382,7 +1382,7 @@ Partial Class frmKontenStamm
         Me.inpBilHv7Pos3.AnzDezimalzahlen = 0
         Me.inpBilHv7Pos3.BearbNummer = 0
         Me.inpBilHv7Pos3.Fehlermeldungen = False
-        Me.inpBilHv7Pos3.FeldType = InputFeld.InputField.EFeldType.fGanzeZahl
+        Me.inpBilHv7Pos3.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBilHv7Pos3.KeinMinus = True
         Me.inpBilHv7Pos3.KeinTausendPkt = True
         Me.inpBilHv7Pos3.Location = New System.Drawing.Point(198, 123)
@@ -1400,7 +1400,7 @@ Partial Class frmKontenStamm
         Me.InputField2.AnzDezimalzahlen = 0
         Me.InputField2.BearbNummer = 0
         Me.InputField2.Fehlermeldungen = False
-        Me.InputField2.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.InputField2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.InputField2.KeinMinus = False
         Me.InputField2.KeinTausendPkt = False
         Me.InputField2.Location = New System.Drawing.Point(198, 123)
@@ -1418,7 +1418,7 @@ Partial Class frmKontenStamm
         Me.inpBilHv7Pos2.AnzDezimalzahlen = 0
         Me.inpBilHv7Pos2.BearbNummer = 0
         Me.inpBilHv7Pos2.Fehlermeldungen = False
-        Me.inpBilHv7Pos2.FeldType = InputFeld.InputField.EFeldType.fGanzeZahl
+        Me.inpBilHv7Pos2.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBilHv7Pos2.KeinMinus = True
         Me.inpBilHv7Pos2.KeinTausendPkt = True
         Me.inpBilHv7Pos2.Location = New System.Drawing.Point(167, 123)
@@ -1436,7 +1436,7 @@ Partial Class frmKontenStamm
         Me.InputField1.AnzDezimalzahlen = 0
         Me.InputField1.BearbNummer = 0
         Me.InputField1.Fehlermeldungen = False
-        Me.InputField1.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.InputField1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.InputField1.KeinMinus = False
         Me.InputField1.KeinTausendPkt = False
         Me.InputField1.Location = New System.Drawing.Point(167, 123)
@@ -1454,7 +1454,7 @@ Partial Class frmKontenStamm
         Me.inpBilHv7Pos1.AnzDezimalzahlen = 0
         Me.inpBilHv7Pos1.BearbNummer = 0
         Me.inpBilHv7Pos1.Fehlermeldungen = False
-        Me.inpBilHv7Pos1.FeldType = InputFeld.InputField.EFeldType.fGanzeZahl
+        Me.inpBilHv7Pos1.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBilHv7Pos1.KeinMinus = True
         Me.inpBilHv7Pos1.KeinTausendPkt = True
         Me.inpBilHv7Pos1.Location = New System.Drawing.Point(136, 123)
@@ -1472,7 +1472,7 @@ Partial Class frmKontenStamm
         Me.inpKontoEbkKontoNr.AnzDezimalzahlen = 0
         Me.inpKontoEbkKontoNr.BearbNummer = 0
         Me.inpKontoEbkKontoNr.Fehlermeldungen = False
-        Me.inpKontoEbkKontoNr.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoEbkKontoNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoEbkKontoNr.KeinMinus = False
         Me.inpKontoEbkKontoNr.KeinTausendPkt = False
         Me.inpKontoEbkKontoNr.Location = New System.Drawing.Point(136, 91)
@@ -1490,7 +1490,7 @@ Partial Class frmKontenStamm
         Me.inpKontoSbkGuvKontoNr.AnzDezimalzahlen = 0
         Me.inpKontoSbkGuvKontoNr.BearbNummer = 0
         Me.inpKontoSbkGuvKontoNr.Fehlermeldungen = False
-        Me.inpKontoSbkGuvKontoNr.FeldType = InputFeld.InputField.EFeldType.fTextFeld
+        Me.inpKontoSbkGuvKontoNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoSbkGuvKontoNr.KeinMinus = False
         Me.inpKontoSbkGuvKontoNr.KeinTausendPkt = False
         Me.inpKontoSbkGuvKontoNr.Location = New System.Drawing.Point(136, 63)

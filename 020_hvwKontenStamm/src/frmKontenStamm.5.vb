@@ -107,7 +107,7 @@ Partial Public Class frmKontenStamm
 
                 sachkontenNummer = hvwMsgBox.inputMessage(
                     "um ein neues Konto zu eröffnen, geben Sie jetzt die neue Kontonummer 4-, 5- oder 6-stellig ein: ",
-                    InputFeld.InputField.EFeldType.Integer_, 6, "neuen Kontenstamm eröffnen", sachkontenNummer, True, True, "")
+                    InputFeld.InputField.EFeldType.Text, 6, "neuen Kontenstamm eröffnen", sachkontenNummer, True, True, "")
 
                 If sachkontenNummer = "" Then 'cancel
                     Exit Sub
@@ -129,7 +129,7 @@ Partial Public Class frmKontenStamm
 
             If intKontostammpos < 0 Then
                 hvwUebernahme.init(Info, AuswahlBuJahr)
-                Dim kontoVorlagenNummer As String = hvwUebernahme.LadeUebernahmeForm(InputFeld.InputField.EFeldType.Integer_, 6,
+                Dim kontoVorlagenNummer As String = hvwUebernahme.LadeUebernahmeForm(InputFeld.InputField.EFeldType.Text, 6,
                         "Daten von vorhandenem Konto übernehmen",
                         "Ein neuer, leerer Konten-Stammsatz wurde angelegt." & vbNewLine & vbNewLine &
                         "Sie können jetzt die Kontendaten von einem bereits vorhandenen Kontoenstamm automatisch übernehmen (Arbeitsersparnis)." & vbNewLine &

@@ -94,7 +94,7 @@ Partial Class frmNeuTermin
         Me.inpBetreff.AnzDezimalzahlen = 0
         Me.inpBetreff.BearbNummer = 0
         Me.inpBetreff.Fehlermeldungen = False
-        Me.inpBetreff.FeldType = InputFeld.InputField.EFeldType.String
+        Me.inpBetreff.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBetreff.KeinMinus = False
         Me.inpBetreff.KeinTausendPkt = False
         Me.inpBetreff.Location = New System.Drawing.Point(70, 35)
@@ -112,7 +112,7 @@ Partial Class frmNeuTermin
         Me.inpOrt.AnzDezimalzahlen = 0
         Me.inpOrt.BearbNummer = 0
         Me.inpOrt.Fehlermeldungen = False
-        Me.inpOrt.FeldType = InputFeld.InputField.EFeldType.String
+        Me.inpOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpOrt.KeinMinus = False
         Me.inpOrt.KeinTausendPkt = False
         Me.inpOrt.Location = New System.Drawing.Point(70, 56)

@@ -59,7 +59,7 @@ Public Class frmManuellUpdate
         Try
             updatesAuswahl = New List(Of Update)
             ' Reset in Finally, so it is cleared again even on the early return below.
-            HvwProperties.DisableObjektSperre = True
+            HvwProperties.hvwProperties.DisableObjektSperre = True
 
             If lstUpdatesAuswahl.Items.Count = 0 Then
                 Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es wurden keine Updates zur Durchführung ausgewählt.", ToolTipIcon.Error)
@@ -102,7 +102,7 @@ Public Class frmManuellUpdate
             err.ProgrammName = "frmManuellUpdate, in cmdOk_Click"
             err.VbStandardFehler(ex)
         Finally
-            HvwProperties.DisableObjektSperre = False
+            HvwProperties.hvwProperties.DisableObjektSperre = False
         End Try
     End Sub
 

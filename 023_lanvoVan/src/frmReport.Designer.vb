@@ -33,7 +33,7 @@ Partial Class frmReport
         Me.anzeigeReport.AnzDezimalzahlen = 0
         Me.anzeigeReport.BearbNummer = 0
         Me.anzeigeReport.Fehlermeldungen = False
-        Me.anzeigeReport.FeldType = InputFeld.InputField.EFeldType.Memo
+        Me.anzeigeReport.FeldType = InputFeld.InputField.EFeldType.Text
         Me.anzeigeReport.KeinMinus = False
         Me.anzeigeReport.KeinTausendPkt = False
         Me.anzeigeReport.Location = New System.Drawing.Point(12, 12)

@@ -238,7 +238,7 @@ Partial Class frmAdressStamm
         Me.inpADRNation.AnzDezimalzahlen = 0
         Me.inpADRNation.BearbNummer = 0
         Me.inpADRNation.Fehlermeldungen = False
-        Me.inpADRNation.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRNation.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRNation.KeinMinus = False
         Me.inpADRNation.KeinTausendPkt = False
         Me.inpADRNation.Location = New System.Drawing.Point(11, 105)
@@ -257,7 +257,7 @@ Partial Class frmAdressStamm
         Me.inpADRStrasse.AnzDezimalzahlen = 0
         Me.inpADRStrasse.BearbNummer = 0
         Me.inpADRStrasse.Fehlermeldungen = False
-        Me.inpADRStrasse.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRStrasse.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRStrasse.KeinMinus = False
         Me.inpADRStrasse.KeinTausendPkt = False
         Me.inpADRStrasse.Location = New System.Drawing.Point(8, 16)
@@ -284,7 +284,7 @@ Partial Class frmAdressStamm
         Me.inpADRPlz.AnzDezimalzahlen = 0
         Me.inpADRPlz.BearbNummer = 0
         Me.inpADRPlz.Fehlermeldungen = False
-        Me.inpADRPlz.FeldType = InputFeld.InputField.EFeldType.vDecimal
+        Me.inpADRPlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpADRPlz.KeinMinus = True
         Me.inpADRPlz.KeinTausendPkt = True
         Me.inpADRPlz.Location = New System.Drawing.Point(114, 105)
@@ -311,7 +311,7 @@ Partial Class frmAdressStamm
         Me.inpADROrt.AnzDezimalzahlen = 0
         Me.inpADROrt.BearbNummer = 0
         Me.inpADROrt.Fehlermeldungen = False
-        Me.inpADROrt.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADROrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADROrt.KeinMinus = False
         Me.inpADROrt.KeinTausendPkt = False
         Me.inpADROrt.Location = New System.Drawing.Point(217, 105)
@@ -338,7 +338,7 @@ Partial Class frmAdressStamm
         Me.inpADRTuerNr.AnzDezimalzahlen = 0
         Me.inpADRTuerNr.BearbNummer = 0
         Me.inpADRTuerNr.Fehlermeldungen = False
-        Me.inpADRTuerNr.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRTuerNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRTuerNr.KeinMinus = False
         Me.inpADRTuerNr.KeinTausendPkt = False
         Me.inpADRTuerNr.Location = New System.Drawing.Point(8, 63)
@@ -365,7 +365,7 @@ Partial Class frmAdressStamm
         Me.inpADRStock.AnzDezimalzahlen = 0
         Me.inpADRStock.BearbNummer = 0
         Me.inpADRStock.Fehlermeldungen = False
-        Me.inpADRStock.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRStock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRStock.KeinMinus = False
         Me.inpADRStock.KeinTausendPkt = False
         Me.inpADRStock.Location = New System.Drawing.Point(114, 63)
@@ -392,7 +392,7 @@ Partial Class frmAdressStamm
         Me.inpADRBlock.AnzDezimalzahlen = 0
         Me.inpADRBlock.BearbNummer = 0
         Me.inpADRBlock.Fehlermeldungen = False
-        Me.inpADRBlock.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRBlock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRBlock.KeinMinus = False
         Me.inpADRBlock.KeinTausendPkt = False
         Me.inpADRBlock.Location = New System.Drawing.Point(217, 63)
@@ -419,7 +419,7 @@ Partial Class frmAdressStamm
         Me.inpADRStiege.AnzDezimalzahlen = 0
         Me.inpADRStiege.BearbNummer = 0
         Me.inpADRStiege.Fehlermeldungen = False
-        Me.inpADRStiege.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRStiege.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRStiege.KeinMinus = False
         Me.inpADRStiege.KeinTausendPkt = False
         Me.inpADRStiege.Location = New System.Drawing.Point(320, 63)
@@ -464,7 +464,7 @@ Partial Class frmAdressStamm
         Me.inpADRTelefonNr.AnzDezimalzahlen = 0
         Me.inpADRTelefonNr.BearbNummer = 0
         Me.inpADRTelefonNr.Fehlermeldungen = False
-        Me.inpADRTelefonNr.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRTelefonNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRTelefonNr.KeinMinus = False
         Me.inpADRTelefonNr.KeinTausendPkt = False
         Me.inpADRTelefonNr.Location = New System.Drawing.Point(9, 182)
@@ -491,7 +491,7 @@ Partial Class frmAdressStamm
         Me.inpADRMobilNr.AnzDezimalzahlen = 0
         Me.inpADRMobilNr.BearbNummer = 0
         Me.inpADRMobilNr.Fehlermeldungen = False
-        Me.inpADRMobilNr.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRMobilNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRMobilNr.KeinMinus = False
         Me.inpADRMobilNr.KeinTausendPkt = False
         Me.inpADRMobilNr.Location = New System.Drawing.Point(9, 223)
@@ -518,7 +518,7 @@ Partial Class frmAdressStamm
         Me.inpADRFaxNr.AnzDezimalzahlen = 0
         Me.inpADRFaxNr.BearbNummer = 0
         Me.inpADRFaxNr.Fehlermeldungen = False
-        Me.inpADRFaxNr.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRFaxNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRFaxNr.KeinMinus = False
         Me.inpADRFaxNr.KeinTausendPkt = False
         Me.inpADRFaxNr.Location = New System.Drawing.Point(361, 182)
@@ -545,7 +545,7 @@ Partial Class frmAdressStamm
         Me.inpADREmail.AnzDezimalzahlen = 0
         Me.inpADREmail.BearbNummer = 0
         Me.inpADREmail.Fehlermeldungen = False
-        Me.inpADREmail.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADREmail.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADREmail.KeinMinus = False
         Me.inpADREmail.KeinTausendPkt = False
         Me.inpADREmail.Location = New System.Drawing.Point(362, 223)
@@ -572,7 +572,7 @@ Partial Class frmAdressStamm
         Me.inpADRHomepage.AnzDezimalzahlen = 0
         Me.inpADRHomepage.BearbNummer = 0
         Me.inpADRHomepage.Fehlermeldungen = False
-        Me.inpADRHomepage.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRHomepage.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRHomepage.KeinMinus = False
         Me.inpADRHomepage.KeinTausendPkt = False
         Me.inpADRHomepage.Location = New System.Drawing.Point(9, 262)
@@ -751,7 +751,7 @@ Partial Class frmAdressStamm
         Me.inpAdrSubBnSammelkonto.AnzDezimalzahlen = 0
         Me.inpAdrSubBnSammelkonto.BearbNummer = 0
         Me.inpAdrSubBnSammelkonto.Fehlermeldungen = False
-        Me.inpAdrSubBnSammelkonto.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpAdrSubBnSammelkonto.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAdrSubBnSammelkonto.KeinMinus = False
         Me.inpAdrSubBnSammelkonto.KeinTausendPkt = False
         Me.inpAdrSubBnSammelkonto.Location = New System.Drawing.Point(121, 38)
@@ -817,7 +817,7 @@ Partial Class frmAdressStamm
         Me.inpADRName.AnzDezimalzahlen = 0
         Me.inpADRName.BearbNummer = 0
         Me.inpADRName.Fehlermeldungen = False
-        Me.inpADRName.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRName.KeinMinus = False
         Me.inpADRName.KeinTausendPkt = False
         Me.inpADRName.Location = New System.Drawing.Point(15, 94)
@@ -835,7 +835,7 @@ Partial Class frmAdressStamm
         Me.inpADRName2.AnzDezimalzahlen = 0
         Me.inpADRName2.BearbNummer = 0
         Me.inpADRName2.Fehlermeldungen = False
-        Me.inpADRName2.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRName2.KeinMinus = False
         Me.inpADRName2.KeinTausendPkt = False
         Me.inpADRName2.Location = New System.Drawing.Point(15, 120)
@@ -861,7 +861,7 @@ Partial Class frmAdressStamm
         Me.inpADRName3.AnzDezimalzahlen = 0
         Me.inpADRName3.BearbNummer = 0
         Me.inpADRName3.Fehlermeldungen = False
-        Me.inpADRName3.FeldType = InputFeld.InputField.EFeldType.vString
+        Me.inpADRName3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRName3.KeinMinus = False
         Me.inpADRName3.KeinTausendPkt = False
         Me.inpADRName3.Location = New System.Drawing.Point(15, 146)

@@ -99,7 +99,7 @@ Partial Class frmAuswahlNeu
         Me.inpKriterium.AnzDezimalzahlen = 0
         Me.inpKriterium.BearbNummer = 0
         Me.inpKriterium.Fehlermeldungen = False
-        Me.inpKriterium.FeldType = InputFeld.InputField.EFeldType.gross
+        Me.inpKriterium.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKriterium.KeinMinus = False
         Me.inpKriterium.KeinTausendPkt = False
         Me.inpKriterium.Location = New System.Drawing.Point(15, 352)
@@ -159,7 +159,7 @@ Partial Class frmAuswahlNeu
         Me.inpObjNr.AnzDezimalzahlen = 0
         Me.inpObjNr.BearbNummer = 0
         Me.inpObjNr.Fehlermeldungen = False
-        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Bitmap
+        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjNr.KeinMinus = True
         Me.inpObjNr.KeinTausendPkt = True
         Me.inpObjNr.Location = New System.Drawing.Point(146, 423)
@@ -178,7 +178,7 @@ Partial Class frmAuswahlNeu
         Me.inpBeNr.AnzDezimalzahlen = 0
         Me.inpBeNr.BearbNummer = 0
         Me.inpBeNr.Fehlermeldungen = False
-        Me.inpBeNr.FeldType = InputFeld.InputField.EFeldType.Bitmap
+        Me.inpBeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeNr.KeinMinus = True
         Me.inpBeNr.KeinTausendPkt = True
         Me.inpBeNr.Location = New System.Drawing.Point(252, 423)
@@ -197,7 +197,7 @@ Partial Class frmAuswahlNeu
         Me.inpBnNr.AnzDezimalzahlen = 0
         Me.inpBnNr.BearbNummer = 0
         Me.inpBnNr.Fehlermeldungen = False
-        Me.inpBnNr.FeldType = InputFeld.InputField.EFeldType.Bitmap
+        Me.inpBnNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnNr.KeinMinus = True
         Me.inpBnNr.KeinTausendPkt = True
         Me.inpBnNr.Location = New System.Drawing.Point(337, 423)

@@ -70,7 +70,7 @@ Partial Class frmNeuAnlage
         Me.inpADRName.AnzDezimalzahlen = 0
         Me.inpADRName.BearbNummer = 0
         Me.inpADRName.Fehlermeldungen = False
-        Me.inpADRName.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRName.KeinMinus = False
         Me.inpADRName.KeinTausendPkt = False
         Me.inpADRName.Location = New System.Drawing.Point(14, 112)
@@ -87,7 +87,7 @@ Partial Class frmNeuAnlage
         Me.inpADRName2.AnzDezimalzahlen = 0
         Me.inpADRName2.BearbNummer = 0
         Me.inpADRName2.Fehlermeldungen = False
-        Me.inpADRName2.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRName2.KeinMinus = False
         Me.inpADRName2.KeinTausendPkt = False
         Me.inpADRName2.Location = New System.Drawing.Point(14, 138)
@@ -104,7 +104,7 @@ Partial Class frmNeuAnlage
         Me.inpADRName3.AnzDezimalzahlen = 0
         Me.inpADRName3.BearbNummer = 0
         Me.inpADRName3.Fehlermeldungen = False
-        Me.inpADRName3.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRName3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRName3.KeinMinus = False
         Me.inpADRName3.KeinTausendPkt = False
         Me.inpADRName3.Location = New System.Drawing.Point(14, 164)
@@ -130,7 +130,7 @@ Partial Class frmNeuAnlage
         Me.inpADRStrasse.AnzDezimalzahlen = 0
         Me.inpADRStrasse.BearbNummer = 0
         Me.inpADRStrasse.Fehlermeldungen = False
-        Me.inpADRStrasse.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRStrasse.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRStrasse.KeinMinus = False
         Me.inpADRStrasse.KeinTausendPkt = False
         Me.inpADRStrasse.Location = New System.Drawing.Point(14, 203)
@@ -156,7 +156,7 @@ Partial Class frmNeuAnlage
         Me.inpADRPlz.AnzDezimalzahlen = 0
         Me.inpADRPlz.BearbNummer = 0
         Me.inpADRPlz.Fehlermeldungen = False
-        Me.inpADRPlz.FeldType = InputFeld.InputField.EFeldType.FT_ZahlINT
+        Me.inpADRPlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpADRPlz.KeinMinus = True
         Me.inpADRPlz.KeinTausendPkt = True
         Me.inpADRPlz.Location = New System.Drawing.Point(14, 292)
@@ -182,7 +182,7 @@ Partial Class frmNeuAnlage
         Me.inpADROrt.AnzDezimalzahlen = 0
         Me.inpADROrt.BearbNummer = 0
         Me.inpADROrt.Fehlermeldungen = False
-        Me.inpADROrt.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADROrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADROrt.KeinMinus = False
         Me.inpADROrt.KeinTausendPkt = False
         Me.inpADROrt.Location = New System.Drawing.Point(117, 292)
@@ -208,7 +208,7 @@ Partial Class frmNeuAnlage
         Me.inpADRTuerNr.AnzDezimalzahlen = 0
         Me.inpADRTuerNr.BearbNummer = 0
         Me.inpADRTuerNr.Fehlermeldungen = False
-        Me.inpADRTuerNr.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRTuerNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRTuerNr.KeinMinus = False
         Me.inpADRTuerNr.KeinTausendPkt = False
         Me.inpADRTuerNr.Location = New System.Drawing.Point(14, 250)
@@ -234,7 +234,7 @@ Partial Class frmNeuAnlage
         Me.inpADRStock.AnzDezimalzahlen = 0
         Me.inpADRStock.BearbNummer = 0
         Me.inpADRStock.Fehlermeldungen = False
-        Me.inpADRStock.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRStock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRStock.KeinMinus = False
         Me.inpADRStock.KeinTausendPkt = False
         Me.inpADRStock.Location = New System.Drawing.Point(106, 250)
@@ -260,7 +260,7 @@ Partial Class frmNeuAnlage
         Me.inpADRBlock.AnzDezimalzahlen = 0
         Me.inpADRBlock.BearbNummer = 0
         Me.inpADRBlock.Fehlermeldungen = False
-        Me.inpADRBlock.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRBlock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRBlock.KeinMinus = False
         Me.inpADRBlock.KeinTausendPkt = False
         Me.inpADRBlock.Location = New System.Drawing.Point(200, 250)
@@ -286,7 +286,7 @@ Partial Class frmNeuAnlage
         Me.inpADRStiege.AnzDezimalzahlen = 0
         Me.inpADRStiege.BearbNummer = 0
         Me.inpADRStiege.Fehlermeldungen = False
-        Me.inpADRStiege.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRStiege.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRStiege.KeinMinus = False
         Me.inpADRStiege.KeinTausendPkt = False
         Me.inpADRStiege.Location = New System.Drawing.Point(293, 250)
@@ -321,7 +321,7 @@ Partial Class frmNeuAnlage
         Me.inpADRTelefonNr.AnzDezimalzahlen = 0
         Me.inpADRTelefonNr.BearbNummer = 0
         Me.inpADRTelefonNr.Fehlermeldungen = False
-        Me.inpADRTelefonNr.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRTelefonNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRTelefonNr.KeinMinus = False
         Me.inpADRTelefonNr.KeinTausendPkt = False
         Me.inpADRTelefonNr.Location = New System.Drawing.Point(14, 331)
@@ -347,7 +347,7 @@ Partial Class frmNeuAnlage
         Me.inpADRMobilNr.AnzDezimalzahlen = 0
         Me.inpADRMobilNr.BearbNummer = 0
         Me.inpADRMobilNr.Fehlermeldungen = False
-        Me.inpADRMobilNr.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRMobilNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRMobilNr.KeinMinus = False
         Me.inpADRMobilNr.KeinTausendPkt = False
         Me.inpADRMobilNr.Location = New System.Drawing.Point(15, 372)
@@ -373,7 +373,7 @@ Partial Class frmNeuAnlage
         Me.inpADRFaxNr.AnzDezimalzahlen = 0
         Me.inpADRFaxNr.BearbNummer = 0
         Me.inpADRFaxNr.Fehlermeldungen = False
-        Me.inpADRFaxNr.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRFaxNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRFaxNr.KeinMinus = False
         Me.inpADRFaxNr.KeinTausendPkt = False
         Me.inpADRFaxNr.Location = New System.Drawing.Point(366, 331)
@@ -399,7 +399,7 @@ Partial Class frmNeuAnlage
         Me.inpADREmail.AnzDezimalzahlen = 0
         Me.inpADREmail.BearbNummer = 0
         Me.inpADREmail.Fehlermeldungen = False
-        Me.inpADREmail.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADREmail.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADREmail.KeinMinus = False
         Me.inpADREmail.KeinTausendPkt = False
         Me.inpADREmail.Location = New System.Drawing.Point(368, 372)
@@ -425,7 +425,7 @@ Partial Class frmNeuAnlage
         Me.inpADRHomepage.AnzDezimalzahlen = 0
         Me.inpADRHomepage.BearbNummer = 0
         Me.inpADRHomepage.Fehlermeldungen = False
-        Me.inpADRHomepage.FeldType = InputFeld.InputField.EFeldType.FT_Text
+        Me.inpADRHomepage.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRHomepage.KeinMinus = False
         Me.inpADRHomepage.KeinTausendPkt = False
         Me.inpADRHomepage.Location = New System.Drawing.Point(15, 411)

@@ -159,7 +159,7 @@ Partial Class frmKautionsdatenListe
         Me.inpDatumBis.BearbNummer = 0
         Me.inpDatumBis.Enabled = False
         Me.inpDatumBis.Fehlermeldungen = False
-        Me.inpDatumBis.FeldType = InputFeld.InputField.EFeldType.EDatumMonatJahr
+        Me.inpDatumBis.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpDatumBis.KeinMinus = False
         Me.inpDatumBis.KeinTausendPkt = False
         Me.inpDatumBis.Location = New System.Drawing.Point(510, 188)

@@ -145,7 +145,7 @@ Public Class frmKautionsdatenListe
                     ' unit has subtenants as of Monatsstatus. The landlord's whole list and its
                     ' PDF come from TabelleFüllenVermieterAdrNr.
                     If Not ArchivierteObjekte.Contains(CInt(Row.Item("AdrNr"))) Then
-                        If HatSubBn(CInt(Row.Item("BnObjNr")), CInt(Row.Item("BnBeNr")), Me.Info.Monatsstatus, Date.MinValue) Then
+                        If funktionen.HatSubBn(CInt(Row.Item("BnObjNr")), CInt(Row.Item("BnBeNr")), Me.Info.Monatsstatus, Date.MinValue) Then
                             ArchivierteObjekte.Add(CInt(Row.Item("AdrNr")))
                             TabelleFüllenVermieterAdrNr(CInt(Row.Item("AdrNr")))
                         End If
@@ -705,7 +705,7 @@ Public Class frmKautionsdatenListe
         If Not IsDate("01." & inpDatumBis.Text) Then
             Return CDate("01.01.1900")
         End If
-        Return dhLastDayinMonth(CDate("01." & inpDatumBis.Text))
+        Return funktionen.dhLastDayinMonth(CDate("01." & inpDatumBis.Text))
     End Function
     Private Sub ExportObjektToPDF(ObjNr As Integer, bInDoku As Boolean)
         Try

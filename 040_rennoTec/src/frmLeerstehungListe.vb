@@ -2,7 +2,7 @@ Imports hvwAllgError.err
 Imports hvwDBCon
 Imports System.Data
 Imports hvwZwInfo
-Imports GlobaleProperties.HvwProperties
+Imports GlobaleProperties
 Imports combit.ListLabel24
 Imports System.Windows.Forms
 Imports quariRa
@@ -71,6 +71,8 @@ Public Class frmLeerstehungListe
             BnCon.pfad = Info.HvDbPfadMand
             BeSchlCon.pfad = Info.HvDbPfadMand
             MaCon.pfad = Info.HvDbPfadMand
+            MandSelect()
+            aktuellerHvMonStatus = MaData.Rows(0)("MandMonStatusDatum")
 
             objAuswahl.SelectKlausel = "SELECT AdrNr, BeObjNr, BeBeNr, BeStrasse, BeTuerNr, BePlz, BeArt, BeTypus, BeKategorie, " _
                 & " BnBezugsDatum, BnAuszugsDatum, BeStiege, " _
@@ -86,8 +88,8 @@ Public Class frmLeerstehungListe
             ' case. In the second, the tenant moved out before the status date. Both exclude BeArt
             ' 99 and properties whose valid-to date has passed. The dates are written into the
             ' string once, from aktuellerHvMonStatus as it is at load time.
-            objAuswahl.ZusatzParameter = " AND ((((BnAuszugsDatum >=datevalue('" & dhLastDayinMonth(aktuellerHvMonStatus) & "') OR BnAuszugsdatum IS NULL OR BnAuszugsDatum <= DateValue('01.01.1900')) " _
-                                & "AND BeArt <> 99  AND (ObjGueltigBisDatum >= datevalue('" & dhLastDayinMonth(aktuellerHvMonStatus) & "') OR ObjGueltigBisdatum  <= DateValue('01.01.1900')))  " _
+            objAuswahl.ZusatzParameter = " AND ((((BnAuszugsDatum >=datevalue('" & funktionen.dhLastDayinMonth(aktuellerHvMonStatus) & "') OR BnAuszugsdatum IS NULL OR BnAuszugsDatum <= DateValue('01.01.1900')) " _
+                                & "AND BeArt <> 99  AND (ObjGueltigBisDatum >= datevalue('" & funktionen.dhLastDayinMonth(aktuellerHvMonStatus) & "') OR ObjGueltigBisdatum  <= DateValue('01.01.1900')))  " _
                                 & "AND Instr(1,UCase(BNName),'LEER') <> 0) OR ((BnAuszugsDatum < datevalue('" & aktuellerHvMonStatus & "') AND BnAuszugsDatum <> 0  AND BnAuszugsDatum > DateValue('01.01.1900')) AND BeArt <> 99 AND (ObjGueltigBisDatum >= datevalue('" & aktuellerHvMonStatus & "') OR ObjGueltigBisdatum  <= DateValue('01.01.1900'))))"
             'ObjGueltigbis: Berücksichtigung des Löschdatums (Datum, ab welchem ein Eintrag in der DB gelöscht wird)
 
@@ -183,7 +185,7 @@ Public Class frmLeerstehungListe
             aktuelleObjNr = 0
 
             ' Read once per run and handed to every PDF export of that run.
-            bInDoku = SaveToDokuVerw(Info)
+            bInDoku = funktionen.SaveToDokuVerw(Info)
 
             For Each Zeile As DataRow In BeData.Rows
                 Dim intObjNr As Integer = CInt(Zeile("BeObjNr"))
@@ -221,7 +223,7 @@ Public Class frmLeerstehungListe
 
                     ÜbergabeZeile = ÜbergabeTabelle.NewRow()
 
-                    ÜbergabeZeile("ObjNr") = FormatierteObjNr(Zeile("BeObjNr"))
+                    ÜbergabeZeile("ObjNr") = funktionen.FormatierteObjNr(Zeile("BeObjNr"))
                     ÜbergabeZeile("BeNr") = Format(CInt(Zeile("BeBeNr")), "0000")       'Bestandeinheitsnummer
                     ÜbergabeZeile("Anschrift") = Zeile("BeStrasse")
                     ÜbergabeZeile("Stiege") = Zeile("BeStiege")                                                            'BestandseinheitStiege
@@ -428,7 +430,7 @@ Public Class frmLeerstehungListe
     '---------------------------------------------------------------
     Private Sub DruckStarten_Click(sender As Object, e As EventArgs) Handles DruckStarten.Click
         ' Returns before the busy flag is set, so nothing needs resetting.
-        If ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\Leerstehung Liste.lst", False) Then Exit Sub
+        If funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\Leerstehung Liste.lst", False) Then Exit Sub
         ' DoEvents lets a second click through while a run is in progress. This flag stops that
         ' click, and the Finally block clears the flag on every exit path, including Exit Sub.
         If inDruckVerarbeitung Then Exit Sub

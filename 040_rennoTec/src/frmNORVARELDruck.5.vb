@@ -90,7 +90,7 @@ Partial Public Class frmNORVARELDruck
 
         For Each zeileBE As DataRow In BEData.Rows
             With zeileBE
-                retwert = chkDate(CDate(.Item("BnBezugsDatum")), CDate(.Item("BnAuszugsDatum")), stichtagDatum, stichtagDatum)
+                retwert = funktionen.chkDate(CDate(.Item("BnBezugsDatum")), CDate(.Item("BnAuszugsDatum")), stichtagDatum, stichtagDatum)
 
                 ' Only rows for which chkDate returns more than 12 are printed or counted.
                 If retwert > 12 Then
@@ -401,7 +401,7 @@ Partial Public Class frmNORVARELDruck
                 If MerkBeNr = .Item("BnBeNr") Then
                 Else
                     ' Letzte Eintragung oder erster Datensatz
-                    retwert = chkDate(CDate(.Item("BnBezugsDatum")), CDate(.Item("BnAuszugsDatum")), stichtagDatum, stichtagDatum)
+                    retwert = funktionen.chkDate(CDate(.Item("BnBezugsDatum")), CDate(.Item("BnAuszugsDatum")), stichtagDatum, stichtagDatum)
                     If retwert = 11 Then
                         ' Leerstand BE ohne Auszug und noch nicht verkauft
                         oExl.Worksheets(worksheet).cells(zeile, spalte) = "Top " & .Item("BeTuerNr")

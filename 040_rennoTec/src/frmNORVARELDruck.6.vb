@@ -136,6 +136,7 @@ Partial Public Class frmNORVARELDruck
                         spalteSta = 8
                         stichtag = stichtagAkt
                 End Select
+                stichtagDatum = CDate(stichtag)
                 'Auslastungsarithmetik auch in aufgezeigter Reihenfolge ausführen um "Zellen durcheinander" zu vermeiden
                 'Verwendbar auf allen 3 Etagen
                 zeile = 7
@@ -392,6 +393,53 @@ Partial Public Class frmNORVARELDruck
                 oExl = Nothing
             End If
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Neuvergaben (move-ins) and Rückgaben (move-outs) of the group's objects from 1 January of the
+    ''' reference year up to the reference date, vacancy records (LEER) left out. The group's block
+    ''' gets them in row zeile; the next group's block starts five rows further down.
+    ''' </summary>
+    Private Sub objVergaben(ByVal range As String, ByVal oExl As Microsoft.Office.Interop.Excel.Application, ByRef zeile As Integer)
+        Dim objekte As List(Of Integer) = Split(range, ";").Select(Function(o) CInt(o)).ToList()
+        Dim beginn As Date = DateSerial(stichtagDatum.Year, 1, 1)
+        Dim imZeitraum = Function(datum As Object) Not IsDBNull(datum) AndAlso CDate(datum) >= beginn AndAlso CDate(datum) <= stichtagDatum
+        Dim bestandnehmer = BECon.abfrageAusführen("SELECT BnObjNr, BnName, BnBezugsDatum, BnAuszugsDatum FROM BestandnehmerDaten").Rows.Cast(Of DataRow) _
+            .Where(Function(r) objekte.Contains(CInt(r("BnObjNr"))) AndAlso InStr(UCase(r("BnName").ToString), "LEER") = 0)
+        anzNeuvergaben = bestandnehmer.Count(Function(r) imZeitraum(r("BnBezugsDatum")))
+        anzRückgaben = bestandnehmer.Count(Function(r) imZeitraum(r("BnAuszugsDatum")))
+        With oExl.Worksheets(1)
+            .cells(zeile, 1) = stichtag
+            .cells(zeile, 3) = anzNeuvergaben
+            .cells(zeile, 4) = anzRückgaben
+        End With
+        zeile += 5
+    End Sub
+
+    ''' <summary>
+    ''' The cell's address, e.g. row 16 and column 28 give "AB16".
+    ''' </summary>
+    Private Function getColName(ByVal worksheet As Integer, ByVal oExl As Microsoft.Office.Interop.Excel.Application, ByVal zeile As Integer, ByVal spalte As Integer) As String
+        Dim name As String = ""
+        Do While spalte > 0
+            name = Chr(65 + (spalte - 1) Mod 26) & name
+            spalte = (spalte - 1) \ 26
+        Loop
+        Return name & zeile
+    End Function
+
+    ''' <summary>
+    ''' Fills anzahl cells of the row from spalte on with the colour rot/grün/blau.
+    ''' </summary>
+    Private Sub CellColor(ByVal worksheet As Integer, ByVal oExl As Microsoft.Office.Interop.Excel.Application, ByVal zeile As Integer, ByVal spalte As Integer, ByVal anzahl As Integer, ByVal rot As Integer, ByVal grün As Integer, ByVal blau As Integer)
+        oExl.Worksheets(worksheet).Range(getColName(worksheet, oExl, zeile, spalte), getColName(worksheet, oExl, zeile, spalte + anzahl - 1)).Interior.Color = RGB(rot, grün, blau)
+    End Sub
+
+    ''' <summary>
+    ''' Draws continuous lines round and between the cells from von to bis.
+    ''' </summary>
+    Private Sub Rahmen(ByVal worksheet As Integer, ByVal oExl As Microsoft.Office.Interop.Excel.Application, ByVal von As String, ByVal bis As String)
+        oExl.Worksheets(worksheet).Range(von, bis).Borders.LineStyle = 1
     End Sub
 
     Private Sub datenÜbertragen(ByVal oExl As Microsoft.Office.Interop.Excel.Application, ByVal zeile As Integer)

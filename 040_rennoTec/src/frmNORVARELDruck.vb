@@ -82,6 +82,15 @@ Partial Public Class frmNORVARELDruck
     Dim retwert As Integer
 
 
+    ' Prozentuale Auswertung: the occupancy (Auslastung) of the objects in percent.
+    Public Enum NorvarelDiagrammArt
+        JahrAusw
+        EinzelAusw
+        PrBez
+        NeuRück
+        Auslastung = PrBez
+    End Enum
+
     Public NorvarelDiaArt As NorvarelDiagrammArt
 
     Private excelTemplateDateiPfad As String
@@ -117,6 +126,48 @@ Partial Public Class frmNORVARELDruck
         ' Add any initialization after the InitializeComponent() call.
 
 
+    End Sub
+
+    Private Sub frmNORVARELDruck_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Try
+            ToolBar.Visible = False
+            err.DllName = "rennoTec"
+            For Each con As hvwDBConNET In {BECon, SchlCon, OOCon}
+                con.pfad = Info.HvDbPfadMand
+            Next
+            ' Unit kinds 0 to 16 by their code; 17 stands for BeArt 4 with BeTypus 6.
+            Dim felder As New clsAllgDictionaryFelder
+            BeArt = Enumerable.Range(0, 17).Select(Function(i) felder.GetBeArtText(i)).Concat({"Pacht"}).ToArray()
+            ' Client 2 lists all objects on the first sheet, client 1 gives each object its own sheet.
+            ObjDatenSelect()
+            Dim objekte As List(Of Integer) = OOData.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ObjNummer"))).ToList()
+            objNummernInWorksheetsMandant2 = objekte.ToLookup(Function(o) 1)
+            objNummernInWorksheetsMandant1 = objekte.ToLookup(Function(o) objekte.IndexOf(o) + 1)
+            lblInfoText.Text = String.Join(", ", objekte)
+            inpDatum.Text = Format(Info.Monatsstatus, "MM.yyyy")
+            lblMonatsstatus.Text = "Monatsstatus: " & inpDatum.Text
+            Dim vorlage As String = {"NORVAREL Jahresauswertung", "NORVAREL Einzelauswertung", "NORVAREL Auslastung", "NORVAREL Neuvergabe"}(NorvarelDiaArt)
+            excelTemplateDateiPfad = Info.HvDbPfadTemplate & "\Templates\" & vorlage & ".xlsx"
+            inpFileName.Text = Info.HvDbPfadTemp & vorlage & ".xlsx"
+        Catch ex As Exception
+            err.ProgrammName = "frmNORVARELDruck, in FormLoad"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    Private Sub cmdFileSpeichern_Click(sender As Object, e As EventArgs) Handles cmdFileSpeichern.Click
+        SaveFileDialog.FileName = inpFileName.Text
+        If SaveFileDialog.ShowDialog() = DialogResult.OK Then inpFileName.Text = SaveFileDialog.FileName
+    End Sub
+
+    Private Sub DruckStarten_Click(sender As Object, e As EventArgs) Handles DruckStarten.Click
+        excelNewFileDateiPfad = inpFileName.Text
+        Select Case NorvarelDiaArt
+            Case NorvarelDiagrammArt.JahrAusw : JahresAuswertung()
+            Case NorvarelDiagrammArt.EinzelAusw : EinzelAuswertung()
+            Case NorvarelDiagrammArt.Auslastung : AuslastungAuswertung()
+            Case NorvarelDiagrammArt.NeuRück : NeuvergabeAuswertung()
+        End Select
     End Sub
 
     ''' <summary>
@@ -356,7 +407,7 @@ Partial Public Class frmNORVARELDruck
             ' Each row is counted only if chkDate returns more than 12. The reference date is
             ' passed as both the start and the end of the checked span. CDate throws on a DBNull,
             ' so both date columns must hold a value.
-            retwert = chkDate(CDate(datR("BnBezugsDatum")), CDate(datR("BnAuszugsDatum")), stichtagDatum, stichtagDatum)
+            retwert = funktionen.chkDate(CDate(datR("BnBezugsDatum")), CDate(datR("BnAuszugsDatum")), stichtagDatum, stichtagDatum)
             ' retwert is a form field and is overwritten for every row, so its value after the
             ' loop belongs to the last row only.
             If retwert > 12 Then
@@ -379,7 +430,7 @@ Partial Public Class frmNORVARELDruck
 
         ' The month field is prefixed with "01." to form a full date. For example, "03.2024" is
         ' checked and parsed as "01.03.2024".
-        Dim tmpStichtag As DateTime = dhLastDayinMonth(CDate("01." + inpDatum.Text))
+        Dim tmpStichtag As DateTime = funktionen.dhLastDayinMonth(CDate("01." + inpDatum.Text))
 
         stichtag = tmpStichtag.ToShortDateString()
         ' The reference date is taken from the same short date string as stichtag, so both fields

@@ -82,7 +82,7 @@ Partial Class frmSachkontenListe
         Me.inpAuswahlJahr.AnzDezimalzahlen = 0
         Me.inpAuswahlJahr.BearbNummer = 0
         Me.inpAuswahlJahr.Fehlermeldungen = False
-        Me.inpAuswahlJahr.FeldType = InputFeld.InputField.EFeldType.Jahreszahl
+        Me.inpAuswahlJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAuswahlJahr.KeinMinus = True
         Me.inpAuswahlJahr.KeinTausendPkt = True
         Me.inpAuswahlJahr.Location = New System.Drawing.Point(123, 191)

@@ -123,6 +123,7 @@ Partial Public Class frmVerständigung
 
                 If Not IsNothing(SubIv1Data) Then
                     If SubIv1Data.Rows.Count > 0 Then
+                        Iv1Data = SubIv1Data
                         TabelleFüllenSubBn()
                     End If
                 End If
@@ -195,7 +196,7 @@ Partial Public Class frmVerständigung
 
     End Function
 
-    Private Sub cmdWertsZahlsDirektdruck_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdWertsZahlsDirektdruck_Click(sender As System.Object, e As System.EventArgs) Handles cmdWertsZahlsDirektdruck.Click
 
         ' Hands the current selection to the payment-slip form, which prints directly.
         Dim WeitergabeDaten As ListBox.ObjectCollection = Auswahl.getAuswahlListe()
@@ -356,17 +357,17 @@ Partial Public Class frmVerständigung
             ' the object number, the next 4 the unit number, the next 2 the tenant or sub-tenant
             ' number. With MaxObjNrLength 4, "0012 0003 01" becomes "0012000301", giving 12, 3 and
             ' 1. A shorter EDVNr makes Substring throw, which ends up in the Catch below.
-            hvwPrinter.ObjNr = CInt(edvnummer.Substring(0, CInt(HvwProperties.MaxObjNrLength)))
-            hvwPrinter.BeNr = CInt(edvnummer.Substring(CInt(HvwProperties.MaxObjNrLength), 4))
+            hvwPrinter.ObjNr = CInt(edvnummer.Substring(0, CInt(HvwProperties.hvwProperties.MaxObjNrLength)))
+            hvwPrinter.BeNr = CInt(edvnummer.Substring(CInt(HvwProperties.hvwProperties.MaxObjNrLength), 4))
 
             If bSubBn = False Then
                 ' In sub-tenant mode the last two digits are the sub-tenant number, and the tenant
                 ' number comes from the BnNr argument instead, which is -1 when the caller omits
                 ' it.
-                hvwPrinter.BnNr = CInt(edvnummer.Substring(CInt(HvwProperties.MaxObjNrLength + 4), 2))
+                hvwPrinter.BnNr = CInt(edvnummer.Substring(CInt(HvwProperties.hvwProperties.MaxObjNrLength + 4), 2))
             Else
                 hvwPrinter.BnNr = BnNr
-                hvwPrinter.SubBnNr = CInt(edvnummer.Substring(CInt(HvwProperties.MaxObjNrLength + 4), 2))
+                hvwPrinter.SubBnNr = CInt(edvnummer.Substring(CInt(HvwProperties.hvwProperties.MaxObjNrLength + 4), 2))
             End If
 
             hvwPrinter.SubBn = bSubBn
@@ -435,7 +436,7 @@ Partial Public Class frmVerständigung
 
     End Sub
 
-    Private Sub chkTextDauerrechnung_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkTextDauerrechnung_CheckedChanged(sender As Object, e As EventArgs) Handles chkTextDauerrechnung.CheckedChanged
         Dim actStr As String = "0"
 
         If chkTextDauerrechnung.Checked = True Then
@@ -446,7 +447,7 @@ Partial Public Class frmVerständigung
         UpdateAllgEinstellungen(381, actStr)
     End Sub
 
-    Private Sub inpTextDauerrech_Leave(sender As Object, e As EventArgs)
+    Private Sub inpTextDauerrech_Leave(sender As Object, e As EventArgs) Handles inpTextDauerrech.Leave
         Dim actStr As String = inpTextDauerrech.Text
         If actStr.Length > 100 Then actStr = actStr.Substring(0, 99)
 

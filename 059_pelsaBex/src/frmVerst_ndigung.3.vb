@@ -32,7 +32,7 @@ Partial Public Class frmVerständigung
             Dim beNrAkt As Integer = 0
             Dim bDateiSpeichern As Boolean
 
-            bDateiSpeichern = SaveToDokuVerw(Info)
+            bDateiSpeichern = funktionen.SaveToDokuVerw(Info)
             InitializePrintDialog(bDateiSpeichern)
 
 
@@ -54,7 +54,7 @@ Partial Public Class frmVerständigung
                 End If
 
                 ' BeNr is padded to four digits, so 7 is shown as 0007.
-                Me.lblProgress.Text = "Verarbeite Wertsicherungsbrief... " + FormatierteObjNr(CType(SubIv1Row("SubIvObjNr"), Integer)) _
+                Me.lblProgress.Text = "Verarbeite Wertsicherungsbrief... " + funktionen.FormatierteObjNr(CType(SubIv1Row("SubIvObjNr"), Integer)) _
                                         + " " + Format(SubIv1Row("SubIvBeNr"), "0000")
                 System.Windows.Forms.Application.DoEvents()
 
@@ -283,7 +283,7 @@ Weiter:
                     Case 2, 3, 5
 
                         Dim HauptZinsItem As String
-                        HauptZinsItem = NeuberechnungHaupzinsposten(Iv1Row)
+                        HauptZinsItem = NeuberechnungHaupzinspostenSubBn(Iv1Row)
 
                         PostenText += vbCrLf + vbCrLf + HauptZinsItem
 
@@ -327,7 +327,7 @@ Weiter:
 
         '---------------------------------------------------------------- Anschrift
         Try
-            SetObjAnschrift(
+            funktionen.SetObjAnschrift(
                             ÜBnRow,
                             Me.ObjData.Rows(0),
                             DruckIndex, "", "", -1, "")
@@ -341,26 +341,26 @@ Weiter:
                         ' The ID ties this row to the DruckIndex under which the PDF is exported
                         ' and logged.
                         .Item("ID") = DruckIndex
-                        .Item("Anrede") = AnredeBildenAdrNr(Info, CType(BeRow("SubAdressNr"), Integer), False)
-                        .Item("Name") = getAdressName(CType(BeRow("SubAdressNr"), Integer), Info, True, False, False)
-                        .Item("Adresse") = getAnschriftMehrzeilig(CType(BeRow("SubAdressNr"), Integer), Info)
+                        .Item("Anrede") = funktionen.AnredeBildenAdrNr(Info, CType(BeRow("SubAdressNr"), Integer), False)
+                        .Item("Name") = funktionen.getAdressName(CType(BeRow("SubAdressNr"), Integer), Info, True, False, False)
+                        .Item("Adresse") = funktionen.getAnschriftMehrzeilig(CType(BeRow("SubAdressNr"), Integer), Info)
                     Else
 
                         .Item("ID") = DruckIndex
-                        .Item("Anrede") = AnredeBildenAdrNr(Info, CType(BeRow("SubVersAdressNr"), Integer), False)
-                        .Item("Name") = getAdressName(CType(BeRow("SubVersAdressNr"), Integer), Info, True, False, False)
-                        .Item("Adresse") = getAnschriftMehrzeilig(CType(BeRow("SubVersAdressNr"), Integer), Info)
+                        .Item("Anrede") = funktionen.AnredeBildenAdrNr(Info, CType(BeRow("SubVersAdressNr"), Integer), False)
+                        .Item("Name") = funktionen.getAdressName(CType(BeRow("SubVersAdressNr"), Integer), Info, True, False, False)
+                        .Item("Adresse") = funktionen.getAnschriftMehrzeilig(CType(BeRow("SubVersAdressNr"), Integer), Info)
                     End If
                 Else
                     .Item("ID") = DruckIndex
-                    .Item("Anrede") = AnredeBildenAdrNr(Info, CType(BeRow("SubAdressNr"), Integer), False)
-                    .Item("Name") = getAdressName(CType(BeRow("SubAdressNr"), Integer), Info, True, False, False)
-                    .Item("Adresse") = getAnschriftMehrzeilig(CType(BeRow("SubAdressNr"), Integer), Info)
+                    .Item("Anrede") = funktionen.AnredeBildenAdrNr(Info, CType(BeRow("SubAdressNr"), Integer), False)
+                    .Item("Name") = funktionen.getAdressName(CType(BeRow("SubAdressNr"), Integer), Info, True, False, False)
+                    .Item("Adresse") = funktionen.getAnschriftMehrzeilig(CType(BeRow("SubAdressNr"), Integer), Info)
                 End If
 
                 ' This always uses SubAdressNr, even when a mailing address exists.
-                .Item("BeAnschrift") = getAnschriftEinzeilig(CType(BeRow("SubAdressNr"), Integer), Info, False)
-                .Item("EDVNr") = FormatObjBeBn(
+                .Item("BeAnschrift") = funktionen.getAnschriftEinzeilig(CType(BeRow("SubAdressNr"), Integer), Info, False)
+                .Item("EDVNr") = funktionen.FormatObjBeBn(
                     CType(BeRow("SubBnObjNr"), Integer),
                     CType(BeRow("SubBnBeNr"), Integer),
                     CType(BeRow("SubBnSubBnNr"), Integer), " ", 0)

@@ -528,7 +528,7 @@ Partial Public Class frmVerständigung
     End Sub
 #End Region
 
-    Private Sub chkSubBn_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkSubBn_CheckedChanged(sender As Object, e As EventArgs) Handles chkSubBn.CheckedChanged
         Auswahl.SubBn = chkSubBn.Checked
     End Sub
 End Class

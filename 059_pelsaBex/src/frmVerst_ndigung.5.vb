@@ -93,7 +93,7 @@ Partial Public Class frmVerständigung
 #End Region
 
 #Region "frmVerständigung_FormClosing"
-    Private Sub frmVerständigung_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub frmVerständigung_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
 
         If Not dbMandant Is Nothing Then dbMandant.DbClose()

@@ -31,7 +31,7 @@ Partial Public Class frmVerständigung
         NeuerDatenRowBnSub = ÜbergabeTabelleBnDaten.NewRow
 
         Try
-            SetObjAnschrift(NeuerDatenRowBnSub, ObjData.Rows(0), DruckIndex, "Wertsicherungs-Verständigung")
+            funktionen.SetObjAnschrift(NeuerDatenRowBnSub, ObjData.Rows(0), DruckIndex, "Wertsicherungs-Verständigung")
 
             With BeRow
                 If IsDBNull(.Item("VersandStrasse")) Then
@@ -49,29 +49,29 @@ Partial Public Class frmVerständigung
                         ' Versandadresse ist gleich wie AdressNr
                         ' ==> AdressNr
                         .Item("ID") = DruckIndex
-                        .Item("Anrede") = AnredeBildenAdrNr(Info, BeRow.Item("AdressNr"))
-                        .Item("Name") = getAdressName(BeRow.Item("AdressNr"), Info)
-                        .Item("Adresse") = getAnschriftMehrzeilig(BeRow.Item("AdressNr"), Info)
+                        .Item("Anrede") = funktionen.AnredeBildenAdrNr(Info, BeRow.Item("AdressNr"))
+                        .Item("Name") = funktionen.getAdressName(BeRow.Item("AdressNr"), Info)
+                        .Item("Adresse") = funktionen.getAnschriftMehrzeilig(BeRow.Item("AdressNr"), Info)
                     Else
                         ' Versandadresse ist ungleich AdressNr
                         ' ==> VersAdressNr
                         .Item("ID") = DruckIndex
-                        .Item("Anrede") = AnredeBildenAdrNr(Info, BeRow.Item("VersAdressNr"))
-                        .Item("Name") = getAdressName(BeRow.Item("VersAdressNr"), Info)
-                        .Item("Adresse") = getAnschriftMehrzeilig(BeRow.Item("VersAdressNr"), Info)
+                        .Item("Anrede") = funktionen.AnredeBildenAdrNr(Info, BeRow.Item("VersAdressNr"))
+                        .Item("Name") = funktionen.getAdressName(BeRow.Item("VersAdressNr"), Info)
+                        .Item("Adresse") = funktionen.getAnschriftMehrzeilig(BeRow.Item("VersAdressNr"), Info)
                     End If
                 Else
                     ' Versandadresse ist gleich wie AdressNr
                     ' ==> AdressNr
                     .Item("ID") = DruckIndex
-                    .Item("Anrede") = AnredeBildenAdrNr(Info, BeRow.Item("AdressNr"))
-                    .Item("Name") = getAdressName(BeRow.Item("AdressNr"), Info)
-                    .Item("Adresse") = getAnschriftMehrzeilig(BeRow.Item("AdressNr"), Info)
+                    .Item("Anrede") = funktionen.AnredeBildenAdrNr(Info, BeRow.Item("AdressNr"))
+                    .Item("Name") = funktionen.getAdressName(BeRow.Item("AdressNr"), Info)
+                    .Item("Adresse") = funktionen.getAnschriftMehrzeilig(BeRow.Item("AdressNr"), Info)
                 End If
                 ' BeAnschrift, and FürText further down, always use AdressNr, so the letter names
                 ' the tenant even when it is sent to a different dispatch address.
-                .Item("BeAnschrift") = getAnschriftEinzeilig(BeRow.Item("AdressNr"), Info)
-                .Item("EDVNr") = FormatObjBeBn(BeRow.Item("BnObjNr"), BeRow.Item("BnBeNr"), BeRow.Item("BnBnNr"))
+                .Item("BeAnschrift") = funktionen.getAnschriftEinzeilig(BeRow.Item("AdressNr"), Info)
+                .Item("EDVNr") = funktionen.FormatObjBeBn(BeRow.Item("BnObjNr"), BeRow.Item("BnBeNr"), BeRow.Item("BnBnNr"))
                 Dim VorschrAbTxt As String = ""
                 Try
                     ' The object's status date is the fallback. A valid BeLetzteWs overrides it.
@@ -98,7 +98,7 @@ Partial Public Class frmVerständigung
                     ' VorschrAb, and the message names the affected Obj/Be/Bn.
                     MsgBox("Achtung : Letztes Wersticherungs-Datum hat Probleme beim Formatieren verursacht. Dies könnte an veränderten Ländereinstellungen von MS Office liegen." & vbNewLine &
                            "Letztes Wertsicherungsdatum scheint somit nicht in Ihrem WS-Brief auf!" & vbNewLine &
-                           "Dies betrifft den folgenden Obj/Be/Bn: " & vbNewLine & FormatObjBeBn(BeRow.Item("BnObjNr"), BeRow.Item("BnBeNr"), BeRow.Item("BnBnNr")), MsgBoxStyle.Exclamation, "Fehler")
+                           "Dies betrifft den folgenden Obj/Be/Bn: " & vbNewLine & funktionen.FormatObjBeBn(BeRow.Item("BnObjNr"), BeRow.Item("BnBeNr"), BeRow.Item("BnBnNr")), MsgBoxStyle.Exclamation, "Fehler")
                     VorschrAbTxt = ""
                 End Try
                 .Item("VorschrAb") = VorschrAbTxt
@@ -116,7 +116,7 @@ Partial Public Class frmVerständigung
                 .Item("BeArt") = BeArtTxt
             End With
 
-            NeuerDatenRowBnSub.Item("FürText") = " für " & getAdressName(BeRow.Item("AdressNr"), Info)
+            NeuerDatenRowBnSub.Item("FürText") = " für " & funktionen.getAdressName(BeRow.Item("AdressNr"), Info)
         Catch ex As Exception
             err.ProgrammName = "frmVerständigung, in TopBlockErzeugen"
             err.VbStandardFehler(ex)
@@ -173,13 +173,13 @@ Partial Public Class frmVerständigung
                                          " ORDER BY SubBeWsObjNr, SubBeWsBeNr, SubBeWsVariante, SubBeWsIndexArt, SubBeWsPoNr ")
     End Function
 
-    Private Sub Designer_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Designer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Designer.Click
         ' This flag blocks a second click while a run is in progress. The Finally block clears it
         ' even when Drucken returns False and the sub exits early.
         If inDruckVerarbeitung Then Exit Sub
         Try
             inDruckVerarbeitung = True
-            hatBriefkopfLokaleKopie = False
+            funktionen.hatBriefkopfLokaleKopie = False
             If Not Drucken(True) Then Exit Sub
             DruckIntoDesigner()
         Finally
@@ -207,15 +207,15 @@ Partial Public Class frmVerständigung
         End Try
     End Sub
 
-    Private Sub DruckStarten_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DruckStarten_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DruckStarten.Click
         ' An outdated client aborts before the re-entry flag is set, so nothing needs to be reset.
-        If ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\Wertsicherung Verständigung.lst") Then Exit Sub
+        If funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\Wertsicherung Verständigung.lst") Then Exit Sub
         If inDruckVerarbeitung Then Exit Sub
 
         Try
             inDruckVerarbeitung = True
-            hatBriefkopfLokaleKopie = False
-            If Not Drucken() Then Exit Sub
+            funktionen.hatBriefkopfLokaleKopie = False
+            If Not Drucken(False) Then Exit Sub
             DruckIntoVorschau()
         Finally
             inDruckVerarbeitung = False

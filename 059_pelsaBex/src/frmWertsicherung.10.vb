@@ -140,7 +140,7 @@ Partial Public Class frmWertsicherung
 
             ' Only when Monatsstatus is in May are the December indices of the two prior years
             ' required. A May of year N needs December of N-1 and of N-2.
-            If DatePart("M", Info.Monatsstatus, FirstWeekOfYear:=FirstWeekOfYear.Jan1) = 5 Then
+            If DatePart("M", Info.Monatsstatus, WeekOfYear:=FirstWeekOfYear.Jan1) = 5 Then
 
                 Dim iydatumakt As Date
                 Dim iydatumvorj As Date

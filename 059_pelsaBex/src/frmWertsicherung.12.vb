@@ -572,11 +572,11 @@ Partial Public Class frmWertsicherung
 
 #Region "Form1 Ereignisse"
 
-    Private Sub chkSubBn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkSubBn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSubBN.CheckedChanged
         Auswahl.SubBn = chkSubBN.Checked
     End Sub
 
-    Private Sub inpGueltigAbDatum_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub inpGueltigAbDatum_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles inpGueltigAbDatum.Leave
         ' An invalid entry falls back to the month status date.
         If GültigAbDatumIsValid() = False Then
             inpGueltigAbDatum.Text = Info.Monatsstatus.ToShortDateString

@@ -81,7 +81,7 @@ Partial Public Class frmWertsicherung
     ''' <summary>
     ''' The date field and its label are editable only while the checkbox is set.
     ''' </summary>
-    Private Sub chkMitGueltigAbDatum_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkMitGueltigAbDatum_CheckedChanged(sender As Object, e As EventArgs) Handles chkMitGueltigAbDatum.CheckedChanged
         inpGueltigAbDatum.Enabled = chkMitGueltigAbDatum.Checked
         lblGueltigAbDatHeader.Enabled = chkMitGueltigAbDatum.Checked
 
@@ -350,7 +350,7 @@ Partial Public Class frmWertsicherung
             err.VbStandardFehler(ex)
         End Try
     End Sub
-    Private Sub btnTestAuswahl_Click(sender As Object, e As EventArgs)
+    Private Sub btnTestAuswahl_Click(sender As Object, e As EventArgs) Handles btnTestAuswahl.Click
         ' Tenants with no move-out date, or moving out on or after the Monatsstatus date.
         Dim ObjektData As DataTable = dbMandant.GetDatenAsDataTable("SELECT * FROM BestandnehmerDaten" &
                             " WHERE BnAuszugsDatum >= DATEVALUE('" & Info.Monatsstatus.ToShortDateString & "')" &
@@ -373,7 +373,7 @@ Partial Public Class frmWertsicherung
         Auswahl.setAuswahlListe(auswahlListe)
     End Sub
 
-    Private Sub frmWertsicherung_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub frmWertsicherung_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If dbMandant IsNot Nothing Then dbMandant.DbClose()
         If dbAllg IsNot Nothing Then dbAllg.DbClose()
     End Sub

@@ -503,8 +503,8 @@ Partial Public Class frmWertsicherung
 
                             ' Runs one address lookup per listed row, and only when address names
                             ' are requested.
-                            Dim addrNr As Integer = quariRa.funktionen.GetAdressNummer(HauptBefüllung.ObjNr, HauptBefüllung.BeNr)
-                            Dim adresseName As String = quariRa.funktionen.getAdressName(addrNr, Info, False, False, True)
+                            Dim addrNr As Integer = GetAdressNummer(HauptBefüllung.ObjNr, HauptBefüllung.BeNr)
+                            Dim adresseName As String = funktionen.getAdressName(addrNr, Info, False, False, True)
                             newRow.Item("AdressName") = adresseName
                         End If
 

@@ -332,7 +332,7 @@ Partial Public Class frmWertsicherung
         End Try
     End Sub
 
-    Private Sub DruckStarten_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub DruckStarten_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DruckStarten.Click
 
         OpSummen = Nothing
 
@@ -372,7 +372,7 @@ Partial Public Class frmWertsicherung
             ' A fresh list per run. It receives one entry per graduated rent report row.
             staffelMieten = New List(Of Staffelmiete)
 
-            DruckVerarbeitung()
+            DruckVerarbeitung() : Console.WriteLine("DBG nach DV " & (ÜbergabeTabelle Is Nothing))
 
             ' If either result table is Nothing, the run ends without output and without a
             ' message.
@@ -428,7 +428,7 @@ Partial Public Class frmWertsicherung
         End Try
     End Sub
 
-    Private Sub Designer_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Designer_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Designer.Click
 
         ' Same guard as in Drucken; it stops a designer run from starting while a print run is
         ' active.

@@ -227,7 +227,7 @@ Partial Class frmWertsicherung
         Me.inpAendRichtwMon.BearbNummer = 0
         Me.inpAendRichtwMon.Enabled = False
         Me.inpAendRichtwMon.Fehlermeldungen = False
-        Me.inpAendRichtwMon.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpAendRichtwMon.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAendRichtwMon.KeinMinus = True
         Me.inpAendRichtwMon.KeinTausendPkt = True
         Me.inpAendRichtwMon.Location = New System.Drawing.Point(173, 136)
@@ -297,7 +297,7 @@ Partial Class frmWertsicherung
         Me.inpNeuIndexDatum.AnzDezimalzahlen = 0
         Me.inpNeuIndexDatum.BearbNummer = 0
         Me.inpNeuIndexDatum.Fehlermeldungen = False
-        Me.inpNeuIndexDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpNeuIndexDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpNeuIndexDatum.KeinMinus = False
         Me.inpNeuIndexDatum.KeinTausendPkt = False
         Me.inpNeuIndexDatum.Location = New System.Drawing.Point(144, 16)
@@ -324,7 +324,7 @@ Partial Class frmWertsicherung
         Me.inpRWAlt.AnzDezimalzahlen = 2
         Me.inpRWAlt.BearbNummer = 0
         Me.inpRWAlt.Fehlermeldungen = False
-        Me.inpRWAlt.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpRWAlt.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRWAlt.KeinMinus = False
         Me.inpRWAlt.KeinTausendPkt = False
         Me.inpRWAlt.Location = New System.Drawing.Point(723, 60)
@@ -443,7 +443,7 @@ Partial Class frmWertsicherung
         Me.inpGueltigAbDatum.BearbNummer = 0
         Me.inpGueltigAbDatum.Enabled = False
         Me.inpGueltigAbDatum.Fehlermeldungen = False
-        Me.inpGueltigAbDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpGueltigAbDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpGueltigAbDatum.KeinMinus = False
         Me.inpGueltigAbDatum.KeinTausendPkt = False
         Me.inpGueltigAbDatum.Location = New System.Drawing.Point(144, 46)
@@ -502,7 +502,7 @@ Partial Class frmWertsicherung
         Me.inpWertsDatum.AnzDezimalzahlen = 0
         Me.inpWertsDatum.BearbNummer = 0
         Me.inpWertsDatum.Fehlermeldungen = False
-        Me.inpWertsDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpWertsDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpWertsDatum.KeinMinus = False
         Me.inpWertsDatum.KeinTausendPkt = False
         Me.inpWertsDatum.Location = New System.Drawing.Point(532, 221)
@@ -646,4 +646,22 @@ Partial Class frmWertsicherung
 
     End Sub
 
+    Friend WithEvents grpWertsichart As System.Windows.Forms.GroupBox
+    Friend WithEvents grpVerarb As System.Windows.Forms.GroupBox
+    Friend WithEvents grpVerarbart As System.Windows.Forms.GroupBox
+    Friend WithEvents grpIndexDat As System.Windows.Forms.GroupBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents inpAendRichtwMon As InputFeld.InputField
+    Friend WithEvents inpWertsDatum As InputFeld.InputField
+    Friend WithEvents chkAendernRichtwMonat As System.Windows.Forms.CheckBox
+    Friend WithEvents chkMonatFIX As System.Windows.Forms.CheckBox
+    Friend WithEvents chkMitRücksetzen As System.Windows.Forms.CheckBox
+    Friend WithEvents optNurKontrListe As System.Windows.Forms.RadioButton
+    Friend WithEvents DruckStarten As System.Windows.Forms.Button
+    Friend WithEvents btnTestAuswahl As System.Windows.Forms.Button
 End Class

@@ -54,12 +54,12 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
 
 
             If IsNothing(datumsSetter) Then
-                datumsSetter = New VoKalkDatum(Info, dbMandant, VerarbeitungsStart, VerarbeitungsEnde)
+                datumsSetter = New quariRa.VoKalkDatum(Info, VerarbeitungsStart, VerarbeitungsEnde)
             Else
                 ' In object calculation the date setter is rebuilt only when the period changes.
                 ' Otherwise an existing setter is kept as it is.
                 If bObjKalk = True Then
-                    If datumsSetter.StartDatum <> VerarbeitungsStart Or datumsSetter.EndeDatum <> VerarbeitungsEnde Then datumsSetter = New VoKalkDatum(Info, dbMandant, VerarbeitungsStart, VerarbeitungsEnde)
+                    If datumsSetter.StartDatum <> VerarbeitungsStart Or datumsSetter.EndeDatum <> VerarbeitungsEnde Then datumsSetter = New quariRa.VoKalkDatum(Info, VerarbeitungsStart, VerarbeitungsEnde)
                 End If
             End If
             ' Except for VoArt 36, the validity check may move the start and end. If the check

@@ -351,7 +351,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
         ' caller.
         If Not bObjKalk And Not bKeepConAlive Then
             'am Ende: Alle DB-Änderungen Abspeichern bzw. Commiten
-            Dim strVoArtBez As String = GetVoArtBezeichnung(einVoSatz.VoArt, einVoSatz.VoObjNr, einVoSatz.VoBeNr, einVoSatz.VoPoNr)
+            Dim strVoArtBez As String = GetVoArtBezeichnung(einVoSatz.VoArt, einVoSatz.VoObjNr, einVoSatz.VoBeNr, einVoSatz.VoPoNr, 0)
             SaveAndCloseDb(True, strVoArtBez, einVoSatz.VoArt)
         End If
     End Sub

@@ -35,7 +35,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
     Public ErrorString As String = String.Empty
     Private postenDictionary As New Dictionary(Of Integer, Integer)
     Public MwstAenderung As Boolean = False
-    Private datumsSetter As VoKalkDatum
+    Private datumsSetter As quariRa.VoKalkDatum
     Private einVoSatz As VoSatz
     Private AenderungsDatum As DateTime
     Private subBetragZkft As Decimal

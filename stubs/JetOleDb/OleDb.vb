@@ -22,6 +22,8 @@ Public Class OleDbConnection
     End Sub
 
     Public Property ConnectionString As String = ""
+    ' ADOX's Catalog.Create: the file is made where it is missing.
+    Friend Anlegen As Boolean
 
     Public ReadOnly Property State As ConnectionState
         Get
@@ -31,7 +33,7 @@ Public Class OleDbConnection
 
     Public Sub Open()
         Dim pfad = Jet.Dateipfad(Text.RegularExpressions.Regex.Match(ConnectionString, "Data Source\s*=\s*([^;]*)", Text.RegularExpressions.RegexOptions.IgnoreCase).Groups(1).Value)
-        Sqlite.ConnectionString = "Data Source=" & pfad & ";FailIfMissing=True"
+        Sqlite.ConnectionString = "Data Source=" & pfad & ";FailIfMissing=" & Not Anlegen
         Try
             Sqlite.Open()
             ' SQLite reads the file only at the first statement; Jet refuses a foreign file already here.
@@ -175,6 +177,8 @@ End Class
 
 Public Class OleDbDataAdapter
     Friend ReadOnly Sqlite As SqliteDataAdapter
+    ' A filled table keeps its adapter here, for ADODB's Recordset.Update.
+    Friend Const Adapter = "JetOleDb.Adapter"
 
     Public Sub New(sql As String, connection As OleDbConnection)
         Sqlite = New SqliteDataAdapter(New SqliteCommand(connection.Übersetzt(sql), connection.Sqlite))
@@ -182,7 +186,8 @@ Public Class OleDbDataAdapter
 
     Public Function Fill(dataSet As DataSet, srcTable As String) As Integer
         Try
-            Return Sqlite.Fill(dataSet, srcTable)
+            Fill = Sqlite.Fill(dataSet, srcTable)
+            If dataSet.Tables.Contains(srcTable) Then dataSet.Tables(srcTable).ExtendedProperties(Adapter) = Sqlite
         Catch ex As SqliteException
             Throw Jet.Fehler(ex)
         End Try
@@ -223,6 +228,7 @@ Public Class OleDbCommandBuilder
         ' Jet keeps Yes as -1: once the builder has written a row's statement, its Yes/No values are negated.
         AddHandler adapter.Sqlite.RowUpdating,
             Sub(s, e)
+                If e.Command Is Nothing Then Return ' the builder skips a row whose values did not change
                 For Each p As IDataParameter In e.Command.Parameters
                     If p.DbType = DbType.Boolean Then e.Command.CommandText = Text.RegularExpressions.Regex.Replace(e.Command.CommandText, "(?<!\(-)" & p.ParameterName & "\b", "(-" & p.ParameterName & ")")
                 Next

@@ -101,6 +101,10 @@ Namespace combit.ListLabel24
             Schreiben(Path.Combine(ordner, name & ".txt"), AutoProjectFile)
         End Sub
 
+        Public Sub Print(ByVal printerName As String)
+            Print()
+        End Sub
+
         Public Sub Export(ByVal configuration As ExportConfiguration)
             Schreiben(configuration.Ziel, configuration.Projekt)
         End Sub

@@ -16,7 +16,7 @@ Public Class RegelnTests
         mand.abfrageAusführen("INSERT INTO ObjDaten (ObjNummer, ObjGueltigAbDatum, ObjGueltigBisDatum) VALUES (12, #3/15/2024#, #11/20/2024#)")
         mand.abfrageAusführen("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt, BeGueltigAbDatum) VALUES (12, 1, 1, #4/1/2024#)")
         mand.abfrageAusführen("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt) VALUES (12, 2, 99)")
-        mand.abfrageAusführen("INSERT INTO ObjEntgPoDaten VALUES (12, 5, #1/1/2024#, #12/31/2024#)")
+        mand.abfrageAusführen("INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum) VALUES (12, 5, #1/1/2024#, #12/31/2024#)")
     End Sub
 
     <Fact>
