@@ -483,7 +483,7 @@ Public Class frmTerminVerwaltung
                     If NeuTermin.ErinnerungDate.ToShortDateString = NeuTermin.StartDate.ToShortDateString Then
                         ' When the reminder is on the start day, it fires one hour before.
                         .ReminderMinutesBeforeStart = 60
-                    ElseIf NeuTermin.ErinnerungDate.ToShortDateString < NeuTermin.StartDate.ToShortDateString Then
+                    ElseIf NeuTermin.ErinnerungDate.Date < NeuTermin.StartDate.Date Then
                         Dim Tage As Integer = DateDiff(DateInterval.Day, NeuTermin.ErinnerungDate, NeuTermin.StartDate)
                         ' The reminder is counted in whole days. A reminder date two days before
                         ' the start gives 2 × 24 × 60 = 2880 minutes, whatever the start time.

@@ -455,6 +455,15 @@ Public Property BearbNummer() As Integer
     End Sub
     Private alreadyFocused As Boolean
     Protected Overrides Sub OnLeave(e As EventArgs)
+        ' The forms save in their Leave handlers through EndCurrentEdit, which under Mono does not
+        ' take the typed value into the row first (as .NET does): write it before Leave is raised.
+        ' A value the column can't take stays in the field, as with .NET's validation.
+        For Each b As Binding In DataBindings
+            Try
+                b.WriteValue()
+            Catch ex As Exception
+            End Try
+        Next
         MyBase.OnLeave(e)
         alreadyFocused = False
     End Sub

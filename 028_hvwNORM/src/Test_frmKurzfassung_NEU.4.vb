@@ -35,7 +35,7 @@ Partial Public Class TEST_frmKurzfassung_NEU
     '============================================================
     ' Klasse BnVariablen
     '============================================================
-    Private Class BnVariablen
+    Friend Class BnVariablen
 
         ' BeNr und BnNr
         Public FNullBeNr As String
@@ -115,7 +115,7 @@ Partial Public Class TEST_frmKurzfassung_NEU
 #End Region
 
 #Region "Klasse ObjVariablen"
-    Private Class ObjVariablen
+    Friend Class ObjVariablen
 
         ' Allgemeine Objektdaten
         Public Pr_ObjNr As String
@@ -177,7 +177,7 @@ Partial Public Class TEST_frmKurzfassung_NEU
     '============================================================
     ' Klasse AnschrObj
     '============================================================
-    Private Class AnschrObj
+    Friend Class AnschrObj
 
         Public AnschrAnredeZeile As String
         Public AnrSymbLangeAnrede As Integer

@@ -355,22 +355,12 @@ Partial Public Class frmKurzfassung
     ' In diesem Bereich sollen die !berabebereiche definiert werden.
     ' die werden dann jeweils in den Variablenteil "hineinverlegt".
     ' bei der Durchbearbeitung der Bestandseinheiten
-    Private ÜbergabeTabelleAufteilungSchlüssel As DataTable
-    Private ÜbergabeTabelleAufstellungKosten As DataTable
-    Private ÜbergabeTabelleGesamtAufwand As DataTable
-    Private ÜbergabeTabelleAkontoVorschreibung As DataTable
-    Private ÜbergabeTabelleGutschrift As DataTable
     Private ÜbergabeTabelleErgebnisUstBasen As DataTable
     Private BeData As DataTable
 
-    Private NachverrPoInAkonto As Boolean
 
-    Private VerarbAbgebrochen As Boolean            'Ist die PostenDurchBearbeitung abgebrochen worden ?
     Private VerarbBuchjahr As Integer               ' Buchungsjahr
-    Private AbrVonDatum As Date               ' Begin der Abrechnungsperiode (in der Regel Jahresanfang, muss aber nicht so sein)
-    Private AbrBisDatum As Date               ' Abrechnungsperiodenende = Ende des Beobachtungsjahres
     Private DurchführDatum As Date
-    Private AuswahlMonstatus As Date          ' Stichtagmonatsulltiert
     Private AbrBisJJJJ As Integer             ' Abrechungsjahr (JJJJ)
     Private AbrVorJJJJ As Integer             ' Abrechungsjahr (JJJJ)
 
@@ -383,8 +373,8 @@ Partial Public Class frmKurzfassung
     Private SaetzeVonDBHolen As Boolean
 
     ' Spezielle Variablen zu Bearbeitung benötigt
-    Private ObjVar As ObjVariablen
-    Private BnVar As BnVariablen
+    Private ObjVar As TEST_frmKurzfassung_NEU.ObjVariablen
+    Private BnVar As TEST_frmKurzfassung_NEU.BnVariablen
     Private PDFÜbergabeTabelleBasis As DataTable
     Private PDFÜbergabeTabelleAufteilungSchlüssel As DataTable
     Private PDFÜbergabeTabelleAufstellungKosten As DataTable
@@ -394,7 +384,7 @@ Partial Public Class frmKurzfassung
     Private PDFÜbergabeTabelleErgebnisUstBasen As DataTable
 
     ' für Drucke in der ObjektEbene
-    Private Anschrift As AnschrObj                  ' Als Objekt ?
+    Private Anschrift As TEST_frmKurzfassung_NEU.AnschrObj                  ' Als Objekt ?
     Private SaldoVortrÜbAusgegeben As Boolean
 
     ''' <summary>

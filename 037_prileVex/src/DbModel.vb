@@ -1,4 +1,4 @@
-Imports sylavoDbAccessor
+Imports hvwDbAccessor
 Public Class DbModel
     Private _dbMandant As DbAccessor
     Private _dbWorkspace As DbAccessor

@@ -1,4 +1,4 @@
-Imports sylavoDbAccessor
+Imports hvwDbAccessor
 Public Module DbModelller
 #Region "Felder"
     Public _dbModel As DbModel

@@ -1,7 +1,7 @@
-Imports sylavoAdressStamm
-Imports sylavoDbAccessor
-Imports sylavoZwInfo
-Imports sylavoBildkonten.clsBildkonten
+Imports hvwAdressStamm
+Imports hvwDbAccessor
+Imports hvwZwInfo
+Imports hvwBildkonten.clsBildkonten
 
 
 Partial Public Class frmDirektbuchen

@@ -1,7 +1,7 @@
-Imports sylavoDbAccessor
+Imports hvwDbAccessor
 Imports quariRa
 Imports JetOleDb
-Imports sylavoAllgError
+Imports hvwAllgError
 Imports hvwAllgError.err
 Imports quariRa.DbModelller
 

@@ -61,7 +61,7 @@ Partial Class frmNeuTextObjListe
         Me.inpKriterium.AnzDezimalzahlen = 0
         Me.inpKriterium.BearbNummer = 0
         Me.inpKriterium.Fehlermeldungen = False
-        Me.inpKriterium.FeldType = InputFeld.InputField.EFeldType.AllText
+        Me.inpKriterium.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKriterium.KeinMinus = False
         Me.inpKriterium.KeinTausendPkt = False
         Me.inpKriterium.Location = New System.Drawing.Point(15, 331)

@@ -203,7 +203,7 @@ Partial Public Class frmRatenbriefTexte
         Me.inpTxtRzTitel.AnzDezimalzahlen = 0
         Me.inpTxtRzTitel.BearbNummer = 0
         Me.inpTxtRzTitel.Fehlermeldungen = False
-        Me.inpTxtRzTitel.FeldType = InputFeld.InputField.EFeldType.String
+        Me.inpTxtRzTitel.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTxtRzTitel.KeinMinus = False
         Me.inpTxtRzTitel.KeinTausendPkt = False
         Me.inpTxtRzTitel.Location = New System.Drawing.Point(139, 26)
@@ -221,7 +221,7 @@ Partial Public Class frmRatenbriefTexte
         Me.inpTxtRzText.AnzDezimalzahlen = 0
         Me.inpTxtRzText.BearbNummer = 0
         Me.inpTxtRzText.Fehlermeldungen = False
-        Me.inpTxtRzText.FeldType = InputFeld.InputField.EFeldType.String
+        Me.inpTxtRzText.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTxtRzText.KeinMinus = False
         Me.inpTxtRzText.KeinTausendPkt = False
         Me.inpTxtRzText.Location = New System.Drawing.Point(31, 127)

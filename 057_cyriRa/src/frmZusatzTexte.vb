@@ -315,7 +315,7 @@ Public Class frmZusatzTexte
     ''' <remarks>Hilfsfunktion für Auswahlhilfe</remarks>
     Private Sub AuswahlHilfe()
 
-        Dim authl As New sylavoAuswahlhilfen.frmZusatzTexteVo
+        Dim authl As New hvwAuswahlhilfen.frmZusatzTexteVo
 
         Try
             authl.init(Info, True, 0, 0)

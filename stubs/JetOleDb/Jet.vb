@@ -58,6 +58,8 @@ Friend Module Jet
         End If
         ' #m/d/yyyy# and #hh:mm:ss# (a time alone is on Jet's day zero, 30.12.1899).
         sql = Regex.Replace(sql, "#([^#]+)#", Function(m) "'" & JetDatum(m.Groups(1).Value).ToString(DatumFormat) & "'")
+        ' A date field compared with 0 means Jet's day zero, the empty date.
+        sql = Regex.Replace(sql, "\b(\w*Datum\w*)\s*(=|<>)\s*0\b(?!\.)", "$1 $2 '" & New Date(1899, 12, 30).ToString(DatumFormat) & "'", I)
         sql = Regex.Replace(sql, "\]!\[", "].[")
         sql = Regex.Replace(sql, "\b(\w+)\s*\(", Function(m) If(Funktionen.ContainsKey(m.Groups(1).Value), Funktionen(m.Groups(1).Value), m.Value))
         sql = Regex.Replace(sql, "\binstr\s*\(\s*1\s*,", "instr(", I)

@@ -19,7 +19,11 @@ Public Class UpdateTests
     Private ReadOnly beantwortet As New HashSet(Of Form)
     Private Sub Antworten(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Modal OrElse Not beantwortet.Add(f) Then Continue For
+            If Not f.Modal Then Continue For
+            If Not beantwortet.Add(f) Then
+                If TypeOf f Is lanvoVan.frmAnredenZuordnung AndAlso Application.OpenForms.Count = 2 + 1 Then f.BeginInvoke(Sub() f.Close())
+                Continue For
+            End If
             Dialoge.Add(f.GetType.Name & ": " & f.Text & " | " & String.Join("|", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
             File.AppendAllText("/tmp/hd_dialoge.txt", Dialoge.Last & vbLf)
             If TypeOf f Is lanvoVan.frmReport Then

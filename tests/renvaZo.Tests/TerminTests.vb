@@ -34,7 +34,7 @@ Public Class TerminTests
 
     Private Sub Termin(nr As Integer, name As String, tag As Date, benutzer As Integer, Optional erinnerung As String = "NULL", Optional erledigt As Integer = 0)
         mand.abfrageAusführen("INSERT INTO Termine (TeNr, TeName, TeBeginnDatum, TeBeginnUhrzeit, TeEndeDatum, TeEndeUhrzeit, TeErledigt, TeErinnerung, TeErinnerungsDatum, TeArt, TeBenutzer, TeOrt) " &
-                              "VALUES (" & nr & ", '" & name & "', '" & tag.ToString("yyyy-MM-dd") & "', '1899-12-30 10:00:00', '" & tag.ToString("yyyy-MM-dd") & "', '1899-12-30 11:00:00', " &
+                              "VALUES (" & nr & ", '" & name & "', '" & tag.ToString("yyyy-MM-dd HH:mm:ss") & "', '1899-12-30 10:00:00', '" & tag.ToString("yyyy-MM-dd HH:mm:ss") & "', '1899-12-30 11:00:00', " &
                               erledigt & ", " & If(erinnerung = "NULL", 0, -1) & ", " & erinnerung & ", 1, '" & benutzer & "', 'Wien')")
     End Sub
 
@@ -61,7 +61,7 @@ Public Class TerminTests
     End Sub
 
     Private Shared Sub Klicken(frm As Form, name As String)
-        CType(frm.Controls.Find(name, True)(0), ButtonBase).PerformClick()
+        CType(frm.Controls.Find(name, True)(0), Button).PerformClick()
     End Sub
 
     Private Shared Function Knopf(frm As frmTerminVerwaltung, name As String) As ToolStripItem
@@ -132,7 +132,7 @@ Public Class TerminTests
     ' A reminder a week before the start goes to Outlook as whole days, also across a month's end.
     <Fact>
     Public Sub Einladung_ErinnertGanzeTageVorher()
-        Termin(4, "Begehung", #12/1/2025#, 1001, "'2025-11-24'")
+        Termin(4, "Begehung", #12/1/2025#, 1001, "'2025-11-24 00:00:00'")
         Using frm = Öffnen()
             CType(frm.Controls.Find("MonthCalendar", True)(0), MonthCalendar).SetDate(#12/3/2025#)
             TerminAnklicken(frm)
@@ -146,12 +146,12 @@ Public Class TerminTests
     ' Today's reminders of this user and of everyone; printing them with the box ticked marks them done.
     <Fact>
     Public Sub Erinnerung_ZeigtHeutigeUndMarkiertSieErledigt()
-        Dim heute = "'" & Now.ToString("yyyy-MM-dd") & "'"
+        Dim heute = "'" & Now.ToString("yyyy-MM-dd 00:00:00") & "'"
         Termin(1, "Eigene", Now.Date.AddDays(3), 1001, heute)
         Termin(2, "Allgemeine", Now.Date.AddDays(3), 0, heute)
         Termin(3, "Fremde", Now.Date.AddDays(3), 1002, heute)
         Termin(4, "Erledigte", Now.Date.AddDays(3), 1001, heute, -1)
-        Termin(5, "Morgige", Now.Date.AddDays(3), 1001, "'" & Now.AddDays(1).ToString("yyyy-MM-dd") & "'")
+        Termin(5, "Morgige", Now.Date.AddDays(3), 1001, "'" & Now.AddDays(1).ToString("yyyy-MM-dd 00:00:00") & "'")
         Using host As New Form, tabForms As New TabControl, frm As New frmTerminErinnerung
             host.Controls.Add(tabForms)
             host.Show()
