@@ -1,16 +1,19 @@
 #!/usr/bin/env bash
-# Builds every project in HVW.sln and runs the tests under Mono (Windows Forms needs a display: Xvfb).
+# Builds every project in HVW.sln and runs the tests under Mono (Windows Forms needs a display: one Xvfb for the run).
 # Each test project runs in a process of its own, with a time limit.
 set -uo pipefail
 cd "$(dirname "$0")"
 dotnet build HVW.sln -nologo -v q -clp:ErrorsOnly || exit 1
 export MONO_IOMAP=all
-runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 rm -rf tests/results && mkdir -p tests/results
-rc=0
-for proj in $(grep -o 'tests\\[^"]*\.Tests\.vbproj' HVW.sln | tr '\\' '/'); do
-  name=$(basename "$proj" .vbproj)
-  timeout 900 xvfb-run -a mono "$runner" "$(dirname "$proj")/bin/Debug/$name.dll" -noappdomain -xml "tests/results/$name.xml" || { rc=1; echo "$name: failed or timed out"; }
-done
-cat tests/results/*.xml 2>/dev/null | grep -o '<assembly [^>]*' | awk '{ match($0, / total="[0-9]+"/); t += substr($0, RSTART + 8, RLENGTH - 9); match($0, / passed="[0-9]+"/); p += substr($0, RSTART + 9, RLENGTH - 10) } END { print p + 0 " passed, " t - p " failed" }'
+xvfb-run -a bash -c '
+  runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+  rc=0
+  for proj in $(grep -o "tests\\\\[^\"]*\.Tests\.vbproj" HVW.sln | tr "\\\\" "/"); do
+    name=$(basename "$proj" .vbproj)
+    timeout 900 mono "$runner" "$(dirname "$proj")/bin/Debug/$name.dll" -noappdomain -xml "tests/results/$name.xml" || { rc=1; echo "$name: failed or timed out"; }
+  done
+  exit $rc'
+rc=$?
+cat tests/results/*.xml 2>/dev/null | grep -o '<assembly [^>]*' | awk '{ match($0, / passed="[0-9]+"/); p += substr($0, RSTART + 9, RLENGTH - 10); match($0, / failed="[0-9]+"/); f += substr($0, RSTART + 9, RLENGTH - 10); match($0, / errors="[0-9]+"/); f += substr($0, RSTART + 9, RLENGTH - 10) } END { print p + 0 " passed, " f + 0 " failed" }'
 exit $rc

@@ -143,7 +143,7 @@ Partial Class hvwBenutzerStamm
         Me.inpPasswort.AnzDezimalzahlen = 0
         Me.inpPasswort.BearbNummer = 0
         Me.inpPasswort.Fehlermeldungen = False
-        Me.inpPasswort.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpPasswort.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPasswort.KeinMinus = False
         Me.inpPasswort.KeinTausendPkt = False
         Me.inpPasswort.Location = New System.Drawing.Point(136, 27)
@@ -170,7 +170,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserGueltigBis.AnzDezimalzahlen = 0
         Me.inpUserGueltigBis.BearbNummer = 0
         Me.inpUserGueltigBis.Fehlermeldungen = False
-        Me.inpUserGueltigBis.FeldType = InputFeld.InputField.EFeldType.dat
+        Me.inpUserGueltigBis.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpUserGueltigBis.KeinMinus = False
         Me.inpUserGueltigBis.KeinTausendPkt = False
         Me.inpUserGueltigBis.Location = New System.Drawing.Point(136, 66)
@@ -202,7 +202,7 @@ Partial Class hvwBenutzerStamm
         Me.inpMandanten.AnzDezimalzahlen = 0
         Me.inpMandanten.BearbNummer = 0
         Me.inpMandanten.Fehlermeldungen = False
-        Me.inpMandanten.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpMandanten.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpMandanten.KeinMinus = False
         Me.inpMandanten.KeinTausendPkt = False
         Me.inpMandanten.Location = New System.Drawing.Point(3, 66)
@@ -534,7 +534,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserSprache.BearbNummer = 0
         Me.inpUserSprache.Enabled = False
         Me.inpUserSprache.Fehlermeldungen = False
-        Me.inpUserSprache.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserSprache.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserSprache.KeinMinus = False
         Me.inpUserSprache.KeinTausendPkt = False
         Me.inpUserSprache.Location = New System.Drawing.Point(108, 343)
@@ -561,7 +561,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserPersNr.AnzDezimalzahlen = 0
         Me.inpUserPersNr.BearbNummer = 0
         Me.inpUserPersNr.Fehlermeldungen = False
-        Me.inpUserPersNr.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserPersNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserPersNr.KeinMinus = False
         Me.inpUserPersNr.KeinTausendPkt = False
         Me.inpUserPersNr.Location = New System.Drawing.Point(108, 317)
@@ -588,7 +588,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserAbteilung.AnzDezimalzahlen = 0
         Me.inpUserAbteilung.BearbNummer = 0
         Me.inpUserAbteilung.Fehlermeldungen = False
-        Me.inpUserAbteilung.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserAbteilung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserAbteilung.KeinMinus = False
         Me.inpUserAbteilung.KeinTausendPkt = False
         Me.inpUserAbteilung.Location = New System.Drawing.Point(108, 291)
@@ -615,7 +615,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserKZ.AnzDezimalzahlen = 0
         Me.inpUserKZ.BearbNummer = 0
         Me.inpUserKZ.Fehlermeldungen = False
-        Me.inpUserKZ.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserKZ.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserKZ.KeinMinus = False
         Me.inpUserKZ.KeinTausendPkt = False
         Me.inpUserKZ.Location = New System.Drawing.Point(451, 37)
@@ -642,7 +642,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserEmail.AnzDezimalzahlen = 0
         Me.inpUserEmail.BearbNummer = 0
         Me.inpUserEmail.Fehlermeldungen = False
-        Me.inpUserEmail.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserEmail.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserEmail.KeinMinus = False
         Me.inpUserEmail.KeinTausendPkt = False
         Me.inpUserEmail.Location = New System.Drawing.Point(108, 248)
@@ -669,7 +669,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserFaxNr.AnzDezimalzahlen = 0
         Me.inpUserFaxNr.BearbNummer = 0
         Me.inpUserFaxNr.Fehlermeldungen = False
-        Me.inpUserFaxNr.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserFaxNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserFaxNr.KeinMinus = False
         Me.inpUserFaxNr.KeinTausendPkt = False
         Me.inpUserFaxNr.Location = New System.Drawing.Point(108, 213)
@@ -696,7 +696,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserMobilNr.AnzDezimalzahlen = 0
         Me.inpUserMobilNr.BearbNummer = 0
         Me.inpUserMobilNr.Fehlermeldungen = False
-        Me.inpUserMobilNr.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserMobilNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserMobilNr.KeinMinus = False
         Me.inpUserMobilNr.KeinTausendPkt = False
         Me.inpUserMobilNr.Location = New System.Drawing.Point(108, 187)
@@ -723,7 +723,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserTelefonNr.AnzDezimalzahlen = 0
         Me.inpUserTelefonNr.BearbNummer = 0
         Me.inpUserTelefonNr.Fehlermeldungen = False
-        Me.inpUserTelefonNr.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserTelefonNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserTelefonNr.KeinMinus = False
         Me.inpUserTelefonNr.KeinTausendPkt = False
         Me.inpUserTelefonNr.Location = New System.Drawing.Point(108, 161)
@@ -750,7 +750,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserLand.AnzDezimalzahlen = 0
         Me.inpUserLand.BearbNummer = 0
         Me.inpUserLand.Fehlermeldungen = False
-        Me.inpUserLand.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserLand.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserLand.KeinMinus = False
         Me.inpUserLand.KeinTausendPkt = False
         Me.inpUserLand.Location = New System.Drawing.Point(108, 113)
@@ -777,7 +777,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserOrt.AnzDezimalzahlen = 0
         Me.inpUserOrt.BearbNummer = 0
         Me.inpUserOrt.Fehlermeldungen = False
-        Me.inpUserOrt.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserOrt.KeinMinus = False
         Me.inpUserOrt.KeinTausendPkt = False
         Me.inpUserOrt.Location = New System.Drawing.Point(199, 88)
@@ -804,7 +804,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserPLZ.AnzDezimalzahlen = 0
         Me.inpUserPLZ.BearbNummer = 0
         Me.inpUserPLZ.Fehlermeldungen = False
-        Me.inpUserPLZ.FeldType = InputFeld.InputField.EFeldType.allgT
+        Me.inpUserPLZ.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserPLZ.KeinMinus = True
         Me.inpUserPLZ.KeinTausendPkt = True
         Me.inpUserPLZ.Location = New System.Drawing.Point(108, 88)
@@ -831,7 +831,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserStrasse.AnzDezimalzahlen = 0
         Me.inpUserStrasse.BearbNummer = 0
         Me.inpUserStrasse.Fehlermeldungen = False
-        Me.inpUserStrasse.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserStrasse.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserStrasse.KeinMinus = False
         Me.inpUserStrasse.KeinTausendPkt = False
         Me.inpUserStrasse.Location = New System.Drawing.Point(108, 62)
@@ -858,7 +858,7 @@ Partial Class hvwBenutzerStamm
         Me.inpUserName.AnzDezimalzahlen = 0
         Me.inpUserName.BearbNummer = 0
         Me.inpUserName.Fehlermeldungen = False
-        Me.inpUserName.FeldType = InputFeld.InputField.EFeldType.textT
+        Me.inpUserName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUserName.KeinMinus = False
         Me.inpUserName.KeinTausendPkt = False
         Me.inpUserName.Location = New System.Drawing.Point(108, 37)

@@ -168,7 +168,7 @@ Public Class hvwBenutzerStamm
             SelUserNr.Text = Trim(UserDatenData.Rows(DataPosition).Item("UserNr"))
             datenSatzGeändert()
 
-            If Info.Zugriffsrecht.BenutzerStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then
+            If Info.Zugriffsrecht.BenutzerStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
                 inpPasswort.PasswordChar = "*"
                 optVollzugriff.Enabled = False

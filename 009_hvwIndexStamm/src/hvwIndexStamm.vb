@@ -5,6 +5,7 @@ Public Class hvwIndexStamm
 
     Private IxCon As New hvwDBCon.hvwDBConNET
     Private IxData As DataTable
+    Private MaData As DataTable
     Friend WithEvents grdIndex As New DataGridView With {.Dock = DockStyle.Fill, .Name = "grdIndex"}
 
     Public Overrides Sub DatenbankenSchließen()
@@ -16,8 +17,14 @@ Public Class hvwIndexStamm
             MyBase.init(nf)
             err.DllName = "hvwIndexStamm"
             Text = "Indexstamm"
+            ' Nur Speichern bleibt; neue Monate und Werte trägt man im Raster ein.
+            userRechteAufsForm = Info.Zugriffsrecht.IndexStamm
+            SetToolstrip("0,1,3,4,5,6,7,8,9,10,11,", "0,1,3,4,5,6,7,8,9,10,11,14,15,17,18,")
             Controls.Add(grdIndex)
             grdIndex.BringToFront()
+            Using MaCon As New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+                MaData = MaCon.abfrageAusführen("SELECT * FROM AllgMandDaten")
+            End Using
             IxCon.pfad = Info.HvDbPfadAllg
             IxData = IxCon.abfrageAusführen("SELECT * FROM AllgIndexTabelle ORDER BY AllgIndDatum DESC")
             grdIndex.DataSource = IxData
@@ -28,9 +35,18 @@ Public Class hvwIndexStamm
         End Try
     End Sub
 
+    ' Die Spalten AllgIndex1 bis 20 tragen die Kurzbezeichnungen der Indexarten aus dem Mandantenstamm.
+    Private Sub grdIndex_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles grdIndex.DataBindingComplete
+        For i As Integer = 1 To 20
+            If MaData.Rows.Count > 0 AndAlso Trim(MaData.Rows(0)("MandIndBezKurz" & i).ToString) <> "" Then grdIndex.Columns("AllgIndex" & i).HeaderText = MaData.Rows(0)("MandIndBezKurz" & i)
+        Next
+    End Sub
+
     Public Overrides Sub tscmdSpeichern_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
+            ' Die Zelle und die Zeile, die noch in Bearbeitung sind, gehen vor dem Speichern in die Tabelle.
             grdIndex.EndEdit()
+            BindingContext(IxData).EndCurrentEdit()
             IxCon.update()
         Catch ex As Exception
             err.ProgrammName = "hvwIndexStamm, in tscmdSpeichern_Click"

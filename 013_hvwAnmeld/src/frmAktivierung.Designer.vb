@@ -72,7 +72,7 @@ Partial Class frmAktivierung
         Me.inpAktivierung.AnzDezimalzahlen = 0
         Me.inpAktivierung.BearbNummer = 0
         Me.inpAktivierung.Fehlermeldungen = False
-        Me.inpAktivierung.FeldType = InputFeld.InputField.EFeldType.t_kein_Limit
+        Me.inpAktivierung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAktivierung.KeinMinus = False
         Me.inpAktivierung.KeinTausendPkt = False
         Me.inpAktivierung.Location = New System.Drawing.Point(15, 216)

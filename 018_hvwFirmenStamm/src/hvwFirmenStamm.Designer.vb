@@ -146,7 +146,7 @@ Partial Class hvwFirmenStamm
         Me.inpHVWDOKPfad.AnzDezimalzahlen = 0
         Me.inpHVWDOKPfad.BearbNummer = 0
         Me.inpHVWDOKPfad.Fehlermeldungen = False
-        Me.inpHVWDOKPfad.FeldType = InputFeld.InputField.EFeldType.tt_alles
+        Me.inpHVWDOKPfad.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHVWDOKPfad.KeinMinus = False
         Me.inpHVWDOKPfad.KeinTausendPkt = False
         Me.inpHVWDOKPfad.Location = New System.Drawing.Point(212, 212)
@@ -205,7 +205,7 @@ Partial Class hvwFirmenStamm
         Me.inpFiNation.AnzDezimalzahlen = 0
         Me.inpFiNation.BearbNummer = 0
         Me.inpFiNation.Fehlermeldungen = False
-        Me.inpFiNation.FeldType = InputFeld.InputField.EFeldType.tt_alles
+        Me.inpFiNation.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFiNation.KeinMinus = False
         Me.inpFiNation.KeinTausendPkt = False
         Me.inpFiNation.Location = New System.Drawing.Point(407, 127)
@@ -223,7 +223,7 @@ Partial Class hvwFirmenStamm
         Me.inpFiOrt.AnzDezimalzahlen = 0
         Me.inpFiOrt.BearbNummer = 0
         Me.inpFiOrt.Fehlermeldungen = False
-        Me.inpFiOrt.FeldType = InputFeld.InputField.EFeldType.tt_alles
+        Me.inpFiOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFiOrt.KeinMinus = False
         Me.inpFiOrt.KeinTausendPkt = False
         Me.inpFiOrt.Location = New System.Drawing.Point(206, 153)
@@ -241,7 +241,7 @@ Partial Class hvwFirmenStamm
         Me.inpFiPLZ.AnzDezimalzahlen = 0
         Me.inpFiPLZ.BearbNummer = 0
         Me.inpFiPLZ.Fehlermeldungen = False
-        Me.inpFiPLZ.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpFiPLZ.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpFiPLZ.KeinMinus = True
         Me.inpFiPLZ.KeinTausendPkt = True
         Me.inpFiPLZ.Location = New System.Drawing.Point(206, 127)
@@ -259,7 +259,7 @@ Partial Class hvwFirmenStamm
         Me.inpFiAnschrift.AnzDezimalzahlen = 0
         Me.inpFiAnschrift.BearbNummer = 0
         Me.inpFiAnschrift.Fehlermeldungen = False
-        Me.inpFiAnschrift.FeldType = InputFeld.InputField.EFeldType.tt_alles
+        Me.inpFiAnschrift.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFiAnschrift.KeinMinus = False
         Me.inpFiAnschrift.KeinTausendPkt = False
         Me.inpFiAnschrift.Location = New System.Drawing.Point(206, 101)
@@ -277,7 +277,7 @@ Partial Class hvwFirmenStamm
         Me.inpFiName3.AnzDezimalzahlen = 0
         Me.inpFiName3.BearbNummer = 0
         Me.inpFiName3.Fehlermeldungen = False
-        Me.inpFiName3.FeldType = InputFeld.InputField.EFeldType.tt_alles
+        Me.inpFiName3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFiName3.KeinMinus = False
         Me.inpFiName3.KeinTausendPkt = False
         Me.inpFiName3.Location = New System.Drawing.Point(206, 75)
@@ -295,7 +295,7 @@ Partial Class hvwFirmenStamm
         Me.inpFiName2.AnzDezimalzahlen = 0
         Me.inpFiName2.BearbNummer = 0
         Me.inpFiName2.Fehlermeldungen = False
-        Me.inpFiName2.FeldType = InputFeld.InputField.EFeldType.tt_alles
+        Me.inpFiName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFiName2.KeinMinus = False
         Me.inpFiName2.KeinTausendPkt = False
         Me.inpFiName2.Location = New System.Drawing.Point(206, 49)
@@ -313,7 +313,7 @@ Partial Class hvwFirmenStamm
         Me.inpFiName.AnzDezimalzahlen = 0
         Me.inpFiName.BearbNummer = 0
         Me.inpFiName.Fehlermeldungen = False
-        Me.inpFiName.FeldType = InputFeld.InputField.EFeldType.tt_alles
+        Me.inpFiName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFiName.KeinMinus = False
         Me.inpFiName.KeinTausendPkt = False
         Me.inpFiName.Location = New System.Drawing.Point(206, 23)
@@ -430,7 +430,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatDatum.AnzDezimalzahlen = 0
         Me.inpKatDatum.BearbNummer = 0
         Me.inpKatDatum.Fehlermeldungen = False
-        Me.inpKatDatum.FeldType = InputFeld.InputField.EFeldType.tt_lhr_Monat_Jahr
+        Me.inpKatDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpKatDatum.KeinMinus = False
         Me.inpKatDatum.KeinTausendPkt = False
         Me.inpKatDatum.Location = New System.Drawing.Point(119, 24)
@@ -484,7 +484,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatNSatz_2_3.AnzDezimalzahlen = 2
         Me.inpKatNSatz_2_3.BearbNummer = 0
         Me.inpKatNSatz_2_3.Fehlermeldungen = False
-        Me.inpKatNSatz_2_3.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatNSatz_2_3.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatNSatz_2_3.KeinMinus = True
         Me.inpKatNSatz_2_3.KeinTausendPkt = True
         Me.inpKatNSatz_2_3.Location = New System.Drawing.Point(255, 143)
@@ -502,7 +502,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatDSatz_2_3.AnzDezimalzahlen = 2
         Me.inpKatDSatz_2_3.BearbNummer = 0
         Me.inpKatDSatz_2_3.Fehlermeldungen = False
-        Me.inpKatDSatz_2_3.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatDSatz_2_3.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatDSatz_2_3.KeinMinus = True
         Me.inpKatDSatz_2_3.KeinTausendPkt = True
         Me.inpKatDSatz_2_3.Location = New System.Drawing.Point(255, 124)
@@ -520,7 +520,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatCSatz_2_3.AnzDezimalzahlen = 2
         Me.inpKatCSatz_2_3.BearbNummer = 0
         Me.inpKatCSatz_2_3.Fehlermeldungen = False
-        Me.inpKatCSatz_2_3.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatCSatz_2_3.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatCSatz_2_3.KeinMinus = True
         Me.inpKatCSatz_2_3.KeinTausendPkt = True
         Me.inpKatCSatz_2_3.Location = New System.Drawing.Point(255, 105)
@@ -538,7 +538,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatBSatz_2_3.AnzDezimalzahlen = 2
         Me.inpKatBSatz_2_3.BearbNummer = 0
         Me.inpKatBSatz_2_3.Fehlermeldungen = False
-        Me.inpKatBSatz_2_3.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatBSatz_2_3.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatBSatz_2_3.KeinMinus = True
         Me.inpKatBSatz_2_3.KeinTausendPkt = True
         Me.inpKatBSatz_2_3.Location = New System.Drawing.Point(255, 86)
@@ -556,7 +556,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatASatz_2_3.AnzDezimalzahlen = 2
         Me.inpKatASatz_2_3.BearbNummer = 0
         Me.inpKatASatz_2_3.Fehlermeldungen = False
-        Me.inpKatASatz_2_3.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatASatz_2_3.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatASatz_2_3.KeinMinus = True
         Me.inpKatASatz_2_3.KeinTausendPkt = True
         Me.inpKatASatz_2_3.Location = New System.Drawing.Point(255, 68)
@@ -574,7 +574,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatNSatz_150.AnzDezimalzahlen = 2
         Me.inpKatNSatz_150.BearbNummer = 0
         Me.inpKatNSatz_150.Fehlermeldungen = False
-        Me.inpKatNSatz_150.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatNSatz_150.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatNSatz_150.KeinMinus = True
         Me.inpKatNSatz_150.KeinTausendPkt = True
         Me.inpKatNSatz_150.Location = New System.Drawing.Point(172, 143)
@@ -592,7 +592,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatDSatz_150.AnzDezimalzahlen = 2
         Me.inpKatDSatz_150.BearbNummer = 0
         Me.inpKatDSatz_150.Fehlermeldungen = False
-        Me.inpKatDSatz_150.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatDSatz_150.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatDSatz_150.KeinMinus = True
         Me.inpKatDSatz_150.KeinTausendPkt = True
         Me.inpKatDSatz_150.Location = New System.Drawing.Point(172, 124)
@@ -610,7 +610,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatCSatz_150.AnzDezimalzahlen = 2
         Me.inpKatCSatz_150.BearbNummer = 0
         Me.inpKatCSatz_150.Fehlermeldungen = False
-        Me.inpKatCSatz_150.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatCSatz_150.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatCSatz_150.KeinMinus = True
         Me.inpKatCSatz_150.KeinTausendPkt = True
         Me.inpKatCSatz_150.Location = New System.Drawing.Point(172, 105)
@@ -628,7 +628,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatBSatz_150.AnzDezimalzahlen = 2
         Me.inpKatBSatz_150.BearbNummer = 0
         Me.inpKatBSatz_150.Fehlermeldungen = False
-        Me.inpKatBSatz_150.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatBSatz_150.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatBSatz_150.KeinMinus = True
         Me.inpKatBSatz_150.KeinTausendPkt = True
         Me.inpKatBSatz_150.Location = New System.Drawing.Point(172, 86)
@@ -646,7 +646,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatASatz_150.AnzDezimalzahlen = 2
         Me.inpKatASatz_150.BearbNummer = 0
         Me.inpKatASatz_150.Fehlermeldungen = False
-        Me.inpKatASatz_150.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatASatz_150.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatASatz_150.KeinMinus = True
         Me.inpKatASatz_150.KeinTausendPkt = True
         Me.inpKatASatz_150.Location = New System.Drawing.Point(172, 68)
@@ -664,7 +664,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatNSatz.AnzDezimalzahlen = 2
         Me.inpKatNSatz.BearbNummer = 0
         Me.inpKatNSatz.Fehlermeldungen = False
-        Me.inpKatNSatz.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatNSatz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatNSatz.KeinMinus = True
         Me.inpKatNSatz.KeinTausendPkt = True
         Me.inpKatNSatz.Location = New System.Drawing.Point(90, 143)
@@ -682,7 +682,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatDSatz.AnzDezimalzahlen = 2
         Me.inpKatDSatz.BearbNummer = 0
         Me.inpKatDSatz.Fehlermeldungen = False
-        Me.inpKatDSatz.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatDSatz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatDSatz.KeinMinus = True
         Me.inpKatDSatz.KeinTausendPkt = True
         Me.inpKatDSatz.Location = New System.Drawing.Point(90, 124)
@@ -700,7 +700,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatCSatz.AnzDezimalzahlen = 2
         Me.inpKatCSatz.BearbNummer = 0
         Me.inpKatCSatz.Fehlermeldungen = False
-        Me.inpKatCSatz.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatCSatz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatCSatz.KeinMinus = True
         Me.inpKatCSatz.KeinTausendPkt = True
         Me.inpKatCSatz.Location = New System.Drawing.Point(90, 105)
@@ -718,7 +718,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatBSatz.AnzDezimalzahlen = 2
         Me.inpKatBSatz.BearbNummer = 0
         Me.inpKatBSatz.Fehlermeldungen = False
-        Me.inpKatBSatz.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatBSatz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatBSatz.KeinMinus = True
         Me.inpKatBSatz.KeinTausendPkt = True
         Me.inpKatBSatz.Location = New System.Drawing.Point(90, 86)
@@ -736,7 +736,7 @@ Partial Class hvwFirmenStamm
         Me.inpKatASatz.AnzDezimalzahlen = 2
         Me.inpKatASatz.BearbNummer = 0
         Me.inpKatASatz.Fehlermeldungen = False
-        Me.inpKatASatz.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpKatASatz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKatASatz.KeinMinus = True
         Me.inpKatASatz.KeinTausendPkt = True
         Me.inpKatASatz.Location = New System.Drawing.Point(90, 68)
@@ -854,7 +854,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzent.AnzDezimalzahlen = 4
         Me.inpRichtwProzent.BearbNummer = 0
         Me.inpRichtwProzent.Fehlermeldungen = False
-        Me.inpRichtwProzent.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzent.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzent.KeinMinus = True
         Me.inpRichtwProzent.KeinTausendPkt = True
         Me.inpRichtwProzent.Location = New System.Drawing.Point(348, 27)
@@ -917,7 +917,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwBetragVbg.AnzDezimalzahlen = 4
         Me.inpRichtwBetragVbg.BearbNummer = 0
         Me.inpRichtwBetragVbg.Fehlermeldungen = False
-        Me.inpRichtwBetragVbg.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwBetragVbg.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwBetragVbg.KeinMinus = True
         Me.inpRichtwBetragVbg.KeinTausendPkt = False
         Me.inpRichtwBetragVbg.Location = New System.Drawing.Point(430, 146)
@@ -935,7 +935,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzentVbg.AnzDezimalzahlen = 4
         Me.inpRichtwProzentVbg.BearbNummer = 0
         Me.inpRichtwProzentVbg.Fehlermeldungen = False
-        Me.inpRichtwProzentVbg.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzentVbg.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzentVbg.KeinMinus = False
         Me.inpRichtwProzentVbg.KeinTausendPkt = True
         Me.inpRichtwProzentVbg.Location = New System.Drawing.Point(348, 146)
@@ -953,7 +953,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwBetragTirol.AnzDezimalzahlen = 4
         Me.inpRichtwBetragTirol.BearbNummer = 0
         Me.inpRichtwBetragTirol.Fehlermeldungen = False
-        Me.inpRichtwBetragTirol.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwBetragTirol.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwBetragTirol.KeinMinus = True
         Me.inpRichtwBetragTirol.KeinTausendPkt = False
         Me.inpRichtwBetragTirol.Location = New System.Drawing.Point(430, 122)
@@ -971,7 +971,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzentTirol.AnzDezimalzahlen = 4
         Me.inpRichtwProzentTirol.BearbNummer = 0
         Me.inpRichtwProzentTirol.Fehlermeldungen = False
-        Me.inpRichtwProzentTirol.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzentTirol.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzentTirol.KeinMinus = False
         Me.inpRichtwProzentTirol.KeinTausendPkt = True
         Me.inpRichtwProzentTirol.Location = New System.Drawing.Point(348, 122)
@@ -989,7 +989,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwBetragSbg.AnzDezimalzahlen = 4
         Me.inpRichtwBetragSbg.BearbNummer = 0
         Me.inpRichtwBetragSbg.Fehlermeldungen = False
-        Me.inpRichtwBetragSbg.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwBetragSbg.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwBetragSbg.KeinMinus = True
         Me.inpRichtwBetragSbg.KeinTausendPkt = False
         Me.inpRichtwBetragSbg.Location = New System.Drawing.Point(430, 98)
@@ -1007,7 +1007,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzentSbg.AnzDezimalzahlen = 4
         Me.inpRichtwProzentSbg.BearbNummer = 0
         Me.inpRichtwProzentSbg.Fehlermeldungen = False
-        Me.inpRichtwProzentSbg.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzentSbg.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzentSbg.KeinMinus = False
         Me.inpRichtwProzentSbg.KeinTausendPkt = True
         Me.inpRichtwProzentSbg.Location = New System.Drawing.Point(348, 98)
@@ -1025,7 +1025,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwBetragOOe.AnzDezimalzahlen = 4
         Me.inpRichtwBetragOOe.BearbNummer = 0
         Me.inpRichtwBetragOOe.Fehlermeldungen = False
-        Me.inpRichtwBetragOOe.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwBetragOOe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwBetragOOe.KeinMinus = True
         Me.inpRichtwBetragOOe.KeinTausendPkt = False
         Me.inpRichtwBetragOOe.Location = New System.Drawing.Point(430, 74)
@@ -1043,7 +1043,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzentOOe.AnzDezimalzahlen = 4
         Me.inpRichtwProzentOOe.BearbNummer = 0
         Me.inpRichtwProzentOOe.Fehlermeldungen = False
-        Me.inpRichtwProzentOOe.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzentOOe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzentOOe.KeinMinus = False
         Me.inpRichtwProzentOOe.KeinTausendPkt = True
         Me.inpRichtwProzentOOe.Location = New System.Drawing.Point(348, 74)
@@ -1061,7 +1061,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwBetragKtn.AnzDezimalzahlen = 4
         Me.inpRichtwBetragKtn.BearbNummer = 0
         Me.inpRichtwBetragKtn.Fehlermeldungen = False
-        Me.inpRichtwBetragKtn.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwBetragKtn.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwBetragKtn.KeinMinus = True
         Me.inpRichtwBetragKtn.KeinTausendPkt = False
         Me.inpRichtwBetragKtn.Location = New System.Drawing.Point(187, 169)
@@ -1079,7 +1079,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzentKtn.AnzDezimalzahlen = 4
         Me.inpRichtwProzentKtn.BearbNummer = 0
         Me.inpRichtwProzentKtn.Fehlermeldungen = False
-        Me.inpRichtwProzentKtn.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzentKtn.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzentKtn.KeinMinus = False
         Me.inpRichtwProzentKtn.KeinTausendPkt = True
         Me.inpRichtwProzentKtn.Location = New System.Drawing.Point(105, 169)
@@ -1097,7 +1097,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwBetragStmk.AnzDezimalzahlen = 4
         Me.inpRichtwBetragStmk.BearbNummer = 0
         Me.inpRichtwBetragStmk.Fehlermeldungen = False
-        Me.inpRichtwBetragStmk.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwBetragStmk.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwBetragStmk.KeinMinus = True
         Me.inpRichtwBetragStmk.KeinTausendPkt = False
         Me.inpRichtwBetragStmk.Location = New System.Drawing.Point(187, 146)
@@ -1115,7 +1115,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzentStmk.AnzDezimalzahlen = 4
         Me.inpRichtwProzentStmk.BearbNummer = 0
         Me.inpRichtwProzentStmk.Fehlermeldungen = False
-        Me.inpRichtwProzentStmk.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzentStmk.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzentStmk.KeinMinus = False
         Me.inpRichtwProzentStmk.KeinTausendPkt = True
         Me.inpRichtwProzentStmk.Location = New System.Drawing.Point(105, 146)
@@ -1133,7 +1133,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwBetragBgl.AnzDezimalzahlen = 4
         Me.inpRichtwBetragBgl.BearbNummer = 0
         Me.inpRichtwBetragBgl.Fehlermeldungen = False
-        Me.inpRichtwBetragBgl.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwBetragBgl.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwBetragBgl.KeinMinus = True
         Me.inpRichtwBetragBgl.KeinTausendPkt = False
         Me.inpRichtwBetragBgl.Location = New System.Drawing.Point(187, 122)
@@ -1151,7 +1151,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzentBgl.AnzDezimalzahlen = 4
         Me.inpRichtwProzentBgl.BearbNummer = 0
         Me.inpRichtwProzentBgl.Fehlermeldungen = False
-        Me.inpRichtwProzentBgl.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzentBgl.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzentBgl.KeinMinus = False
         Me.inpRichtwProzentBgl.KeinTausendPkt = True
         Me.inpRichtwProzentBgl.Location = New System.Drawing.Point(105, 122)
@@ -1169,7 +1169,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwBetragNOe.AnzDezimalzahlen = 4
         Me.inpRichtwBetragNOe.BearbNummer = 0
         Me.inpRichtwBetragNOe.Fehlermeldungen = False
-        Me.inpRichtwBetragNOe.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwBetragNOe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwBetragNOe.KeinMinus = True
         Me.inpRichtwBetragNOe.KeinTausendPkt = False
         Me.inpRichtwBetragNOe.Location = New System.Drawing.Point(187, 98)
@@ -1187,7 +1187,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzentNOe.AnzDezimalzahlen = 4
         Me.inpRichtwProzentNOe.BearbNummer = 0
         Me.inpRichtwProzentNOe.Fehlermeldungen = False
-        Me.inpRichtwProzentNOe.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzentNOe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzentNOe.KeinMinus = False
         Me.inpRichtwProzentNOe.KeinTausendPkt = True
         Me.inpRichtwProzentNOe.Location = New System.Drawing.Point(105, 98)
@@ -1205,7 +1205,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwBetragWien.AnzDezimalzahlen = 4
         Me.inpRichtwBetragWien.BearbNummer = 0
         Me.inpRichtwBetragWien.Fehlermeldungen = False
-        Me.inpRichtwBetragWien.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwBetragWien.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwBetragWien.KeinMinus = True
         Me.inpRichtwBetragWien.KeinTausendPkt = False
         Me.inpRichtwBetragWien.Location = New System.Drawing.Point(187, 74)
@@ -1223,7 +1223,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwProzentWien.AnzDezimalzahlen = 4
         Me.inpRichtwProzentWien.BearbNummer = 0
         Me.inpRichtwProzentWien.Fehlermeldungen = False
-        Me.inpRichtwProzentWien.FeldType = InputFeld.InputField.EFeldType.tt_Zahlen
+        Me.inpRichtwProzentWien.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpRichtwProzentWien.KeinMinus = False
         Me.inpRichtwProzentWien.KeinTausendPkt = True
         Me.inpRichtwProzentWien.Location = New System.Drawing.Point(105, 74)
@@ -1322,7 +1322,7 @@ Partial Class hvwFirmenStamm
         Me.inpRichtwDatum.AnzDezimalzahlen = 0
         Me.inpRichtwDatum.BearbNummer = 0
         Me.inpRichtwDatum.Fehlermeldungen = False
-        Me.inpRichtwDatum.FeldType = InputFeld.InputField.EFeldType.tt_lhr_Monat_Jahr
+        Me.inpRichtwDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpRichtwDatum.KeinMinus = False
         Me.inpRichtwDatum.KeinTausendPkt = False
         Me.inpRichtwDatum.Location = New System.Drawing.Point(119, 27)

@@ -63,7 +63,7 @@ Partial Class frmPostengruppe
         Me.inpPoGruppenBezeichnung.AnzDezimalzahlen = 0
         Me.inpPoGruppenBezeichnung.BearbNummer = 0
         Me.inpPoGruppenBezeichnung.Fehlermeldungen = False
-        Me.inpPoGruppenBezeichnung.FeldType = InputFeld.InputField.EFeldType.StringFeld
+        Me.inpPoGruppenBezeichnung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpPoGruppenBezeichnung.KeinMinus = False
         Me.inpPoGruppenBezeichnung.KeinTausendPkt = False
         Me.inpPoGruppenBezeichnung.Location = New System.Drawing.Point(95, 68)

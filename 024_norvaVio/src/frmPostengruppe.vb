@@ -1,6 +1,6 @@
 Imports hvwDBCon
 Imports quariRa
-Imports sylavoZwInfo
+Imports hvwZwInfo
 
 Public Class frmPostengruppe
     Inherits hvwStandardForm

@@ -260,7 +260,7 @@ Partial Public Class TEST_frmKurzfassung_NEU
         Me.inpDurchfDatum.AnzDezimalzahlen = 0
         Me.inpDurchfDatum.BearbNummer = 0
         Me.inpDurchfDatum.Fehlermeldungen = False
-        Me.inpDurchfDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpDurchfDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDurchfDatum.KeinMinus = False
         Me.inpDurchfDatum.KeinTausendPkt = False
         Me.inpDurchfDatum.Location = New System.Drawing.Point(122, 42)
@@ -287,7 +287,7 @@ Partial Public Class TEST_frmKurzfassung_NEU
         Me.inpBkAbrJahr.AnzDezimalzahlen = 0
         Me.inpBkAbrJahr.BearbNummer = 0
         Me.inpBkAbrJahr.Fehlermeldungen = False
-        Me.inpBkAbrJahr.FeldType = InputFeld.InputField.EFeldType.Integer
+        Me.inpBkAbrJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBkAbrJahr.KeinMinus = True
         Me.inpBkAbrJahr.KeinTausendPkt = True
         Me.inpBkAbrJahr.Location = New System.Drawing.Point(122, 16)

@@ -50,7 +50,7 @@ Partial Public Class TEST_frmKurzfassung_NEU
             '**************************************************************************************************
             ' Suche AppPath aller Mandanten dieser Anwendung, auf deren Mandanten der Anwender berechtigt ist
             '**************************************************************************************************
-            MaData = MandSelect(Info)
+            MaData = funktionen.MandSelect(Info)
 
             '**********************************************************************************************
             ' Daten der Allg.Einstellungen aufbereiten
@@ -68,7 +68,7 @@ Partial Public Class TEST_frmKurzfassung_NEU
             ' With read-only rights, nurLesen locks the form, and printing is switched off as
             ' well.
             If Info.Zugriffsrecht.ÖNORMAbr = Zugriffsrechte.Berechtigung.Lesezugriff Then
-                nurLesen(Me)
+                funktionen.nurLesen(Me)
                 Me.DruckStarten.Enabled = False
             End If
 

@@ -201,9 +201,9 @@ Partial Public Class TEST_frmKurzfassung_NEU
 #End Region
 
 #Region "ListLabel-Funktionen"
-    Private Sub Designer2_Click(sender As Object, e As EventArgs) Handles Designer2.Click
+    Private Sub Designer2_Click(sender As Object, e As EventArgs) Handles Designer2.Click, Designer.Click
 
-        design2 = True
+        design2 = sender Is Designer2
         Call DruckBeginnAllgemein()
         ' Checked after each step, so the designer opens only if VerarbAbgebrochen is still False
         ' after both calls.

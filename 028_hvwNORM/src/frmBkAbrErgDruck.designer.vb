@@ -46,7 +46,7 @@ Partial Class frmBkAbrErgDruck
         Me.inpBuchJahr.AnzDezimalzahlen = 0
         Me.inpBuchJahr.BearbNummer = 0
         Me.inpBuchJahr.Fehlermeldungen = False
-        Me.inpBuchJahr.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpBuchJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBuchJahr.KeinMinus = True
         Me.inpBuchJahr.KeinTausendPkt = True
         Me.inpBuchJahr.Location = New System.Drawing.Point(105, 185)

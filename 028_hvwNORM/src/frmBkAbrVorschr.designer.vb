@@ -55,7 +55,7 @@ Partial Class frmBkAbrVorschr
         Me.inpBkDurchfJahr.AnzDezimalzahlen = CType(0, Long)
         Me.inpBkDurchfJahr.BearbNummer = 0
         Me.inpBkDurchfJahr.Fehlermeldungen = False
-        Me.inpBkDurchfJahr.FeldType = InputFeld.InputField.EFeldType.FTlong
+        Me.inpBkDurchfJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBkDurchfJahr.KeinMinus = True
         Me.inpBkDurchfJahr.KeinTausendPkt = True
         Me.inpBkDurchfJahr.Location = New System.Drawing.Point(213, 308)

@@ -63,7 +63,7 @@ Public Class frmBkAbrVorschr
             ToolBar.Visible = False
             ' Read-only access goes through nurLesen for the whole form.
             If (Info.Zugriffsrecht.ÖNORMAbr = Zugriffsrechte.Berechtigung.Lesezugriff) Then
-                nurLesen(Me)
+                funktionen.nurLesen(Me)
             End If
         Catch ex As Exception
             err.ProgrammName = "frmBkAbrVorschr, in FormLoad"
@@ -74,7 +74,7 @@ Public Class frmBkAbrVorschr
     Private Sub WorktabelleÖffnen()
         Try
             Dim WrkCon As New hvwDBConNET
-            Dim WrkPfad As String = WorkDBanlegen("WrkBkAbrVorschr", Info, False)
+            Dim WrkPfad As String = funktionen.WorkDBanlegen("WrkBkAbrVorschr", Info, False)
             WrkCon.pfad = WrkPfad
             WrkCon.verbinden()
             WrkCon.schließen()
@@ -101,7 +101,7 @@ Public Class frmBkAbrVorschr
             End If
             'Umwandeln des Strings in ein Date-Format
             Dim BkDurchfJahr As Integer = CDate("01.01." + inpBkDurchfJahr.Text).Year
-            Dim WrkPfad As String = WorkDBanlegen("WrkBkAbrVorschr", Info, False)
+            Dim WrkPfad As String = funktionen.WorkDBanlegen("WrkBkAbrVorschr", Info, False)
             Dim WrkCon1 As New hvwDBCon.hvwDBConNET
             WrkCon1.pfad = Info.HvDbPfadMand
             Dim WrkCon2 As New hvwDBCon.hvwDBConNET
@@ -215,10 +215,10 @@ Public Class frmBkAbrVorschr
         Dim VoPeriodeMon As Date
         If Info.Monatsstatus <> ObjektMonStatus Then
             VoPeriodeMon = DateAdd("m", -1, ObjektMonStatus)
-            VoPeriodeMon = dhLastDayinMonth(VoPeriodeMon)
+            VoPeriodeMon = funktionen.dhLastDayinMonth(VoPeriodeMon)
         Else
             VoPeriodeMon = DateAdd("m", -1, Info.Monatsstatus)
-            VoPeriodeMon = dhLastDayinMonth(VoPeriodeMon)
+            VoPeriodeMon = funktionen.dhLastDayinMonth(VoPeriodeMon)
         End If
 
         BkBlockData = BkBlockCon.abfrageAusführen("SELECT * FROM AbrPosBkBlöcke " &
@@ -282,7 +282,7 @@ Public Class frmBkAbrVorschr
 
         '############ einlesen der Objektdaten, Überprüfung der zugehörigen Daten, alle Daten vor Verarbeitung ############
         Dim ErgBetragVorzUmgedreht As Decimal
-        lblProgress.Text = "Verarbeite Obj/Be..." & FormatObjBeBn(AbrRow("AbrObjNr"), AbrRow("AbrHeBeNr"), 0, " ", 0)
+        lblProgress.Text = "Verarbeite Obj/Be..." & funktionen.FormatObjBeBn(AbrRow("AbrObjNr"), AbrRow("AbrHeBeNr"), 0, " ", 0)
         If ObjekteFehler.Contains(AbrRow("AbrObjNr")) Then
             Exit Sub
         End If

@@ -486,6 +486,9 @@ Public Class hvwStandardForm
 
     Private Sub ToolBar_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ToolBar.ItemClicked
         Me.ToolBar.Focus()
+        ' Under Mono the toolbar takes no focus and EndCurrentEdit doesn't take a typed value into its
+        ' row: validating the active field writes it before the button's Click runs.
+        Validate()
     End Sub
 
     ''' <summary>

@@ -120,7 +120,7 @@ Public Class frmBefristeteMietverträge
                     ' has a sub-tenant. That landlord then gets a single PDF with the sub-tenants
                     ' of all its objects.
                     If Not verarbeiteteVermieter.Contains(CInt(row("AdrNr"))) Then     'Vermieteradr. nicht in der Liste verarbeiteter Vermieter
-                        If HatSubBn(CInt(row("BnObjNr")), CInt(row("BnBeNr")), Info.Monatsstatus, Date.MinValue) Then
+                        If funktionen.HatSubBn(CInt(row("BnObjNr")), CInt(row("BnBeNr")), Info.Monatsstatus, Date.MinValue) Then
                             verarbeiteteVermieter.Add(CInt(row("AdrNr")))
                             Call TabelleFüllenVermieterAdrNr(CInt(row("AdrNr")))
                         End If
@@ -172,14 +172,14 @@ Public Class frmBefristeteMietverträge
                         ' CInt does not fail on DBNull.
                         If IsDBNull(row("AdrNr")) Then row("AdrNr") = 0
                         ' Only the first line of the returned address name is kept.
-                        newRow("Name") = getAdressName(CInt(row("AdrNr")), Info, True, False, False).Split(vbCr)(0)
+                        newRow("Name") = funktionen.getAdressName(CInt(row("AdrNr")), Info, True, False, False).Split(vbCr)(0)
                         newRow("Fristdatum") = Format(CDate(row("BnBefristungsDatum")), "dd.MM.yyyy")
                     Else
                         newRow("ObjNr") = Format(CInt(row("SubBnObjNr")), "00000")
                         newRow("BeNr") = Format(CInt(row("SubBnBeNr")), "0000")
                         newRow("BnNr") = Format(CInt(row("SubBnSubBnNr")), "00")
                         If IsDBNull(row("SubAdrNr")) Then row("SubAdrNr") = 0
-                        newRow("Name") = getAdressName(CInt(row("SubAdrNr")), Info, True, False, False).Split(vbCr)(0)
+                        newRow("Name") = funktionen.getAdressName(CInt(row("SubAdrNr")), Info, True, False, False).Split(vbCr)(0)
                         newRow("Fristdatum") = Format(CDate(row("SubBnBefristungsDatum")), "dd.MM.yyyy")
                     End If
                     ' 0 marks rows that belong to no landlord run, because the Firma export
@@ -211,7 +211,7 @@ Public Class frmBefristeteMietverträge
             Dim akutellerWert As Integer = 1
             Dim bInDoku As Boolean = funktionen.SaveToDokuVerw(Info)
             Me.InitializePrintDialog(bInDoku)
-            Dim subBnsVonAlleVermieterObjekten As DataTable = GetSubBnsProVermieter(vermieterAdrNr, Info.Monatsstatus, Date.MinValue)
+            Dim subBnsVonAlleVermieterObjekten As DataTable = funktionen.GetSubBnsProVermieter(vermieterAdrNr, Info.Monatsstatus, Date.MinValue)
             If subBnsVonAlleVermieterObjekten Is Nothing OrElse subBnsVonAlleVermieterObjekten.Rows.Count = 0 Then Exit Sub
             For Each subBn As DataRow In subBnsVonAlleVermieterObjekten.Rows
                 ' Sub-tenants that do not meet the date filter return no row and are skipped.
@@ -230,7 +230,7 @@ Public Class frmBefristeteMietverträge
                 newRow("BnNr") = Format(CInt(bnRow("SubBnSubBnNr")), "00")
                 newRow("VermieterAdrNr") = vermieterAdrNr
                 If bnRow.IsNull("SubAdrNr") Then bnRow("SubAdrNr") = 0
-                newRow("Name") = getAdressName(CInt(bnRow("SubAdrNr")), Info, True, False, False).Split(vbCr)(0)
+                newRow("Name") = funktionen.getAdressName(CInt(bnRow("SubAdrNr")), Info, True, False, False).Split(vbCr)(0)
                 newRow("Fristdatum") = Format(CDate(bnRow("SubBnBefristungsDatum")), "dd.MM.yyyy")
                 ÜbergabeTabelle.Rows.Add(newRow)
                 progBar.PerformStep()
@@ -422,7 +422,7 @@ Public Class frmBefristeteMietverträge
     End Sub
     Private Sub DruckStarten_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DruckStarten.Click
         ' Stops before any processing when the version check reports an outdated client.
-        If ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\" & "Mietverträge_Befristet Liste.lst", False) Then Exit Sub
+        If funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\" & "Mietverträge_Befristet Liste.lst", False) Then Exit Sub
         Me.Druckverarbeitung(False)
     End Sub
     Private Sub inpDatum_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles inpDatum.KeyPress

@@ -187,7 +187,7 @@ Partial Class frmAdressEtiketten
         Me.inpBeginnReihe.AnzDezimalzahlen = 0
         Me.inpBeginnReihe.BearbNummer = 0
         Me.inpBeginnReihe.Fehlermeldungen = False
-        Me.inpBeginnReihe.FeldType = InputFeld.InputField.EFeldType.Integer_Typ
+        Me.inpBeginnReihe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeginnReihe.KeinMinus = True
         Me.inpBeginnReihe.KeinTausendPkt = True
         Me.inpBeginnReihe.Location = New System.Drawing.Point(152, 19)
@@ -215,7 +215,7 @@ Partial Class frmAdressEtiketten
         Me.inpAnzEtikettenJeBe.AnzDezimalzahlen = 0
         Me.inpAnzEtikettenJeBe.BearbNummer = 0
         Me.inpAnzEtikettenJeBe.Fehlermeldungen = False
-        Me.inpAnzEtikettenJeBe.FeldType = InputFeld.InputField.EFeldType.Integer_Typ
+        Me.inpAnzEtikettenJeBe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAnzEtikettenJeBe.KeinMinus = True
         Me.inpAnzEtikettenJeBe.KeinTausendPkt = True
         Me.inpAnzEtikettenJeBe.Location = New System.Drawing.Point(151, 189)

@@ -309,7 +309,7 @@ Partial Class frmIndexDaten
         Me.inpLetzteWsDatum.BearbNummer = 0
         Me.inpLetzteWsDatum.Enabled = False
         Me.inpLetzteWsDatum.Fehlermeldungen = False
-        Me.inpLetzteWsDatum.FeldType = InputFeld.InputField.EFeldType.Datum_MMYYYY
+        Me.inpLetzteWsDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpLetzteWsDatum.KeinMinus = False
         Me.inpLetzteWsDatum.KeinTausendPkt = False
         Me.inpLetzteWsDatum.Location = New System.Drawing.Point(485, 28)

@@ -85,7 +85,7 @@ Partial Class frmNamensliste
         Me.inpDatum.AnzDezimalzahlen = 0
         Me.inpDatum.BearbNummer = 0
         Me.inpDatum.Fehlermeldungen = False
-        Me.inpDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatum.KeinMinus = False
         Me.inpDatum.KeinTausendPkt = False
         Me.inpDatum.Location = New System.Drawing.Point(89, 18)

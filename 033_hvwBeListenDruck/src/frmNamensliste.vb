@@ -181,10 +181,10 @@ Public Class frmNamensliste
             Dim tb = TryCast(Me.Parent.Parent, TabControl)
             If Not tb Is Nothing Then
                 If Info.Zugriffsrecht.Textestamm = Zugriffsrechte.Berechtigung.KeinZugriff Then
-                    BenutzerRechteFehler("Textestamm Namenslisten", tb)
+                    funktionen.BenutzerRechteFehler("Textestamm Namenslisten", tb)
                     Return
                 End If
-                FormÖffnen(Info, tb, frmTexteStamm, "Textestamm Namenslisten", 4)
+                funktionen.FormÖffnen(Info, tb, frmTexteStamm, "Textestamm Namenslisten", 4)
             End If
         Catch ex As Exception
             ProgrammName = "frmNamensliste, in TexteStamm"
@@ -323,7 +323,7 @@ Public Class frmNamensliste
             CurrObj = 1
             Dim loopObj As Integer
             loopObj = 0
-            Dim bInDoku As Boolean = SaveToDokuVerw(Info)
+            Dim bInDoku As Boolean = funktionen.SaveToDokuVerw(Info)
             Dim bNichtOnline As Boolean = False
             InitializePrintDialog(bInDoku)
 
@@ -421,11 +421,11 @@ Public Class frmNamensliste
                 If chkAnrede.Checked = False Then
                     ' Salutation first, with the name appended below. With chkAnrede checked the
                     ' column starts empty.
-                    row("Bestandnehmer") = AnredeBildenAdrNr(Info, BnAdrNr, False) & " "
+                    row("Bestandnehmer") = funktionen.AnredeBildenAdrNr(Info, BnAdrNr, False) & " "
                 End If
 
                 'Bestandnehmer bilden mit Nutzfläche
-                row("Bestandnehmer") += Trim(getAdressName(BnAdrNr, Info, True, False, False))
+                row("Bestandnehmer") += Trim(funktionen.getAdressName(BnAdrNr, Info, True, False, False))
                 If chkNutzfl.Checked Then
 
                     ' The area or share text goes on a second line of the same cell.
@@ -444,7 +444,7 @@ Public Class frmNamensliste
                         ' the landscape one.
                         Dim aufteilen As Integer = 26
                         If Art = FormArt.BnListe Then aufteilen = 50
-                        Dim MailAdr As String = getKontaktEmail(BnAdrNr, Info)
+                        Dim MailAdr As String = funktionen.getKontaktEmail(BnAdrNr, Info)
 
                         Dim ElementList As List(Of String) = New List(Of String)
                         Dim bAddCRLF As Boolean = False
@@ -593,7 +593,7 @@ Public Class frmNamensliste
                         row("Unterschrift") = Nothing
                     Case FormArt.BnListe, FormArt.BnListeHoch
                         If chkTelNr.Checked Then
-                            row("Telefonnummer") = getKontaktTelefon(BnAdrNr, Info)
+                            row("Telefonnummer") = funktionen.getKontaktTelefon(BnAdrNr, Info)
                         End If
                     Case Else
 
@@ -905,7 +905,7 @@ Public Class frmNamensliste
                 Return
             End If
         End If
-        If ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, SetListLabelPfad(), False) Then   'true wenn updateTemplate-config eine ältere Version ist auf dem Pfad
+        If funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, SetListLabelPfad(), False) Then   'true wenn updateTemplate-config eine ältere Version ist auf dem Pfad
             Return
         End If
 
@@ -1287,8 +1287,8 @@ Public Class frmNamensliste
             If Art = FormArt.HkTechemMRGListe And hkRow("BeTypus") = 1 Then Continue For
 
             'Adresse bekommen: Strasse Plz Ort
-            Dim eigentuemAdr As String = getObjAdresse(Info, CInt(hkRow("BeObjNr")), False, True)
-            Dim nutzerName As String = getAdressName(CInt(hkRow("AdrNr")), Info, False, True, False)
+            Dim eigentuemAdr As String = funktionen.getObjAdresse(Info, CInt(hkRow("BeObjNr")), False, True)
+            Dim nutzerName As String = funktionen.getAdressName(CInt(hkRow("AdrNr")), Info, False, True, False)
             Dim tuerNr As String = ""
             ' nur lesen, wenn bTuerNr gleich im Programm von 0 auf "" gestellt wird.
             If Not hkRow.IsNull("BeTuerNr") Then
@@ -1316,7 +1316,7 @@ Public Class frmNamensliste
             rowExcel = ÜbergabeTabelleBeExcel.NewRow
             'sortierfähig sein!!
 
-            Dim ObjBeBnStr As String = FormatObjBeBn(hkRow("BeObjNr"), hkRow("BeBeNr"), hkRow("BnBnNr"), "-", 0)
+            Dim ObjBeBnStr As String = funktionen.FormatObjBeBn(hkRow("BeObjNr"), hkRow("BeBeNr"), hkRow("BnBnNr"), "-", 0)
             Dim abnehmerNr As String = "123456789"
 
             'ob- und be-Nummer trennen mit "-", wenn im ordnungsbegriff enthalten, dann weg damit.

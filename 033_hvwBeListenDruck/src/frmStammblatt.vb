@@ -238,7 +238,7 @@ Public Class frmStammblatt
 
             'Briefkopfdaten
             If mitFirmenLogo Then
-                briefKopfDict = ErstelleObjektBriefkopfDictionary(Info)
+                briefKopfDict = funktionen.ErstelleObjektBriefkopfDictionary(Info)
             Else
                 briefKopfDict = New Dictionary(Of Integer, String)
             End If
@@ -296,7 +296,7 @@ Public Class frmStammblatt
 
             ' InitializePrintDialog must run before the loop, because every object export uses
             ' hvwPrinter.
-            InDoku = SaveToDokuVerw(Info)
+            InDoku = funktionen.SaveToDokuVerw(Info)
             Call InitializePrintDialog(InDoku)
 
             progBar.Value = 0
@@ -316,7 +316,7 @@ Public Class frmStammblatt
                 If BeAuswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.Vermieter Then
                     If Not SammelPDFList.Contains(row("AdrNr")) Then
                         ' CDate(Nothing) yields the default Date value.
-                        If HatSubBn(row("BnObjNr"), row("BnBeNr"), Info.Monatsstatus, CDate(Nothing)) Then
+                        If funktionen.HatSubBn(row("BnObjNr"), row("BnBeNr"), Info.Monatsstatus, CDate(Nothing)) Then
                             SammelPDFList.Add(row("AdrNr"))
                             TabelleFüllenVermieterAdrNr(row("AdrNr"))
                         End If
@@ -334,7 +334,7 @@ Public Class frmStammblatt
                     Continue For
                 End If
 
-                lblProgress.Text = "Erstelle Stammblätter für OBJ/BE: " & FormatObjBeBn(row("BeObjNr"), row("BeBeNr"), 0, "-", 0) & " (" & (Zeile + 1) & "/" & BeData.Rows.Count & ")"
+                lblProgress.Text = "Erstelle Stammblätter für OBJ/BE: " & funktionen.FormatObjBeBn(row("BeObjNr"), row("BeBeNr"), 0, "-", 0) & " (" & (Zeile + 1) & "/" & BeData.Rows.Count & ")"
                 progBar.PerformStep()
                 ' DoEvents lets the form repaint the label and lets the abort button set
                 ' bDruckAbbruch, which is tested right after.
@@ -388,7 +388,7 @@ Public Class frmStammblatt
                         ' keeps the full list of tenants 1 to 99 and EintragObj stays False.
                         For Each rowBn As DataRow In BnData.Rows
                             With rowBn
-                                Dim dateCheck As Integer = chkDate(CDate(.Item("BnBezugsDatum")), _
+                                Dim dateCheck As Integer = funktionen.chkDate(CDate(.Item("BnBezugsDatum")), _
                                                                CDate(.Item("BnAuszugsDatum")), _
                                                                VorschreibDat, VorschreibDat)
                                 ' With chkNurNeueBn only code 12 counts; otherwise any code above
@@ -472,14 +472,14 @@ Public Class frmStammblatt
                                 End With
 
                                 'Standardadresse von Bestandnehmer ermitteln
-                                Bnadresse = getAdresse(BnAdrNr, Info, False, False)
+                                Bnadresse = funktionen.getAdresse(BnAdrNr, Info, False, False)
 
                                 'Bestandseinheit hat keine eigene Versandadresse
                                 If VersAdrNr = -1 Then
                                     BeVersAdresse = String.Empty
                                 Else
                                     'Bestandseinheit hat eigene Versandadresse 
-                                    BeVersAdresse = getAdresse(VersAdrNr, Info, False, False)
+                                    BeVersAdresse = funktionen.getAdresse(VersAdrNr, Info, False, False)
                                 End If
 
                                 'Einfügen/Überschreiben der Standardbnadresse
@@ -501,7 +501,7 @@ Public Class frmStammblatt
                                         .Item("Zahlungsart") = "Einzug"
                                 End Select
 
-                                KontaktInfo = getKontaktInfos(BnAdrNr, Info)
+                                KontaktInfo = funktionen.getKontaktInfos(BnAdrNr, Info)
                                 ' The contact block starts with a heading line. Its CRLF breaks
                                 ' print as line breaks because ConvertCRLF is set in the Load
                                 ' handler.
@@ -813,12 +813,12 @@ Weiter:
             Dim Brutto As Decimal                                'Brutto-Bestandnehmeranteil
             Dim InDoku As Boolean
 
-            InDoku = SaveToDokuVerw(Info)
+            InDoku = funktionen.SaveToDokuVerw(Info)
 
             Call InitializePrintDialog(InDoku)
 
             ' With no sub-tenant units, nothing is added and no PDF is exported for this landlord.
-            Dim SubBNEinheiten = GetSubBnsProVermieter(vermieterAdrNr, Info.Monatsstatus, CDate(Nothing))
+            Dim SubBNEinheiten = funktionen.GetSubBnsProVermieter(vermieterAdrNr, Info.Monatsstatus, CDate(Nothing))
             If SubBNEinheiten Is Nothing OrElse SubBNEinheiten.Rows.Count = 0 Then
                 Return
             End If
@@ -850,7 +850,7 @@ Weiter:
                         With row
                             ' Here the date rule is applied to the one sub-tenant row of this pass
                             ' rather than to all tenants of the unit.
-                            Dim dateCheck As Integer = chkDate(CDate(.Item("SubBnBezugsDatum")), _
+                            Dim dateCheck As Integer = funktionen.chkDate(CDate(.Item("SubBnBezugsDatum")), _
                                                            CDate(.Item("SubBnAuszugsDatum")), _
                                                            VorschreibDat, VorschreibDat)
                             ' EintragObj is reset for every row and set True only when the
@@ -921,14 +921,14 @@ Weiter:
                                 End With
 
                                 'Standardadresse von Bestandnehmer ermitteln
-                                Bnadresse = getAdresse(BnAdrNr, Info, False, False)
+                                Bnadresse = funktionen.getAdresse(BnAdrNr, Info, False, False)
 
                                 'Bestandseinheit hat keine eigene Versandadresse
                                 If VersAdrNr = -1 Then
                                     BeVersAdresse = String.Empty
                                 Else
                                     'Bestandseinheit hat eigene Versandadresse 
-                                    BeVersAdresse = getAdresse(VersAdrNr, Info, False, False)
+                                    BeVersAdresse = funktionen.getAdresse(VersAdrNr, Info, False, False)
                                 End If
 
                                 'Einfügen/Überschreiben der Standardbnadresse
@@ -948,7 +948,7 @@ Weiter:
                                         .Item("Zahlungsart") = "Einzug"
                                 End Select
 
-                                KontaktInfo = getKontaktInfos(BnAdrNr, Info)
+                                KontaktInfo = funktionen.getKontaktInfos(BnAdrNr, Info)
                                 .Item("Telefonnummer") = "Kontaktdaten: " & vbCrLf & KontaktInfo
 
                                 ' Sub-tenant rows do not carry the unit's note, so it is read from
@@ -1498,7 +1498,7 @@ Weiter:
     Private Sub Designer_Click(sender As Object, e As EventArgs) Handles Designer.Click
         Try
             lblProgress.Text = "Beginne Verarbeitung..."
-            hatBriefkopfLokaleKopie = False
+            funktionen.hatBriefkopfLokaleKopie = False
 
             BeData = BeAuswahl.getTable(CDate(Nothing), CDate(Nothing), Nothing)
             If BeData Is Nothing Then
@@ -1526,10 +1526,10 @@ Weiter:
                 briefKopfId = briefKopfDict.Item(0)
             End If
 
-            ErstelleMandantenAnschrift(Info, "", MaData, "", False, False, 14.5, 198.84, briefKopfId)
+            funktionen.ErstelleMandantenAnschrift(Info, "", MaData, "", False, False, 14.5, 198.84, briefKopfId)
 
             Info.ListLabel.Variables.Add("MonStatus", Format(Info.Monatsstatus, "MM.yyyy"))
-            hvwBeListenDruck.SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
+            funktionen.SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
 
             ' BuildTabelle has just created new tables. A DataTable can belong to only one
             ' DataSet, so tables still held by the previous ÜbergabeSet could not be added again.
@@ -1548,7 +1548,7 @@ Weiter:
             Application.DoEvents()
             Application.DoEvents()
 
-            Info.ListLabel.Core.LlPreviewSetTempPath(getDatPath() & "TEMP\PrintTemp\")
+            Info.ListLabel.Core.LlPreviewSetTempPath(funktionen.getDatPath() & "TEMP\PrintTemp\")
 
             Info.ListLabel.AutoProjectType = CType(&H8002, LlProject)
             Info.ListLabel.AutoProjectFile = Info.HvDbPfadTemplate & "\Templates\" & "Stammblatt.lst"
@@ -1665,7 +1665,7 @@ Weiter:
     ''' calls and is cleared in Finally, also after Exit Sub.
     ''' </summary>
     Private Sub DruckStarten_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DruckStarten.Click
-        If ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\" & "Stammblatt.lst", False) Then
+        If funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\" & "Stammblatt.lst", False) Then
             Exit Sub
         End If
 
@@ -1675,7 +1675,7 @@ Weiter:
 
         Try
             inDruckVerarbeitung = True
-            hatBriefkopfLokaleKopie = False
+            funktionen.hatBriefkopfLokaleKopie = False
 
             lblProgress.Text = "Beginne Verarbeitung..."
             BeAuswahl.ZusatzParameter = ""
@@ -1714,7 +1714,7 @@ Weiter:
 
             Info.ListLabel.Variables.Add("MandantZusatzAnschrift", strMandNation & MaData.Rows(0).Item("MandPlz") & " " & MaData.Rows(0).Item("MandOrt"))
             Info.ListLabel.Variables.Add("MonStatus", Format(Info.Monatsstatus, "MM.yyyy"))
-            hvwBeListenDruck.SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
+            funktionen.SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
 
             ÜbergabeSet = New DataSet()           'Übergabeset
             ÜbergabeSet.Tables.Add(ÜbergabeTabelleBn) 'Übergabetabelle mit Übergabeset verbinden
@@ -1815,11 +1815,11 @@ Weiter:
                 briefKopfId = briefKopfDict.Item(0)
             End If
 
-            ErstelleMandantenAnschrift(Info, "", MaData, "", False, False, 14.5, 198.84, briefKopfId)
+            funktionen.ErstelleMandantenAnschrift(Info, "", MaData, "", False, False, 14.5, 198.84, briefKopfId)
 
             Info.ListLabel.Variables.Add("MonStatus", Format(Info.Monatsstatus, "MM.yyyy"))
 
-            SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
+            funktionen.SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
             Application.DoEvents()
 
             ÜbergabeSet = New DataSet()           'Übergabeset
@@ -1923,7 +1923,7 @@ Weiter:
             Dim Mwst As Decimal                                  'Nettowert
             Dim Brutto As Decimal                                'Brutto-Bestandnehmeranteil
 
-            InDoku = SaveToDokuVerw(Info)
+            InDoku = funktionen.SaveToDokuVerw(Info)
             Call InitializePrintDialog(InDoku)
 
             'Schleife über Fremd und Eigentümerverwaltung - Beginn
@@ -1974,7 +1974,7 @@ Weiter:
                         EintragObj = False
                         For Each rowBn As DataRow In SubBnData.Rows
                             With rowBn
-                                Dim dateCheck As Integer = chkDate(CDate(.Item("SubBnBezugsDatum")), _
+                                Dim dateCheck As Integer = funktionen.chkDate(CDate(.Item("SubBnBezugsDatum")), _
                                                                CDate(.Item("SubBnAuszugsDatum")), _
                                                                VorschreibDat, VorschreibDat)
                                 If chkNurNeueBn.Checked Then
@@ -2047,14 +2047,14 @@ Weiter:
                                 End With
 
                                 'Standardadresse von Bestandnehmer ermitteln
-                                Bnadresse = getAdresse(BnAdrNr, Info, False, False)
+                                Bnadresse = funktionen.getAdresse(BnAdrNr, Info, False, False)
 
                                 'Bestandseinheit hat keine eigene Versandadresse
                                 If VersAdrNr = -1 Then
                                     BeVersAdresse = String.Empty
                                 Else
                                     'Bestandseinheit hat eigene Versandadresse 
-                                    BeVersAdresse = getAdresse(VersAdrNr, Info, False, False)
+                                    BeVersAdresse = funktionen.getAdresse(VersAdrNr, Info, False, False)
                                 End If
 
                                 'Einfügen/Überschreiben der Standardbnadresse
@@ -2074,7 +2074,7 @@ Weiter:
                                         .Item("Zahlungsart") = "Einzug"
                                 End Select
 
-                                KontaktInfo = getKontaktInfos(BnAdrNr, Info)
+                                KontaktInfo = funktionen.getKontaktInfos(BnAdrNr, Info)
                                 .Item("Telefonnummer") = "Kontaktdaten: " & vbCrLf & KontaktInfo
 
                                 With row
@@ -2428,11 +2428,11 @@ Weiter:
                 briefKopfId = briefKopfDict.Item(0)
             End If
 
-            ErstelleMandantenAnschrift(Info, "", MaData, "", False, False, 14.5, 198.84, briefKopfId)
+            funktionen.ErstelleMandantenAnschrift(Info, "", MaData, "", False, False, 14.5, 198.84, briefKopfId)
 
             Info.ListLabel.Variables.Add("MonStatus", Format(Info.Monatsstatus, "MM.yyyy"))
 
-            SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
+            funktionen.SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
 
             If PDFÜbergabeTabelleBn.Rows.Count = 0 Then
                 Exit Sub

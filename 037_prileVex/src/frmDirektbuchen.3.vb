@@ -211,8 +211,10 @@ Partial Public Class frmDirektbuchen
         ' MandDB:
         dbMandant = New hvwDbAccessor.DbAccessor(Info.HvDbPfadMand, False, Me.err)
         ' WorkDB:
-        Dim WrkDirBuch As String = WorkDBanlegen("WrkDirBuch", Info, True)
+        Dim WrkDirBuch As String = funktionen.WorkDBanlegen("WrkDirBuch", Info, True)
         dbTmpSpace = New hvwDbAccessor.DbAccessor(WrkDirBuch, False, Me.err)
+        WorkDbPfad = WrkDirBuch
+        DbModelller.EinmaligErzeugen(Info.HvDbPfadMand, WrkDirBuch, Me.Name)
     End Sub
 
 End Class

@@ -184,7 +184,7 @@ Partial Public Class frmDirektbuchen
                 Case 5 'SubBestandnehmerBuchung
 
                     Sub_BB_EinzelBuchungAusgeben(False)
-                    Sub_BB_SammelBuchungAusgeben_NEU(False)
+                    Sub_BB_SammelBuchungAusgeben(False)
                     'Wenn Hauptmieter als Vermieter verbucht zusätzlich speichern, wenn Bn ausgleichend:
                     If BNAlsVermieter IsNot Nothing Then
                         If BNAlsVermieter.BnAusgleichen Then

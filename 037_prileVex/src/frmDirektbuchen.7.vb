@@ -69,14 +69,14 @@ Partial Public Class frmDirektbuchen
 
 
             Dim sammelSaldo As DataTable = dbMandant.GetDatenAsDataTable("SELECT * FROM ObjKanzleiSalden " & _
-                                                                         "WHERE SSJJ = " & buchungsjahr & " AND SSObjNr = " & objNr & " AND SSKontoNr = '" & sammelKontoBn & "'")
+                                                                         "WHERE SSJJ = " & Info.Buchungsjahr & " AND SSObjNr = " & objNr & " AND SSKontoNr = '" & sammelKontoBn & "'")
             ' The booking number comes from the first saldo row. If no saldo row exists for the
             ' year, property and account, Rows(0) throws and the Catch returns False.
             Dim buNr As Integer = sammelSaldo.Rows(0)("SsBuNr")
 
             ' Bookings are kept in one table per year, so the table name is the base name with
             ' buchungsjahr appended.
-            selectqueryBu = "SELECT * FROM ObjKanzleiBuchungen" & buchungsjahr & _
+            selectqueryBu = "SELECT * FROM ObjKanzleiBuchungen" & Info.Buchungsjahr & _
                                 " WHERE BuObjNr = " & objNr & _
                                 " AND BuKontoNr = '" & sammelKontoBn & "'" & _
                                 " AND BuDatum = " & beDatsDate & _
@@ -99,12 +99,12 @@ Partial Public Class frmDirektbuchen
             Dim gegKontoNr As String = inpGegKontoNr.Text.Replace("'", "''")
 
             sammelSaldo = dbMandant.GetDatenAsDataTable("SELECT * FROM ObjKanzleiSalden " & _
-                                                        "WHERE SSJJ = " & buchungsjahr & " AND SSObjNr = " & gegObjNr & " AND SSKontoNr = '" & gegKontoNr & "'")
+                                                        "WHERE SSJJ = " & Info.Buchungsjahr & " AND SSObjNr = " & gegObjNr & " AND SSKontoNr = '" & gegKontoNr & "'")
             buNr = sammelSaldo.Rows(0)("SsBuNr")
 
             ' This check filters on BuArt '2', while the collective check above filters on BuArt
             ' '51'.
-            selectqueryBu = "SELECT * FROM ObjKanzleiBuchungen" & buchungsjahr & _
+            selectqueryBu = "SELECT * FROM ObjKanzleiBuchungen" & Info.Buchungsjahr & _
                                 " WHERE BuObjNr = " & objNr & _
                                 " AND BuKontoNr = '" & gegKontoNr & "'" & _
                                 " AND BuDatum = " & beDatsDate & _

@@ -242,7 +242,7 @@ Partial Class frmDirektbuchen
         Me.inpSkontoProz.AnzDezimalzahlen = 2
         Me.inpSkontoProz.BearbNummer = 0
         Me.inpSkontoProz.Fehlermeldungen = False
-        Me.inpSkontoProz.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpSkontoProz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSkontoProz.KeinMinus = False
         Me.inpSkontoProz.KeinTausendPkt = False
         Me.inpSkontoProz.Location = New System.Drawing.Point(306, 129)
@@ -272,7 +272,7 @@ Partial Class frmDirektbuchen
         Me.inpGegFälligDat.AnzDezimalzahlen = 0
         Me.inpGegFälligDat.BearbNummer = 0
         Me.inpGegFälligDat.Fehlermeldungen = False
-        Me.inpGegFälligDat.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpGegFälligDat.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpGegFälligDat.KeinMinus = False
         Me.inpGegFälligDat.KeinTausendPkt = False
         Me.inpGegFälligDat.Location = New System.Drawing.Point(111, 129)
@@ -365,7 +365,7 @@ Partial Class frmDirektbuchen
         Me.inpGegBetrag.AnzDezimalzahlen = 2
         Me.inpGegBetrag.BearbNummer = 0
         Me.inpGegBetrag.Fehlermeldungen = False
-        Me.inpGegBetrag.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpGegBetrag.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpGegBetrag.KeinMinus = False
         Me.inpGegBetrag.KeinTausendPkt = False
         Me.inpGegBetrag.Location = New System.Drawing.Point(276, 107)
@@ -448,7 +448,7 @@ Partial Class frmDirektbuchen
         Me.inpGegObjNr.AnzDezimalzahlen = 0
         Me.inpGegObjNr.BearbNummer = 0
         Me.inpGegObjNr.Fehlermeldungen = False
-        Me.inpGegObjNr.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpGegObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpGegObjNr.KeinMinus = True
         Me.inpGegObjNr.KeinTausendPkt = True
         Me.inpGegObjNr.Location = New System.Drawing.Point(110, 63)
@@ -503,7 +503,7 @@ Partial Class frmDirektbuchen
         Me.inpBelegNr.AnzDezimalzahlen = 0
         Me.inpBelegNr.BearbNummer = 0
         Me.inpBelegNr.Fehlermeldungen = False
-        Me.inpBelegNr.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpBelegNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBelegNr.KeinMinus = True
         Me.inpBelegNr.KeinTausendPkt = True
         Me.inpBelegNr.Location = New System.Drawing.Point(306, 18)
@@ -522,7 +522,7 @@ Partial Class frmDirektbuchen
         Me.inpDatum.AnzDezimalzahlen = 0
         Me.inpDatum.BearbNummer = 0
         Me.inpDatum.Fehlermeldungen = False
-        Me.inpDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatum.KeinMinus = False
         Me.inpDatum.KeinTausendPkt = False
         Me.inpDatum.Location = New System.Drawing.Point(110, 18)
@@ -698,7 +698,7 @@ Partial Class frmDirektbuchen
         Me.inpBruttoZahlung.AnzDezimalzahlen = 2
         Me.inpBruttoZahlung.BearbNummer = 0
         Me.inpBruttoZahlung.Fehlermeldungen = False
-        Me.inpBruttoZahlung.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpBruttoZahlung.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBruttoZahlung.KeinMinus = False
         Me.inpBruttoZahlung.KeinTausendPkt = False
         Me.inpBruttoZahlung.Location = New System.Drawing.Point(276, 86)
@@ -728,7 +728,7 @@ Partial Class frmDirektbuchen
         Me.inpBnNr.AnzDezimalzahlen = 0
         Me.inpBnNr.BearbNummer = 0
         Me.inpBnNr.Fehlermeldungen = False
-        Me.inpBnNr.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpBnNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnNr.KeinMinus = True
         Me.inpBnNr.KeinTausendPkt = True
         Me.inpBnNr.Location = New System.Drawing.Point(149, 64)
@@ -748,7 +748,7 @@ Partial Class frmDirektbuchen
         Me.inpBeNr.AnzDezimalzahlen = 0
         Me.inpBeNr.BearbNummer = 0
         Me.inpBeNr.Fehlermeldungen = False
-        Me.inpBeNr.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpBeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeNr.KeinMinus = True
         Me.inpBeNr.KeinTausendPkt = True
         Me.inpBeNr.Location = New System.Drawing.Point(111, 64)
@@ -777,7 +777,7 @@ Partial Class frmDirektbuchen
         Me.inpUstBetrag.AnzDezimalzahlen = 2
         Me.inpUstBetrag.BearbNummer = 0
         Me.inpUstBetrag.Fehlermeldungen = False
-        Me.inpUstBetrag.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpUstBetrag.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUstBetrag.KeinMinus = False
         Me.inpUstBetrag.KeinTausendPkt = False
         Me.inpUstBetrag.Location = New System.Drawing.Point(276, 108)
@@ -898,7 +898,7 @@ Partial Class frmDirektbuchen
         Me.inpBetrag.AnzDezimalzahlen = 2
         Me.inpBetrag.BearbNummer = 0
         Me.inpBetrag.Fehlermeldungen = False
-        Me.inpBetrag.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpBetrag.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBetrag.KeinMinus = False
         Me.inpBetrag.KeinTausendPkt = False
         Me.inpBetrag.Location = New System.Drawing.Point(276, 86)
@@ -981,7 +981,7 @@ Partial Class frmDirektbuchen
         Me.inpObjNr.AnzDezimalzahlen = 0
         Me.inpObjNr.BearbNummer = 0
         Me.inpObjNr.Fehlermeldungen = False
-        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjNr.KeinMinus = True
         Me.inpObjNr.KeinTausendPkt = True
         Me.inpObjNr.Location = New System.Drawing.Point(110, 42)
@@ -1650,7 +1650,7 @@ Partial Class frmDirektbuchen
         Me.inpMahnstufe.AnzDezimalzahlen = 0
         Me.inpMahnstufe.BearbNummer = 0
         Me.inpMahnstufe.Fehlermeldungen = False
-        Me.inpMahnstufe.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpMahnstufe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpMahnstufe.KeinMinus = True
         Me.inpMahnstufe.KeinTausendPkt = True
         Me.inpMahnstufe.Location = New System.Drawing.Point(445, 75)
@@ -1902,7 +1902,7 @@ Partial Class frmDirektbuchen
         Me.inpVermieterBnBnNr.AnzDezimalzahlen = 0
         Me.inpVermieterBnBnNr.BearbNummer = 0
         Me.inpVermieterBnBnNr.Fehlermeldungen = False
-        Me.inpVermieterBnBnNr.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpVermieterBnBnNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpVermieterBnBnNr.KeinMinus = True
         Me.inpVermieterBnBnNr.KeinTausendPkt = True
         Me.inpVermieterBnBnNr.Location = New System.Drawing.Point(129, 42)
@@ -1921,7 +1921,7 @@ Partial Class frmDirektbuchen
         Me.inpVermieterBnBeNr.AnzDezimalzahlen = 0
         Me.inpVermieterBnBeNr.BearbNummer = 0
         Me.inpVermieterBnBeNr.Fehlermeldungen = False
-        Me.inpVermieterBnBeNr.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpVermieterBnBeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpVermieterBnBeNr.KeinMinus = True
         Me.inpVermieterBnBeNr.KeinTausendPkt = True
         Me.inpVermieterBnBeNr.Location = New System.Drawing.Point(91, 42)
@@ -1978,7 +1978,7 @@ Partial Class frmDirektbuchen
         Me.inpVermieterBnObjNr.AnzDezimalzahlen = 0
         Me.inpVermieterBnObjNr.BearbNummer = 0
         Me.inpVermieterBnObjNr.Fehlermeldungen = False
-        Me.inpVermieterBnObjNr.FeldType = InputFeld.InputField.EFeldType.Character
+        Me.inpVermieterBnObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpVermieterBnObjNr.KeinMinus = True
         Me.inpVermieterBnObjNr.KeinTausendPkt = True
         Me.inpVermieterBnObjNr.Location = New System.Drawing.Point(91, 21)

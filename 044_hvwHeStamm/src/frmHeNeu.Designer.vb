@@ -43,7 +43,7 @@ Partial Class frmHeNeu
         Me.inpObj.AnzDezimalzahlen = 0
         Me.inpObj.BearbNummer = 0
         Me.inpObj.Fehlermeldungen = False
-        Me.inpObj.FeldType = InputFeld.InputField.EFeldType.IstInteger
+        Me.inpObj.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObj.KeinMinus = True
         Me.inpObj.KeinTausendPkt = True
         Me.inpObj.Location = New System.Drawing.Point(123, 23)
@@ -78,7 +78,7 @@ Partial Class frmHeNeu
         Me.inpHe.AnzDezimalzahlen = 0
         Me.inpHe.BearbNummer = 0
         Me.inpHe.Fehlermeldungen = False
-        Me.inpHe.FeldType = InputFeld.InputField.EFeldType.IstInteger
+        Me.inpHe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHe.KeinMinus = True
         Me.inpHe.KeinTausendPkt = True
         Me.inpHe.Location = New System.Drawing.Point(178, 23)

@@ -197,10 +197,10 @@ Partial Public Class frmHeStamm
     End Sub
 
     ''' <summary>
-    ''' Runs on Leave, not on a selection change, so every time focus leaves the combo the whole
-    ''' record is saved.
+    ''' Runs on Leave, not on a selection change, so every time focus leaves one of the combos the
+    ''' whole record is saved.
     ''' </summary>
-    Private Sub cmdFinanzamt_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFinanzAmt.Leave
+    Private Sub cmdFinanzamt_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFinanzAmt.Leave, cmbHeAfaArt.Leave, cmbNeuGroßrep.Leave, cmbNeuInstandS.Leave, cmbRücklageVeranlagungsjahr.Leave, cmbVersteuerungsKz.Leave
         Try
             DatenSpeichern()
         Catch ex As Exception
@@ -643,6 +643,150 @@ Partial Public Class frmHeStamm
             End If
         End If
     End Sub
+
+    Public Overrides Sub tscmdNeu_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            Dim dlgNeu As New frmHeNeu
+            dlgNeu.ScaleFaktor = Info.ScaleFaktor
+            dlgNeu.ShowDialog()
+            If dlgNeu.AuswahlObjNr <= 0 Or dlgNeu.AuswahlHeNr <= 0 Then Exit Sub
+
+            ObjSelect(dlgNeu.AuswahlObjNr)
+            If ObjData.Rows.Count = 0 Then
+                MsgBox("Objektnummer " & dlgNeu.AuswahlObjNr & " ist nicht vorhanden.", MsgBoxStyle.Exclamation, "falsche Objektnummer")
+                Exit Sub
+            End If
+            If hvwNeuAnlagen.HeExistsAlready(HeData, dlgNeu.AuswahlObjNr, dlgNeu.AuswahlHeNr) Then
+                MsgBox("Der Hauseigentümer " & funktionen.FormatObjBeBn(dlgNeu.AuswahlObjNr, dlgNeu.AuswahlHeNr) & " ist bereits vorhanden.", MsgBoxStyle.Exclamation, "Hauseigentümer vorhanden")
+                Exit Sub
+            End If
+
+            Call DatenSpeichern()
+            ' Zahlenfelder beginnen mit 0, so zeigen die Auswahlfelder ihren ersten Eintrag.
+            Dim HeRow As DataRow = HeData.NewRow
+            For Each Spalte As DataColumn In HeData.Columns
+                If Spalte.DataType IsNot GetType(String) And Spalte.DataType IsNot GetType(Date) Then HeRow(Spalte) = 0
+            Next
+            HeRow("HeObjNr") = dlgNeu.AuswahlObjNr
+            HeRow("HeHeNr") = dlgNeu.AuswahlHeNr
+            HeData.Rows.Add(HeRow)
+            HeCon.update()
+
+            ' neu lesen, damit die Tabelle wieder nach Objekt und Hauseigentümer sortiert ist
+            Call HeSelect()
+            Call DataBindingSetzen()
+            SetEnabled(Me, True)
+            lblAdressenObjekt.Enabled = True
+            SelObjNr.Text = dlgNeu.AuswahlObjNr
+            SelHeNr.Text = dlgNeu.AuswahlHeNr
+            Call DatenSatzSuchen()
+        Catch ex As Exception
+            err.ProgrammName = "frmHeStamm, in tscmdNeu_Click"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    Private Sub cmdBlzAuswahlhilfe_Click(sender As Object, e As EventArgs) Handles cmdBlzAuswahlhilfe.Click
+        Try
+            BlzAuswahl = New hvwAuswahlhilfen.frmBankleitzahlen
+            BlzAuswahl.init(Info, False, 0, 0)
+            BlzAuswahl.ShowDialog()
+            If BlzAuswahl.ausgewählteNummer > 0 Then
+                inpHeBankltz.Text = BlzAuswahl.ausgewählteNummer
+                inpHeBIC.Text = BlzAuswahl.ausgewählterBICCode
+                HeData.Rows(DataPosition)("HeBankltz") = BlzAuswahl.ausgewählteNummer
+                HeData.Rows(DataPosition)("HeBIC") = BlzAuswahl.ausgewählterBICCode
+            End If
+            BlzAuswahl.Dispose()
+        Catch ex As Exception
+            err.ProgrammName = "frmHeStamm, in cmdBlzAuswahlhilfe_Click"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    Private Sub inpHeAnteileBruchNenner_Leave(sender As Object, e As EventArgs) Handles inpHeAnteileBruchNenner.Leave
+        ' Der Bruch ergibt die Anteile in Prozent, z.B. 1/4 = 25,0000.
+        If Val(inpHeAnteileBruchNenner.Text) <= 0 Or HeData.Rows.Count = 0 Then Exit Sub
+        Dim Anteile As Decimal = Math.Round(CDec(Val(inpHeAnteileBruchZähler.Text)) / CDec(Val(inpHeAnteileBruchNenner.Text)) * 100, 4)
+        inpHeAnteile.Text = Format(Anteile, "0.0000")
+        HeData.Rows(DataPosition)("HeAnteile") = Anteile
+    End Sub
+
+    Private Sub cmbHeAfaArt_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbHeAfaArt.SelectedIndexChanged
+        ' Das Beiblatt liest bei Afa-Art 2 und 3 Kaufpreis, Grundanteil, Restnutzdauer und Afa-%, bei 4 bis 6 den Afa-Betrag.
+        For Each inp As InputFeld.InputField In {inpHeKaufpreis, inpHeGrundantProz, inpHeRestNutzJahre, inpHeAfaProz}
+            inp.ReadOnly = Not (cmbHeAfaArt.SelectedIndex = 2 Or cmbHeAfaArt.SelectedIndex = 3)
+        Next
+        inpHeDirektAfaBetr.ReadOnly = cmbHeAfaArt.SelectedIndex < 4
+    End Sub
+
+#Region "Jahreszeilen Instandsetzung (Aufwandsart 2) und Rücklagen (Aufwandsart 5)"
+
+    Private Function AufwArt(ByVal sender As Object) As Integer
+        Return If(sender Is cmdInstandNeu Or sender Is cmdInstandLöschen, 2, 5)
+    End Function
+
+    Private Sub JahreszeileNeu_Click(sender As Object, e As EventArgs) Handles cmdInstandNeu.Click, cmdRücklageNeu.Click
+        Try
+            If HeData.Rows.Count = 0 Then Exit Sub
+            Dim frmJahr As New frmJahrHinzufügen
+            frmJahr.ScaleFaktor = Info.ScaleFaktor
+            frmJahr.ShowDialog()
+            If frmJahr.AuswahlJahr = 0 Then Exit Sub
+
+            Dim ObjNr As Integer = HeData.Rows(DataPosition)("HeObjNr")
+            Dim HeNr As Integer = HeData.Rows(DataPosition)("HeHeNr")
+            If HeBeiblSuche.Find({CStr(ObjNr), CStr(HeNr), CStr(AufwArt(sender)), CStr(frmJahr.AuswahlJahr)}) >= 0 Then
+                Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Eine Zeile für dieses Jahr ist für diesen Hauseigentümer bereits vorhanden.", ToolTipIcon.Error)
+                Exit Sub
+            End If
+            Dim dRow As DataRow = HeBeiblData.NewRow
+            dRow("HeBeiblObjNr") = ObjNr
+            dRow("HeBeiblHeNr") = HeNr
+            dRow("HeBeiblAufwArt") = AufwArt(sender)
+            dRow("HeBeiblJahr") = frmJahr.AuswahlJahr
+            dRow("HeBeiblBetrag") = 0
+            dRow("HeBeiblJN") = "N"
+            HeBeiblData.Rows.Add(dRow)
+            HeBeiblCon.update()
+            JahreszeilenNeuLesen()
+        Catch ex As Exception
+            err.ProgrammName = "frmHeStamm, in JahreszeileNeu_Click"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    Private Sub JahreszeileLöschen_Click(sender As Object, e As EventArgs) Handles cmdInstandLöschen.Click, cmdRücklageDel.Click
+        Try
+            If HeData.Rows.Count = 0 Then Exit Sub
+            Dim frmJahrLö As New frmJahrLöschen
+            frmJahrLö.ScaleFaktor = Info.ScaleFaktor
+            frmJahrLö.ShowDialog()
+            If frmJahrLö.AuswahlJahr = 0 Then Exit Sub
+
+            Dim i As Integer = HeBeiblSuche.Find({CStr(HeData.Rows(DataPosition)("HeObjNr")), CStr(HeData.Rows(DataPosition)("HeHeNr")), CStr(AufwArt(sender)), CStr(frmJahrLö.AuswahlJahr)})
+            If i < 0 Then
+                Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Eine Zeile für dieses Jahr ist für diesen Hauseigentümer nicht vorhanden.", ToolTipIcon.Error)
+                Exit Sub
+            End If
+            HeBeiblSuche(i).Row.Delete()
+            HeBeiblCon.update()
+            JahreszeilenNeuLesen()
+        Catch ex As Exception
+            err.ProgrammName = "frmHeStamm, in JahreszeileLöschen_Click"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    Private Sub JahreszeilenNeuLesen()
+        HeBeiblData = HeBeiblCon.abfrageAusführen("SELECT * FROM HeBeiblJahresDaten ORDER BY HeBeiblObjNr, HeBeiblHeNr, HeBeiblAufwArt, HeBeiblJahr")
+        HeBeiblSuche = New DataView(HeBeiblData)
+        HeBeiblSuche.Sort = "HeBeiblObjNr, HeBeiblHeNr, HeBeiblAufwArt, HeBeiblJahr"
+        gridInstandsetzungFüllen()
+        gridRücklagenFüllen()
+    End Sub
+
+#End Region
 
 #End Region  ' Form
 

@@ -79,12 +79,12 @@ Partial Public Class frmHeStamm
     End Sub
 
     Public Overrides Sub tscmdTerminVerwaltung(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim kuerzel As String = FormatObjBeBn(SelObjNr.Text, SelHeNr.Text, 0, "-", 0) & " / " & lblAdressenObjekt.AdressName
-        Dim outlookSync As Boolean = OutlookSyncActive(Info)
+        Dim kuerzel As String = funktionen.FormatObjBeBn(SelObjNr.Text, SelHeNr.Text, 0, "-", 0) & " / " & lblAdressenObjekt.AdressName
+        Dim outlookSync As Boolean = funktionen.OutlookSyncActive(Info)
         Dim tempSpacePfad As String = ""
         ' The temp path is only needed for Outlook sync and otherwise stays empty.
         If outlookSync Then
-            tempSpacePfad = GetTempSpacePfadEndsWBackslash(Info.HvDbPfadMand, True)
+            tempSpacePfad = funktionen.GetTempSpacePfadEndsWBackslash(Info.HvDbPfadMand, True)
         End If
 
         ' The appointment list is reloaded only if an appointment was actually created.

@@ -176,7 +176,7 @@ Partial Class frmHeStamm
         Me.SelObjNr.AnzDezimalzahlen = 0
         Me.SelObjNr.BearbNummer = 0
         Me.SelObjNr.Fehlermeldungen = False
-        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelObjNr.KeinMinus = True
         Me.SelObjNr.KeinTausendPkt = True
         Me.SelObjNr.Location = New System.Drawing.Point(12, 90)
@@ -194,7 +194,7 @@ Partial Class frmHeStamm
         Me.SelHeNr.AnzDezimalzahlen = 0
         Me.SelHeNr.BearbNummer = 0
         Me.SelHeNr.Fehlermeldungen = False
-        Me.SelHeNr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.SelHeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelHeNr.KeinMinus = True
         Me.SelHeNr.KeinTausendPkt = True
         Me.SelHeNr.Location = New System.Drawing.Point(69, 90)
@@ -313,7 +313,7 @@ Partial Class frmHeStamm
         Me.lblAdressenObjekt.Margin = New System.Windows.Forms.Padding(4)
         Me.lblAdressenObjekt.Name = "lblAdressenObjekt"
         Me.lblAdressenObjekt.Size = New System.Drawing.Size(279, 174)
-        Me.lblAdressenObjekt.StammKz = hvwNeuAnlagen.frmBaseNeuAnlage.StammKz.Versandadresse
+        Me.lblAdressenObjekt.StammKz = hvwNeuAnlagen.frmBaseNeuAnlage.StammKz.He
         Me.lblAdressenObjekt.TabIndex = 44
         Me.lblAdressenObjekt.VersandAdresse = False
         '
@@ -391,7 +391,7 @@ Partial Class frmHeStamm
         Me.inpHeUID.AnzDezimalzahlen = 0
         Me.inpHeUID.BearbNummer = 0
         Me.inpHeUID.Fehlermeldungen = False
-        Me.inpHeUID.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeUID.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeUID.KeinMinus = False
         Me.inpHeUID.KeinTausendPkt = False
         Me.inpHeUID.Location = New System.Drawing.Point(401, 278)
@@ -418,7 +418,7 @@ Partial Class frmHeStamm
         Me.inpHeSteuerNr.AnzDezimalzahlen = 0
         Me.inpHeSteuerNr.BearbNummer = 0
         Me.inpHeSteuerNr.Fehlermeldungen = False
-        Me.inpHeSteuerNr.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeSteuerNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeSteuerNr.KeinMinus = False
         Me.inpHeSteuerNr.KeinTausendPkt = False
         Me.inpHeSteuerNr.Location = New System.Drawing.Point(453, 254)
@@ -445,7 +445,7 @@ Partial Class frmHeStamm
         Me.inpHeReferat.AnzDezimalzahlen = 0
         Me.inpHeReferat.BearbNummer = 0
         Me.inpHeReferat.Fehlermeldungen = False
-        Me.inpHeReferat.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeReferat.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeReferat.KeinMinus = True
         Me.inpHeReferat.KeinTausendPkt = True
         Me.inpHeReferat.Location = New System.Drawing.Point(653, 254)
@@ -499,7 +499,7 @@ Partial Class frmHeStamm
         Me.inpHeEmail.AnzDezimalzahlen = 0
         Me.inpHeEmail.BearbNummer = 0
         Me.inpHeEmail.Fehlermeldungen = False
-        Me.inpHeEmail.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeEmail.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeEmail.KeinMinus = False
         Me.inpHeEmail.KeinTausendPkt = False
         Me.inpHeEmail.Location = New System.Drawing.Point(61, 179)
@@ -528,7 +528,7 @@ Partial Class frmHeStamm
         Me.inpHeTelefonNr.AnzDezimalzahlen = 0
         Me.inpHeTelefonNr.BearbNummer = 0
         Me.inpHeTelefonNr.Fehlermeldungen = False
-        Me.inpHeTelefonNr.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeTelefonNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeTelefonNr.KeinMinus = False
         Me.inpHeTelefonNr.KeinTausendPkt = False
         Me.inpHeTelefonNr.Location = New System.Drawing.Point(61, 158)
@@ -569,7 +569,7 @@ Partial Class frmHeStamm
         Me.inpHeSammHeHeNr.AnzDezimalzahlen = 0
         Me.inpHeSammHeHeNr.BearbNummer = 0
         Me.inpHeSammHeHeNr.Fehlermeldungen = False
-        Me.inpHeSammHeHeNr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeSammHeHeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeSammHeHeNr.KeinMinus = True
         Me.inpHeSammHeHeNr.KeinTausendPkt = True
         Me.inpHeSammHeHeNr.Location = New System.Drawing.Point(103, 122)
@@ -596,7 +596,7 @@ Partial Class frmHeStamm
         Me.inpHeSammHeObjNr.AnzDezimalzahlen = 0
         Me.inpHeSammHeObjNr.BearbNummer = 0
         Me.inpHeSammHeObjNr.Fehlermeldungen = False
-        Me.inpHeSammHeObjNr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeSammHeObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeSammHeObjNr.KeinMinus = True
         Me.inpHeSammHeObjNr.KeinTausendPkt = True
         Me.inpHeSammHeObjNr.Location = New System.Drawing.Point(103, 103)
@@ -632,7 +632,7 @@ Partial Class frmHeStamm
         Me.inpHeBisDatum.AnzDezimalzahlen = 0
         Me.inpHeBisDatum.BearbNummer = 0
         Me.inpHeBisDatum.Fehlermeldungen = False
-        Me.inpHeBisDatum.FeldType = InputFeld.InputField.EFeldType.dat
+        Me.inpHeBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpHeBisDatum.KeinMinus = False
         Me.inpHeBisDatum.KeinTausendPkt = False
         Me.inpHeBisDatum.Location = New System.Drawing.Point(85, 79)
@@ -659,7 +659,7 @@ Partial Class frmHeStamm
         Me.inpHeAbDatum.AnzDezimalzahlen = 0
         Me.inpHeAbDatum.BearbNummer = 0
         Me.inpHeAbDatum.Fehlermeldungen = False
-        Me.inpHeAbDatum.FeldType = InputFeld.InputField.EFeldType.dat
+        Me.inpHeAbDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpHeAbDatum.KeinMinus = False
         Me.inpHeAbDatum.KeinTausendPkt = False
         Me.inpHeAbDatum.Location = New System.Drawing.Point(85, 58)
@@ -686,7 +686,7 @@ Partial Class frmHeStamm
         Me.inpHeAnteile.AnzDezimalzahlen = 4
         Me.inpHeAnteile.BearbNummer = 0
         Me.inpHeAnteile.Fehlermeldungen = False
-        Me.inpHeAnteile.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeAnteile.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeAnteile.KeinMinus = True
         Me.inpHeAnteile.KeinTausendPkt = True
         Me.inpHeAnteile.Location = New System.Drawing.Point(85, 32)
@@ -713,7 +713,7 @@ Partial Class frmHeStamm
         Me.inpHeAnteileBruchNenner.AnzDezimalzahlen = 0
         Me.inpHeAnteileBruchNenner.BearbNummer = 0
         Me.inpHeAnteileBruchNenner.Fehlermeldungen = False
-        Me.inpHeAnteileBruchNenner.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeAnteileBruchNenner.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeAnteileBruchNenner.KeinMinus = True
         Me.inpHeAnteileBruchNenner.KeinTausendPkt = True
         Me.inpHeAnteileBruchNenner.Location = New System.Drawing.Point(157, 13)
@@ -731,7 +731,7 @@ Partial Class frmHeStamm
         Me.inpHeAnteileBruchZähler.AnzDezimalzahlen = 0
         Me.inpHeAnteileBruchZähler.BearbNummer = 0
         Me.inpHeAnteileBruchZähler.Fehlermeldungen = False
-        Me.inpHeAnteileBruchZähler.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeAnteileBruchZähler.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeAnteileBruchZähler.KeinMinus = True
         Me.inpHeAnteileBruchZähler.KeinTausendPkt = True
         Me.inpHeAnteileBruchZähler.Location = New System.Drawing.Point(85, 13)
@@ -758,7 +758,7 @@ Partial Class frmHeStamm
         Me.inpHeOrt.AnzDezimalzahlen = 0
         Me.inpHeOrt.BearbNummer = 0
         Me.inpHeOrt.Fehlermeldungen = False
-        Me.inpHeOrt.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeOrt.KeinMinus = False
         Me.inpHeOrt.KeinTausendPkt = False
         Me.inpHeOrt.Location = New System.Drawing.Point(128, 132)
@@ -797,7 +797,7 @@ Partial Class frmHeStamm
         Me.inpHePlz.AnzDezimalzahlen = 0
         Me.inpHePlz.BearbNummer = 0
         Me.inpHePlz.Fehlermeldungen = False
-        Me.inpHePlz.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHePlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHePlz.KeinMinus = True
         Me.inpHePlz.KeinTausendPkt = True
         Me.inpHePlz.Location = New System.Drawing.Point(61, 132)
@@ -816,7 +816,7 @@ Partial Class frmHeStamm
         Me.inpHeNationalitätSymb.AnzDezimalzahlen = 0
         Me.inpHeNationalitätSymb.BearbNummer = 0
         Me.inpHeNationalitätSymb.Fehlermeldungen = False
-        Me.inpHeNationalitätSymb.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeNationalitätSymb.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeNationalitätSymb.KeinMinus = False
         Me.inpHeNationalitätSymb.KeinTausendPkt = False
         Me.inpHeNationalitätSymb.Location = New System.Drawing.Point(231, 113)
@@ -854,7 +854,7 @@ Partial Class frmHeStamm
         Me.inpHeTürNr.AnzDezimalzahlen = 0
         Me.inpHeTürNr.BearbNummer = 0
         Me.inpHeTürNr.Fehlermeldungen = False
-        Me.inpHeTürNr.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeTürNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeTürNr.KeinMinus = False
         Me.inpHeTürNr.KeinTausendPkt = False
         Me.inpHeTürNr.Location = New System.Drawing.Point(61, 113)
@@ -903,7 +903,7 @@ Partial Class frmHeStamm
         Me.inpHeStock.AnzDezimalzahlen = 0
         Me.inpHeStock.BearbNummer = 0
         Me.inpHeStock.Fehlermeldungen = False
-        Me.inpHeStock.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeStock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeStock.KeinMinus = False
         Me.inpHeStock.KeinTausendPkt = False
         Me.inpHeStock.Location = New System.Drawing.Point(231, 94)
@@ -921,7 +921,7 @@ Partial Class frmHeStamm
         Me.inpHeStiege.AnzDezimalzahlen = 0
         Me.inpHeStiege.BearbNummer = 0
         Me.inpHeStiege.Fehlermeldungen = False
-        Me.inpHeStiege.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeStiege.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeStiege.KeinMinus = False
         Me.inpHeStiege.KeinTausendPkt = False
         Me.inpHeStiege.Location = New System.Drawing.Point(146, 94)
@@ -940,7 +940,7 @@ Partial Class frmHeStamm
         Me.inpHeBlock.AnzDezimalzahlen = 0
         Me.inpHeBlock.BearbNummer = 0
         Me.inpHeBlock.Fehlermeldungen = False
-        Me.inpHeBlock.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeBlock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeBlock.KeinMinus = False
         Me.inpHeBlock.KeinTausendPkt = False
         Me.inpHeBlock.Location = New System.Drawing.Point(61, 94)
@@ -969,7 +969,7 @@ Partial Class frmHeStamm
         Me.inpHeStrasse.AnzDezimalzahlen = 0
         Me.inpHeStrasse.BearbNummer = 0
         Me.inpHeStrasse.Fehlermeldungen = False
-        Me.inpHeStrasse.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeStrasse.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeStrasse.KeinMinus = False
         Me.inpHeStrasse.KeinTausendPkt = False
         Me.inpHeStrasse.Location = New System.Drawing.Point(61, 75)
@@ -1008,7 +1008,7 @@ Partial Class frmHeStamm
         Me.inpHeName2.AnzDezimalzahlen = 0
         Me.inpHeName2.BearbNummer = 0
         Me.inpHeName2.Fehlermeldungen = False
-        Me.inpHeName2.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeName2.KeinMinus = False
         Me.inpHeName2.KeinTausendPkt = False
         Me.inpHeName2.Location = New System.Drawing.Point(61, 49)
@@ -1027,7 +1027,7 @@ Partial Class frmHeStamm
         Me.inpHeName.AnzDezimalzahlen = 0
         Me.inpHeName.BearbNummer = 0
         Me.inpHeName.Fehlermeldungen = False
-        Me.inpHeName.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeName.KeinMinus = False
         Me.inpHeName.KeinTausendPkt = False
         Me.inpHeName.Location = New System.Drawing.Point(61, 30)
@@ -1107,7 +1107,7 @@ Partial Class frmHeStamm
         Me.inpHeKontoBezeich.AnzDezimalzahlen = 0
         Me.inpHeKontoBezeich.BearbNummer = 0
         Me.inpHeKontoBezeich.Fehlermeldungen = False
-        Me.inpHeKontoBezeich.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeKontoBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeKontoBezeich.KeinMinus = False
         Me.inpHeKontoBezeich.KeinTausendPkt = False
         Me.inpHeKontoBezeich.Location = New System.Drawing.Point(113, 6)
@@ -1161,7 +1161,7 @@ Partial Class frmHeStamm
         Me.inpHeBIC.AnzDezimalzahlen = 0
         Me.inpHeBIC.BearbNummer = 0
         Me.inpHeBIC.Fehlermeldungen = False
-        Me.inpHeBIC.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeBIC.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeBIC.KeinMinus = False
         Me.inpHeBIC.KeinTausendPkt = False
         Me.inpHeBIC.Location = New System.Drawing.Point(113, 100)
@@ -1179,7 +1179,7 @@ Partial Class frmHeStamm
         Me.inpHeIBAN.AnzDezimalzahlen = 0
         Me.inpHeIBAN.BearbNummer = 0
         Me.inpHeIBAN.Fehlermeldungen = False
-        Me.inpHeIBAN.FeldType = InputFeld.InputField.EFeldType.strng
+        Me.inpHeIBAN.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHeIBAN.KeinMinus = False
         Me.inpHeIBAN.KeinTausendPkt = False
         Me.inpHeIBAN.Location = New System.Drawing.Point(113, 79)
@@ -1197,7 +1197,7 @@ Partial Class frmHeStamm
         Me.inpHeBankltz.AnzDezimalzahlen = 0
         Me.inpHeBankltz.BearbNummer = 0
         Me.inpHeBankltz.Fehlermeldungen = False
-        Me.inpHeBankltz.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeBankltz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeBankltz.KeinMinus = True
         Me.inpHeBankltz.KeinTausendPkt = True
         Me.inpHeBankltz.Location = New System.Drawing.Point(113, 53)
@@ -1215,7 +1215,7 @@ Partial Class frmHeStamm
         Me.inpHeBankKontoNr.AnzDezimalzahlen = 0
         Me.inpHeBankKontoNr.BearbNummer = 0
         Me.inpHeBankKontoNr.Fehlermeldungen = False
-        Me.inpHeBankKontoNr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeBankKontoNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeBankKontoNr.KeinMinus = True
         Me.inpHeBankKontoNr.KeinTausendPkt = True
         Me.inpHeBankKontoNr.Location = New System.Drawing.Point(113, 32)
@@ -1752,7 +1752,7 @@ Partial Class frmHeStamm
         Me.inpHeDirektAfaBetr.AnzDezimalzahlen = 2
         Me.inpHeDirektAfaBetr.BearbNummer = 0
         Me.inpHeDirektAfaBetr.Fehlermeldungen = False
-        Me.inpHeDirektAfaBetr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeDirektAfaBetr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeDirektAfaBetr.KeinMinus = True
         Me.inpHeDirektAfaBetr.KeinTausendPkt = False
         Me.inpHeDirektAfaBetr.Location = New System.Drawing.Point(101, 157)
@@ -1770,7 +1770,7 @@ Partial Class frmHeStamm
         Me.inpHeAfaProz.AnzDezimalzahlen = 2
         Me.inpHeAfaProz.BearbNummer = 0
         Me.inpHeAfaProz.Fehlermeldungen = False
-        Me.inpHeAfaProz.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeAfaProz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeAfaProz.KeinMinus = True
         Me.inpHeAfaProz.KeinTausendPkt = True
         Me.inpHeAfaProz.Location = New System.Drawing.Point(101, 131)
@@ -1788,7 +1788,7 @@ Partial Class frmHeStamm
         Me.inpHeGrundantProz.AnzDezimalzahlen = 2
         Me.inpHeGrundantProz.BearbNummer = 0
         Me.inpHeGrundantProz.Fehlermeldungen = False
-        Me.inpHeGrundantProz.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeGrundantProz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeGrundantProz.KeinMinus = True
         Me.inpHeGrundantProz.KeinTausendPkt = True
         Me.inpHeGrundantProz.Location = New System.Drawing.Point(101, 105)
@@ -1806,7 +1806,7 @@ Partial Class frmHeStamm
         Me.inpHeRestNutzJahre.AnzDezimalzahlen = 0
         Me.inpHeRestNutzJahre.BearbNummer = 0
         Me.inpHeRestNutzJahre.Fehlermeldungen = False
-        Me.inpHeRestNutzJahre.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeRestNutzJahre.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeRestNutzJahre.KeinMinus = True
         Me.inpHeRestNutzJahre.KeinTausendPkt = True
         Me.inpHeRestNutzJahre.Location = New System.Drawing.Point(101, 79)
@@ -1824,7 +1824,7 @@ Partial Class frmHeStamm
         Me.inpHeKaufpreis.AnzDezimalzahlen = 2
         Me.inpHeKaufpreis.BearbNummer = 0
         Me.inpHeKaufpreis.Fehlermeldungen = False
-        Me.inpHeKaufpreis.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeKaufpreis.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeKaufpreis.KeinMinus = True
         Me.inpHeKaufpreis.KeinTausendPkt = False
         Me.inpHeKaufpreis.Location = New System.Drawing.Point(101, 53)
@@ -1861,7 +1861,7 @@ Partial Class frmHeStamm
         Me.inpHeFinanzamtsKz.BearbNummer = 0
         Me.inpHeFinanzamtsKz.Enabled = False
         Me.inpHeFinanzamtsKz.Fehlermeldungen = False
-        Me.inpHeFinanzamtsKz.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpHeFinanzamtsKz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHeFinanzamtsKz.KeinMinus = True
         Me.inpHeFinanzamtsKz.KeinTausendPkt = True
         Me.inpHeFinanzamtsKz.Location = New System.Drawing.Point(401, 254)

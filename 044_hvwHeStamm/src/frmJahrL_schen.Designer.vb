@@ -42,7 +42,7 @@ Partial Class frmJahrLöschen
         Me.inpJahr.AnzDezimalzahlen = 0
         Me.inpJahr.BearbNummer = 0
         Me.inpJahr.Fehlermeldungen = False
-        Me.inpJahr.FeldType = InputFeld.InputField.EFeldType.IstInteger
+        Me.inpJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpJahr.KeinMinus = True
         Me.inpJahr.KeinTausendPkt = True
         Me.inpJahr.Location = New System.Drawing.Point(184, 23)

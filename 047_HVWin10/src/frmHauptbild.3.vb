@@ -521,7 +521,7 @@ Partial Public Class frmHauptbild
                     ' The six list entries from here on share the UnterschrListe right and the
                     ' frmNamensliste class, and Art alone picks the layout and list kind. Each
                     ' click replaces hvwNamensliste with the newest instance.
-                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.Hochformat
+                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.UnterschriftenListeHoch
                     FormÖffnen(hvwNamensliste, tn.Text, tn.ImageIndex)
 
                 Case "Unterschriftenliste Quer"
@@ -532,7 +532,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     hvwNamensliste = New hvwBeListenDruck.frmNamensliste
-                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.Querformat
+                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.UnterschriftenListe
                     FormÖffnen(hvwNamensliste, tn.Text, tn.ImageIndex)
 
                 Case "Anwesenheitsliste Quer"
@@ -543,7 +543,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     hvwNamensliste = New hvwBeListenDruck.frmNamensliste
-                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.Anwesenheitsliste_quer
+                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.AnwesenheitenListe
                     FormÖffnen(hvwNamensliste, tn.Text, tn.ImageIndex)
 
                 Case "Anwesenheitsliste Hoch"
@@ -554,7 +554,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     hvwNamensliste = New hvwBeListenDruck.frmNamensliste
-                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.Anwesenheitsliste_hoch
+                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.AnwesenheitenListeHoch
                     FormÖffnen(hvwNamensliste, tn.Text, tn.ImageIndex)
 
                 Case "Bestandnehmerliste Quer"
@@ -565,7 +565,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     hvwNamensliste = New hvwBeListenDruck.frmNamensliste
-                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.Bestandnehmerliste_quer
+                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.BnListe
                     FormÖffnen(hvwNamensliste, tn.Text, tn.ImageIndex)
 
                 Case "Bestandnehmerliste Hoch"
@@ -576,7 +576,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     hvwNamensliste = New hvwBeListenDruck.frmNamensliste
-                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.Bestandnehmerliste_hoch
+                    hvwNamensliste.Art = hvwBeListenDruck.frmNamensliste.FormArt.BnListeHoch
                     FormÖffnen(hvwNamensliste, tn.Text, tn.ImageIndex)
 
                 Case "Einzugs- u. Kontodaten"

@@ -313,7 +313,8 @@ Public Class cyriRa
 
                 TxtData.Rows.Add(neueZeile)
 
-                DatenSpeichern()
+                TXTCon.update()
+                TxtData = TXTCon.abfrageAusführen(SelectString)
 
                 Info.NotifyService.ShowBalloonTip(5000, "Standardtext initialisiert", "Es befindet sich kein Text für die ausgewählte Textart in der Datenbank. Es wurde ein Standardtext initialisiert. Sie können diesen Text nun bearbeiten.", ToolTipIcon.Info)
 

@@ -5,7 +5,7 @@ Partial Public Class frmVerständigung
     Private MailversandTable As quariRa.clsMailversandTabelle
     Private bKeinMailVersand As Boolean
 
-    Private Sub DruckStarten_Click(sender As Object, e As System.EventArgs)
+    Private Sub DruckStarten_Click(sender As Object, e As System.EventArgs) Handles DruckStarten.Click
         ' Stops before anything is printed when ClientUpdateIstAlt returns True for this client,
         ' server, database and template.
         Dim blnClientUpdateIstAlt As Boolean = funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate + "\Templates\Verständigung Hoch.lst", False)
@@ -256,29 +256,29 @@ Partial Public Class frmVerständigung
         End Try
     End Sub
 
-    Private Sub chkTextZusatz_CheckedChanged(sender As Object, e As System.EventArgs)
+    Private Sub chkTextZusatz_CheckedChanged(sender As Object, e As System.EventArgs) Handles chkTextZusatz.CheckedChanged
         ' Each option is saved at once under a fixed numeric key. Changing a key separates it from
         ' values already stored.
         Call EinstellungSpeichern(380, Me.chkTextZusatz.Checked)
     End Sub
 
-    Private Sub chkKeineAdresse_CheckedChanged(sender As Object, e As System.EventArgs)
+    Private Sub chkKeineAdresse_CheckedChanged(sender As Object, e As System.EventArgs) Handles chkKeineAdresse.CheckedChanged
         Call EinstellungSpeichern(1, Me.chkKeineAdresse.Checked)
     End Sub
 
-    Private Sub chkKeineAnrede_CheckedChanged(sender As Object, e As System.EventArgs)
+    Private Sub chkKeineAnrede_CheckedChanged(sender As Object, e As System.EventArgs) Handles chkKeineAnrede.CheckedChanged
         Call EinstellungSpeichern(3, Me.chkKeineAnrede.Checked)
     End Sub
 
-    Private Sub chkIbanDrucken_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkIbanDrucken_CheckedChanged(sender As Object, e As EventArgs) Handles chkIbanDrucken.CheckedChanged
         Call EinstellungSpeichern(701, Me.chkIbanDrucken.Checked)
     End Sub
 
-    Private Sub chkTextDauerrechnung_CheckedChanged(sender As Object, e As System.EventArgs)
+    Private Sub chkTextDauerrechnung_CheckedChanged(sender As Object, e As System.EventArgs) Handles chkTextDauerrechnung.CheckedChanged
         Call EinstellungSpeichern(381, Me.chkTextDauerrechnung.Checked)
     End Sub
 
-    Private Sub inpTextDauerrech_Leave(sender As Object, e As System.EventArgs)
+    Private Sub inpTextDauerrech_Leave(sender As Object, e As System.EventArgs) Handles inpTextDauerrech.Leave
         Dim strText As String = Me.inpTextDauerrech.Text
         ' Texts longer than 100 characters are cut to 99. A text of exactly 100 is kept whole.
         If strText.Length > 100 Then
@@ -287,22 +287,22 @@ Partial Public Class frmVerständigung
         Call EinstellungSpeichern(385, strText)
     End Sub
 
-    Private Sub cmbAuswVersAdresse_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+    Private Sub cmbAuswVersAdresse_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbAuswVersAdresse.SelectedIndexChanged
         Call EinstellungSpeichern(8, Me.cmbAuswVersAdresse.SelectedIndex)
     End Sub
-    Private Sub cmbVerstAuswVorschrArt_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+    Private Sub cmbVerstAuswVorschrArt_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbVerstAuswVorschrArt.SelectedIndexChanged
         Call EinstellungSpeichern(9, cmbVerstAuswVorschrArt.SelectedIndex)
     End Sub
-    Private Sub chkIndMonStat_CheckedChanged(sender As Object, e As System.EventArgs)
+    Private Sub chkIndMonStat_CheckedChanged(sender As Object, e As System.EventArgs) Handles chkIndMonStat.CheckedChanged
         ' Only enables the date field. This option is not saved.
         Me.inpMonStatInd.Enabled = Me.chkIndMonStat.Checked
     End Sub
-    Private Sub chkFreiTextEDV_CheckedChanged(sender As Object, e As System.EventArgs)
+    Private Sub chkFreiTextEDV_CheckedChanged(sender As Object, e As System.EventArgs) Handles chkFreiTextEDV.CheckedChanged
         Me.inpTextEDV.Enabled = Me.chkFreiTextEDV.Checked
         Call EinstellungSpeichern(386, Me.chkFreiTextEDV.Checked)
     End Sub
 
-    Private Sub inpTextEDV_Leave(sender As Object, e As System.EventArgs)
+    Private Sub inpTextEDV_Leave(sender As Object, e As System.EventArgs) Handles inpTextEDV.Leave
         Dim strText As String = Me.inpTextEDV.Text
         ' Cut to at most 20 characters before saving. For example, 25 characters become 20.
         If strText.Length > 20 Then

@@ -146,7 +146,7 @@ Partial Class frmEmailProtokollDruck
         Me.inpPeriodeBis.BearbNummer = 0
         Me.inpPeriodeBis.Enabled = False
         Me.inpPeriodeBis.Fehlermeldungen = False
-        Me.inpPeriodeBis.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpPeriodeBis.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpPeriodeBis.KeinMinus = False
         Me.inpPeriodeBis.KeinTausendPkt = False
         Me.inpPeriodeBis.Location = New System.Drawing.Point(36, 140)
@@ -165,7 +165,7 @@ Partial Class frmEmailProtokollDruck
         Me.inpPeriodeVon.BearbNummer = 0
         Me.inpPeriodeVon.Enabled = False
         Me.inpPeriodeVon.Fehlermeldungen = False
-        Me.inpPeriodeVon.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpPeriodeVon.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpPeriodeVon.KeinMinus = False
         Me.inpPeriodeVon.KeinTausendPkt = False
         Me.inpPeriodeVon.Location = New System.Drawing.Point(36, 114)
@@ -184,7 +184,7 @@ Partial Class frmEmailProtokollDruck
         Me.inpMonAuswahl.BearbNummer = 0
         Me.inpMonAuswahl.Enabled = False
         Me.inpMonAuswahl.Fehlermeldungen = False
-        Me.inpMonAuswahl.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpMonAuswahl.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpMonAuswahl.KeinMinus = False
         Me.inpMonAuswahl.KeinTausendPkt = False
         Me.inpMonAuswahl.Location = New System.Drawing.Point(36, 65)

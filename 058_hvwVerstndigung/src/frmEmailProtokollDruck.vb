@@ -124,13 +124,13 @@ Public Class frmEmailProtokollDruck
                 ' The day of the "von" date is dropped, so 20.01.2024 to 10.03.2024 starts at
                 ' 01.01.2024 and ends at dhLastDayinMonth of the "bis" date.
                 BeAuswahl.ZusatzParameter = " AND EmProSendeDatum BETWEEN DATEVALUE('" & CDate("01." & AuswertAbDatum.Month.ToString("D2") & "." & AuswertAbDatum.Year.ToString("D4")) & "')" &
-                                " " & " AND DATEVALUE('" & dhLastDayinMonth(AuswertBisDatum).ToShortDateString & "') "
+                                " " & " AND DATEVALUE('" & funktionen.dhLastDayinMonth(AuswertBisDatum).ToShortDateString & "') "
             Else
                 ' Covers both "aktueller Monat" and "Monatsauswahl": the whole month of
                 ' AuswertAbDatum, e.g. an entered 15.03.2024 gives 01.03.2024 up to
                 ' dhLastDayinMonth of that date.
                 BeAuswahl.ZusatzParameter = " AND EmProSendeDatum BETWEEN DATEVALUE('" & CDate("01." & AuswertAbDatum.Month.ToString("D2") & "." & AuswertAbDatum.Year.ToString("D4")) & "')" &
-                                                                  " " & " AND DATEVALUE('" & dhLastDayinMonth(AuswertAbDatum).ToShortDateString & "') "
+                                                                  " " & " AND DATEVALUE('" & funktionen.dhLastDayinMonth(AuswertAbDatum).ToShortDateString & "') "
             End If
 
             EmProTable = BeAuswahl.getTable(DateTime.MinValue, DateTime.MinValue, Nothing)
@@ -189,7 +189,7 @@ Public Class frmEmailProtokollDruck
     Private Sub DruckStarten_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DruckStarten.Click
         ' Stops before any work when ClientUpdateIstAlt returns True for this client, server and
         ' database version and the EMailProtokoll.lst template.
-        If ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\EMailProtokoll.lst", False) Then Exit Sub
+        If funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\EMailProtokoll.lst", False) Then Exit Sub
 
         ' Guards against a second run, since the DoEvents calls below let the button be clicked
         ' again; the Finally block always clears the flag.

@@ -142,7 +142,7 @@ Partial Public Class frmVerständigung
         BeAuswahl.OrderParamter = " ORDER BY BeObjNr, BeBenr, BnBnNr"
     End Sub
 
-    Private Sub Designer_Click(sender As Object, e As EventArgs)
+    Private Sub Designer_Click(sender As Object, e As EventArgs) Handles Designer.Click
         Try
 
 

@@ -552,6 +552,103 @@ Partial Public Class frmVerständigung
 
     End Sub
 
+    ''' <summary>
+    ''' As VorschreibungenSelect, for a sub-tenant: SubVorschreibungen holds the charges per unit, without a sub-tenant
+    ''' number. The varying items and the item validity follow ObjMonStatus.
+    ''' </summary>
+    Private Function VorschreibungenSelectSubBn(BeRow As DataRow, ObjNr As Integer, BeNr As Integer, SubBnNr As Integer, ObjMonStatus As Date, perdatum As Date, perdatumBis As Date, retwert As Integer) As Boolean
+        Try
+            Dim werte As New List(Of Object) From {ObjNr, BeNr}
+            Dim sql As String = "SELECT ObjPoNr, ObjPoSchlPos, PoKurzBezeich, PoBezeichnung, PoBezeichnung2, PoMwstProz, SubVoPoMwstProzent, SubVoPoBetrag, SubVoPoAbdatum " &
+                                "FROM (ObjEntgPoDaten INNER JOIN SubVorschreibungen ON (ObjEntgPoDaten.ObjPoNr = SubVorschreibungen.SubVoPoNr) AND (ObjEntgPoDaten.ObjPoObjNr = SubVorschreibungen.SubVoPoObjNr)) INNER JOIN AllgPostenDaten ON ObjEntgPoDaten.ObjPoNr = AllgPostenDaten.PoNr " &
+                                "WHERE ObjPoObjNr = ? AND SubVoPoBeNr = ?"
+            ' The period as in whereparaalongesetzen: on move-out (31, 41) the items that end in it, if there are any.
+            If (retwert = 31 Or retwert = 41) AndAlso AbfrageMitWerten("SELECT SubVoPoNr FROM SubVorschreibungen WHERE SubVoPoObjNr = ? AND SubVoPoBeNr = ? AND SubVoPoBisdatum BETWEEN ? AND ? AND SubVoPoBetrag <> 0", ObjNr, BeNr, perdatum, perdatumBis).Rows.Count > 0 Then
+                sql &= " AND SubVoPoBisdatum BETWEEN ? AND ?"
+                werte.AddRange({perdatum, perdatumBis})
+            ElseIf retwert = 32 Or retwert = 42 Then
+                sql &= " AND SubVoPoAbdatum BETWEEN ? AND ?"
+                werte.AddRange({perdatum, perdatumBis})
+            Else
+                sql &= " AND ? BETWEEN SubVoPoAbdatum AND SubVoPoBisdatum"
+                werte.Add(perdatum)
+            End If
+            If chkSonderVo.Checked Then
+                sql &= " AND PoArtKennz = 5"
+            Else
+                ' Codes below 2 every month, 2 to 13 in one month, 14 to 16 quarterly, 17 to 22 half-yearly.
+                sql &= " AND (PoVarKz < 2 OR PoVarKz = ? OR PoVarKz = ? OR PoVarKz = ?)"
+                werte.AddRange({ObjMonStatus.Month + 1, 14 + (ObjMonStatus.Month - 1) Mod 3, 17 + (ObjMonStatus.Month - 1) Mod 6})
+            End If
+            sql &= " AND ? BETWEEN ObjPoAbdatum AND ObjPoBisdatum AND SubVoPoBetrag <> 0 ORDER BY ObjPoPlazierungNr"
+            werte.Add(ObjMonStatus)
+            OpData = AbfrageMitWerten(sql, werte.ToArray)
+            Return OpData.Rows.Count > 0
+        Catch ex As Exception
+            err.ProgrammName = "frmVerständigung, in VorschreibungSelectSubBn"
+            err.VbStandardFehler(ex)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' As BeVorschrZeileBilden, with the sub-tenant's tax rate and VAT display and the charges of SubVorschreibungen.
+    ''' </summary>
+    Private Sub BeVorschrZeileBildenSubBn(BeRow As DataRow, ObjNr As Integer, BeNr As Integer, SubBnNr As Integer, ZahlschPerDatum As Date,
+                                          HvStatus As Date, ObjMonStatus As Date, OpRowCounter As Integer, DruckIndex As Integer, NonEuro As Boolean)
+        Try
+            Dim LLBez As String = Nothing, schldaten As String = ""
+            SchluesselSelect(ObjNr, BeNr, ObjMonStatus, OpRowCounter)
+            If SchlData.Rows.Count > 0 Then
+                Dim stellen As Integer = SchlData.Rows(0)("SchlAnzDezimalen")
+                schldaten = Format(SchlData.Rows(0)("BeSchlBetrag"), If(stellen >= 2 And stellen <= 4, "#,##0." & New String("0"c, stellen), "#,##0.00####"))
+                LLBez = SchlData.Rows(0)("SchlKurzBezeich")
+            End If
+            With OpData.Rows(OpRowCounter)
+                Dim MwProz As Integer = BeRow("SubBnMwstProzent")
+                Dim AktMwstsatz As Integer = .Item("PoMwstProz")
+                Select Case AktMwstsatz
+                    Case 98
+                        AktMwstsatz = If(MwProz = 0, 0, 20)
+                    Case 88
+                        AktMwstsatz = If(MwProz = 0, 0, 19)
+                    Case 99, 89
+                        AktMwstsatz = MwProz
+                End Select
+                If Not IsDBNull(.Item("SubVoPoMwstProzent")) AndAlso .Item("SubVoPoMwstProzent") <> AktMwstsatz Then
+                    AbfrageMitWerten("UPDATE SubVorschreibungen SET SubVoPoMwstProzent = ? WHERE SubVoPoObjNr = ? AND SubVoPoBeNr = ? AND SubVoPoNr = ? AND SubVoPoAbdatum = ?",
+                                     AktMwstsatz, ObjNr, BeNr, .Item("ObjPoNr"), .Item("SubVoPoAbdatum"))
+                End If
+                Dim betr As Decimal = .Item("SubVoPoBetrag")
+                Dim mwstbetr As Decimal = Format(betr * AktMwstsatz / 100, "0.00")
+                Dim btto As Decimal = If(BeRow("SubBnMwstAusweis") = 1, betr + mwstbetr, betr)
+                Dim pobez As String = If(NonEuro, .Item("PoBezeichnung") & If(IsDBNull(.Item("PoBezeichnung2")), "", " " & .Item("PoBezeichnung2")), .Item("PoKurzBezeich"))
+                ÜbergabeTabelleVo.Rows.Add(DruckIndex, pobez, betr, AktMwstsatz, mwstbetr, btto, LLBez, schldaten,
+                                           OUT(12, 0), OUT(13, 0), OUT(14, 0), OUT(15, 0), OUT(16, 0), OUT(18, 0), OUT(19, 0))
+                sumPoBtto += btto
+            End With
+        Catch ex As Exception
+            err.ProgrammName = "frmVerständigung, in BeVorschrZeileBildenSubBn"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    Private Function AbfrageMitWerten(sql As String, ParamArray werte() As Object) As DataTable
+        Using con As New hvwDBCon.hvwDBConNET
+            con.pfad = Info.HvDbPfadMand
+            con.verbinden()
+            Dim cmd As New JetOleDb.OleDbCommand(sql, con.OLEconnection)
+            For Each w In werte
+                cmd.Parameters.Add(New JetOleDb.OleDbParameter("?", w))
+            Next
+            Dim dt As New DataTable
+            Using leser = cmd.ExecuteReader()
+                dt.Load(leser)
+            End Using
+            Return dt
+        End Using
+    End Function
+
 #End Region
 
 End Class

@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmVerständigung
     Inherits quariRa.hvwStandardForm
 
@@ -231,7 +232,7 @@ Partial Class frmVerständigung
         Me.inpTextDauerrech.AnzDezimalzahlen = 0
         Me.inpTextDauerrech.BearbNummer = 0
         Me.inpTextDauerrech.Fehlermeldungen = False
-        Me.inpTextDauerrech.FeldType = InputFeld.InputField.EFeldType.Mitteilungstext
+        Me.inpTextDauerrech.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextDauerrech.KeinMinus = False
         Me.inpTextDauerrech.KeinTausendPkt = False
         Me.inpTextDauerrech.Location = New System.Drawing.Point(128, 114)
@@ -262,7 +263,7 @@ Partial Class frmVerständigung
         Me.inpTextEDV.BearbNummer = 0
         Me.inpTextEDV.Enabled = False
         Me.inpTextEDV.Fehlermeldungen = False
-        Me.inpTextEDV.FeldType = InputFeld.InputField.EFeldType.Mitteilungstext
+        Me.inpTextEDV.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextEDV.KeinMinus = False
         Me.inpTextEDV.KeinTausendPkt = False
         Me.inpTextEDV.Location = New System.Drawing.Point(160, 205)
@@ -343,7 +344,7 @@ Partial Class frmVerständigung
         Me.inpAnzVorschrMonate.AnzDezimalzahlen = 0
         Me.inpAnzVorschrMonate.BearbNummer = 0
         Me.inpAnzVorschrMonate.Fehlermeldungen = False
-        Me.inpAnzVorschrMonate.FeldType = InputFeld.InputField.EFeldType.nurZahlen
+        Me.inpAnzVorschrMonate.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAnzVorschrMonate.KeinMinus = True
         Me.inpAnzVorschrMonate.KeinTausendPkt = True
         Me.inpAnzVorschrMonate.Location = New System.Drawing.Point(178, 63)
@@ -370,7 +371,7 @@ Partial Class frmVerständigung
         Me.inpVerstDatum.AnzDezimalzahlen = 0
         Me.inpVerstDatum.BearbNummer = 0
         Me.inpVerstDatum.Fehlermeldungen = False
-        Me.inpVerstDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpVerstDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpVerstDatum.KeinMinus = False
         Me.inpVerstDatum.KeinTausendPkt = False
         Me.inpVerstDatum.Location = New System.Drawing.Point(145, 105)
@@ -399,7 +400,7 @@ Partial Class frmVerständigung
         Me.inpMonStatInd.BearbNummer = 0
         Me.inpMonStatInd.Enabled = False
         Me.inpMonStatInd.Fehlermeldungen = False
-        Me.inpMonStatInd.FeldType = InputFeld.InputField.EFeldType.Monat
+        Me.inpMonStatInd.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpMonStatInd.KeinMinus = False
         Me.inpMonStatInd.KeinTausendPkt = False
         Me.inpMonStatInd.Location = New System.Drawing.Point(145, 23)
@@ -622,4 +623,27 @@ Partial Class frmVerständigung
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents btnAddMailAttachments As System.Windows.Forms.Button
+    Friend WithEvents lblAddMailAttachments As System.Windows.Forms.Label
+    Friend WithEvents chkAnzLeerzeilen As System.Windows.Forms.CheckBox
+    Friend WithEvents inpAnzLeerzeilen As System.Windows.Forms.NumericUpDown
+    Friend WithEvents chkPDF As System.Windows.Forms.CheckBox
+    Friend WithEvents Designer As System.Windows.Forms.Button
+    Friend WithEvents DruckStarten As System.Windows.Forms.Button
+    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
+    Friend WithEvents fd As System.Windows.Forms.OpenFileDialog
 End Class

@@ -30,6 +30,45 @@ Partial Public Class frmVerständigung
     Friend WithEvents cmbVerstAuswVorschrArt As System.Windows.Forms.ComboBox
     Friend WithEvents cmbAuswVersAdresse As System.Windows.Forms.ComboBox
 
+    Private BeKzToTxtTranslator As New quariRa.clsAllgDictionaryFelder
+    Private keinPDF As Boolean
+
+    Private Sub frmVerständigung_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Try
+            err.DllName = "hvwVerständigung"
+            EinstCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            FwCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
+            ObjCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            OpCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            VoCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            SchlCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            ' The translation table fills OUT(field number, sub number), the tax rates MWSTsatz(0 to 6).
+            ReDim OUT(100, 20)
+            ReDim MWSTsatz(6)
+            EinstellungLaden()
+            FremdSprachenLaden()
+            BeAuswahl.init(Info)
+            inpVerstDatum.Text = Format(Today, "dd.MM.yyyy")
+            inpMonStatInd.Text = Format(Info.Monatsstatus, "MM.yyyy")
+            ' Only user number 0 gets the Designer button.
+            Designer.Visible = (Info.UserNr = 0)
+        Catch ex As Exception
+            err.ProgrammName = "frmVerständigung, in FormLoad"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Gives "Für Telebanking:", a line break, then "Zahlungsreferenz: &lt;ref&gt;    IBAN: &lt;iban&gt;    BIC: &lt;bic&gt;"
+    ''' with the bank account of the object in ObjData. TabelleFüllen reads the reference back between "Zahlungsreferenz: "
+    ''' and "IBAN".
+    ''' </summary>
+    Private Function CreateZahlungsreferenz(ByVal objNr As String, ByVal beNr As String, ByVal bnNr As String) As String
+        ' The first digit of the four-digit unit number is dropped unless the unit number is above 999.
+        Dim refNr As String = "00" & objNr & If(CInt(beNr) > 999, beNr, beNr.Substring(1)) & bnNr
+        Return "Für Telebanking:" & vbCrLf & "Zahlungsreferenz: " & refNr & "    IBAN: " & ObjData.Rows(0)("ObjMiIBAN").ToString & "    BIC: " & ObjData.Rows(0)("ObjMiBIC").ToString
+    End Function
+
 #Region "Einstellungen"
     ''' <summary>
     ''' Each missing setting row is created with its default and written back at once, so that later
@@ -303,7 +342,7 @@ Partial Public Class frmVerständigung
             ÜbergabeTabelleOben.Columns.Add("QrBildPfad")
             ' This runs before the header table is cloned, so the clone carries these columns as
             ' well.
-            AddObjReDatenFelderToLlTable(ÜbergabeTabelleOben)
+            funktionen.AddObjReDatenFelderToLlTable(ÜbergabeTabelleOben)
 
             ÜbergabeTabelleVo = New DataTable
             ÜbergabeTabelleVo.TableName = "Vorschreibungen"
@@ -343,7 +382,7 @@ Partial Public Class frmVerständigung
             ' When there is no logo, an empty dictionary is used, so briefKopfDict is never
             ' Nothing after this step.
             If mitFirmenLogo Then
-                briefKopfDict = ErstelleObjektBriefkopfDictionary(Info)
+                briefKopfDict = funktionen.ErstelleObjektBriefkopfDictionary(Info)
             Else
                 briefKopfDict = New Dictionary(Of Integer, String)
             End If

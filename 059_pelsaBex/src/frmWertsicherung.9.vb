@@ -372,7 +372,7 @@ Partial Public Class frmWertsicherung
             ' A fresh list per run. It receives one entry per graduated rent report row.
             staffelMieten = New List(Of Staffelmiete)
 
-            DruckVerarbeitung() : Console.WriteLine("DBG nach DV " & (ÜbergabeTabelle Is Nothing))
+            DruckVerarbeitung()
 
             ' If either result table is Nothing, the run ends without output and without a
             ' message.

@@ -61,7 +61,6 @@ Partial Public Class frmWertsicherung
         Try
             progBar.Maximum = BeData.Rows.Count
             progBar.Value = 0
-            Console.WriteLine("DBG BeData " & BeData.Rows.Count)
             For Each BeRow As DataRow In BeData.Rows
                 progBar.PerformStep()
                 Dim objNr As Integer = BeRow("BeObjNr"), beNr As Integer = BeRow("BeBeNr")
@@ -77,7 +76,6 @@ Partial Public Class frmWertsicherung
                     ' Objekte, deren Monatsstatus nicht passt, werden nur protokolliert
                     If ObjData.Rows.Count = 0 Then ProtokolliereObjekteMitAnderemMonatsstatus(objNr)
                 End If
-                Console.WriteLine("DBG obj " & ObjData.Rows.Count)
                 If ObjData.Rows.Count = 0 Then Continue For
                 If chkMitGueltigAbDatum.Checked AndAlso Not GültigAbDatumIsValidBeiObjMonStatus(objNr) Then Continue For
 
@@ -92,12 +90,11 @@ Partial Public Class frmWertsicherung
                     abbruchWegenVoDatumInVergangenheit = False
                 End If
                 Dim voRows() As DataRow = VoData.Select(If(bSubBn, "SubVoPoNr", "VoPoNr") & " = " & BeRow(ws & "PoNr"))
-                Console.WriteLine("DBG vo " & voRows.Length & " of " & VoData.Rows.Count)
                 If voRows.Length = 0 Then Continue For
 
                 WsVariante = BeRow(ws & "Variante")
                 WsIndexArt = BeRow(ws & "IndexArt")
-                WsPrüfMon = BeRow(ws & "PrfMon")
+                WsPrüfMon = BeRow(If(bSubBn, "SubBeWsPrfMon", "BeWertsDaten.BeWsPrfMon"))
                 WsTolProz = BeRow(ws & "TlProz")
                 WsBlKz = BeRow(ws & "BlKz")
                 WsLtztIndMon = BeRow(ws & "LtztIndexDatum")
@@ -124,7 +121,6 @@ Partial Public Class frmWertsicherung
                         GemeinsamerWertsTeil1(BeRow, voRows(0), ltztIndex, WsLtztIndMon, katSatz)
                         If Not KeineWsVerarb Then GemeinsamerWertsTeil2(BeRow, ltztIndex, WsLtztIndMon, 0)
                 End Select
-                Console.WriteLine("DBG keine " & KeineWsVerarb & " fehler " & fehlerText & FehlerEingetreten & " rows " & ÜbergabeTabelle.Rows.Count)
                 If fehlerText <> "" And Not bSubBn Then ErstelleFehlerProtokollZeile(BeRow, voRows(0))
             Next
             SetVoBetragWsPostenAktuellNichtWertgesichertProBe()

@@ -316,8 +316,10 @@ Public Class Auswahl
         ElseIf sql = "" Then
             sql = "SELECT * FROM " & TabellenBezeichner
         End If
-        If Not (sql.ToUpper.EndsWith("WHERE") OrElse sql.ToUpper.EndsWith("AND")) Then sql &= " WHERE"
-        sql &= " " & If(wo = "", "1 = 1", wo)
+        ' A clause ending in "WHERE (" takes the condition inside the bracket.
+        Dim klammer = sql.EndsWith("(")
+        If Not (klammer OrElse sql.ToUpper.EndsWith("WHERE") OrElse sql.ToUpper.EndsWith("AND")) Then sql &= " WHERE"
+        sql &= " " & If(wo = "", "1 = 1", wo) & If(klammer, ")", "")
         Dim zusatz = ZusatzParameter.Trim
         Dim anschluss = {"AND ", "OR ", "GROUP ", "HAVING ", "ORDER "}.Any(Function(w) zusatz.ToUpper.StartsWith(w))
         If zusatz <> "" Then sql &= If(anschluss, " ", " AND ") & zusatz

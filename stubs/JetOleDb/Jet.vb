@@ -16,9 +16,10 @@ Friend Module Jet
     ' Jet functions under SQLite's names; Year and Month become DatePart.
     Private ReadOnly Funktionen As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
         {"ucase", "upper("}, {"len", "length("}, {"mid", "substr("}, {"int", "floor("},
-        {"year", "datepart('yyyy',"}, {"month", "datepart('m',"}}
+        {"year", "datepart('yyyy',"}, {"month", "datepart('m',"}, {"left", "leftstr("}}
 
     Private ReadOnly Meldungen As String(,) = {
+        {"^DROP TABLE[\s\S]*no such table: (\S+)", "Tabelle '$1' ist nicht vorhanden."},
         {"no such table: (\S+)", "Das Microsoft Jet-Datenbankmodul findet die Eingangstabelle oder Abfrage '$1' nicht."},
         {"syntax error|incomplete input", "Syntaxfehler in der SQL-Anweisung."},
         {"table (\S+) already exists", "Tabelle '$1' ist bereits vorhanden."},
@@ -28,7 +29,7 @@ Friend Module Jet
         {"not a database", "Nicht erkennbares Datenbankformat '{0}'."},
         {"unable to open", "Die Datei '{0}' wurde nicht gefunden."}}
 
-    Friend Function Übersetzen(sql As String, dateien As List(Of String)) As String
+    Friend Function Übersetzen(sql As String, dateien As List(Of String), spalten As Func(Of String, String)) As String
         ' String literals ('…', or Jet's "…") are set aside, so that the rules see only the statement's own words.
         Dim texte As New List(Of String)
         sql = Regex.Replace(sql, "'(?:[^']|'')*'|""(?:[^""]|"""")*""",
@@ -38,6 +39,35 @@ Friend Module Jet
             End Function)
         Dim text As Func(Of Group, String) = Function(g) texte(CInt(g.Value))
 
+        ' A date as the user writes it ('31.12.2099') is kept as the stored dates are, so that it reads back as a date.
+        For n = 0 To texte.Count - 1
+            Dim d As Date
+            If Date.TryParseExact(texte(n).Trim("'"c), {"d.M.yyyy", "d.M.yyyy H:mm", "d.M.yyyy H:mm:ss"}, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then texte(n) = "'" & d.ToString(DatumFormat) & "'"
+        Next
+        ' Jet makes a table by SELECT * INTO and adds or drops its key in place; SQLite writes the table anew from the
+        ' columns of the old one (spalten: "[name] type, …"), so that they keep their types and the table gets its key.
+        Dim r = Regex.Match(sql, "^\s*SELECT\s+\*\s+INTO\s+(\S+)\s+FROM\s+(\S+)(.*)$", I Or RegexOptions.Singleline)
+        If r.Success Then sql = Neuanlage(r.Groups(1).Value, r.Groups(2).Value & r.Groups(3).Value, spalten(r.Groups(2).Value), "")
+        r = Regex.Match(sql, "^\s*(?:ALTER\s+TABLE\s+(\S+)\s+(?:ADD\s+(?:CONSTRAINT\s+\S+\s+)?PRIMARY\s+KEY\s*(\([^)]*\))|DROP\s+CONSTRAINT\s+\S+)|CREATE\s+(?:UNIQUE\s+)?INDEX\s+\S+\s+ON\s+(\S+)\s*(\([^)]*\))\s*WITH\s+PRIMARY)\s*;?\s*$", I)
+        If r.Success Then
+            Dim t = r.Groups(1).Value & r.Groups(3).Value, neu = "[" & t.Trim("["c, "]"c) & "_neu]"
+            sql = "DROP TABLE IF EXISTS " & neu & "; " & Neuanlage(neu, t, spalten(t), r.Groups(2).Value & r.Groups(4).Value) & "; DROP TABLE " & t & "; ALTER TABLE " & neu & " RENAME TO " & t
+        End If
+        ' Jet names an index within its table, SQLite within the file.
+        sql = Regex.Replace(sql, "^(\s*CREATE\s+(?:UNIQUE\s+)?INDEX\s+)\[?([^\s\]]+)\]?(\s+ON\s+)\[?([^\s\](]+)\]?", "$1[$4.$2]$3[$4]", I)
+        ' UPDATE a INNER JOIN b ON … SET a.x = … WHERE …: SQLite joins b in FROM and sets a's columns by their bare names.
+        r = Regex.Match(sql, "^\s*UPDATE\s+(\S+)\s+INNER\s+JOIN\s+(\S+)\s+ON\s+(.*?)\s+SET\s+(.*?)(?:\s+WHERE\s+(.*?))?\s*;?\s*$", I Or RegexOptions.Singleline)
+        If r.Success Then sql = "UPDATE " & r.Groups(1).Value & " SET " & Regex.Replace(r.Groups(4).Value, "(^|,)\s*[\w\[\]]+\.(?=[\w\[\]]+\s*=)", "$1 ") &
+            " FROM " & r.Groups(2).Value & " WHERE (" & r.Groups(3).Value & ")" & If(r.Groups(5).Success, " AND (" & r.Groups(5).Value & ")", "")
+
+        ' Jet names a field that the select list takes from two tables after its table, e.g. [Tabelle.Feld].
+        Dim liste = Regex.Match(sql, "^\s*SELECT\s+(.*?)\s+FROM\s", I Or RegexOptions.Singleline)
+        Dim feld As New Regex("(?<![\w.\]])(\w+)\.(\w+)\b(?!\s*\()(?!\s+AS\b)", I)
+        Dim doppelt = feld.Matches(liste.Groups(1).Value).Cast(Of Match).GroupBy(Function(m) m.Groups(2).Value.ToLower()).
+            Where(Function(g) g.Select(Function(m) m.Groups(1).Value.ToLower()).Distinct().Count() > 1).Select(Function(g) g.Key).ToList()
+        If doppelt.Count > 0 Then sql = sql.Substring(0, liste.Groups(1).Index) &
+            feld.Replace(liste.Groups(1).Value, Function(m) If(doppelt.Contains(m.Groups(2).Value.ToLower()), m.Value & " AS [" & m.Value & "]", m.Value)) &
+            sql.Substring(liste.Groups(1).Index + liste.Groups(1).Length)
         ' LIKE: Jet's * is SQLite's %.
         For Each m As Match In Regex.Matches(sql, "\bLIKE\s+\x01(\d+)\x02", I)
             texte(CInt(m.Groups(1).Value)) = text(m.Groups(1)).Replace("*"c, "%"c)
@@ -51,6 +81,10 @@ Friend Module Jet
             End Function, I)
         sql = Regex.Replace(sql, "^\s*SELECT\b(.*?)\bINTO\s+(\[[^\]]+\]\.\S+|\S+)\s+(?=FROM\b)", "CREATE TABLE $2 AS SELECT$1 ", I Or RegexOptions.Singleline)
         sql = Regex.Replace(sql, "\bDELETE\s+\*\s+FROM\b", "DELETE FROM", I)
+        ' TRANSFORM agg(x) SELECT … PIVOT col IN (a, b): a column a and b each, agg(x) over the rows whose col has that value.
+        sql = Regex.Replace(sql, "^\s*TRANSFORM\s+(\w+)\s*\(\s*\[?(\w+)\]?\s*\)\s*SELECT\b(.*?)\s+FROM\b(.*?)\s*\bPIVOT\s+(\w+)\s+IN\s*\(([^)]*)\)\s*$",
+            Function(m) "SELECT" & m.Groups(3).Value & String.Concat(m.Groups(6).Value.Split(","c).Select(Function(w) ", " & m.Groups(1).Value & "(CASE WHEN " &
+                m.Groups(5).Value & " = '" & w.Trim() & "' THEN " & m.Groups(2).Value & " END) AS " & w.Trim())) & " FROM" & m.Groups(4).Value, I Or RegexOptions.Singleline)
         ' A SQLite file has no password, and its text columns no length to widen.
         sql = Regex.Replace(sql, "^\s*ALTER\s+(DATABASE\s+PASSWORD|TABLE\s+\S+\s+ALTER\s+COLUMN)\b.*", ";", I Or RegexOptions.Singleline)
         If Regex.IsMatch(sql, "^\s*(CREATE|ALTER)\s+TABLE\b", I) Then
@@ -68,6 +102,12 @@ Friend Module Jet
         Return Regex.Replace(sql, "\x01(\d+)\x02", Function(m) text(m.Groups(1)))
     End Function
 
+    Private Function Neuanlage(ziel As String, quelle As String, spalten As String, schlüssel As String) As String
+        ' Without columns the old table is missing, and SQLite says so.
+        If spalten = "" Then Return "SELECT * FROM " & quelle
+        Return "CREATE TABLE " & ziel & " (" & spalten & If(schlüssel = "", "", ", PRIMARY KEY " & schlüssel) & "); INSERT INTO " & ziel & " SELECT * FROM " & quelle
+    End Function
+
     Private Function JetDatum(t As String) As Date
         If Not Regex.IsMatch(t, "[/.-]") Then Return New Date(1899, 12, 30).Add(TimeSpan.Parse(t))
         Return Date.Parse(t, If(t.Contains("/"), CultureInfo.InvariantCulture, CultureInfo.CurrentCulture))
@@ -75,7 +115,7 @@ Friend Module Jet
 
     ''' <summary>A stored date (yyyy-MM-dd …) or a date as the user's culture writes it.</summary>
     Friend Function Datum(wert As Object) As Date
-        If TypeOf wert Is String AndAlso Not Regex.IsMatch(CStr(wert), "^\d{4}-") Then Return Date.Parse(CStr(wert), CultureInfo.CurrentCulture)
+        If TypeOf wert Is String AndAlso Not Regex.IsMatch(CStr(wert), "^\d{4}-") Then Return JetDatum(CStr(wert))
         Return Convert.ToDateTime(wert, CultureInfo.InvariantCulture)
     End Function
 
@@ -88,9 +128,10 @@ Friend Module Jet
         Return pfad.Trim().Replace("\"c, "/"c)
     End Function
 
-    Friend Function Fehler(ex As SqliteException, Optional pfad As String = "") As OleDbException
+    Friend Function Fehler(ex As SqliteException, Optional pfad As String = "", Optional sql As String = "") As OleDbException
+        Dim text = If(Regex.IsMatch(sql, "^\s*DROP\s+TABLE\b", I), "DROP TABLE ", "") & ex.Message
         For n = 0 To Meldungen.GetLength(0) - 1
-            Dim m = Regex.Match(ex.Message, Meldungen(n, 0), I)
+            Dim m = Regex.Match(text, Meldungen(n, 0), I)
             If m.Success Then Return New OleDbException(String.Format(m.Result(Meldungen(n, 1)), pfad), ex)
         Next
         Return New OleDbException(ex.Message, ex)
@@ -103,6 +144,15 @@ Friend Class FnDateValue
     Public Overrides Function Invoke(args() As Object) As Object
         If IsDBNull(args(0)) Then Return args(0)
         Return Datum(args(0)).Date.ToString(DatumFormat)
+    End Function
+End Class
+
+<SqliteFunction(Name:="leftstr", Arguments:=2, FuncType:=FunctionType.Scalar)>
+Friend Class FnLeft
+    Inherits SqliteFunction
+    Public Overrides Function Invoke(args() As Object) As Object
+        If IsDBNull(args(0)) Then Return args(0)
+        Return Strings.Left(CStr(args(0)), CInt(args(1)))
     End Function
 End Class
 

@@ -12,6 +12,7 @@ Public Class OleDbConnection
     Shared Sub New()
         SqliteFunction.RegisterFunction(GetType(FnDateValue))
         SqliteFunction.RegisterFunction(GetType(FnDatePart))
+        SqliteFunction.RegisterFunction(GetType(FnLeft))
     End Sub
 
     Public Sub New()
@@ -61,7 +62,7 @@ Public Class OleDbConnection
     ''' <summary>Translates a statement and attaches the files that its IN 'file' clauses name.</summary>
     Friend Function Übersetzt(sql As String) As String
         Dim dateien As New List(Of String)
-        sql = Jet.Übersetzen(sql, dateien)
+        sql = Jet.Übersetzen(sql, dateien, AddressOf Spalten)
         For Each datei In dateien.Where(Function(d) Not angehängt.Contains(d))
             Using c As New SqliteCommand("ATTACH DATABASE @datei AS [" & datei & "]", Sqlite)
                 c.Parameters.Add(New SqliteParameter("@datei", datei))
@@ -70,6 +71,20 @@ Public Class OleDbConnection
             angehängt.Add(datei)
         Next
         Return sql
+    End Function
+
+    ' A table's columns as DDL ("[name] type, …"); "" where the table is missing.
+    Private Function Spalten(tabelle As String) As String
+        Dim liste As New List(Of String)
+        Using c As New SqliteCommand("SELECT name, type FROM pragma_table_info(@t)", Sqlite)
+            c.Parameters.Add(New SqliteParameter("@t", tabelle.Trim("["c, "]"c)))
+            Using r = c.ExecuteReader()
+                While r.Read()
+                    liste.Add("[" & r.GetString(0) & "] " & r.GetString(1))
+                End While
+            End Using
+        End Using
+        Return String.Join(", ", liste)
     End Function
 
     Public Function GetSchema(art As String, restrictions As String()) As DataTable
@@ -159,7 +174,7 @@ Public Class OleDbCommand
                 Return c.ExecuteNonQuery()
             End Using
         Catch ex As SqliteException
-            Throw Jet.Fehler(ex)
+            Throw Jet.Fehler(ex, sql:=CommandText)
         End Try
     End Function
 
@@ -186,10 +201,13 @@ Public Class OleDbDataAdapter
 
     Public Function Fill(dataSet As DataSet, srcTable As String) As Integer
         Try
+            ' A statement that Jet carries out and SQLite needs not (ALTER COLUMN) is left out.
+            If Sqlite.SelectCommand.CommandText.Trim(";"c, " "c) = "" Then Return 0
             Fill = Sqlite.Fill(dataSet, srcTable)
             If dataSet.Tables.Contains(srcTable) Then dataSet.Tables(srcTable).ExtendedProperties(Adapter) = Sqlite
         Catch ex As SqliteException
-            Throw Jet.Fehler(ex)
+            IO.File.AppendAllText("/tmp/hd_sql.txt", Sqlite.SelectCommand.CommandText & " => " & ex.Message & vbLf) 'HDDEBUG
+            Throw Jet.Fehler(ex, sql:=Sqlite.SelectCommand.CommandText)
         End Try
     End Function
 

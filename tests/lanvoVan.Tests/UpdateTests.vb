@@ -1,53 +1,93 @@
 Imports System.Globalization
-Imports System.IO
 Imports System.Threading
 Imports Xunit
 
+' The database updates as the main window runs them: at the start (frmUpdate) and by hand (frmManuellUpdate),
+' on a data folder made from the schema (client database at update version 51).
 Public Class UpdateTests
+    Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
     Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb",
         .HvDbPfadDoc = ordner & "\hvwdok.mdb", .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .MandantNummer = 1, .UserNr = 1001, .Buchungsjahr = 2024}
     Private Bericht As String = ""
-    Private ReadOnly Dialoge As New List(Of String)
+    Private ReadOnly Fragen As New List(Of String)
+    Private ReadOnly beantwortet As New HashSet(Of Form)
+    Private ReadOnly Uhr As New Timer With {.Interval = 50}
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
-        AddHandler Application.Idle, AddressOf Antworten
+        AddHandler Uhr.Tick, AddressOf Antworten
+        Uhr.Start()
     End Sub
 
-    ' Answers the dialogs that the updates open: Yes to a question, the preset choice in the salutation dialog; keeps the report.
-    Private ReadOnly beantwortet As New HashSet(Of Form)
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Uhr.Dispose()
+    End Sub
+
+    ' Answers the dialogs as a user would: Yes to each question, the preset salutations, and keeps the report.
     Private Sub Antworten(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Modal Then Continue For
-            If Not beantwortet.Add(f) Then
-                If TypeOf f Is lanvoVan.frmAnredenZuordnung AndAlso Application.OpenForms.Count = 2 + 1 Then f.BeginInvoke(Sub() f.Close())
-                Continue For
-            End If
-            Dialoge.Add(f.GetType.Name & ": " & f.Text & " | " & String.Join("|", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
-            File.AppendAllText("/tmp/hd_dialoge.txt", Dialoge.Last & vbLf)
+            If Not f.Modal OrElse beantwortet.Contains(f) Then Continue For
             If TypeOf f Is lanvoVan.frmReport Then
                 Bericht = f.Controls.Find("anzeigeReport", True)(0).Text
                 f.BeginInvoke(Sub() f.Close())
             ElseIf TypeOf f Is lanvoVan.frmAnredenZuordnung Then
                 f.BeginInvoke(Sub() CType(f.Controls.Find("btnSave", True)(0), Button).PerformClick())
             Else
-                Dim knopf = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.DialogResult = DialogResult.OK)
-                f.BeginInvoke(Sub() If knopf IsNot Nothing Then knopf.PerformClick() Else f.Close())
+                ' A message box puts its buttons up once it is on screen.
+                Dim ja = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.DialogResult = DialogResult.OK)
+                If ja Is Nothing Then Continue For
+                Fragen.Add(f.Text)
+                f.BeginInvoke(Sub() ja.PerformClick())
             End If
+            beantwortet.Add(f)
         Next
     End Sub
 
+    Private Function Wert(pfad As String, sql As String) As Object
+        Return New hvwDBCon.hvwDBConNET With {.pfad = pfad}.abfrageAusführen(sql).Rows(0)(0)
+    End Function
+
+    Private Sub Klicken(frm As Form, knopf As String)
+        CType(frm.Controls.Find(knopf, True)(0), Button).PerformClick()
+    End Sub
+
     <Fact>
-    Public Sub Updates_BringenDieDatenbankAufDenNeuestenStand()
+    Public Sub Start_BringtBeideDatenbankenAufDenNeuestenStand_UndDerErsteBenutzerKannSichAnmelden()
         Using frm As New lanvoVan.frmUpdate(Info)
             frm.init(Info)
             Assert.True(frm.checkUpdate())
             frm.Show()
-            CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+            Klicken(frm, "cmdStart")
         End Using
-        File.WriteAllText("/tmp/hd_bericht.txt", Bericht & vbLf & String.Join(vbLf, Dialoge))
-        Dim dt = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}.abfrageAusführen("SELECT MandVersionsNrHVWin10 FROM AllgMandDaten")
-        Assert.Equal(117, CInt(dt.Rows(0)(0)))
+        Assert.Equal(117, CInt(Wert(Info.HvDbPfadMand, "SELECT MandVersionsNrHVWin10 FROM AllgMandDaten")))
+        Assert.Contains("Update 117", Bericht)
+        Assert.DoesNotContain("Syntaxfehler", Bericht)
+        Assert.Contains("Konvertierung der Adressdaten", Fragen)
+        ' Update 52 gives the shared database its users and their rights.
+        Assert.Equal(New lanvoVan.Update52().passwVerschlüsseln("h"), Wert(Info.HvDbPfadAllg, "SELECT UserPass FROM UserDaten WHERE UserNr = 1001"))
+        Assert.Equal(#12/31/2099#, Wert(Info.HvDbPfadAllg, "SELECT UserGueltigBis FROM UserDaten WHERE UserNr = 1001"))
+        Assert.Equal("Vollzugriff", Wert(Info.HvDbPfadAllg, "SELECT UserBerechtigung FROM UserPermissions WHERE UserNr = 0 AND UserProgrammName = 'Objektstamm'"))
+        Using frm As New lanvoVan.frmUpdate(Info)
+            frm.init(Info)
+            Assert.False(frm.checkUpdate())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Manuell_FuehrtDieGewaehltenUpdatesAus_EinZweiterLaufMeldetNurEchteFehler()
+        For Each lauf In {1, 2}
+            Using frm As New lanvoVan.frmManuellUpdate(Info)
+                frm.init(Info)
+                frm.Show()
+                Dim liste = CType(frm.Controls.Find("lstUpdates", True)(0), ListBox)
+                liste.SelectedItem = "Update 60"
+                Klicken(frm, "cmdUpdateAdd")
+                Klicken(frm, "cmdOk")
+            End Using
+            Assert.Contains("Update 60" & vbCrLf & "Keine Fehler bei der Durchführung.", Bericht)
+        Next
+        Assert.Equal("Test-Vorlage", Wert(Info.HvDbPfadMand, "SELECT TxVorName FROM TextVorlagen WHERE TxVorID = 0"))
+        Assert.Equal(60, CInt(Wert(Info.HvDbPfadMand, "SELECT MandVersionsNrHVWin10 FROM AllgMandDaten")))
     End Sub
 End Class

@@ -23,17 +23,19 @@ Public Class WertsicherungTests
         Info.AllgError.autoMail = True
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
         Dim status = "'" & monatsstatus.ToString("yyyy-MM-dd") & " 00:00:00'"
-        ' Tabellen aus lanvoVans Updates (Adressen 52, Wertsicherungsdaten 54/78/89/112, Briefe 80/107), mit ihren Anweisungen
+        ' Tabellen und Spalten, die lanvoVans Updates (ab 52) anlegen, mit deren Anweisungen
         Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
             "CREATE TABLE BeWertsDaten(BeWsObjNr LONG, BeWsBeNr LONG, BeWsPoNr LONG, BeWsVariante LONG, BeWsIndexArt LONG, BeWsPrfMon LONG, BeWsLtztIndex CURRENCY, BeWsLtztIndexDatum DATE, BeWsTlProz CURRENCY, BeWsBlKz LONG, PRIMARY KEY(BeWsObjNr,BeWsBeNr,BeWsPoNr));",
             "ALTER TABLE BeWertsDaten ADD COLUMN BeWsLimitBetr CURRENCY", "ALTER TABLE BeWertsDaten ADD COLUMN BeWsLetzteWS DATE",
             "ALTER TABLE BeWertsDaten ADD COLUMN BeWsUebernahmeInVo DATE;", "ALTER TABLE BeWertsDaten ADD COLUMN BeWsLaufObjStatus DATE;", "ALTER TABLE BeWertsDaten ADD COLUMN BeWsZeitstempel DATE;",
             "ALTER TABLE BeWertsBriefe1 ADD COLUMN IvPoNr LONG", "ALTER TABLE BeWertsBriefe1 ADD COLUMN IvLetzteWsDatum DATE",
-            "ALTER TABLE BeWertsBriefe2 ADD COLUMN Iv2PoAbDatum DATE; ", "ALTER TABLE BeWertsBriefe2 ADD COLUMN Iv2PoBisdatum DATE; ")
+            "ALTER TABLE BeWertsBriefe2 ADD COLUMN Iv2PoAbDatum DATE; ", "ALTER TABLE BeWertsBriefe2 ADD COLUMN Iv2PoBisdatum DATE; ",
+            "ALTER TABLE Vorschreibungen ADD COLUMN VoRollNr LONG", "ALTER TABLE Vorschreibungen ADD COLUMN VoPoRollungAb DATE", "ALTER TABLE Vorschreibungen ADD COLUMN VoPoRollungBis DATE",
+            "ALTER TABLE Vorschreibungen ADD COLUMN VoPoLogDatum DATE", "ALTER TABLE Vorschreibungen ADD COLUMN VoPoRestore BIT")
         ' Objekt 1, Einheit 1 (Kategorie A) mit Mieterin Huber: Miete 500,- netto zu 10 %, wertgesichert nach Indexart 2 (zuletzt 100,0)
         Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol) VALUES (10, 'Huber Anna', 'Hauptstraße 1', 1010, 'Wien', 2)",
-            "UPDATE AllgMandDaten SET MandName2 = 'Hausverwaltung', MandAnschrift = 'Ring 1, 1010 Wien', MandMonStatusDatum = " & status & ", MandIndBezLang2 = 'VPI 2020'",
-            "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum, ObjGueltigBisDatum, ObjMonÜbKz, ObjNutzflSchlNr, ObjUID) VALUES (1, 'Hauptstraße 1', " & status & ", '2099-12-31 00:00:00', 0, 1, 'ATU11111111')",
+            "UPDATE AllgMandDaten SET MandName2 = 'Hausverwaltung', MandAnschrift = 'Ring 1, 1010 Wien', MandMonStatusDatum = " & status & ", MandDVR = 0, MandIndBezLang2 = 'VPI 2020'",
+            "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum, ObjGueltigBisDatum, ObjMonÜbKz, ObjNutzflSchlNr, ObjUID, ObjMiIBAN, ObjMiBIC, ObjMikoBezeich) VALUES (1, 'Hauptstraße 1', " & status & ", '2099-12-31 00:00:00', 0, 1, 'ATU11111111', 'AT611904300234573201', 'BKAUATWW', 'HV Mietkonto')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeKategorie, BeTypus, BeArt, BeStrasse, BePlz, BeOrt) VALUES (1, 1, 1, 'A', 0, 0, 'Hauptstraße 1', '1010', 'Wien')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum, AdrNr, BnMwstProzent, BnMwstAusweis, BnVorschreibArtSymbol, BnKuerzungsproz, BnRwBlKz) VALUES (1, 1, 1, 'Huber', '2020-01-01 00:00:00', '1899-12-30 00:00:00', 10, 10, 1, 1, 0, 0)",
             "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoBezeichnung, PoMwstProz, PoVarKz, PoArtKennz, PoIndexKennz, PoAbDatum, PoBisDatum) VALUES (1, 'Miete', 'Hauptmietzins', 10, 0, 1, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
@@ -69,37 +71,135 @@ Public Class WertsicherungTests
         Return CType(frm.Controls.Find(name, True)(0), T)
     End Function
 
-    ' Klickt den Knopf und im Druckdialog, sobald er offen ist, auf Drucken.
+    ' Klickt den Knopf und im Druckdialog, sobald er offen ist, auf Drucken; eine Meldung (MsgBox) schließt es und lässt den Test scheitern.
     Private Sub Drucken(frm As Form, knopf As String)
+        Dim meldungen As New List(Of String)
         Dim klick As EventHandler = Sub()
-                                        For Each f In Application.OpenForms.OfType(Of quariRa.hvwPrintDialog).ToArray()
-                                            If f.Visible Then Feld(Of Button)(f, "cmdDrucken").PerformClick()
+                                        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToArray()
+                                            If TypeOf f Is quariRa.hvwPrintDialog Then Feld(Of Button)(f, "cmdDrucken").PerformClick()
+                                            If f.GetType().Name.Contains("MessageBox") Then meldungen.Add(f.Text) : f.Close()
                                         Next
                                     End Sub
         AddHandler Application.Idle, klick
         Feld(Of Button)(frm, knopf).PerformClick()
         RemoveHandler Application.Idle, klick
+        Assert.Empty(meldungen)
     End Sub
 
-    Private Function Fehler() As String
-        If Info.AllgError.ErrorReport Is Nothing Then Return ""
-        Return String.Join(vbLf, Info.AllgError.ErrorReport.Rows.Cast(Of DataRow).Select(Function(r) r("Programm") & ": " & r("Fehler") & " " & Info.AllgError.DbConErrorMsg))
-    End Function
-
-    <Fact>
-    Public Sub Verarbeitung_IndexsteigerungErhoehtDieMiete()
+    ' Verarbeitung für Objekt 1 mit dem Index des Vormonats; echt: mit Bestandsveränderungen, sonst nur Kontrollliste.
+    Private Function Verarbeiten(echt As Boolean) As frmWertsicherung
         Dim frm = Öffnen(New frmWertsicherung)
         Feld(Of RadioButton)(frm, "optAngMZ").Checked = True
-        Feld(Of RadioButton)(frm, "optEchteÄnd").Checked = True
+        Feld(Of RadioButton)(frm, If(echt, "optEchteÄnd", "optNurKontrListe")).Checked = True
         Feld(Of Control)(frm, "inpNeuIndexDatum").Text = monatsstatus.AddMonths(-1).ToString("MM.yyyy")
         Feld(Of TextBox)(frm, "txtVon0").Text = "1"
         Drucken(frm, "DruckStarten")
-        Console.WriteLine("FEHLER: " & Fehler() & " BALLOON: " & Info.NotifyService.BalloonTipText & " LBL: " & Feld(Of Label)(frm, "lblProgress").Text)
-        Dim d = Path.Combine(ordner, "Druck", "Wertsicherung.txt")
-        If File.Exists(d) Then Console.WriteLine(File.ReadAllText(d))
-        For Each q In {"SELECT * FROM Vorschreibungen", "SELECT * FROM BeWertsDaten", "SELECT * FROM BeWertsBriefe1", "SELECT * FROM BeWertsBriefe2"}
-            Dim t = mand.abfrageAusführen(q)
-            Console.WriteLine(q & ": " & If(t Is Nothing, "NOTHING", String.Join(" | ", t.Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)))))
-        Next
+        Assert.Null(Info.AllgError.ErrorReport)
+        Return frm
+    End Function
+
+    Private Function Tabelle(sql As String) As String()
+        Return mand.abfrageAusführen(sql).Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)).ToArray()
+    End Function
+
+    ' Die an den Druck übergebene Tabelle, je Zeile die genannten Spalten mit ; verbunden.
+    Private Function Gedruckt(tabelle As String, ParamArray spalten() As String) As String()
+        Return CType(Info.ListLabel.DataSource, DataSet).Tables(tabelle).Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", spalten.Select(Function(sp) CStr(r(sp))))).ToArray()
+    End Function
+
+    ' Index 100 auf 110 über der Toleranz von 3 %: die Miete steigt ab dem Monatsstatus auf 550,-, die alte endet davor; der
+    ' neue Index wird gespeichert und die Briefdaten für die Verständigung angelegt.
+    <Fact>
+    Public Sub Verarbeitung_IndexsteigerungErhoehtDieMiete()
+        Verarbeiten(True)
+        Assert.Equal({"500;" & monatsstatus.AddDays(-1).ToString("dd.MM.yyyy"), "550;31.12.2099"},
+                     Tabelle("SELECT VoPoBetrag, VoPoBisDatum FROM Vorschreibungen ORDER BY VoPoAbDatum").Select(Function(z) z.Replace(" 00:00:00", "")))
+        Assert.Equal({"110"}, Tabelle("SELECT BeWsLtztIndex FROM BeWertsDaten"))
+        Assert.Equal({"1;2;110;10"}, Tabelle("SELECT IvMrgTypus, IvIndexArt, IvNeuIndex, IvNeuProz FROM BeWertsBriefe1"))
+        Assert.Equal({"500;550"}, Tabelle("SELECT Iv2PoBetragAlt, Iv2PoBetragNeu FROM BeWertsBriefe2"))
+        Assert.Equal({"0000100011;Miete;500,00;550,00"}, Gedruckt("Wertsicherung", "ObjBe", "PoText", "BetragAlt", "BetragNeu"))
+    End Sub
+
+    ' Die Kontrollliste zeigt die Änderung, ändert aber nichts.
+    <Fact>
+    Public Sub Kontrollliste_AendertNichts()
+        Verarbeiten(False)
+        Assert.Equal({"Miete;500,00;550,00"}, Gedruckt("Wertsicherung", "PoText", "BetragAlt", "BetragNeu"))
+        Assert.Equal({"500"}, Tabelle("SELECT VoPoBetrag FROM Vorschreibungen"))
+        Assert.Equal({"100"}, Tabelle("SELECT BeWsLtztIndex FROM BeWertsDaten"))
+        Assert.Empty(Tabelle("SELECT * FROM BeWertsBriefe1"))
+    End Sub
+
+    ' Eine Steigerung innerhalb der Toleranz (102 bei 3 %) wird nicht verarbeitet.
+    <Fact>
+    Public Sub Toleranz_NichtUeberschritten()
+        allg.abfrageAusführen("UPDATE AllgIndexTabelle SET AllgIndex2 = 102")
+        Dim frm = Verarbeiten(True)
+        Assert.Equal("Verarbeitung beendet.", Feld(Of Label)(frm, "lblProgress").Text)
+        Assert.Equal({"500"}, Tabelle("SELECT VoPoBetrag FROM Vorschreibungen"))
+    End Sub
+
+    ' Ein ausgewähltes Objekt, dessen Monatsstatus über ein halbes Jahr zurückliegt, wird nicht verarbeitet, nur gemeldet.
+    <Fact>
+    Public Sub ObjektMitAnderemMonatsstatus_WirdGemeldet()
+        Dim alt = monatsstatus.AddMonths(-7)
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum, ObjGueltigBisDatum, ObjMonÜbKz) VALUES (2, 'Nebengasse 2', '" & alt.ToString("yyyy-MM-dd") & " 00:00:00', '2099-12-31 00:00:00', 0)",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeKategorie) VALUES (2, 1, 1, 'A')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnBezugsDatum, BnAuszugsDatum, BnVorschreibArtSymbol) VALUES (2, 1, 1, '2020-01-01 00:00:00', '1899-12-30 00:00:00', 1)",
+            "INSERT INTO BeWertsDaten (BeWsObjNr, BeWsBeNr, BeWsPoNr, BeWsVariante, BeWsIndexArt, BeWsPrfMon, BeWsLtztIndex, BeWsLtztIndexDatum, BeWsTlProz, BeWsBlKz) VALUES (2, 1, 1, 1, 2, 0, 100, '2020-01-01 00:00:00', 3, 0)")
+        Dim frm = Öffnen(New frmWertsicherung)
+        Feld(Of RadioButton)(frm, "optAngMZ").Checked = True
+        Feld(Of Control)(frm, "inpNeuIndexDatum").Text = monatsstatus.AddMonths(-1).ToString("MM.yyyy")
+        Feld(Of TextBox)(frm, "txtVon0").Text = "1"
+        Feld(Of TextBox)(frm, "txtBis0").Text = "2"
+        Drucken(frm, "DruckStarten")
+        Assert.Equal({"00001"}, Gedruckt("Wertsicherung", "ObjNr"))
+        Assert.Equal({"00002;" & alt.ToString("MM.yyyy")}, Gedruckt("AndererMonatsstatus", "ObjNr", "ObjHvStatusDatum"))
+    End Sub
+
+    ' Die Verständigung nach der Verarbeitung: ein Brief je Einheit mit altem und neuem Betrag und der neuen Bruttosumme,
+    ' gedruckt und als PDF der Einheit abgelegt.
+    <Fact>
+    Public Sub Verstaendigung_BriefJeEinheit()
+        Verarbeiten(True)
+        Sql("INSERT INTO AllgEinstellungen VALUES (665, '" & ordner & "', 'Temp')")
+        Dim verst = Öffnen(New frmVerständigung)
+        Feld(Of TextBox)(verst, "txtVon0").Text = "1"
+        Drucken(verst, "DruckStarten")
+        Assert.Null(Info.AllgError.ErrorReport)
+        Assert.True(File.Exists(Path.Combine(ordner, "Druck", "Wertsicherung Verständigung.txt")))
+        Assert.Equal({"0;Huber Anna;0001-0001-01"}, Gedruckt("BnDaten", "ID", "Name", "EDVNr"))
+        Assert.Equal({"0;Hauptmietzins;500;550"}, Gedruckt("Wertsicherung", "ID", "Entgelt", "VorWertsich", "NachWertsich"))
+        Assert.Contains("auf Brutto 605,00", Gedruckt("Textblock", "text")(0))
+        Assert.Single(Directory.GetFiles(ordner, "Werts_0001-0001-01_*.pdf", SearchOption.AllDirectories))
+    End Sub
+
+    ' Beim 150%-Kat-Mietzins (Typus 3) rechnet der Brief den fiktiven Kat-Zins aus Kategoriesatz und Nutzfläche vor und nennt
+    ' die Begrenzung auf das Eineinhalbfache.
+    <Fact>
+    Public Sub Verstaendigung_KatMietzinsMitNeuberechnung()
+        Dim neu = "'" & monatsstatus.AddMonths(-1).ToString("yyyy-MM-dd") & " 00:00:00'"
+        Sql("UPDATE BeWertsDaten SET BeWsVariante = 3", "UPDATE BestandseinheitsDaten SET BeLetzteWs = '" & monatsstatus.ToString("yyyy-MM-dd") & " 00:00:00'",
+            "INSERT INTO BeWertsBriefe1 (IvObjNr, IvBeNr, IvMrgTypus, IvIndexArt, IvKategorie, IvNeuIndexDatum, IvNutzfl, IvNichtWertgEntg00, IvNichtWertgEntg10, IvNichtWertgEntg20, IvPoNr) VALUES (1, 1, 3, 2, 'A', " & neu & ", 60, 0, 0, 0, 1)",
+            "INSERT INTO BeWertsBriefe2 (Iv2ObjNr, Iv2BeNr, Iv2PoNr, Iv2PoBetragAlt, Iv2PoBetragNeu, Iv2PoMwstProzent, Iv2PoIndexKennz, Iv2PoArtKennz, Iv2PoInfoKennz) VALUES (1, 1, 1, 380, 405, 10, 1, '1', 0)")
+        Dim verst = Öffnen(New frmVerständigung)
+        Feld(Of TextBox)(verst, "txtVon0").Text = "1"
+        Drucken(verst, "DruckStarten")
+        Assert.Null(Info.AllgError.ErrorReport)
+        Dim text = Gedruckt("BnDaten", "HauptText")(0)
+        Assert.Contains("Kategorie A 4,50 mal m2-Nutzfl. 60,00 ergibt fiktiven Kat-Zins von 270,00.", text)
+        Assert.Contains("Davon 150 % ergibt einen Hauptmietzins von 405,00.", text)
+    End Sub
+
+    ' Aus der Verständigung: Zahlscheine für die wertgesicherten Einheiten, mit dem neuen Betrag (550,- netto, 605,- brutto).
+    <Fact>
+    Public Sub Verstaendigung_ZahlscheineMitNeuemBetrag()
+        Verarbeiten(True)
+        allg.abfrageAusführen("CREATE TABLE AllgDruckEinstellungen(DruckFormularName varchar(80), DruckDrucker varchar(80), DruckEinstellung varchar(80), DruckEinstWert DOUBLE, PRIMARY KEY(DruckFormularName,DruckDrucker,DruckEinstellung))")
+        Dim verst = Öffnen(New frmVerständigung)
+        Drucken(verst, "cmdWertsZahlsDirektdruck")
+        Assert.Null(Info.AllgError.ErrorReport)
+        Dim zahlscheine = CType(Info.ListLabel.DataSource, DataTable)
+        Assert.Equal({"605,00"}, zahlscheine.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Betrag"))))
     End Sub
 End Class

@@ -1,14 +1,12 @@
-Imports quariRa
+﻿Imports quariRa
 Imports hvwDbAccessor
 Imports hvwDBCon
 Imports prileVex.hvwEnumsConst
 Imports hvwZwInfo
 
 
-Partial Public Class frmDirektbuchenRefactored
+Partial Public Class frmDirektbuchen
     Inherits hvwStandardForm
-
-    Public Const VstKZUVA As Integer = 60
 
     Private Sub OO_UstBuchungAusgeben(ByVal GegBuchungVerarb As Boolean)
         Try
@@ -54,6 +52,8 @@ Partial Public Class frmDirektbuchenRefactored
             Dim ustbetrag As Decimal = 0
             Decimal.TryParse(inpUstBetrag.Text, ustbetrag)
             SummeBisherGebuchte_ohneLetzte_Addieren(ustbetrag)
+            SS_SaldensatzLesen()
+            BuchungAusgeben(New ObjKanzleiEinzelBuchung, BuData, New SachKonto(CInt(AbfrageObjNr), KontoNr6stellig, Info.Buchungsjahr), ustbetrag, inpSH.Text, SB_JournalPlazierungNr, 61, , , "US")
 
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in OO UstBuchungAusgeben"
@@ -212,6 +212,7 @@ Partial Public Class frmDirektbuchenRefactored
 
                 SB_JournalPlazierungNr += 1
                 SummeBisherGebuchte_ohneLetzte_Addieren(NeuerBetragBestandEinheit)
+                BuchungAusgeben(New ObjKanzleiEinzelBuchung, BuData, New SachKonto(CInt(AbfrageObjNr), KontoNr6stellig, Info.Buchungsjahr), NeuerBetragBestandEinheit, inpSH.Text, SB_JournalPlazierungNr, 61, , , "US")
 
                 KontoNr6stellig = ObjnutzflKontoNr
                 AbfrageKontoNr = ObjAbfrageKontoNr
@@ -452,6 +453,7 @@ Partial Public Class frmDirektbuchenRefactored
                 SB_JournalPlazierungNr += 1
             End If
             JournalPlazierungNr += 1
+            BuchungAusgeben(New KredEinzelBuchung, KbData, New KreditorenKonto(CInt(AbfrageObjNr), CInt(Val(AbfrageKrKontoNr))), kbBetrag, inpSH.Text, JournalPlazierungNr, 4)
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in KB EinzelBuchungAusgeben"
             err.VbStandardFehler(ex)

@@ -1,183 +1,9 @@
-Partial Public Class frmDirektbuchenRefactored
+Partial Public Class frmDirektbuchen
     Inherits quariRa.hvwStandardForm
 
-    ''' <summary>
-    ''' Left-pads wert with spaces to lang characters, so amounts line up right in the combo. An
-    ''' 8-character amount with lang 14 gets 6 leading spaces. Longer values are returned unchanged.
-    ''' </summary>
-    Private Function leerstellen(wert As Object, lang As Integer) As String
-        Dim i As Integer
-        leerstellen = wert
-        Try
-            For i = 1 To lang - Len(wert)
-                leerstellen = " " & leerstellen
-            Next
-            leerstellen = leerstellen
-            Exit Function
-        Catch ex As Exception
-            err.ProgrammName = "frmDirektbuchen, in leerstellen"
-            err.VbStandardFehler(ex)
-        End Try
-    End Function
 
-    Private Sub cmbZahlungsVorschlagBn_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbZahlungsVorschlagBn.SelectedIndexChanged
-        Dim Ausdr As String
-        Dim WnatWithDate As Date
-        Dim VorschlagDat As DateTime
-        Dim wb As DataRow
-        Dim TextGefunden As Boolean
-        Try
-            If cmbZahlungsVorschlagBn.SelectedIndex < 0 Then Exit Sub
-            wb = ObjData.Rows(0)
-            ' The proposal date is the first day of the month before ObjHvStatusDatum. Status
-            ' month 1 gives 1 December of the prior year; status month 5 gives 1 April of the same
-            ' year. The date string is built in day.month.year order.
-            If Month(wb!ObjHvStatusDatum) - 1 = 0 Then
-                WnatWithDate = DateValue("1.12." & Year(wb!ObjHvStatusDatum) - 1)
-            Else
-                WnatWithDate = DateValue("1." & Month(wb!ObjHvStatusDatum) - 1 _
-                                                            & "." & Year(wb!ObjHvStatusDatum))
-            End If
-            wb = Nothing
-            ' VorschlagDat is only taken over when the date differs from 30.12.1899. Otherwise it
-            ' keeps the Date default, and the query then matches no booking date.
-            If WnatWithDate <> DateValue("30.12.1899") Then VorschlagDat = WnatWithDate
 
-            Ausdr = cmbZahlungsVorschlagBn.Text
-            ' The key text is everything before the first double space.
-            ' SubBnZahlungVorschlagBilden builds each entry as booking text, then padding, then
-            ' the left-padded amount, so the cut drops the amount columns.
-            Ausdr = Mid(Ausdr, 1, InStr(Ausdr, "  ") - 1)
-            BbSaldData = DbModelller._dbModel.DbMandant.GetDatenAsDataTable("SELECT BbBetrag, BbFremdWae, BbFremdWaeKZ, BbText1 " _
-                                                                          & "FROM BestandnehmerBuchungen " _
-                                                                          & "WHERE BBObjNr = " & Val(inpObjNr.Text) _
-                                                                          & " AND BBBeNr = " & Val(inpBeNr.Text) _
-                                                                          & " AND BBBnNr = " & Val(inpBnNr.Text) _
-                                                                          & " AND BbDatum = datevalue('" & VorschlagDat & "')" _
-                                                                          & " AND BbSH = 'S' AND mid(BbText1,1,1) = '*'")
-            TextGefunden = False
-            ' A row matches if its text equals the key exactly, or the key plus " MM.YY" or "
-            ' MM.YYYY" of the proposal month. For proposal month 3 that means a suffix of " 03."
-            ' followed by two or four year digits. The first match ends the loop.
-            For Each wb In BbSaldData.Rows
-                If wb("BbText1") = Ausdr Then
-                    TextGefunden = True
-                ElseIf wb("BbText1") = Ausdr & " " & WnatWithDate.Month.ToString("D2") & "." & _
-                                      Microsoft.VisualBasic.Right(WnatWithDate.Year.ToString("D2"), 2) Then
-                    TextGefunden = True
-                ElseIf wb("BbText1") = Ausdr & " " & WnatWithDate.Month.ToString("D2") & "." & _
-                                      WnatWithDate.Year.ToString("D4") Then
-                    TextGefunden = True
-                End If
-                If Not TextGefunden Then Continue For
-                VorschlBetrag = wb!BbBetrag
-                If Not IsDBNull(wb("BbFremdWae")) Then
-                    If wb("BbFremdWae") <> 0 Then
-                        VorschlBetragFremdwae = wb("BbFremdWae")
-                        swcode = ""
-                        If Not wb.IsNull("BbFremdWaeKZ") Then
-                            swcode = wb("BbFremdWaeKZ")
-                        End If
-                    End If
-                End If
-                Exit For
-            Next wb
-            ' A zero amount leaves inpBetrag as the user had it.
-            If VorschlBetrag <> 0 Then
-                inpBetrag.Text = VorschlBetrag
-            End If
-            Exit Sub
-        Catch ex As Exception
-            err.ProgrammName = "frmDirektbuchen, in cmbFremdWae_SelectedIndexChanged"
-            err.VbStandardFehler(ex)
-        End Try
-    End Sub
 
-    Private Sub Sub_BB_EinzelBuchungAusgeben(GegBuchungVerarb As Boolean)
-        Try
-            AbfrageBeNr = inpBeNr.Text
-            AbfrageBnNr = inpBnNr.Text
-            AbfrageObjNr = inpObjNr.Text
-            DbHandler.SubBnSaldenSetzen(AbfrageObjNr, AbfrageBeNr, AbfrageBnNr)
-            BuZähler += 1
-            lblAnzahlBuchungen.Text = BuZähler
-            BuZählerInnerhalbBuKreis += 1
-
-            If VorschlBetragFremdwae <> "" Then
-            Else
-            End If
-
-            If IsDBNull(swcode) Then swcode = ""
-
-            SummeBisherGebuchte_ohneLetzte_Addieren("!SubBbBetrag")
-
-            GegKontoNrErmitteln(GegBuchungVerarb)
-
-            JournalPlazierungNr += 1
-
-            ' The SB placement counter only advances for bookings with a VAT amount of 0. The main
-            ' journal placement always advances.
-            If inpUstBetrag.Text = 0 Then
-                SB_JournalPlazierungNr += 1
-            End If
-
-            If SubBnVermieterMitbuchen Then
-            Else
-            End If
-        Catch ex As Exception
-            err.ProgrammName = "frmDirektbuchen, in BB EinzelBuchungAusgeben"
-            err.VbStandardFehler(ex)
-        End Try
-    End Sub
-
-    Private Sub Sub_BB_SammelBuchungAusgeben(GegBuchungVerarb As Boolean)
-        Dim wKtoNr As String
-        Dim AusgabeBetrag As Decimal
-        Dim GegAusgabeBetrag As Decimal
-        Try
-
-            ' The gegen flag decides whether the counter fields or the main fields supply side,
-            ' object number and amount.
-            AbfrageSH = IIf(GegBuchungVerarb, inpGegSH.Text, inpSH.Text)
-            If IsDBNull(ObjData.Rows(0)!ObjBuKonto1) Then
-                wKtoNr = Nothing
-            Else
-                wKtoNr = ObjData.Rows(0)!ObjBuKonto1
-            End If
-            ' Six spaces mark an undefined collective account. The fallback 999998 and "0" are
-            ' both posted without an object number.
-            If wKtoNr = Space(6) Then
-                MsgBox("in Objektstamm fehlt Definition des Bestandnehmer-Sammelkontos." & vbCrLf _
-                    & "Anstelle der fehlenden Kontonummer wird Kontonr 999998 verwendet.")
-                wKtoNr = "999998"
-            End If
-            KontoNr6stellig = RTrim(wKtoNr)
-            ' The quotes make the account number usable as a string literal in later queries.
-            AbfrageKontoNr = "'" & KontoNr6stellig & "'"
-            If wKtoNr = "999998" Or wKtoNr = "0" Then
-                AbfrageObjNr = 0
-            Else ' hier alles, was keine Rechnungen an Bestandnehmer erstellt
-                KontoNr6stellig = wKtoNr
-                ' Find needs a primary key on the account number in KkData. An unknown number
-                ' leaves wb Nothing, and the next line throws into the Catch.
-                Dim wb As DataRow = KkData.Rows.Find(KontoNr6stellig)
-                If wb!KontoTypus = 0 Then
-                    AbfrageObjNr = 0
-                Else
-                    AbfrageObjNr = IIf(GegBuchungVerarb, inpGegObjNr.Text, inpObjNr.Text)
-                End If
-            End If
-            AusgabeBetrag = 0
-            GegAusgabeBetrag = 0
-            ' Non-numeric amount fields count as 0.
-            If IsNumeric(inpGegBetrag.Text) Then GegAusgabeBetrag = inpGegBetrag.Text
-            If IsNumeric(inpBetrag.Text) Then AusgabeBetrag = inpBetrag.Text
-            BuchungsBetrag = IIf(GegBuchungVerarb, GegAusgabeBetrag, AusgabeBetrag)
-        Catch ex As Exception
-            err.ProgrammName = "frmDirektbuchen, in BB SammelBuchungAusgeben"
-            err.VbStandardFehler(ex)
-        End Try
-    End Sub
 
     Private Sub Sub_BB_Vermieter_EinzelBuchungAusgeben(GegBuchungVerarb As Boolean)
         Dim newrow As DataRow
@@ -347,7 +173,7 @@ Partial Public Class frmDirektbuchenRefactored
         Try
             ' For types 1 to 3 the proportional counter step runs first, then the collective
             ' booking for the same side. Types 4 and 5 write nothing here.
-            Select Case gegenComboBuArt
+            Select Case cmbGegBuchArt.SelectedIndex
                 Case 0  ' Objekt an Objekt
                     OO_GegenBuchungAnteiligAusgeben_Obj2()
                 Case 1  ' Objekt an Kreditor+Bestandnehmer
@@ -413,6 +239,7 @@ Partial Public Class frmDirektbuchenRefactored
 
             ' The placement number advances only after GegKontoNrErmitteln has run.
             JournalPlazierungNr += 1
+            BuchungAusgeben(New ObjKanzleiEinzelBuchung, BuData, New SachKonto(CInt(AbfrageObjNr), KontoNr6stellig, Info.Buchungsjahr), anteiligerBetrag, anteiligeSH, JournalPlazierungNr, 2, , , "OG")
 
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in OO GgenBuchungAnteiligAusgeben_Obj2"
@@ -457,6 +284,7 @@ Partial Public Class frmDirektbuchenRefactored
             GegKontoNrErmitteln(True)
 
             JournalPlazierungNr += 1
+            BuchungAusgeben(New KredGegenbuchung, KbData, New KreditorenKonto(CInt(AbfrageObjNr), CInt(Val(AbfrageKrKontoNr))), GegBuchungsBetrag, GegBuchungsSH, JournalPlazierungNr, 5)
 
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in KB GegenBuchungAnteiligAusgeben_Obj2"
@@ -498,6 +326,7 @@ Partial Public Class frmDirektbuchenRefactored
             GegKontoNrErmitteln(True)
 
             JournalPlazierungNr += 1
+            BuchungAusgeben(New DebGegenbuchung, DbData, New DebitorenKonto(CInt(AbfrageObjNr), CInt(Val(AbfrageKrKontoNr))), GegBuchungsBetrag, GegBuchungsSH, JournalPlazierungNr, 8)
 
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in DB GegenBuchungAnteiligAusgeben_Obj2"

@@ -1,6 +1,6 @@
 Option Explicit On 
 
-Partial Public Class frmDirektbuchenRefactored
+Partial Public Class frmDirektbuchen
     Inherits quariRa.hvwStandardForm
 
     ''' <summary>
@@ -95,6 +95,7 @@ Partial Public Class frmDirektbuchenRefactored
                 BuchungsBetrag = 0
                 Decimal.TryParse(inpBetrag.Text, BuchungsBetrag)
             End If
+            SammelBuchungAusgeben(New KredSammelBuchung, If(GegBuchungVerarb, GegBuchungsBetrag, BuchungsBetrag))
 
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in KB_SammelBuchungAusgeben"
@@ -126,7 +127,8 @@ Partial Public Class frmDirektbuchenRefactored
             lblAnzahlBuchungen.Text = BuZähler
             BuZählerInnerhalbBuKreis += 1   ' für Abfrragen der Sollbuchung bei Haus-Hausbank-Buchungen
 
-            SummeBisherGebuchte_ohneLetzte_Addieren("!DbBetrag")
+            Decimal.TryParse(inpBetrag.Text, BewegungBetrag)
+            SummeBisherGebuchte_ohneLetzte_Addieren()
 
             GegKontoNrErmitteln(GegBuchungVerarb)
 
@@ -138,7 +140,7 @@ Partial Public Class frmDirektbuchenRefactored
                 SB_JournalPlazierungNr += 1
 
             End If
-
+            BuchungAusgeben(New DebEinzelBuchung, DbData, New DebitorenKonto(CInt(AbfrageObjNr), CInt(Val(AbfrageKrKontoNr))), BewegungBetrag, inpSH.Text, JournalPlazierungNr, 7)
 
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in DB EinzelbuchungAusgeben"
@@ -228,6 +230,7 @@ Partial Public Class frmDirektbuchenRefactored
                 BuchungsBetrag = 0
                 Decimal.TryParse(inpBetrag.Text, BuchungsBetrag)
             End If
+            SammelBuchungAusgeben(New DebSammelBuchung, If(GegBuchungVerarb, GegBuchungsBetrag, BuchungsBetrag))
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in DB SammelBuchungAusgeben"
             err.VbStandardFehler(ex)
@@ -251,14 +254,15 @@ Partial Public Class frmDirektbuchenRefactored
 
             BuZählerInnerhalbBuKreis += 1   ' für Abfrragen der Sollbuchung bei Haus-Hausbank-Buchungen
 
-            SummeBisherGebuchte_ohneLetzte_Addieren("!HbBetrag")
+            Decimal.TryParse(inpBetrag.Text, BewegungBetrag)
+            SummeBisherGebuchte_ohneLetzte_Addieren()
             GegKontoNrErmitteln(GegBuchVerarb)
             JournalPlazierungNr += 1 'nur für Summenzeile
 
             If inpUstBetrag.Text = 0 Then
                 SB_JournalPlazierungNr += 1
             End If
-
+            BuchungAusgeben(New HeEinzelBuchung, HbData, New HauseigentümerKonto(CInt(AbfrageObjNr), CInt(Val(AbfrageHeKontoNr))), BewegungBetrag, inpSH.Text, JournalPlazierungNr, 6)
 
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in HB EinzelBuchungAusgeben"
@@ -323,193 +327,11 @@ Partial Public Class frmDirektbuchenRefactored
                 BuchungsBetrag = 0
                 Decimal.TryParse(inpBetrag.Text, BuchungsBetrag)
             End If
+            SammelBuchungAusgeben(New HeSammelBuchung, If(GegBuchungVerarb, GegBuchungsBetrag, BuchungsBetrag))
         Catch ex As Exception
             err.ProgrammName = "frmDirektbuchen, in HB SammelBuchungAusgeben"
             err.VbStandardFehler(ex)
         End Try
-    End Sub
-    ''' <summary>
-    ''' Tenant counterpart to the debtor single booking, keyed by object, BeNr and BnNr.
-    ''' </summary>
-    Private Sub BB_EinzelBuchungAusgeben(ByVal GegBuchungVerarb As Boolean)
-        Try
-
-            AbfrageBeNr = inpBeNr.Text
-            AbfrageBnNr = inpBnNr.Text
-            AbfrageObjNr = inpObjNr.Text
-            NeueBuNr = DbHandler.BnSaldenSetzen(AbfrageObjNr, AbfrageBeNr, AbfrageBnNr)
-
-            BuZähler += 1  ' für Anzeige auf Bildschirmmaske
-            lblAnzahlBuchungen.Text = BuZähler
-
-            BuZählerInnerhalbBuKreis += 1   ' für Abfrragen der Sollbuchung bei Haus-Hausbank-Buchungen
-            If IsDBNull(swcode) Then
-                swcode = ""
-            End If
-
-            SummeBisherGebuchte_ohneLetzte_Addieren("!BbBetrag")
-
-            GegKontoNrErmitteln(GegBuchungVerarb)
-            JournalPlazierungNr += 1
-
-            If inpUstBetrag.Text = 0 Then
-                SB_JournalPlazierungNr += 1
-
-            End If
-
-        Catch ex As Exception
-            err.ProgrammName = "frmDirektbuchen, in BB EinzelBuchungAusgeben"
-            err.VbStandardFehler(ex)
-        End Try
-    End Sub
-    ''' <summary>
-    ''' Picks the tenant collective account from ObjBuKonto1. Unlike the other cases, the object
-    ''' number is set only after the account type is known.
-    ''' </summary>
-    Private Sub BB_SammelBuchungAusgeben(ByVal GegBuchungVerarb As Boolean)
-
-        Try
-
-            AbfrageSH = IIf(GegBuchungVerarb, inpGegSH.Text, inpSH.Text)
-
-            Dim GefundenesKontoKlasse As String
-            If IsDBNull(ObjData.Rows(0).Item("ObjBuKonto1")) Then
-                GefundenesKontoKlasse = Nothing
-            Else
-                GefundenesKontoKlasse = ObjData.Rows(0).Item("ObjBuKonto1")
-            End If
-
-            If GefundenesKontoKlasse = Space(6) Then
-                MsgBox("in Objektstamm fehlt Definition des Bestandnehmer-Sammelkontos." + vbNewLine + "Anstelle der fehlenden Kontonummer wird Kontonr 999998 verwendet.")
-                GefundenesKontoKlasse = "999998"
-            End If
-
-            KontoNr6stellig = RTrim(GefundenesKontoKlasse)
-            AbfrageKontoNr = "'" + KontoNr6stellig + "'"
-
-            ' The placeholder and "0" skip the account lookup and are always booked without an
-            ' object.
-            If GefundenesKontoKlasse = "999998" Or GefundenesKontoKlasse = "0" Then
-                AbfrageObjNr = 0
-            Else
-                KontoNr6stellig = GefundenesKontoKlasse
-                Dim KtRow As DataRow = KkData.Rows.Find(KontoNr6stellig)
-                ' KontoTypus 0 accounts carry no object number; other types take the object number
-                ' of the side being processed.
-                If KtRow.Item("KontoTypus") = 0 Then
-                    AbfrageObjNr = 0
-                Else
-                    AbfrageObjNr = IIf(GegBuchungVerarb, inpGegObjNr.Text, inpObjNr.Text)
-                End If
-            End If
-
-            Dim GegBetrag, Betrag As Decimal
-
-            ' Non-numeric amount text leaves the amount at 0 instead of throwing.
-            If IsNumeric(inpGegBetrag.Text) Then GegBetrag = inpGegBetrag.Text
-            If IsNumeric(inpBetrag.Text) Then Betrag = inpBetrag.Text
-
-            BuchungsBetrag = IIf(GegBuchungVerarb, GegBetrag, Betrag)
-
-        Catch ex As Exception
-            err.ProgrammName = "frmDirektbuchen, in BB SammelBuchungAusgeben"
-            err.VbStandardFehler(ex)
-        End Try
-
-    End Sub
-    Private Sub BnZahlungVorschlagBilden()
-        Try
-            ' CInt throws on a non-numeric object number, which ends in the Catch handler.
-            ObjSelect(CInt(inpObjNr.Text))
-            ' With no object found, the amount field and the suggestion list are left as they are.
-            If ObjData.Rows.Count = 0 Then Exit Sub
-
-            Dim VorschlBuchtg As DateTime
-            Dim VorschlagZeile As String
-            VorschlBetrag = 0
-            Dim rowObj As DataRow
-            Dim Preis As Decimal
-            rowObj = ObjData.Rows(0)
-            If Month(rowObj.Item("ObjHvStatusDatum")) - 1 = 0 Then
-                ' Arithmetic binds tighter than &, so the year minus 1 is computed before it is
-                ' joined. A status date in January gives 1 December of the year before; one in May
-                ' gives 1 April of the same year. The text is day.month.year, so DateValue relies
-                ' on a culture that reads the day first.
-                VorschlBuchtg = DateValue("1.12." & Year(rowObj.Item("ObjHvStatusDatum")) - 1)
-            Else
-                VorschlBuchtg = DateValue("1." & Month(rowObj.Item("ObjHvStatusDatum")) - 1 & "." & Year(rowObj.Item("ObjHvStatusDatum")))
-            End If
-            rowObj = Nothing
-
-
-            ' Only debit postings (BbSH = 'S') on the suggestion date whose text starts with '*'
-            ' are read. A booking type of 5 reads the "Sub" table. Val turns non-numeric key
-            ' fields into 0.
-            BbSaldData = DbModelller._dbModel.DbMandant.GetDatenAsDataTable("SELECT BbBetrag, BbFremdWae, " _
-                & "BbFremdWaeKZ, BbText1 FROM " & IIf(einzelComboBuArt = 5, "Sub", "") & "BestandnehmerBuchungen" & _
-            " WHERE BBObjNr = " & Val(inpObjNr.Text) & " AND BBBeNr = " & Val(inpBeNr.Text) & " AND BBBnNr = " & Val(inpBnNr.Text) & " AND BbDatum = datevalue('" & VorschlBuchtg & "')" & " AND BbSH = '" & "S" & "'" & " AND mid(BbText1,1,1) = '*'")
-
-            ' With no matching posting, the amount is set to 0 and the suggestion list is emptied
-            ' before leaving.
-            If BbSaldData.Rows.Count > 0 Then
-                Dim BBRow As DataRow = BbSaldData.Rows(0)
-                ' The first row supplies the amount put into the amount field.
-                VorschlBetrag = BBRow.Item("BbBetrag")
-                BBRow = Nothing
-            Else
-                inpBetrag.Text = 0
-                cmbZahlungsVorschlagBn.Items.Clear()
-                cmbZahlungsVorschlagBn.Text = ""
-
-                Exit Sub
-            End If
-
-            inpBetrag.Text = VorschlBetrag
-            Preis = VorschlBetrag
-
-            cmbZahlungsVorschlagBn.Items.Clear()
-            If VorschlBetrag <> 0 Then
-
-                Dim zeile As DataRow
-                Dim SollWe As String
-
-                For Each zeile In BbSaldData.Rows
-                    With zeile
-                        VorschlBetrag = .Item("BbBetrag")
-                        SollWe = .Item("BbText1")
-
-                        ' Each suggestion is a fixed-width line: text cut or padded to 15
-                        ' characters, then the amount in a 14-wide column and "EUR".
-                        VorschlagZeile = Mid(.Item("BbText1"), 1, 15)
-                        If Len(SollWe) < 15 Then VorschlagZeile = VorschlagZeile & Mid("               ", 1, 15 - Len(SollWe))
-                        VorschlagZeile = VorschlagZeile & leerstellen(Format(VorschlBetrag, "###,##0.00"), 14) & " EUR"
-
-                        If Not IsDBNull(.Item("BbFremdWae")) Then
-                            ' A foreign amount is shown only when it is not 0; a missing currency
-                            ' code shows as empty.
-                            If .Item("BbFremdWae") <> 0 Then
-                                VorschlBetragFremdwae = .Item("BbFremdWae")
-                                swcode = ""
-                                If Not .IsNull("BbFremdWaeKZ") Then
-                                    swcode = .Item("BbFremdWaeKZ")
-                                End If
-                                VorschlagZeile = VorschlagZeile + leerstellen(Format(.Item("BbFremdWae"), "###,##0.00"), 14) + "  " + swcode
-                            End If
-                        End If
-
-                        cmbZahlungsVorschlagBn.Items.Add(VorschlagZeile)
-                    End With
-                Next
-                ' The first suggestion is preselected.
-                If cmbZahlungsVorschlagBn.Items.Count > 0 Then cmbZahlungsVorschlagBn.SelectedIndex = 0
-            End If
-            ' If the first amount is 0, the loop was skipped and VorschlBetrag is still 0.
-            If Preis <> 0 Then VorschlBetrag = Preis
-        Catch ex As Exception
-            err.ProgrammName = "frmDirektbuchen, in BnZahlungVorhsclagBilden"
-            err.VbStandardFehler(ex)
-        End Try
-
     End Sub
 
 

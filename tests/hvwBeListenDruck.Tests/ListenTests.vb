@@ -1,0 +1,174 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports hvwBeListenDruck
+Imports hvwDBCon
+Imports quariRa
+Imports Xunit
+
+' The unit lists of the main window's print tree, opened as the main window does (New, FormÖffnen into a tab) and
+' printed through their start button and the print dialog, on a data folder made from the schema.
+Public Class ListenTests
+    Implements IDisposable
+    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadDoc = ordner & "\hvwdok.mdb",
+                                                           .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .MandantNummer = 1, .UserNr = 1001,
+                                                           .Buchungsjahr = 2024, .Monatsstatus = #3/1/2024#, .NotifyService = New NotifyIcon}
+    Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+    Private ReadOnly host As New Form
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        ' The forms' errors go to the error report instead of a message box that would wait for a person.
+        Info.AllgError.autoMail = True
+        Sql("INSERT INTO AllgEinstellungen VALUES (665, '" & ordner & "', 'Temp')",
+            "UPDATE AllgMandDaten SET MandName = 'Hausverwaltung Berger', MandIndBezKurz1 = 'VPI 2020', MandDVR = 0, MandNation = '', MandPlz = 1010, MandOrt = 'Wien'",
+            "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjAnschrift, ObjPlz, ObjOrt, ObjGueltigBisDatum, ObjHvStatusDatum, ObjMonÜbKz) VALUES (12, 'Haus', 'Hauptstraße 1', '1010', 'Wien', '2099-12-31 00:00:00', '2024-03-01 00:00:00', 0)",
+            "CREATE TABLE AdressStamm(ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), " &
+            "ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
+            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2) VALUES (7, 'Maier', 'Anna')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeTuerNr, BeArt, BeFreiesFeld) VALUES (12, 1, 1, '3', 0, '')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr, BnAnredeSymbol) VALUES (12, 1, 1, 'Maier', 7, 0)",
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz) VALUES (1, 'HMZ', 10, 0)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoPlazierungNr, ObjPoSchlPos) VALUES (12, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 1, 0)")
+        Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        host.Dispose()
+        Info.NotifyService.Dispose()
+    End Sub
+
+    Private Sub Sql(ParamArray befehle() As String)
+        For Each befehl In befehle
+            mand.abfrageAusführen(befehl)
+        Next
+    End Sub
+
+    Private Sub Öffnen(frm As hvwStandardForm)
+        Dim tabForms As New TabControl
+        host.Controls.Add(tabForms)
+        host.Show()
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, frm.GetType().Name)
+    End Sub
+
+    ' Presses the form's button; the print dialog it shows is answered with "Drucken" once it is on screen.
+    Private Sub Drucken(frm As Form, Optional knopf As String = "DruckStarten")
+        Dim antworten As EventHandler = Nothing
+        antworten = Sub()
+                        Dim dlg = Application.OpenForms.OfType(Of hvwPrintDialog).FirstOrDefault(Function(f) f.Visible)
+                        If dlg Is Nothing Then Return
+                        RemoveHandler Application.Idle, antworten
+                        CType(dlg.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
+                    End Sub
+        AddHandler Application.Idle, antworten
+        CType(frm.Controls.Find(knopf, True)(0), Button).PerformClick()
+        RemoveHandler Application.Idle, antworten
+    End Sub
+
+    Private Function Gedruckt(liste As String) As String()
+        Return File.ReadAllLines(Path.Combine(ordner, liste & ".txt"))
+    End Function
+
+    ' The object's own list text comes before the standard text.
+    <Fact>
+    Public Sub Unterschriftenliste_DrucktJedenBestandnehmerMitTür()
+        Sql("INSERT INTO TexteSys (TxtArt, TxtObjNr, TxtText) VALUES ('Namenslisten', 0, 'Standard')",
+            "INSERT INTO TexteSys (TxtArt, TxtObjNr, TxtText) VALUES ('Namenslisten', 12, 'Versammlung Haus 12')")
+        Using frm As New frmNamensliste With {.Art = frmNamensliste.FormArt.UnterschriftenListeHoch}
+            Öffnen(frm)
+            Drucken(frm)
+        End Using
+        Assert.Contains("00012;Hauptstraße 1, 1010 Wien;Versammlung Haus 12;3; Maier", File.ReadAllText(Path.Combine(ordner, "Unterschriften_Hoch Liste.txt")))
+    End Sub
+
+    ' The tenant list with phone numbers uses its own template and takes the mobile number where there is no landline.
+    <Fact>
+    Public Sub Bestandnehmerliste_MitTelefonnummer()
+        Sql("UPDATE AdressStamm SET ADRMobilNr = '0664 1234567' WHERE ADRNummer = 7")
+        Using frm As New frmNamensliste With {.Art = frmNamensliste.FormArt.BnListe}
+            Öffnen(frm)
+            CType(frm.Controls.Find("chkTelNr", True)(0), CheckBox).Checked = True
+            Drucken(frm)
+        End Using
+        Assert.Contains("Anna;;0664 1234567", Gedruckt("Bestandnehmer_Tel_Quer Liste"))
+    End Sub
+
+    ' The direct debits list: the tenant's bank details and the prescription of the object's month.
+    <Fact>
+    Public Sub Einzugsliste_DrucktBankdatenUndVorschreibung()
+        Sql("UPDATE ObjDaten SET ObjMikoBankltz = 32000, ObjMiKontoNr = '1234567'",
+            "UPDATE BestandnehmerDaten SET BnBezugsDatum = '2020-01-01 00:00:00', BnAuszugsDatum = '1899-12-30 00:00:00', BnMwstProzent = 10, BnMwstAusweis = 1",
+            "UPDATE BestandseinheitsDaten SET BeRestguth = 0",
+            "ALTER TABLE BnBankVerbind ADD COLUMN EzErwuenschtAm LONG",
+            "INSERT INTO BnBankVerbind (EzObjNr, EzBeNr, EzBnNr, EzEinzugKz, EzName, EzIBAN, EzBIC, EzBelegNr, EzErwuenschtAm) VALUES (12, 1, 1, 1, 'Maier Anna', 'AT483200000012345864', 'RLNWATWW', 4, 0)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
+        Using frm As New frmEzListe
+            Öffnen(frm)
+            Drucken(frm)
+        End Using
+        Dim zeilen = Gedruckt("Bankdaten Liste")
+        Assert.Contains("00012;1;1;Maier Anna;4;;;AT483200000012345864;RLNWATWW;???;;J;0;550,00;32000;1234567;03.2024;", zeilen)
+        Assert.Contains("SummeDurchfuehrbarer=550,00", zeilen)
+    End Sub
+    ' Fixed-term leases that end by the given date, with the unit's address.
+    <Fact>
+    Public Sub BefristeteMietverträge_BisZumDatum()
+        Sql("UPDATE BestandseinheitsDaten SET BeStrasse = 'Hauptstraße 1', BePlz = '1010'",
+            "UPDATE BestandnehmerDaten SET BnAuszugsDatum = '1899-12-30 00:00:00', BnBefristungsDatum = '2025-06-30 00:00:00'",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeTuerNr, BeArt) VALUES (12, 2, 1, '4', 0)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr, BnAuszugsDatum, BnBefristungsDatum) VALUES (12, 2, 1, 'Später', 7, '1899-12-30 00:00:00', '2030-01-31 00:00:00')")
+        Using frm As New frmBefristeteMietverträge
+            Öffnen(frm)
+            frm.Controls.Find("inpDatum", True)(0).Text = "31.12.2026"
+            Drucken(frm)
+        End Using
+        Dim zeilen = Gedruckt("Mietverträge_Befristet Liste")
+        Assert.Contains("00012;0001;01;Maier;Hauptstraße 1;3;1010;30.06.2025;............................................;0", zeilen)
+        Assert.DoesNotContain(zeilen, Function(z) z.StartsWith("00012;0002;"))
+    End Sub
+
+    ' The value protection of each tenant's item, with the client's name of the index.
+    <Fact>
+    Public Sub Indexdaten_DrucktDieWertsicherung()
+        Sql("CREATE TABLE BeWertsDaten(BeWsObjNr LONG, BeWsBeNr LONG, BeWsPoNr LONG, BeWsVariante LONG, BeWsIndexArt LONG, BeWsPrfMon LONG, BeWsLtztIndex CURRENCY, BeWsLtztIndexDatum DATE, BeWsTlProz CURRENCY, BeWsBlKz LONG, PRIMARY KEY(BeWsObjNr,BeWsBeNr,BeWsPoNr));",
+            "ALTER TABLE BeWertsDaten ADD COLUMN BeWsLimitBetr CURRENCY",
+            "INSERT INTO BeWertsDaten VALUES (12, 1, 1, 1, 1, 3, 105.4, '2024-03-01 00:00:00', 5, 0, 10)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
+        Using frm As New frmIndexDaten
+            Öffnen(frm)
+            Drucken(frm)
+        End Using
+        Assert.Contains("00012;0001;01;Maier;angemess.Mietzins;VPI 2020;105,4;03.2024;5,0;10,00;03;03.2024;HMZ;1;Hauptstraße 1", Gedruckt("BnIndexdaten Liste"))
+    End Sub
+
+    ' A tenant's label goes to the mailing address where there is one.
+    <Fact>
+    Public Sub AdressEtiketten_DruckenDieVersandadresse()
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (8, 'Maier Post', 'Postfach 5', 1020, 'Wien')",
+            "UPDATE BestandnehmerDaten SET VersAdrNr = 8")
+        Using frm As New frmAdressEtiketten
+            Öffnen(frm)
+            Drucken(frm)
+        End Using
+        Dim etiketten = File.ReadAllText(Path.Combine(ordner, "BeEtiketten.txt"))
+        Assert.Contains("Maier Post", etiketten)
+        Assert.DoesNotContain("Anna", etiketten)
+    End Sub
+
+    ' The unit's master sheet: tenant, payment, floor space and the prescribed items with VAT.
+    <Fact>
+    Public Sub Stammblatt_DrucktBestandnehmerUndPosten()
+        Sql("UPDATE ObjDaten SET ObjTypus = 0, ObjNutzflSchlNr = 1",
+            "INSERT INTO BeSchlDaten VALUES (12, 1, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 75.5)",
+            "UPDATE BestandnehmerDaten SET BnBezugsDatum = '2020-01-01 00:00:00', BnAuszugsDatum = '1899-12-30 00:00:00', BnMwstProzent = 10, BnMwstAusweis = 1, BnVorschreibArtSymbol = 1, BnKautionBetrag = 0, BnKautionErlagKz = 0, BnKautionDatum = '1899-12-30 00:00:00'",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
+        Using frm As New frmStammblatt
+            Öffnen(frm)
+            Drucken(frm)
+        End Using
+        Dim blatt = File.ReadAllText(Path.Combine(ordner, "Stammblatt.txt"))
+        Assert.Contains(";Zahlschein;Nutzfläche: 75,5;", blatt)
+        Assert.Contains("1;12;1;1;01;001;HMZ;500;10;50,00;550,00;;", blatt)
+    End Sub
+End Class

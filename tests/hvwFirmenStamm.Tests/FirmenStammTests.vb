@@ -1,0 +1,106 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports hvwDBCon
+Imports Xunit
+
+' Der Firmenstamm (Anschrift, Kat-Sätze, Richtwerte), geöffnet wie im Hauptfenster (New, FormÖffnen).
+Public Class FirmenStammTests
+    Implements IDisposable
+    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .NotifyService = New NotifyIcon}
+    Private ReadOnly allg As New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
+    Private ReadOnly host As New Form
+    Private Const DokPfad As String = "HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDokPath"
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        Directory.CreateDirectory(ordner & "\Dok")
+        Call New RegReader.RegReader().RegWrite(DokPfad, ordner & "\Dok", "REG_SZ")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        host.Dispose()
+        Info.NotifyService.Dispose()
+    End Sub
+
+    Private Function Öffnen() As Global.hvwFirmenStamm.hvwFirmenStamm
+        Dim frm As New Global.hvwFirmenStamm.hvwFirmenStamm
+        Dim tabForms As New TabControl
+        host.Controls.Add(tabForms)
+        host.Show()
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, "Firmenstamm")
+        Return frm
+    End Function
+
+    Private Shared Function Feld(frm As Form, name As String) As Control
+        Return frm.Controls.Find(name, True)(0)
+    End Function
+
+    Private Shared Sub Seite(frm As Form, index As Integer)
+        CType(Feld(frm, "tabStammdaten"), TabControl).SelectedIndex = index
+    End Sub
+
+    ' Wie ein Benutzer: ins Feld, tippen, mit Tab hinaus.
+    Private Shared Sub Eingeben(frm As Form, name As String, text As String)
+        Dim f = Feld(frm, name)
+        f.Focus()
+        f.Text = text
+        frm.SelectNextControl(f, True, True, True, True)
+    End Sub
+
+    ' Gibt im Datumsdialog, den der Knopf öffnet, Monat und Jahr ein und bestätigt.
+    Private Shared Sub DatumEingeben(knopf As ToolStripItem, datum As String)
+        Dim h As EventHandler = Sub()
+                                    For Each f As Form In Application.OpenForms
+                                        If f.Modal Then
+                                            f.Controls.Find("inpDatum", True)(0).Text = datum
+                                            CType(f.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        AddHandler Application.Idle, h
+        knopf.PerformClick()
+        RemoveHandler Application.Idle, h
+    End Sub
+
+    Private Function Werte(sql As String) As String()
+        Return allg.abfrageAusführen(sql).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub Anschrift_WirdBeimVerlassenGespeichert()
+        Using frm = Öffnen()
+            Eingeben(frm, "inpFiName", "Hausverwaltung Huber GmbH")
+            Eingeben(frm, "inpFiOrt", "Wien")
+            Assert.Equal({"Hausverwaltung Huber GmbH|Wien"}, Werte("SELECT FiName, FiOrt FROM AllgFirmenDaten"))
+        End Using
+    End Sub
+
+    ' Ein neuer Kat-Satz gilt ab dem Ersten des eingegebenen Monats; ein Satz wird mit 150 % und 2/3 ergänzt.
+    <Fact>
+    Public Sub KatSatz_NeuAnlegenUndAbleiten()
+        allg.abfrageAusführen("INSERT INTO KatSaetze (KatDatum, KatASatz) VALUES (#1/1/2020#, 3)")
+        Using frm = Öffnen()
+            Seite(frm, 1)
+            DatumEingeben(frm.tscmdNeu, "03.2024")
+            Assert.Equal({"01.01.2020 00:00:00", "01.03.2024 00:00:00"}, Werte("SELECT KatDatum FROM KatSaetze ORDER BY KatDatum"))
+            Eingeben(frm, "inpKatASatz", "12")
+            Assert.Equal({"12"}, Werte("SELECT KatASatz FROM KatSaetze WHERE KatDatum = #3/1/2024#"))
+            Assert.Equal({18D, 8D}, {CDec(Feld(frm, "inpKatASatz_150").Text), CDec(Feld(frm, "inpKatASatz_2_3").Text)})
+        End Using
+    End Sub
+
+    ' Der Richtwert zeigt die Änderung in Prozent gegenüber dem vorigen Datum.
+    <Fact>
+    Public Sub Richtwert_ProzentGegenueberVorigemDatum()
+        allg.abfrageAusführen("INSERT INTO Richtwerte (RichtwDatum, RichtwBetragWien) VALUES (#4/1/2022#, 5)")
+        allg.abfrageAusführen("INSERT INTO Richtwerte (RichtwDatum, RichtwBetragWien) VALUES (#4/1/2023#, 5)")
+        Using frm = Öffnen()
+            Seite(frm, 2)
+            Eingeben(frm, "inpRichtwBetragWien", "5,5")
+            Assert.Equal(10D, CDec(Feld(frm, "inpRichtwProzentWien").Text))
+        End Using
+    End Sub
+End Class

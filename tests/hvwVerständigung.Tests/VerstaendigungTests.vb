@@ -1,0 +1,99 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports hvwDBCon
+Imports Xunit
+
+' The notices of "Vorschreibungen Hoch" and the reprint of the e-mail log, opened as the main window does (New, FormÖffnen).
+Public Class VerstaendigungTests
+    Implements IDisposable
+    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadTemplate = Datenordner.Vorlagen(),
+                                                           .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .Monatsstatus = #3/1/2024#, .NotifyService = New NotifyIcon}
+    Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+    Private ReadOnly host As New Form
+    Private ReadOnly meldungen As New List(Of String)
+    ' The print dialog the form shows, and the button the user presses in it.
+    Private druckDialog As quariRa.hvwPrintDialog
+    Private druckKnopf As String = "cmdDrucken"
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        AddHandler Application.Idle, AddressOf Benutzer
+        Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Vorschau"))
+        Dim reg As New RegReader.RegReader
+        reg.RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDATPath", ordner & "\", "REG_SZ")
+        reg.RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDokPath", ordner & "\Dok", "REG_SZ")
+        ' Updates 52, 66 and 67 of the program (lanvoVan) and the update that makes the extra texts.
+        Sql("INSERT INTO AllgEinstellungen VALUES (665, '" & ordner & "', 'Temp')",
+            "CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
+            "CREATE TABLE EmailProtokoll (EmProAdrNr LONG,  EmProObjNr LONG, EmProBeNr LONG, EmProBnNr LONG,  EmProBnName TEXT(80), EmProMail TEXT (100), EmProSendeDatum DATE, EmProDateiName Text(255),  CONSTRAINT PrimaerSchluessel  PRIMARY KEY (EmProAdrNr, EmProSendeDatum, EmProDateiName))",
+            "ALTER TABLE EmailProtokoll ADD COLUMN EmProAdressArt LONG",
+            "INSERT INTO AdressStamm VALUES(7, 'Maier', '', '', 'Hauptstraße 1', 'A', 4020, 'Linz', '', '', '', '', '', '', '', 'maier@example.at', '', 1, #12/31/2999#)",
+            "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjTypus, ObjHvStatusDatum, ObjMiKontoNr, ObjMikoBankltz, ObjMiIBAN, ObjMiBIC) VALUES (1, 'Haus 1', 0, #3/1/2024#, '12345', '20111', 'AT611904300234573201', 'BKAUATWW')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeTypus, BeArt, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 3, 0, 0, 'Gasse 2', '4', '4020', 'Linz')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr, BnBezugsDatum, BnAuszugsDatum, BnMwstProzent, BnMwstAusweis, BnVorschreibArtSymbol, BnEmailVersandJN) VALUES (1, 3, 1, 'Maier', 7, #1/1/2020#, #12/31/2999#, 10, 1, 1, 1)",
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoArtKennz) VALUES (1, 'Miete', 99, 0, 1)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoPlazierungNr, ObjPoSchlPos) VALUES (1, 1, #1/1/2000#, #12/31/2999#, 1, 0)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBnNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (1, 3, 1, 0, 500, 10, #1/1/2024#, #12/31/2999#)")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RemoveHandler Application.Idle, AddressOf Benutzer
+        host.Dispose()
+        Info.NotifyService.Dispose()
+    End Sub
+
+    Private Sub Benutzer(sender As Object, e As EventArgs)
+        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray
+            If f.GetType.Name = "MessageBoxForm" Then
+                meldungen.Add(f.Text & ": " & String.Join(" ", f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
+                f.Close()
+            ElseIf TypeOf f Is quariRa.hvwPrintDialog AndAlso druckDialog Is Nothing Then
+                druckDialog = f
+                CType(f.Controls.Find(druckKnopf, True)(0), Button).PerformClick()
+            End If
+        Next
+    End Sub
+
+    Private Sub Sql(ParamArray befehle() As String)
+        For Each befehl In befehle
+            mand.abfrageAusführen(befehl)
+        Next
+    End Sub
+
+    Private Function Öffnen(frm As quariRa.hvwStandardForm, titel As String) As quariRa.hvwStandardForm
+        Dim tabForms As New TabControl
+        host.Controls.Add(tabForms)
+        host.Show()
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, titel)
+        Return frm
+    End Function
+
+    Private Shared Function Feld(frm As Form, name As String) As Control
+        Return frm.Controls.Find(name, True)(0)
+    End Function
+
+    Private Function Gedruckt(vorlage As String) As String
+        Return File.ReadAllText(Path.Combine(ordner, "Vorschau", vorlage & ".txt"))
+    End Function
+
+    ' The tenant's notice for 03.2024: rent 500 with 10 % VAT, the payment reference from the object's account, one PDF for the
+    ' tenant who wants it by e-mail, and the collected print.
+    <Fact>
+    Public Sub VorschreibungenHoch_DrucktDieVerstaendigung()
+        Using frm = Öffnen(New hvwVerständigung.frmVerständigung With {.druckSupportsBriefkopf = True}, "Vorschreibungen Hoch")
+            Feld(frm, "txtVon0").Text = "1"
+            Feld(frm, "txtBis0").Text = "1"
+            CType(Feld(frm, "chkIbanDrucken"), CheckBox).Checked = True
+            CType(Feld(frm, "DruckStarten"), Button).PerformClick()
+            Assert.True(meldungen.Count = 0, String.Join(vbLf, meldungen))
+            Dim druck = Gedruckt("Verständigung Hoch")
+            Assert.Contains("Miete;500;10;50;550", druck)
+            Assert.Contains("Zahlungsreferenz: 000000131" & "01    IBAN: AT611904300234573201", druck)
+            Assert.Contains("Vorschreibung-Verständigung 03.2024", druck)
+            Assert.True(File.Exists(Path.Combine(ordner, "Dok", "1", "1", "3", "1", "Verst_00001-0003-01_03_2024.pdf")))
+            Assert.Equal(1, druckDialog.dtDruckProtokoll.Rows.Count)
+        End Using
+    End Sub
+End Class
