@@ -244,8 +244,8 @@ Public Class hvwDBConNET
     Public Function datenBankErstellen() As Boolean
         On Error GoTo fail
         Dim conString As String = "Provider=" & providerString & ";Data Source=" & datenbankPfad
-        Dim catType As Type = Type.GetTypeFromProgID("ADOX.Catalog")
-        Dim cat As Object = Activator.CreateInstance(catType)
+        Dim cat As Object = CreateObject("ADOX.Catalog")
+        Dim catType As Type = cat.GetType()
         catType.InvokeMember("Create", System.Reflection.BindingFlags.InvokeMethod, Nothing, cat, New Object() {conString})
         catType = Nothing
         Return True

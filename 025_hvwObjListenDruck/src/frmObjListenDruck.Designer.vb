@@ -83,7 +83,7 @@ Partial Class frmObjListenDruck
         Me.inpMonstat.BearbNummer = 0
         Me.inpMonstat.Enabled = False
         Me.inpMonstat.Fehlermeldungen = False
-        Me.inpMonstat.FeldType = InputFeld.InputField.EFeldType.DatumMMJJJJ
+        Me.inpMonstat.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpMonstat.KeinMinus = False
         Me.inpMonstat.KeinTausendPkt = False
         Me.inpMonstat.Location = New System.Drawing.Point(178, 86)

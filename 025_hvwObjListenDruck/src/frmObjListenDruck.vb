@@ -780,7 +780,7 @@ Public Class frmObjListenDruck
 
             'Drucken
             progBar.PerformStep()
-            Call SetStandardDrucker(Info)
+            Call funktionen.SetStandardDrucker(Info)
             lblProgress.Text = "Starte Druckvorgang..."
 
             hvwPrinter = New quariRa.hvwPrintDialog

@@ -24,7 +24,7 @@ Partial Public Class frmBeiblatt_NEU
                                             " WHERE HbObjNr = " & CInt(HeRow("HeObjNr")) & " AND HbHeNr = " & CInt(HeRow("HeHeNr")) &
                                             " AND HbBeiblKz = 1 AND ((HbKorrKz) IS NULL  OR rtrim(HbKorrKz) = '')" &
                                             " AND (HbDatum Between datevalue('" & CDate(inpAbrVonDatum.Text) & "') AND datevalue('" _
-                                            & dhLastDayinMonth(CDate(inpAbrBisDatum.Text)) & "')) " &
+                                            & funktionen.dhLastDayinMonth(CDate(inpAbrBisDatum.Text)) & "')) " &
                                             " ORDER BY HbDatum, HbBelegNr, HbNr  ")
 
         Catch ex As Exception
@@ -350,7 +350,7 @@ Partial Public Class frmBeiblatt_NEU
                                             " WHERE HbObjNr = " & CInt(ObjRow.Item("ObjNummer")) & " AND HbHeNr = " & CInt(HeRow.Item("HeHeNr")) &
                                             " AND HbBeiblKz = 1 AND ((HbKorrKz) IS NULL OR rtrim(HbKorrKz) = '')" &
                                             " AND (HbDatum  BETWEEN datevalue('" & CDate(inpAbrVonDatum.Text) & "') " &
-                                            " AND datevalue('" & dhLastDayinMonth(CDate(inpAbrBisDatum.Text)) & "'))")
+                                            " AND datevalue('" & funktionen.dhLastDayinMonth(CDate(inpAbrBisDatum.Text)) & "'))")
             ' An aggregate without GROUP BY returns exactly one row, so Rows(0) exists even with
             ' no bookings.
             With HbData.Rows(0)

@@ -174,7 +174,7 @@ Partial Public Class frmBeiblatt_NEU
             End If
             ' Pending edits are committed to the table before the update is sent.
             Me.BindingContext(Me.HeBeiblDataRückl).EndCurrentEdit()
-            Me.HeBeiblCon.update()
+            Me.HeBeiblConRückl.update()
 
         Catch ex As Exception
             err.ProgrammName = "frmBeiblatt, in NeueHeRücklUpdaten"

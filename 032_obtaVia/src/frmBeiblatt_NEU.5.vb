@@ -19,11 +19,11 @@ Partial Public Class frmBeiblatt_NEU
 
             Dim lstOfObjekte As List(Of Integer)
 
-            hatBriefkopfLokaleKopie = False
+            funktionen.hatBriefkopfLokaleKopie = False
             If Not SindDatumsAngabenValide() Then Return False
 
             LtztBeiblJahr = 0
-            MaData = MandSelect(Me.Info)
+            MaData = funktionen.MandSelect(Me.Info)
             ' Must come before HoleDaten, which builds its filter from this year;
             ' SindDatumsAngabenValide has already ensured both dates lie in this year.
             AbrechnungsEndeJahr = CDate(inpAbrBisDatum.Text).Year
@@ -149,7 +149,7 @@ Partial Public Class frmBeiblatt_NEU
                 Zeilenzaehler = briefKopfDict.Item(0)
             End If
 
-            ErstelleMandantenAnschrift(Me.Info, "", MaData, "", False, True, 10.5, 199.51, Zeilenzaehler)
+            funktionen.ErstelleMandantenAnschrift(Me.Info, "", MaData, "", False, True, 10.5, 199.51, Zeilenzaehler)
             ' Writes the four digits of the year with two spaces between them, e.g. 2024 becomes
             ' "2  0  2  4"; a year of other length would not fit this pattern.
             Info.ListLabel.Variables.Add("Jahr", Mid(AbrechnungsEndeJahr.ToString, 1, 1) & Space(2) & Mid(AbrechnungsEndeJahr.ToString, 2, 1) & Space(2) & Mid(AbrechnungsEndeJahr.ToString, 3, 1) & Space(2) & Mid(AbrechnungsEndeJahr.ToString, 4, 1))
@@ -163,7 +163,7 @@ Partial Public Class frmBeiblatt_NEU
             End If
             Info.ListLabel.Variables.Add("FormatierungsStringObjnr", objnrFormatierungsString)
 
-            SetFirmenLogo(Me.Info, briefKopfDict, mitFirmenLogo, 0)
+            funktionen.SetFirmenLogo(Me.Info, briefKopfDict, mitFirmenLogo, 0)
             Application.DoEvents()
 
             Info.ListLabel.AutoProjectFile = SetListLabelPfad()
@@ -376,7 +376,7 @@ Partial Public Class frmBeiblatt_NEU
             If optKontrolliste.Checked Then PDFDateiName = "Beiblattkontroll-Liste_"
             ' HeNr is padded to four digits and both dates are written as MM_yyyy, e.g. HeNr 7 for
             ' 01/2024 to 12/2024 ends in "-0007_01_2024-12_2024.pdf".
-            PDFDateiName &= FormatierteObjNr(ObjNr) & "-" & HeNr.ToString("D4") & "_" & Format(DatumVon, "MM_yyyy") & "-" & Format(DatumBis, "MM_yyyy") & ".pdf"
+            PDFDateiName &= funktionen.FormatierteObjNr(ObjNr) & "-" & HeNr.ToString("D4") & "_" & Format(DatumVon, "MM_yyyy") & "-" & Format(DatumBis, "MM_yyyy") & ".pdf"
 
 
         Catch ex As Exception
@@ -394,7 +394,7 @@ Partial Public Class frmBeiblatt_NEU
 
         Try
 
-            Dim ObjHeNr As String = FormatierteObjNr(objNr) & heNr.ToString("D4")
+            Dim ObjHeNr As String = funktionen.FormatierteObjNr(objNr) & heNr.ToString("D4")
 
             dr = ÜbergabeTabelle.Select("ObjNr = '" & objNr.ToString & "'", "")
             ' Without rows for the object, all PDF tables stay empty clones.
@@ -414,9 +414,9 @@ Partial Public Class frmBeiblatt_NEU
                 PDFÜbergabeTabelleObjAntrag.ImportRow(row)
                 Application.DoEvents()
             Next
-            ' The key is the formatted object number followed by HeNr padded to five digits, e.g.
-            ' HeNr 12 gives "00012" after the object part.
-            dr = ÜbergabeTabelleHeBasis.Select("ObjHeNr = '" & FormatierteObjNr(objNr) & heNr.ToString("D5") & "'", "")
+            ' The key is object and owner number, each padded to five digits as the He rows write it, e.g.
+            ' object 12 and HeNr 3 give "0001200003".
+            dr = ÜbergabeTabelleHeBasis.Select("ObjHeNr = '" & objNr.ToString("D5") & heNr.ToString("D5") & "'", "")
             ' He and Rücklage rows are taken per matching HeBasis row, so only data of this HeNr
             ' reaches the PDF tables.
             For Each row In dr

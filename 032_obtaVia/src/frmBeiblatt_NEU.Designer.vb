@@ -163,7 +163,7 @@ Partial Class frmBeiblatt_NEU
         Me.inpAbrBisDatum.AnzDezimalzahlen = 0
         Me.inpAbrBisDatum.BearbNummer = 0
         Me.inpAbrBisDatum.Fehlermeldungen = False
-        Me.inpAbrBisDatum.FeldType = InputFeld.InputField.EFeldType.monatjahr
+        Me.inpAbrBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpAbrBisDatum.KeinMinus = False
         Me.inpAbrBisDatum.KeinTausendPkt = False
         Me.inpAbrBisDatum.Location = New System.Drawing.Point(77, 68)
@@ -190,7 +190,7 @@ Partial Class frmBeiblatt_NEU
         Me.inpAbrVonDatum.AnzDezimalzahlen = 0
         Me.inpAbrVonDatum.BearbNummer = 0
         Me.inpAbrVonDatum.Fehlermeldungen = False
-        Me.inpAbrVonDatum.FeldType = InputFeld.InputField.EFeldType.monatjahr
+        Me.inpAbrVonDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpAbrVonDatum.KeinMinus = False
         Me.inpAbrVonDatum.KeinTausendPkt = False
         Me.inpAbrVonDatum.Location = New System.Drawing.Point(77, 45)

@@ -88,60 +88,7 @@ Partial Public Class frmBeiblatt_NEU
     Dim ObjData As DataTable
 
 
-    ''' <summary>
-    ''' Holds the totals at object level. As a Structure it is a value type: a local copy taken from
-    ''' ObjSummen does not change the field, and every member starts at 0.
-    ''' </summary>
-    Private Structure ObjSummObjekt
-
-        Dim NetObjBetr As Decimal
-        Dim AfaObjBetr As Decimal
-        Dim MindAfaObjBetr As Decimal
-        Dim MaxAfaObjBetr As Decimal
-        Dim RestObjBetr As Decimal
-        Dim VerglObjBetr As Decimal
-        Dim AbrObjBetr As Decimal
-
-        Dim FinanzObjKMK As Decimal
-
-        Dim HeAktivAbschnObjBetr As Decimal
-        Dim HeAktivRzObjBetr As Decimal
-        Dim HePassivAbschnObjBetr As Decimal
-        Dim HeAbschnAfaObjBetr As Decimal
-        Dim HeAktivRzAfaObjBetr As Decimal
-        Dim HeAbschnAusschObjBetr As Decimal
-        Dim HeRzAusschObjBetr As Decimal
-        Dim HeAbschnGemeldetObjBetr As Decimal
-        Dim HeAbschnPZGemeldetObjBetr As Decimal
-        Dim HeRzGemeldetObjBetr As Decimal
-    End Structure
-    ''' <summary>
-    ''' Assigning New ObjSummObjekt clears all of its totals at once.
-    ''' </summary>
     Private ObjSummen As ObjSummObjekt
-
-    ''' <summary>
-    ''' Holds the totals at the He level next to the object totals, with the same value-type copy
-    ''' and zero-start rules.
-    ''' </summary>
-    Private Structure HeSummObjekt
-        Dim NetHeBetr As Decimal
-        Dim AfaHeBetr As Decimal
-        Dim RestHeBetr As Decimal
-        Dim VerglHeBetr As Decimal 'Vergleichsbetrag 
-
-        Dim AktivHeAbschnBetr As Decimal
-        Dim AktivHeRzBetr As Decimal
-        Dim PassivHeAbschnBetr As Decimal
-        Dim HeAbschnAfaBetr As Decimal
-        Dim HeAktivRzAfaBetr As Decimal
-        Dim AbschnAusschBetr As Decimal
-        Dim RzAusschBetr_Vor As Decimal     '16.07.2015 auf _Vor geändert
-        Dim RzAusschForderung As Decimal
-        Dim HeAbschnGemeldetBetr As Decimal
-        Dim HeAbschnPZGemeldetBetr As Decimal
-        Dim HeRzGemeldetBetr As Decimal
-    End Structure
     Private HeSummen As HeSummObjekt
 
     ''' <summary>

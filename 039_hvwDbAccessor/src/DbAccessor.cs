@@ -70,8 +70,8 @@ namespace hvwDbAccessor
             try
             {
                 var connString = "Provider=" + providerString + ";Data Source=" + dbName;
-                var type = Type.GetTypeFromProgID("ADOX.Catalog");
-                var instanceOfCatalog = Activator.CreateInstance(type);
+                var instanceOfCatalog = Microsoft.VisualBasic.Interaction.CreateObject("ADOX.Catalog");
+                var type = instanceOfCatalog.GetType();
                 // ADOX.Catalog is bound late by its ProgID, so the COM component must be
                 // registered on the machine. Create fails when the file already exists; the
                 // message is shown and false is returned.

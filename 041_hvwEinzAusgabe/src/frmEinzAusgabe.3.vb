@@ -536,14 +536,14 @@ Partial Public Class frmEinzAusgabe
                                 ' A tenant without an IBAN stops the whole run. Rows already
                                 ' updated stay updated.
                                 If IsDBNull(.Item("EzIBAN")) Then
-                                    MsgBox("Die Einzugsdaten des Bestandnehmers " & FormatObjBeBn(CInt(Obj), CInt(BeNummer), CInt(BnNummer), "-", 0) & " enthalten keinen gültigen IBAN." & vbNewLine & _
+                                    MsgBox("Die Einzugsdaten des Bestandnehmers " & funktionen.FormatObjBeBn(CInt(Obj), CInt(BeNummer), CInt(BnNummer), "-", 0) & " enthalten keinen gültigen IBAN." & vbNewLine & _
                                            "Erstellung des Datenträgers fehlgeschlagen!", MsgBoxStyle.Exclamation, "Achtung")
                                     lblProgress.Text = "Fehler in der Verarbeitung des XML-Datenträgers."
                                     GoTo Verlassen
                                 Else
 
                                     If .Item("EzIBAN") = "" Then
-                                        MsgBox("Die Einzugsdaten des Bestandnehmers " & FormatObjBeBn(CInt(Obj), CInt(BeNummer), CInt(BnNummer), "-", 0) & " enthalten keinen gültigen IBAN." & vbNewLine & _
+                                        MsgBox("Die Einzugsdaten des Bestandnehmers " & funktionen.FormatObjBeBn(CInt(Obj), CInt(BeNummer), CInt(BnNummer), "-", 0) & " enthalten keinen gültigen IBAN." & vbNewLine & _
                                                "Erstellung des Datenträgers fehlgeschlagen!", MsgBoxStyle.Exclamation, "Achtung")
                                         lblProgress.Text = "Fehler in der Verarbeitung des XML-Datenträgers."
                                         GoTo Verlassen
@@ -651,14 +651,14 @@ Partial Public Class frmEinzAusgabe
 
                             Dim ZeilenSP As DataRow = ÜbergabeTabelleFRST.NewRow
                             With ZeilenSP
-                                .Item("Anschrift") = getAdresse(CInt(eAdresse), Info, False, False)
-                                Dim AnredePart As String = AnredeBildenAdrNr(Info, CInt(eAdresse), True)
-                                If Not KeinNameNachAnrede Then
-                                    .Item("AnredeName") = AnredePart & " " & getAdressName(CInt(eAdresse), Info, False, False, False)
+                                .Item("Anschrift") = funktionen.getAdresse(CInt(eAdresse), Info, False, False)
+                                Dim AnredePart As String = funktionen.AnredeBildenAdrNr(Info, CInt(eAdresse), True)
+                                If Not funktionen.KeinNameNachAnrede Then
+                                    .Item("AnredeName") = AnredePart & " " & funktionen.getAdressName(CInt(eAdresse), Info, False, False, False)
                                 Else
                                     .Item("AnredeName") = AnredePart
                                 End If
-                                .Item("KeinNameNachAnrede") = KeinNameNachAnrede
+                                .Item("KeinNameNachAnrede") = funktionen.KeinNameNachAnrede
                                 .Item("MandatID") = Mandatsnummer
                                 .Item("SignaturDatum") = SignaturDatum
                                 .Item("KreditorID") = EGB_Kreditor

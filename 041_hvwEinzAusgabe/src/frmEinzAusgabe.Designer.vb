@@ -99,7 +99,7 @@ Partial Class frmEinzAusgabe
         Me.inpDatumEigentHaus.AnzDezimalzahlen = 0
         Me.inpDatumEigentHaus.BearbNummer = 0
         Me.inpDatumEigentHaus.Fehlermeldungen = False
-        Me.inpDatumEigentHaus.FeldType = InputFeld.InputField.EFeldType.DatumFeld
+        Me.inpDatumEigentHaus.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatumEigentHaus.KeinMinus = False
         Me.inpDatumEigentHaus.KeinTausendPkt = False
         Me.inpDatumEigentHaus.Location = New System.Drawing.Point(159, 50)
@@ -117,7 +117,7 @@ Partial Class frmEinzAusgabe
         Me.inpDatumMiethaus.AnzDezimalzahlen = 0
         Me.inpDatumMiethaus.BearbNummer = 0
         Me.inpDatumMiethaus.Fehlermeldungen = False
-        Me.inpDatumMiethaus.FeldType = InputFeld.InputField.EFeldType.DatumFeld
+        Me.inpDatumMiethaus.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatumMiethaus.KeinMinus = False
         Me.inpDatumMiethaus.KeinTausendPkt = False
         Me.inpDatumMiethaus.Location = New System.Drawing.Point(159, 28)
@@ -196,7 +196,7 @@ Partial Class frmEinzAusgabe
         Me.inpEmpfängerBez.AnzDezimalzahlen = 0
         Me.inpEmpfängerBez.BearbNummer = 0
         Me.inpEmpfängerBez.Fehlermeldungen = False
-        Me.inpEmpfängerBez.FeldType = InputFeld.InputField.EFeldType.Empfängerbez_Feld
+        Me.inpEmpfängerBez.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpEmpfängerBez.KeinMinus = False
         Me.inpEmpfängerBez.KeinTausendPkt = False
         Me.inpEmpfängerBez.Location = New System.Drawing.Point(9, 157)
@@ -225,7 +225,7 @@ Partial Class frmEinzAusgabe
         Me.inpAbsenderBez.AnzDezimalzahlen = 0
         Me.inpAbsenderBez.BearbNummer = 0
         Me.inpAbsenderBez.Fehlermeldungen = False
-        Me.inpAbsenderBez.FeldType = InputFeld.InputField.EFeldType.Empfängerbez_Feld
+        Me.inpAbsenderBez.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAbsenderBez.KeinMinus = False
         Me.inpAbsenderBez.KeinTausendPkt = False
         Me.inpAbsenderBez.Location = New System.Drawing.Point(9, 121)
@@ -295,7 +295,7 @@ Partial Class frmEinzAusgabe
         Me.inpMonstat.AnzDezimalzahlen = 0
         Me.inpMonstat.BearbNummer = 0
         Me.inpMonstat.Fehlermeldungen = False
-        Me.inpMonstat.FeldType = InputFeld.InputField.EFeldType.Monstat_Feld
+        Me.inpMonstat.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpMonstat.KeinMinus = False
         Me.inpMonstat.KeinTausendPkt = False
         Me.inpMonstat.Location = New System.Drawing.Point(172, 92)
@@ -313,7 +313,7 @@ Partial Class frmEinzAusgabe
         Me.inpBLZ.AnzDezimalzahlen = 0
         Me.inpBLZ.BearbNummer = 0
         Me.inpBLZ.Fehlermeldungen = False
-        Me.inpBLZ.FeldType = InputFeld.InputField.EFeldType.Zahlenfeld
+        Me.inpBLZ.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBLZ.KeinMinus = True
         Me.inpBLZ.KeinTausendPkt = True
         Me.inpBLZ.Location = New System.Drawing.Point(172, 114)
@@ -332,7 +332,7 @@ Partial Class frmEinzAusgabe
         Me.inpDatumErstellung.BearbNummer = 0
         Me.inpDatumErstellung.Enabled = False
         Me.inpDatumErstellung.Fehlermeldungen = False
-        Me.inpDatumErstellung.FeldType = InputFeld.InputField.EFeldType.DatumFeld
+        Me.inpDatumErstellung.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatumErstellung.KeinMinus = False
         Me.inpDatumErstellung.KeinTausendPkt = False
         Me.inpDatumErstellung.Location = New System.Drawing.Point(172, 149)
@@ -550,4 +550,16 @@ Partial Class frmEinzAusgabe
     Friend WithEvents chkMediumBank As System.Windows.Forms.CheckBox
     Friend WithEvents cmbDrive As System.Windows.Forms.ComboBox
     Friend WithEvents inpMonstat As InputFeld.InputField
+    Friend WithEvents lblEmfänger As System.Windows.Forms.Label
+    Friend WithEvents lblAbsenderBez As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents lblBLZ As System.Windows.Forms.Label
+    Friend WithEvents cmdOk As System.Windows.Forms.Button
+    Friend WithEvents FolderBrowser As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents Designer As System.Windows.Forms.Button
+    Friend WithEvents cmdLeererDesigner As System.Windows.Forms.Button
 End Class

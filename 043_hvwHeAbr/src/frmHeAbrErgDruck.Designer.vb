@@ -44,7 +44,7 @@ Partial Class frmHeAbrErgDruck
         Me.inpBuchJahr.AnzDezimalzahlen = 0
         Me.inpBuchJahr.BearbNummer = 0
         Me.inpBuchJahr.Fehlermeldungen = False
-        Me.inpBuchJahr.FeldType = InputFeld.InputField.EFeldType.Integer_Renamed
+        Me.inpBuchJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBuchJahr.KeinMinus = True
         Me.inpBuchJahr.KeinTausendPkt = True
         Me.inpBuchJahr.Location = New System.Drawing.Point(91, 190)

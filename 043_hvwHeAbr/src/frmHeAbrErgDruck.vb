@@ -59,7 +59,7 @@ Public Class frmHeAbrErgDruck
         If AbrAuswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.ProAdrNr Then
             path = Info.HvDbPfadTemplate + "\Templates\HeAbr Ergebnis_ProAdrNr.lst"
         End If
-        If quariRa.funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer _
+        If funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer _
                                          , Info.DBVersion, path, False) Then Exit Sub
 
         'die eigentliche Verarbeitung die Datenbereitstellung sowie den Ausdruck durchführen

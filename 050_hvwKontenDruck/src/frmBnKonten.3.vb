@@ -147,7 +147,7 @@ Partial Public Class frmBnKonten
             ' An empty result only shows a five-second warning balloon. BbData remains an empty
             ' table.
             If BbData.Rows.Count = 0 Then
-                Info.NotifyService.ShowBalloonTip(5000, "Hinweis", "Konto " & FormatObjBeBn(ObjNr, BeNr, BnNr, "-", 0) & " enthält innerhalb der ausgewählten Zahlungsperiode (bis " & ZahlungenBisDatum & ") keine Bewegungen", ToolTipIcon.Warning)
+                Info.NotifyService.ShowBalloonTip(5000, "Hinweis", "Konto " & funktionen.FormatObjBeBn(ObjNr, BeNr, BnNr, "-", 0) & " enthält innerhalb der ausgewählten Zahlungsperiode (bis " & ZahlungenBisDatum & ") keine Bewegungen", ToolTipIcon.Warning)
 
             ElseIf chkAlsMahnung.Checked And chkFälligkeit.Checked Then
                 If IstFälligkeitNochNichtErreicht(beRow) Then
@@ -248,7 +248,7 @@ Partial Public Class frmBnKonten
         ' Due date is the first of the cut-off month plus BnZahlungsziel days. With a payment term
         ' of 14 and a cut-off on day 10, the due date is day 15, which is later, so the charge is
         ' not yet due.
-        fälligkeit = DateAdd(DateInterval.Day, zahlungsziel, "01." & datumBis.Month & "." & datumBis.Year)
+        fälligkeit = DateAdd(DateInterval.Day, zahlungsziel, CDate("01." & datumBis.Month & "." & datumBis.Year))
         Return fälligkeit > datumBis
 
     End Function
@@ -307,7 +307,7 @@ Partial Public Class frmBnKonten
             SubBbData = SubBbCon.abfrageAusführen("SELECT * FROM SubBestandnehmerBuchungen " &
                 "WHERE " & SelectString & " ORDER BY SubBbObjNr, SubBbBeNr, SubBbSubBnNr, SubBbDatum, SubBbBelegNr, SubBbNr ")
             If SubBbData.Rows.Count = 0 Then
-                Info.NotifyService.ShowBalloonTip(5000, "Hinweis", "Konto " & FormatObjBeBn(ObjNr, BeNr, SubBnNr, "-", 0) & " enthält innerhalb der ausgewählten Zahlungsperiode (bis " & ZahlungenBisDatum & ") keine Bewegungen", ToolTipIcon.Warning)
+                Info.NotifyService.ShowBalloonTip(5000, "Hinweis", "Konto " & funktionen.FormatObjBeBn(ObjNr, BeNr, SubBnNr, "-", 0) & " enthält innerhalb der ausgewählten Zahlungsperiode (bis " & ZahlungenBisDatum & ") keine Bewegungen", ToolTipIcon.Warning)
             End If
         Catch err As Exception
             ProgrammName = "frmBnKonten, in SubBnBuchungenSelect"

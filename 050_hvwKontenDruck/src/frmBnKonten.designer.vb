@@ -74,7 +74,7 @@ Partial Class frmBnKonten
         Me.inpMahnAuswahl.BearbNummer = 0
         Me.inpMahnAuswahl.Enabled = False
         Me.inpMahnAuswahl.Fehlermeldungen = False
-        Me.inpMahnAuswahl.FeldType = InputFeld.InputField.EFeldType._Standard
+        Me.inpMahnAuswahl.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpMahnAuswahl.KeinMinus = True
         Me.inpMahnAuswahl.KeinTausendPkt = True
         Me.inpMahnAuswahl.Location = New System.Drawing.Point(186, 14)
@@ -331,7 +331,7 @@ Partial Class frmBnKonten
         Me.inpDatumListe.AnzDezimalzahlen = 0
         Me.inpDatumListe.BearbNummer = 0
         Me.inpDatumListe.Fehlermeldungen = False
-        Me.inpDatumListe.FeldType = InputFeld.InputField.EFeldType._Datum
+        Me.inpDatumListe.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatumListe.KeinMinus = False
         Me.inpDatumListe.KeinTausendPkt = False
         Me.inpDatumListe.Location = New System.Drawing.Point(131, 132)
@@ -360,7 +360,7 @@ Partial Class frmBnKonten
         Me.inpDatumBis.AnzDezimalzahlen = 0
         Me.inpDatumBis.BearbNummer = 0
         Me.inpDatumBis.Fehlermeldungen = False
-        Me.inpDatumBis.FeldType = InputFeld.InputField.EFeldType._Datum
+        Me.inpDatumBis.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatumBis.KeinMinus = False
         Me.inpDatumBis.KeinTausendPkt = False
         Me.inpDatumBis.Location = New System.Drawing.Point(419, 54)
@@ -387,7 +387,7 @@ Partial Class frmBnKonten
         Me.inpDatumAb.AnzDezimalzahlen = 0
         Me.inpDatumAb.BearbNummer = 0
         Me.inpDatumAb.Fehlermeldungen = False
-        Me.inpDatumAb.FeldType = InputFeld.InputField.EFeldType._Datum
+        Me.inpDatumAb.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatumAb.KeinMinus = False
         Me.inpDatumAb.KeinTausendPkt = False
         Me.inpDatumAb.Location = New System.Drawing.Point(167, 54)

@@ -107,6 +107,11 @@ Partial Public Class frmBnKonten
     ''' </summary>
     Public Art As AufrufArt = AufrufArt.Bestandnehmer
 
+    Public Enum AufrufArt
+        Bestandnehmer
+        SubBestandnehmer
+    End Enum
+
     Private qrCodeMitDrucken As Boolean
 
     Private BeKzToTxtTranslator As New quariRa.clsAllgDictionaryFelder

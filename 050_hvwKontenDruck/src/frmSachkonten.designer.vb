@@ -117,7 +117,7 @@ Partial Class frmSachkonten
         Me.inpDatumBis.AnzDezimalzahlen = 0
         Me.inpDatumBis.BearbNummer = 0
         Me.inpDatumBis.Fehlermeldungen = False
-        Me.inpDatumBis.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpDatumBis.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpDatumBis.KeinMinus = False
         Me.inpDatumBis.KeinTausendPkt = False
         Me.inpDatumBis.Location = New System.Drawing.Point(128, 45)
@@ -144,7 +144,7 @@ Partial Class frmSachkonten
         Me.inpDatumAb.AnzDezimalzahlen = 0
         Me.inpDatumAb.BearbNummer = 0
         Me.inpDatumAb.Fehlermeldungen = False
-        Me.inpDatumAb.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpDatumAb.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpDatumAb.KeinMinus = False
         Me.inpDatumAb.KeinTausendPkt = False
         Me.inpDatumAb.Location = New System.Drawing.Point(128, 19)

@@ -163,7 +163,7 @@ Partial Class frmBilanz
         Me.inpPerDatum.BearbNummer = 0
         Me.inpPerDatum.Enabled = False
         Me.inpPerDatum.Fehlermeldungen = False
-        Me.inpPerDatum.FeldType = InputFeld.InputField.EFeldType.MonatJahr
+        Me.inpPerDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpPerDatum.KeinMinus = False
         Me.inpPerDatum.KeinTausendPkt = False
         Me.inpPerDatum.Location = New System.Drawing.Point(103, 86)

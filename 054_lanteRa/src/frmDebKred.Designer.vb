@@ -72,7 +72,7 @@ Partial Class frmDebKred
         Me.inpPeriodeAb.AnzDezimalzahlen = 0
         Me.inpPeriodeAb.BearbNummer = 0
         Me.inpPeriodeAb.Fehlermeldungen = False
-        Me.inpPeriodeAb.FeldType = InputFeld.InputField.EFeldType.Monat
+        Me.inpPeriodeAb.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpPeriodeAb.KeinMinus = False
         Me.inpPeriodeAb.KeinTausendPkt = False
         Me.inpPeriodeAb.Location = New System.Drawing.Point(123, 18)
@@ -189,7 +189,7 @@ Partial Class frmDebKred
         Me.inpObjNrVon.AnzDezimalzahlen = 0
         Me.inpObjNrVon.BearbNummer = 0
         Me.inpObjNrVon.Fehlermeldungen = False
-        Me.inpObjNrVon.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpObjNrVon.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjNrVon.KeinMinus = True
         Me.inpObjNrVon.KeinTausendPkt = True
         Me.inpObjNrVon.Location = New System.Drawing.Point(193, 395)
@@ -208,7 +208,7 @@ Partial Class frmDebKred
         Me.inpKontoNrVon.AnzDezimalzahlen = 0
         Me.inpKontoNrVon.BearbNummer = 0
         Me.inpKontoNrVon.Fehlermeldungen = False
-        Me.inpKontoNrVon.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpKontoNrVon.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKontoNrVon.KeinMinus = True
         Me.inpKontoNrVon.KeinTausendPkt = True
         Me.inpKontoNrVon.Location = New System.Drawing.Point(256, 395)
@@ -227,7 +227,7 @@ Partial Class frmDebKred
         Me.inpKontoNrBis.AnzDezimalzahlen = 0
         Me.inpKontoNrBis.BearbNummer = 0
         Me.inpKontoNrBis.Fehlermeldungen = False
-        Me.inpKontoNrBis.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpKontoNrBis.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpKontoNrBis.KeinMinus = True
         Me.inpKontoNrBis.KeinTausendPkt = True
         Me.inpKontoNrBis.Location = New System.Drawing.Point(256, 434)
@@ -246,7 +246,7 @@ Partial Class frmDebKred
         Me.inpObjNrBis.AnzDezimalzahlen = 0
         Me.inpObjNrBis.BearbNummer = 0
         Me.inpObjNrBis.Fehlermeldungen = False
-        Me.inpObjNrBis.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpObjNrBis.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjNrBis.KeinMinus = True
         Me.inpObjNrBis.KeinTausendPkt = True
         Me.inpObjNrBis.Location = New System.Drawing.Point(193, 434)

@@ -73,7 +73,7 @@ Partial Class frmSachkonten
         Me.inpPeriodeBis.AnzDezimalzahlen = 0
         Me.inpPeriodeBis.BearbNummer = 0
         Me.inpPeriodeBis.Fehlermeldungen = False
-        Me.inpPeriodeBis.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpPeriodeBis.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpPeriodeBis.KeinMinus = False
         Me.inpPeriodeBis.KeinTausendPkt = False
         Me.inpPeriodeBis.Location = New System.Drawing.Point(129, 45)
@@ -100,7 +100,7 @@ Partial Class frmSachkonten
         Me.inpPeriodeAb.AnzDezimalzahlen = 0
         Me.inpPeriodeAb.BearbNummer = 0
         Me.inpPeriodeAb.Fehlermeldungen = False
-        Me.inpPeriodeAb.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpPeriodeAb.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpPeriodeAb.KeinMinus = False
         Me.inpPeriodeAb.KeinTausendPkt = False
         Me.inpPeriodeAb.Location = New System.Drawing.Point(129, 19)

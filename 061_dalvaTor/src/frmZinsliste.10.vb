@@ -83,7 +83,7 @@ Partial Public Class frmZinsliste
 
                 ' An item counts only if both the object item and the sub-contract item cover the
                 ' whole span; sorting by placement number puts duplicate ObjPoNr rows together.
-                Dim opRows() As DataRow = OpData.Select("SubVoPoObjNr = " & BeNr & " AND ObjPoAbdatum <= '" & monatAb & "' AND ObjPoBisdatum >= '" & monatBis & "' AND SubVoPoAbDatum <= '" & monatAb & "' AND SubVoPoBisDatum >= '" & monatBis & "'" & WhereParamPostenKennzeichen(_monatInPeriode.Month), "ObjPoPlazierungNr")
+                Dim opRows() As DataRow = OpData.Select("SubVoPoBeNr = " & BeNr & " AND ObjPoAbdatum <= '" & monatAb & "' AND ObjPoBisdatum >= '" & monatBis & "' AND SubVoPoAbDatum <= '" & monatAb & "' AND SubVoPoBisDatum >= '" & monatBis & "'" & WhereParamPostenKennzeichen(_monatInPeriode.Month), "ObjPoPlazierungNr")
                 Dim letztePoNr As Integer = 0
 
                 For Each opRow As DataRow In opRows

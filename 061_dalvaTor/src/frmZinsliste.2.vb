@@ -15,7 +15,7 @@ Partial Public Class frmZinsliste
 #End Region
 
 #Region "Drucken"
-    Private Sub DruckStarten_Click(sender As Object, e As EventArgs)
+    Private Sub DruckStarten_Click(sender As Object, e As EventArgs) Handles DruckStarten.Click
 #Region "Deklarationen und Initialisierungen"
         Dim bNurExcelProperty As Boolean
 
@@ -77,14 +77,14 @@ Partial Public Class frmZinsliste
                     BeAuswahl.TabellenBezeichner = "BestandnehmerDaten"
                     BeAuswahl.BeBezeichner = "BnBeNr"
                     BeAuswahl.ObjBezeichner = "BnObjNr"
-                    SelectBuilder()
+                    SelectBuilderNachAdressNr()
                     BeData = BeAuswahl.getTable(PeriodeVon, PeriodeBis, Nothing)
                 Else
                     BeAuswahl.SubBn = True
                     BeAuswahl.TabellenBezeichner = "SubBestandnehmerDaten"
                     BeAuswahl.BeBezeichner = "SubBnBeNr"
                     BeAuswahl.ObjBezeichner = "SubBnObjNr"
-                    SelectBuilder()
+                    SelectBuilderNachAdressNr()
                     ' The sub-tenant query gets no period bounds, unlike the other two paths.
                     BeData = BeAuswahl.getTable(Nothing, Nothing, Nothing)
                 End If
@@ -315,19 +315,19 @@ Partial Public Class frmZinsliste
     ''' The three area options exclude each other. Checking one disables the other two, and
     ''' unchecking it enables them again.
     ''' </summary>
-    Private Sub chkAntNutzfl_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkAntNutzfl_CheckedChanged(sender As Object, e As EventArgs) Handles chkAntNutzfl.CheckedChanged
         EinstellungSpeichern(602, chkAntNutzfl.Checked)
         chkWEGNutzfl.Enabled = Not chkAntNutzfl.Checked
         chkGesamtFl.Enabled = Not chkAntNutzfl.Checked
     End Sub
 
-    Private Sub chkWEGNutzfl_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkWEGNutzfl_CheckedChanged(sender As Object, e As EventArgs) Handles chkWEGNutzfl.CheckedChanged
         EinstellungSpeichern(601, chkWEGNutzfl.Checked)
         chkAntNutzfl.Enabled = Not chkWEGNutzfl.Checked
         chkGesamtFl.Enabled = Not chkWEGNutzfl.Checked
     End Sub
 
-    Private Sub chkGesamtFl_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkGesamtFl_CheckedChanged(sender As Object, e As EventArgs) Handles chkGesamtFl.CheckedChanged
         EinstellungSpeichern(604, chkGesamtFl.Checked)
         chkWEGNutzfl.Enabled = Not chkGesamtFl.Checked
         chkAntNutzfl.Enabled = Not chkGesamtFl.Checked
@@ -336,13 +336,13 @@ Partial Public Class frmZinsliste
     ''' <summary>
     ''' This only toggles enabled state. Clearing the inputs is left to RadioHandler.
     ''' </summary>
-    Private Sub rdMonAuswahl_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub rdMonAuswahl_CheckedChanged(sender As Object, e As EventArgs) Handles rdMonAuswahl.CheckedChanged
         inpPeriodeBis.Enabled = Not rdMonAuswahl.Checked
         inpPeriodeVon.Enabled = Not rdMonAuswahl.Checked
         inpMonAuswahl.Enabled = rdMonAuswahl.Checked
     End Sub
 
-    Private Sub rdPeriode_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub rdPeriode_CheckedChanged(sender As Object, e As EventArgs) Handles rdPeriode.CheckedChanged
         inpPeriodeBis.Enabled = rdPeriode.Checked
         inpPeriodeVon.Enabled = rdPeriode.Checked
         inpMonAuswahl.Enabled = Not rdPeriode.Checked
@@ -352,50 +352,62 @@ Partial Public Class frmZinsliste
     ''' Unlike the other checkboxes, this one saves no setting. It requires a menu item named
     ''' AuswahlHilfe_Posten to exist.
     ''' </summary>
-    Private Sub chkNurPostenAuswahl_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkNurPostenAuswahl_CheckedChanged(sender As Object, e As EventArgs) Handles chkNurPostenAuswahl.CheckedChanged
         cmbPostenNr.Enabled = chkNurPostenAuswahl.Checked
         MenuBar.Items("AuswahlHilfe_Posten").Enabled = chkNurPostenAuswahl.Checked
     End Sub
 
-    Private Sub chkVersandAdresse_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkVersandAdresse_CheckedChanged(sender As Object, e As EventArgs) Handles chkVersandAdresse.CheckedChanged
         EinstellungSpeichern(13, chkVersandAdresse.Checked)
     End Sub
 
-    Private Sub chkLeerBefr_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkLeerBefr_CheckedChanged(sender As Object, e As EventArgs) Handles chkLeerBefr.CheckedChanged
         EinstellungSpeichern(204, chkLeerBefr.Checked)
     End Sub
 
-    Private Sub chkEinAuszugdatum_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkEinAuszugdatum_CheckedChanged(sender As Object, e As EventArgs) Handles chkEinAuszugdatum.CheckedChanged
         EinstellungSpeichern(410, chkEinAuszugdatum.Checked)
     End Sub
 
-    Private Sub chkÜbergabedatum_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkÜbergabedatum_CheckedChanged(sender As Object, e As EventArgs) Handles chkÜbergabedatum.CheckedChanged
         EinstellungSpeichern(610, chkÜbergabedatum.Checked)
     End Sub
 
-    Private Sub chkMietstatistik_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkMietstatistik_CheckedChanged(sender As Object, e As EventArgs) Handles chkMietstatistik.CheckedChanged
         EinstellungSpeichern(611, chkMietstatistik.Checked)
     End Sub
 
-    Private Sub chkNurSummen_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkNurSummen_CheckedChanged(sender As Object, e As EventArgs) Handles chkNurSummen.CheckedChanged
         EinstellungSpeichern(10, chkNurSummen.Checked)
     End Sub
 
-    Private Sub chkSeperatInfo_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkSeperatInfo_CheckedChanged(sender As Object, e As EventArgs) Handles chkSeperatInfo.CheckedChanged
         EinstellungSpeichern(201, chkSeperatInfo.Checked)
     End Sub
 
-    Private Sub chkRechDuplikat_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkRechDuplikat_CheckedChanged(sender As Object, e As EventArgs) Handles chkRechDuplikat.CheckedChanged
         EinstellungSpeichern(603, chkRechDuplikat.Checked)
     End Sub
 
-    Private Sub chkPoNr_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkPoNr_CheckedChanged(sender As Object, e As EventArgs) Handles chkPoNr.CheckedChanged
         EinstellungSpeichern(12, chkPoNr.Checked)
     End Sub
 
-    Private Sub chkPreisProQM_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkPreisProQM_CheckedChanged(sender As Object, e As EventArgs) Handles chkPreisProQM.CheckedChanged
         EinstellungSpeichern(612, chkPreisProQM.Checked)
     End Sub
 
 #End Region
+
+    ''' <summary>
+    ''' A period must not begin after the month it ends in.
+    ''' </summary>
+    Private Function DatumPrüfen() As Boolean
+        If rdPeriode.Checked AndAlso IsDate("01." & inpPeriodeVon.Text) AndAlso IsDate("01." & inpPeriodeBis.Text) AndAlso CDate("01." & inpPeriodeVon.Text) > CDate("01." & inpPeriodeBis.Text) Then
+            Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Der Beginn der Periode liegt nach ihrem Ende.", ToolTipIcon.Error)
+            Return False
+        End If
+        Return True
+    End Function
+
 End Class

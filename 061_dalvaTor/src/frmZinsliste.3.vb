@@ -484,4 +484,38 @@ Partial Public Class frmZinsliste
         WhereParamPostenKennzeichen = " AND (((PoVarKz > 1 AND PoVarKz < 14 AND " & I & " = PoVarKz) or (PoVarKz < 2)) OR ((PoVarKz > 13 AND PoVarKz < 17 AND " & P_VORMIETE & " = PoVarKz) or (PoVarKz < 2)) OR ((PoVarKz > 16 AND PoVarKz < 23 AND " & P_ENTGELT & " = PoVarKz) or (PoVarKz < 2)))"
     End Function
 
+    ''' <summary>
+    ''' As OpDataSelect, for the charges of the sub-tenants (SubVorschreibungen).
+    ''' </summary>
+    Private Sub OpDataSelectSubBn(ByVal ObjNr As Integer)
+        Try
+            OpData = AbfrageMitWerten("SELECT ObjPoObjNr, ObjPoPlazierungNr, ObjPoNr, ObjPoSchlPos, ObjPoAbdatum, ObjPoBisdatum, PoKurzBezeich, PoBezeichnung, PoBezeichnung2, PoMwstProz, PoVarKz, " &
+                                      "SubVoPoMwstProzent, SubVoPoBetrag, SubVoPoAbdatum, SubVoPoBisDatum, SubVoPoBeNr " &
+                                      "FROM (ObjEntgPoDaten INNER JOIN SubVorschreibungen ON (ObjEntgPoDaten.ObjPoNr = SubVorschreibungen.SubVoPoNr) AND (ObjEntgPoDaten.ObjPoObjNr = SubVorschreibungen.SubVoPoObjNr)) " &
+                                      "INNER JOIN AllgPostenDaten ON ObjEntgPoDaten.ObjPoNr = AllgPostenDaten.PoNr " &
+                                      "WHERE ObjPoObjNr = ? AND (PoVarKz < 14 OR PoVarKz = 16 OR PoVarKz = 19) AND SubVoPoBisDatum >= ? AND SubVoPoAbDatum <= ? " &
+                                      "AND ((ObjPoBisDatum >= ? AND ObjPoAbDatum <= ?) OR ObjPoAbDatum IS NULL) ORDER BY ObjPoPlazierungNr",
+                                      ObjNr, PeriodeVon, PeriodeBis, PeriodeVon, PeriodeBis)
+        Catch ex As Exception
+            err.ProgrammName = "frmZinsliste, in OpDataSelectSubBn"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    Private Function AbfrageMitWerten(ByVal sql As String, ByVal ParamArray werte() As Object) As DataTable
+        Using con As New hvwDBConNET
+            con.pfad = Info.HvDbPfadMand
+            con.verbinden()
+            Dim cmd As New OleDbCommand(sql, con.OLEconnection)
+            For Each w In werte
+                cmd.Parameters.Add(New OleDbParameter("?", w))
+            Next
+            Dim dt As New DataTable
+            Using leser = cmd.ExecuteReader()
+                dt.Load(leser)
+            End Using
+            Return dt
+        End Using
+    End Function
+
 End Class

@@ -111,7 +111,7 @@ Partial Public Class frmZinsliste
         'Zinsliste wird bei Import ohne Bestandnehmer gemacht
 
         Try
-            BeBnBisDat = chkDate(BeRow("BnBezugsdatum"), BeRow("BnAuszugsDatum"), PeriodeVon, PeriodeBis)   ''Strangeabfrage dazwischengehängt    '07.01.2011
+            BeBnBisDat = funktionen.chkDate(BeRow("BnBezugsdatum"), BeRow("BnAuszugsDatum"), PeriodeVon, PeriodeBis)   ''Strangeabfrage dazwischengehängt    '07.01.2011
             ' Code 12 from chkDate means the tenant is not processed at all.
             If BeBnBisDat = 12 Then Return
             If BeBnBisDat = 11 And BeAuswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.Leerstehung Then Return
@@ -129,7 +129,7 @@ Partial Public Class frmZinsliste
             ''leerstehen Bestandnehmer bei optionaler BeBn-Loop entfernt. In Vergangenheit existiert kein Bestandnehmer. Für Zinsliste Rückgängig!!
             If BeBnBisDat = 11 And BeRow("BeArt") = 99 Then Return
 
-            lblProgress.Text = "Verarbeite Bestandnehmer..." & FormatObjBeBn(ObjNr, BeNr, BnNr, "-", 0)
+            lblProgress.Text = "Verarbeite Bestandnehmer..." & funktionen.FormatObjBeBn(ObjNr, BeNr, BnNr, "-", 0)
             ' DoEvents repaints the progress label, but it also lets other form events run while
             ' processing is still going on.
             Application.DoEvents()
@@ -186,7 +186,7 @@ Partial Public Class frmZinsliste
             While BezugsZeitRaumAbDat <= BezugsZeitRaumEnd  'Wiederhole bis der Bestandnehmer ausgezogen ist
 
                 BezugsZeitRaumStart = BezugsZeitRaumAbDat
-                BezugsZeitRaumBisDat = dhLastDayinMonth(BezugsZeitRaumAbDat)
+                BezugsZeitRaumBisDat = funktionen.dhLastDayinMonth(BezugsZeitRaumAbDat)
                 ' The last slice ends on the move-out date instead of the month end when the
                 ' tenant leaves before the last day of that month.
                 If BezugsZeitRaumAbDat.Month = BezugsZeitRaumEnd.Month And Not BezugsZeitRaumEnd.Day = BezugsZeitRaumBisDat.Day Then BezugsZeitRaumBisDat = BezugsZeitRaumEnd

@@ -530,4 +530,94 @@ Partial Public Class frmZinsliste
         End If
     End Function
 
+    ''' <summary>
+    ''' Creates the tables of the list (objects, tenants, their items, object totals, item totals per object, rent
+    ''' statistics, Excel table) and fills them; for the empty designer they stay empty. Sub-tenants are listed by address.
+    ''' </summary>
+    Private Sub BuildTabelle()
+        ÜbergabeTabelleObj = NeueTabelle("Objekt", "ObjNr", "ObjAnschrift", "ObjPlz", "ObjOrt", "ObjTypusBezeichnung", "ObjReAnschrift", "ObjRePlz", "ObjReOrt", "ObjUID", "Listenart")
+        ÜbergabeTabelleBe = NeueTabelle("Bestandnehmer", "ObjNr", "DruckIndex", "BeNr", "BnNr", "Name", "BeArt", "Lage", "Leerstehung", "Bezugsdatum", "Auszugsdatum",
+                                        "Übergabedatum", "Befristungsdatum", "Wertsicherung", "SchlBez1", "SchlBez1Wert", "SchlBez2", "SchlBez2Wert")
+        ÜbergabeTabelleVo = NeueTabelle("Vorschreibung", "DruckIndex", "PoNr", "Bezeichnung", "Mwst", "SchlBez", "PreisProQM", "ObjPoPlatzNr", "#Netto", "#MwstBetrag", "#Brutto", "#Schlüssel")
+        ÜbergabeTabelleObjSumme = NeueTabelle("ObjektSumme", "ObjNr", "AdrNr", "AnzBe", "SchlBez1", "SchlBez1Wert", "SchlBez2", "SchlBez2Wert", "ObjLeerstehungssumme", "AnzahlLeerstehungen", "NurObjektSummen")
+        ÜbergabeTabelleObjSummeVo = NeueTabelle("ObjektSummeVo", "ObjNr", "AdrNr", "PoNr", "Bezeichnung", "Mwst", "SchlBez", "ObjPoPlatzNr", "#Netto", "#MwstBetrag", "#Brutto", "#Schlüssel")
+        ÜbergabeTabelleMietstat = NeueTabelle("Mietstatistik", "ObjNr", "PoNr", "Bezeichnung", "Mwst", "#ProzGesMiete", "#MieteM2proPo")
+        ' The Excel table has one column group for each of the first 20 items (see ErstelleExcelTable).
+        ÜbergabeTabelleBeExcel = NeueTabelle("BeDatenExcel", "ObjNr", "DruckIndex", "BeNr", "BnNr", "Name", "MaxPoNr")
+        For i = 1 To 20
+            For Each Spalte In {"PoNr", "Bezeichnung", "Netto", "Mwst", "MwstBetrag", "Brutto", "SchlBez", "Schlüssel"}
+                ÜbergabeTabelleBeExcel.Columns.Add(Spalte & "_Z" & i)
+            Next
+        Next
+        TempDataForExcel = NeueTabelle("PostenExcel", "PoNr", "PoBez", "SchlBez")
+        TempDataForExcel.Columns.Add("PoPlatzNr", GetType(Integer))
+        If leeresDeisgn Then Exit Sub
+
+        BttoLeerstehungsSum = 0
+        AnzahlLeerstehungen = 0
+        If BeAuswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.rbtBNrAskReport OrElse chkSubBn.Checked Then
+            TabelleFüllenAdrNr()
+        Else
+            TabelleFüllen()
+        End If
+    End Sub
+
+    ' Columns named with a leading # hold amounts.
+    Private Shared Function NeueTabelle(ByVal name As String, ByVal ParamArray spalten() As String) As DataTable
+        Dim tabelle As New DataTable(name)
+        For Each spalte In spalten
+            If spalte.StartsWith("#") Then tabelle.Columns.Add(spalte.Substring(1), GetType(Decimal)) Else tabelle.Columns.Add(spalte)
+        Next
+        Return tabelle
+    End Function
+
+    ''' <summary>
+    ''' Adds the tenant's row (BnRow) to the list and to the Excel table; a vacant unit (a name with "leer" or no address)
+    ''' is counted. The options add the move-in and move-out, handover and fixed-term dates and the value-securing details.
+    ''' </summary>
+    Private Sub BeBnInfosSammeln(ByVal ObjNr As Integer, ByVal BeNr As Integer, ByVal BnNr As Integer, ByVal DruckIndex As Integer, ByVal BeRow As DataRow, ByRef BnRow As DataRow, ByVal BeBnBisDat As Integer)
+        Try
+            Dim AdrNr As Integer = If(BeRow.IsNull("AdressNummer"), -1, CInt(BeRow("AdressNummer")))
+            Dim Name As String = GetBnName(AdrNr)
+            bLeerstehung = IstEinLeerstand(Name, AdrNr)
+            If bLeerstehung Then AnzahlLeerstehungen += 1
+
+            BnRow = ÜbergabeTabelleBe.NewRow
+            BnRow("ObjNr") = ObjNr
+            BnRow("DruckIndex") = DruckIndex
+            BnRow("BeNr") = BeNr
+            BnRow("BnNr") = BnNr
+            BnRow("Name") = Name
+            BnRow("BeArt") = BeKzToTxtTranslator.GetBeArtText(CInt(BeRow("BeArt")))
+            BnRow("Lage") = Trim(BeRow("BeStrasse") & " " & BeRow("BeTuerNr"))
+            BnRow("Leerstehung") = bLeerstehung
+            If chkEinAuszugdatum.Checked Then
+                BnRow("Bezugsdatum") = BeRow("BnBezugsdatum")
+                BnRow("Auszugsdatum") = BeRow("BnAuszugsDatum")
+            End If
+            If chkÜbergabedatum.Checked Then BnRow("Übergabedatum") = BeRow("BnUebergabeDatum")
+            If chkLeerBefr.Checked Then BnRow("Befristungsdatum") = BeRow("BnBefristungsDatum")
+            If chkSeperatInfo.Checked Then BnRow("Wertsicherung") = If(chkSubBn.Checked, WertsicherungsInfosSubBn(BeRow), WertsicherungsInfos(BeRow))
+            Dim Schlüsselwerte() As String = GetSchluesselWerte(ObjNr, BeNr, BeRow, False)
+            If Schlüsselwerte IsNot Nothing Then
+                BnRow("SchlBez1") = Schlüsselwerte(0)
+                BnRow("SchlBez2") = Schlüsselwerte(1)
+                BnRow("SchlBez1Wert") = Schlüsselwerte(2)
+                BnRow("SchlBez2Wert") = Schlüsselwerte(3)
+            End If
+            ÜbergabeTabelleBe.Rows.Add(BnRow)
+
+            Dim ExcelRow As DataRow = ÜbergabeTabelleBeExcel.NewRow
+            ExcelRow("ObjNr") = ObjNr
+            ExcelRow("DruckIndex") = DruckIndex
+            ExcelRow("BeNr") = BeNr
+            ExcelRow("BnNr") = BnNr
+            ExcelRow("Name") = Name
+            ÜbergabeTabelleBeExcel.Rows.Add(ExcelRow)
+        Catch ex As Exception
+            err.ProgrammName = "frmZinsliste, in BeBnInfosSammeln"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
 End Class

@@ -216,7 +216,7 @@ Partial Public Class frmZinsliste
         Try
             Using dbCon As New hvwDBConNET
                 With dbCon
-                    .pfad = HvDbPfadMand
+                    .pfad = Info.HvDbPfadMand
                     ' Units with BeArt 99 are left out of key sums.
                     beDaten = .abfrageAusführen("SELECT BeBeNr FROM BestandseinheitsDaten WHERE BeObjNr = " & objNr & " AND BeArt <> 99 ORDER BY BeObjNr, BeBeNr;")
                 End With
@@ -366,7 +366,7 @@ Partial Public Class frmZinsliste
 
         Using dbCon As New hvwDBConNET
             With dbCon
-                .pfad = HvDbPfadMand
+                .pfad = Info.HvDbPfadMand
 
                 ' This selects tenants who moved in on or before the start and leave after the
                 ' start or have no move-out date. It also selects tenants who moved in after the
@@ -389,7 +389,7 @@ Partial Public Class frmZinsliste
 
         Using dbCon As New hvwDBConNET
             With dbCon
-                .pfad = HvDbPfadMand
+                .pfad = Info.HvDbPfadMand
 
                 bnMwstDaten = .abfrageAusführen(" SELECT SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnMwstProzent, SubBnBezugsDatum, SubBnAuszugsDatum FROM SubBestandnehmerDaten " & _
                " WHERE SubBnObjNr = " & objNr & " AND ( " & _
@@ -553,5 +553,32 @@ Partial Public Class frmZinsliste
         End Try
     End Sub
 #End Region
+
+    ''' <summary>
+    ''' Collects the items of the current object (OpData) for the rent statistics, once per item and VAT rate, with the
+    ''' item's kind.
+    ''' </summary>
+    Private Sub GetPoArtProPoNr()
+        PoArtKz.Rows.Clear()
+        For Each op As DataRow In OpData.Rows
+            If PoArtKz.Select("PoNr = " & op("ObjPoNr") & " AND PoMwst = " & op("VoPoMwstProzent")).Length = 0 Then
+                Dim po() As DataRow = PoData.Select("PoNr = " & op("ObjPoNr"))
+                PoArtKz.Rows.Add(op("ObjPoNr"), op("VoPoMwstProzent"), If(po.Length > 0, po(0)("PoArtKennz"), DBNull.Value))
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The usable area (the object's area key ObjNutzflSchlNr) of the units that are charged the item.
+    ''' </summary>
+    Private Function PostenNutzFl(ByVal PoNr As Integer, ByVal ObjNr As Integer) As Decimal
+        Dim ObjRows() As DataRow = BeData.Select("ObjNummer = " & ObjNr)
+        If ObjRows.Length = 0 OrElse ObjRows(0).IsNull("ObjNutzflSchlNr") Then Return 0
+        Dim Fläche As Decimal = 0
+        For Each BeNr In OpData.Select("ObjPoNr = " & PoNr).Select(Function(op) CInt(op("VoPoBeNr"))).Distinct
+            Fläche += GetSchluesselBetragBn(ObjNr, BeNr, CInt(ObjRows(0)("ObjNutzflSchlNr")))
+        Next
+        Return Fläche
+    End Function
 
 End Class

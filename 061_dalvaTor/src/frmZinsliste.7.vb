@@ -153,7 +153,7 @@ Partial Public Class frmZinsliste
         End Try
     End Sub
 
-    Private Sub chkSubBn_CheckedChanged(sender As Object, e As System.EventArgs)
+    Private Sub chkSubBn_CheckedChanged(sender As Object, e As System.EventArgs) Handles chkSubBn.CheckedChanged
         BeAuswahl.SubBn = chkSubBn.Checked
     End Sub
 
@@ -329,9 +329,9 @@ Partial Public Class frmZinsliste
                     ÄnderungAdr = True
                     tmpAdrNr = AdrNr
 
-                    ' singleCallVermieter makes sure each landlord's subtenant list is built only
+                    ' Sub-tenants are no landlords. singleCallVermieter makes sure each landlord's subtenant list is built only
                     ' once, even if the address comes up again later.
-                    If Not singleCallVermieter.Contains(AdrNr) AndAlso funktionen.HatSubBn(ObjNr, BeData.Rows(z)("BeBeNr"), PeriodeVon, PeriodeBis) Then
+                    If Not chkSubBn.Checked AndAlso Not singleCallVermieter.Contains(AdrNr) AndAlso funktionen.HatSubBn(ObjNr, BeData.Rows(z)("BeBeNr"), PeriodeVon, PeriodeBis) Then
                         'subbündiger Vermieter wird nicht belastet, wird erst später
                         isSubVermieterdruck = True
                         vermieterDruck = True
@@ -341,7 +341,7 @@ Partial Public Class frmZinsliste
                     End If
                 End If
 
-                If vermieterDruck Then Continue For
+                If isSubVermieterdruck Then Continue For
 
                 SchlusselSelect(ObjNr)
 
@@ -531,4 +531,50 @@ Partial Public Class frmZinsliste
             Return Nothing
         End Try
     End Function
+
+    ''' <summary>
+    ''' In the list by address a tenant's rows belong to its address: ObjAdrVerarbeitung makes the object row with the
+    ''' address number as ObjNr.
+    ''' </summary>
+    Private Sub BeBnVerarbeitungProAdrNr(ByVal ObjNr As Integer, ByVal BeNr As Integer, ByVal BnNr As Integer, ByVal DruckIndex As Integer, ByVal BeRow As DataRow)
+        If BeAuswahl.b0erFlag AndAlso BeAuswahl.IstNullerObjekteAufZinsliste(ObjNr) Then
+            BeBnVerarbeitungNurSummen(ObjNr, BeNr, BnNr, DruckIndex, BeRow)
+        Else
+            BeBnVerarbeitung(ObjNr, BeNr, BnNr, DruckIndex, BeRow)
+        End If
+        ZeilenZurAdresse(ObjNr, DruckIndex, CInt(BeRow("AdressNummer")))
+    End Sub
+
+    ''' <summary>
+    ''' As BeBnVerarbeitungProAdrNr for a sub-tenant: its columns and charges go through BeBnVerarbeitung under the
+    ''' tenants' names. For a landlord's list (vermieterAdrNr above 0) the rows belong to the landlord's address.
+    ''' </summary>
+    Private Sub BeBnVerarbeitungProAdrNrSubBn(ByVal ObjNr As Integer, ByVal BeNr As Integer, ByVal BnNr As Integer, ByVal DruckIndex As Integer, ByVal BeRow As DataRow, ByVal vermieterAdrNr As Integer)
+        If BeAuswahl.b0erFlag AndAlso BeAuswahl.IstNullerObjekteAufZinsliste(ObjNr) Then
+            BeSubBnVerarbeitungNurSummen(ObjNr, BeNr, BnNr, DruckIndex, BeRow)
+        Else
+            Dim SubOpData As DataTable = OpData
+            Dim BnZeile As DataTable = BeRow.Table.Clone
+            BnZeile.Rows.Add(BeRow.ItemArray)
+            OpData = MitBnSpalten(SubOpData.Copy)
+            BeBnVerarbeitung(ObjNr, BeNr, BnNr, DruckIndex, MitBnSpalten(BnZeile).Rows(0))
+            OpData = SubOpData
+        End If
+        ZeilenZurAdresse(ObjNr, DruckIndex, If(vermieterAdrNr > 0, vermieterAdrNr, CInt(BeRow("AdressNummer"))))
+    End Sub
+
+    Private Sub ZeilenZurAdresse(ByVal ObjNr As Integer, ByVal DruckIndex As Integer, ByVal AdrNr As Integer)
+        For Each BnRow As DataRow In ÜbergabeTabelleBe.Select("DruckIndex = '" & DruckIndex & "' AND ObjNr = '" & ObjNr & "'")
+            BnRow("ObjNr") = AdrNr
+        Next
+    End Sub
+
+    ' SubBnName becomes BnName, SubVoPoBetrag VoPoBetrag and so on.
+    Private Shared Function MitBnSpalten(ByVal tabelle As DataTable) As DataTable
+        For Each Spalte As DataColumn In tabelle.Columns
+            If Spalte.ColumnName.StartsWith("Sub") Then Spalte.ColumnName = Spalte.ColumnName.Substring(3)
+        Next
+        Return tabelle
+    End Function
+
 End Class

@@ -26,7 +26,7 @@ Partial Public Class frmZinsliste
 
 
     Private Function AktuellerBnIstNichtVermieterAdresse(ByVal objNr As Integer, ByVal beNr As Integer, ByVal vermieterAdrNr As Integer) As Boolean
-        Dim tmpAdrNr = getAdrNr(Info.HvDbPfadMand, objNr, beNr, 0, -1)
+        Dim tmpAdrNr = funktionen.getAdrNr(Info.HvDbPfadMand, objNr, beNr, 0, -1)
         Return tmpAdrNr <> vermieterAdrNr
     End Function
     Private Sub OpAdrDataSelect(ByVal AdrNr As Integer, Optional ByVal vermieterDruck As Boolean = False, Optional ByVal vermieterAdrNr As Integer = 0)
@@ -167,7 +167,7 @@ Partial Public Class frmZinsliste
                 tmpRow("ObjOrt") = BeRow("ObjOrt")
                 tmpRow("ObjReAnschrift") = BeRow("ObjReStr")
             Else
-                Dim tmpAdrRow As DataRow = getAdressRow(adrNr, Info)
+                Dim tmpAdrRow As DataRow = funktionen.getAdressRow(adrNr, Info)
                 tmpRow("ObjAnschrift") = tmpAdrRow("ADRName")
                 tmpRow("ObjPlz") = tmpAdrRow("ADRPlz")
                 tmpRow("ObjOrt") = tmpAdrRow("ADROrt")

@@ -110,13 +110,13 @@ Partial Public Class frmZinsliste
         Return Convert.ToDecimal(row(FeldName))
     End Function
 
-    Private Sub cmbPostenNr_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub cmbPostenNr_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cmbPostenNr.KeyPress
         ' --> Nur Zahlen und Backspace sind gültige Eingaben!
         ' --> e.Handled muss auf True gesetzt werden, um die ungültigen Zeichen zu unterdrücken.
         e.Handled = Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = ChrW(Keys.Back))
     End Sub
 
-    Private Sub cmbPostenNr_Validated(sender As Object, e As System.EventArgs)
+    Private Sub cmbPostenNr_Validated(sender As Object, e As System.EventArgs) Handles cmbPostenNr.Validated
 
         ' Falls back to the first entry when the text is not numeric or is not one of the list
         ' entries, e.g. empty text.
@@ -129,7 +129,7 @@ Partial Public Class frmZinsliste
         End If
     End Sub
 
-    Private Sub cmdLeererDesigner_Click(sender As Object, e As EventArgs)
+    Private Sub cmdLeererDesigner_Click(sender As Object, e As EventArgs) Handles cmdLeererDesigner.Click
 
 
         ' The flag is only set while the designer runs; Finally clears it even after an exception.

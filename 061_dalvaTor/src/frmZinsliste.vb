@@ -39,6 +39,82 @@ Partial Public Class frmZinsliste
 
     Private vermieterDruck As Boolean
 
+    Private EinstCon As hvwDBCon.hvwDBConNET
+    Private EinstData As DataTable
+    ' Die Tabellen der Zinsliste eines Objekts für seine PDF-Datei
+    Private PDFÜbergabeTabelleObj, PDFÜbergabeTabelleBe, PDFÜbergabeTabelleVo, PDFÜbergabeTabelleObjSumme, PDFÜbergabeTabelleObjSummeVo, PDFÜbergabeTabelleMietstat As DataTable
+
+    Private Sub frmZinsliste_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Try
+            err.DllName = "dalvaTor"
+            setMenu(False)
+            addMenuBarItem("AuswahlHilfe_Posten", "Auswahlhilfe Posten", "")
+            MenuBar.Items("AuswahlHilfe_Posten").Enabled = False
+            AddHandler MenuBar.Items("AuswahlHilfe_Posten").Click, AddressOf PostenAuswahlhilfe
+            For Each rd In {rdMonStatus, rdMonAuswahl, rdPeriode}
+                AddHandler rd.CheckedChanged, AddressOf RadioHandler
+            Next
+            EinstCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            OpCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            SchlCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            HlpCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            PoCon = New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            ' Formate der Schlüsselwerte nach ihrer Anzahl Dezimalstellen (2, 3, sonst 1)
+            Maske = New List(Of String) From {"", "#,##0.00####", "#,##0.00", "#,##0.000"}
+            MaData = funktionen.MandSelect(Info)
+            PoSelect()
+            For Each po As DataRow In PoData.Rows
+                cmbPostenNr.Items.Add(po("PoNr").ToString)
+            Next
+            If cmbPostenNr.Items.Count > 0 Then cmbPostenNr.SelectedIndex = 0
+            EinstellungLaden()
+            BeAuswahl.init(Info)
+            rdMonStatus.Checked = True
+            ' Only user number 0 gets the designer buttons.
+            Designer.Visible = (Info.UserNr = 0)
+            cmdLeererDesigner.Visible = (Info.UserNr = 0)
+        Catch ex As Exception
+            err.ProgrammName = "frmZinsliste, in FormLoad"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Loads the options of the list from the settings (1 = ticked); a setting not yet stored is created unticked.
+    ''' </summary>
+    Private Sub EinstellungLaden()
+        Try
+            Dim Optionen As New Dictionary(Of Integer, CheckBox) From {{10, chkNurSummen}, {12, chkPoNr}, {13, chkVersandAdresse}, {201, chkSeperatInfo}, {204, chkLeerBefr}, {410, chkEinAuszugdatum},
+                {601, chkWEGNutzfl}, {602, chkAntNutzfl}, {603, chkRechDuplikat}, {604, chkGesamtFl}, {610, chkÜbergabedatum}, {611, chkMietstatistik}, {612, chkPreisProQM}}
+            EinstData = EinstCon.abfrageAusführen("SELECT * FROM AllgEinstellungen WHERE AllgEinstNr IN (10, 12, 13, 201, 204, 410, 601, 602, 603, 604, 610, 611, 612)")
+            EinstData.PrimaryKey = {EinstData.Columns("AllgEinstNr")}
+            For Each o In Optionen
+                If EinstData.Rows.Find(o.Key) Is Nothing Then
+                    Dim neu As DataRow = EinstData.NewRow
+                    neu("AllgEinstNr") = o.Key
+                    neu("AllgEinstWert") = 0
+                    neu("AllgEinstText") = "Zinsliste " & o.Value.Text
+                    EinstData.Rows.Add(neu)
+                End If
+            Next
+            EinstCon.update()
+            For Each o In Optionen
+                o.Value.Checked = Val(EinstData.Rows.Find(o.Key)("AllgEinstWert").ToString) <> 0
+            Next
+        Catch ex As Exception
+            err.ProgrammName = "frmZinsliste, in EinstellungLaden"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    Private Sub PostenAuswahlhilfe()
+        Using hilfe As New hvwAuswahlhilfen.frmPosten
+            hilfe.init(Info)
+            hilfe.ShowDialog()
+            If hilfe.ausgewählteNummer > 0 Then cmbPostenNr.Text = hilfe.ausgewählteNummer.ToString
+        End Using
+    End Sub
+
 #Region "Verarbeitung"
 
 
@@ -46,7 +122,7 @@ Partial Public Class frmZinsliste
     ''' Validates the period, loads tenants, builds the linked tables and opens the rent-roll
     ''' template in the List &amp; Label designer.
     ''' </summary>
-    Private Sub Designer_Click(sender As Object, e As EventArgs)
+    Private Sub Designer_Click(sender As Object, e As EventArgs) Handles Designer.Click
         Try
 
             ' The designer run always passes VermieterZinsliste as False.
@@ -58,7 +134,7 @@ Partial Public Class frmZinsliste
 
             BeAuswahl.b0erFlag = False
 
-            If BeAuswahl.AuswahlArt = CAuswahlhilfen.EAuswahlArt.rbtZinsliste Then
+            If BeAuswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.rbtZinsliste Then
                 BeAuswahl.bZinsliste = True
             Else
                 BeAuswahl.bZinsliste = False
@@ -95,14 +171,14 @@ Partial Public Class frmZinsliste
                     BeAuswahl.TabellenBezeichner = "BestandnehmerDaten"
                     BeAuswahl.BeBezeichner = "BnBeNr"
                     BeAuswahl.ObjBezeichner = "BnObjNr"
-                    SelectBuilder()
+                    SelectBuilderNachAdressNr()
                     BeData = BeAuswahl.getTable(PeriodeVon, PeriodeBis, Nothing)
                 Else
                     BeAuswahl.SubBn = True
                     BeAuswahl.TabellenBezeichner = "SubBestandnehmerDaten"
                     BeAuswahl.BeBezeichner = "SubBnBeNr"
                     BeAuswahl.ObjBezeichner = "SubBnObjNr"
-                    SelectBuilder()
+                    SelectBuilderNachAdressNr()
                     ' Sub-tenants are queried without period bounds; main tenants get PeriodeVon
                     ' and PeriodeBis.
                     BeData = BeAuswahl.getTable(Nothing, Nothing, Nothing)

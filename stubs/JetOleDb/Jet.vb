@@ -68,6 +68,9 @@ Friend Module Jet
         If doppelt.Count > 0 Then sql = sql.Substring(0, liste.Groups(1).Index) &
             feld.Replace(liste.Groups(1).Value, Function(m) If(doppelt.Contains(m.Groups(2).Value.ToLower()), m.Value & " AS [" & m.Value & "]", m.Value)) &
             sql.Substring(liste.Groups(1).Index + liste.Groups(1).Length)
+        ' UPDATE t SET t.x = …: SQLite names the columns that SET assigns bare.
+        r = Regex.Match(sql, "^\s*UPDATE\s+\[?(\w+)\]?\s+SET\s", I)
+        If r.Success Then sql = Regex.Replace(sql, "(\bSET\s+|,\s*)\[?" & r.Groups(1).Value & "\]?\.(?=\[?\w+\]?\s*=)", "$1", I)
         ' LIKE: Jet's * is SQLite's %.
         For Each m As Match In Regex.Matches(sql, "\bLIKE\s+\x01(\d+)\x02", I)
             texte(CInt(m.Groups(1).Value)) = text(m.Groups(1)).Replace("*"c, "%"c)

@@ -89,11 +89,64 @@ Public Class VerstaendigungTests
             CType(Feld(frm, "DruckStarten"), Button).PerformClick()
             Assert.True(meldungen.Count = 0, String.Join(vbLf, meldungen))
             Dim druck = Gedruckt("Verständigung Hoch")
-            Assert.Contains("Miete;500;10;50;550", druck)
-            Assert.Contains("Zahlungsreferenz: 000000131" & "01    IBAN: AT611904300234573201", druck)
-            Assert.Contains("Vorschreibung-Verständigung 03.2024", druck)
-            Assert.True(File.Exists(Path.Combine(ordner, "Dok", "1", "1", "3", "1", "Verst_00001-0003-01_03_2024.pdf")))
-            Assert.Equal(1, druckDialog.dtDruckProtokoll.Rows.Count)
+            Assert.Contains("0;Miete;500;10;50,00;550,00;", druck)
+            Assert.Contains("Zahlungsreferenz: 000000100301    IBAN: AT611904300234573201    BIC: BKAUATWW", druck)
+            Assert.Contains("Vorschreibung-Verständigung 03.2024;für Maier", druck)
+            ' The tenant's PDF is logged for the e-mail dispatch that the print dialog offers.
+            Assert.Equal("Verst_0001-0003-01_03_2024.pdf", druckDialog.dtDruckProtokoll.Rows(0)("HVWCreatedPrintPDF").ToString)
+        End Using
+    End Sub
+
+    ' The reprint of the e-mail log lists what went out in the chosen month.
+    <Fact>
+    Public Sub EmailProtokollNachdrucken_DrucktDieMailsDesMonats()
+        Sql("INSERT INTO EmailProtokoll VALUES (7, 1, 3, 1, 'Maier', 'maier@example.at', #3/5/2024#, 'Verst_0001-0003-01_03_2024.pdf', 3)",
+            "INSERT INTO EmailProtokoll VALUES (7, 1, 3, 1, 'Maier', 'maier@example.at', #5/5/2024#, 'Verst_0001-0003-01_05_2024.pdf', 3)")
+        Using frm = Öffnen(New hvwVerständigung.frmEmailProtokollDruck, "Email-Protokoll nachdrucken")
+            CType(Feld(frm, "rdMonAuswahl"), RadioButton).Checked = True
+            Feld(frm, "inpMonAuswahl").Text = "15.03.2024"
+            CType(Feld(frm, "DruckStarten"), Button).PerformClick()
+            Dim druck = Gedruckt("EMailProtokoll")
+            Assert.Contains("Monstat=03.2024", druck)
+            Assert.Contains("7;1;3;1;Maier;maier@example.at;True;3;05.03.2024;Verst_0001-0003-01_03_2024.pdf", druck)
+            Assert.DoesNotContain("05_2024", druck)
+        End Using
+    End Sub
+
+    ' A sub-tenant's notice: code 98 gives 20 % for a sub-tenant with VAT, the stored 10 % is corrected, and without VAT display
+    ' the gross stays the net amount.
+    <Fact>
+    Public Sub VorschreibungenHoch_SubBestandnehmer()
+        Sql("UPDATE BestandseinheitsDaten SET BeAktuellBnNr = 1",
+            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubAdrNr, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubBnMwstAusweis, SubBnVorschreibArtSymbol, SubBnEmailVersandJN) VALUES (1, 3, 1, 'Maier', 7, #1/1/2020#, #12/31/2999#, 20, 0, 1, 0)",
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoArtKennz) VALUES (2, 'Untermiete', 98, 0, 1)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoPlazierungNr, ObjPoSchlPos) VALUES (1, 2, #1/1/2000#, #12/31/2999#, 2, 0)",
+            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoMwstProzent, SubVoPoAbDatum, SubVoPoBisDatum) VALUES (1, 3, 2, 300, 10, #1/1/2024#, #12/31/2999#)")
+        Using frm = Öffnen(New hvwVerständigung.frmVerständigung, "Vorschreibungen Hoch")
+            Feld(frm, "txtVon0").Text = "1"
+            Feld(frm, "txtBis0").Text = "1"
+            CType(Feld(frm, "chkSubBn"), CheckBox).Checked = True
+            CType(Feld(frm, "DruckStarten"), Button).PerformClick()
+            Assert.True(meldungen.Count = 0, String.Join(vbLf, meldungen))
+            Assert.Contains("0;Untermiete;300;20;60,00;300;", Gedruckt("Verständigung Hoch"))
+            Assert.Equal("20", mand.abfrageAusführen("SELECT SubVoPoMwstProzent FROM SubVorschreibungen").Rows(0)(0).ToString)
+        End Using
+    End Sub
+
+    ' The options are kept in the settings: what is ticked is ticked again on the next opening and reaches the print.
+    <Fact>
+    Public Sub Optionen_BleibenGespeichert()
+        Using frm = Öffnen(New hvwVerständigung.frmVerständigung, "Vorschreibungen Hoch")
+            CType(Feld(frm, "chkKeineAnrede"), CheckBox).Checked = True
+            CType(Feld(frm, "cmbVerstAuswVorschrArt"), ComboBox).SelectedIndex = 2
+        End Using
+        Using frm = Öffnen(New hvwVerständigung.frmVerständigung, "Vorschreibungen Hoch")
+            Assert.True(CType(Feld(frm, "chkKeineAnrede"), CheckBox).Checked)
+            Assert.Equal(2, CType(Feld(frm, "cmbVerstAuswVorschrArt"), ComboBox).SelectedIndex)
+            Feld(frm, "txtVon0").Text = "1"
+            Feld(frm, "txtBis0").Text = "1"
+            CType(Feld(frm, "DruckStarten"), Button).PerformClick()
+            Assert.Contains("KeineAnrede=True", Gedruckt("Verständigung Hoch"))
         End Using
     End Sub
 End Class

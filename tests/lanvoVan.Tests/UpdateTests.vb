@@ -12,7 +12,7 @@ Public Class UpdateTests
     Private Bericht As String = ""
     Private ReadOnly Fragen As New List(Of String)
     Private ReadOnly beantwortet As New HashSet(Of Form)
-    Private ReadOnly Uhr As New Timer With {.Interval = 50}
+    Private ReadOnly Uhr As New System.Windows.Forms.Timer With {.Interval = 50}
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")

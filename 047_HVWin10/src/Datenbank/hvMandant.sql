@@ -475,3 +475,73 @@ ALTER TABLE AllgMandDaten ADD COLUMN MwstSatz1 CURRENCY;
 ALTER TABLE AllgMandDaten ADD COLUMN MwstSatz2 CURRENCY;
 UPDATE AllgMandDaten SET MwstSatz0 = 0, MwstSatz1 = 10, MwstSatz2 = 20;
 CREATE TABLE BeFreieVerwendung (FrObjNr INT, FrBeNr INT, FrTextNr INT, FrText TEXT(100), CONSTRAINT PrimaerSchluessel PRIMARY KEY (FrObjNr, FrBeNr, FrTextNr));
+-- hvwVerständigung: die Verständigung der Sub-Bestandnehmer (Vorschreibungen und Versandadressen je Sub-Bestandnehmer).
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBNUID TEXT(20);
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnAnredeSymbol INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMahnKz INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMwstProzent INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMwstAusweis INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubVersAdrNr INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnVorschreibArtSymbol INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnEmailVersandJN INT;
+ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzObjNr INT;
+ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzBeNr INT;
+ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzSubBnNr INT;
+ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzEinzugKz INT;
+ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzIBAN TEXT(34);
+CREATE TABLE SubVersandAdressen (SubVersandObjNr INT, SubVersandBeNr INT, SubVersandSubBnNr INT, SubVersandName TEXT(80), SubVersandName2 TEXT(80), SubVersandStrasse TEXT(80), SubVersandTuerNr TEXT(10), SubVersandPlz TEXT(10), SubVersandOrt TEXT(40), SubVersandBlock TEXT(10), SubVersandStiege TEXT(10), SubVersandStock TEXT(10), SubVersandNationalitätSymb TEXT(5), CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubVersandObjNr, SubVersandBeNr, SubVersandSubBnNr));
+CREATE TABLE SubVorschreibungen (SubVoPoObjNr INT, SubVoPoBeNr INT, SubVoPoNr INT, SubVoPoBetrag CURRENCY, SubVoPoMwstProzent INT, SubVoPoAbDatum DATE, SubVoPoBisDatum DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum));
+-- hvwMahnDruck: Mahngebühr JN und "bei Guthaben oder Nullsaldo Mahnstufe 0-stellen" je Bestandnehmer.
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnMahngebKz INT;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnMahnstufeNullStellen BIT DEFAULT 0;
+-- lanteRa: Saldenlisten (Sammelobjekte), Bilanz/GuV.
+ALTER TABLE ObjDaten ADD COLUMN ObjSammelObjNr INT;
+ALTER TABLE ObjDaten ADD COLUMN ObjVoranmPeriode INT;
+ALTER TABLE ObjDaten ADD COLUMN ObjFaNr INT;
+ALTER TABLE ObjDaten ADD COLUMN ObjSteuerNr TEXT(20);
+ALTER TABLE ObjDaten ADD COLUMN ObjReferat TEXT(10);
+ALTER TABLE ObjDaten ADD COLUMN ObjHeObjNr INT;
+ALTER TABLE ObjDaten ADD COLUMN ObjHeHeNr INT;
+-- dalvaTor: Zinsliste (Listentexte je Objekt, Kostenstellen, Übergabedatum; die Sub-Bestandnehmer haben dieselben Spalten).
+ALTER TABLE ObjDaten ADD COLUMN ObjNationalitätSymb TEXT(5);
+ALTER TABLE ObjDaten ADD COLUMN ObjZinslTextMRG TEXT(30);
+ALTER TABLE ObjDaten ADD COLUMN ObjZinslTextWEG TEXT(30);
+ALTER TABLE ObjDaten ADD COLUMN ObjKostenStelle INT;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnUebergabeDatum DATE;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnKostenStelle INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnKuerzungsproz INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnBefristungsDatum DATE;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnUebergabeDatum DATE;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubPersNr TEXT(20);
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnKostenStelle INT;
+-- Der Mandant sitzt in Österreich (Zinsliste und Briefe stellen das Länderkennzeichen vor die Postleitzahl).
+UPDATE AllgMandDaten SET MandNation = 'A' WHERE MandNummer = 1;
+-- hvwHeAbr: Optionen der Hauseigentümer-Abrechnung (He-Teil, Saldovorträge) und die Konten der He-Abrechnung im Objektstamm.
+ALTER TABLE AllgMandDaten ADD COLUMN MandHeAufteil INT;
+ALTER TABLE AllgMandDaten ADD COLUMN MandHeKeinSv INT;
+ALTER TABLE AllgMandDaten ADD COLUMN MandHeKeinSvAuswVorm INT;
+ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto16 TEXT(10);
+ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto17 TEXT(10);
+ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoFremdWKz TEXT(3);
+ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoFremdWBetrag CURRENCY;
+-- obtaVia: Beiblatt zur Einkommensteuererklärung (Einheitswert und AfA des Objekts, Verteilung der Aufwände, aufgelöste Rücklagen, Instandsetzungsjahre je Eigentümer).
+ALTER TABLE ObjDaten ADD COLUMN ObjEinhWertAlt CURRENCY;
+ALTER TABLE ObjDaten ADD COLUMN ObjEinhWertAltDatum DATE;
+ALTER TABLE ObjDaten ADD COLUMN ObjAfaProz DOUBLE;
+ALTER TABLE ObjDaten ADD COLUMN ObjGrossrepNeu INT;
+ALTER TABLE ObjDaten ADD COLUMN ObjInstandsNeu INT;
+ALTER TABLE ObjDaten ADD COLUMN ObjInstandhNeu INT;
+ALTER TABLE ObjDaten ADD COLUMN ObjHerstaufwNeu INT;
+ALTER TABLE HeBeiblJahresDaten ADD COLUMN HeBeiblBetrag2 CURRENCY;
+ALTER TABLE HeBeiblJahresDaten ADD COLUMN HeInstJahre INT;
+ALTER TABLE HeBeiblJahresDaten ADD COLUMN HeInstAnfJahr INT;
+-- hvwKontenDruck: Zahlungsziel of a tenant (frmBnKonten, "Zahlungsziel / Erwünscht-Am berücksichtigen").
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnZahlungsziel INT;
+-- hvwEinzAusgabe: Einzugsdaten der Bestandnehmer (SEPA-Mandat) und verbuchte Einzugsdatenträger.
+ALTER TABLE BnBankVerbind ADD COLUMN EzNummer TEXT(14);
+ALTER TABLE BnBankVerbind ADD COLUMN EzSignatur DATE;
+ALTER TABLE BnBankVerbind ADD COLUMN EzErstEinzug DATE;
+ALTER TABLE BnBankVerbind ADD COLUMN EzLetzterEinzug DATE;
+ALTER TABLE BnBankVerbind ADD COLUMN EzErsteinzugMonstat DATE;
+ALTER TABLE ObjDaten ADD COLUMN ObjMikoCreditorID TEXT(80);
+CREATE TABLE EinzugAusgabeVerbuchen (EvDateiname TEXT(255), EvJournalNrFirst INT, EvJournalNrNext INT, PRIMARY KEY(EvDateiname));
