@@ -139,7 +139,7 @@ Partial Public Class frmEinzAusgabe
     End Sub
 
 
-    Private Sub cmdOk_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdOk_Click(sender As System.Object, e As System.EventArgs) Handles cmdOk.Click
         ' DoEvents inside the processing lets the button be clicked again. This flag ignores those
         ' clicks until Finally clears it.
         If inDruckVerarbeitung Then

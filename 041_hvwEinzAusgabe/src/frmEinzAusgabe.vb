@@ -29,6 +29,10 @@ Partial Public Class frmEinzAusgabe
     Private ObjData As DataTable
     Private ObjCon As hvwDBConNET
 
+    Private EzData As DataTable
+    Private EzCon As New hvwDBConNET
+    Private ÜbergabeTabelleFRST, ÜbergabeTabelleFRSTBottom As DataTable
+
     Private MaData As DataTable
 
     Private AusgabePfad As String
@@ -293,5 +297,235 @@ Partial Public Class frmEinzAusgabe
             Return False
         End Try
     End Function
+
+    Private Sub frmEinzAusgabe_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Try
+            err.DllName = "hvwEinzAusgabe"
+            ToolBar.Visible = False
+            setMenu(False)
+            addMenuBarItem("mnuPfad", "Dateipfad-Spezifikation", "")
+            AddHandler MenuBar.Items("mnuPfad").Click, Sub()
+                                                          If FolderBrowser.ShowDialog() <> DialogResult.OK Then Exit Sub
+                                                          AusgabePfad = FolderBrowser.SelectedPath & "\"
+                                                          ErstelleDateinamenLabels()
+                                                      End Sub
+            BaCon = New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
+            ObjCon = New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            EvCon = New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            BhCon = New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+            EzCon.pfad = Info.HvDbPfadMand
+            MaData = funktionen.MandSelect(Info)
+            ' Die Dateien entstehen im Ordner der Mandantendatenbank, bis ein anderer gewählt wird.
+            AusgabePfad = Mid(Info.HvDbPfadMand, 1, InStrRev(Info.HvDbPfadMand, "\"))
+            inpMonstat.Text = Format(Info.Monatsstatus, "MM.yyyy")
+            inpDatumErstellung.Text = Format(Today, "dd.MM.yyyy")
+            inpDatumMiethaus.Text = inpDatumErstellung.Text
+            inpDatumEigentHaus.Text = inpDatumErstellung.Text
+            cmbDrive.Items.AddRange(DriveInfo.GetDrives().Where(Function(d) d.DriveType = DriveType.Removable).Select(Function(d) d.Name.Substring(0, 1)).ToArray())
+            ErstelleDateinamenLabels()
+        Catch ex As Exception
+            err.ProgrammName = "frmEinzAusgabe, in FormLoad"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    Private Sub inpMonstat_Leave(sender As Object, e As EventArgs) Handles inpMonstat.Leave, inpBLZ.Leave
+        ErstelleDateinamenLabels()
+    End Sub
+
+    ''' <summary>
+    ''' Einzugsdatei (.dat), EDIFACT- und XML-Datei im Ausgabepfad, benannt nach Bankleitzahl und Monat, z. B. EZ20111_202403.dat.
+    ''' </summary>
+    Private Sub ErstelleDateinamenLabels()
+        If Not IsDate("01." & inpMonstat.Text) Then Exit Sub
+        Dim name As String = AusgabePfad & "EZ" & Val(inpBLZ.Text) & "_" & Format(CDate("01." & inpMonstat.Text), "yyyyMM")
+        lblPfadAusgabe.Text = name & ".dat"
+        lblPfadEdifact.Text = name & ".edi"
+        lblXMLFile.Text = name & ".xml"
+    End Sub
+
+    ' Die Bank der Bankleitzahl aus dem Bankleitzahlenstamm (BaData hält nur ihre Zeile); Absender- und Empfängerbezeichnung
+    ' kommen von dort, solange keine eingegeben ist.
+    Private Sub BankLeitzPrüfung()
+        BaData = BaCon.abfrageAusführen("SELECT * FROM AllgBankDaten")
+        For Each andere In BaData.Select("BaBankleitz <> " & CInt(inpBLZ.Text))
+            BaData.Rows.Remove(andere)
+        Next
+        If BaData.Rows.Count = 0 Then Exit Sub
+        With BaData.Rows(0)
+            lblBLZ.Text = .Item("BaKurzBezeich").ToString
+            If inpAbsenderBez.Text = "" Then inpAbsenderBez.Text = .Item("BaAbsenderKz").ToString
+            If inpEmpfängerBez.Text = "" Then inpEmpfängerBez.Text = .Item("BaEmpfaengerKz").ToString
+        End With
+    End Sub
+
+    Private Function LaufwerkCheck() As Boolean
+        Return cmbDrive.SelectedItem IsNot Nothing AndAlso New DriveInfo(cmbDrive.SelectedItem & ":\").IsReady
+    End Function
+
+    ''' <summary>
+    ''' Bricht den Text an Leerzeichen um, sodass eine Zeile höchstens maxLänge Zeichen hat (ein längeres Wort bleibt ganz).
+    ''' </summary>
+    Private Function LimitStringLength(text As String, maxLänge As Integer) As String
+        Dim zeilen As New List(Of String) From {""}
+        For Each wort In text.Split(" "c)
+            If zeilen.Last.Length > 0 AndAlso zeilen.Last.Length + 1 + wort.Length > maxLänge Then zeilen.Add("")
+            zeilen(zeilen.Count - 1) = (zeilen.Last & " " & wort).TrimStart()
+        Next
+        Return String.Join(vbNewLine, zeilen)
+    End Function
+
+    ' Vorabprüfung: ein XML-Datenträger braucht die Kreditoren-ID des Mandanten (oder des Objekts).
+    Private Sub VorAbTest()
+        If chkXML.Checked AndAlso MaData.Rows(0).Item("MandCreditorID").ToString.Trim = "" Then
+            Info.NotifyService.ShowBalloonTip(5000, "Hinweis", "Im Mandantenstamm ist keine Kreditoren-ID angegeben; sie muss dann bei jedem Objekt stehen.", ToolTipIcon.Warning)
+        End If
+    End Sub
+
+    Private Sub BuildTabelle()
+        ÜbergabeTabelle = New DataTable("Einzüge")
+        For Each spalte In {"ObjNr", "BeNr", "BnNr", "Name", "IBAN", "Betrag", "Durchführung"}
+            ÜbergabeTabelle.Columns.Add(spalte)
+        Next
+    End Sub
+
+    Private Sub BuildTabelleUnverarbeitete()
+        ÜbergabeTabelleUnverarbeitete = New DataTable("Unverarbeitete")
+        For Each spalte In {"ObjNr", "BeNr", "BnNr", "Name", "Betrag", "Grund"}
+            ÜbergabeTabelleUnverarbeitete.Columns.Add(spalte)
+        Next
+    End Sub
+
+    ' Ein Feld des Datenträgers: Text linksbündig, Zahlen rechtsbündig mit Nullen, auf die Länge gebracht.
+    Private Shared Function Feld(wert As Object, länge As Integer, Optional zahl As Boolean = False) As String
+        If zahl Then Return Strings.Right(CLng(Val(Convert.ToString(wert))).ToString.PadLeft(länge, "0"c), länge)
+        Return Convert.ToString(wert).PadRight(länge).Substring(0, länge)
+    End Function
+
+    ''' <summary>
+    ''' Schreibt den Einzugsdatenträger (Sätze zu 120 Zeichen): je Objekt der Bankleitzahl (ObjData) einen Bestand mit Kopfsatz 00,
+    ''' je Bestandnehmer mit Einzug (BnBankVerbind, EzEinzugKz 1), der im Monat dort wohnt, den Umsatz 01 über seine
+    ''' Bruttovorschreibung des Monats mit dem Anschriftsatz 02, und den Endsatz 99 mit Anzahl und Summe. Ein Bestandnehmer
+    ''' ohne IBAN oder ohne Vorschreibung kommt in die Liste der unverarbeiteten. Der Umsatztext trägt Monat und Obj-Be-Bn,
+    ''' z. B. "Miete 03.2024/00012-0003-01".
+    ''' </summary>
+    Private Sub DruckVerarbeitung00erDatei(dateiPfad As String)
+        Dim monatsEnde As Date = funktionen.dhLastDayinMonth(VerarbMonstat)
+        Dim erstellt As String = Format(CDate(inpDatumErstellung.Text), "yyMMdd")
+        AnzSätze = 0
+        AnzBestände = 0
+        Using datei As New StreamWriter(dateiPfad, False, System.Text.Encoding.Default), con As New JetOleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Info.HvDbPfadMand)
+            con.Open()
+            For Each obj As DataRow In ObjData.Rows
+                Dim cmd As New JetOleDb.OleDbCommand("SELECT EzBeNr, EzBnNr, EzIBAN, EzBankltz, EzBankKontoNr, BnName, " &
+                    "(SELECT SUM(VoPoBetrag + (Int(((VoPoBetrag * VoPoMwstProzent / 100) + 0.0051) * 100) / 100)) FROM Vorschreibungen WHERE VoPoObjNr = EzObjNr AND VoPoBeNr = EzBeNr AND VoPoBnNr = EzBnNr AND VoPoAbDatum <= ? AND VoPoBisDatum >= ?) AS Betrag " &
+                    "FROM BnBankVerbind INNER JOIN BestandnehmerDaten ON (BnBankVerbind.EzObjNr = BestandnehmerDaten.BnObjNr AND BnBankVerbind.EzBeNr = BestandnehmerDaten.BnBeNr AND BnBankVerbind.EzBnNr = BestandnehmerDaten.BnBnNr) " &
+                    "WHERE EzObjNr = ? AND EzEinzugKz = 1 AND BnBezugsDatum <= ? AND (BnAuszugsDatum >= ? OR BnAuszugsDatum <= ?) ORDER BY EzBeNr, EzBnNr", con)
+                For Each wert As Object In {monatsEnde, VerarbMonstat, obj("ObjNummer"), monatsEnde, VerarbMonstat, #1/1/1900#}
+                    cmd.Parameters.Add(New JetOleDb.OleDbParameter("", wert))
+                Next
+                Dim einzüge As New DataTable
+                einzüge.Load(cmd.ExecuteReader())
+                Dim objNr As Integer = obj("ObjNummer")
+                Dim durchführung As String = If(obj("ObjTypus").ToString = "1", inpDatumEigentHaus, inpDatumMiethaus).Text
+                Dim absender As String = If(obj("ObjMikoBezeich").ToString = "", inpAbsenderBez.Text, obj("ObjMikoBezeich").ToString)
+                Dim umsätze As New List(Of String)
+                Dim summe As Long = 0
+                For Each ez As DataRow In einzüge.Rows
+                    Dim betrag As Long = CLng(Math.Round(Val(Convert.ToString(ez("Betrag"), Globalization.CultureInfo.InvariantCulture)) * 100))
+                    Dim grund As String = If(ez("EzIBAN").ToString.Trim = "", "kein IBAN", If(betrag <= 0, "keine Vorschreibung", ""))
+                    If grund <> "" Then
+                        ÜbergabeTabelleUnverarbeitete.Rows.Add(objNr, ez("EzBeNr"), ez("EzBnNr"), ez("BnName"), betrag / 100, grund)
+                        Continue For
+                    End If
+                    Dim text As String = "Miete " & Format(VerarbMonstat, "MM.yyyy") & "/" & Format(objNr, "00000") & "-" & Format(ez("EzBeNr"), "0000") & "-" & Format(ez("EzBnNr"), "00")
+                    umsätze.Add("05" & Space(3) & Feld(betrag, 11, True) & Feld(ez("EzBankltz"), 7, True) & Feld(ez("EzBankltz"), 5, True) & Feld(ez("EzBankKontoNr"), 11, True) &
+                                Feld(ez("EzBankltz"), 5, True) & Feld(obj("ObjMiKontoNr"), 11, True) & Space(7) & Feld(text, 28) & Feld(objNr & Format(ez("EzBeNr"), "0000") & Format(ez("EzBnNr"), "00"), 12, True) &
+                                "000000" & "00" & Format(CDate(durchführung), "yyMMdd") & "00" & "01")
+                    umsätze.Add("05" & Feld(ez("BnName"), 38) & Space(40) & Feld(absender, 38) & "02")
+                    ÜbergabeTabelle.Rows.Add(objNr, ez("EzBeNr"), ez("EzBnNr"), ez("BnName"), ez("EzIBAN"), betrag / 100, durchführung)
+                    summe += betrag
+                Next
+                If umsätze.Count = 0 Then Continue For
+                AnzBestände += 1
+                AnzSätze += umsätze.Count \ 2
+                Dim bank As String = Feld(inpBLZ.Text, 7, True) & Feld(0, 11, True) & erstellt
+                datei.WriteLine("00" & Space(14) & Feld(AnzBestände, 8, True) & bank & Space(6) & Feld(obj("ObjMikoBankltz"), 7, True) & Feld(obj("ObjMiKontoNr"), 11, True) & Feld(absender, 38) & Space(8) & "00")
+                umsätze.ForEach(AddressOf datei.WriteLine)
+                datei.WriteLine("99" & Feld(summe, 14, True) & Feld(AnzBestände, 8, True) & bank & Feld(umsätze.Count \ 2, 6, True) & Feld(obj("ObjMikoBankltz"), 7, True) & Feld(obj("ObjMiKontoNr"), 11, True) &
+                                Feld(summe, 14, True) & Feld(summe, 14, True) & Space(10) & Feld(0, 8, True) & "99")
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Setzt den Einzugsdatenträger in eine EDIFACT-Nachricht DIRDEB um (lblPfadEdifact): je Bestand das Gläubigerkonto, je
+    ''' Umsatz Durchführungsdatum, Betrag, Schuldnerkonto und Text.
+    ''' </summary>
+    Private Sub DirDebConverter(anzahl As Integer)
+        Dim segmente As New List(Of String) From {"UNH+1+DIRDEB:D:96A:UN", "BGM+380+" & Path.GetFileNameWithoutExtension(lblPfadAusgabe.Text) & "+9", "DTM+137:" & Format(Today, "yyyyMMdd") & ":102"}
+        Dim zeilen() As String = File.ReadAllLines(lblPfadAusgabe.Text, System.Text.Encoding.Default)
+        Dim bestand As Integer = 0, umsatz As Integer = 0
+        For i As Integer = 0 To zeilen.Length - 1
+            Dim z As String = zeilen(i)
+            Select Case z.Substring(118, 2)
+                Case "00"
+                    bestand += 1 : umsatz = 0
+                    segmente.Add("LIN+" & bestand)
+                    segmente.Add("FII+BF+" & z.Substring(61, 11).TrimStart("0"c) & ":" & Sonderzeichenkonvertierung(RTrim(z.Substring(72, 38))) & "+:::" & z.Substring(54, 7).TrimStart("0"c) & ":25:5+AT")
+                Case "01"
+                    umsatz += 1
+                    segmente.Add("SEQ++" & umsatz)
+                    segmente.Add("DTM+203:20" & z.Substring(110, 6) & ":102")
+                    segmente.Add("MOA+9:" & (CLng(z.Substring(5, 11)) / 100).ToString(Globalization.CultureInfo.InvariantCulture) & ":EUR")
+                    segmente.Add("FII+OR+" & z.Substring(28, 11).TrimStart("0"c) & ":" & Sonderzeichenkonvertierung(RTrim(zeilen(i + 1).Substring(2, 38))) & "+:::" & z.Substring(39, 5).TrimStart("0"c) & ":25:5+AT")
+                    segmente.Add("FTX+PMD+++" & Sonderzeichenkonvertierung(RTrim(z.Substring(62, 28))))
+            End Select
+        Next
+        segmente.Add("CNT+2:" & anzahl)
+        segmente.Add("UNT+" & (segmente.Count + 1) & "+1")
+        File.WriteAllText(lblPfadEdifact.Text, "UNA:+.? 'UNB+UNOC:3+" & Sonderzeichenkonvertierung(inpAbsenderBez.Text) & "+" & Sonderzeichenkonvertierung(inpEmpfängerBez.Text) & "+" & Format(Now, "yyMMdd:HHmm") & "+1'" &
+                          String.Join("'", segmente) & "'UNZ+1+1'", System.Text.Encoding.Default)
+    End Sub
+
+    ' Die Mandatsbriefe zu den Ersteinzügen (FRST) des XML-Datenträgers.
+    Private Sub DruckFirstMandate()
+        If ÜbergabeTabelleFRST Is Nothing OrElse ÜbergabeTabelleFRST.Rows.Count = 0 Then Exit Sub
+        Dim mandate As New DataSet
+        mandate.Tables.Add(ÜbergabeTabelleFRST)
+        mandate.Tables.Add(ÜbergabeTabelleFRSTBottom)
+        Info.ListLabel.SetDataBinding(mandate)
+        Info.ListLabel.AutoProjectFile = Info.HvDbPfadTemplate & "\Templates\EinzugMandat.lst"
+        hvwPrinter = New quariRa.hvwPrintDialog
+        hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
+        hvwPrinter.ShowDialog()
+    End Sub
+
+    ' EndToEndId aus Obj-Be-Bn des Umsatztexts, Durchführungsdatum (TTMMJJ) und Monat (MMJJ), z. B. 000120003011503240324.
+    Private Function CreateEndToEndId(text As String, datum As String, monat As String) As String
+        Return Mid(text, 15, 5) & Mid(text, 21, 4) & Mid(text, 26, 2) & datum & monat
+    End Function
+
+    ' Setzt in freiem Text das EDIFACT-Freigabezeichen ? vor +, : und '.
+    Private Function Sonderzeichenkonvertierung(ByVal InputString As String) As String
+        Return System.Text.RegularExpressions.Regex.Replace(InputString, "[+:']", "?$0")
+    End Function
+
+    ' Die Sätze des Einzugsdatenträgers, wie XMLDirDeb2 sie liest.
+    Private Class V2Record00
+        Public BelegArt, Leer1, BestandsKontrollNr, BLZEmpfaenger, KontoEmpfaenger, DatumErstellung, Leer2, BLZAbsender, KontoAbsender, NameAbsender, Leer3, SatzArt As String
+    End Class
+
+    Private Class V2Record01
+        Public BelegArt, Leer1, Betrag, LeitwegA, LeitwegB, KontoEmpfaenger, BLZEmpfaenger, KontoAuftraggeber, Leer2, Text, IdentiNr, KlauselDatum, FunktionsSchluessel, FormularArt, BuchungsDatum, AnzahlTextzeilen, SatzArt As String
+    End Class
+
+    Private Class V2Record02
+        Public BelegArt, NameEmpfaenger, AnschriftEmpfaenger, Leer1, NameAuftraggeber, SatzArt As String
+    End Class
+
+    Private Class V2Record99
+        Public BelegArt, KontrollSumme1, BestandsKontrollNr, BLZEmpfaenger, KontoEmpfaenger, DatumErstellung, AnzahlUmsaetze, BLZAbsender, KontoAbsender, KontrollSumme2, KontrollSumme3, Leer1, AnzahlZusatzInfoZeilen, SatzArt As String
+    End Class
 
 End Class

@@ -33,7 +33,7 @@ Partial Public Class frmExport
                 inpVonDatum.Text = "01." & Info.Monatsstatus.Month & "." & Info.Monatsstatus.Year
                 ' In monthly mode the period defaults to the current status month, from its first
                 ' to its last day.
-                inpBisDatum.Text = dhLastDayinMonth(CDate(inpVonDatum.Text)).ToString
+                inpBisDatum.Text = funktionen.dhLastDayinMonth(CDate(inpVonDatum.Text)).ToString
 
                 FillTabellenCombo()
             End If
@@ -61,7 +61,7 @@ Partial Public Class frmExport
             'AE holen für Berechtigter und Verfasser im  Deckblatt
             Call AESelect()
             'Mandantendaten holen
-            MaData = MandSelect(Info)
+            MaData = funktionen.MandSelect(Info)
 
             ' Only UserNr 0 keeps the report designer button.
             If Info.UserNr <> 0 Then
@@ -112,7 +112,7 @@ Partial Public Class frmExport
 
             ' Runs last so read-only mode overrides the enabling above.
             If Info.Zugriffsrecht.AllgBuSchnittstelle = Zugriffsrechte.Berechtigung.KeinZugriff Then
-                nurLesen(Me)
+                funktionen.nurLesen(Me)
                 DruckStarten.Enabled = False
             End If
         Catch ex As Exception
@@ -124,7 +124,7 @@ Partial Public Class frmExport
     ''' <summary>
     ''' Closes every connection the form opened, including ExportCon.
     ''' </summary>
-    Overrides Sub DatenbankenSchließen()
+    Overrides Sub DatenbankenSchließen() Handles Me.VisibleChanged, Me.FormClosed
         ZsCon.schließen()
         ExpCon.schließen()
         AeCon.schließen()
@@ -192,7 +192,7 @@ Partial Public Class frmExport
 
         ' The From field holds month.year, and "01." turns it into the first day of that month.
         DatVon = CDate("01." & inpVonDatum.Text)
-        DatBis = dhLastDayinMonth(CDate(inpBisDatum.Text))
+        DatBis = funktionen.dhLastDayinMonth(CDate(inpBisDatum.Text))
 
         ' Compares the last four characters of the text, so both entries must end in a four-digit
         ' year.
@@ -291,7 +291,7 @@ Partial Public Class frmExport
             jahresdatum = CDate("01." & jahresdatum.Month & "." & jahresdatum.Year)
 
             Dim akMonatInt As Integer = jahresdatum.Month
-            Dim akMonaT As String = dhLastDayinMonth(jahresdatum).ToString
+            Dim akMonaT As String = funktionen.dhLastDayinMonth(jahresdatum).ToString
             ' DataTable.Select date literals are read as month/day/year. The day is cut from the
             ' ToString of the month's last day, which assumes the text starts with a two-digit
             ' day. Example: BuDatum 15.02.2024 gives MonatVon "02/01/2024" and akMonaT
@@ -356,7 +356,7 @@ Partial Public Class frmExport
         End If
     End Function
 
-    Private Sub KundenAnsichtSwitch()
+    Private Sub KundenAnsichtSwitch() Handles cmbKundenAuswahl.SelectedIndexChanged
         ' The combo is only filled for license 99 or UserNr 0. For everyone else, leave the
         ' settings from FormLoad alone.
         If cmbKundenAuswahl.Items.Count = 0 Then Exit Sub
@@ -375,7 +375,7 @@ Partial Public Class frmExport
             Case 1
                 'Fenrivex
                 inpVonDatum.Text = CDate("01." & Now.Month & "." & Now.Year)
-                inpBisDatum.Text = dhLastDayinMonth(Now)
+                inpBisDatum.Text = funktionen.dhLastDayinMonth(Now)
                 chkTabelleWaehlen.Visible = True
                 cmbTabellen.Visible = True
                 bFenrivexKz = True

@@ -97,7 +97,7 @@ Partial Public Class frmExport
                 ObjAuswahl.TabellenBezeichner = x$
                 ObjAuswahl.ObjBezeichner = tmpSpalte2$
                 If bFenrivexKz = False Then
-                    ObjAuswahl.ZusatzParameter = " AND " & tmpSpalte1$ & " BETWEEN DateValue('" & Me.inpVonDatum.Text & "') AND DateValue('" & Me.inpBisDatum.Text & "') AND BuText1 NOT LIKE '*Bk-Abrechnung*'"
+                    ObjAuswahl.ZusatzParameter = " AND " & tmpSpalte1$ & " BETWEEN DateValue('" & Me.inpVonDatum.Text & "') AND DateValue('" & tmpDatumBis.ToString & "') AND BuText1 NOT LIKE '*Bk-Abrechnung*'"
                 Else
                     ObjAuswahl.ZusatzParameter = " AND " & tmpSpalte1$ & " BETWEEN DateValue('" & tmpDatumVon.ToString & "') AND DateValue('" & tmpDatumBis.ToString & "') AND BuText1 NOT LIKE '*Bk-Abrechnung*'"
                 End If
@@ -106,7 +106,7 @@ Partial Public Class frmExport
             Else
                 ObjAuswahl.TabellenBezeichner = x$
                 ObjAuswahl.ObjBezeichner = tmpSpalte2$
-                ObjAuswahl.ZusatzParameter = " AND " & tmpSpalte1$ & " BETWEEN DateValue('" & Me.inpVonDatum.Text & "') AND DateValue('" & Me.inpBisDatum.Text & "')"
+                ObjAuswahl.ZusatzParameter = " AND " & tmpSpalte1$ & " BETWEEN DateValue('" & Me.inpVonDatum.Text & "') AND DateValue('" & tmpDatumBis.ToString & "')"
                 ObjAuswahl.OrderParamter = " ORDER BY " & tmpSpalte2$ & "," & tmpSpalte1$
                 Me.ExpData = ObjAuswahl.getTable(Date.MinValue, Date.MinValue, Nothing)
             End If

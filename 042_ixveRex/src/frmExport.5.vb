@@ -22,9 +22,9 @@ Partial Public Class frmExport
         Try
             ObjAuswahl.TabellenBezeichner = tbl
             ObjAuswahl.ObjBezeichner = FldObj
-            ' Single quotes in the typed dates are doubled so they stay inside the literal. The
+            ' The from date is quoted as typed, the period ends on the last day of the to-month. The
             ' pattern drops entries whose text contains Bk-Abrechnung.
-            ObjAuswahl.ZusatzParameter = " AND " + FldDate + " BETWEEN DateValue('" + Replace(inpVonDatum.Text, "'", "''") + "') AND DateValue('" + Replace(inpBisDatum.Text, "'", "''") + "') AND BuText1 NOT LIKE '*Bk-Abrechnung*'"
+            ObjAuswahl.ZusatzParameter = " AND " + FldDate + " BETWEEN DateValue('" + Replace(inpVonDatum.Text, "'", "''") + "') AND DateValue('" + funktionen.dhLastDayinMonth(CDate("01." & inpBisDatum.Text)).ToString + "') AND BuText1 NOT LIKE '*Bk-Abrechnung*'"
             ObjAuswahl.OrderParamter = " ORDER BY BuObjNr"
 
             ZsData = ObjAuswahl.getTable()
@@ -122,7 +122,7 @@ Partial Public Class frmExport
 
             ObjAuswahl.TabellenBezeichner = tbl
             ObjAuswahl.ObjBezeichner = FldObj
-            ObjAuswahl.ZusatzParameter = " AND " + FldDate + " BETWEEN DateValue('" + Replace(inpVonDatum.Text, "'", "''") + "') AND DateValue('" + Replace(inpBisDatum.Text, "'", "''") + "')"
+            ObjAuswahl.ZusatzParameter = " AND " + FldDate + " BETWEEN DateValue('" + Replace(inpVonDatum.Text, "'", "''") + "') AND DateValue('" + funktionen.dhLastDayinMonth(CDate("01." & inpBisDatum.Text)).ToString + "')"
             ObjAuswahl.OrderParamter = " ORDER BY BbObjNr, BbBeNr, BbBnNr"
 
             ZsData = ObjAuswahl.getTable()

@@ -88,7 +88,7 @@ Partial Class frmExport
         Me.inpVonDatum.AnzDezimalzahlen = 0
         Me.inpVonDatum.BearbNummer = 0
         Me.inpVonDatum.Fehlermeldungen = False
-        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpVonDatum.KeinMinus = False
         Me.inpVonDatum.KeinTausendPkt = False
         Me.inpVonDatum.Location = New System.Drawing.Point(97, 191)
@@ -106,7 +106,7 @@ Partial Class frmExport
         Me.inpBisDatum.AnzDezimalzahlen = 0
         Me.inpBisDatum.BearbNummer = 0
         Me.inpBisDatum.Fehlermeldungen = False
-        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpBisDatum.KeinMinus = False
         Me.inpBisDatum.KeinTausendPkt = False
         Me.inpBisDatum.Location = New System.Drawing.Point(203, 192)
@@ -152,7 +152,7 @@ Partial Class frmExport
         Me.inpTrennzeichen.AnzDezimalzahlen = 0
         Me.inpTrennzeichen.BearbNummer = 0
         Me.inpTrennzeichen.Fehlermeldungen = False
-        Me.inpTrennzeichen.FeldType = InputFeld.InputField.EFeldType.Zeichenfolge
+        Me.inpTrennzeichen.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTrennzeichen.KeinMinus = False
         Me.inpTrennzeichen.KeinTausendPkt = False
         Me.inpTrennzeichen.Location = New System.Drawing.Point(172, 434)
@@ -233,7 +233,7 @@ Partial Class frmExport
         Me.inpFileName.AnzDezimalzahlen = 0
         Me.inpFileName.BearbNummer = 0
         Me.inpFileName.Fehlermeldungen = False
-        Me.inpFileName.FeldType = InputFeld.InputField.EFeldType.Zeichenfolge
+        Me.inpFileName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFileName.KeinMinus = False
         Me.inpFileName.KeinTausendPkt = False
         Me.inpFileName.Location = New System.Drawing.Point(137, 471)
@@ -358,7 +358,7 @@ Partial Class frmExport
         Me.inpTextdateiEndung.AnzDezimalzahlen = 0
         Me.inpTextdateiEndung.BearbNummer = 0
         Me.inpTextdateiEndung.Fehlermeldungen = False
-        Me.inpTextdateiEndung.FeldType = InputFeld.InputField.EFeldType.Zeichenfolge
+        Me.inpTextdateiEndung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextdateiEndung.KeinMinus = False
         Me.inpTextdateiEndung.KeinTausendPkt = False
         Me.inpTextdateiEndung.Location = New System.Drawing.Point(171, 26)

@@ -231,7 +231,7 @@ Partial Class frmExportfelderDefinieren
         Me.inpFAuffuell.AnzDezimalzahlen = 0
         Me.inpFAuffuell.BearbNummer = 0
         Me.inpFAuffuell.Fehlermeldungen = False
-        Me.inpFAuffuell.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpFAuffuell.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpFAuffuell.KeinMinus = True
         Me.inpFAuffuell.KeinTausendPkt = True
         Me.inpFAuffuell.Location = New System.Drawing.Point(343, 238)
@@ -334,7 +334,7 @@ Partial Class frmExportfelderDefinieren
         Me.inpFFreierText.BearbNummer = 0
         Me.inpFFreierText.Enabled = False
         Me.inpFFreierText.Fehlermeldungen = False
-        Me.inpFFreierText.FeldType = InputFeld.InputField.EFeldType.NormaleEingabe
+        Me.inpFFreierText.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFFreierText.KeinMinus = False
         Me.inpFFreierText.KeinTausendPkt = False
         Me.inpFFreierText.Location = New System.Drawing.Point(32, 182)
@@ -407,7 +407,7 @@ Partial Class frmExportfelderDefinieren
         Me.inpFLen.AnzDezimalzahlen = 0
         Me.inpFLen.BearbNummer = 0
         Me.inpFLen.Fehlermeldungen = False
-        Me.inpFLen.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpFLen.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpFLen.KeinMinus = True
         Me.inpFLen.KeinTausendPkt = True
         Me.inpFLen.Location = New System.Drawing.Point(343, 110)
@@ -434,7 +434,7 @@ Partial Class frmExportfelderDefinieren
         Me.inpFZUeberschrift.AnzDezimalzahlen = 0
         Me.inpFZUeberschrift.BearbNummer = 0
         Me.inpFZUeberschrift.Fehlermeldungen = False
-        Me.inpFZUeberschrift.FeldType = InputFeld.InputField.EFeldType.NormaleEingabe
+        Me.inpFZUeberschrift.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFZUeberschrift.KeinMinus = False
         Me.inpFZUeberschrift.KeinTausendPkt = False
         Me.inpFZUeberschrift.Location = New System.Drawing.Point(32, 55)

@@ -256,7 +256,7 @@ Public Class frmExportfelderDefinieren
         anzeigeTextToDbValue = New Dictionary(Of String, String)
 
         anzeigeTextToDbValue.Add("rechts", "re")
-        anzeigeTextToDbValue.Add("links", "l")
+        anzeigeTextToDbValue.Add("links", "li")
 
         anzeigeTextToDbValue.Add("ohne", "k")
         anzeigeTextToDbValue.Add("vorne", "v")
@@ -1052,12 +1052,12 @@ Public Class frmExportfelderDefinieren
 
         Dim conStr As String = exportFeldCon.OLEconnection.ConnectionString
 
-        ' The lengths are read from HV01.MDB. The path comes from exportFeldCon's connection
-        ' string by replacing the hv00.mdb file name, in either spelling.
+        ' The lengths are read from the client database (Info.HvDbPfadMand). The path comes from exportFeldCon's
+        ' connection string by replacing the hv00.mdb file name, in either spelling, with the client's file name.
         If conStr.IndexOf("hv00.mdb") > 0 Then
-            conStr = conStr.Replace("hv00.mdb", "HV01.MDB")
+            conStr = conStr.Replace("hv00.mdb", IO.Path.GetFileName(Info.HvDbPfadMand))
         ElseIf conStr.IndexOf("HV00.MDB") > 0 Then
-            conStr = conStr.Replace("HV00.MDB", "HV01.MDB")
+            conStr = conStr.Replace("HV00.MDB", IO.Path.GetFileName(Info.HvDbPfadMand))
         End If
 
         adoxCon.Open(conStr)

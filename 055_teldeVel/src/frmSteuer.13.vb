@@ -20,6 +20,8 @@ Partial Public Class frmSteuer
     Public Enum Art
         VoranmeldFormularInklDruck = 6
         VoranmeldKontendetailListe = 1
+        VoranmeldFormularOhneDruck = 2
+        JahreserklFormularInklDruck = 7
         VoranmeldListendruck = 3
         JahreserklListendruck = 4
         JahreserklKontendetailListe = 5

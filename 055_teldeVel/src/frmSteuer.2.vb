@@ -109,7 +109,7 @@ Partial Public Class frmSteuer
             ' This default is set for every report kind, even when the field is hidden.
             inpPerDatum.Text = DateSerial(Now.Year, DateAndTime.Now.Month - 2, 1)
 
-            MaData = MandSelect(Info)
+            MaData = funktionen.MandSelect(Info)
             ' Assumes the client query returns at least one row. An empty table throws here and is
             ' reported through the Catch below.
             With MaData.Rows(0)

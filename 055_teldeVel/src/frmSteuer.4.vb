@@ -32,7 +32,7 @@ Partial Public Class frmSteuer
             SammelObjVerarbeitung = False
             ' 1. Objektbestimmung und Exlusion Einzelobjekte innerhalb Sammelobjekte mit Einzeldarstellung
             If KanzleiVerarb Then
-                formObjNr = FormatierteObjNr(0)
+                formObjNr = funktionen.FormatierteObjNr(0)
             Else
                 With ObjRow
                     formObjNr = funktionen.FormatierteObjNr(CInt(.Item("ObjNummer")))

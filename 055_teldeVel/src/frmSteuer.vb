@@ -228,7 +228,7 @@ Partial Public Class frmSteuer
         Me.inpVonDatum.AnzDezimalzahlen = 0
         Me.inpVonDatum.BearbNummer = 0
         Me.inpVonDatum.Fehlermeldungen = False
-        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.CtrlMonatDatum
+        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpVonDatum.KeinMinus = False
         Me.inpVonDatum.KeinTausendPkt = False
         Me.inpVonDatum.Location = New System.Drawing.Point(82, 186)
@@ -264,7 +264,7 @@ Partial Public Class frmSteuer
         Me.inpPerDatum.AnzDezimalzahlen = 0
         Me.inpPerDatum.BearbNummer = 0
         Me.inpPerDatum.Fehlermeldungen = False
-        Me.inpPerDatum.FeldType = InputFeld.InputField.EFeldType.CtrlMonatDatum
+        Me.inpPerDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpPerDatum.KeinMinus = False
         Me.inpPerDatum.KeinTausendPkt = False
         Me.inpPerDatum.Location = New System.Drawing.Point(82, 209)
@@ -291,7 +291,7 @@ Partial Public Class frmSteuer
         Me.inpBisDatum.AnzDezimalzahlen = 0
         Me.inpBisDatum.BearbNummer = 0
         Me.inpBisDatum.Fehlermeldungen = False
-        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.CtrlMonatDatum
+        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpBisDatum.KeinMinus = False
         Me.inpBisDatum.KeinTausendPkt = False
         Me.inpBisDatum.Location = New System.Drawing.Point(206, 186)
@@ -318,7 +318,7 @@ Partial Public Class frmSteuer
         Me.inpVoranmDatum.AnzDezimalzahlen = 0
         Me.inpVoranmDatum.BearbNummer = 0
         Me.inpVoranmDatum.Fehlermeldungen = False
-        Me.inpVoranmDatum.FeldType = InputFeld.InputField.EFeldType.ctrlDatum
+        Me.inpVoranmDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpVoranmDatum.KeinMinus = False
         Me.inpVoranmDatum.KeinTausendPkt = False
         Me.inpVoranmDatum.Location = New System.Drawing.Point(144, 245)

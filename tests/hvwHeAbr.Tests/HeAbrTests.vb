@@ -17,6 +17,7 @@ Public Class HeAbrTests
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        DebugDialoge.Melden()
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
         Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjBuKonto3, ObjBuKonto16) VALUES (12, 'Hauptstraße 1', '1010', 'Wien', '3300', '9800')",
             "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeName2, HeAnteile) VALUES (12, 1, 'Maier', '', 60)",

@@ -43,7 +43,11 @@ Public Class DirektbuchenTests
         mand.abfrageAusführen("INSERT INTO AdDaten (AdNr, AdArtCode, AdName) VALUES (77, 2, 'Installateur Maier')")
     End Sub
 
+    ' The program closes a form's tab with Close, which also closes the form's databases.
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In host.Controls.OfType(Of TabControl).SelectMany(Function(t) t.Controls.Cast(Of Control).SelectMany(Function(p) p.Controls.OfType(Of Form))).ToList
+            f.Close()
+        Next
         host.Dispose()
         Info.NotifyService.Dispose()
     End Sub
@@ -103,7 +107,7 @@ Public Class DirektbuchenTests
 
     <Fact>
     Public Sub Sachbuchung_MitVorsteuer_GegenBank_SchreibtNettoUstUndGegenbuchung_SchließtDenKreis_UndDrucktDasJournal()
-        Using frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
+        Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
             Gegenbuchung(frm, "120", "S")
             Eingeben(frm, "inpObjNr=1", "inpKontoNr=4000", "inpBetrag=120", "inpText1=Installateur")
             Assert.Equal("20,00", Text(frm, "inpUstBetrag"))
@@ -115,7 +119,6 @@ Public Class DirektbuchenTests
             Assert.Equal("0", Text(frm, "inpObjNr"))
             Beantworten("hvwPrintDialog", "cmdDrucken")
             Menü(frm, 2)
-        End Using
         Dim druck = File.ReadAllText(Path.Combine(ordner, "BuJournal.txt"))
         Assert.Contains("MandantName1=Mandant 1", druck)
         Assert.Equal(3, druck.Split({vbLf}, StringSplitOptions.None).Count(Function(z) z.Contains("Installateur")))
@@ -124,13 +127,12 @@ Public Class DirektbuchenTests
     ' A tenant's payment goes to the tenant's account and, as BN-Sammelbuchung, to the object's collective account ObjBuKonto1.
     <Fact>
     Public Sub Bestandnehmerzahlung_GehtAufsBnKontoUndAufsBnSammelkonto()
-        Using frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
+        Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
             Gegenbuchung(frm, "500", "S")
             CType(frm.Controls.Find("cmbBuchArt", True)(0), ComboBox).SelectedIndex = 4
             Eingeben(frm, "inpObjNr=1", "inpBeNr=3", "inpBnNr=1", "inpBetrag=500", "inpText1=Miete April")
             Assert.Equal("Huber", Text(frm, "lblEinzelKontoBezeichnung"))
             Speichern(frm)
-        End Using
         Assert.Equal({"1|3|1|500|H|2800|1|3"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbGegKontoNr, BbJournalNr, BbArt FROM BestandnehmerBuchungen"))
         Assert.Equal({"2800|500|0|S|2|000301|1", "2300|500|0|H|51|2800|1"}, Zeilen(ObjBuchungen))
         Assert.Equal({"1|3|1|1"}, Zeilen("SELECT * FROM BestandnehmerSalden"))
@@ -139,13 +141,12 @@ Public Class DirektbuchenTests
     ' A creditor booking goes through the creditor booking class: the creditor's account and the collective account ObjBuKonto5.
     <Fact>
     Public Sub Kreditorenbuchung_GehtAufsKreditorenkontoUndAufsKreditorenSammelkonto()
-        Using frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
+        Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
             Gegenbuchung(frm, "50", "H")
             CType(frm.Controls.Find("cmbBuchArt", True)(0), ComboBox).SelectedIndex = 1
             Eingeben(frm, "inpObjNr=1", "inpKontoNr=77", "inpBetrag=50", "inpText1=Rechnung 12")
             Assert.Equal("Installateur Maier", Text(frm, "lblEinzelKontoBezeichnung"))
             Speichern(frm)
-        End Using
         Assert.Equal({"1|77|50|S|-1|4|2800|1"}, Zeilen("SELECT KbObjNr, KbKontoNr, KbBetrag, KbSH, KbSHVorzeichen, KbArt, KbGegKontoNr, KbJournalNr FROM KreditorenBuchungen"))
         Assert.Equal({"2800|50|0|H|2|77|1", "3300|50|0|S|52|2800|1"}, Zeilen(ObjBuchungen))
         Assert.Equal({"1|77|1"}, Zeilen("SELECT * FROM KreditorenSalden"))
@@ -154,7 +155,7 @@ Public Class DirektbuchenTests
     ' Until the single bookings add up to the counter-booking the circle stays open; each booking of the circle draws the next number.
     <Fact>
     Public Sub OffenerBuchungskreis_LässtSichNichtAbschließen_BisDerRestVerbuchtIst()
-        Using frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
+        Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
             Gegenbuchung(frm, "150", "S")
             Eingeben(frm, "inpObjNr=1", "inpKontoNr=2500", "inpBetrag=100")
             Speichern(frm)
@@ -164,7 +165,6 @@ Public Class DirektbuchenTests
             Eingeben(frm, "inpKontoNr=2500", "inpBetrag=50")
             Speichern(frm)
             Assert.Equal("0,00", Text(frm, "lblNochZuVerbuchen"))
-        End Using
         Assert.Equal({"2500|100|0|H|1|2800|1", "2500|50|0|H|1|2800|1", "2800|100|0|S|2|2500|1", "2800|50|0|S|2|2500|1"},
                      Zeilen(ObjBuchungen & ", BuNr"))
         Assert.Equal({"2024|1|2500|2", "2024|1|2800|2"}, Zeilen("SELECT * FROM ObjKanzleiSalden ORDER BY SsKontoNr"))
@@ -172,11 +172,10 @@ Public Class DirektbuchenTests
 
     <Fact>
     Public Sub Buchung_AußerhalbDesBuchungsjahres_WirdNichtGespeichert()
-        Using frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
+        Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
             Gegenbuchung(frm, "120", "S")
             Eingeben(frm, "inpDatum=31.12.2023", "inpObjNr=1", "inpKontoNr=4000", "inpBetrag=120")
             Menü(frm, 0)
-        End Using
         Assert.Empty(Zeilen(ObjBuchungen))
         Assert.Empty(Zeilen("SELECT * FROM BhJahresDaten"))
     End Sub
@@ -184,7 +183,7 @@ Public Class DirektbuchenTests
     ' Removing the only booking of the journal removes its rows and the journal, so the next booking starts journal 1 again.
     <Fact>
     Public Sub EinzigeBuchungEntfernen_EntferntAuchDasJournal()
-        Using frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
+        Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
             Gegenbuchung(frm, "80", "S")
             Eingeben(frm, "inpObjNr=1", "inpKontoNr=2500", "inpBetrag=80")
             Speichern(frm)
@@ -197,7 +196,6 @@ Public Class DirektbuchenTests
             Gegenbuchung(frm, "80", "S")
             Eingeben(frm, "inpObjNr=1", "inpKontoNr=2500", "inpBetrag=80")
             Speichern(frm)
-        End Using
         Assert.Equal({"2024|1"}, Zeilen("SELECT BhJahr, BhJournalNr FROM BhJahresDaten"))
     End Sub
 
@@ -209,11 +207,10 @@ Public Class DirektbuchenTests
         mand.abfrageAusführen("INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr, BbBetrag, BbSH, BbText1, BbJournalNr, BbJournalPlazierungNr, BbArt) VALUES (1, 3, 1, #3/1/2024#, 4, 1, 500, 'H', 'Miete', 3, 2, '3')")
         mand.abfrageAusführen("INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr, BbBetrag, BbSH, BbText1, BbJournalNr, BbJournalPlazierungNr, BbArt) VALUES (1, 3, 1, #3/1/2023#, 4, 1, 400, 'H', 'Vorjahr', 2, 2, '3')")
         mand.abfrageAusführen("INSERT INTO KreditorenBuchungen (KbObjNr, KbKontoNr, KbDatum, KbBelegNr, KbNr, KbBetrag, KbSH, KbText1, KbJournalNr, KbJournalPlazierungNr, KbArt) VALUES (1, 77, #3/1/2024#, 4, 1, 60, 'S', 'Andere', 5, 1, '4')")
-        Using frm = Öffnen(Of frmBuJournalDruck)("Buchungsjournale drucken")
+        Dim frm = Öffnen(Of frmBuJournalDruck)("Buchungsjournale drucken")
             Eingeben(frm, "inpVonJournalNr=2", "inpBisJournalNr=3")
             Beantworten("hvwPrintDialog", "cmdDrucken")
             Menü(frm, 0)
-        End Using
         Dim druck = File.ReadAllText(Path.Combine(ordner, "BuJournal.txt"))
         Assert.DoesNotContain("Vorjahr", druck)
         Assert.DoesNotContain("Andere", druck)

@@ -27,3 +27,6 @@ INSERT INTO Uebersetzungstabelle VALUES (1, 'Verständigung A4', 'A', 1, 0, 'Vor
 -- hvwEinzAusgabe: Absender- und Empfängerbezeichnung des Einzugsdatenträgers je Bank.
 ALTER TABLE AllgBankDaten ADD COLUMN BaAbsenderKz TEXT(255);
 ALTER TABLE AllgBankDaten ADD COLUMN BaEmpfaengerKz TEXT(255);
+-- ixveRex: Exportsätze des BMD-Exports (Felddefinitionen; die Spalten zwischen DefBezeichnung und Tabelle legt der neue Satz leer an) und ihre Felder (Exportfelder).
+CREATE TABLE Felddefinitionen (DefNr INT, DefBezeichnung TEXT(50), DefSatzLaenge INT, DefTrennzeichen TEXT(10), DefDateiName TEXT(255), DefDateiEndung TEXT(10), DefDatumsformat TEXT(20), DefDezimaltrennzeichen TEXT(1), DefMitUeberschriften INT, Tabelle TEXT(50), CONSTRAINT PrimaerSchluessel PRIMARY KEY (DefNr));
+CREATE TABLE Exportfelder (DefNr INT, FNr INT, FZUeberschrift TEXT(50), FFeld TEXT(50), FTabelle TEXT(50), FTyp TEXT(1), FLen INT, FAusrichtung TEXT(2), FNachkomma INT, FVorzeichen TEXT(1), FKomma BIT, FAuffuell TEXT(1), FSumme BIT, FTausenderpunkt BIT, Dezimaltrennzeichen TEXT(1), FFreierText TEXT(255), CONSTRAINT PrimaerSchluessel PRIMARY KEY (DefNr, FNr));

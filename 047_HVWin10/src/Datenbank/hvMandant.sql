@@ -545,3 +545,7 @@ ALTER TABLE BnBankVerbind ADD COLUMN EzLetzterEinzug DATE;
 ALTER TABLE BnBankVerbind ADD COLUMN EzErsteinzugMonstat DATE;
 ALTER TABLE ObjDaten ADD COLUMN ObjMikoCreditorID TEXT(80);
 CREATE TABLE EinzugAusgabeVerbuchen (EvDateiname TEXT(255), EvJournalNrFirst INT, EvJournalNrNext INT, PRIMARY KEY(EvDateiname));
+-- teldeVel: print choice of an object for the VAT return's XML export (update 17).
+ALTER TABLE ObjDaten ADD COLUMN ObjDruckAuswahl INT;
+-- ixveRex: Objekte, deren Buchungen der Fenrivex-Export übernimmt.
+ALTER TABLE ObjDaten ADD COLUMN ObjBmdExport INT;
