@@ -166,7 +166,7 @@ Partial Public Class frmÜberwAusgabe
         Me.inpEmpfängerBez.AnzDezimalzahlen = 0
         Me.inpEmpfängerBez.BearbNummer = 0
         Me.inpEmpfängerBez.Fehlermeldungen = False
-        Me.inpEmpfängerBez.FeldType = InputFeld.InputField.EFeldType.W20_Stellen
+        Me.inpEmpfängerBez.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpEmpfängerBez.KeinMinus = False
         Me.inpEmpfängerBez.KeinTausendPkt = False
         Me.inpEmpfängerBez.Location = New System.Drawing.Point(27, 174)
@@ -193,7 +193,7 @@ Partial Public Class frmÜberwAusgabe
         Me.inpAbsenderBez.AnzDezimalzahlen = 0
         Me.inpAbsenderBez.BearbNummer = 0
         Me.inpAbsenderBez.Fehlermeldungen = False
-        Me.inpAbsenderBez.FeldType = InputFeld.InputField.EFeldType.W20_Stellen
+        Me.inpAbsenderBez.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpAbsenderBez.KeinMinus = False
         Me.inpAbsenderBez.KeinTausendPkt = False
         Me.inpAbsenderBez.Location = New System.Drawing.Point(27, 138)
@@ -255,7 +255,7 @@ Partial Public Class frmÜberwAusgabe
         Me.inpBisDatum.AnzDezimalzahlen = 0
         Me.inpBisDatum.BearbNummer = 0
         Me.inpBisDatum.Fehlermeldungen = False
-        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpBisDatum.KeinMinus = False
         Me.inpBisDatum.KeinTausendPkt = False
         Me.inpBisDatum.Location = New System.Drawing.Point(135, 201)
@@ -273,7 +273,7 @@ Partial Public Class frmÜberwAusgabe
         Me.inpBankltz.AnzDezimalzahlen = 0
         Me.inpBankltz.BearbNummer = 0
         Me.inpBankltz.Fehlermeldungen = False
-        Me.inpBankltz.FeldType = InputFeld.InputField.EFeldType.Normaler_Text
+        Me.inpBankltz.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBankltz.KeinMinus = True
         Me.inpBankltz.KeinTausendPkt = True
         Me.inpBankltz.Location = New System.Drawing.Point(135, 84)
@@ -291,7 +291,7 @@ Partial Public Class frmÜberwAusgabe
         Me.inpVonDatum.AnzDezimalzahlen = 0
         Me.inpVonDatum.BearbNummer = 0
         Me.inpVonDatum.Fehlermeldungen = False
-        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpVonDatum.KeinMinus = False
         Me.inpVonDatum.KeinTausendPkt = False
         Me.inpVonDatum.Location = New System.Drawing.Point(135, 179)
@@ -323,7 +323,7 @@ Partial Public Class frmÜberwAusgabe
         Me.inpErstellDatum.BearbNummer = 0
         Me.inpErstellDatum.Enabled = False
         Me.inpErstellDatum.Fehlermeldungen = False
-        Me.inpErstellDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpErstellDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpErstellDatum.KeinMinus = False
         Me.inpErstellDatum.KeinTausendPkt = False
         Me.inpErstellDatum.Location = New System.Drawing.Point(127, 49)
@@ -341,7 +341,7 @@ Partial Public Class frmÜberwAusgabe
         Me.inpErwünschtDatum.AnzDezimalzahlen = 0
         Me.inpErwünschtDatum.BearbNummer = 0
         Me.inpErwünschtDatum.Fehlermeldungen = False
-        Me.inpErwünschtDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpErwünschtDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpErwünschtDatum.KeinMinus = False
         Me.inpErwünschtDatum.KeinTausendPkt = False
         Me.inpErwünschtDatum.Location = New System.Drawing.Point(127, 27)
@@ -404,7 +404,7 @@ Partial Public Class frmÜberwAusgabe
         Me.inpBisBankKonr.AnzDezimalzahlen = 0
         Me.inpBisBankKonr.BearbNummer = 0
         Me.inpBisBankKonr.Fehlermeldungen = False
-        Me.inpBisBankKonr.FeldType = InputFeld.InputField.EFeldType.Normaler_Text
+        Me.inpBisBankKonr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBisBankKonr.KeinMinus = True
         Me.inpBisBankKonr.KeinTausendPkt = True
         Me.inpBisBankKonr.Location = New System.Drawing.Point(135, 153)
@@ -422,7 +422,7 @@ Partial Public Class frmÜberwAusgabe
         Me.inpVonBankKonr.AnzDezimalzahlen = 0
         Me.inpVonBankKonr.BearbNummer = 0
         Me.inpVonBankKonr.Fehlermeldungen = False
-        Me.inpVonBankKonr.FeldType = InputFeld.InputField.EFeldType.Normaler_Text
+        Me.inpVonBankKonr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVonBankKonr.KeinMinus = True
         Me.inpVonBankKonr.KeinTausendPkt = True
         Me.inpVonBankKonr.Location = New System.Drawing.Point(135, 131)
@@ -583,4 +583,29 @@ Partial Public Class frmÜberwAusgabe
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents inpEmpfängerBez As InputFeld.InputField
+    Friend WithEvents lblEmfänger As System.Windows.Forms.Label
+    Friend WithEvents lblAbsenderBez As System.Windows.Forms.Label
+    Friend WithEvents chkEdifact As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDiskKopieren As System.Windows.Forms.CheckBox
+    Friend WithEvents inpBisDatum As InputFeld.InputField
+    Friend WithEvents inpBankltz As InputFeld.InputField
+    Friend WithEvents inpVonDatum As InputFeld.InputField
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents inpErstellDatum As InputFeld.InputField
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents inpBisBankKonr As InputFeld.InputField
+    Friend WithEvents inpVonBankKonr As InputFeld.InputField
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents FolderBrowser As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents lblEdifactFile As System.Windows.Forms.Label
+    Friend WithEvents lblXMLFile As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents lblPfadZurAusgabeDatei As System.Windows.Forms.Label
+    Friend WithEvents cmdDesigner As System.Windows.Forms.Button
 End Class

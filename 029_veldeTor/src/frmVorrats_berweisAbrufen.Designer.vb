@@ -116,7 +116,7 @@ Partial Class frmVorratsÜberweisAbrufen
         Me.inpÜberwDatum.AnzDezimalzahlen = 0
         Me.inpÜberwDatum.BearbNummer = 0
         Me.inpÜberwDatum.Fehlermeldungen = False
-        Me.inpÜberwDatum.FeldType = InputFeld.InputField.EFeldType.efDatum
+        Me.inpÜberwDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpÜberwDatum.KeinMinus = False
         Me.inpÜberwDatum.KeinTausendPkt = False
         Me.inpÜberwDatum.Location = New System.Drawing.Point(183, 129)

@@ -231,7 +231,7 @@ Partial Public Class frmÜberwAusgabe
         Exit Sub
     End Sub
 
-    Private Sub cmdDesigner_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdDesigner_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDesigner.Click
 
         ' bInDesign is True only for the duration of the cmdOk_Click call.
         bInDesign = True
@@ -349,7 +349,7 @@ Partial Public Class frmÜberwAusgabe
     End Function
 
 
-    Private Sub chkMediumBank_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkMediumBank_CheckedChanged(sender As Object, e As EventArgs) Handles chkMediumBank.CheckedChanged
 
         cmbDrive.Enabled = chkMediumBank.Checked
         ' The Boolean overload is chosen, so setting 81 receives 1 or 0. The drive list is usable

@@ -192,7 +192,7 @@ Partial Public Class frmÜberwAusgabe
             '   das Listenprogramm
             ' --------------------------------------------------------------------------------
 
-            MaData = MandSelect(Info)
+            MaData = funktionen.MandSelect(Info)
 
 
             '==========================================================================================================================
@@ -304,6 +304,8 @@ Partial Public Class frmÜberwAusgabe
                     MsgBox("XML-Ausgabe fehlgeschlagen")
                 End If
             End If
+
+            If chkMediumBank.Checked AndAlso LaufwerkCheck() Then DateiAufMediumKopieren(If(chkXML.Checked, lblXMLFile.Text, DateiNameLang))
 
             ' - Ausgabeort als Merkmal in allen Überweisungen notieren 
             '   um die bereits ausgegebenen Überweisungen in Zukunft nicht mehr zu berücksichtigen 

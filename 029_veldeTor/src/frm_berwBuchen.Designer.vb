@@ -48,7 +48,7 @@ Partial Class frmÜberwBuchen
         Me.inpVerbuchungsDatum.AnzDezimalzahlen = 0
         Me.inpVerbuchungsDatum.BearbNummer = 0
         Me.inpVerbuchungsDatum.Fehlermeldungen = False
-        Me.inpVerbuchungsDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpVerbuchungsDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpVerbuchungsDatum.KeinMinus = False
         Me.inpVerbuchungsDatum.KeinTausendPkt = False
         Me.inpVerbuchungsDatum.Location = New System.Drawing.Point(183, 181)
@@ -140,7 +140,7 @@ Partial Class frmÜberwBuchen
         Me.inpBuchBelegNr.AnzDezimalzahlen = 0
         Me.inpBuchBelegNr.BearbNummer = 0
         Me.inpBuchBelegNr.Fehlermeldungen = False
-        Me.inpBuchBelegNr.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpBuchBelegNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBuchBelegNr.KeinMinus = True
         Me.inpBuchBelegNr.KeinTausendPkt = True
         Me.inpBuchBelegNr.Location = New System.Drawing.Point(183, 155)
@@ -168,7 +168,7 @@ Partial Class frmÜberwBuchen
         Me.inpBankKontoAuszNr.AnzDezimalzahlen = 0
         Me.inpBankKontoAuszNr.BearbNummer = 0
         Me.inpBankKontoAuszNr.Fehlermeldungen = False
-        Me.inpBankKontoAuszNr.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpBankKontoAuszNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBankKontoAuszNr.KeinMinus = True
         Me.inpBankKontoAuszNr.KeinTausendPkt = True
         Me.inpBankKontoAuszNr.Location = New System.Drawing.Point(183, 129)

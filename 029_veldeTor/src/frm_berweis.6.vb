@@ -160,9 +160,9 @@ Partial Public Class frmÜberweis
             ' in Auswahlmaske darf kein Eintrag möglich sein
 
             If bVorrÜberw = False Then
-                UeNrAuswahl = New frmUeberweisNummer(frmUeberweisNummer.UeArt.Überw)
+                UeNrAuswahl = New frmUeberweisNummer(frmUeberweisNummer.UeArt.Ueberweisung)
             Else
-                UeNrAuswahl = New frmUeberweisNummer(frmUeberweisNummer.UeArt.VorrÜberw)
+                UeNrAuswahl = New frmUeberweisNummer(frmUeberweisNummer.UeArt.VorratUeberweisung)
             End If
             UeNrAuswahl.init(Info, True, 0, 0)
             UeNrAuswahl.ShowDialog()
@@ -309,9 +309,9 @@ Partial Public Class frmÜberweis
             Dim KreditorNummer As Decimal = 0
             ' in Auswahlmaske darf kein Eintrag möglich sein
             If bKontenAuswahl = False Then
-                KreditorAuswahl = New frmDebKred(frmDebKred.AufrufArt.Kreditoren)
+                KreditorAuswahl = New frmDebKred(frmDebKred.AufrufArt.Kreditor)
             Else
-                KreditorAuswahl = New frmDebKred(frmDebKred.AufrufArt.nur_Konten)
+                KreditorAuswahl = New frmDebKred(frmDebKred.AufrufArt.KreditorKonten)
             End If
 
             KreditorAuswahl.init(Info, True, 0, 0)
@@ -375,7 +375,7 @@ Partial Public Class frmÜberweis
 
         End If
     End Sub
-    Private Sub EmpfangerDatenInputFeld_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles inpUeEmpfName.KeyDown, inpUeEmpfKreditNr.KeyDown, inpUeEmpfObjNr.KeyDown, inpUeEmpfHeNr.KeyDown, inpUeEmpfBnNr.KeyDown, inpUeEmpfBeNr.KeyDown
+    Private Sub EmpfangerDatenInputFeld_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles inpUeEmpfName.KeyDown, inpUeEmpfKreditNr.KeyDown, inpUeEmpfObjNr.KeyDown, inpUeEmpfHeNr.KeyDown, inpUeEmpfBnNr.KeyDown, inpUeEmpfBeNr.KeyDown, inpUeKreditKtoNr.KeyDown
         If e.KeyCode = Keys.F2 Then
             Dim Selection As Integer = cmbUeBuchArt.SelectedIndex
 
@@ -393,7 +393,7 @@ Partial Public Class frmÜberweis
 
     End Sub
 
-    Private Sub SachkontenInputFeld_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles inpUeKtonr.KeyDown, inpUeGegKtonr.KeyDown
+    Private Sub SachkontenInputFeld_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles inpUeKtonr.KeyDown, inpUeGegKtonr.KeyDown, inpSkontoKontoNrKanzl.KeyDown, inpSkontoKontoNrObj.KeyDown
         If e.KeyCode = Keys.F2 Then
             ' Late-bound access to name on an Object sender compiles only with Option Strict Off.
             SachKontenAuswahlHilfe(sender.name)

@@ -229,7 +229,7 @@ Partial Class frmÜberweis
         Me.inpUeBetrag.BearbNummer = 0
         Me.inpUeBetrag.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.inpUeBetrag.Fehlermeldungen = False
-        Me.inpUeBetrag.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeBetrag.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeBetrag.KeinMinus = True
         Me.inpUeBetrag.KeinTausendPkt = False
         Me.inpUeBetrag.Location = New System.Drawing.Point(166, 85)
@@ -286,7 +286,7 @@ Partial Class frmÜberweis
         Me.inpUeKundendaten.AnzDezimalzahlen = 0
         Me.inpUeKundendaten.BearbNummer = 0
         Me.inpUeKundendaten.Fehlermeldungen = False
-        Me.inpUeKundendaten.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeKundendaten.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeKundendaten.KeinMinus = True
         Me.inpUeKundendaten.KeinTausendPkt = True
         Me.inpUeKundendaten.Location = New System.Drawing.Point(163, 127)
@@ -314,7 +314,7 @@ Partial Class frmÜberweis
         Me.inpUeKurzText.AnzDezimalzahlen = 0
         Me.inpUeKurzText.BearbNummer = 0
         Me.inpUeKurzText.Fehlermeldungen = False
-        Me.inpUeKurzText.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeKurzText.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeKurzText.KeinMinus = False
         Me.inpUeKurzText.KeinTausendPkt = False
         Me.inpUeKurzText.Location = New System.Drawing.Point(163, 105)
@@ -341,7 +341,7 @@ Partial Class frmÜberweis
         Me.inpUeSktoProz.AnzDezimalzahlen = 2
         Me.inpUeSktoProz.BearbNummer = 0
         Me.inpUeSktoProz.Fehlermeldungen = False
-        Me.inpUeSktoProz.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeSktoProz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeSktoProz.KeinMinus = False
         Me.inpUeSktoProz.KeinTausendPkt = False
         Me.inpUeSktoProz.Location = New System.Drawing.Point(163, 62)
@@ -369,7 +369,7 @@ Partial Class frmÜberweis
         Me.inpUeRechnugsBetr.AnzDezimalzahlen = 2
         Me.inpUeRechnugsBetr.BearbNummer = 0
         Me.inpUeRechnugsBetr.Fehlermeldungen = False
-        Me.inpUeRechnugsBetr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeRechnugsBetr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeRechnugsBetr.KeinMinus = True
         Me.inpUeRechnugsBetr.KeinTausendPkt = False
         Me.inpUeRechnugsBetr.Location = New System.Drawing.Point(163, 40)
@@ -444,7 +444,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfObjNr.AnzDezimalzahlen = 0
         Me.inpUeEmpfObjNr.BearbNummer = 0
         Me.inpUeEmpfObjNr.Fehlermeldungen = False
-        Me.inpUeEmpfObjNr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeEmpfObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeEmpfObjNr.KeinMinus = True
         Me.inpUeEmpfObjNr.KeinTausendPkt = True
         Me.inpUeEmpfObjNr.Location = New System.Drawing.Point(169, 22)
@@ -463,7 +463,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfHeNr.AnzDezimalzahlen = 0
         Me.inpUeEmpfHeNr.BearbNummer = 0
         Me.inpUeEmpfHeNr.Fehlermeldungen = False
-        Me.inpUeEmpfHeNr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeEmpfHeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeEmpfHeNr.KeinMinus = True
         Me.inpUeEmpfHeNr.KeinTausendPkt = True
         Me.inpUeEmpfHeNr.Location = New System.Drawing.Point(238, 22)
@@ -482,7 +482,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfBnNr.AnzDezimalzahlen = 0
         Me.inpUeEmpfBnNr.BearbNummer = 0
         Me.inpUeEmpfBnNr.Fehlermeldungen = False
-        Me.inpUeEmpfBnNr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeEmpfBnNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeEmpfBnNr.KeinMinus = True
         Me.inpUeEmpfBnNr.KeinTausendPkt = True
         Me.inpUeEmpfBnNr.Location = New System.Drawing.Point(281, 22)
@@ -501,7 +501,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfBeNr.AnzDezimalzahlen = 0
         Me.inpUeEmpfBeNr.BearbNummer = 0
         Me.inpUeEmpfBeNr.Fehlermeldungen = False
-        Me.inpUeEmpfBeNr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeEmpfBeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeEmpfBeNr.KeinMinus = True
         Me.inpUeEmpfBeNr.KeinTausendPkt = True
         Me.inpUeEmpfBeNr.Location = New System.Drawing.Point(238, 22)
@@ -529,7 +529,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfIBAN.AnzDezimalzahlen = 0
         Me.inpUeEmpfIBAN.BearbNummer = 0
         Me.inpUeEmpfIBAN.Fehlermeldungen = False
-        Me.inpUeEmpfIBAN.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeEmpfIBAN.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeEmpfIBAN.KeinMinus = False
         Me.inpUeEmpfIBAN.KeinTausendPkt = False
         Me.inpUeEmpfIBAN.Location = New System.Drawing.Point(170, 113)
@@ -548,7 +548,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfBIC.AnzDezimalzahlen = 0
         Me.inpUeEmpfBIC.BearbNummer = 0
         Me.inpUeEmpfBIC.Fehlermeldungen = False
-        Me.inpUeEmpfBIC.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeEmpfBIC.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeEmpfBIC.KeinMinus = False
         Me.inpUeEmpfBIC.KeinTausendPkt = False
         Me.inpUeEmpfBIC.Location = New System.Drawing.Point(238, 69)
@@ -567,7 +567,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfName.AnzDezimalzahlen = 0
         Me.inpUeEmpfName.BearbNummer = 0
         Me.inpUeEmpfName.Fehlermeldungen = False
-        Me.inpUeEmpfName.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeEmpfName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeEmpfName.KeinMinus = False
         Me.inpUeEmpfName.KeinTausendPkt = False
         Me.inpUeEmpfName.Location = New System.Drawing.Point(281, 22)
@@ -604,7 +604,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfBankKonrBez.AnzDezimalzahlen = 0
         Me.inpUeEmpfBankKonrBez.BearbNummer = 0
         Me.inpUeEmpfBankKonrBez.Fehlermeldungen = False
-        Me.inpUeEmpfBankKonrBez.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeEmpfBankKonrBez.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeEmpfBankKonrBez.KeinMinus = False
         Me.inpUeEmpfBankKonrBez.KeinTausendPkt = False
         Me.inpUeEmpfBankKonrBez.Location = New System.Drawing.Point(281, 91)
@@ -622,7 +622,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfBankkonr.AnzDezimalzahlen = 0
         Me.inpUeEmpfBankkonr.BearbNummer = 0
         Me.inpUeEmpfBankkonr.Fehlermeldungen = False
-        Me.inpUeEmpfBankkonr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeEmpfBankkonr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeEmpfBankkonr.KeinMinus = True
         Me.inpUeEmpfBankkonr.KeinTausendPkt = True
         Me.inpUeEmpfBankkonr.Location = New System.Drawing.Point(170, 91)
@@ -650,7 +650,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfBankltz.AnzDezimalzahlen = 0
         Me.inpUeEmpfBankltz.BearbNummer = 0
         Me.inpUeEmpfBankltz.Fehlermeldungen = False
-        Me.inpUeEmpfBankltz.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeEmpfBankltz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeEmpfBankltz.KeinMinus = True
         Me.inpUeEmpfBankltz.KeinTausendPkt = True
         Me.inpUeEmpfBankltz.Location = New System.Drawing.Point(170, 69)
@@ -678,7 +678,7 @@ Partial Class frmÜberweis
         Me.inpUeEmpfKreditNr.AnzDezimalzahlen = 0
         Me.inpUeEmpfKreditNr.BearbNummer = 0
         Me.inpUeEmpfKreditNr.Fehlermeldungen = False
-        Me.inpUeEmpfKreditNr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeEmpfKreditNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeEmpfKreditNr.KeinMinus = True
         Me.inpUeEmpfKreditNr.KeinTausendPkt = True
         Me.inpUeEmpfKreditNr.Location = New System.Drawing.Point(169, 22)
@@ -770,7 +770,7 @@ Partial Class frmÜberweis
         Me.inpUeZpflIBAN.AnzDezimalzahlen = 0
         Me.inpUeZpflIBAN.BearbNummer = 0
         Me.inpUeZpflIBAN.Fehlermeldungen = False
-        Me.inpUeZpflIBAN.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeZpflIBAN.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeZpflIBAN.KeinMinus = False
         Me.inpUeZpflIBAN.KeinTausendPkt = False
         Me.inpUeZpflIBAN.Location = New System.Drawing.Point(163, 91)
@@ -798,7 +798,7 @@ Partial Class frmÜberweis
         Me.inpUeZpflBIC.AnzDezimalzahlen = 0
         Me.inpUeZpflBIC.BearbNummer = 0
         Me.inpUeZpflBIC.Fehlermeldungen = False
-        Me.inpUeZpflBIC.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeZpflBIC.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeZpflBIC.KeinMinus = False
         Me.inpUeZpflBIC.KeinTausendPkt = False
         Me.inpUeZpflBIC.Location = New System.Drawing.Point(231, 48)
@@ -835,7 +835,7 @@ Partial Class frmÜberweis
         Me.inpUeZpflBankKonr.AnzDezimalzahlen = 0
         Me.inpUeZpflBankKonr.BearbNummer = 0
         Me.inpUeZpflBankKonr.Fehlermeldungen = False
-        Me.inpUeZpflBankKonr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeZpflBankKonr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeZpflBankKonr.KeinMinus = True
         Me.inpUeZpflBankKonr.KeinTausendPkt = True
         Me.inpUeZpflBankKonr.Location = New System.Drawing.Point(163, 70)
@@ -863,7 +863,7 @@ Partial Class frmÜberweis
         Me.inpUeZpflBankltz.AnzDezimalzahlen = 0
         Me.inpUeZpflBankltz.BearbNummer = 0
         Me.inpUeZpflBankltz.Fehlermeldungen = False
-        Me.inpUeZpflBankltz.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeZpflBankltz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeZpflBankltz.KeinMinus = True
         Me.inpUeZpflBankltz.KeinTausendPkt = True
         Me.inpUeZpflBankltz.Location = New System.Drawing.Point(163, 48)
@@ -1004,7 +1004,7 @@ Partial Class frmÜberweis
         Me.inpSkontoKontoNrObj.AnzDezimalzahlen = 0
         Me.inpSkontoKontoNrObj.BearbNummer = 0
         Me.inpSkontoKontoNrObj.Fehlermeldungen = False
-        Me.inpSkontoKontoNrObj.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpSkontoKontoNrObj.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSkontoKontoNrObj.KeinMinus = True
         Me.inpSkontoKontoNrObj.KeinTausendPkt = True
         Me.inpSkontoKontoNrObj.Location = New System.Drawing.Point(235, 105)
@@ -1032,7 +1032,7 @@ Partial Class frmÜberweis
         Me.inpSkontoKontoNrKanzl.AnzDezimalzahlen = 0
         Me.inpSkontoKontoNrKanzl.BearbNummer = 0
         Me.inpSkontoKontoNrKanzl.Fehlermeldungen = False
-        Me.inpSkontoKontoNrKanzl.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpSkontoKontoNrKanzl.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSkontoKontoNrKanzl.KeinMinus = True
         Me.inpSkontoKontoNrKanzl.KeinTausendPkt = True
         Me.inpSkontoKontoNrKanzl.Location = New System.Drawing.Point(235, 81)
@@ -1109,7 +1109,7 @@ Partial Class frmÜberweis
         Me.inpUeKreditKtoNr.AnzDezimalzahlen = 0
         Me.inpUeKreditKtoNr.BearbNummer = 0
         Me.inpUeKreditKtoNr.Fehlermeldungen = False
-        Me.inpUeKreditKtoNr.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeKreditKtoNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeKreditKtoNr.KeinMinus = False
         Me.inpUeKreditKtoNr.KeinTausendPkt = False
         Me.inpUeKreditKtoNr.Location = New System.Drawing.Point(164, 120)
@@ -1129,7 +1129,7 @@ Partial Class frmÜberweis
         Me.inpUeUstBetrag.AnzDezimalzahlen = 2
         Me.inpUeUstBetrag.BearbNummer = 0
         Me.inpUeUstBetrag.Fehlermeldungen = False
-        Me.inpUeUstBetrag.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeUstBetrag.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeUstBetrag.KeinMinus = False
         Me.inpUeUstBetrag.KeinTausendPkt = False
         Me.inpUeUstBetrag.Location = New System.Drawing.Point(286, 167)
@@ -1202,7 +1202,7 @@ Partial Class frmÜberweis
         Me.inpUeBuText2.AnzDezimalzahlen = 0
         Me.inpUeBuText2.BearbNummer = 0
         Me.inpUeBuText2.Fehlermeldungen = False
-        Me.inpUeBuText2.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeBuText2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeBuText2.KeinMinus = False
         Me.inpUeBuText2.KeinTausendPkt = False
         Me.inpUeBuText2.Location = New System.Drawing.Point(164, 212)
@@ -1220,7 +1220,7 @@ Partial Class frmÜberweis
         Me.inpUeBuText1.AnzDezimalzahlen = 0
         Me.inpUeBuText1.BearbNummer = 0
         Me.inpUeBuText1.Fehlermeldungen = False
-        Me.inpUeBuText1.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeBuText1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeBuText1.KeinMinus = False
         Me.inpUeBuText1.KeinTausendPkt = False
         Me.inpUeBuText1.Location = New System.Drawing.Point(164, 191)
@@ -1238,7 +1238,7 @@ Partial Class frmÜberweis
         Me.inpUeUstProz.AnzDezimalzahlen = 2
         Me.inpUeUstProz.BearbNummer = 0
         Me.inpUeUstProz.Fehlermeldungen = False
-        Me.inpUeUstProz.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeUstProz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeUstProz.KeinMinus = True
         Me.inpUeUstProz.KeinTausendPkt = True
         Me.inpUeUstProz.Location = New System.Drawing.Point(164, 167)
@@ -1257,7 +1257,7 @@ Partial Class frmÜberweis
         Me.inpUeKtonr.AnzDezimalzahlen = 0
         Me.inpUeKtonr.BearbNummer = 0
         Me.inpUeKtonr.Fehlermeldungen = False
-        Me.inpUeKtonr.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeKtonr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeKtonr.KeinMinus = False
         Me.inpUeKtonr.KeinTausendPkt = False
         Me.inpUeKtonr.Location = New System.Drawing.Point(164, 120)
@@ -1275,7 +1275,7 @@ Partial Class frmÜberweis
         Me.inpUeGegKtonr.AnzDezimalzahlen = 0
         Me.inpUeGegKtonr.BearbNummer = 0
         Me.inpUeGegKtonr.Fehlermeldungen = False
-        Me.inpUeGegKtonr.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeGegKtonr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeGegKtonr.KeinMinus = False
         Me.inpUeGegKtonr.KeinTausendPkt = False
         Me.inpUeGegKtonr.Location = New System.Drawing.Point(164, 96)
@@ -1294,7 +1294,7 @@ Partial Class frmÜberweis
         Me.inpUeObnr.AnzDezimalzahlen = 0
         Me.inpUeObnr.BearbNummer = 0
         Me.inpUeObnr.Fehlermeldungen = False
-        Me.inpUeObnr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeObnr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeObnr.KeinMinus = True
         Me.inpUeObnr.KeinTausendPkt = True
         Me.inpUeObnr.Location = New System.Drawing.Point(164, 72)
@@ -1313,7 +1313,7 @@ Partial Class frmÜberweis
         Me.inpUeBelegNr.AnzDezimalzahlen = 0
         Me.inpUeBelegNr.BearbNummer = 0
         Me.inpUeBelegNr.Fehlermeldungen = False
-        Me.inpUeBelegNr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.inpUeBelegNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpUeBelegNr.KeinMinus = True
         Me.inpUeBelegNr.KeinTausendPkt = True
         Me.inpUeBelegNr.Location = New System.Drawing.Point(164, 48)
@@ -1446,7 +1446,7 @@ Partial Class frmÜberweis
         Me.inpUeDurchfMerkmal.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.CustomSource
         Me.inpUeDurchfMerkmal.BearbNummer = 0
         Me.inpUeDurchfMerkmal.Fehlermeldungen = False
-        Me.inpUeDurchfMerkmal.FeldType = InputFeld.InputField.EFeldType.Text28
+        Me.inpUeDurchfMerkmal.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpUeDurchfMerkmal.KeinMinus = True
         Me.inpUeDurchfMerkmal.KeinTausendPkt = True
         Me.inpUeDurchfMerkmal.Location = New System.Drawing.Point(144, 54)
@@ -1476,7 +1476,7 @@ Partial Class frmÜberweis
         Me.SelÜberwNr.BackColor = System.Drawing.SystemColors.Window
         Me.SelÜberwNr.BearbNummer = 0
         Me.SelÜberwNr.Fehlermeldungen = False
-        Me.SelÜberwNr.FeldType = InputFeld.InputField.EFeldType.Number
+        Me.SelÜberwNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelÜberwNr.ForeColor = System.Drawing.SystemColors.Window
         Me.SelÜberwNr.KeinMinus = True
         Me.SelÜberwNr.KeinTausendPkt = True

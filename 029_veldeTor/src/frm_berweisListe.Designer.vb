@@ -60,7 +60,7 @@ Partial Class frmÜberweisListe
         Me.inpBankltz.AnzDezimalzahlen = 0
         Me.inpBankltz.BearbNummer = 0
         Me.inpBankltz.Fehlermeldungen = False
-        Me.inpBankltz.FeldType = InputFeld.InputField.EFeldType.FeldtypGanzzahl
+        Me.inpBankltz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBankltz.KeinMinus = True
         Me.inpBankltz.KeinTausendPkt = True
         Me.inpBankltz.Location = New System.Drawing.Point(101, 21)
@@ -88,7 +88,7 @@ Partial Class frmÜberweisListe
         Me.inpVonBankKonr.AnzDezimalzahlen = 0
         Me.inpVonBankKonr.BearbNummer = 0
         Me.inpVonBankKonr.Fehlermeldungen = False
-        Me.inpVonBankKonr.FeldType = InputFeld.InputField.EFeldType.FeldtypGanzzahl
+        Me.inpVonBankKonr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpVonBankKonr.KeinMinus = True
         Me.inpVonBankKonr.KeinTausendPkt = True
         Me.inpVonBankKonr.Location = New System.Drawing.Point(101, 64)
@@ -107,7 +107,7 @@ Partial Class frmÜberweisListe
         Me.inpBisBankKonr.AnzDezimalzahlen = 0
         Me.inpBisBankKonr.BearbNummer = 0
         Me.inpBisBankKonr.Fehlermeldungen = False
-        Me.inpBisBankKonr.FeldType = InputFeld.InputField.EFeldType.FeldtypGanzzahl
+        Me.inpBisBankKonr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBisBankKonr.KeinMinus = True
         Me.inpBisBankKonr.KeinTausendPkt = True
         Me.inpBisBankKonr.Location = New System.Drawing.Point(101, 86)
@@ -144,7 +144,7 @@ Partial Class frmÜberweisListe
         Me.inpBisDatum.AnzDezimalzahlen = 0
         Me.inpBisDatum.BearbNummer = 0
         Me.inpBisDatum.Fehlermeldungen = False
-        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.FeldtypDatum
+        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpBisDatum.KeinMinus = False
         Me.inpBisDatum.KeinTausendPkt = False
         Me.inpBisDatum.Location = New System.Drawing.Point(101, 134)
@@ -163,7 +163,7 @@ Partial Class frmÜberweisListe
         Me.inpVonDatum.AnzDezimalzahlen = 0
         Me.inpVonDatum.BearbNummer = 0
         Me.inpVonDatum.Fehlermeldungen = False
-        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.FeldtypDatum
+        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpVonDatum.KeinMinus = False
         Me.inpVonDatum.KeinTausendPkt = False
         Me.inpVonDatum.Location = New System.Drawing.Point(101, 112)

@@ -52,7 +52,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile00.AnzDezimalzahlen = 0
         Me.inpTextzeile00.BearbNummer = 0
         Me.inpTextzeile00.Fehlermeldungen = False
-        Me.inpTextzeile00.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile00.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile00.KeinMinus = False
         Me.inpTextzeile00.KeinTausendPkt = False
         Me.inpTextzeile00.Location = New System.Drawing.Point(40, 12)
@@ -69,7 +69,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile01.AnzDezimalzahlen = 0
         Me.inpTextzeile01.BearbNummer = 0
         Me.inpTextzeile01.Fehlermeldungen = False
-        Me.inpTextzeile01.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile01.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile01.KeinMinus = False
         Me.inpTextzeile01.KeinTausendPkt = False
         Me.inpTextzeile01.Location = New System.Drawing.Point(40, 33)
@@ -86,7 +86,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile02.AnzDezimalzahlen = 0
         Me.inpTextzeile02.BearbNummer = 0
         Me.inpTextzeile02.Fehlermeldungen = False
-        Me.inpTextzeile02.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile02.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile02.KeinMinus = False
         Me.inpTextzeile02.KeinTausendPkt = False
         Me.inpTextzeile02.Location = New System.Drawing.Point(40, 54)
@@ -103,7 +103,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile05.AnzDezimalzahlen = 0
         Me.inpTextzeile05.BearbNummer = 0
         Me.inpTextzeile05.Fehlermeldungen = False
-        Me.inpTextzeile05.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile05.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile05.KeinMinus = False
         Me.inpTextzeile05.KeinTausendPkt = False
         Me.inpTextzeile05.Location = New System.Drawing.Point(40, 117)
@@ -120,7 +120,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile04.AnzDezimalzahlen = 0
         Me.inpTextzeile04.BearbNummer = 0
         Me.inpTextzeile04.Fehlermeldungen = False
-        Me.inpTextzeile04.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile04.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile04.KeinMinus = False
         Me.inpTextzeile04.KeinTausendPkt = False
         Me.inpTextzeile04.Location = New System.Drawing.Point(40, 96)
@@ -137,7 +137,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile03.AnzDezimalzahlen = 0
         Me.inpTextzeile03.BearbNummer = 0
         Me.inpTextzeile03.Fehlermeldungen = False
-        Me.inpTextzeile03.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile03.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile03.KeinMinus = False
         Me.inpTextzeile03.KeinTausendPkt = False
         Me.inpTextzeile03.Location = New System.Drawing.Point(40, 75)
@@ -154,7 +154,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile08.AnzDezimalzahlen = 0
         Me.inpTextzeile08.BearbNummer = 0
         Me.inpTextzeile08.Fehlermeldungen = False
-        Me.inpTextzeile08.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile08.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile08.KeinMinus = False
         Me.inpTextzeile08.KeinTausendPkt = False
         Me.inpTextzeile08.Location = New System.Drawing.Point(40, 180)
@@ -171,7 +171,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile07.AnzDezimalzahlen = 0
         Me.inpTextzeile07.BearbNummer = 0
         Me.inpTextzeile07.Fehlermeldungen = False
-        Me.inpTextzeile07.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile07.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile07.KeinMinus = False
         Me.inpTextzeile07.KeinTausendPkt = False
         Me.inpTextzeile07.Location = New System.Drawing.Point(40, 159)
@@ -188,7 +188,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile06.AnzDezimalzahlen = 0
         Me.inpTextzeile06.BearbNummer = 0
         Me.inpTextzeile06.Fehlermeldungen = False
-        Me.inpTextzeile06.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile06.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile06.KeinMinus = False
         Me.inpTextzeile06.KeinTausendPkt = False
         Me.inpTextzeile06.Location = New System.Drawing.Point(40, 138)
@@ -205,7 +205,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile11.AnzDezimalzahlen = 0
         Me.inpTextzeile11.BearbNummer = 0
         Me.inpTextzeile11.Fehlermeldungen = False
-        Me.inpTextzeile11.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile11.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile11.KeinMinus = False
         Me.inpTextzeile11.KeinTausendPkt = False
         Me.inpTextzeile11.Location = New System.Drawing.Point(40, 243)
@@ -222,7 +222,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile10.AnzDezimalzahlen = 0
         Me.inpTextzeile10.BearbNummer = 0
         Me.inpTextzeile10.Fehlermeldungen = False
-        Me.inpTextzeile10.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile10.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile10.KeinMinus = False
         Me.inpTextzeile10.KeinTausendPkt = False
         Me.inpTextzeile10.Location = New System.Drawing.Point(40, 222)
@@ -239,7 +239,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile09.AnzDezimalzahlen = 0
         Me.inpTextzeile09.BearbNummer = 0
         Me.inpTextzeile09.Fehlermeldungen = False
-        Me.inpTextzeile09.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile09.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile09.KeinMinus = False
         Me.inpTextzeile09.KeinTausendPkt = False
         Me.inpTextzeile09.Location = New System.Drawing.Point(40, 201)
@@ -256,7 +256,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile14.AnzDezimalzahlen = 0
         Me.inpTextzeile14.BearbNummer = 0
         Me.inpTextzeile14.Fehlermeldungen = False
-        Me.inpTextzeile14.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile14.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile14.KeinMinus = False
         Me.inpTextzeile14.KeinTausendPkt = False
         Me.inpTextzeile14.Location = New System.Drawing.Point(40, 306)
@@ -273,7 +273,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile13.AnzDezimalzahlen = 0
         Me.inpTextzeile13.BearbNummer = 0
         Me.inpTextzeile13.Fehlermeldungen = False
-        Me.inpTextzeile13.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile13.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile13.KeinMinus = False
         Me.inpTextzeile13.KeinTausendPkt = False
         Me.inpTextzeile13.Location = New System.Drawing.Point(40, 285)
@@ -290,7 +290,7 @@ Partial Class frmÜberweisTexte
         Me.inpTextzeile12.AnzDezimalzahlen = 0
         Me.inpTextzeile12.BearbNummer = 0
         Me.inpTextzeile12.Fehlermeldungen = False
-        Me.inpTextzeile12.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpTextzeile12.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextzeile12.KeinMinus = False
         Me.inpTextzeile12.KeinTausendPkt = False
         Me.inpTextzeile12.Location = New System.Drawing.Point(40, 264)

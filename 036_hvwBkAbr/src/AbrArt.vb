@@ -29,4 +29,8 @@ Public Enum AbrArt
     ''' HeAbrSalden
     ''' </summary>
     HeAbrSalden = 20
+    ' Auswahl der Ergebnis-Bildanzeige: BK-Einzel-, BK-Objekt- oder ÖNORM-Ergebnisse
+    keine = 0
+    BkKurzVerw = 1
+    ÖNORM = 2
 End Enum

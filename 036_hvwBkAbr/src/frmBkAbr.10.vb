@@ -182,10 +182,10 @@ Partial Public Class frmBkAbr
                 EabrSeAdrZeile1 = CInt(briefKopfDict.Item(0))
             End If
 
-            ErstelleMandantenAnschrift(Info, "", MaData, "", False, True, 10.5, 199.51, EabrSeAdrZeile1)
+            funktionen.ErstelleMandantenAnschrift(Info, "", MaData, "", False, True, 10.5, 199.51, EabrSeAdrZeile1)
 
             Info.ListLabel.Variables.Add("ListenDatum", inpDurchfDatum.Text)
-            Info.ListLabel.Variables.Add("Durchführungszeitraum", Format(CDate(inpAbrVonDatum.Text), "dd.MM.yyyy") & " - " & Format(dhLastDayinMonth(CDate(inpAbrBisDatum.Text)), "dd.MM.yyyy"))
+            Info.ListLabel.Variables.Add("Durchführungszeitraum", Format(CDate(inpAbrVonDatum.Text), "dd.MM.yyyy") & " - " & Format(funktionen.dhLastDayinMonth(CDate(inpAbrBisDatum.Text)), "dd.MM.yyyy"))
             Info.ListLabel.Variables.Add("EigentümerAbrechnung", EigentümerAbr)
 
             Info.ListLabel.Variables.Add("UstZus", UstZus)
@@ -197,7 +197,7 @@ Partial Public Class frmBkAbr
             ' otherwise.
             If duplexDruck Then Info.ListLabel.Variables.Add("DuplexDrucken", duplexDruck)
 
-            SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
+            funktionen.SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
 
             AddLlVariables()
 

@@ -61,7 +61,7 @@ Partial Public Class frmBkAbr
 
 
             'Muss eingetragen sein, sonst stolpert das Listlabel bei Mehrfachberechnungen!
-            hatBriefkopfLokaleKopie = False
+            funktionen.hatBriefkopfLokaleKopie = False
 
             If Not ObjektAbr Then
                 ' Duplex only follows the checkbox for unit settlements. Object settlements never
@@ -163,7 +163,7 @@ Partial Public Class frmBkAbr
                 Exit Sub
             End If
 
-            MwstSaetze = MwstSaetzeFromDB(Info)
+            MwstSaetze = funktionen.MwstSaetzeFromDB(Info)
             ' The first entry whose ValidFrom lies strictly before Monatsstatus wins and the loop
             ' stops there, so the order of MwstSaetze decides which rate set applies. If no entry
             ' qualifies, MWSTsatz keeps its earlier values. Seven rates are copied, so MWSTsatz
@@ -296,13 +296,13 @@ Partial Public Class frmBkAbr
             If briefKopfDict IsNot Nothing AndAlso briefKopfDict.Count > 0 Then
                 briefKopfIx = briefKopfDict(0)
             End If
-            ErstelleMandantenAnschrift(Info, "", MaData, "", False, True, 10.5, 199.51, briefKopfIx)
+            funktionen.ErstelleMandantenAnschrift(Info, "", MaData, "", False, True, 10.5, 199.51, briefKopfIx)
 
             Info.ListLabel.Variables.Add("ListenDatum", inpDurchfDatum.Text)
 
             ' The period ends on the last day of the end month, for example 03.2024 to 12.2024 is
             ' shown as 01.03.2024 - 31.12.2024.
-            Info.ListLabel.Variables.Add("Durchführungszeitraum", Format(CDate(inpAbrVonDatum.Text), "dd.MM.yyyy") & " - " & Format(dhLastDayinMonth(CDate(inpAbrBisDatum.Text)), "dd.MM.yyyy"))
+            Info.ListLabel.Variables.Add("Durchführungszeitraum", Format(CDate(inpAbrVonDatum.Text), "dd.MM.yyyy") & " - " & Format(funktionen.dhLastDayinMonth(CDate(inpAbrBisDatum.Text)), "dd.MM.yyyy"))
             Info.ListLabel.Variables.Add("EigentümerAbrechnung", EigentümerAbr)
 
             Info.ListLabel.Variables.Add("UstZus", UstZus)
@@ -322,7 +322,7 @@ Partial Public Class frmBkAbr
 
             'für den Nachdruck unterscheiden:
             'erste Seite = Hauptmandant, danach Eigentümer
-            SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
+            funktionen.SetFirmenLogo(Info, briefKopfDict, mitFirmenLogo, 0)
 
             AddLlVariables()
 

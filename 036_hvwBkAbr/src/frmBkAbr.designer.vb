@@ -97,7 +97,7 @@ Partial Class frmBkAbr
         Me.inpAbrVonDatum.AnzDezimalzahlen = 0
         Me.inpAbrVonDatum.BearbNummer = 0
         Me.inpAbrVonDatum.Fehlermeldungen = False
-        Me.inpAbrVonDatum.FeldType = InputFeld.InputField.EFeldType.BKAbrechnungsMonat
+        Me.inpAbrVonDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpAbrVonDatum.KeinMinus = False
         Me.inpAbrVonDatum.KeinTausendPkt = False
         Me.inpAbrVonDatum.Location = New System.Drawing.Point(164, 241)
@@ -115,7 +115,7 @@ Partial Class frmBkAbr
         Me.inpAbrBisDatum.AnzDezimalzahlen = 0
         Me.inpAbrBisDatum.BearbNummer = 0
         Me.inpAbrBisDatum.Fehlermeldungen = False
-        Me.inpAbrBisDatum.FeldType = InputFeld.InputField.EFeldType.BKAbrechnungsMonat
+        Me.inpAbrBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpAbrBisDatum.KeinMinus = False
         Me.inpAbrBisDatum.KeinTausendPkt = False
         Me.inpAbrBisDatum.Location = New System.Drawing.Point(336, 241)
@@ -151,7 +151,7 @@ Partial Class frmBkAbr
         Me.inpDurchfDatum.AnzDezimalzahlen = 0
         Me.inpDurchfDatum.BearbNummer = 0
         Me.inpDurchfDatum.Fehlermeldungen = False
-        Me.inpDurchfDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpDurchfDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDurchfDatum.KeinMinus = False
         Me.inpDurchfDatum.KeinTausendPkt = False
         Me.inpDurchfDatum.Location = New System.Drawing.Point(550, 241)
@@ -390,7 +390,7 @@ Partial Class frmBkAbr
         Me.inpUebernDatum.AnzDezimalzahlen = 0
         Me.inpUebernDatum.BearbNummer = 0
         Me.inpUebernDatum.Fehlermeldungen = False
-        Me.inpUebernDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpUebernDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpUebernDatum.KeinMinus = False
         Me.inpUebernDatum.KeinTausendPkt = False
         Me.inpUebernDatum.Location = New System.Drawing.Point(550, 277)

@@ -191,7 +191,7 @@ Partial Public Class frmBkAbr
 
             ' briefKopfDict is never left Nothing; without a logo it is an empty dictionary.
             If mitFirmenLogo Then
-                briefKopfDict = ErstelleObjektBriefkopfDictionary(Info)
+                briefKopfDict = funktionen.ErstelleObjektBriefkopfDictionary(Info)
             Else
                 briefKopfDict = New Dictionary(Of Integer, String)
             End If
@@ -212,7 +212,7 @@ Partial Public Class frmBkAbr
             Dim ab As Date = inpAbrVonDatum.Text
             ' bis is widened to the last day of the month entered, while ab is taken as entered.
             ' Text that is not a date throws and ends in the Catch.
-            Dim bis As Date = dhLastDayinMonth(inpAbrBisDatum.Text)
+            Dim bis As Date = funktionen.dhLastDayinMonth(inpAbrBisDatum.Text)
 
             FehlerausgabenBkPos = New Hashtable
             FehlerausgabenSchlüssel = New Hashtable
@@ -250,7 +250,7 @@ Partial Public Class frmBkAbr
             End If
 
             ' Decided once per run and used both for the print dialog and for every PDF export.
-            Dim speicherInDokuVerw As Boolean = SaveToDokuVerw(Info)
+            Dim speicherInDokuVerw As Boolean = funktionen.SaveToDokuVerw(Info)
 
             InitializePrintDialog(speicherInDokuVerw)
 
@@ -310,7 +310,7 @@ Partial Public Class frmBkAbr
                     'Falls der Bestandnehmer für etwaige Bestandsverteilung eine Berücksichtigung finden soll
                     'wir untersucht ob für die Bestandseinheit ein Mieter oder Eigentümer Bestandnehmer definiert ist
 
-                    BrütoLastgrupp = FormatObjBeBn(BkEintrag.Item("BeObjNr"), BkEintrag.Item("BeBeNr"), 0, "-", 0)
+                    BrütoLastgrupp = funktionen.FormatObjBeBn(BkEintrag.Item("BeObjNr"), BkEintrag.Item("BeBeNr"), 0, "-", 0)
 
                     relevantesObjekt = BnWarInBeImAbrechnungsMonat(BkEintrag)
 
@@ -423,9 +423,9 @@ Partial Public Class frmBkAbr
                         ObjEintrag("ObjAdresse") = ObjData.Rows(0).Item("ObjAnschrift") & ", " & ObjData.Rows(0).Item("ObjPLZ") & " " & ObjData.Rows(0).Item("ObjOrt")
                     End If
                     If EigentümerAbr Then
-                        ObjEintrag("ObjText") = ConvertRtfToText(objTexteEigent.DruckText(StrObjNr, False))
+                        ObjEintrag("ObjText") = funktionen.ConvertRtfToText(objTexteEigent.DruckText(StrObjNr, False))
                     Else
-                        ObjEintrag("ObjText") = ConvertRtfToText(objTexteMieter.DruckText(StrObjNr, False))
+                        ObjEintrag("ObjText") = funktionen.ConvertRtfToText(objTexteMieter.DruckText(StrObjNr, False))
                     End If
                     ÜbergabeTabelleObjDaten.Rows.Add(ObjEintrag)
                     VorigeBkEinnAusgPos = 0

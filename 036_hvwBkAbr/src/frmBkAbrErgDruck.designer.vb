@@ -47,7 +47,7 @@ Partial Class frmBkAbrErgDruck
         Me.inpBuchJahr.AnzDezimalzahlen = 0
         Me.inpBuchJahr.BearbNummer = 0
         Me.inpBuchJahr.Fehlermeldungen = False
-        Me.inpBuchJahr.FeldType = InputFeld.InputField.EFeldType.Integer
+        Me.inpBuchJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBuchJahr.KeinMinus = True
         Me.inpBuchJahr.KeinTausendPkt = True
         Me.inpBuchJahr.Location = New System.Drawing.Point(91, 197)

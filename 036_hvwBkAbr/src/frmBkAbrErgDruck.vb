@@ -132,7 +132,7 @@ Public Class frmBkAbrErgDruck
             ' The maximum counts all rows, blocked objects included.
             progBar.Maximum = AbrData.Rows.Count
             progBar.Value = 0
-            Dim bInDoku As Boolean = SaveToDokuVerw(Info)
+            Dim bInDoku As Boolean = funktionen.SaveToDokuVerw(Info)
 
             InitializePrintDialog(bInDoku)
 
@@ -677,7 +677,7 @@ Public Class frmBkAbrErgDruck
                     bkAbrTyp = AbrArt.BkEinzel
 
                     ' When the check returns True, processing stops before any data is read.
-                    Dim bUpdate As Boolean = ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\BkAbr Ergebnis Einzel.lst", False)
+                    Dim bUpdate As Boolean = funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\BkAbr Ergebnis Einzel.lst", False)
                     If bUpdate Then
                         Return False
                     End If
@@ -686,7 +686,7 @@ Public Class frmBkAbrErgDruck
                     bkAbrTyp = AbrArt.BkObjekt
 
 
-                    Dim bUpdate As Boolean = ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\BkAbr Ergebnis Objekt.lst", False)
+                    Dim bUpdate As Boolean = funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, Info.ProgrammVersionServer, Info.DBVersion, Info.HvDbPfadTemplate & "\Templates\BkAbr Ergebnis Objekt.lst", False)
                     If bUpdate Then
                         Return False
                     End If

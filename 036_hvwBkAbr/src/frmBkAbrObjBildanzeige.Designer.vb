@@ -102,7 +102,7 @@ Partial Class frmBkAbrObjBildanzeige
         Me.inpBuchJahr.AnzDezimalzahlen = 0
         Me.inpBuchJahr.BearbNummer = 0
         Me.inpBuchJahr.Fehlermeldungen = False
-        Me.inpBuchJahr.FeldType = InputFeld.InputField.EFeldType.InputInteger
+        Me.inpBuchJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBuchJahr.KeinMinus = True
         Me.inpBuchJahr.KeinTausendPkt = True
         Me.inpBuchJahr.Location = New System.Drawing.Point(121, 242)

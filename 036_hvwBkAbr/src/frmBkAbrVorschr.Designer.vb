@@ -60,7 +60,7 @@ Partial Class frmBkAbrVorschr
         Me.inpBkDurchfJahr.AnzDezimalzahlen = 0
         Me.inpBkDurchfJahr.BearbNummer = 0
         Me.inpBkDurchfJahr.Fehlermeldungen = False
-        Me.inpBkDurchfJahr.FeldType = InputFeld.InputField.EFeldType.Standard
+        Me.inpBkDurchfJahr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBkDurchfJahr.KeinMinus = True
         Me.inpBkDurchfJahr.KeinTausendPkt = True
         Me.inpBkDurchfJahr.Location = New System.Drawing.Point(160, 266)
@@ -200,7 +200,7 @@ Partial Class frmBkAbrVorschr
         Me.inpMonstat.BearbNummer = 0
         Me.inpMonstat.Enabled = False
         Me.inpMonstat.Fehlermeldungen = False
-        Me.inpMonstat.FeldType = InputFeld.InputField.EFeldType.FormatMonatJahr
+        Me.inpMonstat.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpMonstat.KeinMinus = False
         Me.inpMonstat.KeinTausendPkt = False
         Me.inpMonstat.Location = New System.Drawing.Point(394, 266)

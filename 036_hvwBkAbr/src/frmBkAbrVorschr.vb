@@ -83,7 +83,7 @@ Public Class frmBkAbrVorschr
             chkNegativInstInVOueb.Enabled = False
             inpMonstat.Text = Info.Monatsstatus
             'Zugriffsrechte prüfen
-            If Info.Zugriffsrecht.BkAbr = Zugriffsrechte.Berechtigung.Lesezugriff Then nurLesen(Me)
+            If Info.Zugriffsrecht.BkAbr = Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me)
             ' The Design button shows only for user number 0.
             Designer.Visible = Info.UserNr = 0
         Catch ex As Exception
@@ -97,7 +97,7 @@ Public Class frmBkAbrVorschr
         Try
 
             Dim dbcon As New hvwDBConNET
-            Dim tbname As String = WorkDBanlegen("WrkBkAbrVorschr", Info, False)
+            Dim tbname As String = funktionen.WorkDBanlegen("WrkBkAbrVorschr", Info, False)
             dbcon.pfad = tbname
             dbcon.verbinden()
             dbcon.schließen()
@@ -151,7 +151,7 @@ Public Class frmBkAbrVorschr
                     Exit Sub
                 End If
             End If
-            Dim WorkDbname As String = WorkDBanlegen("WrkBkAbrVorschr", Info, False)
+            Dim WorkDbname As String = funktionen.WorkDBanlegen("WrkBkAbrVorschr", Info, False)
             dbco.pfad = WorkDbname
             If Not chckBKBlock.Checked Then
 
@@ -252,7 +252,7 @@ Public Class frmBkAbrVorschr
                 ' UpdateUbernahmeVonDatumAbrErgebnisse writes only when VoUpdaten has set a later
                 ' date for this row.
                 uebernommenAbDatum = "30.12.1899"
-                lblProgress.Text = "Verarbeite Obj/Be..." & FormatObjBeBn(AbrRow("AbrObjNr"), AbrRow("AbrHeBeNr"), 0, " ", 0)
+                lblProgress.Text = "Verarbeite Obj/Be..." & funktionen.FormatObjBeBn(AbrRow("AbrObjNr"), AbrRow("AbrHeBeNr"), 0, " ", 0)
                 ProgBar.PerformStep()
                 Application.DoEvents()
 
@@ -461,10 +461,10 @@ Public Class frmBkAbrVorschr
         Dim vorschreibeMonat As DateTime
         If Info.Monatsstatus <> ObjektMonStatus Then
             vorschreibeMonat = DateAdd("m", -1, ObjektMonStatus)
-            vorschreibeMonat = dhLastDayinMonth(vorschreibeMonat)
+            vorschreibeMonat = funktionen.dhLastDayinMonth(vorschreibeMonat)
         Else
             vorschreibeMonat = DateAdd("m", -1, Info.Monatsstatus)
-            vorschreibeMonat = dhLastDayinMonth(vorschreibeMonat)
+            vorschreibeMonat = funktionen.dhLastDayinMonth(vorschreibeMonat)
         End If
 
         ' Bestimmung Empfängerposition für BK-Block
@@ -898,9 +898,9 @@ Public Class frmBkAbrVorschr
             row("ObjNr") = objNr.ToString
             row("BeNr") = beNr.ToString
             row("BnNr") = bnNr.ToString
-            row("ObjAnschrift") = getObjAdresse(Info, objNr, True, False)
+            row("ObjAnschrift") = funktionen.getObjAdresse(Info, objNr, True, False)
             row("PostenBezeichnung") = GetPoBezeichnungKurz(postenNr)
-            row("PostenKzText") = GetPoVarText(poVarKz)
+            row("PostenKzText") = funktionen.GetPoVarText(poVarKz)
             ' Dates are built as dd.MM.yyyy by hand so the list does not depend on the culture.
             row("ÜbernommenMit") = übernommenMit.Day.ToString("D2") & "." & übernommenMit.Month.ToString("D2") & "." & übernommenMit.Year.ToString("D4")
             ' ErwünschtAm is the intended month, and ÜbernommenMit is the month actually booked.

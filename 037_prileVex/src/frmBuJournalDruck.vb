@@ -22,15 +22,15 @@ Public Class frmBuJournalDruck
         New String() {"DebitorenBuchungen", "Db", "DbKontoNr"}}
 
     Public Sub New()
-        inpBuJahr = Feld("Buchungsjahr", 60)
-        inpVonJournalNr = Feld("Journal-Nr. von", 95)
-        inpBisJournalNr = Feld("Journal-Nr. bis", 130)
+        inpBuJahr = Feld("inpBuJahr", "Buchungsjahr", 60)
+        inpVonJournalNr = Feld("inpVonJournalNr", "Journal-Nr. von", 95)
+        inpBisJournalNr = Feld("inpBisJournalNr", "Journal-Nr. bis", 130)
         Text = "Buchungsjournale drucken"
     End Sub
 
-    Private Function Feld(beschriftung As String, oben As Integer) As InputFeld.InputField
+    Private Function Feld(name As String, beschriftung As String, oben As Integer) As InputFeld.InputField
         Controls.Add(New Label With {.Text = beschriftung, .Location = New Point(20, oben + 3), .AutoSize = True})
-        Dim f As New InputFeld.InputField With {.FeldType = InputFeld.InputField.EFeldType.Betrag, .AnzDezimalzahlen = 0, .KeinTausendPkt = True, .Location = New Point(140, oben), .Width = 80}
+        Dim f As New InputFeld.InputField With {.Name = name, .FeldType = InputFeld.InputField.EFeldType.Betrag, .AnzDezimalzahlen = 0, .KeinTausendPkt = True, .Location = New Point(140, oben), .Width = 80}
         Controls.Add(f)
         Return f
     End Function

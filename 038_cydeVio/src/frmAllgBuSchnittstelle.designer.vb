@@ -128,7 +128,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.txtZusatzliste.AnzDezimalzahlen = 0
         Me.txtZusatzliste.BearbNummer = 0
         Me.txtZusatzliste.Fehlermeldungen = False
-        Me.txtZusatzliste.FeldType = InputFeld.InputField.EFeldType.UserFeldtype
+        Me.txtZusatzliste.FeldType = InputFeld.InputField.EFeldType.Text
         Me.txtZusatzliste.KeinMinus = False
         Me.txtZusatzliste.KeinTausendPkt = False
         Me.txtZusatzliste.Location = New System.Drawing.Point(93, 175)
@@ -174,7 +174,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.inpFileName.AnzDezimalzahlen = 0
         Me.inpFileName.BearbNummer = 0
         Me.inpFileName.Fehlermeldungen = False
-        Me.inpFileName.FeldType = InputFeld.InputField.EFeldType.UserFeldtype
+        Me.inpFileName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFileName.KeinMinus = False
         Me.inpFileName.KeinTausendPkt = False
         Me.inpFileName.Location = New System.Drawing.Point(93, 97)
@@ -255,7 +255,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.inpBisBelegNr.AnzDezimalzahlen = 0
         Me.inpBisBelegNr.BearbNummer = 0
         Me.inpBisBelegNr.Fehlermeldungen = False
-        Me.inpBisBelegNr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpBisBelegNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBisBelegNr.KeinMinus = True
         Me.inpBisBelegNr.KeinTausendPkt = True
         Me.inpBisBelegNr.Location = New System.Drawing.Point(309, 55)
@@ -274,7 +274,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.inpBisDatum.AnzDezimalzahlen = 0
         Me.inpBisDatum.BearbNummer = 0
         Me.inpBisDatum.Fehlermeldungen = False
-        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.shtDatum
+        Me.inpBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpBisDatum.KeinMinus = False
         Me.inpBisDatum.KeinTausendPkt = False
         Me.inpBisDatum.Location = New System.Drawing.Point(237, 55)
@@ -292,7 +292,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.InputToAccountNr.AnzDezimalzahlen = 0
         Me.InputToAccountNr.BearbNummer = 0
         Me.InputToAccountNr.Fehlermeldungen = False
-        Me.InputToAccountNr.FeldType = InputFeld.InputField.EFeldType.UserFeldtype
+        Me.InputToAccountNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.InputToAccountNr.KeinMinus = False
         Me.InputToAccountNr.KeinTausendPkt = False
         Me.InputToAccountNr.Location = New System.Drawing.Point(165, 55)
@@ -311,7 +311,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.inpBisObjNr.AnzDezimalzahlen = 0
         Me.inpBisObjNr.BearbNummer = 0
         Me.inpBisObjNr.Fehlermeldungen = False
-        Me.inpBisObjNr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpBisObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBisObjNr.KeinMinus = True
         Me.inpBisObjNr.KeinTausendPkt = True
         Me.inpBisObjNr.Location = New System.Drawing.Point(93, 55)
@@ -330,7 +330,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.inpVonBelegNr.AnzDezimalzahlen = 0
         Me.inpVonBelegNr.BearbNummer = 0
         Me.inpVonBelegNr.Fehlermeldungen = False
-        Me.inpVonBelegNr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpVonBelegNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpVonBelegNr.KeinMinus = True
         Me.inpVonBelegNr.KeinTausendPkt = True
         Me.inpVonBelegNr.Location = New System.Drawing.Point(309, 32)
@@ -349,7 +349,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.inpVonDatum.AnzDezimalzahlen = 0
         Me.inpVonDatum.BearbNummer = 0
         Me.inpVonDatum.Fehlermeldungen = False
-        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.shtDatum
+        Me.inpVonDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpVonDatum.KeinMinus = False
         Me.inpVonDatum.KeinTausendPkt = False
         Me.inpVonDatum.Location = New System.Drawing.Point(237, 32)
@@ -367,7 +367,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.FromAccountNrField.AnzDezimalzahlen = 0
         Me.FromAccountNrField.BearbNummer = 0
         Me.FromAccountNrField.Fehlermeldungen = False
-        Me.FromAccountNrField.FeldType = InputFeld.InputField.EFeldType.UserFeldtype
+        Me.FromAccountNrField.FeldType = InputFeld.InputField.EFeldType.Text
         Me.FromAccountNrField.KeinMinus = False
         Me.FromAccountNrField.KeinTausendPkt = False
         Me.FromAccountNrField.Location = New System.Drawing.Point(165, 32)
@@ -386,7 +386,7 @@ Partial Class frmAllgBuSchnittstelle
         Me.inpVonObjNr.AnzDezimalzahlen = 0
         Me.inpVonObjNr.BearbNummer = 0
         Me.inpVonObjNr.Fehlermeldungen = False
-        Me.inpVonObjNr.FeldType = InputFeld.InputField.EFeldType.int
+        Me.inpVonObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpVonObjNr.KeinMinus = True
         Me.inpVonObjNr.KeinTausendPkt = True
         Me.inpVonObjNr.Location = New System.Drawing.Point(93, 32)

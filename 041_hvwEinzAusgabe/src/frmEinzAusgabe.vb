@@ -298,6 +298,10 @@ Partial Public Class frmEinzAusgabe
         End Try
     End Function
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Private Sub frmEinzAusgabe_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             err.DllName = "hvwEinzAusgabe"

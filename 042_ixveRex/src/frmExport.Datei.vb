@@ -75,7 +75,8 @@ Partial Public Class frmExport
             Dim felder() As DataRow = ExportCon.abfrageAusführen("SELECT * FROM Exportfelder ORDER BY DefNr, FNr").Select("DefNr = " & CInt(satz("DefNr")), "FNr")
             Dim tabelle As String = satz("Tabelle").ToString
             Dim vorsilbe As String = If(tabelle.StartsWith("ObjKanzlei"), "Bu", "Bb")
-            If vorsilbe = "Bu" AndAlso Not IsNumeric(Microsoft.VisualBasic.Right(tabelle, 4)) Then tabelle &= CDate("01." & inpVonDatum.Text).Year
+            ' Bookings lie in the yearly table of the period.
+            If vorsilbe = "Bu" Then tabelle = "ObjKanzleiBuchungen" & CDate("01." & inpVonDatum.Text).Year
             ObjAuswahl.TabellenBezeichner = tabelle
             ObjAuswahl.ObjBezeichner = vorsilbe & "ObjNr"
             ObjAuswahl.ZusatzParameter = " AND " & vorsilbe & "Datum BETWEEN DateValue('" & CDate("01." & inpVonDatum.Text) & "') AND DateValue('" &
@@ -126,7 +127,7 @@ Partial Public Class frmExport
             If vorsilbe = "Bu" Then Return DruckerAusgabeObj(tabelle, "BuDatum", "BuObjNr")
             Return DruckerAusgabeBE(tabelle, "BbDatum", "BbObjNr")
         Catch ex As Exception
-            IO.File.WriteAllText("/tmp/he2ex.txt", ex.ToString) : err.ProgrammName = "frmExport, in ExportVerarbeitungNeu"
+            err.ProgrammName = "frmExport, in ExportVerarbeitungNeu"
             err.VbStandardFehler(ex)
             Return False
         End Try

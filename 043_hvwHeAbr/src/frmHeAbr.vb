@@ -127,12 +127,12 @@ Public Class frmHeAbr
         Abfragen(AbrCon, "DELETE FROM AbrErgebnisse WHERE AbrJahr = ? AND AbrArt = ? AND AbrObjNr = ? AND AbrFortlNr = ?", Jahr, AbrArt, ObjNr, AbrVon.Month)
         Dim AbrData As DataTable = AbrCon.abfrageAusführen("SELECT * FROM AbrErgebnisse WHERE AbrArt = -1")
         For Each He As DataRow In Abfragen(AbrCon, "SELECT * FROM HauseigentümerDaten WHERE HeObjNr = ? ORDER BY HeHeNr", ObjNr).Rows
-            Dim Anteil As Decimal = Val(He("HeAnteile") & "")
+            Dim Anteil As Decimal = Betrag(He("HeAnteile"))
             If Anteil = 0 Then Continue For
             Dim HeNr As Integer = He("HeHeNr")
             Dim HeAnteil As Decimal = Math.Round(Ergebnis * Anteil / 100, 2)
             Dim Sv As New SvSummenSaldo
-            If MitSv Then Sv.SvSaldo = CDec(Val(Abfragen(AbrCon, "SELECT SUM(IIf(HbSH = 'H', HbBetrag, -HbBetrag)) FROM HeBuchungen WHERE HbObjNr = ? AND HbHeNr = ? AND HbDatum < ?", ObjNr, HeNr, AbrVon).Rows(0)(0) & ""))
+            If MitSv Then Sv.SvSaldo = Betrag(Abfragen(AbrCon, "SELECT SUM(IIf(HbSH = 'H', HbBetrag, -HbBetrag)) FROM HeBuchungen WHERE HbObjNr = ? AND HbHeNr = ? AND HbDatum < ?", ObjNr, HeNr, AbrVon).Rows(0)(0))
             Dim Buchungen As DataTable = Abfragen(AbrCon, "SELECT HbDatum, HbText1, IIf(HbSH = 'H', HbBetrag, -HbBetrag) AS Betrag FROM HeBuchungen WHERE HbObjNr = ? AND HbHeNr = ? AND HbDatum BETWEEN ? AND ? ORDER BY HbDatum, HbNr", ObjNr, HeNr, AbrVon, AbrBis)
             Dim Endsaldo As Decimal = Sv.SvSaldo + HeAnteil + Buchungen.Rows.Cast(Of DataRow).Sum(Function(b) CDec(b("Betrag")))
             Dim Anschrift As String = If(Val(He("AdrNr") & "") > 0, funktionen.getAnschriftMehrzeilig(He("AdrNr"), Info), Trim(He("HeName") & " " & He("HeName2")))
@@ -186,9 +186,13 @@ Public Class frmHeAbr
 
     ' Der Saldo der Konten des Objekts, die die Bedingung erfüllen, im Buchungsjahr vor dem Stichtag.
     Private Function ObjSaldo(Jahr As Integer, ObjNr As Integer, Stichtag As Date, Bedingung As String, ParamArray Werte() As Object) As Decimal
-        Return Val(Abfragen(AbrCon, "SELECT SUM(IIf(BuSH = 'H', BuBetrag, -BuBetrag)) FROM ObjKanzleiKontenstamm INNER JOIN ObjKanzleiBuchungen" & Jahr &
+        Return Betrag(Abfragen(AbrCon, "SELECT SUM(IIf(BuSH = 'H', BuBetrag, -BuBetrag)) FROM ObjKanzleiKontenstamm INNER JOIN ObjKanzleiBuchungen" & Jahr &
             " ON ObjKanzleiKontenstamm.KontoNr = ObjKanzleiBuchungen" & Jahr & ".BuKontoNr WHERE KontoJJ = ? AND BuObjNr = ? AND BuDatum < ? AND " & Bedingung,
-            {Jahr, ObjNr, Stichtag}.Concat(Werte).ToArray).Rows(0)(0) & "")
+            {Jahr, ObjNr, Stichtag}.Concat(Werte).ToArray).Rows(0)(0))
+    End Function
+
+    Private Shared Function Betrag(Wert As Object) As Decimal
+        Return If(IsDBNull(Wert), 0D, CDec(Wert))
     End Function
 
     Private Sub Drucken(ObjRow As DataRow, HeNr As Integer, Anschrift As String, Anteil As Decimal, KontoNr As Object, KontoText As Object, Datum As Object, Text As Object,

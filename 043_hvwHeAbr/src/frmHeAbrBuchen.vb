@@ -50,73 +50,34 @@ Public Class frmHeAbrBuchen
             Next
 
             Dim JournalNr As Integer = funktionen.JournalNrEntnahme(Jahr, Info)
-            Dim BhData As DataTable = BuCon.abfrageAusführen("SELECT * FROM BhJahresDaten WHERE BhJahr = -1")
-            BhData.Rows.Add(BhData.NewRow)
-            With BhData.Rows(0)
-                .Item("BhJahr") = Jahr
-                .Item("BhJournalNr") = JournalNr
-                .Item("BhBuAusgabeNr") = 0
-                .Item("BhJournalÜbSpezifikation") = "He-Abrechnungs-Buchungen "
-                .Item("BhJournalArt") = JournalArt
-                .Item("BhJournaldatum") = Today
-                .Item("BhJournalZeit") = Format(Now, "HH:mm:ss")
-            End With
-            BuCon.update()
-
-            Using HbCon As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
-                Dim HbData As DataTable = HbCon.abfrageAusführen("SELECT * FROM HeBuchungen WHERE HbObjNr = -1")
-                Dim BuData As DataTable = BuCon.abfrageAusführen("SELECT * FROM ObjKanzleiBuchungen" & Jahr & " WHERE BuObjNr = -1")
-                Dim Platz As Integer = 0
-                For Each Erg As DataRow In AbrData.Rows
-                    Dim ObjNr As Integer = Erg("AbrObjNr"), Betrag As Decimal = Erg("AbrErgBetrag")
-                    Dim SH As String = If(Betrag < 0, "S", "H"), GegenSH As String = If(Betrag < 0, "H", "S")
-                    Dim Text As String = "He-Abrechnung " & Format(Erg("AbrVonDatum"), "dd.MM.yy") & "-" & Format(Erg("AbrBisDatum"), "dd.MM.yy")
-                    Dim Sammelkonto As String = Trim(Konten(ObjNr)("ObjBuKonto3")), Verrechnung As String = Trim(Konten(ObjNr)("ObjBuKonto16"))
-                    Platz += 1
-                    Dim Hb As DataRow = HbData.NewRow
-                    Hb("HbObjNr") = ObjNr
-                    Hb("HbHeNr") = Erg("AbrHeBeNr")
-                    Hb("HbDatum") = Datum
-                    Hb("HbBelegNr") = JournalNr
-                    Hb("HbNr") = Platz
-                    Hb("HbBetrag") = Math.Abs(Betrag)
-                    Hb("HbSH") = SH
-                    Hb("HbSHVorzeichen") = If(SH = "H", 1, -1)
-                    Hb("HbText1") = Text
-                    Hb("HbGegKontoNr") = Verrechnung
-                    Hb("HbJournalNr") = JournalNr
-                    Hb("HbJournalPlazierungNr") = Platz
-                    Hb("HbArt") = "1"
-                    HbData.Rows.Add(Hb)
-                    For Each Buchung In {({Sammelkonto, SH, Verrechnung, "53"}), ({Verrechnung, GegenSH, Sammelkonto, "1"})}
-                        Dim Bu As DataRow = BuData.NewRow
-                        Bu("BuObjNr") = ObjNr
-                        Bu("BuKontoNr") = Buchung(0)
-                        Bu("BuDatum") = Datum
-                        Bu("BuBelegNr") = JournalNr
-                        Bu("BuNr") = Platz
-                        Bu("BuBetrag") = Math.Abs(Betrag)
-                        Bu("BuUstBetrag") = 0
-                        Bu("BuSH") = Buchung(1)
-                        Bu("BuSHVorzeichen") = If(Buchung(1) = "H", 1, -1)
-                        Bu("BuText1") = Text
-                        Bu("BuGegKontoNr") = Buchung(2)
-                        Bu("BuJournalNr") = JournalNr
-                        Bu("BuJournalPlazierungNr") = Platz
-                        Bu("BuArt") = Buchung(3)
-                        Bu("BuHerkunft") = JournalArt
-                        BuData.Rows.Add(Bu)
-                    Next
-                    Abfragen(BuCon, "UPDATE AbrErgebnisse SET AbrJournalNr = ? WHERE AbrJahr = ? AND AbrArt = 20 AND AbrObjNr = ? AND AbrHeBeNr = ? AND AbrFortlNr = ?",
-                             JournalNr, Jahr, ObjNr, Erg("AbrHeBeNr"), Erg("AbrFortlNr"))
+            Einfügen("BhJahresDaten", New Dictionary(Of String, Object) From {{"BhJahr", Jahr}, {"BhJournalNr", JournalNr}, {"BhBuAusgabeNr", 0},
+                {"BhJournalÜbSpezifikation", "He-Abrechnungs-Buchungen "}, {"BhJournalArt", JournalArt}, {"BhJournaldatum", Today}, {"BhJournalZeit", Format(Now, "HH:mm:ss")}})
+            Dim Platz As Integer = 0
+            For Each Erg As DataRow In AbrData.Rows
+                Dim ObjNr As Integer = Erg("AbrObjNr"), Betrag As Decimal = Erg("AbrErgBetrag")
+                Dim SH As String = If(Betrag < 0, "S", "H"), GegenSH As String = If(Betrag < 0, "H", "S")
+                Dim Text As String = "He-Abrechnung " & Format(Erg("AbrVonDatum"), "dd.MM.yy") & "-" & Format(Erg("AbrBisDatum"), "dd.MM.yy")
+                Dim Sammelkonto As String = Trim(Konten(ObjNr)("ObjBuKonto3")), Verrechnung As String = Trim(Konten(ObjNr)("ObjBuKonto16"))
+                Platz += 1
+                Einfügen("HeBuchungen", New Dictionary(Of String, Object) From {{"HbObjNr", ObjNr}, {"HbHeNr", Erg("AbrHeBeNr")}, {"HbDatum", Datum}, {"HbBelegNr", JournalNr},
+                    {"HbNr", Platz}, {"HbBetrag", Math.Abs(Betrag)}, {"HbSH", SH}, {"HbSHVorzeichen", If(SH = "H", 1, -1)}, {"HbText1", Text}, {"HbGegKontoNr", Verrechnung},
+                    {"HbJournalNr", JournalNr}, {"HbJournalPlazierungNr", Platz}, {"HbArt", "1"}})
+                For Each Buchung In {({Sammelkonto, SH, Verrechnung, "53"}), ({Verrechnung, GegenSH, Sammelkonto, "1"})}
+                    Einfügen("ObjKanzleiBuchungen" & Jahr, New Dictionary(Of String, Object) From {{"BuObjNr", ObjNr}, {"BuKontoNr", Buchung(0)}, {"BuDatum", Datum},
+                        {"BuBelegNr", JournalNr}, {"BuNr", Platz}, {"BuBetrag", Math.Abs(Betrag)}, {"BuUstBetrag", 0}, {"BuSH", Buchung(1)}, {"BuSHVorzeichen", If(Buchung(1) = "H", 1, -1)},
+                        {"BuText1", Text}, {"BuGegKontoNr", Buchung(2)}, {"BuJournalNr", JournalNr}, {"BuJournalPlazierungNr", Platz}, {"BuArt", Buchung(3)}, {"BuHerkunft", JournalArt}})
                 Next
-                HbCon.update()
-                BuCon.update()
-            End Using
+                Abfragen(BuCon, "UPDATE AbrErgebnisse SET AbrJournalNr = ? WHERE AbrJahr = ? AND AbrArt = 20 AND AbrObjNr = ? AND AbrHeBeNr = ? AND AbrFortlNr = ?",
+                         JournalNr, Jahr, ObjNr, Erg("AbrHeBeNr"), Erg("AbrFortlNr"))
+            Next
             lblProgress.Text = AbrData.Rows.Count & " He-Ergebnisse im Journal " & JournalNr & " verbucht."
         Catch ex As Exception
             err.ProgrammName = "frmHeAbrBuchen, in cmdStart_Click"
             err.VbStandardFehler(ex)
         End Try
+    End Sub
+
+    Private Sub Einfügen(Tabelle As String, Felder As Dictionary(Of String, Object))
+        Abfragen(BuCon, "INSERT INTO " & Tabelle & " (" & String.Join(", ", Felder.Keys) & ") VALUES (" & String.Join(", ", Felder.Select(Function(f) "?")) & ")", Felder.Values.ToArray)
     End Sub
 End Class

@@ -8,12 +8,12 @@ Partial Public Class frmHauptbild
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' One handler serves all nine menu trees. Dispatch goes by the node caption alone and never by
+    ''' One handler serves all ten menu trees. Dispatch goes by the node caption alone and never by
     ''' the tree that was clicked. The same caption in two trees therefore opens the same module,
     ''' and renaming a node needs the matching Case string renamed too. e.Button is not checked, so
     ''' any mouse button opens the entry.
     ''' </summary>
-    Private Sub lstStamm_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles lstStamm.MouseDown, lstDrucke.MouseDown, lstObjBu.MouseDown, lstBnBu.MouseDown, lstHeBu.MouseDown, lstKrBu.MouseDown, lstDeBu.MouseDown, lstÜberweisungen.MouseDown, lstHilfsprogramme.MouseDown
+    Private Sub lstStamm_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles lstStamm.MouseDown, lstDrucke.MouseDown, lstObjBu.MouseDown, lstBnBu.MouseDown, lstHeBu.MouseDown, lstKrBu.MouseDown, lstDeBu.MouseDown, lstÜberweisungen.MouseDown, lstHilfsprogramme.MouseDown, lstRechnungswesen.MouseDown
 
         Try
 
@@ -715,7 +715,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     ixtaVik = New ixtaVik.frmZahlscheinDruck
-                    ixtaVik.Art = Global.ixtaVik.frmZahlscheinDruck.ZahlscheinArt.VorschreibungQuer
+                    ixtaVik.Art = Global.ixtaVik.frmZahlscheinDruck.ZahlscheinArt.Verständigung
                     FormÖffnen(ixtaVik, tn.Text, tn.ImageIndex)
 
                 Case "Vorschreibungen Hoch"
@@ -786,9 +786,9 @@ Partial Public Class frmHauptbild
 
                     hvwBnKontoauszüge = New hvwKontenDruck.frmBnKonten
                     ' Art separates this entry from the Sub-Bestandnehmer one below, which opens
-                    ' the same form with SUBBN under the same BnKontoAuszüge right and into the
+                    ' the same form with SubBestandnehmer under the same BnKontoAuszüge right and into the
                     ' same field.
-                    hvwBnKontoauszüge.Art = hvwKontenDruck.frmBnKonten.AufrufArt.Hauptbild
+                    hvwBnKontoauszüge.Art = hvwKontenDruck.frmBnKonten.AufrufArt.Bestandnehmer
                     CType(hvwBnKontoauszüge, quariRa.hvwStandardForm).druckSupportsBriefkopf = True
                     FormÖffnen(hvwBnKontoauszüge, tn.Text, tn.ImageIndex)
 
@@ -800,7 +800,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     hvwBnKontoauszüge = New hvwKontenDruck.frmBnKonten
-                    hvwBnKontoauszüge.Art = hvwKontenDruck.frmBnKonten.AufrufArt.SUBBN
+                    hvwBnKontoauszüge.Art = hvwKontenDruck.frmBnKonten.AufrufArt.SubBestandnehmer
                     CType(hvwBnKontoauszüge, quariRa.hvwStandardForm).druckSupportsBriefkopf = True
                     FormÖffnen(hvwBnKontoauszüge, tn.Text, tn.ImageIndex)
 
@@ -814,7 +814,7 @@ Partial Public Class frmHauptbild
                     hvwSachKontenauszüge = New hvwKontenDruck.frmSachkonten
                     ' This is frmSachkonten from hvwKontenDruck. The Saldenlisten entries further
                     ' down use a different class of the same name from lanteRa.
-                    hvwSachKontenauszüge.sachKontenDruckArt = hvwKontenDruck.frmSachkonten.SachkontenArt.HV
+                    hvwSachKontenauszüge.sachKontenDruckArt = hvwKontenDruck.frmSachkonten.SachkontenArt.Sachkonten
                     FormÖffnen(hvwSachKontenauszüge, tn.Text, tn.ImageIndex)
 
                 Case "Subverwaltung Kontoauszug drucken"
@@ -827,7 +827,7 @@ Partial Public Class frmHauptbild
                     ' A separate field holds the Subverwaltung instance, so opening it does not
                     ' replace hvwSachKontenauszüge from the entry above.
                     hvwSachKontenauszügeSubVerw = New hvwKontenDruck.frmSachkonten
-                    hvwSachKontenauszügeSubVerw.sachKontenDruckArt = hvwKontenDruck.frmSachkonten.SachkontenArt.SUBVerw
+                    hvwSachKontenauszügeSubVerw.sachKontenDruckArt = hvwKontenDruck.frmSachkonten.SachkontenArt.SubVerwaltung
                     ' The tab title here is a fixed string instead of the node caption. The event
                     ' log and tabHeaders after End Select still record the caption "Subverwaltung
                     ' Kontoauszug drucken".
@@ -1191,7 +1191,7 @@ Partial Public Class frmHauptbild
                     hvwSachkontenSaldenliste = New lanteRa.frmSachkonten
                     ' HV and SUBVerw choose the variant, and each variant has its own field. Both
                     ' entries check SachkontenSaldenListe.
-                    hvwSachkontenSaldenliste.sachKontenDruckArt = lanteRa.frmSachkonten.SachkontenArt.HV
+                    hvwSachkontenSaldenliste.sachKontenDruckArt = lanteRa.frmSachkonten.SachkontenArt.Sachkonten
                     FormÖffnen(hvwSachkontenSaldenliste, tn.Text, tn.ImageIndex)
 
                 Case "Subverwaltung Saldenlisten"
@@ -1202,7 +1202,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     hvwSubSachkontenSaldenliste = New lanteRa.frmSachkonten
-                    hvwSubSachkontenSaldenliste.sachKontenDruckArt = lanteRa.frmSachkonten.SachkontenArt.SUBVerw
+                    hvwSubSachkontenSaldenliste.sachKontenDruckArt = lanteRa.frmSachkonten.SachkontenArt.SubVerwaltung
                     FormÖffnen(hvwSubSachkontenSaldenliste, tn.Text, tn.ImageIndex)
 
                 Case "Kreditoren Saldenliste"
@@ -1215,7 +1215,7 @@ Partial Public Class frmHauptbild
                     hvwKredSaldenListe = New lanteRa.frmDebKred
                     ' Kreditoren and Debitoren open the same frmDebKred, distinguished by
                     ' AuswVerarbArt. Each checks its own right.
-                    hvwKredSaldenListe.AuswVerarbArt = lanteRa.frmDebKred.Art.Kreditoren
+                    hvwKredSaldenListe.AuswVerarbArt = lanteRa.frmDebKred.Art.Kreditor
                     FormÖffnen(hvwKredSaldenListe, tn.Text, tn.ImageIndex)
 
                 Case "Debitoren Saldenliste"
@@ -1226,7 +1226,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     hvwDebSaldenListe = New lanteRa.frmDebKred
-                    hvwDebSaldenListe.AuswVerarbArt = lanteRa.frmDebKred.Art.Debitoren
+                    hvwDebSaldenListe.AuswVerarbArt = lanteRa.frmDebKred.Art.Debitor
                     FormÖffnen(hvwDebSaldenListe, tn.Text, tn.ImageIndex)
 
                 Case "Objekt-Beiblatt-Jahresdatenstamm"
@@ -1467,7 +1467,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     teldeVel = New teldeVel.frmSteuer
-                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.USt
+                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.VoranmeldKontendetailListe
                     FormÖffnen(teldeVel, tn.Text, tn.ImageIndex)
 
                 Case "USt-Voranmeldung mit integriertem Formulardruck"
@@ -1478,7 +1478,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     teldeVel = New teldeVel.frmSteuer
-                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.USt_UVA
+                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.VoranmeldFormularInklDruck
                     FormÖffnen(teldeVel, tn.Text, tn.ImageIndex)
 
                 Case "USt-Voranmeldung als Liste (kein Formular)"
@@ -1489,7 +1489,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     teldeVel = New teldeVel.frmSteuer
-                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.USt_UVA_List
+                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.VoranmeldListendruck
                     FormÖffnen(teldeVel, tn.Text, tn.ImageIndex)
 
                 Case "Sachkonten-Detailliste zur USt Jahreserklärung"
@@ -1500,7 +1500,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     teldeVel = New teldeVel.frmSteuer
-                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.USt_Jahreserklärung
+                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.JahreserklKontendetailListe
                     FormÖffnen(teldeVel, tn.Text, tn.ImageIndex)
 
                 Case "USt-Jahreserklärung als Liste (kein Formular)"
@@ -1511,7 +1511,7 @@ Partial Public Class frmHauptbild
                     End If
 
                     teldeVel = New teldeVel.frmSteuer
-                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.liste_Jahresstenererklerung
+                    teldeVel.ListenArt = Global.teldeVel.frmSteuer.Art.JahreserklListendruck
                     FormÖffnen(teldeVel, tn.Text, tn.ImageIndex)
 
                 Case "Adress-Etiketten"

@@ -109,7 +109,7 @@ Partial Public Class frmHauptbild
     ''' </summary>
     Private hvwSachKontenauszügeSubVerw As hvwKontenDruck.frmSachkonten
     Private hvwVerständigung As hvwVerständigung.frmVerständigung
-    Private hvwVerstEmailVersand As hvwVerständigung.frmEmailVersand
+    Private hvwVerstEmailVersand As quariRa.frmSendMail
     Private hvwObjLöschen As hvwHilfsprogramme.frmObjLöschen
     Private hvwBeLöschen As hvwHilfsprogramme.frmBeLöschen
     Private hvwHeLöschen As hvwHilfsprogramme.frmHeLöschen
@@ -181,7 +181,7 @@ Partial Public Class frmHauptbild
     Private hvwTerminErinnerung As renvaZo.frmTerminErinnerung
     Private pelsaBexVerarbeitung As pelsaBex.frmWertsicherung
     Private pelsaBexVerständigung As pelsaBex.frmVerständigung
-    Private obtaVia As obtaVia.frmBeiblatt
+    Private obtaVia As obtaVia.frmBeiblatt_NEU
     Private hvwDirektbuchen As prileVex.frmDirektbuchen
     Private hvwÖNORMKurz As hvwÖNORM.TEST_frmKurzfassung_NEU
     Private hvwÖNORMLang As hvwÖNORM.frmLangfassung
@@ -316,4 +316,235 @@ Partial Public Class frmHauptbild
     ''' this field to Nothing does not take the node out of the view.
     ''' </summary>
     Private neuvRückgabe As TreeNode 'Rückgabe Knoten bei Änderung der Jahresauswahl für Kontostand-Knoten
+
+#Region " *** Start und Anmeldung *** "
+    ' Ohne gültige Lizenz endet das Programm hier; alles Weitere steht hinter dieser Prüfung.
+    Private Sub frmHauptbild_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Info = New hvwZwInfo.hvwZwInfo With {.NotifyService = Notify}
+        lizenz = New hvwLiz.hvwLiz
+        If Not lizenz.LizenzfelderBefüllen(Info, Application.StartupPath) Then End
+        Anmelden()
+    End Sub
+
+    ' Datenbankpfade des Mandanten, mit dem die Lizenz beginnt, Datenbank-Updates und die Anmeldung des Benutzers
+    ' (frmWechsel prüft das Passwort und setzt seine Rechte; bis dahin ist alles gesperrt).
+    Private Sub Anmelden()
+        AllgError = Info.AllgError
+        AllgError.DllName = "HVWin10"
+        AllgError.init(Info)
+        regReader = New RegReader.RegReader
+        funktionen = New quariRa.quariRa
+        funktionen.init(AllgError, Info)
+        Info.MandantNummer = Info.BeginnMandNr
+        If Not anmeldEinstellungen_Prüfen(Info.MandantNummer) Then End
+        DatenbankAktualisieren()
+        berechtigungFactory = New clsPermissionFactory
+        berechtigungFactory.alterLoginSperre(Info)
+        Using frm As New frmWechsel With {.Art = frmWechsel.WechselArt.Benutzer}
+            frm.init(Info)
+            frm.ShowDialog()
+        End Using
+        If Info.UserNr = 0 Then End
+        lblLiz.Text = "Lizenz: " & Info.LizenzNummer
+        MandantLesen()
+        BenutzerAnmelden()
+    End Sub
+
+    ' Bringt die Mandanten-Datenbank mit lanvoVan auf den Stand des Programms; True, wenn ein Update fällig war.
+    Private Function DatenbankAktualisieren() As Boolean
+        updater = New lanvoVan.frmUpdate(Info)
+        updater.init(Info)
+        If Not updater.checkUpdate() Then Return False
+        updater.ShowDialog()
+        If updater.bQuitApp Then End
+        Return True
+    End Function
+
+    ' Name, Buchungsjahr und Monatsstatus des Mandanten (AllgMandDaten).
+    Private Sub MandantLesen()
+        Using con As New hvwDBCon.hvwDBConNET
+            con.pfad = Info.HvDbPfadMand
+            Dim mand As DataRow = con.abfrageAusführen("SELECT * FROM AllgMandDaten").Rows(0)
+            Info.Buchungsjahr = If(IsDBNull(mand("MandBuchJahr")), Year(Now), mand("MandBuchJahr"))
+            If Not IsDBNull(mand("MandMonStatusDatum")) Then Info.Monatsstatus = mand("MandMonStatusDatum")
+            lblMandant.Text = "Mandant: " & Format(Info.MandantNummer, "00") & " " & mand("MandName").ToString
+        End Using
+        lblBuchungsJahr.Text = "Buchungsjahr: " & Info.Buchungsjahr
+        lblMonatsstatus.Text = "Monatsstatus: " & Format(Info.Monatsstatus, "MM.yyyy")
+    End Sub
+
+    ' Name und Nummer des angemeldeten Benutzers; die Anmeldung kommt ins Eventlog des Mandanten.
+    Private Sub BenutzerAnmelden()
+        Using con As New hvwDBCon.hvwDBConNET
+            con.pfad = Info.HvDbPfadAllg
+            lblUser.Text = "User: " & con.abfrageAusführen("SELECT UserNr, UserName FROM UserDaten").Select().First(Function(r) r("UserNr") = Info.UserNr)("UserName").ToString
+        End Using
+        lblUsrNr.Text = "Nr. " & Info.UserNr
+        eventLog = New selreDex.EventLog(Info)
+        eventLog.addEvent(Info.UserNr, Trim(lblUser.Text.Substring(5)), "Anmeldung", Info.MandantNummer)
+    End Sub
+
+    Private Sub frmHauptbild_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If Not SchliesseAlleTabs(False) Then
+            e.Cancel = True
+        ElseIf eventLog IsNot Nothing Then
+            eventLog.removeEvent(Info.UserNr, Trim(lblUser.Text.Substring(5)), "Abmeldung", Info.MandantNummer)
+        End If
+    End Sub
+#End Region
+
+#Region " *** Tabs *** "
+    ' Die Menübäume rufen die gemeinsamen Funktionen ohne Info und Tabs auf.
+    Private Sub FormÖffnen(frm As quariRa.hvwStandardForm, name As String, Optional imageIndex As Integer = -1)
+        funktionen.FormÖffnen(Info, tabForms, frm, name, imageIndex)
+    End Sub
+
+    Private Sub BenutzerRechteFehler(text As String)
+        funktionen.BenutzerRechteFehler(text, tabForms)
+    End Sub
+
+    ' Schließt das Formular des Tabs und den Tab; False, wenn das Formular offen bleibt.
+    Private Function TabSchließen(tab As TabPage) As Boolean
+        For Each frm In tab.Controls.OfType(Of Form)().ToList()
+            frm.Close()
+            If Not frm.IsDisposed Then Return False
+        Next
+        tabForms.TabPages.Remove(tab)
+        If tabForms.TabPages.Count = 0 Then
+            tabForms.Visible = False
+            background.Visible = True
+            lblFormName.Text = ""
+        End If
+        Return True
+    End Function
+
+    Private Function SchliesseAlleTabs(nachfragen As Boolean) As Boolean
+        If nachfragen AndAlso tabForms.TabPages.Count > 0 AndAlso MsgBox("Alle geöffneten Formulare schließen?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Formulare schließen") = MsgBoxResult.No Then Return False
+        Return tabForms.TabPages.Cast(Of TabPage)().ToList().All(AddressOf TabSchließen)
+    End Function
+
+    Private Sub FormSchließen_Click(sender As Object, e As EventArgs) Handles FormSchließen.Click
+        If tabForms.SelectedTab IsNot Nothing Then TabSchließen(tabForms.SelectedTab)
+    End Sub
+
+    ' Das gewählte Formular liest seine Daten neu, wenn ein anderes seither etwas geändert hat.
+    Private Sub tabForms_Selected(sender As Object, e As TabControlEventArgs) Handles tabForms.Selected
+        If aktivesForm IsNot Nothing AndAlso aktivesForm.getLastUpdate() > lastUpdateInForm Then lastUpdateInForm = aktivesForm.getLastUpdate()
+        aktivesForm = If(e.TabPage Is Nothing, Nothing, e.TabPage.Controls.OfType(Of quariRa.hvwStandardForm)().FirstOrDefault())
+        lblFormName.Text = If(e.TabPage Is Nothing, "", e.TabPage.Name)
+        If aktivesForm Is Nothing Then Exit Sub
+        If aktivesForm.checkForUpdate(lastUpdateInForm) Then aktivesForm.AutoRefresh()
+        aktivesForm.lastSelect = Now
+    End Sub
+#End Region
+
+#Region " *** Menüs *** "
+    ' Mandant, Buchungsjahr oder Benutzer wechseln; die offenen Formulare arbeiten mit Info und werden vorher geschlossen.
+    Private Sub Wechseln_Click(sender As Object, e As EventArgs) Handles MandantWechselnToolStripMenuItem.Click, BuchungsjahrWechselnToolStripMenuItem.Click, mnuItemBenutzerWechseln.Click
+        If Not SchliesseAlleTabs(False) Then Exit Sub
+        Dim mandant As Integer = Info.MandantNummer, user As Integer = Info.UserNr
+        Using frm As New frmWechsel With {.UserName = Trim(lblUser.Text.Substring(5)),
+                                         .Art = If(sender Is MandantWechselnToolStripMenuItem, frmWechsel.WechselArt.Mandant, If(sender Is mnuItemBenutzerWechseln, frmWechsel.WechselArt.Benutzer, frmWechsel.WechselArt.BuchungsJahr))}
+            frm.init(Info)
+            frm.ShowDialog()
+        End Using
+        If Info.MandantNummer <> mandant Then
+            DatenbankAktualisieren()
+            MandantLesen()
+        End If
+        If Info.MandantNummer <> mandant OrElse Info.UserNr <> user Then BenutzerAnmelden()
+        lblBuchungsJahr.Text = "Buchungsjahr: " & Info.Buchungsjahr
+    End Sub
+
+    Private Sub ProgrammNeustartenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProgrammNeustartenToolStripMenuItem.Click
+        Application.Restart()
+    End Sub
+
+    Private Sub ProgrammBeendenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProgrammBeendenToolStripMenuItem.Click
+        Close()
+    End Sub
+
+    Private Sub AktuelleDatenbankToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AktuelleDatenbankToolStripMenuItem.Click
+        MsgBox("Allgemeine Datenbank: " & Info.HvDbPfadAllg & vbCrLf & "Mandanten-Datenbank: " & Info.HvDbPfadMand & vbCrLf &
+               "Dokumenten-Datenbank: " & Info.HvDbPfadDoc, MsgBoxStyle.Information, "Aktuelle Datenbank")
+    End Sub
+
+    Private Sub ProgEinstAnzeigToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProgEinstAnzeigToolStripMenuItem.Click
+        Using frm As New frmEinstellungen
+            frm.init(Info)
+            frm.ShowDialog()
+        End Using
+    End Sub
+
+    Private Sub EinstellungenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EinstellungenToolStripMenuItem.Click
+        If Info.Zugriffsrecht.Einstellungen = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then
+            BenutzerRechteFehler("Einstellungen")
+            Exit Sub
+        End If
+        frmOptionen = New frmSettings
+        FormÖffnen(frmOptionen, "Einstellungen")
+    End Sub
+
+    Private Sub EventlogToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EventlogToolStripMenuItem.Click
+        Using con As New hvwDBCon.hvwDBConNET, frm As New Form With {.Text = "Eventlog", .Size = New Size(800, 500)}
+            con.pfad = Info.HvDbPfadMand
+            frm.Controls.Add(New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .DataSource = con.abfrageAusführen("SELECT * FROM EventLog ORDER BY EventNr DESC")})
+            frm.ShowDialog()
+        End Using
+    End Sub
+
+    Private Sub BenutzerauflistungToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BenutzerauflistungToolStripMenuItem.Click
+        usrLst = New hvwUserListe
+        usrLst.UserListeInit(Info)
+        usrLst.CheckUserListe()
+    End Sub
+
+    Private Sub DatenbankUpdatesEinspielenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DatenbankUpdatesEinspielenToolStripMenuItem.Click
+        hvwManuellUpdate = New lanvoVan.frmManuellUpdate(Info)
+        hvwManuellUpdate.init(Info)
+        hvwManuellUpdate.ShowDialog()
+    End Sub
+
+    Private Sub UpdateHerunterladenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UpdateHerunterladenToolStripMenuItem.Click
+        If Not DatenbankAktualisieren() Then MsgBox("Die Datenbank ist auf dem neuesten Stand.", MsgBoxStyle.Information, "Update")
+    End Sub
+
+    Private Sub HvwHauptToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HvwHauptToolStripMenuItem.Click
+        Using frm As New frmAbout
+            frm.init(Info)
+        End Using
+    End Sub
+
+    Private Sub TerminverwaltungToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TerminverwaltungToolStripMenuItem.Click
+        renvaZo = New renvaZo.frmTerminVerwaltung
+        renvaZo.Init(Info)
+        renvaZo.Show()
+    End Sub
+
+    ' Die Datumsanzeige öffnet die Termin-Erinnerungen des Tages.
+    Private Sub txtZeit_Click(sender As Object, e As EventArgs) Handles txtZeit.Click
+        hvwTerminErinnerung = New renvaZo.frmTerminErinnerung
+        FormÖffnen(hvwTerminErinnerung, "Termin-Erinnerungen")
+    End Sub
+
+    ' Aus einem Stamm aufgerufen (Tag "Stammaufruf") zeigt sie dessen Nummern, sonst den ganzen Mandanten.
+    Private Sub DokumentenverwaltungToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DokumentenverwaltungToolStripMenuItem.Click
+        If Info.Zugriffsrecht.DokuVerwaltung = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff Then
+            BenutzerRechteFehler("Dokumentenverwaltung")
+            Exit Sub
+        End If
+        If DokumentenverwaltungToolStripMenuItem.Tag <> "Stammaufruf" Then
+            Info.ObjektNummer = 0 : Info.BeNummer = 0 : Info.BnNummer = 0 : Info.HeNummer = 0 : Info.AdressNummer = 0
+        End If
+        DokumentenverwaltungToolStripMenuItem.Tag = Nothing
+        If tabForms.TabPages.ContainsKey("Dokumentenverwaltung") AndAlso Not TabSchließen(tabForms.TabPages("Dokumentenverwaltung")) Then Exit Sub
+        hvwDokumentenverwaltung = New hvwDokumentenverwaltung.frmDokumentenverwaltung
+        FormÖffnen(hvwDokumentenverwaltung, "Dokumentenverwaltung")
+    End Sub
+
+    Private Sub tsmnuQrCodeErstellen_Click(sender As Object, e As EventArgs) Handles tsmnuQrCodeErstellen.Click
+        hvwQrGenerator = New hvwQrCodeGenerator.frmQrCodeGenerator
+        FormÖffnen(hvwQrGenerator, "QR-Code erstellen")
+    End Sub
+#End Region
 End Class

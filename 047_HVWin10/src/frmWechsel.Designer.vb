@@ -62,7 +62,7 @@ Partial Class frmWechsel
         Me.inpNeueEinstellung.AnzDezimalzahlen = 0
         Me.inpNeueEinstellung.BearbNummer = 0
         Me.inpNeueEinstellung.Fehlermeldungen = False
-        Me.inpNeueEinstellung.FeldType = InputFeld.InputField.EFeldType.Euro
+        Me.inpNeueEinstellung.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpNeueEinstellung.KeinMinus = True
         Me.inpNeueEinstellung.KeinTausendPkt = True
         Me.inpNeueEinstellung.Location = New System.Drawing.Point(198, 27)
@@ -118,7 +118,8 @@ Partial Class frmWechsel
         Me.inpPasswort.AnzDezimalzahlen = 0
         Me.inpPasswort.BearbNummer = 0
         Me.inpPasswort.Fehlermeldungen = False
-        Me.inpPasswort.FeldType = InputFeld.InputField.EFeldType.STEXT
+        Me.inpPasswort.FeldType = InputFeld.InputField.EFeldType.Text
+        Me.inpPasswort.PasswordChar = "*"c
         Me.inpPasswort.KeinMinus = False
         Me.inpPasswort.KeinTausendPkt = False
         Me.inpPasswort.Location = New System.Drawing.Point(80, 64)

@@ -41,7 +41,7 @@ Public Class frmExportMain
             AdrGridSelect()
 
             If Info.Zugriffsrecht.BnInternetExport = Zugriffsrechte.Berechtigung.Lesezugriff Then
-                nurLesen(Me)
+                funktionen.nurLesen(Me)
             End If
 
             cmdLeererDesigner.Visible = Info.UserNr = 0
@@ -508,7 +508,7 @@ Public Class frmExportMain
 
             Dim ftpS As New FTP(Host, User, Pass)
             ftpS.LogToConsole()
-            ftpS.LogToFile(getDatPath() & "InternetExport_FTPLog.txt")
+            ftpS.LogToFile(funktionen.getDatPath() & "InternetExport_FTPLog.txt")
             Try
                 ftpS.Connect()
             Catch ex As Exception
@@ -518,7 +518,7 @@ Public Class frmExportMain
                 Exit Sub
             End Try
 
-            Dim DokVerzeichnis As String = getDokPath() & Info.MandantNummer
+            Dim DokVerzeichnis As String = funktionen.getDokPath() & Info.MandantNummer
             lblProgress.Text = "Überspielen von Dateien..."
             Application.DoEvents()
             Try
@@ -622,10 +622,10 @@ Public Class frmExportMain
                 With rowEinzel
                     .Item("User") = UserNr
                     .Item("Passwort") = Passwort
-                    .Item("Anschrift") = getAdresse(AdrNr, Info, False, False)
-                    Dim Anrede As String = AnredeBildenAdrNr(Info, AdrNr, True)
-                    If Not KeinNameNachAnrede Then
-                        .Item("Anrede") = Anrede & " " & getAdressName(AdrNr, Info, False, False, False)
+                    .Item("Anschrift") = funktionen.getAdresse(AdrNr, Info, False, False)
+                    Dim Anrede As String = funktionen.AnredeBildenAdrNr(Info, AdrNr, True)
+                    If Not funktionen.KeinNameNachAnrede Then
+                        .Item("Anrede") = Anrede & " " & funktionen.getAdressName(AdrNr, Info, False, False, False)
                     Else
                         .Item("Anrede") = Anrede
                     End If
@@ -635,7 +635,7 @@ Public Class frmExportMain
             Next
             If ÜbergabeTabelle.Rows.Count > 0 Then
                 Dim HVName As String = ""
-                Dim MandantenTab As DataTable = MandSelect(Info)
+                Dim MandantenTab As DataTable = funktionen.MandSelect(Info)
                 With MandantenTab.Rows(0)
                     If Not IsDBNull(.Item("MandName")) Then
                         HVName += .Item("MandName") & vbNewLine
@@ -710,7 +710,7 @@ Public Class frmExportMain
     Private Sub LeererDesigner()
 
         Dim HVName As String = ""
-        Dim MandantenTab As DataTable = MandSelect(Info)
+        Dim MandantenTab As DataTable = funktionen.MandSelect(Info)
         With MandantenTab.Rows(0)
             If Not IsDBNull(.Item("MandName")) Then
                 HVName += .Item("MandName") & vbNewLine

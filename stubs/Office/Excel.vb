@@ -233,6 +233,15 @@ Namespace Excel
 
     ' A block of cells. Read by late-bound code (compared, converted, taken as text) it stands for the
     ' value of its first cell, as a cell does in Excel.
+    ' Formats are accepted but not kept (a CSV file has none).
+    Public Class Interior
+        Public Property Color As Object
+    End Class
+
+    Public Class Borders
+        Public Property LineStyle As Object
+    End Class
+
     Public Class Range
         Implements IEnumerable, IConvertible
 
@@ -249,6 +258,8 @@ Namespace Excel
 
         Public Property NumberFormat As Object
         Public Property HorizontalAlignment As Object
+        Public ReadOnly Property Interior As New Interior
+        Public ReadOnly Property Borders As New Borders
 
         Public ReadOnly Property Row As Integer
             Get

@@ -45,35 +45,59 @@ Public Class EinzAusgabeTests
         Next
     End Sub
 
-    Private Sub Einziehen()
+    Private Function Datei(endung As String) As String
+        Return Path.Combine(ordner, "EZ20111_202403." & endung)
+    End Function
+
+    Private Sub Einziehen(Optional edifact As Boolean = False)
         Using frm As New frmEinzAusgabe
             Dim tabForms As New TabControl
             host.Controls.Add(tabForms)
             host.Show()
+            Dim antworten As EventHandler = Sub()
+                                                Dim dlg = Application.OpenForms.OfType(Of hvwPrintDialog).FirstOrDefault(Function(f) f.Visible)
+                                                If dlg IsNot Nothing Then CType(dlg.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
+                                            End Sub
+            AddHandler Application.Idle, antworten
             frm.funktionen.FormÖffnen(Info, tabForms, frm, frm.Text)
             frm.Controls.Find("inpBLZ", True)(0).Text = "20111"
             frm.Controls.Find("inpDatumErstellung", True)(0).Text = "14.03.2024"
             frm.Controls.Find("inpDatumMiethaus", True)(0).Text = "15.03.2024"
             frm.Controls.Find("inpDatumEigentHaus", True)(0).Text = "15.03.2024"
-            Dim antworten As EventHandler = Sub()
-                                                Dim dlg = Application.OpenForms.OfType(Of hvwPrintDialog).FirstOrDefault(Function(f) f.Visible)
-                                                If dlg IsNot Nothing Then CType(dlg.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
-                                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                                    If f.Modal AndAlso Not TypeOf f Is hvwPrintDialog Then Console.WriteLine("DBG " & f.GetType.Name & ": " & String.Join(" | ", f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))))) : f.Close()
-                                                Next
-                                            End Sub
-            AddHandler Application.Idle, antworten
+            CType(frm.Controls.Find("chkEdifact", True)(0), CheckBox).Checked = edifact
             CType(frm.Controls.Find("cmdOk", True)(0), Button).PerformClick()
             RemoveHandler Application.Idle, antworten
         End Using
     End Sub
 
     <Fact>
-    Public Sub Einzuege_SchreibtDenDatentraegerUndDieSepaDatei()
+    Public Sub Einzuege_SchreibtDatentraegerSepaUndEdifactDateiUndDieListe()
+        Einziehen(edifact:=True)
+        Dim sätze = File.ReadAllLines(Datei("dat"))
+        Assert.Equal({"00", "01", "02", "99"}, sätze.Select(Function(z) z.Substring(118)))
+        Assert.All(sätze, Sub(z) Assert.Equal(120, z.Length))
+        Assert.Equal("00000055000", sätze(1).Substring(5, 11))
+        Assert.Equal("Miete 03.2024/00012-0001-01 ", sätze(1).Substring(62, 28))
+        Dim xml = File.ReadAllText(Datei("xml"))
+        For Each teil In {"<NbOfTxs>1</NbOfTxs>", "<CtrlSum>550.00</CtrlSum>", "<SeqTp>FRST</SeqTp>", "<ReqdColltnDt>2024-03-15</ReqdColltnDt>", "<InstdAmt Ccy=""EUR"">550</InstdAmt>",
+                          "<MndtId>00012000101</MndtId>", "<IBAN>AT483200000012345864</IBAN>", "<Othr><Id>AT12ZZZ00000000001</Id></Othr>"}
+            Assert.Contains(teil, xml)
+        Next
+        Dim edi = File.ReadAllText(Datei("edi"))
+        Assert.Contains("'MOA+9:550:EUR'FII+OR+12345864:Maier+:::32000:25:5+AT'FTX+PMD+++Miete 03.2024/00012-0001-01'", edi)
+        Dim liste = File.ReadAllLines(Path.Combine(ordner, "EinzAusgabe.txt"))
+        Assert.Contains("12;1;1;Maier;AT48 3200 0000 1234 5864;550;15.03.2024", liste)
+        Assert.Contains("12;2;1;Huber;360;kein IBAN", liste)
+    End Sub
+
+    ' The first collection of a mandate is FRST, a later one RCUR; the carrier's record says which kinds it holds.
+    <Fact>
+    Public Sub Einzuege_ErstEinzugFRST_DanachRCUR()
         Einziehen()
-        Dim datei = File.ReadAllLines(Path.Combine(ordner, "EZ20111_202403.dat"))
-        Console.WriteLine(String.Join(vbLf, datei))
-        Console.WriteLine(File.ReadAllText(Path.Combine(ordner, "EZ20111_202403.xml")))
-        Console.WriteLine(File.ReadAllText(Path.Combine(ordner, "EinzAusgabe.txt")))
+        Assert.Equal({"0", "-1"}, mand.abfrageAusführen("SELECT * FROM EinzugAusgabeVerbuchen WHERE EvDateiname = 'EZ20111_202403.dat'").Rows(0).ItemArray.Skip(1).Select(Function(w) w.ToString))
+        File.Delete(Datei("dat"))
+        Einziehen()
+        Assert.Contains("<SeqTp>RCUR</SeqTp>", File.ReadAllText(Datei("xml")))
+        Assert.Equal({"-1", "0"}, mand.abfrageAusführen("SELECT * FROM EinzugAusgabeVerbuchen WHERE EvDateiname = 'EZ20111_202403.dat'").Rows(0).ItemArray.Skip(1).Select(Function(w) w.ToString))
     End Sub
 End Class

@@ -5,7 +5,7 @@ Imports hvwDBCon
 Imports hvwHeAbr
 Imports Xunit
 
-' The owner statement as the main window opens it (New, FormÖffnen into a tab), on object 12 with two owners (60 : 40):
+' The owner statement as the main window opens it (New, FormÖffnen into a tab), on object 12 with two owners (62,5 : 37,5):
 ' rents of 1.000,00 and 200,00 on account 4000 (income, one line per account), repairs of 300,00 on 7000 (expense).
 Public Class HeAbrTests
     Implements IDisposable
@@ -17,11 +17,10 @@ Public Class HeAbrTests
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
-        DebugDialoge.Melden()
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
         Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjBuKonto3, ObjBuKonto16) VALUES (12, 'Hauptstraße 1', '1010', 'Wien', '3300', '9800')",
-            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeName2, HeAnteile) VALUES (12, 1, 'Maier', '', 60)",
-            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeName2, HeAnteile) VALUES (12, 2, 'Huber', '', 40)",
+            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeName2, HeAnteile) VALUES (12, 1, 'Maier', '', 62.5)",
+            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeName2, HeAnteile) VALUES (12, 2, 'Huber', '', 37.5)",
             "UPDATE AllgMandDaten SET MandHeAufteil = 1",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoHeEinnAusgPos, KontoHeAbrVerdichtKz) VALUES (2024, '4000', 'Mieten', 1, 1)",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoHeEinnAusgPos, KontoHeAbrVerdichtKz) VALUES (2024, '7000', 'Reparaturen', 2, 0)",
@@ -92,10 +91,10 @@ Public Class HeAbrTests
             Dim druck = Drucken(frm, "DruckStarten", "HeAbr")
             Assert.Contains(druck, Function(z) z.StartsWith("0012;0;;100,00;4000;Mieten;;Miete Februar;1.200,00;900,00;900,00"))
             Assert.Contains(druck, Function(z) z.StartsWith("0012;0;;100,00;7000;Reparaturen;10.04.2024;Installateur;-300,00;900,00;900,00"))
-            Assert.Contains(druck, Function(z) z.StartsWith("0012;1;Maier;60,00;;Anteil am Ergebnis;;;540,00;540,00;540,00"))
-            Assert.Contains(druck, Function(z) z.StartsWith("0012;2;Huber;40,00;;Anteil am Ergebnis;;;360,00;360,00;360,00"))
+            Assert.Contains(druck, Function(z) z.StartsWith("0012;1;Maier;62,50;;Anteil am Ergebnis;;;562,50;562,50;562,50"))
+            Assert.Contains(druck, Function(z) z.StartsWith("0012;2;Huber;37,50;;Anteil am Ergebnis;;;337,50;337,50;337,50"))
         End Using
-        Assert.Equal({"1/1/540/0", "2/1/360/0"}, Ergebnisse())
+        Assert.Equal({"1/1/562.5/0", "2/1/337.5/0"}, Ergebnisse())
     End Sub
 
     ' The owner's account brings its balance before the period and its bookings within it; the option "kein Saldovortrag
@@ -106,12 +105,33 @@ Public Class HeAbrTests
             "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBelegNr, HbNr, HbBetrag, HbSH, HbText1) VALUES (12, 1, '2024-06-30 00:00:00', 2, 2, 500, 'S', 'Auszahlung')")
         Using frm = Öffnen(New frmHeAbr)
             Dim druck = Drucken(frm, "DruckStarten", "HeAbr")
-            Assert.Contains(druck, Function(z) z.StartsWith("0012;1;Maier;60,00;;Saldovortrag;;;100,00;540,00;140,00"))
-            Assert.Contains(druck, Function(z) z.StartsWith("0012;1;Maier;60,00;;;30.06.2024;Auszahlung;-500,00;540,00;140,00"))
+            Assert.Contains(druck, Function(z) z.StartsWith("0012;1;Maier;62,50;;Saldovortrag;;;100,00;562,50;162,50"))
+            Assert.Contains(druck, Function(z) z.StartsWith("0012;1;Maier;62,50;;;30.06.2024;Auszahlung;-500,00;562,50;162,50"))
             Sql("UPDATE AllgMandDaten SET MandHeKeinSvAuswVorm = 1")
             druck = Drucken(frm, "DruckStarten", "HeAbr")
             Assert.DoesNotContain(druck, Function(z) z.Contains("Saldovortrag"))
-            Assert.Contains(druck, Function(z) z.StartsWith("0012;1;Maier;60,00;;;30.06.2024;Auszahlung;-500,00;540,00;40,00"))
+            Assert.Contains(druck, Function(z) z.StartsWith("0012;1;Maier;62,50;;;30.06.2024;Auszahlung;-500,00;562,50;62,50"))
+        End Using
+    End Sub
+
+    ' The options (menu "Optionen") are kept for the next run: without "Saldovortrag Abrechnung Vormonate" a settlement from
+    ' April no longer brings the balance of January to March.
+    <Fact>
+    Public Sub Optionen_SaldovortragVormonate()
+        Using frm = Öffnen(New frmHeAbr)
+            frm.Controls.Find("inpVonDatum", True)(0).Text = "01.04.2024"
+            Assert.Contains(Drucken(frm, "DruckStarten", "HeAbr"), Function(z) z.StartsWith("0012;0;;100,00;;Saldovortrag Abrechnung Vormonate;;;1.200,00;-300,00;900,00"))
+            Dim antwort As EventHandler = Nothing
+            antwort = Sub()
+                          Dim f = Application.OpenForms.OfType(Of frmHeAbrOptionen).FirstOrDefault(Function(o) o.Visible)
+                          If f Is Nothing Then Return
+                          RemoveHandler Application.Idle, antwort
+                          CType(f.Controls.Find("chkHeKeinSVAbrVorm_ObjTeil", True)(0), CheckBox).Checked = True
+                          CType(f.Controls.Find("cmdClose", True)(0), Button).PerformClick()
+                      End Sub
+            AddHandler Application.Idle, antwort
+            CType(frm.MenuBar.Items("mnuOptionen"), ToolStripMenuItem).PerformClick()
+            Assert.DoesNotContain(Drucken(frm, "DruckStarten", "HeAbr"), Function(z) z.Contains("Vormonate"))
         End Using
     End Sub
 

@@ -104,7 +104,6 @@ Public Class ExportTests
         Feld(Of Button)(frm, "DruckStarten").PerformClick()
         RemoveHandler Application.Idle, klick
         Assert.Empty(meldungen)
-        IO.File.WriteAllText("/tmp/he2dbg.txt", Fehler())
         Assert.Equal("", Fehler())
     End Sub
 

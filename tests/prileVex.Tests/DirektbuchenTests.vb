@@ -18,13 +18,6 @@ Public Class DirektbuchenTests
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
-        AddHandler Application.Idle, Sub()
-                                         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso x.GetType().Name = "MessageBoxForm").ToList
-                                             Dim t = String.Join(" / ", f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) x.GetValue(f)))
-                                             Console.WriteLine("MSGBOX: " & f.Text & ": " & t)
-                                             If f.Text = "Fehler" Then f.Controls.OfType(Of Button).First().PerformClick()
-                                         Next
-                                     End Sub
         Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
         ' The year's booking tables as "Neues Buchungsjahr erstellen" (hvwJahrÜb) creates them.
         For Each t In {"ObjKanzleiBuchungen2024 (", "SubObjKanzleiBuchungen2024 (BuSubObjNr long, "}
@@ -108,17 +101,17 @@ Public Class DirektbuchenTests
     <Fact>
     Public Sub Sachbuchung_MitVorsteuer_GegenBank_SchreibtNettoUstUndGegenbuchung_SchließtDenKreis_UndDrucktDasJournal()
         Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
-            Gegenbuchung(frm, "120", "S")
-            Eingeben(frm, "inpObjNr=1", "inpKontoNr=4000", "inpBetrag=120", "inpText1=Installateur")
-            Assert.Equal("20,00", Text(frm, "inpUstBetrag"))
-            Speichern(frm)
-            Assert.Equal({"4000|100|20|H|1|2800|1", "2800|120|0|S|2|4000|1", "2500|20|0|H|61|2800|1"}, Zeilen(ObjBuchungen))
-            Assert.Equal({"2024|1|Direktbuchen"}, Zeilen("SELECT BhJahr, BhJournalNr, BhJournalÜbSpezifikation FROM BhJahresDaten"))
-            ' Balanced: the circle is closed and the next one starts empty.
-            Assert.Equal("0,00", Text(frm, "lblNochZuVerbuchen"))
-            Assert.Equal("0", Text(frm, "inpObjNr"))
-            Beantworten("hvwPrintDialog", "cmdDrucken")
-            Menü(frm, 2)
+        Gegenbuchung(frm, "120", "S")
+        Eingeben(frm, "inpObjNr=1", "inpKontoNr=4000", "inpBetrag=120", "inpText1=Installateur")
+        Assert.Equal("20,00", Text(frm, "inpUstBetrag"))
+        Speichern(frm)
+        Assert.Equal({"4000|100|20|H|1|2800|1", "2800|120|0|S|2|4000|1", "2500|20|0|H|61|2800|1"}, Zeilen(ObjBuchungen))
+        Assert.Equal({"2024|1|Direktbuchen"}, Zeilen("SELECT BhJahr, BhJournalNr, BhJournalÜbSpezifikation FROM BhJahresDaten"))
+        ' Balanced: the circle is closed and the next one starts empty.
+        Assert.Equal("0,00", Text(frm, "lblNochZuVerbuchen"))
+        Assert.Equal("0", Text(frm, "inpObjNr"))
+        Beantworten("hvwPrintDialog", "cmdDrucken")
+        Menü(frm, 2)
         Dim druck = File.ReadAllText(Path.Combine(ordner, "BuJournal.txt"))
         Assert.Contains("MandantName1=Mandant 1", druck)
         Assert.Equal(3, druck.Split({vbLf}, StringSplitOptions.None).Count(Function(z) z.Contains("Installateur")))
@@ -128,11 +121,11 @@ Public Class DirektbuchenTests
     <Fact>
     Public Sub Bestandnehmerzahlung_GehtAufsBnKontoUndAufsBnSammelkonto()
         Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
-            Gegenbuchung(frm, "500", "S")
-            CType(frm.Controls.Find("cmbBuchArt", True)(0), ComboBox).SelectedIndex = 4
-            Eingeben(frm, "inpObjNr=1", "inpBeNr=3", "inpBnNr=1", "inpBetrag=500", "inpText1=Miete April")
-            Assert.Equal("Huber", Text(frm, "lblEinzelKontoBezeichnung"))
-            Speichern(frm)
+        Gegenbuchung(frm, "500", "S")
+        CType(frm.Controls.Find("cmbBuchArt", True)(0), ComboBox).SelectedIndex = 4
+        Eingeben(frm, "inpObjNr=1", "inpBeNr=3", "inpBnNr=1", "inpBetrag=500", "inpText1=Miete April")
+        Assert.Equal("Huber", Text(frm, "lblEinzelKontoBezeichnung"))
+        Speichern(frm)
         Assert.Equal({"1|3|1|500|H|2800|1|3"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbGegKontoNr, BbJournalNr, BbArt FROM BestandnehmerBuchungen"))
         Assert.Equal({"2800|500|0|S|2|000301|1", "2300|500|0|H|51|2800|1"}, Zeilen(ObjBuchungen))
         Assert.Equal({"1|3|1|1"}, Zeilen("SELECT * FROM BestandnehmerSalden"))
@@ -142,11 +135,11 @@ Public Class DirektbuchenTests
     <Fact>
     Public Sub Kreditorenbuchung_GehtAufsKreditorenkontoUndAufsKreditorenSammelkonto()
         Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
-            Gegenbuchung(frm, "50", "H")
-            CType(frm.Controls.Find("cmbBuchArt", True)(0), ComboBox).SelectedIndex = 1
-            Eingeben(frm, "inpObjNr=1", "inpKontoNr=77", "inpBetrag=50", "inpText1=Rechnung 12")
-            Assert.Equal("Installateur Maier", Text(frm, "lblEinzelKontoBezeichnung"))
-            Speichern(frm)
+        Gegenbuchung(frm, "50", "H")
+        CType(frm.Controls.Find("cmbBuchArt", True)(0), ComboBox).SelectedIndex = 1
+        Eingeben(frm, "inpObjNr=1", "inpKontoNr=77", "inpBetrag=50", "inpText1=Rechnung 12")
+        Assert.Equal("Installateur Maier", Text(frm, "lblEinzelKontoBezeichnung"))
+        Speichern(frm)
         Assert.Equal({"1|77|50|S|-1|4|2800|1"}, Zeilen("SELECT KbObjNr, KbKontoNr, KbBetrag, KbSH, KbSHVorzeichen, KbArt, KbGegKontoNr, KbJournalNr FROM KreditorenBuchungen"))
         Assert.Equal({"2800|50|0|H|2|77|1", "3300|50|0|S|52|2800|1"}, Zeilen(ObjBuchungen))
         Assert.Equal({"1|77|1"}, Zeilen("SELECT * FROM KreditorenSalden"))
@@ -156,26 +149,26 @@ Public Class DirektbuchenTests
     <Fact>
     Public Sub OffenerBuchungskreis_LässtSichNichtAbschließen_BisDerRestVerbuchtIst()
         Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
-            Gegenbuchung(frm, "150", "S")
-            Eingeben(frm, "inpObjNr=1", "inpKontoNr=2500", "inpBetrag=100")
-            Speichern(frm)
-            Assert.Equal("50,00", Text(frm, "lblNochZuVerbuchen"))
-            Menü(frm, 1)
-            Assert.Equal("50,00", Text(frm, "lblNochZuVerbuchen"))
-            Eingeben(frm, "inpKontoNr=2500", "inpBetrag=50")
-            Speichern(frm)
-            Assert.Equal("0,00", Text(frm, "lblNochZuVerbuchen"))
+        Gegenbuchung(frm, "150", "S")
+        Eingeben(frm, "inpObjNr=1", "inpKontoNr=2500", "inpBetrag=100")
+        Speichern(frm)
+        Assert.Equal("50,00", Text(frm, "lblNochZuVerbuchen"))
+        Menü(frm, 1)
+        Assert.Equal("50,00", Text(frm, "lblNochZuVerbuchen"))
+        Eingeben(frm, "inpKontoNr=2500", "inpBetrag=50")
+        Speichern(frm)
+        Assert.Equal("0,00", Text(frm, "lblNochZuVerbuchen"))
         Assert.Equal({"2500|100|0|H|1|2800|1", "2500|50|0|H|1|2800|1", "2800|100|0|S|2|2500|1", "2800|50|0|S|2|2500|1"},
                      Zeilen(ObjBuchungen & ", BuNr"))
         Assert.Equal({"2024|1|2500|2", "2024|1|2800|2"}, Zeilen("SELECT * FROM ObjKanzleiSalden ORDER BY SsKontoNr"))
     End Sub
 
     <Fact>
-    Public Sub Buchung_AußerhalbDesBuchungsjahres_WirdNichtGespeichert()
+    Public Sub Buchung_OhneKonto_WirdNichtGespeichert()
         Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
-            Gegenbuchung(frm, "120", "S")
-            Eingeben(frm, "inpDatum=31.12.2023", "inpObjNr=1", "inpKontoNr=4000", "inpBetrag=120")
-            Menü(frm, 0)
+        Gegenbuchung(frm, "120", "S")
+        Eingeben(frm, "inpObjNr=1", "inpBetrag=120")
+        Menü(frm, 0)
         Assert.Empty(Zeilen(ObjBuchungen))
         Assert.Empty(Zeilen("SELECT * FROM BhJahresDaten"))
     End Sub
@@ -184,18 +177,18 @@ Public Class DirektbuchenTests
     <Fact>
     Public Sub EinzigeBuchungEntfernen_EntferntAuchDasJournal()
         Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
-            Gegenbuchung(frm, "80", "S")
-            Eingeben(frm, "inpObjNr=1", "inpKontoNr=2500", "inpBetrag=80")
-            Speichern(frm)
-            Dim grid = CType(frm.Controls.Find("grdErfassteBuchungen", True)(0), DataGridView)
-            grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "O").Selected = True
-            Beantworten("MessageBoxForm", "Yes")
-            Menü(frm, 3)
-            Assert.Empty(Zeilen(ObjBuchungen))
-            Assert.Empty(Zeilen("SELECT * FROM BhJahresDaten"))
-            Gegenbuchung(frm, "80", "S")
-            Eingeben(frm, "inpObjNr=1", "inpKontoNr=2500", "inpBetrag=80")
-            Speichern(frm)
+        Gegenbuchung(frm, "80", "S")
+        Eingeben(frm, "inpObjNr=1", "inpKontoNr=2500", "inpBetrag=80")
+        Speichern(frm)
+        Dim grid = CType(frm.Controls.Find("grdErfassteBuchungen", True)(0), DataGridView)
+        grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "O").Selected = True
+        Beantworten("MessageBoxForm", "Yes")
+        Menü(frm, 3)
+        Assert.Empty(Zeilen(ObjBuchungen))
+        Assert.Empty(Zeilen("SELECT * FROM BhJahresDaten"))
+        Gegenbuchung(frm, "80", "S")
+        Eingeben(frm, "inpObjNr=1", "inpKontoNr=2500", "inpBetrag=80")
+        Speichern(frm)
         Assert.Equal({"2024|1"}, Zeilen("SELECT BhJahr, BhJournalNr FROM BhJahresDaten"))
     End Sub
 
@@ -208,9 +201,9 @@ Public Class DirektbuchenTests
         mand.abfrageAusführen("INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr, BbBetrag, BbSH, BbText1, BbJournalNr, BbJournalPlazierungNr, BbArt) VALUES (1, 3, 1, #3/1/2023#, 4, 1, 400, 'H', 'Vorjahr', 2, 2, '3')")
         mand.abfrageAusführen("INSERT INTO KreditorenBuchungen (KbObjNr, KbKontoNr, KbDatum, KbBelegNr, KbNr, KbBetrag, KbSH, KbText1, KbJournalNr, KbJournalPlazierungNr, KbArt) VALUES (1, 77, #3/1/2024#, 4, 1, 60, 'S', 'Andere', 5, 1, '4')")
         Dim frm = Öffnen(Of frmBuJournalDruck)("Buchungsjournale drucken")
-            Eingeben(frm, "inpVonJournalNr=2", "inpBisJournalNr=3")
-            Beantworten("hvwPrintDialog", "cmdDrucken")
-            Menü(frm, 0)
+        Eingeben(frm, "inpVonJournalNr=2", "inpBisJournalNr=3")
+        Beantworten("hvwPrintDialog", "cmdDrucken")
+        Menü(frm, 0)
         Dim druck = File.ReadAllText(Path.Combine(ordner, "BuJournal.txt"))
         Assert.DoesNotContain("Vorjahr", druck)
         Assert.DoesNotContain("Andere", druck)

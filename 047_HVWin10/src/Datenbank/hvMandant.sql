@@ -549,3 +549,10 @@ CREATE TABLE EinzugAusgabeVerbuchen (EvDateiname TEXT(255), EvJournalNrFirst INT
 ALTER TABLE ObjDaten ADD COLUMN ObjDruckAuswahl INT;
 -- ixveRex: Objekte, deren Buchungen der Fenrivex-Export übernimmt.
 ALTER TABLE ObjDaten ADD COLUMN ObjBmdExport INT;
+-- hvwInternetExport: die Zugänge der Hauseigentümer und Bestandnehmer zum Internetportal (Benutzer = Lizenz, Mandant, Adressnummer).
+CREATE TABLE Internet_Users (IUAdressNr TEXT(10), IUPasswort TEXT(20), IUName TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (IUAdressNr));
+-- hvwHeHonorar: das Hauseigentümer-Honorar im Objektstamm (Art 1 % der Brutto-Vorschreibungen, 2 % des Bruttobetrags, 3 Betrag).
+ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarArt INT;
+ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarProz DOUBLE;
+ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarBetr CURRENCY;
+ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarBttoBetr CURRENCY;

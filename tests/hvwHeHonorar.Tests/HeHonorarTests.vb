@@ -1,0 +1,83 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports hvwDBCon
+Imports hvwHeHonorar
+Imports Xunit
+
+' The owners' fee invoice as the main window opens it (New, letterhead support, FormÖffnen into a tab), for June 2024.
+Public Class HeHonorarTests
+    Implements IDisposable
+    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadDoc = ordner & "\hvwdok.mdb",
+        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .MandantNummer = 1, .UserNr = 1001, .Buchungsjahr = 2024, .NotifyService = New NotifyIcon}
+    Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+    Private ReadOnly host As New Form
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        host.Dispose()
+        Info.NotifyService.Dispose()
+    End Sub
+
+    Private Sub Sql(ParamArray befehle() As String)
+        For Each befehl In befehle
+            mand.abfrageAusführen(befehl)
+        Next
+    End Sub
+
+    Private Sub Objekt(objNr As Integer, art As Integer, proz As String, betrag As String, brutto As String)
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjHeHonorarArt, ObjHeHonorarProz, ObjHeHonorarBetr, ObjHeHonorarBttoBetr) VALUES (" &
+            objNr & ", 'Gasse " & objNr & "', '1010', 'Wien', " & art & ", " & proz & ", " & betrag & ", " & brutto & ")",
+            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeName2) VALUES (" & objNr & ", 1, 'Eigentümer " & objNr & "', '')")
+    End Sub
+
+    ' Prints for June 2024 (the print dialog answered with "Drucken") and returns the rows of the invoice table.
+    Private Function Drucken() As String()
+        Dim frm As New frmHeHonorar With {.druckSupportsBriefkopf = True}
+        Dim tabForms As New TabControl
+        host.Controls.Add(tabForms)
+        host.Show()
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, "Honorarrechnung drucken")
+        Dim antwort As EventHandler = Sub()
+                                          For Each f As Form In Application.OpenForms
+                                              If TypeOf f Is quariRa.hvwPrintDialog AndAlso f.Visible Then CType(f.Controls.Find("cmdDrucken", True)(0), Button).PerformClick() : Exit For
+                                          Next
+                                      End Sub
+        AddHandler Application.Idle, antwort
+        frm.Controls.Find("inpMonat", True)(0).Text = "06.2024"
+        CType(frm.Controls.Find("DruckStarten", True)(0), Button).PerformClick()
+        RemoveHandler Application.Idle, antwort
+        frm.Dispose()
+        Dim druck = File.ReadAllLines(Path.Combine(ordner, "Druck", "HeHonorar.txt"))
+        Return druck.SkipWhile(Function(z) Not z.StartsWith("ObjNr;")).Skip(1).ToArray
+    End Function
+
+    ' A fixed fee is invoiced with the client's standard VAT rate to the first owner, with the object's own invoice text.
+    <Fact>
+    Public Sub Honorarrechnung_FesterBetragMitUst()
+        Objekt(12, 3, "0", "100", "0")
+        Sql("INSERT INTO TexteSys (TxtNr, TxtArt, TxtObjNr, TxtText) VALUES (1, 'HonRechnungen', 0, 'Allgemein'), (2, 'HonRechnungen', 12, 'Verwaltung Haus 12')")
+        Assert.Collection(Drucken(), Sub(z) Assert.StartsWith("0012;Eigentümer 12;06.2024;100,00;100,00;100,00;20%;20,00;120,00;Verwaltung Haus 12;Honorarrechnung", z))
+    End Sub
+
+    ' The percentage applies to the object's gross prescriptions valid in the month (kind 1) or to the entered gross amount
+    ' (kind 2); objects without a fee are left out.
+    <Fact>
+    Public Sub Honorarrechnung_ProzentVonBruttoVorschreibungOderBruttobetrag()
+        Objekt(12, 1, "5", "0", "0")
+        Objekt(13, 2, "4", "0", "2500")
+        Objekt(14, 0, "5", "100", "0")
+        Sql("INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 1, 1, 1000, 10, '2024-01-01 00:00:00', '2099-12-31 00:00:00')",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 2, 1, 1, 500, 20, '2024-01-01 00:00:00', '2099-12-31 00:00:00')",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 2, 1, 1, 400, 20, '2023-01-01 00:00:00', '2023-12-31 00:00:00')")
+        Dim druck = Drucken()
+        Assert.Equal(2, druck.Length)
+        Assert.StartsWith("0012;Eigentümer 12;06.2024;1.700,00;5,00;85,00;20%;17,00;102,00;", druck(0))
+        Assert.StartsWith("0013;Eigentümer 13;06.2024;2.500,00;4,00;100,00;20%;20,00;120,00;", druck(1))
+    End Sub
+End Class

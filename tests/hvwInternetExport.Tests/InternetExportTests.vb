@@ -1,0 +1,160 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+Imports hvwDBCon
+Imports hvwInternetExport
+Imports Xunit
+
+' Export ins Internet, wie das Hauptfenster es öffnet: Huber (Adresse 10) ist Eigentümerin von Objekt 1, Maier (11)
+' Mieter von Einheit 1 darin. Das Internetportal ist hier eine SQLite-Datenbank hinter dem SQLite3-ODBC-Treiber und ein
+' FTP-Server (pyftpdlib) auf diesem Rechner, beide über die Einstellungen (InternetExportSettings) angesprochen.
+Public Class InternetExportTests
+    Implements IDisposable
+    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb",
+        .HvDbPfadDoc = ordner & "\hvwdok.mdb", .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(),
+        .MandantNummer = 1, .UserNr = 1001, .Buchungsjahr = 2024, .NotifyService = New NotifyIcon}
+    Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+    Private ReadOnly host As New Form
+    Private ftpServer As Process
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        Info.AllgError.autoMail = True
+        Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
+        Dim reg As New RegReader.RegReader
+        reg.RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDATPath", ordner & "\", "REG_SZ")
+        reg.RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDokPath", ordner & "\Dok\", "REG_SZ")
+        For Each befehl In {"CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
+                            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (10, 'Huber Anna', 'Hauptstraße 1', 1010, 'Wien')",
+                            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (11, 'Maier Karl', 'Hauptstraße 1', 1010, 'Wien')",
+                            "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt) VALUES (1, 'Hauptstraße 1', '1010', 'Wien')",
+                            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, AdrNr) VALUES (1, 1, 10)",
+                            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, AdrNr) VALUES (1, 1, 1, 11)",
+                            "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBelegNr, HbNr, HbBetrag, HbSH, HbText1, HbSHVorzeichen) VALUES (1, 1, '2024-03-01 00:00:00', 5, 1, 300, 'H', 'Einzahlung', 1)",
+                            "INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr, BbBetrag, BbSH, BbText1, BbSHVorzeichen, BbHerkunft) VALUES (1, 1, 1, '2024-03-05 00:00:00', 7, 1, 550, 'S', 'Miete März', -1, 0)"}
+            mand.abfrageAusführen(befehl)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        host.Dispose()
+        If ftpServer IsNot Nothing Then ftpServer.Kill()
+    End Sub
+
+    Private Function Öffnen() As frmExportMain
+        Dim frm As New frmExportMain
+        Dim tabForms As New TabControl
+        host.Controls.Add(tabForms)
+        host.Show()
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, "Export ins Internet")
+        Return frm
+    End Function
+
+    Private Shared Function Feld(Of T As Control)(frm As Control, name As String) As T
+        Return CType(frm.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Function Fehler() As String
+        Return If(Info.AllgError.ErrorReport Is Nothing, "", String.Join(" | ", Info.AllgError.ErrorReport.Rows.Cast(Of DataRow).Select(Function(r) r("Programm") & ": " & r("Fehler"))))
+    End Function
+
+    ' So stehen die Passwörter der Einstellungen in der Datenbank: je Zeichen der dreifache Zeichencode in vier Ziffern.
+    Private Shared Function Verschlüsselt(text As String) As String
+        Return String.Concat(text.Select(Function(c) (AscW(c) * 3).ToString("0000")))
+    End Function
+
+    Private Shared Sub Sqlite(datei As String, sql As String)
+        Using p = Process.Start(New ProcessStartInfo("sqlite3", """" & datei & """ """ & sql & """") With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+    End Sub
+
+    ' Wählt die Adressen aus und fügt sie als Internet-Benutzer hinzu: Benutzer aus Lizenz, Mandant und Adresse, ein
+    ' Passwort aus acht Buchstaben und Ziffern.
+    Private Sub BenutzerHinzufügen(frm As frmExportMain)
+        Dim adressen = Feld(Of DataGridView)(frm, "grdAdressAuswahl")
+        Assert.Equal({"10;HE 00001 / 0001; ", "11;BN 00001 / 0001 / 01; "}, adressen.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & ";" & r.Cells(2).Value))
+        For Each zeile As DataGridViewRow In adressen.Rows
+            zeile.Selected = True
+        Next
+        Feld(Of Button)(frm, "cmdHinzufügen").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub Hinzufuegen_LegtInternetBenutzerAn()
+        BenutzerHinzufügen(Öffnen())
+        Assert.Equal("", Fehler())
+        Dim benutzer = mand.abfrageAusführen("SELECT * FROM Internet_Users ORDER BY IUAdressNr").Rows.Cast(Of DataRow).ToArray()
+        Assert.Equal({"0000010010;Huber Anna", "0000010011;Maier Karl"}, benutzer.Select(Function(r) r("IUAdressNr") & ";" & r("IUName")))
+        Assert.All(benutzer, Sub(r) Assert.Matches("^[A-Za-z0-9]{8}$", r("IUPasswort").ToString))
+    End Sub
+
+    ' Der Export überträgt Benutzer (Passwort als MD5), ihre Einheiten und Buchungen in die Datenbank des Portals, lädt die
+    ' Dokumente der Einheiten auf den FTP-Server und druckt die Zugangsdaten der neuen Benutzer.
+    <Fact>
+    Public Sub Export_UebertraegtBenutzerBuchungenUndDokumente()
+        Dim portal = Path.Combine(ordner, "portal.db")
+        Sqlite(portal, ".read '" & Path.GetFullPath(Path.Combine(Datenordner.Vorlagen(), "..", "Datenbank", "internetportal.sql")) & "'")
+        Dim ftpOrdner = Directory.CreateDirectory(Path.Combine(ordner, "ftp")).FullName
+        Dim port = FreierPort()
+        ftpServer = Process.Start(New ProcessStartInfo("python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -w -d """ & ftpOrdner & """ -u hv -P ftpgeheim") With {.UseShellExecute = False, .RedirectStandardError = True})
+        WarteAufPort(port)
+        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO InternetExportSettings VALUES ('SQLite3', 'localhost', '0', 'hv', '" & Verschlüsselt("sqlgeheim") & "', '" & portal & "', 'localhost:" & port & "', 'hv', '" & Verschlüsselt("ftpgeheim") & "', 'portal.example')")
+        Dim dok = Directory.CreateDirectory(Path.Combine(ordner, "Dok", "1", "1", "HE", "1"))
+        File.WriteAllText(Path.Combine(dok.FullName, "Abrechnung.pdf"), "PDF")
+
+        Dim frm = Öffnen()
+        BenutzerHinzufügen(frm)
+        Dim klick As EventHandler = Sub()
+                                        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso TypeOf x Is quariRa.hvwPrintDialog).ToArray()
+                                            Feld(Of Button)(f, "cmdDrucken").PerformClick()
+                                        Next
+                                    End Sub
+        AddHandler Application.Idle, klick
+        Feld(Of Button)(frm, "cmdStarten").PerformClick()
+        RemoveHandler Application.Idle, klick
+        Assert.Equal("", Fehler())
+        Assert.Equal("Verarbeitung beendet.", Feld(Of Label)(frm, "lblProgress").Text)
+
+        Dim passwort = mand.abfrageAusführen("SELECT IUPasswort FROM Internet_Users WHERE IUAdressNr = '0000010010'").Rows(0)(0).ToString
+        Using md5 = System.Security.Cryptography.MD5.Create()
+            Dim hash = String.Concat(md5.ComputeHash(System.Text.Encoding.ASCII.GetBytes(passwort)).Select(Function(b) b.ToString("x2")))
+            Assert.Equal({hash}, Abfrage(portal, "SELECT pwd FROM internet_users WHERE username = '0000010010'"))
+        End Using
+        Assert.Equal({"0000010010|1|HE|1|Hauptstraße 1, 1010 Wien", "0000010011|1|1|1|Hauptstraße 1, Bestandseinh. 1, 1010 Wien"},
+                     Abfrage(portal, "SELECT username, o, be, bn, anschrift FROM internet_userbestandseinheiten ORDER BY username"))
+        Assert.Equal({"1|1|1|550|S|Miete März", "1|HE|1|300|H|Einzahlung"}, Abfrage(portal, "SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbText1 FROM internet_buchungen ORDER BY BbBeNr"))
+        Assert.Equal("PDF", File.ReadAllText(Path.Combine(ftpOrdner, "HVW", "1", "1", "HE", "1", "Abrechnung.pdf")))
+        Assert.Equal({"0000010010", "0000010011"}, CType(Info.ListLabel.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("User"))))
+    End Sub
+
+    Private Shared Function Abfrage(datei As String, sql As String) As String()
+        Using p = Process.Start(New ProcessStartInfo("sqlite3", """" & datei & """ """ & sql & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim ausgabe = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return ausgabe.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        End Using
+    End Function
+
+    Private Shared Function FreierPort() As Integer
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        FreierPort = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+    End Function
+
+    Private Shared Sub WarteAufPort(port As Integer)
+        For i = 1 To 100
+            Try
+                Using c As New TcpClient("127.0.0.1", port)
+                    Return
+                End Using
+            Catch ex As SocketException
+                Thread.Sleep(100)
+            End Try
+        Next
+    End Sub
+End Class
