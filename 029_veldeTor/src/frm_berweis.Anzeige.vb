@@ -100,16 +100,16 @@ Partial Public Class frmÜberweis
                 If Trim(inpUeEmpfIBAN.Text) = "" AndAlso ParseDecimal(inpUeEmpfBankkonr.Text) AndAlso CDec(inpUeEmpfBankkonr.Text) <> 0 Then
                     inpUeEmpfIBAN.Text = IBANCalc("AT", inpUeEmpfBankltz.Text, inpUeEmpfBankkonr.Text, 5, 11)
                 End If
-            Case sender Is inpUeKtonr
-                If Trim(inpUeKtonr.Text) <> tmpSachKtoNr Then FillSachkonto(Trim(inpUeKtonr.Text), True)
+            Case sender Is inpUeKtonr, sender Is inpUeUstProz
+                If sender Is inpUeUstProz Then inpUeUstBetrag.Text = MwstNeuRechnen().ToString
+                If sender Is inpUeKtonr And Trim(inpUeKtonr.Text) <> tmpSachKtoNr Then FillSachkonto(Trim(inpUeKtonr.Text), True)
+                UeData.Rows(DataPositionUe)("UeUstBetrag") = If(ParseDecimal(inpUeUstBetrag.Text), CDec(inpUeUstBetrag.Text), 0)
             Case sender Is inpUeGegKtonr
                 lblGegKtoNrBez.Text = SachKontoBezeichnung(inpUeGegKtonr.Text)
             Case sender Is inpUeKreditKtoNr
                 KreditKontoAnzeigen()
             Case sender Is inpUeObnr
                 ObjPrüfung()
-            Case sender Is inpUeUstProz
-                inpUeUstBetrag.Text = MwstNeuRechnen().ToString
             Case sender Is inpUeDurchfMerkmal
                 ' Vorratspakete werden in Großschrift abgerufen.
                 inpUeDurchfMerkmal.Text = UCase(Trim(inpUeDurchfMerkmal.Text))

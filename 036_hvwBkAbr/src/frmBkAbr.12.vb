@@ -11,7 +11,7 @@ Partial Public Class frmBkAbr
     Private datumInAbrechnung As Date
 
     'Events
-    Private Sub chkNachdrucke_CheckedChanged(sender As Object, e As System.EventArgs)
+    Private Sub chkNachdrucke_CheckedChanged(sender As Object, e As System.EventArgs) Handles chkNachdrucke.CheckedChanged
         ' In reprint mode all inputs are disabled except the period fields and the checkbox
         ' itself, because reprinting only needs the statement period.
         For Each ctr As Control In GroupBox1.Controls()
@@ -76,7 +76,7 @@ Partial Public Class frmBkAbr
 #Enable Warning BC42105 ' Funktionsergebnis wird nicht von allen Pfaden zurückgegeben
 #Enable Warning BC42106 ' Funktionsergebnis wird nicht von allen Pfaden zurückgegeben
 
-    Private Sub inpUebernDatum_Leave(sender As Object, e As System.EventArgs)
+    Private Sub inpUebernDatum_Leave(sender As Object, e As System.EventArgs) Handles inpUebernDatum.Leave
         If InDruckVerarbeitung Then Exit Sub
 
         'Durchführendatum muss gefüllt sein -> Nicht datiert -> false, dann standardmäßig Jetzt

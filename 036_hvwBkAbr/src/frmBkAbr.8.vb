@@ -44,7 +44,7 @@ Partial Public Class frmBkAbr
     ''' Checks the period, saves the print options, selects units or objects, computes the tables,
     ''' binds them to List &amp; Label and opens the designer.
     ''' </summary>
-    Private Sub Designer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Designer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Designer.Click
         Try
 
             objTexteMieter = New AuswTextArt(Info.HvDbPfadMand, err, "BkAbrMieter")

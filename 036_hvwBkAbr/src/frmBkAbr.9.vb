@@ -4,7 +4,7 @@ Imports combit.ListLabel24
 Partial Public Class frmBkAbr
     Inherits quariRa.hvwStandardForm
 
-    Private Sub cmdStart_Click(sender As Object, e As EventArgs)
+    Private Sub cmdStart_Click(sender As Object, e As EventArgs) Handles cmdStart.Click
 
         ' When this check returns True, the method ends before the button is disabled or any
         ' setting is saved.

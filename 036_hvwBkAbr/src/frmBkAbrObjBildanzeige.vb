@@ -4,6 +4,8 @@ Imports quariRa
 Public Class frmBkAbrObjBildanzeige
     Inherits hvwStandardForm
     Dim AbrData As DataTable
+    ' Die angezeigte Abrechnungsart (AbrErgebnisse.AbrArt).
+    Protected AbrArtNr As Integer = AbrArt.BkObjekt
 
     Public Sub New()
         InitializeComponent()
@@ -65,10 +67,10 @@ Public Class frmBkAbrObjBildanzeige
 
             ' Year 0 leaves out the AbrJahr condition, so every year is listed.
             If Jahr = 0 Then
-                AbrAuswahl.ZusatzParameter = " AND AbrArt = " + CStr(9) +
+                AbrAuswahl.ZusatzParameter = " AND AbrArt = " + CStr(AbrArtNr) +
                                              " AND ((NOT AbrJournalNr < " + VonJR.ToString + ") AND (NOT AbrJournalNr > " + BisJr.ToString + "))"
             Else
-                AbrAuswahl.ZusatzParameter = " AND AbrArt = " + CStr(9) +
+                AbrAuswahl.ZusatzParameter = " AND AbrArt = " + CStr(AbrArtNr) +
                                              " AND AbrJahr = " + Jahr.ToString +
                                              " AND ((NOT AbrJournalNr < " + VonJR.ToString + ") AND (NOT AbrJournalNr > " + BisJr.ToString + "))"
             End If
@@ -121,6 +123,29 @@ Public Class frmBkAbrObjBildanzeige
         Finally
             inDruckVerarbeitung = False
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Jahreszeile hinzufügen: eine leere Ergebniszeile der Abrechnungsart zu Jahr, Objekt und Einheit aus frmNeueJahreszeile;
+    ''' Jahreszeile löschen: die gewählte Zeile. Beides wird sofort gespeichert.
+    ''' </summary>
+    Private Sub MenuBar_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles MenuBar.ItemClicked
+        If AbrData Is Nothing Then Exit Sub
+        Select Case e.ClickedItem.Name
+            Case "mnuAdd"
+                Using neu As New frmNeueJahreszeile
+                    neu.init(AbrArtNr, Val(inpBuchJahr.Text))
+                    neu.ShowDialog()
+                    If neu.auswJahr = 0 OrElse neu.auswObjNr = 0 Then Exit Sub
+                    AbrData.Rows.Add(New AbrechnugsSatz(AbrArtNr).InitAbrZeile(AbrData, neu.auswJahr, neu.auswObjNr, neu.auswBeHeNr))
+                End Using
+            Case "mnuDel"
+                If gridErgebnisse.CurrentRow Is Nothing Then Exit Sub
+                CType(gridErgebnisse.CurrentRow.DataBoundItem, DataRowView).Row.Delete()
+            Case Else
+                Exit Sub
+        End Select
+        AbrAuswahl.DbUpdate()
     End Sub
 
 #End Region

@@ -12,16 +12,14 @@ Partial Public Class frmDirektbuchen
     Private Sub BuchungsPrüfung()
         FehlerEingetreten = True
         Dim betrag As Decimal
-        If Not IsDate(inpDatum.Text) OrElse CDate(inpDatum.Text).Year <> Info.Buchungsjahr Then
-            Fehler(inpDatum, "Das Buchungsdatum muss im Buchungsjahr " & Info.Buchungsjahr & " liegen.")
+        If Not IsDate(inpDatum.Text) Then
+            Fehler(inpDatum, "Bitte ein Buchungsdatum eingeben.")
         ElseIf Not IsNumeric(inpBelegNr.Text) Then
             Fehler(inpBelegNr, "Bitte eine Belegnummer eingeben.")
-        ElseIf Trim(inpGegKontoNr.Text) = "" Then
-            Fehler(inpGegKontoNr, "Bitte das Gegenkonto eingeben.")
-        ElseIf cmbBuchArt.SelectedIndex >= 4 AndAlso (Val(inpBeNr.Text) = 0 OrElse Val(inpBnNr.Text) = 0) Then
-            Fehler(inpBnNr, "Bitte Bestandseinheit und Bestandnehmer eingeben.")
-        ElseIf cmbBuchArt.SelectedIndex < 4 AndAlso Trim(inpKontoNr.Text) = "" Then
-            Fehler(inpKontoNr, "Bitte das Konto eingeben.")
+        ElseIf Not KontoVorhanden(cmbGegBuchArt.SelectedIndex Mod 4, inpGegKontoNr, lblKontoBezeichnung) Then
+            Fehler(inpGegKontoNr, "Das Gegenkonto ist nicht vorhanden.")
+        ElseIf Not KontoVorhanden(cmbBuchArt.SelectedIndex, inpKontoNr, lblEinzelKontoBezeichnung) Then
+            Fehler(If(cmbBuchArt.SelectedIndex >= 4, inpBnNr, inpKontoNr), "Das Konto der Einzelbuchung ist nicht vorhanden.")
         ElseIf Not Decimal.TryParse(inpBetrag.Text, betrag) OrElse betrag = 0 Then
             Fehler(inpBetrag, "Bitte einen Betrag eingeben.")
         ElseIf inpSH.Text <> "S" And inpSH.Text <> "H" Or inpGegSH.Text <> "S" And inpGegSH.Text <> "H" Then
@@ -37,6 +35,16 @@ Partial Public Class frmDirektbuchen
         Info.NotifyService.ShowBalloonTip(5000, "Eingabefehler", text, ToolTipIcon.Error)
         feld.Focus()
     End Sub
+
+    Private Function KontoVorhanden(art As Integer, feld As InputFeld.InputField, lbl As Label) As Boolean
+        Select Case art
+            Case 0 : KontoNr6stellig = RTrim(feld.Text) : Return KontoDirektfind().Length > 0
+            Case 4 : BeBnNrPrüfung()
+            Case 5 : SubBnNrPrüfung()
+            Case Else : PersonenKontoPrüfung(art, feld, lbl)
+        End Select
+        Return Not FehlerEingetreten
+    End Function
 
     Private Sub KontoNrPrüfung(ByVal GegBuchungVerarb As Boolean)
         Dim feld As InputFeld.InputField = If(GegBuchungVerarb, inpGegKontoNr, inpKontoNr)

@@ -199,7 +199,7 @@ Public Class frmHeAbr
                         Betrag As Decimal, Ergebnis As Decimal, Endsaldo As Decimal)
         Dim Zeile As DataRow = ÜbergabeTabelle.NewRow
         funktionen.SetObjAnschrift(Zeile, ObjRow, ÜbergabeTabelle.Rows.Count, "Hauseigentümer-Abrechnung")
-        Zeile.ItemArray = {funktionen.FormatierteObjNr(ObjRow("ObjNummer")), HeNr, Anschrift, Format(Anteil, "0.00"), KontoNr, KontoText,
+        Zeile.ItemArray = New Object() {funktionen.FormatierteObjNr(ObjRow("ObjNummer")), HeNr, Anschrift, Format(Anteil, "0.00"), KontoNr, KontoText,
             If(IsDBNull(Datum) OrElse Datum Is Nothing, "", Format(Datum, "dd.MM.yyyy")), Text, Format(Betrag, "#,##0.00"), Format(Ergebnis, "#,##0.00"), Format(Endsaldo, "#,##0.00")}.
             Concat(Zeile.ItemArray.Skip(11)).ToArray
         ÜbergabeTabelle.Rows.Add(Zeile)

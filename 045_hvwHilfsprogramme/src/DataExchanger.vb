@@ -48,7 +48,12 @@ Public Class DataExchanger
         RaiseEvent ResetProgress(maximum)
     End Sub
 
+    ''' <summary>
+    ''' True, wenn die Tabelle höchstens noch einen Datensatz hält: der letzte bleibt.
+    ''' </summary>
     Public Function IstEinzigesObjekt(tableName As String) As Boolean
+        Dim anzahl As DataTable = _sourceDb.abfrageAusführen("SELECT COUNT(*) FROM " & tableName)
+        Return anzahl IsNot Nothing AndAlso CInt(anzahl.Rows(0)(0)) <= 1
     End Function
 
     ''' <summary>

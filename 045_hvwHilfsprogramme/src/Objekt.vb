@@ -57,6 +57,7 @@ Public Class Hauseigentuemer
 End Class
 Public Class Bestandnehmer
     Inherits Bestandseinheit
+    Implements IDatenObjekt
     Public Property BnNr As Integer
     Dim BnTablesCollector As BestandnehmerTablesCollector
 
@@ -76,13 +77,13 @@ Public Class Bestandnehmer
         Return MyBase.SetFilter(fieldName) & filter
     End Function
 
-    Public Sub Delete(_exchanger As DataExchanger)
+    Public Sub Delete(_exchanger As DataExchanger) Implements IDatenObjekt.Delete
         DbHandler.LogDeleting(_exchanger.SourceDbPfad, ObjNr, BeNr, BnNr, "BN")
         BnTablesCollector = New BestandnehmerTablesCollector(Me)
         _exchanger.ExchangeData(BnTablesCollector.TablesAndFilters)
     End Sub
 
-    Public Sub Restore(_exchanger As DataExchanger)
+    Public Sub Restore(_exchanger As DataExchanger) Implements IDatenObjekt.Restore
         BnTablesCollector = New BestandnehmerTablesCollector(Me)
         _exchanger.ExchangeData(BnTablesCollector.TablesAndFilters)
         ' Log columns carry the "Loe" prefix, so the same filter builder selects this tenant's log
@@ -92,6 +93,7 @@ Public Class Bestandnehmer
 End Class
 Public Class SubBestandnehmer
     Inherits Bestandseinheit
+    Implements IDatenObjekt
     Public Property SubBnNr As Integer
     Dim SubBnTablesCollector As SubBestandnehmerTablesCollector
     Public Sub New(ByVal objNr As Integer, ByVal beNr As Integer, ByVal subbnNr As Integer)
@@ -111,7 +113,7 @@ Public Class SubBestandnehmer
         Return MyBase.SetFilter(fieldName) & filter
     End Function
 
-    Public Sub Delete(_exchanger As DataExchanger)
+    Public Sub Delete(_exchanger As DataExchanger) Implements IDatenObjekt.Delete
         ' Logged with the subtenant number and the type "SUBBN" before the records leave the
         ' source database.
         DbHandler.LogDeleting(_exchanger.SourceDbPfad, ObjNr, BeNr, SubBnNr, "SUBBN")
@@ -119,7 +121,7 @@ Public Class SubBestandnehmer
         _exchanger.ExchangeData(SubBnTablesCollector.TablesAndFilters)
     End Sub
 
-    Public Sub Restore(_exchanger As DataExchanger)
+    Public Sub Restore(_exchanger As DataExchanger) Implements IDatenObjekt.Restore
         SubBnTablesCollector = New SubBestandnehmerTablesCollector(Me)
         _exchanger.ExchangeData(SubBnTablesCollector.TablesAndFilters)
         DbHandler.DeleteLog(_exchanger.DestinationDbPfad, SetFilter("Loe"))

@@ -125,7 +125,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRName.AnzDezimalzahlen = 0
         Me.inpADRName.BearbNummer = 0
         Me.inpADRName.Fehlermeldungen = False
-        Me.inpADRName.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADRName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRName.KeinMinus = False
         Me.inpADRName.KeinTausendPkt = False
         Me.inpADRName.Location = New System.Drawing.Point(17, 68)
@@ -142,7 +142,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRName2.AnzDezimalzahlen = 0
         Me.inpADRName2.BearbNummer = 0
         Me.inpADRName2.Fehlermeldungen = False
-        Me.inpADRName2.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADRName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRName2.KeinMinus = False
         Me.inpADRName2.KeinTausendPkt = False
         Me.inpADRName2.Location = New System.Drawing.Point(17, 99)
@@ -159,7 +159,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRName3.AnzDezimalzahlen = 0
         Me.inpADRName3.BearbNummer = 0
         Me.inpADRName3.Fehlermeldungen = False
-        Me.inpADRName3.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADRName3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRName3.KeinMinus = False
         Me.inpADRName3.KeinTausendPkt = False
         Me.inpADRName3.Location = New System.Drawing.Point(17, 128)
@@ -210,7 +210,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRNation.AnzDezimalzahlen = 0
         Me.inpADRNation.BearbNummer = 0
         Me.inpADRNation.Fehlermeldungen = False
-        Me.inpADRNation.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADRNation.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRNation.KeinMinus = False
         Me.inpADRNation.KeinTausendPkt = False
         Me.inpADRNation.Location = New System.Drawing.Point(27, 128)
@@ -228,7 +228,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRStrasse.AnzDezimalzahlen = 0
         Me.inpADRStrasse.BearbNummer = 0
         Me.inpADRStrasse.Fehlermeldungen = False
-        Me.inpADRStrasse.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADRStrasse.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRStrasse.KeinMinus = False
         Me.inpADRStrasse.KeinTausendPkt = False
         Me.inpADRStrasse.Location = New System.Drawing.Point(24, 39)
@@ -245,7 +245,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRPlz.AnzDezimalzahlen = 0
         Me.inpADRPlz.BearbNummer = 0
         Me.inpADRPlz.Fehlermeldungen = False
-        Me.inpADRPlz.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpADRPlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpADRPlz.KeinMinus = True
         Me.inpADRPlz.KeinTausendPkt = True
         Me.inpADRPlz.Location = New System.Drawing.Point(130, 128)
@@ -262,7 +262,7 @@ Partial Class frmAdressenSplitter
         Me.inpADROrt.AnzDezimalzahlen = 0
         Me.inpADROrt.BearbNummer = 0
         Me.inpADROrt.Fehlermeldungen = False
-        Me.inpADROrt.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADROrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADROrt.KeinMinus = False
         Me.inpADROrt.KeinTausendPkt = False
         Me.inpADROrt.Location = New System.Drawing.Point(233, 128)
@@ -279,7 +279,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRTuerNr.AnzDezimalzahlen = 0
         Me.inpADRTuerNr.BearbNummer = 0
         Me.inpADRTuerNr.Fehlermeldungen = False
-        Me.inpADRTuerNr.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADRTuerNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRTuerNr.KeinMinus = False
         Me.inpADRTuerNr.KeinTausendPkt = False
         Me.inpADRTuerNr.Location = New System.Drawing.Point(24, 86)
@@ -296,7 +296,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRStock.AnzDezimalzahlen = 0
         Me.inpADRStock.BearbNummer = 0
         Me.inpADRStock.Fehlermeldungen = False
-        Me.inpADRStock.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADRStock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRStock.KeinMinus = False
         Me.inpADRStock.KeinTausendPkt = False
         Me.inpADRStock.Location = New System.Drawing.Point(130, 86)
@@ -313,7 +313,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRBlock.AnzDezimalzahlen = 0
         Me.inpADRBlock.BearbNummer = 0
         Me.inpADRBlock.Fehlermeldungen = False
-        Me.inpADRBlock.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADRBlock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRBlock.KeinMinus = False
         Me.inpADRBlock.KeinTausendPkt = False
         Me.inpADRBlock.Location = New System.Drawing.Point(233, 86)
@@ -339,7 +339,7 @@ Partial Class frmAdressenSplitter
         Me.inpADRStiege.AnzDezimalzahlen = 0
         Me.inpADRStiege.BearbNummer = 0
         Me.inpADRStiege.Fehlermeldungen = False
-        Me.inpADRStiege.FeldType = InputFeld.InputField.EFeldType.Language
+        Me.inpADRStiege.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRStiege.KeinMinus = False
         Me.inpADRStiege.KeinTausendPkt = False
         Me.inpADRStiege.Location = New System.Drawing.Point(336, 86)

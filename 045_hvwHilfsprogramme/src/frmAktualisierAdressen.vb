@@ -258,7 +258,7 @@ ByVal TextFont As Font)
                                     Continue For
                                 End If
                                 AdressenAktualisierer.AktualStammDaten(BnData.Rows(i)("AdrNr"),
-                                                               BnData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Bestandnehmer)
+                                                               BnData.Rows(i), hvwAktualisiereStamm.AdressenTyp.BN)
                                 If AdressenAktualisierer.bWasEdited = True Then
                                     ' The report table is created at the first change only. If
                                     ' nothing is reported, it stays Nothing.
@@ -274,7 +274,7 @@ ByVal TextFont As Font)
                                     AdressenAktualisierer.AdressNummer = 0
                                 Else
                                     AdressenAktualisierer.AktualStammDaten(-1,
-                                                               BnData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Bestandnehmer)
+                                                               BnData.Rows(i), hvwAktualisiereStamm.AdressenTyp.BN)
                                 End If
 
                                 ' The number is written into the loaded row, so the row saved by
@@ -363,7 +363,7 @@ ByVal TextFont As Font)
                                 End If
 
                                 AdressenAktualisierer.AktualStammDaten(AdData.Rows(i)("AdrNr"),
-                                                               AdData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Debitor)
+                                                               AdData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Deb)
                                 If AdressenAktualisierer.bWasEdited = True Then
                                     If IsNothing(ÜbergabeTabelle) = True Then
                                         BuildTabelle()
@@ -373,7 +373,7 @@ ByVal TextFont As Font)
                                 End If
                             Else
                                 AdressenAktualisierer.AktualStammDaten(-1,
-                                                               AdData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Debitor)
+                                                               AdData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Deb)
                                 AdData.Rows(i)("AdrNr") = AdressenAktualisierer.AdressNummer
 
                                 If IsNothing(ÜbergabeTabelle) = True Then
@@ -385,7 +385,7 @@ ByVal TextFont As Font)
                         Else                                            '(es ist intern ein int.... 1 = Debitor ; 2 = Kreditor)
                             If IsDBNull(AdData.Rows(i)("AdrNr")) = False Then
                                 AdressenAktualisierer.AktualStammDaten(AdData.Rows(i)("AdrNr"),
-                                                               AdData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Kreditor)
+                                                               AdData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Kred)
                                 If AdressenAktualisierer.bWasEdited = True Then
                                     If IsNothing(ÜbergabeTabelle) = True Then
                                         BuildTabelle()
@@ -395,7 +395,7 @@ ByVal TextFont As Font)
                                 End If
                             Else
                                 AdressenAktualisierer.AktualStammDaten(-1,
-                                                               AdData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Kreditor)
+                                                               AdData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Kred)
                                 AdData.Rows(i)("AdrNr") = AdressenAktualisierer.AdressNummer
 
                                 If IsNothing(ÜbergabeTabelle) = True Then
@@ -445,7 +445,7 @@ ByVal TextFont As Font)
                             End If
 
                             AdressenAktualisierer.AktualStammDaten(HeData.Rows(i)("AdrNr"),
-                                                               HeData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Hauseigentümer)
+                                                               HeData.Rows(i), hvwAktualisiereStamm.AdressenTyp.HE)
                             If AdressenAktualisierer.bWasEdited = True Then
                                 If IsNothing(ÜbergabeTabelle) = True Then
                                     BuildTabelle()
@@ -455,7 +455,7 @@ ByVal TextFont As Font)
                             End If
                         Else
                             AdressenAktualisierer.AktualStammDaten(-1,
-                                                               HeData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Hauseigentümer)
+                                                               HeData.Rows(i), hvwAktualisiereStamm.AdressenTyp.HE)
                             HeData.Rows(i)("AdrNr") = AdressenAktualisierer.AdressNummer
 
                             If IsNothing(ÜbergabeTabelle) = True Then

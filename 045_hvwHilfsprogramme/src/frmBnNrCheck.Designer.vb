@@ -54,7 +54,7 @@ Partial Class frmBnNrCheck
         Me.inpVonObjNr.AnzDezimalzahlen = 0
         Me.inpVonObjNr.BearbNummer = 0
         Me.inpVonObjNr.Fehlermeldungen = False
-        Me.inpVonObjNr.FeldType = InputFeld.InputField.EFeldType.ganzzahlV
+        Me.inpVonObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpVonObjNr.KeinMinus = True
         Me.inpVonObjNr.KeinTausendPkt = True
         Me.inpVonObjNr.Location = New System.Drawing.Point(154, 260)
@@ -101,7 +101,7 @@ Partial Class frmBnNrCheck
         Me.inpBisObjNr.AnzDezimalzahlen = 0
         Me.inpBisObjNr.BearbNummer = 0
         Me.inpBisObjNr.Fehlermeldungen = False
-        Me.inpBisObjNr.FeldType = InputFeld.InputField.EFeldType.ganzzahlV
+        Me.inpBisObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBisObjNr.KeinMinus = True
         Me.inpBisObjNr.KeinTausendPkt = True
         Me.inpBisObjNr.Location = New System.Drawing.Point(382, 261)

@@ -56,7 +56,7 @@ Partial Class frmBuJournalLöschen
         Me.inpJournal.AnzDezimalzahlen = 0
         Me.inpJournal.BearbNummer = 0
         Me.inpJournal.Fehlermeldungen = False
-        Me.inpJournal.FeldType = InputFeld.InputField.EFeldType.Any
+        Me.inpJournal.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpJournal.KeinMinus = True
         Me.inpJournal.KeinTausendPkt = True
         Me.inpJournal.Location = New System.Drawing.Point(96, 458)
@@ -101,7 +101,7 @@ Partial Class frmBuJournalLöschen
         Me.inpBuJahr.AnzDezimalzahlen = 0
         Me.inpBuJahr.BearbNummer = 0
         Me.inpBuJahr.Fehlermeldungen = False
-        Me.inpBuJahr.FeldType = InputFeld.InputField.EFeldType.Any
+        Me.inpBuJahr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBuJahr.KeinMinus = True
         Me.inpBuJahr.KeinTausendPkt = True
         Me.inpBuJahr.Location = New System.Drawing.Point(92, 205)

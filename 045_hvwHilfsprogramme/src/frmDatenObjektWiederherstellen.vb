@@ -23,7 +23,7 @@ Public MustInherit Class frmDatenobjektWiederherstellen
 
             ' If the backup database is missing, loading stops here. FormGeladen then stays False,
             ' so the start button is never enabled.
-            _tempDbPfad = GetPfadZurTempDb(Me.Info.HvDbPfadMand)
+            _tempDbPfad = funktionen.GetPfadZurTempDb(Me.Info.HvDbPfadMand)
             If Not IO.File.Exists(_tempDbPfad) Then
                 MsgBox("Datenbank oder TMP Ordner noch nicht vorhanden. Bitte wenden Sie sich an den Musterdienst Support.", MsgBoxStyle.Exclamation, "Temporäre DB fehlt")
                 Exit Sub
@@ -34,7 +34,7 @@ Public MustInherit Class frmDatenobjektWiederherstellen
             LadeGelöschtesDatenobjekt()
 
             SetBerechtigung()
-            If userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then Call nurLesen(Me)
+            If userRechteAufsForm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then Call funktionen.nurLesen(Me)
 
             _dataExchanger = New DataExchanger(_tempDbPfad, Me.Info.HvDbPfadMand, err)
 
@@ -85,7 +85,7 @@ Public MustInherit Class frmDatenobjektWiederherstellen
 
     Private Sub cmdStart_Click(sender As Object, e As EventArgs) Handles cmdStart.Click
         ' The backup and main databases must share a version, checked on every click.
-        If Not DbHandler.IstDbUpdateVersionIdentisch(GetPfadZurTempDb(Me.Info.HvDbPfadMand), Me.Info.DBVersion) Then
+        If Not DbHandler.IstDbUpdateVersionIdentisch(funktionen.GetPfadZurTempDb(Me.Info.HvDbPfadMand), Me.Info.DBVersion) Then
             MsgBox("Unterschiedliche Datenbank-Versionen. Verarbeitung kann nicht durchgeführt werden...",
                    MsgBoxStyle.Exclamation, "Abbruch")
             Exit Sub

@@ -121,7 +121,7 @@ Partial Class frmDatenobjektLöschen
         Me.inpBeNr.AnzDezimalzahlen = 0
         Me.inpBeNr.BearbNummer = 0
         Me.inpBeNr.Fehlermeldungen = False
-        Me.inpBeNr.FeldType = InputFeld.InputField.EFeldType.numerisch
+        Me.inpBeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeNr.KeinMinus = True
         Me.inpBeNr.KeinTausendPkt = True
         Me.inpBeNr.Location = New System.Drawing.Point(321, 230)
@@ -158,7 +158,7 @@ Partial Class frmDatenobjektLöschen
         Me.inpObjNr.AnzDezimalzahlen = 0
         Me.inpObjNr.BearbNummer = 0
         Me.inpObjNr.Fehlermeldungen = False
-        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.numerisch
+        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjNr.KeinMinus = True
         Me.inpObjNr.KeinTausendPkt = True
         Me.inpObjNr.Location = New System.Drawing.Point(268, 230)

@@ -80,7 +80,7 @@ Public MustInherit Class frmDatenobjektLöschen
             setMenu(False)
             ToolBar.Visible = False
             addMenuBarItem("AuswahlHilfe", "Auswahlhilfe (F2)", "")
-            AddHandler MenuBar.Items("AuswahlHilfe").Click, AddressOf Auswahlhilfe
+            AddHandler MenuBar.Items("AuswahlHilfe").Click, Sub(s, e) Auswahlhilfe()
         Catch ex As Exception
             err.ProgrammName = "frmDatenobjektLöschen, in ErstelleToolbar"
             err.VbStandardFehler(ex)

@@ -76,7 +76,7 @@ Partial Class frmObjAuslagern
         Me.inpExterneDB.AnzDezimalzahlen = 0
         Me.inpExterneDB.BearbNummer = 0
         Me.inpExterneDB.Fehlermeldungen = False
-        Me.inpExterneDB.FeldType = InputFeld.InputField.EFeldType.Text100
+        Me.inpExterneDB.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpExterneDB.KeinMinus = False
         Me.inpExterneDB.KeinTausendPkt = False
         Me.inpExterneDB.Location = New System.Drawing.Point(120, 21)

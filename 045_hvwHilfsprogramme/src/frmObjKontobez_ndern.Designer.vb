@@ -71,7 +71,7 @@ Partial Class frmObjKontobezÄndern
         Me.inpKontoBezNeu.AnzDezimalzahlen = 0
         Me.inpKontoBezNeu.BearbNummer = 0
         Me.inpKontoBezNeu.Fehlermeldungen = False
-        Me.inpKontoBezNeu.FeldType = InputFeld.InputField.EFeldType.tToString
+        Me.inpKontoBezNeu.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoBezNeu.KeinMinus = False
         Me.inpKontoBezNeu.KeinTausendPkt = False
         Me.inpKontoBezNeu.Location = New System.Drawing.Point(164, 243)
@@ -124,7 +124,7 @@ Partial Class frmObjKontobezÄndern
         Me.inpKontoKurzBezNeu.AnzDezimalzahlen = 0
         Me.inpKontoKurzBezNeu.BearbNummer = 0
         Me.inpKontoKurzBezNeu.Fehlermeldungen = False
-        Me.inpKontoKurzBezNeu.FeldType = InputFeld.InputField.EFeldType.tToString
+        Me.inpKontoKurzBezNeu.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoKurzBezNeu.KeinMinus = False
         Me.inpKontoKurzBezNeu.KeinTausendPkt = False
         Me.inpKontoKurzBezNeu.Location = New System.Drawing.Point(164, 263)
@@ -168,7 +168,7 @@ Partial Class frmObjKontobezÄndern
         Me.inpKontoKurzBezAlt.BearbNummer = 0
         Me.inpKontoKurzBezAlt.Enabled = False
         Me.inpKontoKurzBezAlt.Fehlermeldungen = False
-        Me.inpKontoKurzBezAlt.FeldType = InputFeld.InputField.EFeldType.tToString
+        Me.inpKontoKurzBezAlt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoKurzBezAlt.KeinMinus = False
         Me.inpKontoKurzBezAlt.KeinTausendPkt = False
         Me.inpKontoKurzBezAlt.Location = New System.Drawing.Point(164, 208)
@@ -196,7 +196,7 @@ Partial Class frmObjKontobezÄndern
         Me.inpKontoBezAlt.BearbNummer = 0
         Me.inpKontoBezAlt.Enabled = False
         Me.inpKontoBezAlt.Fehlermeldungen = False
-        Me.inpKontoBezAlt.FeldType = InputFeld.InputField.EFeldType.tToString
+        Me.inpKontoBezAlt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpKontoBezAlt.KeinMinus = False
         Me.inpKontoBezAlt.KeinTausendPkt = False
         Me.inpKontoBezAlt.Location = New System.Drawing.Point(164, 188)

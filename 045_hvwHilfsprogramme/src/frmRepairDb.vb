@@ -22,7 +22,7 @@ Public Class frmRepairDb
         ' Lacking either right makes the form read-only and disables both buttons.
         If Info.Zugriffsrecht.DBReperatur = Zugriffsrechte.Berechtigung.KeinZugriff Or
                 Info.Zugriffsrecht.KomprRepairDb = Zugriffsrechte.Berechtigung.KeinZugriff Then
-            nurLesen(Me)
+            funktionen.nurLesen(Me)
             cmdAllgDbVerarb.Enabled = False
             cmdMandDbVerarb.Enabled = False
         End If

@@ -104,7 +104,7 @@ Partial Class frmRollungLöschen
         Me.selObjNr.AnzDezimalzahlen = 0
         Me.selObjNr.BearbNummer = 0
         Me.selObjNr.Fehlermeldungen = False
-        Me.selObjNr.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.selObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.selObjNr.KeinMinus = True
         Me.selObjNr.KeinTausendPkt = True
         Me.selObjNr.Location = New System.Drawing.Point(153, 66)

@@ -73,7 +73,7 @@ Public Class frmRollungLöschen
 
             ' Users with read-only delete rights get the form in read-only mode.
             If Info.Zugriffsrecht.BeLöschen = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
-                nurLesen(Me)
+                funktionen.nurLesen(Me)
             End If
         Catch ex As Exception
             err.ProgrammName = "frmRollungLöschen, in Form_Load"
@@ -147,7 +147,7 @@ Public Class frmRollungLöschen
             'neu 06.06.2006
             'ändern Originalposten
             'datum errechnen
-            Dim letzterTagInMonat As Date = dhLastDayinMonth(DateAdd(DateInterval.Month, -1, RollDatum))
+            Dim letzterTagInMonat As Date = funktionen.dhLastDayinMonth(DateAdd(DateInterval.Month, -1, RollDatum))
 
             'neu 06.06.2006
             VoData = VoCon.abfrageAusführen("SELECT * FROM Vorschreibungen " _

@@ -50,7 +50,7 @@ Partial Class frmSHprüfen
         Me.inpBuJahr.AnzDezimalzahlen = 0
         Me.inpBuJahr.BearbNummer = 0
         Me.inpBuJahr.Fehlermeldungen = False
-        Me.inpBuJahr.FeldType = InputFeld.InputField.EFeldType.CF_INT
+        Me.inpBuJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBuJahr.KeinMinus = True
         Me.inpBuJahr.KeinTausendPkt = True
         Me.inpBuJahr.Location = New System.Drawing.Point(150, 71)

@@ -193,7 +193,7 @@ Public Class frmSHprüfen
             Exit Sub
         End If
         Try
-            Dim SaldenTable As DataTable = GetShCheckTable(SelectJahr, Info.HvDbPfadMand)
+            Dim SaldenTable As DataTable = funktionen.GetShCheckTable(SelectJahr, Info.HvDbPfadMand)
             ' With no result table the check ends without a message.
             If IsNothing(SaldenTable) Then Exit Sub
 

@@ -63,7 +63,7 @@ Partial Public Class frmHKParameterStamm
 
         grpBox.Visible = True
         ' Every shown panel stays read-only unless the user holds heating-cost rights.
-        grpBox.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung
+        grpBox.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
     End Sub
 
     Private Sub HideGroupBox(grpBox As System.Windows.Forms.GroupBox)
@@ -95,13 +95,13 @@ Partial Public Class frmHKParameterStamm
     End Sub
 
     Private Sub chkFixerText_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkFixerText.CheckedChanged
-        inpHKSFixerText.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung)
+        inpHKSFixerText.Enabled = (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff)
     End Sub
 
 
     Private Sub chkIstSchluesselFeld_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkIstSchluesselFeld.CheckedChanged
         ' Editable only when the field is a key field and the user has heating-cost rights.
-        grpSchluesselFelder.Enabled = Me.chkIstSchluesselFeld.Checked AndAlso (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung)
+        grpSchluesselFelder.Enabled = Me.chkIstSchluesselFeld.Checked AndAlso (Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff)
         ' Visibility follows the checkbox's visibility, not its checked state.
         grpSchluesselFelder.Visible = Me.chkIstSchluesselFeld.Visible
     End Sub
@@ -472,8 +472,8 @@ Partial Public Class frmHKParameterStamm
         ' clearing and the first list stays.
         GetTablesHvwDb(GetHv01ConnectionString())
 
-        Me.cmbHKSDbTabellenname.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung
-        Me.cmbHKSDbSpaltenname.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung
+        Me.cmbHKSDbTabellenname.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
+        Me.cmbHKSDbSpaltenname.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
     End Sub
 
     Private Sub cmbHKSDbTabellenname_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbHKSDbTabellenname.SelectedIndexChanged
@@ -663,8 +663,8 @@ Partial Public Class frmHKParameterStamm
             ' The grid row index is the field ID minus one, which holds only while IDs run 1..n in
             ' grid order.
             Me.gridFeldDefinitionen.Rows(HkSatzAufbauRow.Item("HKSFeldId") - 1).Selected = True
-            btnEditHkFeld.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung
-            btnDeleteHkFeld.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung
+            btnEditHkFeld.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
+            btnDeleteHkFeld.Enabled = Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
         Catch ex As Exception
             err.ProgrammName = "frmHKParameterStamm, in NeuesHkFeld"
             err.VbStandardFehler(ex)

@@ -223,7 +223,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKFFAHvAnschrift.AnzDezimalzahlen = 0
         Me.inpHKFFAHvAnschrift.BearbNummer = CType(0, Long)
         Me.inpHKFFAHvAnschrift.Fehlermeldungen = False
-        Me.inpHKFFAHvAnschrift.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKFFAHvAnschrift.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKFFAHvAnschrift.KeinMinus = False
         Me.inpHKFFAHvAnschrift.KeinTausendPkt = False
         Me.inpHKFFAHvAnschrift.Location = New System.Drawing.Point(22, 111)
@@ -241,7 +241,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKFFAHvPlz.AnzDezimalzahlen = 0
         Me.inpHKFFAHvPlz.BearbNummer = CType(0, Long)
         Me.inpHKFFAHvPlz.Fehlermeldungen = False
-        Me.inpHKFFAHvPlz.FeldType = InputFeld.InputField.EFeldType.BedNummer
+        Me.inpHKFFAHvPlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHKFFAHvPlz.KeinMinus = True
         Me.inpHKFFAHvPlz.KeinTausendPkt = True
         Me.inpHKFFAHvPlz.Location = New System.Drawing.Point(468, 110)
@@ -268,7 +268,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKFFAHvOrt.AnzDezimalzahlen = 0
         Me.inpHKFFAHvOrt.BearbNummer = CType(0, Long)
         Me.inpHKFFAHvOrt.Fehlermeldungen = False
-        Me.inpHKFFAHvOrt.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKFFAHvOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKFFAHvOrt.KeinMinus = False
         Me.inpHKFFAHvOrt.KeinTausendPkt = False
         Me.inpHKFFAHvOrt.Location = New System.Drawing.Point(571, 110)
@@ -313,7 +313,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKFFAHvTelNr.AnzDezimalzahlen = 0
         Me.inpHKFFAHvTelNr.BearbNummer = CType(0, Long)
         Me.inpHKFFAHvTelNr.Fehlermeldungen = False
-        Me.inpHKFFAHvTelNr.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKFFAHvTelNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKFFAHvTelNr.KeinMinus = False
         Me.inpHKFFAHvTelNr.KeinTausendPkt = False
         Me.inpHKFFAHvTelNr.Location = New System.Drawing.Point(236, 226)
@@ -331,7 +331,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKFMail.AnzDezimalzahlen = 0
         Me.inpHKFMail.BearbNummer = CType(0, Long)
         Me.inpHKFMail.Fehlermeldungen = False
-        Me.inpHKFMail.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKFMail.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKFMail.KeinMinus = False
         Me.inpHKFMail.KeinTausendPkt = False
         Me.inpHKFMail.Location = New System.Drawing.Point(416, 226)
@@ -358,7 +358,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKFFAHvAnsprechPartner.AnzDezimalzahlen = 0
         Me.inpHKFFAHvAnsprechPartner.BearbNummer = CType(0, Long)
         Me.inpHKFFAHvAnsprechPartner.Fehlermeldungen = False
-        Me.inpHKFFAHvAnsprechPartner.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKFFAHvAnsprechPartner.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKFFAHvAnsprechPartner.KeinMinus = False
         Me.inpHKFFAHvAnsprechPartner.KeinTausendPkt = False
         Me.inpHKFFAHvAnsprechPartner.Location = New System.Drawing.Point(22, 226)
@@ -385,7 +385,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKFFAHvName.AnzDezimalzahlen = 0
         Me.inpHKFFAHvName.BearbNummer = CType(0, Long)
         Me.inpHKFFAHvName.Fehlermeldungen = False
-        Me.inpHKFFAHvName.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKFFAHvName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKFFAHvName.KeinMinus = False
         Me.inpHKFFAHvName.KeinTausendPkt = False
         Me.inpHKFFAHvName.Location = New System.Drawing.Point(22, 49)
@@ -461,7 +461,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKSADateiFormat.AnzDezimalzahlen = 0
         Me.inpHKSADateiFormat.BearbNummer = CType(0, Long)
         Me.inpHKSADateiFormat.Fehlermeldungen = False
-        Me.inpHKSADateiFormat.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKSADateiFormat.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKSADateiFormat.KeinMinus = False
         Me.inpHKSADateiFormat.KeinTausendPkt = False
         Me.inpHKSADateiFormat.Location = New System.Drawing.Point(344, 232)
@@ -488,7 +488,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKSADateiNameSpez.AnzDezimalzahlen = 0
         Me.inpHKSADateiNameSpez.BearbNummer = CType(0, Long)
         Me.inpHKSADateiNameSpez.Fehlermeldungen = False
-        Me.inpHKSADateiNameSpez.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKSADateiNameSpez.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKSADateiNameSpez.KeinMinus = False
         Me.inpHKSADateiNameSpez.KeinTausendPkt = False
         Me.inpHKSADateiNameSpez.Location = New System.Drawing.Point(88, 232)
@@ -515,7 +515,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKSAGueltigAb.AnzDezimalzahlen = 0
         Me.inpHKSAGueltigAb.BearbNummer = CType(0, Long)
         Me.inpHKSAGueltigAb.Fehlermeldungen = False
-        Me.inpHKSAGueltigAb.FeldType = InputFeld.InputField.EFeldType.BedMonatJahr
+        Me.inpHKSAGueltigAb.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpHKSAGueltigAb.KeinMinus = False
         Me.inpHKSAGueltigAb.KeinTausendPkt = False
         Me.inpHKSAGueltigAb.Location = New System.Drawing.Point(88, 153)
@@ -560,7 +560,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKSABezeichnung.AnzDezimalzahlen = 0
         Me.inpHKSABezeichnung.BearbNummer = CType(0, Long)
         Me.inpHKSABezeichnung.Fehlermeldungen = False
-        Me.inpHKSABezeichnung.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKSABezeichnung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKSABezeichnung.KeinMinus = False
         Me.inpHKSABezeichnung.KeinTausendPkt = False
         Me.inpHKSABezeichnung.Location = New System.Drawing.Point(88, 72)
@@ -666,7 +666,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKSDbSpaltenname.BearbNummer = CType(0, Long)
         Me.inpHKSDbSpaltenname.Enabled = False
         Me.inpHKSDbSpaltenname.Fehlermeldungen = False
-        Me.inpHKSDbSpaltenname.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKSDbSpaltenname.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKSDbSpaltenname.KeinMinus = False
         Me.inpHKSDbSpaltenname.KeinTausendPkt = False
         Me.inpHKSDbSpaltenname.Location = New System.Drawing.Point(472, 268)
@@ -686,7 +686,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKSDbTabellenname.BearbNummer = CType(0, Long)
         Me.inpHKSDbTabellenname.Enabled = False
         Me.inpHKSDbTabellenname.Fehlermeldungen = False
-        Me.inpHKSDbTabellenname.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKSDbTabellenname.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKSDbTabellenname.KeinMinus = False
         Me.inpHKSDbTabellenname.KeinTausendPkt = False
         Me.inpHKSDbTabellenname.Location = New System.Drawing.Point(222, 268)
@@ -867,7 +867,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKSFixerText.BearbNummer = CType(0, Long)
         Me.inpHKSFixerText.Enabled = False
         Me.inpHKSFixerText.Fehlermeldungen = False
-        Me.inpHKSFixerText.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKSFixerText.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKSFixerText.KeinMinus = False
         Me.inpHKSFixerText.KeinTausendPkt = False
         Me.inpHKSFixerText.Location = New System.Drawing.Point(204, 156)
@@ -939,7 +939,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKSLen.AnzDezimalzahlen = 0
         Me.inpHKSLen.BearbNummer = CType(0, Long)
         Me.inpHKSLen.Fehlermeldungen = False
-        Me.inpHKSLen.FeldType = InputFeld.InputField.EFeldType.BedNummer
+        Me.inpHKSLen.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHKSLen.KeinMinus = True
         Me.inpHKSLen.KeinTausendPkt = True
         Me.inpHKSLen.Location = New System.Drawing.Point(315, 86)
@@ -983,7 +983,7 @@ Partial Class frmHKParameterStamm
         Me.inpHKSInhalt.AnzDezimalzahlen = 0
         Me.inpHKSInhalt.BearbNummer = CType(0, Long)
         Me.inpHKSInhalt.Fehlermeldungen = False
-        Me.inpHKSInhalt.FeldType = InputFeld.InputField.EFeldType.BEDmitFreiemText
+        Me.inpHKSInhalt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKSInhalt.KeinMinus = False
         Me.inpHKSInhalt.KeinTausendPkt = False
         Me.inpHKSInhalt.Location = New System.Drawing.Point(39, 86)

@@ -199,7 +199,7 @@ Partial Class frmHKSchnittstelleExport
         Me.inpPeriodeBis.AnzDezimalzahlen = 0
         Me.inpPeriodeBis.BearbNummer = 0
         Me.inpPeriodeBis.Fehlermeldungen = False
-        Me.inpPeriodeBis.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpPeriodeBis.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpPeriodeBis.KeinMinus = False
         Me.inpPeriodeBis.KeinTausendPkt = False
         Me.inpPeriodeBis.Location = New System.Drawing.Point(254, 264)
@@ -216,7 +216,7 @@ Partial Class frmHKSchnittstelleExport
         Me.inpPeriodeVon.AnzDezimalzahlen = 0
         Me.inpPeriodeVon.BearbNummer = 0
         Me.inpPeriodeVon.Fehlermeldungen = False
-        Me.inpPeriodeVon.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpPeriodeVon.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpPeriodeVon.KeinMinus = False
         Me.inpPeriodeVon.KeinTausendPkt = False
         Me.inpPeriodeVon.Location = New System.Drawing.Point(142, 264)

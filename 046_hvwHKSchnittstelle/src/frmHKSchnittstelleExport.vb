@@ -133,7 +133,7 @@ Public Class frmHKSchnittstelleExport
 
             ' With read-only rights, both the folder choice and the export are disabled.
             If Info.Zugriffsrecht.Heizkosten = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
-                Call nurLesen(Me)
+                Call funktionen.nurLesen(Me)
                 cmdFileDialog.Enabled = False
                 DruckStarten.Enabled = False
             End If
@@ -390,13 +390,13 @@ Public Class frmHKSchnittstelleExport
                                     strBuchName = curFeldValue
                                     bErlaubtLeerFeld = False
                                 Case 10
-                                    curFeldValue = getAnschriftPLZ(BnRow("AdrNr"), Info)
+                                    curFeldValue = funktionen.getAnschriftPLZ(BnRow("AdrNr"), Info)
                                     bErlaubtLeerFeld = False
                                 Case 11
-                                    curFeldValue = getAnschriftOrt(BnRow("AdrNr"), Info)
+                                    curFeldValue = funktionen.getAnschriftOrt(BnRow("AdrNr"), Info)
                                     bErlaubtLeerFeld = False
                                 Case 13
-                                    curFeldValue = getAnschriftOhnePlzOrt(BnRow("AdrNr"), Info, True)
+                                    curFeldValue = funktionen.getAnschriftOhnePlzOrt(BnRow("AdrNr"), Info, True)
                                     bErlaubtLeerFeld = False
                                 Case 15
                                     curFeldValue = dateExportBeginn
@@ -496,13 +496,13 @@ Public Class frmHKSchnittstelleExport
                                         bErlaubtLeerFeld = True
                                     End If
                                 Case 6
-                                    curFeldValue = getAnschriftPLZ(BnRow("AdrNr"), Info)
+                                    curFeldValue = funktionen.getAnschriftPLZ(BnRow("AdrNr"), Info)
                                     bErlaubtLeerFeld = False
                                 Case 7
-                                    curFeldValue = getAnschriftOrt(BnRow("AdrNr"), Info)
+                                    curFeldValue = funktionen.getAnschriftOrt(BnRow("AdrNr"), Info)
                                     bErlaubtLeerFeld = False
                                 Case 9
-                                    curFeldValue = getAnschriftOhnePlzOrt(BnRow("AdrNr"), Info, True)
+                                    curFeldValue = funktionen.getAnschriftOhnePlzOrt(BnRow("AdrNr"), Info, True)
                                     bErlaubtLeerFeld = False
                                 Case 11
                                     curFeldValue = dateExportBeginn
@@ -581,13 +581,13 @@ Public Class frmHKSchnittstelleExport
                                     strBuchName = curFeldValue
                                     bErlaubtLeerFeld = False
                                 Case 9
-                                    curFeldValue = getAnschriftPLZ(BnRow("AdrNr"), Info)
+                                    curFeldValue = funktionen.getAnschriftPLZ(BnRow("AdrNr"), Info)
                                     bErlaubtLeerFeld = False
                                 Case 10
-                                    curFeldValue = getAnschriftOrt(BnRow("AdrNr"), Info)
+                                    curFeldValue = funktionen.getAnschriftOrt(BnRow("AdrNr"), Info)
                                     bErlaubtLeerFeld = False
                                 Case 12
-                                    curFeldValue = getAnschriftOhnePlzOrt(BnRow("AdrNr"), Info, True)
+                                    curFeldValue = funktionen.getAnschriftOhnePlzOrt(BnRow("AdrNr"), Info, True)
                                     bErlaubtLeerFeld = False
                                 Case 14
                                     curFeldValue = dateExportBeginn
@@ -649,13 +649,13 @@ Public Class frmHKSchnittstelleExport
                                         bErlaubtLeerFeld = True
                                     End If
                                 Case 5
-                                    curFeldValue = getAnschriftPLZ(BnRow("AdrNr"), Info)
+                                    curFeldValue = funktionen.getAnschriftPLZ(BnRow("AdrNr"), Info)
                                     bErlaubtLeerFeld = False
                                 Case 6
-                                    curFeldValue = getAnschriftOrt(BnRow("AdrNr"), Info)
+                                    curFeldValue = funktionen.getAnschriftOrt(BnRow("AdrNr"), Info)
                                     bErlaubtLeerFeld = False
                                 Case 8
-                                    curFeldValue = getAnschriftOhnePlzOrt(BnRow("AdrNr"), Info, True)
+                                    curFeldValue = funktionen.getAnschriftOhnePlzOrt(BnRow("AdrNr"), Info, True)
                                     bErlaubtLeerFeld = False
                                 Case 10
                                     curFeldValue = dateExportBeginn
@@ -713,8 +713,8 @@ Public Class frmHKSchnittstelleExport
                     Row = AeData.NewRow()
                     With Row
                         .Item("AllgEinstNr") = 403
-                        .Item("AllgEinstWert") = getDokPath() & Info.MandantNummer.ToString() & "\Heizkosten\Export\"
-                        strExportDatei = getDokPath() & Info.MandantNummer.ToString() & "\Heizkosten\Export\"
+                        .Item("AllgEinstWert") = funktionen.getDokPath() & Info.MandantNummer.ToString() & "\Heizkosten\Export\"
+                        strExportDatei = funktionen.getDokPath() & Info.MandantNummer.ToString() & "\Heizkosten\Export\"
 
                         If Not IO.Directory.Exists(strExportDatei) Then
                             ' A failure to create the default folder is swallowed. The label still
@@ -741,8 +741,8 @@ Public Class frmHKSchnittstelleExport
                         Try : IO.Directory.CreateDirectory(strExportDatei) : Catch ex As Exception
                             MsgBox("Das von Ihnen eingestellte Basisverzeichnis für den Export von Heizkosten-Abrechnungs-Dateien ist nicht (mehr) vorhanden.  Es wird automatisch auf das Standardverzeichnis zurückgesetzt.  Sie können es jederzeit über den Button '...' auf ein von Ihnen dafür vorgesehenes Verzeichnis abändern.", MsgBoxStyle.Exclamation,
                                    "Verzeichnis nicht gefunden")
-                            Row("AllgEinstWert") = getDokPath() & Info.MandantNummer.ToString() & "\Heizkosten\Export\"
-                            strExportDatei = getDokPath() & Info.MandantNummer.ToString() & "\Heizkosten\Export\"
+                            Row("AllgEinstWert") = funktionen.getDokPath() & Info.MandantNummer.ToString() & "\Heizkosten\Export\"
+                            strExportDatei = funktionen.getDokPath() & Info.MandantNummer.ToString() & "\Heizkosten\Export\"
                             BindingContext(AeData).EndCurrentEdit()
 
                             AeCon.update()
@@ -796,7 +796,7 @@ Public Class frmHKSchnittstelleExport
 
     Private Function GetAdrName() As String
         Try
-            GetAdrName = getAdressName(BnRow("AdrNr"), Info, True, True, False)
+            GetAdrName = funktionen.getAdressName(BnRow("AdrNr"), Info, True, True, False)
         Catch ex As Exception
             ' übergibt eine informative Message-Box im Fehlerfall, 
             ' die Programmausführung wird dadurch NICHT unterbrochen
@@ -1099,7 +1099,7 @@ Public Class frmHKSchnittstelleExport
             ' The round trip through ToShortDateString drops any time part from the entered dates.
             dateExportBeginn = CDate(inpPeriodeVon.Text).ToShortDateString
             dateExportEnde = CDate(inpPeriodeBis.Text).ToShortDateString
-            dateExportEnde = dhLastDayinMonth(dateExportEnde)
+            dateExportEnde = funktionen.dhLastDayinMonth(dateExportEnde)
 
             ' The empty export file is created before the record type is loaded. An exit after
             ' this point leaves an empty file behind.
@@ -1199,7 +1199,7 @@ Public Class frmHKSchnittstelleExport
 
     Private varSendenEmpfangenKz As SendenEmpfangenKz
     Private Sub DruckStarten_Click(sender As Object, e As EventArgs) Handles DruckStarten.Click
-        If ClientUpdateIstAlt(Info.ProgrammVersionClient,
+        If funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient,
                               Info.ProgrammVersionServer,
                               Info.DBVersion,
                               Info.HvDbPfadTemplate & "\Templates\HeizkostenExport.lst", False) Then Exit Sub
@@ -1295,7 +1295,7 @@ Public Class frmHKSchnittstelleExport
         Dim strFileName As String = cmbHKSatzart.SelectedItem.ToString & "_" & Now.ToShortDateString & "_" & Replace(Now.ToShortTimeString, ":", "") & ".txt"
         ' The folder is built from getDokPath, the client number and the provider name. The base
         ' directory shown in lblBasisverzeichnis is not part of this path.
-        Dim strDestinationPath As String = getDokPath() & Info.MandantNummer & "\" & cmbHzLieferanten.SelectedItem.ToString
+        Dim strDestinationPath As String = funktionen.getDokPath() & Info.MandantNummer & "\" & cmbHzLieferanten.SelectedItem.ToString
 
         If Not IO.Directory.Exists(strDestinationPath) Then
             Try : IO.Directory.CreateDirectory(strDestinationPath) : Catch ex As Exception

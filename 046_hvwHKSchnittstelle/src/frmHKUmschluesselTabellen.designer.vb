@@ -201,7 +201,7 @@ Partial Class frmHKUmschluesselTabellen
         Me.inpHKCBedeutung.BearbNummer = 0
         Me.inpHKCBedeutung.Enabled = False
         Me.inpHKCBedeutung.Fehlermeldungen = False
-        Me.inpHKCBedeutung.FeldType = InputFeld.InputField.EFeldType.GanzzahlOZiffer
+        Me.inpHKCBedeutung.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpHKCBedeutung.KeinMinus = True
         Me.inpHKCBedeutung.KeinTausendPkt = True
         Me.inpHKCBedeutung.Location = New System.Drawing.Point(145, 196)
@@ -218,7 +218,7 @@ Partial Class frmHKUmschluesselTabellen
         Me.inpHKCEbc.AnzDezimalzahlen = 0
         Me.inpHKCEbc.BearbNummer = 0
         Me.inpHKCEbc.Fehlermeldungen = False
-        Me.inpHKCEbc.FeldType = InputFeld.InputField.EFeldType.HexEbcdic
+        Me.inpHKCEbc.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKCEbc.KeinMinus = False
         Me.inpHKCEbc.KeinTausendPkt = False
         Me.inpHKCEbc.Location = New System.Drawing.Point(309, 62)
@@ -236,7 +236,7 @@ Partial Class frmHKUmschluesselTabellen
         Me.inpHKCAscii.AnzDezimalzahlen = 0
         Me.inpHKCAscii.BearbNummer = 0
         Me.inpHKCAscii.Fehlermeldungen = False
-        Me.inpHKCAscii.FeldType = InputFeld.InputField.EFeldType.HexEbcdic
+        Me.inpHKCAscii.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKCAscii.KeinMinus = False
         Me.inpHKCAscii.KeinTausendPkt = False
         Me.inpHKCAscii.Location = New System.Drawing.Point(136, 142)
@@ -309,7 +309,7 @@ Partial Class frmHKUmschluesselTabellen
         Me.inpHKUTBezeichnung.AnzDezimalzahlen = 0
         Me.inpHKUTBezeichnung.BearbNummer = 0
         Me.inpHKUTBezeichnung.Fehlermeldungen = False
-        Me.inpHKUTBezeichnung.FeldType = InputFeld.InputField.EFeldType.HexEbcdic
+        Me.inpHKUTBezeichnung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpHKUTBezeichnung.KeinMinus = False
         Me.inpHKUTBezeichnung.KeinTausendPkt = False
         Me.inpHKUTBezeichnung.Location = New System.Drawing.Point(12, 90)

@@ -439,7 +439,7 @@ Public Module AllgMethodenZahleingang
     ''' True when the object has any tenant with a unit number above 999. Object 0 gives False
     ''' without a query.
     ''' </summary>
-    Private Function Bn4StellenCheck(ByVal trueObj As Integer, ByVal dbMandant As DbAccessor) As Boolean
+    Public Function Bn4StellenCheck(ByVal trueObj As Integer, ByVal dbMandant As DbAccessor) As Boolean
 
         '   Prüft, ob es zum Objekt Bestandnehmer mit 4-stelliger Be-Nummer gibt
 

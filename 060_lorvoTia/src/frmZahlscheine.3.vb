@@ -1,6 +1,6 @@
 Imports System.Math
 Imports System.IO
-Imports sylavoDbAccessor.DbAccessor
+Imports hvwDbAccessor.DbAccessor
 Imports quariRa.CommonFunctions
 Imports quariRa.sylavoDBFunktions
 Imports sylavoZwInfo.Info
@@ -373,7 +373,7 @@ Partial Public Class frmZahlscheine
         End Try
     End Sub
 
-    Private Sub cmdResetCsv_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdResetCsv_Click(sender As System.Object, e As System.EventArgs) Handles cmdResetCsv.Click
         Try
             Dim csvFilePath As String = Trim(Me.inpDateiName.Text)
 
@@ -509,7 +509,7 @@ Partial Public Class frmZahlscheine
     ''' Both option changes rerun the format check, but only when a file name is entered and that
     ''' file exists.
     ''' </summary>
-    Private Sub rdCmt54_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub rdCmt54_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles rdCmt54.CheckedChanged
         If IsNothing(Me.inpDateiName.Text) OrElse Trim(Me.inpDateiName.Text).Length = 0 Then Exit Sub
         If Not IO.File.Exists(Me.inpDateiName.Text) Then Exit Sub
 
@@ -518,7 +518,7 @@ Partial Public Class frmZahlscheine
         Return
     End Sub
 
-    Private Sub rdCremul_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub rdCremul_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles rdCremul.CheckedChanged
 
         If IsNothing(Me.inpDateiName.Text) OrElse Trim(Me.inpDateiName.Text).Length = 0 Then Exit Sub
         If Not IO.File.Exists(Me.inpDateiName.Text) Then Exit Sub

@@ -59,7 +59,7 @@ Public Class frmHeHonorar
                 If He.Rows.Count > 0 Then Empfänger = If(Betrag(He.Rows(0)("AdrNr")) > 0, funktionen.getAnschriftMehrzeilig(He.Rows(0)("AdrNr"), Info), Trim(He.Rows(0)("HeName") & " " & He.Rows(0)("HeName2")))
                 Dim Zeile As DataRow = ÜbergabeTabelle.NewRow
                 funktionen.SetObjAnschrift(Zeile, ObjRow, ÜbergabeTabelle.Rows.Count, "Honorarrechnung")
-                Zeile.ItemArray = {funktionen.FormatierteObjNr(ObjNr), Empfänger, Format(Monat, "MM.yyyy"), Format(Basis, "#,##0.00"), Format(Prozent, "0.00"), Format(Netto, "#,##0.00"),
+                Zeile.ItemArray = New Object() {funktionen.FormatierteObjNr(ObjNr), Empfänger, Format(Monat, "MM.yyyy"), Format(Basis, "#,##0.00"), Format(Prozent, "0.00"), Format(Netto, "#,##0.00"),
                     Format(MwstProz, "0") & "%", Format(Mwst, "#,##0.00"), Format(Netto + Mwst, "#,##0.00"), Texte.DruckText(ObjNr)}.Concat(Zeile.ItemArray.Skip(10)).ToArray
                 ÜbergabeTabelle.Rows.Add(Zeile)
             Next

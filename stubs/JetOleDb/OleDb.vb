@@ -206,7 +206,6 @@ Public Class OleDbDataAdapter
             Fill = Sqlite.Fill(dataSet, srcTable)
             If dataSet.Tables.Contains(srcTable) Then dataSet.Tables(srcTable).ExtendedProperties(Adapter) = Sqlite
         Catch ex As SqliteException
-            IO.File.AppendAllText("/tmp/hd_sql.txt", Sqlite.SelectCommand.CommandText & " => " & ex.Message & vbLf) 'HDDEBUG
             Throw Jet.Fehler(ex, sql:=Sqlite.SelectCommand.CommandText)
         End Try
     End Function

@@ -34,11 +34,8 @@ Public Class UpdateTests
             ElseIf TypeOf f Is lanvoVan.frmAnredenZuordnung Then
                 f.BeginInvoke(Sub() CType(f.Controls.Find("btnSave", True)(0), Button).PerformClick())
             Else
-                ' A message box puts its buttons up once it is on screen.
-                Dim ja = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.DialogResult = DialogResult.OK)
-                If ja Is Nothing Then Continue For
                 Fragen.Add(f.Text)
-                f.BeginInvoke(Sub() ja.PerformClick())
+                f.BeginInvoke(Sub() f.DialogResult = DialogResult.Yes)
             End If
             beantwortet.Add(f)
         Next

@@ -195,7 +195,7 @@ Public Class DirektbuchenTests
     ' The journal print collects the journal's lines of the booking year from every booking table, single before collective lines.
     <Fact>
     Public Sub Buchungsjournal_DrucktDieZeilenDerJournaleDesJahresAusAllenTabellen()
-        mand.abfrageAusführen("INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuUstBetrag, BuText1, BuJournalNr, BuJournalPlazierungNr, BuArt) VALUES (1, '2300', #3/1/2024#, 4, 1, 500, 'H', 0, 'Sammel', 2, 1, '51')")
+        mand.abfrageAusführen("INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuUstBetrag, BuText1, BuJournalNr, BuJournalPlazierungNr, BuArt) VALUES (1, '2300', #3/1/2024#, 4, 1, 500, 'H', 0, 'BN-Sammel', 2, 1, '51')")
         mand.abfrageAusführen("INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuUstBetrag, BuText1, BuJournalNr, BuJournalPlazierungNr, BuArt) VALUES (1, '4000', #3/1/2024#, 4, 1, 100, 'S', 20, 'Reparatur', 2, 1, '1')")
         mand.abfrageAusführen("INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr, BbBetrag, BbSH, BbText1, BbJournalNr, BbJournalPlazierungNr, BbArt) VALUES (1, 3, 1, #3/1/2024#, 4, 1, 500, 'H', 'Miete', 3, 2, '3')")
         mand.abfrageAusführen("INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr, BbBetrag, BbSH, BbText1, BbJournalNr, BbJournalPlazierungNr, BbArt) VALUES (1, 3, 1, #3/1/2023#, 4, 1, 400, 'H', 'Vorjahr', 2, 2, '3')")
@@ -207,7 +207,7 @@ Public Class DirektbuchenTests
         Dim druck = File.ReadAllText(Path.Combine(ordner, "BuJournal.txt"))
         Assert.DoesNotContain("Vorjahr", druck)
         Assert.DoesNotContain("Andere", druck)
-        Dim reihe = {"Reparatur", "Sammel", "Miete"}.Select(Function(t) druck.IndexOf(t)).ToArray()
+        Dim reihe = {"Reparatur", "BN-Sammel", "Miete"}.Select(Function(t) druck.IndexOf(t)).ToArray()
         Assert.True(reihe(0) > 0 And reihe(0) < reihe(1) And reihe(1) < reihe(2), druck)
         Assert.Contains("120", druck)
     End Sub

@@ -1,0 +1,92 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports hvwDBCon
+Imports hvwHKSchnittstelle
+Imports Xunit
+
+' The heating-cost interface as the main window opens it (New, FormÖffnen into a tab). The providers, record types and
+' their fields come from the program's own updates 69 and 73; unit 12/1 is let to Maier, who is known to ista as
+' plant 123456, consumer 0007.
+Public Class HKSchnittstelleTests
+    Implements IDisposable
+    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadDoc = ordner & "\hvwdok.mdb",
+        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .MandantNummer = 1, .UserNr = 1001, .Buchungsjahr = 2024, .NotifyService = New NotifyIcon}
+    Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+    Private ReadOnly allg As New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
+    Private ReadOnly host As New Form
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        DebugDialoge.Melden()
+        Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
+        Call New RegReader.RegReader().RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDokPath", ordner & "\Dok\", "REG_SZ")
+        For Each u As lanvoVan.Update In {New lanvoVan.Update69, New lanvoVan.Update73}
+            u.init(Info)
+            u.update()
+        Next
+        Sql(mand, "CREATE TABLE AdressStamm(ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), " &
+            "ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
+            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRStrasse, ADRPLZ, ADROrt) VALUES (7, 'Maier', 'Anna', 'Gasse 3', 1020, 'Wien')",
+            "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt) VALUES (12, 'Hauptstraße 1', '1010', 'Wien')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr) VALUES (12, 1)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr, BnMwstProzent, BnBezugsDatum, BnAuszugsDatum, BnHKAnlageNr, BnHKAbnehmerNr) VALUES (12, 1, 1, 'Maier', 7, 10, '2020-03-01 00:00:00', '1899-12-30 00:00:00', '123456', '0007')",
+            "INSERT INTO ObjHZLieferanten VALUES (12, 2, '2020-01-01 00:00:00', '2099-12-31 00:00:00', 0)",
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoArtKennz) VALUES (17, 'Heizung', 20, 51)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum) VALUES (12, 17, '2000-01-01 00:00:00', '1899-12-30 00:00:00')",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 1, 17, 80, 20, '2016-01-01 00:00:00', '1899-12-30 00:00:00')")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        host.Dispose()
+        Info.NotifyService.Dispose()
+    End Sub
+
+    Private Sub Sql(db As hvwDBConNET, ParamArray befehle() As String)
+        For Each befehl In befehle
+            db.abfrageAusführen(befehl)
+        Next
+    End Sub
+
+    Private Function Öffnen(Of T As quariRa.hvwStandardForm)(frm As T) As T
+        Dim tabForms As New TabControl
+        host.Controls.Add(tabForms)
+        host.Show()
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, frm.GetType().Name)
+        Return frm
+    End Function
+
+    ' Presses the start button; the print dialog it opens is answered with "Drucken". Returns the printed journal.
+    Private Function Drucken(frm As Form, vorlage As String) As String()
+        Dim antwort As EventHandler = Sub()
+                                          For Each f As Form In Application.OpenForms
+                                              If TypeOf f Is quariRa.hvwPrintDialog AndAlso f.Visible Then CType(f.Controls.Find("cmdDrucken", True)(0), Button).PerformClick() : Exit For
+                                          Next
+                                      End Sub
+        AddHandler Application.Idle, antwort
+        CType(frm.Controls.Find("DruckStarten", True)(0), Button).PerformClick()
+        RemoveHandler Application.Idle, antwort
+        Return File.ReadAllLines(Path.Combine(ordner, "Druck", vorlage & ".txt"))
+    End Function
+
+    Private Sub Wählen(frm As Form, combo As String, text As String)
+        Dim c = CType(frm.Controls.Find(combo, True)(0), ComboBox)
+        c.SelectedIndex = c.Items.IndexOf(text)
+    End Sub
+
+    ' The consumer record for ista: one fixed-width line per let unit in the provider's folder, and the journal.
+    <Fact>
+    Public Sub Export_AbnehmerdatenFürIsta()
+        Using frm = Öffnen(New frmHKSchnittstelleExport)
+            Wählen(frm, "cmbHzLieferanten", "ista")
+            Wählen(frm, "cmbHKSatzart", "Abnehmer-Daten")
+            frm.Controls.Find("inpPeriodeVon", True)(0).Text = "01.01.2024"
+            frm.Controls.Find("inpPeriodeBis", True)(0).Text = "31.12.2024"
+            Dim druck = Drucken(frm, "HeizkostenExport")
+            Console.WriteLine(String.Join(vbLf, druck))
+            Dim datei = Directory.GetFiles(Path.Combine(ordner, "Dok", "1", "ista")).Single
+            Console.WriteLine(File.ReadAllText(datei))
+        End Using
+    End Sub
+End Class
