@@ -78,7 +78,9 @@ Partial Public Class frmBkAbr
     ''' </summary>
     Private Sub AeSelect()
         Try
-            AeData = AeCon.abfrageAusführen("SELECT * FROM AllgEinstellungen WHERE AllgEinstNr IN (" & String.Join(", ", Einstellungen.Keys) & ")")
+            ' Die Zeilen stehen nach der Nummer geordnet, wie die Positionen, die cmdStart aus der sortierten Sicht nimmt.
+            Dim abfrage As String = "SELECT * FROM AllgEinstellungen WHERE AllgEinstNr IN (" & String.Join(", ", Einstellungen.Keys) & ") ORDER BY AllgEinstNr"
+            AeData = AeCon.abfrageAusführen(abfrage)
             AeData.PrimaryKey = {AeData.Columns("AllgEinstNr")}
             For Each einst In Einstellungen
                 If AeData.Rows.Find(einst.Key) Is Nothing Then
@@ -91,6 +93,8 @@ Partial Public Class frmBkAbr
             Next
             BindingContext(AeData).EndCurrentEdit()
             AeCon.update()
+            AeData = AeCon.abfrageAusführen(abfrage)
+            AeData.PrimaryKey = {AeData.Columns("AllgEinstNr")}
 
             EabrUstAutomJN = CInt(AeWert(133))
             ZusammenstellJN = Not CBool(AeWert(136))

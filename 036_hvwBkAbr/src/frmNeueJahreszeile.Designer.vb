@@ -69,7 +69,7 @@ Partial Class frmNeueJahreszeile
         Me.inpObjNr.AnzDezimalzahlen = 0
         Me.inpObjNr.BearbNummer = 0
         Me.inpObjNr.Fehlermeldungen = False
-        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.DatumTag
+        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjNr.KeinMinus = True
         Me.inpObjNr.KeinTausendPkt = True
         Me.inpObjNr.Location = New System.Drawing.Point(117, 41)
@@ -88,7 +88,7 @@ Partial Class frmNeueJahreszeile
         Me.inpBeHeNr.AnzDezimalzahlen = 0
         Me.inpBeHeNr.BearbNummer = 0
         Me.inpBeHeNr.Fehlermeldungen = False
-        Me.inpBeHeNr.FeldType = InputFeld.InputField.EFeldType.DatumTag
+        Me.inpBeHeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeHeNr.KeinMinus = True
         Me.inpBeHeNr.KeinTausendPkt = True
         Me.inpBeHeNr.Location = New System.Drawing.Point(117, 86)
@@ -108,7 +108,7 @@ Partial Class frmNeueJahreszeile
         Me.inpAbrJahr.AnzDezimalzahlen = 0
         Me.inpAbrJahr.BearbNummer = 0
         Me.inpAbrJahr.Fehlermeldungen = False
-        Me.inpAbrJahr.FeldType = InputFeld.InputField.EFeldType.DatumTag
+        Me.inpAbrJahr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpAbrJahr.KeinMinus = True
         Me.inpAbrJahr.KeinTausendPkt = True
         Me.inpAbrJahr.Location = New System.Drawing.Point(117, 128)

@@ -140,7 +140,7 @@ Public Class frmBuJournalDruck
     ''' <summary>
     ''' Eine Abfrage mit ihren Werten als Parameter (?) auf die Datenbank des Pfades.
     ''' </summary>
-    Friend Shared Function Abfrage(pfad As String, sql As String, ParamArray werte() As Object) As DataTable
+    Public Shared Function Abfrage(pfad As String, sql As String, ParamArray werte() As Object) As DataTable
         Using db As New hvwDBCon.hvwDBConNET
             db.pfad = pfad
             db.verbinden()

@@ -245,7 +245,7 @@ Partial Public Class frmAllgBuSchnittstelle
                     With BuDZeile
 
 
-                        lblProgress.Text = quariRa.funktionen.FormatObjBeBn(.Item("BuObjNr"), .Item("BuKontoNr"), 0, "-", 0)
+                        lblProgress.Text = funktionen.FormatObjBeBn(.Item("BuObjNr"), .Item("BuKontoNr"), 0, "-", 0)
                         ' DoEvents lets the progress label repaint during the long loop. It also
                         ' handles other events of the form while the export runs.
                         System.Windows.Forms.Application.DoEvents()

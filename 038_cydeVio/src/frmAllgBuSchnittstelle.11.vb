@@ -338,11 +338,11 @@ Partial Public Class frmAllgBuSchnittstelle
 
                     ' betr is 12 digits of hundredths. The last two digits are split off behind a
                     ' comma to give a decimal amount. Example: "000000012345" becomes 123,45.
-                    VerdichtSoll += Format(Left(stcSAPRecord.betr, 10) & "," & Right(stcSAPRecord.betr, 2), "00000000.00")
+                    VerdichtSoll += Format(Strings.Left(stcSAPRecord.betr, 10) & "," & Strings.Right(stcSAPRecord.betr, 2), "00000000.00")
 
                 Else
 
-                    VerdichtHaben += Format(Left(stcSAPRecord.betr, 10) & "," & Right(stcSAPRecord.betr, 2), "00000000.00")
+                    VerdichtHaben += Format(Strings.Left(stcSAPRecord.betr, 10) & "," & Strings.Right(stcSAPRecord.betr, 2), "00000000.00")
 
                 End If
 
@@ -533,7 +533,7 @@ Partial Public Class frmAllgBuSchnittstelle
             HV7BuchungsTxt = stcrecord.BuText1
             ' Only the first text is carried over, cut to 30 characters. The second text is
             ' dropped.
-            .BuText = Left(HV7BuchungsTxt, 30)
+            .BuText = Strings.Left(HV7BuchungsTxt, 30)
             .BuTextNr = stcrecord.BuTextNr
             .datum = stcrecord.datum
             .GegKtNr = stcrecord.GegKtNr

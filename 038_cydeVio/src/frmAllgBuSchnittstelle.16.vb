@@ -30,7 +30,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
             ' Text that is not a date makes CDate throw, and the Catch below reports it.
             VonDatum = CDate(inpVonDatum.Text)
-            BisDatum = dhLastDayinMonth(VonDatum)
+            BisDatum = funktionen.dhLastDayinMonth(VonDatum)
 
             ' The whole table is loaded so new rows get its schema and can be written back through
             ' dbSAPNeuCon.
@@ -115,7 +115,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
                                                 If AusschlussQ = False Then
                                                     ''zusätzlich müssen Bestandnehmer existieren
-                                                    DritteZiffer = chkDate(CDate(OoZeile.Item("BnBezugsdatum")), CDate(OoZeile.Item("BnAuszugsdatum")), VonDatum, BisDatum)
+                                                    DritteZiffer = funktionen.chkDate(CDate(OoZeile.Item("BnBezugsdatum")), CDate(OoZeile.Item("BnAuszugsdatum")), VonDatum, BisDatum)
                                                     ' For results 32 and 42 the charge must be valid on
                                                     ' the last day of the month. Otherwise it must be
                                                     ' valid on the first day.
@@ -216,7 +216,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                         ' ending on the last day of BisDatum's month also
                                                         ' replaces the open end 31.12.9999 with BisDatum,
                                                         ' even when BnAuszugKz is 0.
-                                                        If (BuData.Rows(0)("VoPoBisDatum") = dhLastDayinMonth(DateValue(BisDatum))) Then
+                                                        If (BuData.Rows(0)("VoPoBisDatum") = funktionen.dhLastDayinMonth(DateValue(BisDatum))) Then
                                                             BuZeileNeu("AusgangMonatDateBis") = BisDatum
                                                         End If
                                                         ' Only code 1 is flagged as NachVer.

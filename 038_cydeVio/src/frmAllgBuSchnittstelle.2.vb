@@ -56,7 +56,7 @@ Partial Public Class frmAllgBuSchnittstelle
     ''' <summary>
     ''' Lets the user pick the booking file. Import opens an existing file; every other mode saves.
     ''' </summary>
-    Private Sub cmdBuchungsdatei_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdBuchungsdatei_Click(sender As System.Object, e As System.EventArgs) Handles cmdBuchungsdatei.Click
         Dim FileName As String = ""
         Try
             If Trim(inpFileName.Text) <> "" Then
@@ -87,7 +87,7 @@ Partial Public Class frmAllgBuSchnittstelle
         End Try
     End Sub
 
-    Private Sub cmdZusatzliste_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdZusatzliste_Click(sender As System.Object, e As System.EventArgs) Handles cmdZusatzliste.Click
         Dim FileName As String = ""
         Try
             If Trim(inpFileName.Text) <> "" Then

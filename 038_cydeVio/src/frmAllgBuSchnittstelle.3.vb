@@ -7,7 +7,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
 #Region "Button"
 
-	Private Sub DruckStarten_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStart.Click
+	Private Sub DruckStarten_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DruckStarten.Click
 		Dim sPath As String = ""
 
 

@@ -10,7 +10,7 @@ Partial Public Class frmAllgBuSchnittstelle
     Inherits quariRa.hvwStandardForm
 
 #Region "Designer Generated Code"
-    Private Sub Designer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Designer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Designer.Click
 
         Try
 

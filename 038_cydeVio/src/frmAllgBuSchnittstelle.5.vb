@@ -167,13 +167,13 @@ Partial Public Class frmAllgBuSchnittstelle
             ' check.
             If UstProz = 220 Or UstProz = 320 Then
                 UstProz = 20
-                KkData = _accountConnection.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & Buchungsjahr & " AND Trim(KontoNr) LIKE '" & Replace(Trim(uberKtoNr), "'", "''") & "' AND KontoUstProz = " & UstProz)
+                KkData = _accountConnection.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & Info.Buchungsjahr & " AND Trim(KontoNr) LIKE '" & Replace(Trim(uberKtoNr), "'", "''") & "' AND KontoUstProz = " & UstProz)
             ElseIf UstProz = 210 Or UstProz = 310 Then
                 UstProz = 10
-                KkData = _accountConnection.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & Buchungsjahr & " AND Trim(KontoNr) LIKE '" & Replace(Trim(uberKtoNr), "'", "''") & "' AND KontoUstProz = " & UstProz)
+                KkData = _accountConnection.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & Info.Buchungsjahr & " AND Trim(KontoNr) LIKE '" & Replace(Trim(uberKtoNr), "'", "''") & "' AND KontoUstProz = " & UstProz)
             Else
                 UstProz = 0
-                KkData = _accountConnection.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & Buchungsjahr & " AND Trim(KontoNr) LIKE '" & Replace(Trim(uberKtoNr), "'", "''") & "'")
+                KkData = _accountConnection.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & Info.Buchungsjahr & " AND Trim(KontoNr) LIKE '" & Replace(Trim(uberKtoNr), "'", "''") & "'")
             End If
 
             If KkData.Rows.Count > 0 Then
@@ -202,7 +202,7 @@ Partial Public Class frmAllgBuSchnittstelle
                         _objectNotFoundHE = True
                     End If
                 Else
-                    KkData = _accountConnection.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & Buchungsjahr & " AND Trim(KontoNr) LIKE '" & Replace(Trim(uberGegKtoNr), "'", "''") & "'")
+                    KkData = _accountConnection.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & Info.Buchungsjahr & " AND Trim(KontoNr) LIKE '" & Replace(Trim(uberGegKtoNr), "'", "''") & "'")
                     If KkData.Rows.Count = 0 Then
                         CheckKontoNummer = False
                         errortext = "GegKtoNr " & uberGegKtoNr & " konnte nicht gefunden werden, in der Funktion ChechKontonummer"
@@ -239,7 +239,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
                 Dim datacol As DataRow = BhData.NewRow()
                 With datacol
-                    .Item("BhJahr") = Buchungsjahr
+                    .Item("BhJahr") = Info.Buchungsjahr
                     .Item("BhJournalNr") = BuJournSetzen
                     ' Formatting to a day string and parsing it back drops the time of day from
                     ' the journal date.
@@ -273,7 +273,7 @@ Partial Public Class frmAllgBuSchnittstelle
             Dim UstBuNr As Long = 0
             ' The bookings table name carries Buchungsjahr, so each booking year is written to its
             ' own table.
-            BuData = _bookingConnection.abfrageAusführen("SELECT * FROM ObjKanzleiBuchungen" & Buchungsjahr)
+            BuData = _bookingConnection.abfrageAusführen("SELECT * FROM ObjKanzleiBuchungen" & Info.Buchungsjahr)
             Dim drw1 As DataRow
             Dim drw As DataRow = BuData.NewRow()
             With drw
@@ -357,12 +357,12 @@ Partial Public Class frmAllgBuSchnittstelle
                     ' One subledger row is kept per object, account and year. The first booking
                     ' creates it with SSBuNr 1 and each later one adds 1, so the third booking for
                     ' object 12 on 2500 gets number 3.
-                    Dim foundRows As DataRow() = .Select("SSObjNr = " & ubergObjNr & " AND SSKontoNr = '" & BuKtoNr & "' AND SSJJ = " & Buchungsjahr)
+                    Dim foundRows As DataRow() = .Select("SSObjNr = " & ubergObjNr & " AND SSKontoNr = '" & BuKtoNr & "' AND SSJJ = " & Info.Buchungsjahr)
                     If foundRows.Length > 0 Then drw1 = foundRows(0) Else drw1 = Nothing
                     If drw1 Is Nothing Then
                         drw1 = SsData.NewRow()
                         With drw1
-                            .Item("SSJJ") = Buchungsjahr
+                            .Item("SSJJ") = Info.Buchungsjahr
                             .Item("SSObjNr") = ubergObjNr
                             .Item("SSKontoNr") = BuKtoNr
                             .Item("SSBuNr") = 1
@@ -385,7 +385,7 @@ Partial Public Class frmAllgBuSchnittstelle
                 ' If a row already exists for this object, date and number on the VAT account, no
                 ' second correction entry is written. Repeating the step for the same booking then
                 ' adds nothing.
-                BuData = _bookingConnection.abfrageAusführen("SELECT * FROM ObjKanzleiBuchungen" & Buchungsjahr & " WHERE BuObjNr = " & ubergObjNr & " AND BuKontoNr LIKE '" & Replace(_vatAccountNumber, "'", "''") & "' AND BuDatum = datevalue('" & ubergDatum & "') AND BuNr = " & UstBuNr)
+                BuData = _bookingConnection.abfrageAusführen("SELECT * FROM ObjKanzleiBuchungen" & Info.Buchungsjahr & " WHERE BuObjNr = " & ubergObjNr & " AND BuKontoNr LIKE '" & Replace(_vatAccountNumber, "'", "''") & "' AND BuDatum = datevalue('" & ubergDatum & "') AND BuNr = " & UstBuNr)
                 With BuData
                     If .Rows.Count = 0 Then
                         drw = BuData.NewRow()

@@ -53,6 +53,11 @@ Partial Public Class frmAllgBuSchnittstelle
     ''' </summary>
     Public SchnittstArt As ESchnittstArt = ESchnittstArt.Export
 
+    Public Enum ESchnittstArt
+        Export
+        Import
+    End Enum
+
     Private EchtDurchführen As Boolean
     '===========================================EXP
     Dim BuData As DataTable

@@ -132,7 +132,7 @@ Public Class frmBnNrCheck
                             ' The original move-out date is kept in tmpNow before the shift. If
                             ' the old tenant moved out on 31.03, that tenant now ends on 30.03 and
                             ' the new record gets 31.03.
-                            .Item("bnauszugsdatum") = .Item("bnauszugsdatum") - 1
+                            .Item("bnauszugsdatum") = tmpNow.AddDays(-1)
                         End With
                         ObjCon.update()
                         ' Restores the index; without it the loop would process the previous row

@@ -75,15 +75,11 @@ Public Class frmEinzelBnCheck
             For Each row As DataRow In BnData.Rows
 
                 lblProgress.Text = "Lösche Datensätze...."
-                ' Rows are only marked here. The count for the message was taken before the loop.
-                row.Delete()
+                ' The list joins two tables, so each tenant is deleted through DelCon by its key.
+                DbWerte.Ausführen(DelCon, "DELETE FROM BestandnehmerDaten WHERE BnObjNr = ? AND BnBeNr = ? AND BnBnNr = ?", row("BnObjNr"), row("BnBeNr"), row("BnBnNr"))
                 progBar.PerformStep()
                 Application.DoEvents()
             Next row
-
-            ' Commits any edit still pending in the bound grid before the changes are written.
-            BindingContext(BnData).EndCurrentEdit()
-            BnCon.update()
 
             lblInfotext.Text = "Verarbeitung beendet!"
             progBar.Value = progBar.Maximum

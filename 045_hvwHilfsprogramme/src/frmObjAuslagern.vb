@@ -193,12 +193,12 @@ Public Class frmObjAuslagern
             If Trim(queryString).Length = 0 Then Exit Sub
             ExtObjData = ExtObjCon.abfrageAusführen("SELECT * FROM ObjDaten " & queryString)
             lblExtern.Text = "Externer Datenbestand: " & vbNewLine & "(" & ExtObjCon.pfad & ")"
-            grdExtern.DataSource = ExtObjData
             colExtObjNr.DataPropertyName = "ObjNummer"
             colExtAnschrift.DataPropertyName = "ObjAnschrift"
             colExtPlz.DataPropertyName = "ObjPLZ"
             colExtOrt.DataPropertyName = "ObjOrt"
             colExtHvStatus.DataPropertyName = "ObjHvStatusDatum"
+            grdExtern.DataSource = ExtObjData
 
         Catch ex As Exception
             err.ProgrammName = "frmObjAuslagern, in ExtObjSelect"
@@ -211,12 +211,12 @@ Public Class frmObjAuslagern
             ' A null ObjAuslSperr counts as not moved.
             IntObjData = IntObjCon.abfrageAusführen("SELECT * FROM ObjDaten WHERE ObjAuslSperr = 0 OR ObjAuslSperr IS NULL ORDER BY ObjNummer")
             lblIntern.Text = "Interner Datenbestand: " & vbNewLine & "(" & IntObjCon.pfad & ")"
-            grdIntern.DataSource = IntObjData
             colIntObjNr.DataPropertyName = "ObjNummer"
             colIntAnschrift.DataPropertyName = "ObjAnschrift"
             colIntPlz.DataPropertyName = "ObjPLZ"
             colIntOrt.DataPropertyName = "ObjOrt"
             colIntHvStatus.DataPropertyName = "ObjHvStatusDatum"
+            grdIntern.DataSource = IntObjData
         Catch ex As Exception
             err.ProgrammName = "frmObjAuslagern, in IntObjSelect"
             err.VbStandardFehler(ex)

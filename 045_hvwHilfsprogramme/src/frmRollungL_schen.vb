@@ -106,6 +106,14 @@ Public Class frmRollungLöschen
     End Sub
 
     Private Sub Auswahlhilfe()
+        Using ost As New hvwAuswahlhilfen.frmObjekte
+            ost.init(Info, True, 0, 0)
+            ost.ShowDialog()
+            If ost.ausgewählteNummer > 0 Then
+                selObjNr.Text = ost.ausgewählteNummer
+                selObjNr_Validated(selObjNr, EventArgs.Empty)
+            End If
+        End Using
     End Sub
 
     Private Sub RollungLoeschen()

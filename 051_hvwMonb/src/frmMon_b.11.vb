@@ -21,7 +21,7 @@ Partial Public Class frmMonÜb
         End Try
     End Function
 
-    Private Sub inpBelegNr_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub inpBelegNr_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles inpBelegNr.Leave
 
         ' Empty or non-numeric text, for example "12a", becomes "0".
         If Not (inpBelegNr.Text IsNot Nothing AndAlso inpBelegNr.Text.Length <> 0) OrElse Not IsNumeric(inpBelegNr.Text) Then

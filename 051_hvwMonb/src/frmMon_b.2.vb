@@ -238,7 +238,7 @@ Partial Public Class frmMonÜb
         Dim VBDat As Date
         Try
             ' Nothing is booked unless the check passes.
-            If Me.NachVCheck = False Then Exit Sub
+            If Info.SAPExport = False Then Exit Sub
             ' A text that is not a date throws here, so neither the update nor the booking runs.
             VBDat = inpVerbuchDatum.Text
             SAPDatum = AuswMonStatus

@@ -39,7 +39,7 @@ Partial Public Class frmMonÜb
 
             ' An unparsable month field falls back to Info.Monatsstatus.
             If Not Date.TryParse(Me.inpAuswahlMonStat.Text, AuswMonStatus) Then AuswMonStatus = CDate(Info.Monatsstatus) Else AuswMonStatus = CDate(Me.inpAuswahlMonStat.Text)
-            LetzterTagAuswMon = dhLastDayinMonth(AuswMonStatus)
+            LetzterTagAuswMon = funktionen.dhLastDayinMonth(AuswMonStatus)
             ' From here on the posting date comes from inpVerbuchDatum; the label value was used
             ' only for the status update above.
             VerbuchungsDatum = CDate(Me.inpVerbuchDatum.Text)
@@ -110,7 +110,7 @@ Partial Public Class frmMonÜb
                         BuildTabelleGeteilteVoschreibung()
 
                         Call GeteilteVoschrDrucken(AuswMonStatus, LetzterTagAuswMon, CInt(objRow("ObjNummer")))
-                        Call GeteilteVoschrDruckenSubBn(AuswMonStatus, dhLastDayinMonth(AuswMonStatus), 0)
+                        Call GeteilteVoschrDruckenSubBn(AuswMonStatus, funktionen.dhLastDayinMonth(AuswMonStatus), 0)
                         Call ErstelleBuchungsJournal(BuchJournalNr.ToString & " / Objekt: " & Pr_ObjNr)
                         Call SetLuLVariables()
 
@@ -157,7 +157,7 @@ Partial Public Class frmMonÜb
                             Dim VerbuchenListObjLocal As List(Of String) = (From sh In VerbuchenZielObjNrlistAdress.Keys Where VerbuchenZielObjNrlistAdress(sh) = ObjNrAdrNrInhalt).ToList
 
                             BnSammelkontoSub = ""
-                            BnSammelkontoSub = getAdrSubBnSammelkontonr(ObjNrAdrNrInhalt, Info)
+                            BnSammelkontoSub = funktionen.getAdrSubBnSammelkontonr(ObjNrAdrNrInhalt, Info)
 
                             ' The message does not stop the collective-account posting below.
                             If Trim(BnSammelKonto).Length = 0 Then
@@ -203,7 +203,7 @@ Partial Public Class frmMonÜb
 
     Private Sub ExportToPdf(ByVal objRow As DataRow)
         Try
-            Dim storeToDoku As Boolean = SaveToDokuVerw(Info)
+            Dim storeToDoku As Boolean = funktionen.SaveToDokuVerw(Info)
 
             ' These settings suppress the file selection and print option dialogs, so the export
             ' runs without prompts for each object.
@@ -212,12 +212,12 @@ Partial Public Class frmMonÜb
             Info.ListLabel.AutoDestination = LlPrintMode.Normal
             Info.ListLabel.AutoShowPrintOptions = False
 
-            lblProgress.Text = "Exportiere PDF...  Journal-Nr.: " & BuchJournalNr.ToString & " / Objekt: " & FormatierteObjNr(objRow("ObjNummer"))
+            lblProgress.Text = "Exportiere PDF...  Journal-Nr.: " & BuchJournalNr.ToString & " / Objekt: " & funktionen.FormatierteObjNr(objRow("ObjNummer"))
             Application.DoEvents()
 
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
-            Dim pfad As String = getDokPath()
+            Dim pfad As String = funktionen.getDokPath()
             pfad += Info.MandantNummer & "\"
             pfad += objRow("ObjNummer") & "\"
             hvwPrinter.bInDokuSpeichern = storeToDoku
@@ -336,7 +336,7 @@ Partial Public Class frmMonÜb
                 ' Only ObjAuslSperr = 1 skips the object; null or any other value lets it through.
                 If Not IsDBNull(ObjRow.Item("ObjAuslSperr")) Then
                     If ObjRow.Item("ObjAuslSperr") = 1 Then
-                        MsgBox("Achtung: ObjektNr. " & FormatierteObjNr(CInt(ObjRow.Item("ObjNummer"))) & " wurde aufgrund einer Auslagerung dessen gesperrt und wird somit nicht übergeleitet.", MsgBoxStyle.OkOnly, "Hinweis")
+                        MsgBox("Achtung: ObjektNr. " & funktionen.FormatierteObjNr(CInt(ObjRow.Item("ObjNummer"))) & " wurde aufgrund einer Auslagerung dessen gesperrt und wird somit nicht übergeleitet.", MsgBoxStyle.OkOnly, "Hinweis")
                         Exit Sub
                     End If
                 End If
@@ -359,7 +359,7 @@ Partial Public Class frmMonÜb
 
                 End If
 
-                Pr_ObjNr = FormatierteObjNr(ObjRow.Item("ObjNummer"))
+                Pr_ObjNr = funktionen.FormatierteObjNr(ObjRow.Item("ObjNummer"))
 
                 If EchtVerarbeitung = True Then
                     Me.lblProgress.Text = "Verarbeite Objekt... " & Pr_ObjNr
@@ -427,7 +427,7 @@ Partial Public Class frmMonÜb
                 ' The checked period runs from the entered posting day to the last day of its
                 ' month; DateValue parses with the current culture.
                 Dim fromDate As Date = DateValue(Me.inpVerbuchDatum.Text)
-                Dim toDate As Date = dhLastDayinMonth(fromDate)
+                Dim toDate As Date = funktionen.dhLastDayinMonth(fromDate)
 
                 ' BeRowCount is also advanced inside the body by the tenant look-ahead, and the
                 ' For loop continues from that advanced value, so rows consumed by the look-ahead
@@ -444,7 +444,7 @@ Partial Public Class frmMonÜb
 
                     ' A null move-in or move-out date makes CDate throw; the Catch then ends this
                     ' object with its remaining units unposted.
-                    ChkDatumErgebnis = chkDate(CDate(ObjektAbrechnungsParameter("BnBezugsdatum")), CDate(ObjektAbrechnungsParameter("BnAuszugsdatum")), fromDate, toDate)
+                    ChkDatumErgebnis = funktionen.chkDate(CDate(ObjektAbrechnungsParameter("BnBezugsdatum")), CDate(ObjektAbrechnungsParameter("BnAuszugsdatum")), fromDate, toDate)
 
                     If ChkDatumErgebnis = 11 Or ChkDatumErgebnis = 21 Or ChkDatumErgebnis = 0 Then
 
@@ -486,14 +486,14 @@ Partial Public Class frmMonÜb
                                 Exit For
                             End If
 
-                            ChkDatumErgebnis = chkDate(CDate(BeDatensatz.Rows(BeRowCount)("BnBezugsdatum")), CDate(BeDatensatz.Rows(BeRowCount)("BnAuszugsdatum")), fromDate, toDate)
+                            ChkDatumErgebnis = funktionen.chkDate(CDate(BeDatensatz.Rows(BeRowCount)("BnBezugsdatum")), CDate(BeDatensatz.Rows(BeRowCount)("BnAuszugsdatum")), fromDate, toDate)
 
                             If ChkDatumErgebnis = 12 Or ChkDatumErgebnis = 22 Then 'gefundener Bn ist ebenfalls Leerstehung, holen und beenden
                                 Leerstehung = True
                                 ' The tenant just found is also vacant, so the look-ahead steps
                                 ' back one row and recomputes the result for that row.
                                 BeRowCount -= 1
-                                ChkDatumErgebnis = chkDate(CDate(BeDatensatz.Rows(BeRowCount)("BnBezugsdatum")), CDate(BeDatensatz.Rows(BeRowCount)("BnAuszugsdatum")), fromDate, toDate)
+                                ChkDatumErgebnis = funktionen.chkDate(CDate(BeDatensatz.Rows(BeRowCount)("BnBezugsdatum")), CDate(BeDatensatz.Rows(BeRowCount)("BnAuszugsdatum")), fromDate, toDate)
 
                                 Exit For
                             End If

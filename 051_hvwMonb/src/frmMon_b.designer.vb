@@ -108,7 +108,7 @@ Partial Class frmMonÜb
         Me.inpAuswahlMonStat.AnzDezimalzahlen = 0
         Me.inpAuswahlMonStat.BearbNummer = 0
         Me.inpAuswahlMonStat.Fehlermeldungen = False
-        Me.inpAuswahlMonStat.FeldType = InputFeld.InputField.EFeldType.tInteger
+        Me.inpAuswahlMonStat.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpAuswahlMonStat.KeinMinus = False
         Me.inpAuswahlMonStat.KeinTausendPkt = False
         Me.inpAuswahlMonStat.Location = New System.Drawing.Point(133, 230)
@@ -135,7 +135,7 @@ Partial Class frmMonÜb
         Me.inpBelegNr.AnzDezimalzahlen = 0
         Me.inpBelegNr.BearbNummer = 0
         Me.inpBelegNr.Fehlermeldungen = False
-        Me.inpBelegNr.FeldType = InputFeld.InputField.EFeldType.tString
+        Me.inpBelegNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBelegNr.KeinMinus = True
         Me.inpBelegNr.KeinTausendPkt = True
         Me.inpBelegNr.Location = New System.Drawing.Point(130, 277)
@@ -154,7 +154,7 @@ Partial Class frmMonÜb
         Me.inpVerbuchDatum.BearbNummer = 0
         Me.inpVerbuchDatum.Enabled = False
         Me.inpVerbuchDatum.Fehlermeldungen = False
-        Me.inpVerbuchDatum.FeldType = InputFeld.InputField.EFeldType.DatumKomplett
+        Me.inpVerbuchDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpVerbuchDatum.KeinMinus = False
         Me.inpVerbuchDatum.KeinTausendPkt = False
         Me.inpVerbuchDatum.Location = New System.Drawing.Point(130, 303)

@@ -15,11 +15,11 @@ Partial Public Class frmAuftragNEUTEST
         BnBuchung = 4
     End Enum
 
-    Private Sub mnuFakturaDrucken_Click(sender As Object, e As EventArgs)
+    Private Sub mnuFakturaDrucken_Click(sender As Object, e As EventArgs) Handles mnuFakturaDrucken.Click
         DruckAusFormAuftragErfassen(FakturaLieferschDruck.HrwDruckVariante.Faktura)
     End Sub
 
-    Private Sub mnuLieferscheinDrucken_Click(sender As Object, e As EventArgs)
+    Private Sub mnuLieferscheinDrucken_Click(sender As Object, e As EventArgs) Handles mnuLieferscheinDrucken.Click
         DruckAusFormAuftragErfassen(FakturaLieferschDruck.HrwDruckVariante.Lieferschein)
     End Sub
 
@@ -125,7 +125,7 @@ Partial Public Class frmAuftragNEUTEST
         tsKurztext.Enabled = mnuAddFakturenposition.Enabled
     End Sub
 
-    Private Sub lbldbAfStornoAuftrNr_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub lbldbAfStornoAuftrNr_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lbldbAfStornoAuftrNr.LinkClicked
         Try
             ' If no order matches, indexing (0) throws and the message box shows it.
             Me.BindingContext(AfData).Position = AfData.Rows.IndexOf(AfData.Select("AfAuftrNr = " & lbldbAfStornoAuftrNr.Text, "")(0))

@@ -109,7 +109,7 @@ Partial Class frmFakturenDruck
         Me.inpRechLieferDatum.AnzDezimalzahlen = 0
         Me.inpRechLieferDatum.BearbNummer = 0
         Me.inpRechLieferDatum.Fehlermeldungen = False
-        Me.inpRechLieferDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpRechLieferDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpRechLieferDatum.KeinMinus = False
         Me.inpRechLieferDatum.KeinTausendPkt = False
         Me.inpRechLieferDatum.Location = New System.Drawing.Point(144, 225)

@@ -240,12 +240,12 @@ Public Class frmFakturenDruck
                             Case 3
                                 'AdKeyNr = 5 + 4 + 2 + 4. Stellen
                                 AdData = AdCon.abfrageAusführen("SELECT * FROM HauseigentümerDaten " & _
-                                                                " WHERE HeObjNr = " & CLng(Left(.Item("AfAdKeyNr"), 5)) &
+                                                                " WHERE HeObjNr = " & CLng(Strings.Left(.Item("AfAdKeyNr"), 5)) &
                                                                 " AND HeHeNr = " & CLng(Mid(.Item("AfAdKeyNr"), 6, 4)))
                             Case 4
                                 AdData = AdCon.abfrageAusführen("SELECT * FROM BestandnehmerDaten" &
                                                                 " INNER JOIN BestandseinheitsDaten ON (BestandnehmerDaten.BnBeNr = BestandseinheitsDaten.BeBeNr) AND (BestandnehmerDaten.BnObjNr = BestandseinheitsDaten.BeObjNr) " &
-                                                                " WHERE BnObjNr = " & CLng(Left(.Item("AfAdKeyNr"), 5)) &
+                                                                " WHERE BnObjNr = " & CLng(Strings.Left(.Item("AfAdKeyNr"), 5)) &
                                                                 " AND BnBeNr = " & CLng(Mid(.Item("AfAdKeyNr"), 6, 4)) &
                                                                 " AND BnBnNr = " & CLng(Mid(.Item("AfAdKeyNr"), 10, 2)))
                         End Select
@@ -700,7 +700,7 @@ Public Class frmFakturenDruck
                                 End If
                             End If
                         End With
-                        AdresseBilden = getAdresse(VaAdressNummer, Info, False, False)
+                        AdresseBilden = funktionen.getAdresse(VaAdressNummer, Info, False, False)
 
 
                 End Select
@@ -866,7 +866,7 @@ Public Class frmFakturenDruck
                     If Not IsDBNull(AfData.Rows(BindingContext(AfData).Position).Item("AfAdrNr")) Then
                         adressNummer = CInt(AfData.Rows(BindingContext(AfData).Position).Item("AfAdrNr"))
                     End If
-                    Dim renadress As String = getAdresse(adressNummer, Info, False, False)
+                    Dim renadress As String = funktionen.getAdresse(adressNummer, Info, False, False)
                     'Names- und Adressbites wiederherstellen.
 
                     fd.HrwDruckenSchleife(AfData, AuftrAufstellungDaten, renadress)
@@ -956,9 +956,9 @@ Public Class frmFakturenDruck
                 progBar.PerformStep()
 
                 lblProgress.Text = "Starte Druckvorgang..."
-                sylavoPrinter = New quariRa.hvwPrintDialog
-                sylavoPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
-                sylavoPrinter.ShowDialog()
+                hvwPrinter = New quariRa.hvwPrintDialog
+                hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
+                hvwPrinter.ShowDialog()
 
 
                 progBar.PerformStep()

@@ -91,11 +91,11 @@ Public Class frmFakturenListe
             ' of the following year.
             If IsDate(lblLtztSoftwMMJJJJ.Text) Then
                 PerDatum = CDate(lblLtztSoftwMMJJJJ.Text)
-                PerDatum = DateSerial(Year(PerDatum), Month(PerDatum) + 1, Day(PerDatum))
+                PerDatum = DateSerial(Year(PerDatum), Month(PerDatum) + 1, DateAndTime.Day(PerDatum))
                 ChkWartungsPeriodeDatum = PerDatum
             Else
                 PerDatum = Info.Monatsstatus
-                PerDatum = DateSerial(Year(PerDatum), Month(PerDatum) + 1, Day(PerDatum))
+                PerDatum = DateSerial(Year(PerDatum), Month(PerDatum) + 1, DateAndTime.Day(PerDatum))
                 ChkWartungsPeriodeDatum = PerDatum
             End If
 

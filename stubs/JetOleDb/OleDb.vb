@@ -2,6 +2,7 @@
 ' members that the program calls, handed on to SQLite through Mono.Data.Sqlite. An .mdb file is a SQLite file; the
 ' Jet SQL is turned into SQLite's (Jet.vb) and SQLite's errors into the Jet messages that the callers look for.
 Imports System.Data.Common
+Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
 Public Class OleDbConnection
@@ -70,7 +71,15 @@ Public Class OleDbConnection
             End Using
             angehängt.Add(datei)
         Next
-        Return sql
+        ' Jet reads names regardless of case, umlauts too; SQLite only for A to Z.
+        If Not Regex.IsMatch(sql, "[äöüÄÖÜ]") Then Return sql
+        Dim namen As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Using c As New SqliteCommand("SELECT DISTINCT p.name FROM sqlite_master m, pragma_table_info(m.name) p WHERE m.type = 'table'", Sqlite), r = c.ExecuteReader()
+            While r.Read()
+                namen(r.GetString(0)) = r.GetString(0)
+            End While
+        End Using
+        Return Regex.Replace(sql, "\w*[äöüÄÖÜ]\w*", Function(m) If(namen.ContainsKey(m.Value), namen(m.Value), m.Value))
     End Function
 
     ' A table's columns as DDL ("[name] type, …"); "" where the table is missing.

@@ -43,7 +43,7 @@ Public Class HauptbildTests
                 Case "frmAnredenZuordnung" : f.BeginInvoke(Sub() Klicken(f, "btnSave"))
                 Case "frmReport" : f.BeginInvoke(Sub() f.Close())
                 Case Else
-                    Dim ja = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.DialogResult = DialogResult.OK)
+                    Dim ja = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Yes" OrElse b.Text = "OK")
                     If ja Is Nothing Then Continue For
                     meldungen.Add(f.Text)
                     f.BeginInvoke(Sub() ja.PerformClick())
@@ -61,6 +61,10 @@ Public Class HauptbildTests
         Return If(feld IsNot Nothing, feld.GetValue(frm), GetType(HVWin10.frmHauptbild).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm))
     End Function
 
+    Private Sub Setzen(name As String, wert As Object)
+        GetType(HVWin10.frmHauptbild).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, wert)
+    End Sub
+
     Private Function Aufrufen(name As String, ParamArray werte() As Object) As Object
         Return GetType(HVWin10.frmHauptbild).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, werte)
     End Function
@@ -68,13 +72,16 @@ Public Class HauptbildTests
     ' The start behind the licence check: data paths, database updates, login and the user's rights.
     Private Function Starten() As hvwZwInfo.hvwZwInfo
         Dim info As New hvwZwInfo.hvwZwInfo With {.BeginnMandNr = 1, .MaxMandanten = 2, .NotifyService = New NotifyIcon}
-        GetType(HVWin10.frmHauptbild).GetField("Info", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, info)
+        Setzen("Info", info)
         Aufrufen("Anmelden")
+        meldungen.Clear()
         Return info
     End Function
 
     Private Sub Klick(baum As String, text As String)
         Dim lst As TreeView = Mitglied(baum)
+        ' The tree lays out its nodes once it has a window.
+        Dim fenster = lst.Handle
         Dim knoten = lst.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = text)
         Aufrufen("lstStamm_MouseDown", lst, New MouseEventArgs(MouseButtons.Left, 1, knoten.Bounds.X + 2, knoten.Bounds.Y + 2, 0))
     End Sub
@@ -87,7 +94,67 @@ Public Class HauptbildTests
         Klick("lstStamm", "Mandantenstamm")
         Dim tabForms As TabControl = Mitglied("tabForms")
         Assert.IsType(Of welvoVik.welvoVik)(tabForms.TabPages("Mandantenstamm").Controls(0))
-        Dim log = New hvwDBCon.hvwDBConNET With {.pfad = info.HvDbPfadMand}.abfrageAusführen("SELECT EventProgramm FROM EventLog ORDER BY EventNr")
-        Assert.Equal({"Anmeldung", "Mandantenstamm"}, log.Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray())
+        Assert.Equal({"Anmeldung", "Mandantenstamm"}, Geöffnet(info.HvDbPfadMand))
     End Sub
+
+    ' A right the user lacks: the message, no tab and nothing in the event log.
+    <Fact>
+    Public Sub OhneRecht_MeldetEs_UndÖffnetKeinenTab()
+        Dim info = Starten()
+        info.Zugriffsrecht.FirmenStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff
+        Klick("lstStamm", "Firmenstamm")
+        Assert.Equal({"Fehler"}, meldungen)
+        Assert.Equal(0, CType(Mitglied("tabForms"), TabControl).TabPages.Count)
+        Assert.Equal({"Anmeldung"}, Geöffnet(info.HvDbPfadMand))
+    End Sub
+
+    ' The data folder is the current folder, and only when hv00.mdb lies there; the client number names the client's file.
+    <Fact>
+    Public Sub Datenpfade_NurAusEinemOrdnerMitHv00()
+        Dim info As New hvwZwInfo.hvwZwInfo
+        Setzen("Info", info)
+        Setzen("regReader", New RegReader.RegReader)
+        frm.AllgError = info.AllgError
+        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(ordner, "leer")).FullName
+        Assert.False(Aufrufen("anmeldEinstellungen_Prüfen", 1))
+        Assert.Equal({"Keine Datenbank gefunden"}, meldungen)
+        Assert.Equal("", info.HvDbPfadAllg)
+        Environment.CurrentDirectory = ordner
+        Assert.True(Aufrufen("anmeldEinstellungen_Prüfen", 3))
+        Assert.Equal({ordner & "\hv00.mdb", ordner & "\hv03.mdb", ordner & "\hvwdok.mdb", ordner & "\TEMP\", Datenordner.Vorlagen()},
+                     {info.HvDbPfadAllg, info.HvDbPfadMand, info.HvDbPfadDoc, info.HvDbPfadTemp, info.HvDbPfadTemplate})
+    End Sub
+
+    ' A client within the licence, one of the user's clients and with its database: only then does Info point at it.
+    <Fact>
+    Public Sub Mandantwechsel_NurInnerhalbDerLizenzUndDerMandantenDesBenutzers()
+        Dim info = Starten()
+        For Each nr In {"02", "03"}
+            File.Copy(Path.Combine(ordner, "hv01.mdb"), Path.Combine(ordner, "hv" & nr & ".mdb"))
+        Next
+        Dim allg As New hvwDBCon.hvwDBConNET With {.pfad = info.HvDbPfadAllg}
+        allg.abfrageAusführen("UPDATE UserDaten SET UserMandanten = ',1,3,' WHERE UserNr = 1001")
+        Assert.Equal(1, Wechseln(info, "3"))
+        Assert.Equal(1, Wechseln(info, "2"))
+        Assert.Equal({"Zugriff verweigert", "Zugriff verweigert"}, meldungen)
+        allg.abfrageAusführen("UPDATE UserDaten SET UserMandanten = ',1,2,' WHERE UserNr = 1001")
+        Assert.Equal(2, Wechseln(info, "2"))
+        Assert.Equal(ordner & "\hv02.mdb", info.HvDbPfadMand)
+    End Sub
+
+    Private Shared Function Wechseln(info As hvwZwInfo.hvwZwInfo, mandant As String) As Integer
+        Using w As New HVWin10.frmWechsel With {.Art = HVWin10.frmWechsel.WechselArt.Mandant}
+            w.init(info)
+            w.Show()
+            w.Controls.Find("inpNeueEinstellung", True)(0).Text = mandant
+            Klicken(w, "cmdOk")
+        End Using
+        Return info.MandantNummer
+    End Function
+
+    ' What the main window logged as opened in the client's event log.
+    Private Shared Function Geöffnet(mandant As String) As String()
+        Dim log = New hvwDBCon.hvwDBConNET With {.pfad = mandant}.abfrageAusführen("SELECT EventProgramm FROM EventLog WHERE EventType = 'Öffnen' ORDER BY EventNr")
+        Return log.Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray()
+    End Function
 End Class

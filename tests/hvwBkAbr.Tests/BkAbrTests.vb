@@ -24,6 +24,8 @@ Public Class BkAbrTests
             "INSERT INTO ObjSchlDaten VALUES (12, 1, 10, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
             "INSERT INTO AbrPosBkBlöcke (BkBlockPos, BkBlockText, BkBlockSchlPos, BkAntAnReserven, BkBlockArt, BkBlockUebPosten) VALUES (1001, 'Wasser', 1, 0, 0, 40)",
             "INSERT INTO ObjKontenZuord VALUES (12, 1001, 1, 0, '5500', '5600')",
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz) VALUES (40, 'BK-Nachverr.', 99)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoSchlPos) VALUES (12, 40, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 1)",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoBkENAbrDef, KontoBkBlockPos, KontoBkEinnAusgPos, KontoAbrUstProz, KontoAbrSchlPos, KontoBkAbrVerdichtKz) VALUES (2024, '4000', 'Wasser', 1, 1001, 1, 10, 1, 0)",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoBkENAbrDef, KontoBkBlockPos, KontoBkEinnAusgPos, KontoAbrUstProz, KontoAbrSchlPos, KontoBkAbrVerdichtKz) VALUES (2024, '4500', 'BK-Akonto', 1, 1001, 2, 10, 1, 0)",
             "CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
@@ -32,10 +34,14 @@ Public Class BkAbrTests
             " Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));",
             "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuSHVorzeichen, BuArt, BuHerkunft, BuText1) VALUES (12, '4000', '2024-03-01 00:00:00', 1, 1, 1000, 'S', -1, '10', 1, 'Wasserwerk')",
             "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuSHVorzeichen, BuArt, BuHerkunft, BuText1) VALUES (12, '4500', '2024-06-30 00:00:00', 2, 1, 900, 'H', 1, '10', 1, 'Akonto')")
+        ' Updates 52 and 108 of the program (lanvoVan) make AdressStamm.
+        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
+            "INSERT INTO AdressStamm VALUES(1, 'Maier', '', '', 'Hauptstraße 1', 'A', 1010, 'Wien', '1', '', '', '', '', '', '', '', '', 1, #12/31/2999#)",
+            "INSERT INTO AdressStamm VALUES(2, 'Huber', '', '', 'Hauptstraße 1', 'A', 1010, 'Wien', '2', '', '', '', '', '', '', '', '', 2, #12/31/2999#)")
         For Each be In {"1, 'Maier', 60", "2, 'Huber', 40"}
             Dim t = be.Split(","c)
             Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeStrasse, BeTuerNr, BePlz, BeOrt, BeTypus, BeArt, BeGueltigAbDatum) VALUES (12, " & t(0) & ", 1, 'Hauptstraße 1', '" & t(0) & "', '1010', 'Wien', 1, 1, '2000-01-01 00:00:00')",
-                "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnName2, BnMwstProzent, BnBezugsDatum, BnAuszugsDatum, BnEmailVersandJN) VALUES (12, " & t(0) & ", 1, " & t(1) & ", '', 10, '2000-01-01 00:00:00', '1899-12-30 00:00:00', 0)",
+                "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnName2, BnMwstProzent, BnBezugsDatum, BnAuszugsDatum, BnEmailVersandJN, AdrNr, BnVorschreibArtSymbol) VALUES (12, " & t(0) & ", 1, " & t(1) & ", '', 10, '2000-01-01 00:00:00', '1899-12-30 00:00:00', 0, " & t(0) & ", 1)",
                 "INSERT INTO BeSchlDaten VALUES (12, " & t(0) & ", 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', " & t(2) & ")")
         Next
     End Sub
@@ -77,14 +83,215 @@ Public Class BkAbrTests
             .Select(Function(r) String.Join("/", r.ItemArray.Select(Function(o) CDec(o).ToString("0.##", CultureInfo.InvariantCulture)))).ToArray()
     End Function
 
-    ' Jede Einheit trägt ihren Schlüsselanteil an den Kosten und am Akonto; das Ergebnis wird je Block und Ust-Satz gespeichert.
+    Private Function Bk(eigentümer As Boolean, objekt As Boolean) As frmBkAbr
+        Dim frm As New frmBkAbr With {.EigentümerAbr = eigentümer, .ObjektAbr = objekt}
+        frm.druckSupportsBriefkopf = True
+        Öffnen(frm)
+        Return frm
+    End Function
+
+    Private Function Zeilen(sql As String) As String()
+        Return mand.abfrageAusführen(sql).Rows.Cast(Of DataRow).Select(Function(r) String.Join("/", r.ItemArray.Select(Function(o) If(TypeOf o Is Decimal, CDec(o).ToString("0.##", CultureInfo.InvariantCulture), o.ToString)))).ToArray()
+    End Function
+
+    Private Sub Ergebnis(art As Integer, beNr As Integer, pos As Integer, mwst As Integer, betrag As String, Optional journal As Integer = 0)
+        Sql("INSERT INTO AbrErgebnisse VALUES (2024, " & art & ", 1, 12, " & beNr & ", 0, " & pos & ", 0, " & mwst & ", " & betrag & ", 'S', '2024-01-01 00:00:00', '2024-12-31 00:00:00', '2025-02-01 00:00:00', " & journal & ", 0, NULL)")
+    End Sub
+
+    ' Die Eigentümer rechnen die WEG-Konten ab: ein Instandhaltungsblock mit 2.000,00 Kosten nach demselben Schlüssel.
+    Private Sub EigentümerKonten()
+        Sql("INSERT INTO AbrPosBkBlöcke (BkBlockPos, BkBlockText, BkBlockSchlPos, BkAntAnReserven, BkBlockArt, BkBlockUebPosten) VALUES (2001, 'Instandhaltung', 1, 1, 1, 0)",
+            "INSERT INTO ObjKontenZuord VALUES (12, 2001, 2, 0, '5510', '5610')",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoBkENAbrDef, KontoBkBlockPos, KontoBkEinnAusgPos, KontoAbrUstProz, KontoAbrSchlPos, KontoBkAbrVerdichtKz) VALUES (2024, '4800', 'Reparaturen', 2, 2001, 1, 20, 1, 0)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuSHVorzeichen, BuArt, BuHerkunft, BuText1) VALUES (12, '4800', '2024-05-02 00:00:00', 3, 1, 2000, 'S', -1, '10', 1, 'Dach')")
+    End Sub
+
+    ' Jede Einheit trägt ihren Schlüsselanteil an Kosten und Akonto; das Ergebnis wird je Block und Ust-Satz gespeichert
+    ' und, mit umgedrehtem Vorzeichen, als neue Vorschreibung des Empfängerpostens verständigt.
     <Fact>
     Public Sub Einzelabrechnung_Mieter_ErgebnisJeEinheit()
-        Using frm As New frmBkAbr With {.EigentümerAbr = False, .ObjektAbr = False}
-            Öffnen(frm)
+        Using frm = Bk(False, False)
             Dim druck = Drucken(frm, "cmdStart", "BkAbr_Be-SjK")
-            Console.WriteLine(String.Join(vbLf, druck))
+            Assert.Contains("00012;1001;Wasser;4000;Wasser; 10;-1000;1;;;;0;Adresse", druck)
+            Assert.Contains("PewPew;;0001;01;100,00;BKS;60,00;-600,00;000120001;Maier;;0;False; 10;False", druck)
+            Assert.Contains(druck, Function(z) z.StartsWith("1;000120001;BK-Nachverr.;60;10;6,00;66,00;BKS;60,00;"))
         End Using
         Assert.Equal({"12/1/1001/10/-60", "12/2/1001/10/-40"}, Ergebnisse(10))
+    End Sub
+
+    ' Die Objektabrechnung speichert je Block den Stand am Ende des Zeitraums.
+    <Fact>
+    Public Sub Objektabrechnung_Mieter_ErgebnisJeBlock()
+        Using frm = Bk(False, True)
+            Dim druck = Drucken(frm, "cmdStart", "BkAbr_Obj-SjK")
+            Assert.Contains("00012;1001;Wasser;4500;BK-Akonto;10;900;2;;;;0;;0;False;;False", druck)
+        End Using
+        Assert.Equal({"12/0/1001/0/-100"}, Ergebnisse(9))
+    End Sub
+
+    ' Eigentümer rechnen nur ihre (WEG-)Konten ab, Mieterkonten bleiben draußen.
+    <Fact>
+    Public Sub Objektabrechnung_Eigentümer_NurWegKonten()
+        EigentümerKonten()
+        Using frm = Bk(True, True)
+            Drucken(frm, "cmdStart", "BkAbr_Obj-SjK")
+        End Using
+        Assert.Equal({"12/0/2001/0/-2000"}, Ergebnisse(9))
+    End Sub
+
+    ' Mit Ust-Automatik (Einstellung 133) bekommen Eigentümer zur Instandhaltung die Ust auf ihren Anteil ausgewiesen.
+    <Fact>
+    Public Sub Einzelabrechnung_Eigentümer_UstDerInstandhaltung()
+        EigentümerKonten()
+        Sql("INSERT INTO AllgEinstellungen VALUES (133, '1', 'UstAutomatik')")
+        Using frm = Bk(True, False)
+            Dim druck = Drucken(frm, "cmdStart", "BkAbr_Be-SjK")
+            Assert.Contains("00012;2001;Instandhaltung;;Ust 20 % von -2.000,00;20;-400;1;;;;1;;;0001;01;;;;-240,00;000120001;;;0;True;20;True", druck)
+            Assert.Contains("000120001;;Instandhaltung;-2000;20;-400;60,00;-1200,00;;;00012 0001 01 12/24;1", druck)
+        End Using
+        Assert.Equal({"12/1/2001/20/-1200", "12/2/2001/20/-800"}, Ergebnisse(10))
+    End Sub
+
+    ' Akonto aus der Vorschreibung: je Einheit die vorgeschriebenen BK-Akontoposten ihres Blocks in den Monaten des
+    ' Zeitraums, Quartalsposten nur in ihren Monaten; das Akontokonto der Buchhaltung bleibt dann draußen.
+    <Fact>
+    Public Sub Einzelabrechnung_AkontoAusVorschreibung()
+        Sql("INSERT INTO AllgEinstellungen VALUES (130, '1', 'Akonto aus Vorschreibung')",
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoArtKennz, PoMwstProz, PoVarKz, PoBkBlockPos) VALUES (5, 'BK-Akonto', 11, 10, 0, 1001)",
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoArtKennz, PoMwstProz, PoVarKz, PoBkBlockPos) VALUES (6, 'BK-Akonto Quartal', 11, 10, 16, 1001)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 1, 5, 50, 10, '2023-01-01 00:00:00', '2099-12-31 00:00:00')",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 2, 1, 6, 90, 10, '2024-04-01 00:00:00', '2099-12-31 00:00:00')")
+        Using frm = Bk(False, False)
+            Drucken(frm, "cmdStart", "BkAbr_Be-SjK")
+        End Using
+        Assert.Equal({"12/1/1001/10/0", "12/2/1001/10/-130"}, Ergebnisse(10))
+    End Sub
+
+    ' Ein zweiter Lauf ersetzt die Ergebnisse des ersten.
+    <Fact>
+    Public Sub Objektabrechnung_NeuerLaufErsetztErgebnisse()
+        Using frm = Bk(False, True)
+            Drucken(frm, "cmdStart", "BkAbr_Obj-SjK")
+            Sql("UPDATE ObjKanzleiBuchungen2024 SET BuBetrag = 1200 WHERE BuKontoNr = '4000'")
+            Drucken(frm, "cmdStart", "BkAbr_Obj-SjK")
+        End Using
+        Assert.Equal({"12/0/1001/0/-300"}, Ergebnisse(9))
+    End Sub
+
+    ' Ein im Objekt ausgelassener Block wird nicht abgerechnet.
+    <Fact>
+    Public Sub Einzelabrechnung_AusgelassenerBlock()
+        Sql("UPDATE ObjKontenZuord SET OkPosAuslassen = 1")
+        Using frm = Bk(False, False)
+            CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+        End Using
+        Assert.Empty(Ergebnisse(10))
+    End Sub
+
+    ' Die Bildanzeige zeigt je Aufruf die Ergebnisse ihrer Abrechnungsart: BK-Einzel-, BK-Objekt- oder ÖNORM-Ergebnisse.
+    <Fact>
+    Public Sub ErgebnisBildanzeige_JeAbrechnungsart()
+        Ergebnis(10, 1, 1001, 10, "-60")
+        Ergebnis(10, 2, 1001, 10, "-40")
+        Ergebnis(9, 0, 1001, 0, "-100")
+        Ergebnis(15, 1, 0, 10, "25")
+        For Each fall In {(AbrArt.keine, "2"), (AbrArt.BkKurzVerw, "1"), (AbrArt.ÖNORM, "1")}
+            Using frm As New frmBkAbrEinzelBildanzeige
+                frm.init(fall.Item1)
+                Öffnen(frm)
+                frm.Controls.Find("inpBuchJahr", True)(0).Text = "2024"
+                CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+                Assert.Equal(fall.Item2, frm.Controls.Find("lblAnz", True)(0).Text)
+            End Using
+        Next
+    End Sub
+
+    ' "Jahreszeile hinzufügen" legt eine leere Ergebniszeile der angezeigten Art an, "löschen" entfernt die gewählte.
+    <Fact>
+    Public Sub ErgebnisBildanzeige_JahreszeileHinzufügenUndLöschen()
+        Ergebnis(10, 1, 1001, 10, "-60")
+        Using frm As New frmBkAbrEinzelBildanzeige
+            frm.init(AbrArt.keine)
+            Öffnen(frm)
+            frm.Controls.Find("inpBuchJahr", True)(0).Text = "2024"
+            CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+            Dim antwort As EventHandler = Sub()
+                                              Dim neu = Application.OpenForms.OfType(Of frmNeueJahreszeile).FirstOrDefault(Function(f) f.Visible)
+                                              If neu Is Nothing Then Return
+                                              For Each feld In {"inpAbrJahr=2023", "inpObjNr=12", "inpBeHeNr=2"}
+                                                  neu.Controls.Find(feld.Split("="c)(0), True)(0).Text = feld.Split("="c)(1)
+                                              Next
+                                              CType(neu.Controls.Find("toolStripButtons", True)(0), ToolStrip).Items("tsAuswahlOk").PerformClick()
+                                          End Sub
+            AddHandler Application.Idle, antwort
+            Menü(frm, "mnuAdd")
+            RemoveHandler Application.Idle, antwort
+            Assert.Equal({"2023/10/12/2/0"}, Zeilen("SELECT AbrJahr, AbrArt, AbrObjNr, AbrHeBeNr, AbrErgBetrag FROM AbrErgebnisse WHERE AbrJahr = 2023"))
+            Menü(frm, "mnuDel")
+        End Using
+        Assert.Equal({"2023/10/12/2/0"}, Zeilen("SELECT AbrJahr, AbrArt, AbrObjNr, AbrHeBeNr, AbrErgBetrag FROM AbrErgebnisse WHERE AbrJahr = 2023"))
+        Assert.Empty(Zeilen("SELECT * FROM AbrErgebnisse WHERE AbrJahr = 2024"))
+    End Sub
+
+    ' Ein Klick auf einen Menüpunkt, wie ihn die Menüleiste meldet (Mono meldet PerformClick nicht als ItemClicked).
+    Private Sub Menü(frm As quariRa.hvwStandardForm, name As String)
+        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.MenuBar, {New ToolStripItemClickedEventArgs(frm.MenuBar.Items(name))})
+    End Sub
+
+    ' Die nicht verbuchten Einzelergebnisse gehen in ein Journal: auf das Bestandnehmerkonto und im Objekt auf das
+    ' Bestandnehmer-Sammelkonto gegen das Verrechnungskonto des Blocks; verbuchte Ergebnisse bleiben, wie sie sind.
+    <Fact>
+    Public Sub ErgebnisseBuchen_AufBestandnehmerUndSammelkonto()
+        Ergebnis(10, 1, 1001, 10, "-60")
+        Ergebnis(10, 2, 1001, 10, "-40", 7)
+        Using frm As New frmBkAbrBuchen
+            Öffnen(frm)
+            frm.Controls.Find("inpBuchDatum", True)(0).Text = "31.12.2024"
+            CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+        End Using
+        Assert.Equal({"12/1/1/60/S/5500/1/50"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbGegKontoNr, BbJournalNr, BbHerkunft FROM BestandnehmerBuchungen"))
+        Assert.Equal({"2000/60/S/5500", "5500/60/H/2000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 WHERE BuJournalNr = 1 ORDER BY BuKontoNr"))
+        Assert.Equal({"1/1", "2/7"}, Zeilen("SELECT AbrHeBeNr, AbrJournalNr FROM AbrErgebnisse ORDER BY AbrHeBeNr"))
+        Assert.Equal({"1/50"}, Zeilen("SELECT BhJournalNr, BhJournalArt FROM BhJahresDaten WHERE BhJahr = 2024"))
+    End Sub
+
+    ' Ohne Verrechnungskonto des Blocks wird nichts gebucht.
+    <Fact>
+    Public Sub ErgebnisseBuchen_OhneVerrechnungskontoKeinJournal()
+        Ergebnis(10, 1, 1001, 10, "-60")
+        Sql("UPDATE ObjKontenZuord SET OkKontoNr00v = ''")
+        Using frm As New frmBkAbrBuchen
+            Öffnen(frm)
+            frm.Controls.Find("inpBuchDatum", True)(0).Text = "31.12.2024"
+            CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+        End Using
+        Assert.Empty(Zeilen("SELECT * FROM BhJahresDaten"))
+        Assert.Equal({"0"}, Zeilen("SELECT AbrJournalNr FROM AbrErgebnisse"))
+    End Sub
+
+    ' Ein Ergebnis geht mit umgedrehtem Vorzeichen in die Vorschreibung der Einheit, unter dem Ergebnisposten seines Ust-Satzes.
+    <Fact>
+    Public Sub ErgebnisInVorschreibung_UnterDemPostenDesMwstSatzes()
+        Ergebnis(10, 1, 1001, 10, "-60")
+        ' Update 76 of the program (lanvoVan) adds the log date to the prescriptions.
+        Sql("ALTER TABLE Vorschreibungen ADD COLUMN VoPoLogDatum DATE",
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoArtKennz, PoMwstProz, PoVarKz) VALUES (41, 'BK-Ergebnis 10%', 32, 10, 0)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum) VALUES (12, 41, '2000-01-01 00:00:00', '2099-12-31 00:00:00')")
+        Using frm As New frmBkAbrVorschr
+            Öffnen(frm)
+            frm.Controls.Find("inpBkDurchfJahr", True)(0).Text = "2024"
+            CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+        End Using
+        Assert.Equal({"41/60/10"}, Zeilen("SELECT VoPoNr, VoPoBetrag, VoPoMwstProzent FROM Vorschreibungen WHERE VoPoObjNr = 12 AND VoPoBeNr = 1"))
+    End Sub
+
+    ' Die Ergebnisse der Einheiten werden je Objekt mit Ust und Bruttobetrag gedruckt.
+    <Fact>
+    Public Sub AbrechnungsergebnisseDrucken_EinzelergebnisseMitMwst()
+        Ergebnis(10, 1, 1001, 10, "-60")
+        Using frm = Öffnen(New frmBkAbrErgDruck)
+            Dim druck = Drucken(frm, "cmdStart", "BkAbr Ergebnis Einzel")
+            Assert.Contains(druck, Function(z) z.StartsWith("00012;01.01.2024;31.12.2024;01.02.2025;1001;"))
+        End Using
     End Sub
 End Class

@@ -19,7 +19,6 @@ Public Class HKSchnittstelleTests
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
-        DebugDialoge.Melden()
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
         Call New RegReader.RegReader().RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDokPath", ordner & "\Dok\", "REG_SZ")
         For Each u As lanvoVan.Update In {New lanvoVan.Update69, New lanvoVan.Update73}
@@ -75,7 +74,9 @@ Public Class HKSchnittstelleTests
         c.SelectedIndex = c.Items.IndexOf(text)
     End Sub
 
-    ' The consumer record for ista: one fixed-width line per let unit in the provider's folder, and the journal.
+    ' The consumer record for ista: one fixed-width line per let unit of an object that the provider serves, in the
+    ' provider's folder (fields in the order of the record layout, numbers padded with 0 on the left, texts with blanks on
+    ' the right), and the journal; the object's assignment is marked as sent.
     <Fact>
     Public Sub Export_AbnehmerdatenFürIsta()
         Using frm = Öffnen(New frmHKSchnittstelleExport)
@@ -84,9 +85,56 @@ Public Class HKSchnittstelleTests
             frm.Controls.Find("inpPeriodeVon", True)(0).Text = "01.01.2024"
             frm.Controls.Find("inpPeriodeBis", True)(0).Text = "31.12.2024"
             Dim druck = Drucken(frm, "HeizkostenExport")
-            Console.WriteLine(String.Join(vbLf, druck))
+            Assert.Equal("1;01.01.24;31.12.24;00012;0001;00;Maier;80;WARMWASSER ???", druck.Last)
             Dim datei = Directory.GetFiles(Path.Combine(ordner, "Dok", "1", "ista")).Single
-            Console.WriteLine(File.ReadAllText(datei))
+            Assert.Equal({"01123456    000700012000101     Maier                         00000000000000200301991231000000080000000000              "}, File.ReadAllLines(datei))
         End Using
+        Assert.Equal(1, CInt(mand.abfrageAusführen("SELECT ObjHzErstAnlage FROM ObjHZLieferanten WHERE ObjHZObjNr = 12").Rows(0)(0)))
+    End Sub
+
+    ' A new record type for the chosen provider and its first field are kept in the shared database.
+    <Fact>
+    Public Sub ParameterStamm_NeueSatzartMitFeld()
+        Using frm = Öffnen(New frmHKParameterStamm)
+            Wählen(frm, "cmbHkFirmen", "ista")
+            CType(frm.Controls.Find("btnNewHkSatzArt", True)(0), Button).PerformClick()
+            CType(frm.Controls.Find("btnNewHkFeld", True)(0), Button).PerformClick()
+        End Using
+        Dim satzart = allg.abfrageAusführen("SELECT HKSAHKCFaNr, HKSABezeichnung FROM HKSatzArt WHERE HKSANr = 14").Rows
+        Assert.Equal("ista", satzart(0)(1).ToString.Split(" "c).Last)
+        Assert.Equal(2, CInt(satzart(0)(0)))
+        Dim feld = allg.abfrageAusführen("SELECT HKSFeldId, HKSZeichenposBeginn, HKSInhalt FROM HKSatzaufbau WHERE HKSHKSAID = 14").Rows
+        Assert.Equal("1;1;Neue Feld-Nr. 1", String.Join(";", feld.Cast(Of DataRow).Single.ItemArray))
+    End Sub
+
+    ' Imports one ista line (01 heating, G credit or N charge, the amount in cents) for plant 123456, consumer 0007.
+    Private Function Importieren(kennzeichen As String, cent As String) As String()
+        Dim importOrdner = Path.Combine(ordner, "Dok", "1", "Heizkosten", "Import")
+        Directory.CreateDirectory(importOrdner)
+        File.WriteAllText(Path.Combine(importOrdner, "Dat_von_ista_Heizung.txt"), "01" & "0001200010100000" & kennzeichen & cent & "0002469" & "20" & "000000" & "000000" & "00000000" & Space(12) & "123456" & "0007" & "24" & vbCrLf)
+        Using frm = Öffnen(New frmHKSchnittstelleImport)
+            Wählen(frm, "cmbHzLieferanten", "ista")
+            CType(frm.Controls.Find("cmbHzBuDateien", True)(0), ComboBox).SelectedIndex = 0
+            Return Drucken(frm, "HeizkostenImport")
+        End Using
+    End Function
+
+    Private Function Heizung() As Decimal
+        Return CDec(mand.abfrageAusführen("SELECT VoPoBetrag FROM Vorschreibungen WHERE VoPoObjNr = 12 AND VoPoBeNr = 1 AND VoPoNr = 17").Rows.Cast(Of DataRow).Single()(0))
+    End Function
+
+    ' The ista cost split: the heating line found by plant and consumer number becomes the unit's heating prepayment
+    ' (position of kind 51), listed in the journal.
+    <Fact>
+    Public Sub Import_IstaHeizkostenWerdenVorschreibung()
+        Assert.Equal("1;01.01.16;30.12.99;00012;0001;00;Maier;123,45;HEIZUNG 17", Importieren("N", "00012345").Last)
+        Assert.Equal(123.45D, Heizung())
+    End Sub
+
+    ' A line marked G is a credit: its amount is taken negative.
+    <Fact>
+    Public Sub Import_GutschriftWirdNegativ()
+        Importieren("G", "00002000")
+        Assert.Equal(-20D, Heizung())
     End Sub
 End Class

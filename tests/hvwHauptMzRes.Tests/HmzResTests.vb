@@ -66,7 +66,7 @@ Public Class HmzResTests
         Sql("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoHmzresPos, KontoHmzresVerdichtKz) VALUES (2024, '4000', 'Hauptmietzins', 1, 1), (2024, '4100', 'Werbung', 11, 0), (2024, '7000', 'Reparatur', 25, 0), (2024, '4500', 'EHB', 50, 0)",
             "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuText1) VALUES (12, '4000', '2024-01-05 00:00:00', 1, 1, 800, 'H', 'Jänner'), (12, '4000', '2024-02-05 00:00:00', 2, 1, 800, 'H', 'Februar')," &
             " (12, '4100', '2024-03-01 00:00:00', 3, 1, 400, 'H', 'Plakat'), (12, '7000', '2024-04-01 00:00:00', 4, 1, 500, 'S', 'Dach'), (12, '4500', '2024-05-01 00:00:00', 5, 1, 150, 'H', 'EHB Mai')",
-            "INSERT INTO ObjHmzResJahresSummen VALUES (12, 2023, 1000, 200), (12, 2014, 5000, 0)")
+            "INSERT INTO ObjHmzResJahresSummen (HmzObjNr, HmzJahr, HmzHMZOhneEHB, HmzVereinnEHB) VALUES (12, 2023, 1000, 200), (12, 2014, 5000, 0)")
         Assert.Equal({"Jahr;2023;;;;;;1.000,00;200,00;2.650,00",
                       "Jahr;2024;;;;;;1.300,00;150,00;2.650,00",
                       "Konto;2024;1;4000;Hauptmietzins;;;1.600,00;0,00;2.650,00",
@@ -79,7 +79,7 @@ Public Class HmzResTests
     <Fact>
     Public Sub Abrechnung_VorjahreVor2002InSchilling()
         Buchungsjahr(2010)
-        Sql("INSERT INTO ObjHmzResJahresSummen VALUES (12, 2001, 13760.3, 0), (12, 2009, 100, 0)")
+        Sql("INSERT INTO ObjHmzResJahresSummen (HmzObjNr, HmzJahr, HmzHMZOhneEHB, HmzVereinnEHB) VALUES (12, 2001, 13760.3, 0), (12, 2009, 100, 0)")
         Assert.Equal({"Jahr;2001;;;;;;1.000,00;0,00;1.100,00", "Jahr;2009;;;;;;100,00;0,00;1.100,00", "Jahr;2010;;;;;;0,00;0,00;1.100,00"}, Drucken(2010))
     End Sub
 End Class

@@ -50,7 +50,8 @@ Public Class HeAbrTests
     End Sub
 
     Private Sub Ergebnis(heNr As Integer, betrag As String, journal As Integer)
-        Sql("INSERT INTO AbrErgebnisse VALUES (2024, 20, 0, 12, " & heNr & ", 0, 0, 1, 0, " & betrag & ", 'H', '2024-01-01 00:00:00', '2024-12-31 00:00:00', '2025-01-15 00:00:00', " & journal & ")")
+        Sql("INSERT INTO AbrErgebnisse (AbrJahr, AbrArt, AbrUnterArt, AbrObjNr, AbrHeBeNr, AbrBnBnNr, AbrPos, AbrFortlNr, AbrMwstProz, AbrErgBetrag, AbrErgSH, AbrVonDatum, AbrBisDatum, AbrDurchfDatum, AbrJournalNr)" &
+            " VALUES (2024, 20, 0, 12, " & heNr & ", 0, 0, 1, 0, " & betrag & ", 'H', '2024-01-01 00:00:00', '2024-12-31 00:00:00', '2025-01-15 00:00:00', " & journal & ")")
     End Sub
 
     Private Function Öffnen(Of T As quariRa.hvwStandardForm)(frm As T) As T

@@ -100,7 +100,7 @@ Public Class InternetExportTests
         Sqlite(portal, ".read '" & Path.GetFullPath(Path.Combine(Datenordner.Vorlagen(), "..", "Datenbank", "internetportal.sql")) & "'")
         Dim ftpOrdner = Directory.CreateDirectory(Path.Combine(ordner, "ftp")).FullName
         Dim port = FreierPort()
-        ftpServer = Process.Start(New ProcessStartInfo("python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -w -d """ & ftpOrdner & """ -u hv -P ftpgeheim") With {.UseShellExecute = False, .RedirectStandardError = True})
+        ftpServer = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -w -d """ & ftpOrdner & """ -u hv -P ftpgeheim") With {.UseShellExecute = False, .RedirectStandardError = True})
         WarteAufPort(port)
         Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO InternetExportSettings VALUES ('SQLite3', 'localhost', '0', 'hv', '" & Verschlüsselt("sqlgeheim") & "', '" & portal & "', 'localhost:" & port & "', 'hv', '" & Verschlüsselt("ftpgeheim") & "', 'portal.example')")
         Dim dok = Directory.CreateDirectory(Path.Combine(ordner, "Dok", "1", "1", "HE", "1"))
@@ -108,14 +108,17 @@ Public Class InternetExportTests
 
         Dim frm = Öffnen()
         BenutzerHinzufügen(frm)
+        Dim meldungen As New List(Of String)
         Dim klick As EventHandler = Sub()
-                                        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso TypeOf x Is quariRa.hvwPrintDialog).ToArray()
-                                            Feld(Of Button)(f, "cmdDrucken").PerformClick()
+                                        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToArray()
+                                            If TypeOf f Is quariRa.hvwPrintDialog Then Feld(Of Button)(f, "cmdDrucken").PerformClick()
+                                            If f.GetType().Name.Contains("MessageBox") Then meldungen.Add(f.Text) : f.Close()
                                         Next
                                     End Sub
         AddHandler Application.Idle, klick
         Feld(Of Button)(frm, "cmdStarten").PerformClick()
         RemoveHandler Application.Idle, klick
+        Assert.Empty(meldungen)
         Assert.Equal("", Fehler())
         Assert.Equal("Verarbeitung beendet.", Feld(Of Label)(frm, "lblProgress").Text)
 
@@ -128,7 +131,7 @@ Public Class InternetExportTests
                      Abfrage(portal, "SELECT username, o, be, bn, anschrift FROM internet_userbestandseinheiten ORDER BY username"))
         Assert.Equal({"1|1|1|550|S|Miete März", "1|HE|1|300|H|Einzahlung"}, Abfrage(portal, "SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbText1 FROM internet_buchungen ORDER BY BbBeNr"))
         Assert.Equal("PDF", File.ReadAllText(Path.Combine(ftpOrdner, "HVW", "1", "1", "HE", "1", "Abrechnung.pdf")))
-        Assert.Equal({"0000010010", "0000010011"}, CType(Info.ListLabel.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("User"))))
+        Assert.Equal({"0000010010", "0000010011"}, CType(Info.ListLabel.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("User"))).OrderBy(Function(u) u))
     End Sub
 
     Private Shared Function Abfrage(datei As String, sql As String) As String()

@@ -118,7 +118,7 @@ Public Class ÖNORMTests
     End Sub
 
     Private Sub Ergebnis(abrArt As Integer, beNr As Integer, pos As Integer, mwst As Integer, betrag As String)
-        Sql("INSERT INTO AbrErgebnisse VALUES (2024, " & abrArt & ", 0, 12, " & beNr & ", 1, " & pos & ", 0, " & mwst & ", " & betrag & ", NULL, '2024-01-01 00:00:00', '2024-12-31 00:00:00', '2025-02-01 00:00:00', 0)")
+        Sql("INSERT INTO AbrErgebnisse (AbrJahr, AbrArt, AbrUnterArt, AbrObjNr, AbrHeBeNr, AbrBnBnNr, AbrPos, AbrFortlNr, AbrMwstProz, AbrErgBetrag, AbrErgSH, AbrVonDatum, AbrBisDatum, AbrDurchfDatum, AbrJournalNr) VALUES (2024, " & abrArt & ", 0, 12, " & beNr & ", 1, " & pos & ", 0, " & mwst & ", " & betrag & ", NULL, '2024-01-01 00:00:00', '2024-12-31 00:00:00', '2025-02-01 00:00:00', 0)")
     End Sub
 
     ' The single results are printed per unit with their VAT amount and gross sum.

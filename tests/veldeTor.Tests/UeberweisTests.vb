@@ -1,6 +1,6 @@
+Imports System.ComponentModel
 Imports System.Globalization
 Imports System.IO
-Imports System.ComponentModel
 Imports System.Reflection
 Imports System.Threading
 Imports hvwDBCon
@@ -8,6 +8,8 @@ Imports quariRa
 Imports veldeTor
 Imports Xunit
 
+' The transfer jobs as the main window opens them (New, mode fields, FormÖffnen) on a data folder made from the schema;
+' the program's message boxes are confirmed and its print dialogs answered.
 Public Class UeberweisTests
     Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
@@ -16,32 +18,51 @@ Public Class UeberweisTests
     Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
     Private ReadOnly host As New Form
     Private ReadOnly tabForms As New TabControl
+    Private ReadOnly Meldungen As New List(Of String)
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         Info.NotifyService = New NotifyIcon
         Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
-        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich, BaBezeich, BaBIC, BaAbsenderKz, BaEmpfaengerKz) VALUES (20111, 'Erste Bank', 'Erste Bank der oesterreichischen Sparkassen', 'GIBAATWWXXX', 'HV Muster', 'Erste')")
-        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich, BaBezeich, BaBIC) VALUES (32000, 'Raiffeisen', 'Raiffeisenlandesbank', 'RLNWATWWXXX')")
+        Dim allg As New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
+        allg.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich, BaBezeich, BaBIC, BaAbsenderKz, BaEmpfaengerKz) VALUES (20111, 'Erste Bank', 'Erste Bank der oesterreichischen Sparkassen', 'GIBAATWWXXX', 'HV Muster', 'Erste')")
+        allg.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich, BaBezeich, BaBIC) VALUES (32000, 'Raiffeisen', 'Raiffeisenlandesbank', 'RLNWATWWXXX')")
+        ' Columns and tables that the database updates add (lanvoVan), with their own statements.
         Sql("ALTER TABLE Überweisungen ADD COLUMN UeSktoKz INTEGER", "ALTER TABLE VorrÜberweisungen ADD COLUMN UeSktoKz INTEGER",
             "ALTER TABLE Überweisungen ADD COLUMN UeIstValid BYTE;", "ALTER TABLE VorrÜberweisungen ADD COLUMN UeIstValid BYTE;",
             "ALTER TABLE Überweisungen ADD COLUMN UeEmpfObjNr LONG", "ALTER TABLE Überweisungen ADD COLUMN UeEmpfBeNr LONG",
             "ALTER TABLE Überweisungen ADD COLUMN UeEmpfBnNr LONG", "ALTER TABLE Überweisungen ADD COLUMN UeEmpfHeNr LONG",
             "CREATE TABLE AdressStamm(ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), PRIMARY KEY(ADRNummer))",
             "INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (7, 'Installateur Huber')",
-            "INSERT INTO AdDaten (AdNr, AdArtCode, AdrNr, AdKontoTypus, AdBankKto, AdBankKtoBezeich, AdBlz, AdIBAN, AdBIC, AdKontoNr) VALUES (300001, 2, 7, 0, '12345864', 'Huber Installationen', '32000', 'AT483200000012345864', 'RLNWATWWXXX', '5000')",
+            "INSERT INTO AdDaten (AdNr, AdArtCode, AdrNr, AdKontoTypus, AdBankKto, AdBlz, AdIBAN, AdBIC, AdKontoNr) VALUES (300001, 2, 7, 0, '12345864', '32000', 'AT483200000012345864', 'RLNWATWWXXX', '500000')",
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjGueltigAbDatum, ObjGueltigBisDatum) VALUES (12, 'Ring 12', '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
-            "INSERT INTO ÜberwBankdaten (BkNr, BkBankBlz, BkKonr, BkObnr, BkKurzbezeich, BkBezeich, BkIBAN, BkBIC) VALUES (234573201, 20111, '2800', 12, 'Hausbank', 'HV Ring 12', 'AT611904300234573201', 'GIBAATWWXXX')",
-            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr) VALUES (2024, '2800', 'Bank', 1, 0, '')",
-            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr) VALUES (2024, '5000', 'Instandhaltung', 1, 20, '2500')",
-            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr) VALUES (2024, '2500', 'Vorsteuer', 1, 0, '')",
+            "INSERT INTO ÜberwBankdaten (BkNr, BkBankBlz, BkKonr, BkObnr, BkKurzbezeich, BkBezeich, BkIBAN, BkBIC) VALUES (234573201, 20111, '280000', 12, 'Hausbank', 'HV Ring 12', 'AT611904300234573201', 'GIBAATWWXXX')",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '280000', 'Bank', 1, 0, '', 0)",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '500000', 'Instandhaltung', 1, 20, '250000', 0)",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '250000', 'Vorsteuer', 1, 0, '', 0)",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '580000', 'Skontoertrag', 1, 20, '250000', 0)",
+            "INSERT INTO AllgEinstellungen (AllgEinstNr, AllgEinstWert, AllgEinstText) VALUES (87, '580000', 'Überweis.Erfassen Skonto-Kontonr-Objekte(f.Buchart 1)')",
             "UPDATE AllgMandDaten SET MandName = 'HV Muster', MandName2 = '', MandName3 = '', MandAnschrift = 'Ring 1', MandNation = '', MandPlz = '1010', MandOrt = 'Wien'")
         host.Controls.Add(tabForms)
         host.Show()
+        ' Every message box is confirmed (Yes/OK) and its text kept; the print dialog prints.
+        AddHandler Application.Idle, AddressOf Antworten
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        RemoveHandler Application.Idle, AddressOf Antworten
         host.Dispose()
+    End Sub
+
+    Private Sub Antworten(sender As Object, e As EventArgs)
+        Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso (f.GetType().Name = "MessageBoxForm" OrElse TypeOf f Is hvwPrintDialog))
+        If dlg Is Nothing Then Return
+        If TypeOf dlg Is hvwPrintDialog Then
+            CType(dlg.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
+        Else
+            Meldungen.Add(String.Join(" ", dlg.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(dlg)))))
+            CType(dlg.Controls.Cast(Of Control).First(Function(c) c.Text = "Yes" Or c.Text = "OK"), Button).PerformClick()
+        End If
     End Sub
 
     Private Sub Sql(ParamArray befehle() As String)
@@ -50,165 +71,177 @@ Public Class UeberweisTests
         Next
     End Sub
 
-    Private Shared Sub Verlassen(feld As Control, Optional text As String = Nothing)
-        If text IsNot Nothing Then feld.Text = text
-        GetType(Control).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(feld, {EventArgs.Empty})
-        GetType(Control).GetMethod("OnValidating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(feld, {New CancelEventArgs})
-    End Sub
+    Private Function Zeilen(abfrage As String) As String()
+        Return mand.abfrageAusführen(abfrage).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
+    End Function
+
+    Private Function Oeffnen(Of T As hvwStandardForm)(frm As T, Optional titel As String = Nothing) As T
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, If(titel, frm.Text))
+        Return frm
+    End Function
 
     Private Shared Function Feld(frm As Form, name As String) As Control
         Return frm.Controls.Find(name, True)(0)
     End Function
 
-    <Fact>
-    Public Sub Erfassen_SchreibtGueltigeUeberweisung()
-        Dim frm As New frmÜberweis With {.bBeginnMitNeuer = False, .bVorrÜberw = False}
-        Dialoge.Beantworten("MessageBoxForm", "Yes")
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "Überweisungen erfassen, ändern")
-        Verlassen(Feld(frm, "inpUeZpflBankKonr"), "234573201")
-        Assert.Equal("20111", Feld(frm, "inpUeZpflBankltz").Text)
-        Assert.Equal("2800", Feld(frm, "inpUeGegKtonr").Text)
-        Verlassen(Feld(frm, "inpUeEmpfBankltz"), "32000")
-        Verlassen(Feld(frm, "inpUeEmpfBankkonr"), "12345864")
-        Assert.Equal("300001", Feld(frm, "inpUeEmpfKreditNr").Text)
-        Assert.Equal("AT483200000012345864", Feld(frm, "inpUeEmpfIBAN").Text)
-        Verlassen(Feld(frm, "inpUeKtonr"), "5000")
-        Verlassen(Feld(frm, "inpUeRechnugsBetr"), "1200,00")
-        Verlassen(Feld(frm, "inpUeEmpfBankKonrBez"), "Huber Installationen")
-        Verlassen(Feld(frm, "inpUeKurzText"), "Rechnung 4711")
-        Verlassen(Feld(frm, "inpUeBuText1"), "Rechnung 4711 Huber")
-        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
-        Dim ue = mand.abfrageAusführen("SELECT * FROM Überweisungen").Rows(0)
-        For Each c As DataColumn In ue.Table.Columns
-            Console.WriteLine(c.ColumnName & "=" & ue(c).ToString)
-        Next
-        Assert.Equal(1, CInt(ue("UeIstValid")))
+    ' Typing into a field and leaving it with Tab: Leave, then Validating.
+    Private Shared Sub Eingeben(frm As Form, name As String, text As String)
+        Dim f = Feld(frm, name)
+        f.Text = text
+        GetType(Control).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+        GetType(Control).GetMethod("OnValidating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New CancelEventArgs})
     End Sub
+
+    Private Shared Sub Klicken(frm As Form, name As String)
+        CType(Feld(frm, name), Button).PerformClick()
+    End Sub
+
     Private Sub Ueberweisung(nr As Integer, Optional aktiv As Integer = 0, Optional merkmal As String = "", Optional tabelle As String = "Überweisungen")
         Sql("INSERT INTO " & tabelle & " (UeNr, UeAktivKz, UeDurchfMerkmal, UeZpflBankltz, UeZpflBankkonr, UeZpflBIC, UeZpflIBAN, UeDatum, UeEmpfKreditNr, UeEmpfBankltz, UeEmpfBankkonr, UeEmpfName, UeEmpfBankkonrBez, UeEmpfBIC, UeEmpfIBAN, UeBetrag, UeKurztext, UeKundendaten, UeButext1, UeButext2, UeBuchArt, UeJournalNr, UeGegKtonr, UeKtonr, UeKreditKtoNr, UeObnr, UeUstproz, UeUstBetrag, UeSktoproz, UeSktoBetrag, UeBelegNr, UeSktoKz, UeIstValid) " &
-            "VALUES (" & nr & ", " & aktiv & ", '" & merkmal & "', 20111, 234573201, 'GIBAATWWXXX', 'AT611904300234573201', '2024-03-15 00:00:00', 300001, 32000, 12345864, 'Installateur Huber', 'Huber Installationen', 'RLNWATWWXXX', 'AT483200000012345864', 1200, 'Rechnung 47" & nr & "', '', 'Rechnung Huber', '', 0, 0, '2800', '5000', '', 12, 20, 200, 0, 0, " & nr & ", 0, 1)")
+            "VALUES (" & nr & ", " & aktiv & ", '" & merkmal & "', 20111, 234573201, 'GIBAATWWXXX', 'AT611904300234573201', '2024-03-15 00:00:00', 300001, 32000, 12345864, 'Installateur Huber', 'Huber Installationen', 'RLNWATWWXXX', 'AT483200000012345864', " & nr * 100 & ", 'Rechnung " & nr & "', '', 'Rechnung Huber', '', 0, 0, '280000', '500000', '', 12, 20, " & nr * 100 \ 6 & ", 0, 0, " & nr & ", 0, 1)")
         Sql("INSERT INTO " & If(tabelle = "Überweisungen", "ÜberwTexte", "VorrÜberwTexte") & " (UtUeNr, UtTextNr, UtTextzeile) VALUES (" & nr & ", 1, 'Zusatztext " & nr & "')")
     End Sub
 
-    Private Sub Drucken(druck As Action)
-        Dim antworten As EventHandler = Sub()
-                                            Dim dlg = Application.OpenForms.OfType(Of hvwPrintDialog).FirstOrDefault(Function(f) f.Visible)
-                                            If dlg IsNot Nothing Then CType(dlg.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
-                                        End Sub
-        AddHandler Application.Idle, antworten
-        druck()
-        RemoveHandler Application.Idle, antworten
+    ' A new transfer from the house bank account to a creditor's bank account; the form fills bank, BIC, IBAN and accounts.
+    Private Function NeueUeberweisung(Optional vorrat As Boolean = False, Optional kontoBez As String = "Huber Installationen") As frmÜberweis
+        Dim frm = Oeffnen(New frmÜberweis With {.bBeginnMitNeuer = False, .bVorrÜberw = vorrat})
+        If vorrat Then Eingeben(frm, "inpUeDurchfMerkmal", "miete")
+        Eingeben(frm, "inpUeZpflBankKonr", "234573201")
+        Eingeben(frm, "inpUeEmpfBankltz", "32000")
+        Eingeben(frm, "inpUeEmpfBankkonr", "12345864")
+        Eingeben(frm, "inpUeKtonr", "500000")
+        Eingeben(frm, "inpUeRechnugsBetr", "1200,00")
+        Eingeben(frm, "inpUeEmpfBankKonrBez", kontoBez)
+        Eingeben(frm, "inpUeKurzText", "Rechnung 4711")
+        Eingeben(frm, "inpUeBuText1", "Rechnung 4711 Huber")
+        Return frm
+    End Function
+
+    Private Const Gespeichert As String = "SELECT UeNr, UeZpflBankltz, UeZpflBIC, UeZpflIBAN, UeGegKtonr, UeObnr, UeEmpfKreditNr, UeEmpfName, UeEmpfBIC, UeEmpfIBAN, UeBetrag, UeKtonr, UeUstKonr, UeUstBetrag, UeIstValid FROM "
+
+    <Fact>
+    Public Sub Erfassen_SpeichertGueltigeUeberweisungMitHausbankUndKreditor()
+        NeueUeberweisung().tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"1|20111|GIBAATWWXXX|AT611904300234573201|280000|12|300001|Installateur Huber|RLNWATWWXXX|AT483200000012345864|1200|500000|250000|200|1"}, Zeilen(Gespeichert & "Überweisungen"))
     End Sub
 
     <Fact>
-    Public Sub Ausgabe_SchreibtDatentraegerUndMarkiert()
+    Public Sub VorratErfassen_SpeichertPaketInGrossschrift()
+        NeueUeberweisung(vorrat:=True).tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"MIETE|1"}, Zeilen("SELECT UeDurchfMerkmal, UeIstValid FROM VorrÜberweisungen"))
+    End Sub
+
+    ' Every mandatory field is checked before a transfer counts as valid: without the recipient's account name it stays open.
+    <Fact>
+    Public Sub Erfassen_OhneKontobezeichnungBleibtUngueltig()
+        NeueUeberweisung(kontoBez:="").tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"0"}, Zeilen("SELECT UeIstValid FROM Überweisungen"))
+    End Sub
+
+    ' A positive discount is a percentage of the invoice, a negative one an amount; the transfer is the invoice less it.
+    <Fact>
+    Public Sub Erfassen_SkontoMindertUeberweisungsbetrag()
+        Dim frm = NeueUeberweisung()
+        Eingeben(frm, "inpUeSktoProz", "2")
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"1176|2|-24|0"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
+        Eingeben(frm, "inpUeSktoProz", "-50")
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"1150|4,17|-50|1"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
+    End Sub
+
+    <Fact>
+    Public Sub Bildanzeige_ZeigtOffeneUeberweisungenUndVorraete()
+        Ueberweisung(1)
+        Ueberweisung(2, 1, "UE150548.txt")
+        Ueberweisung(3, 0, "MIETE", "VorrÜberweisungen")
+        For Each vorrat In {False, True}
+            Dim frm = Oeffnen(New frmBildanzeige With {.VorrÜberw = vorrat}, If(vorrat, "Vorratsüberweisungen Bildanzeige", "Erfasste Überweisungen Bildanzeige"))
+            Dim grid = CType(Feld(frm, "gridÜberweis"), DataGridView)
+            Assert.Equal(1, grid.RowCount)
+            Assert.Equal(If(vorrat, "3", "1"), grid.Rows(0).Cells(0).Value.ToString)
+            Assert.Equal(If(vorrat, "300,00", "100,00"), Feld(frm, "lblÜberweisSummeBrutto").Text)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Reaktivieren_GibtAusgegebenesPaketWiederFrei()
+        Ueberweisung(1, 1, "UE150548.txt")
+        Klicken(Oeffnen(New frmReaktivieren), "cmdOK")
+        Assert.Equal({"|0|0"}, Zeilen("SELECT UeDurchfMerkmal, UeAktivKz, UeJournalNr FROM Überweisungen"))
+    End Sub
+
+    <Fact>
+    Public Sub Listendruck_DrucktOffeneUeberweisungen()
+        Ueberweisung(1)
+        Ueberweisung(2, 1, "UE150548.txt")
+        Klicken(Oeffnen(New frmÜberweisListe), "DruckStarten")
+        Dim liste = File.ReadAllLines(Path.Combine(ordner, "ÜberweisListe.txt"))
+        Assert.Equal("20111;00234573201;15.03.24;100;0,00;100,00;Huber Installationen;Rechnung 1;00012;1", liste.Last)
+    End Sub
+
+    <Fact>
+    Public Sub Belege_DruckenDasAusgegebenePaket()
+        Ueberweisung(1, 1, "UE150548.txt")
+        Klicken(Oeffnen(New frmBeleg), "Button3")
+        Assert.Contains("15.03.2024 00:00:00;Erste Bank der oesterreichischen Sparkassen;20111;00012345864;32000;Huber Installationen;Rechnung 1;00012;100;00234573201;20111;HV Ring 12;0",
+                        File.ReadAllLines(Path.Combine(ordner, "ÜberweisBelege.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub VorratAbrufen_LegtUeberweisungenMitTextenAn()
+        Ueberweisung(1)
+        Ueberweisung(5, 0, "MIETE", "VorrÜberweisungen")
+        Dim frm = Oeffnen(New frmVorratsÜberweisAbrufen)
+        Feld(frm, "inpÜberwDatum").Text = "01.04.2024"
+        Klicken(frm, "cmdOk")
+        Assert.Equal({"2|01.04.2024 00:00:00|MIETE|500|1|Zusatztext 5"}, Zeilen("SELECT UeNr, UeDatum, UeVorratPaket, UeBetrag, UeIstValid, UtTextzeile FROM Überweisungen INNER JOIN ÜberwTexte ON UtUeNr = UeNr WHERE UeNr = 2"))
+    End Sub
+
+    ' A package already retrieved and not yet issued counts as a second retrieval; confirming the warning cancels it.
+    <Fact>
+    Public Sub VorratAbrufen_ZweiterAbrufWirdAbgebrochen()
+        Ueberweisung(5, 0, "MIETE", "VorrÜberweisungen")
+        Dim frm = Oeffnen(New frmVorratsÜberweisAbrufen)
+        Klicken(frm, "cmdOk")
+        Klicken(frm, "cmdOk")
+        Assert.Single(Zeilen("SELECT UeNr FROM Überweisungen"))
+        Assert.Contains(Meldungen, Function(m) m.Contains("Wahrscheinlich Mehrfachabruf"))
+    End Sub
+
+    <Fact>
+    Public Sub Buchen_BuchtAusgegebenesPaketUndDrucktJournal()
+        ' The year's booking table as "Neues Buchungsjahr erstellen" (hvwJahrÜb) creates it.
+        Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
+            " BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer," &
+            " BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long," &
+            " Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
+        Ueberweisung(12, 1, "UE150548.txt")
+        Dim frm = Oeffnen(New frmÜberwBuchen)
+        Feld(frm, "inpVerbuchungsDatum").Text = "31.03.2024"
+        Klicken(frm, "cmdOk")
+        Assert.Equal({"250000|200|S|280000", "280000|1200|H|500000", "500000|1000|S|280000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Equal({"1"}, Zeilen("SELECT UeJournalNr FROM Überweisungen"))
+        Assert.Equal(4, File.ReadAllLines(Path.Combine(ordner, "BuJournal DirBu.txt")).SkipWhile(Function(z) Not z.StartsWith("JBuObjNr")).Count)
+    End Sub
+
+    <Fact>
+    Public Sub Ausgabe_SchreibtDatentraegerUndSepaDateiUndMarkiertDieUeberweisungen()
         Ueberweisung(1)
         Ueberweisung(2)
-        Dim frm As New frmÜberwAusgabe
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "Überweisungen Ausgabe auf Normdatenträger")
+        Dim frm = Oeffnen(New frmÜberwAusgabe)
         Feld(frm, "inpBankltz").Text = "20111"
-        Drucken(Sub() CType(Feld(frm, "cmdOk"), Button).PerformClick())
-        For Each f In Directory.GetFiles(ordner)
-            Console.WriteLine(f)
+        Klicken(frm, "cmdOk")
+        Dim datei = Directory.GetFiles(ordner, "UV*.txt").Single()
+        Dim sätze = File.ReadAllLines(datei)
+        Assert.Equal({"00", "01", "02", "03", "01", "02", "03", "99"}, sätze.Select(Function(z) z.Substring(118, 2)))
+        Assert.Equal("00000010000", sätze(1).Substring(5, 11))
+        Dim merkmal = "UE" & Path.GetFileName(datei).Substring(2)
+        Dim xml = File.ReadAllText(Path.Combine(ordner, Path.ChangeExtension(merkmal, ".xml")))
+        For Each teil In {"<NbOfTxs>2</NbOfTxs>", "<CtrlSum>300.00</CtrlSum>", "<IBAN>AT611904300234573201</IBAN>", "<IBAN>AT483200000012345864</IBAN>", "<Nm>INSTALLATEUR HUBER</Nm>"}
+            Assert.Contains(teil, xml)
         Next
-        For Each f In Directory.GetFiles(ordner, "U*")
-            Console.WriteLine(File.ReadAllText(f))
-        Next
-        For Each r As DataRow In mand.abfrageAusführen("SELECT UeNr, UeDurchfMerkmal, UeAktivKz FROM Überweisungen").Rows
-            Console.WriteLine(String.Join(";", r.ItemArray))
-        Next
-    End Sub
-
-    <Fact>
-    Public Sub Bildanzeige()
-        Ueberweisung(1)
-        Dim frm As New frmBildanzeige With {.VorrÜberw = False}
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "x")
-        Dim g = CType(Feld(frm, "gridÜberweis"), DataGridView)
-        Console.WriteLine("Zeilen " & g.RowCount & " " & Feld(frm, "lblÜberweisSummeNetto").Text & " " & String.Join("|", g.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value)))
-    End Sub
-
-    <Fact>
-    Public Sub Liste()
-        Ueberweisung(1)
-        Dim frm As New frmÜberweisListe
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "x")
-        Drucken(Sub() CType(Feld(frm, "DruckStarten"), Button).PerformClick())
-        For Each f In Directory.GetFiles(ordner, "*.txt")
-            Console.WriteLine(f & vbLf & File.ReadAllText(f))
-        Next
-    End Sub
-
-    <Fact>
-    Public Sub Beleg()
-        Ueberweisung(1, 1, "UE150548.txt")
-        Dim frm As New frmBeleg
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "x")
-        Dialoge.Beantworten("MessageBoxForm", "OK")
-        Drucken(Sub() CType(Feld(frm, "Button3"), Button).PerformClick())
-        For Each f In Directory.GetFiles(ordner, "*.txt")
-            Console.WriteLine(f & vbLf & File.ReadAllText(f))
-        Next
-    End Sub
-
-    <Fact>
-    Public Sub Reaktivieren()
-        Ueberweisung(1, 1, "UE150548.txt")
-        Dim frm As New frmReaktivieren
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "x")
-        Dialoge.Beantworten("MessageBoxForm", "OK")
-        CType(Feld(frm, "cmdOK"), Button).PerformClick()
-        For Each r As DataRow In mand.abfrageAusführen("SELECT UeNr, UeDurchfMerkmal, UeAktivKz FROM Überweisungen").Rows
-            Console.WriteLine(String.Join(";", r.ItemArray))
-        Next
-    End Sub
-
-    <Fact>
-    Public Sub VorratAbrufen()
-        Ueberweisung(5, 0, "MIETE", "VorrÜberweisungen")
-        Ueberweisung(1)
-        Dim frm As New frmVorratsÜberweisAbrufen
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "x")
-        Feld(frm, "inpÜberwDatum").Text = "01.04.2024"
-        Dialoge.Beantworten("MessageBoxForm", "OK")
-        CType(Feld(frm, "cmdOk"), Button).PerformClick()
-        For Each r As DataRow In mand.abfrageAusführen("SELECT UeNr, UeDatum, UeVorratPaket, UeBetrag, UeIstValid FROM Überweisungen").Rows
-            Console.WriteLine(String.Join(";", r.ItemArray))
-        Next
-        For Each r As DataRow In mand.abfrageAusführen("SELECT * FROM ÜberwTexte").Rows
-            Console.WriteLine(String.Join(";", r.ItemArray))
-        Next
-    End Sub
-
-    <Fact>
-    Public Sub Buchen()
-        Ueberweisung(1, 1, "UE150548.txt")
-        Dim frm As New frmÜberwBuchen
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "x")
-        Feld(frm, "inpVerbuchungsDatum").Text = "31.03.2024"
-        Dialoge.Beantworten("MessageBoxForm", "OK")
-        Dim h As EventHandler = Sub()
-                                    Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "MessageBoxForm")
-                                    If f Is Nothing Then Return
-                                    Console.WriteLine("MSG: " & String.Join("|", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
-                                    Dim b = f.Controls.Cast(Of Control).FirstOrDefault(Function(c) c.Text = "Yes" Or c.Text = "OK")
-                                    If b IsNot Nothing Then CType(b, Button).PerformClick()
-                                End Sub
-        AddHandler Application.Idle, h
-        Drucken(Sub() CType(Feld(frm, "cmdOk"), Button).PerformClick())
-        RemoveHandler Application.Idle, h
-        For Each r As DataRow In mand.abfrageAusführen("SELECT UeNr, UeJournalNr FROM Überweisungen").Rows
-            Console.WriteLine(String.Join(";", r.ItemArray))
-        Next
-        For Each t In {"KreditorenBuchungen", "ObjKanzleiBuchungen", "BhJahresDaten"}
-            Dim d = mand.abfrageAusführen("SELECT * FROM " & t)
-            If d Is Nothing Then Continue For
-            For Each r As DataRow In d.Rows
-                Console.WriteLine(t & ": " & String.Join(";", r.ItemArray))
-            Next
-        Next
-        For Each f In Directory.GetFiles(ordner, "*.txt")
-            Console.WriteLine(f & vbLf & File.ReadAllText(f))
-        Next
+        Assert.Equal({merkmal & "|1", merkmal & "|1"}, Zeilen("SELECT UeDurchfMerkmal, UeAktivKz FROM Überweisungen"))
+        Assert.Contains("1;00234573201;00000001;300,00;2", File.ReadAllLines(Path.Combine(ordner, "ÜberwAusgabe.txt")))
     End Sub
 End Class

@@ -443,12 +443,12 @@ ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbAusgabeNr INT;
 ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbKorrKz TEXT(1);
 ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbFremdWae CURRENCY;
 ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbFremdWaeKZ TEXT(3);
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN Zeitstempel DATE;
+ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubZeitstempel DATE;
 ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbKreisNr INT;
 ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbLoeschPos INT;
 ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbRollNr INT;
 ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbUeberleitungKZ INT;
-CREATE TABLE BhJahresDaten (BhJahr INT, BhJournalNr INT, BhBuletzteAusgabeAuswahlDatum DATE, BhBuAusgabeNr INT, BhJournalÜbSpezifikation TEXT(50), BhJournalArt INT, BhJournaldatum DATE, BhJahrMaxNr INT, BhJournalObjNr INT, BhJournalZeit TEXT(8), BhJournalObjSub INT);
+CREATE TABLE BhJahresDaten (BhJahr INT, BhJournalNr INT, BhJournaldatum DATE, BhJournalArt INT, BhJournalÜbSpezifikation TEXT(50), BhBuAusgabeNr INT, BhBuletzteAusgabeAuswahlDatum DATE, BhJahrMaxNr INT, BhJournalObjNr INT, BhJournalZeit TEXT(8), BhJournalObjSub INT);
 CREATE TABLE BestandnehmerSalden (BsObjNr INT, BsBeNr INT, BsBnNr INT, BsBuNr INT);
 CREATE TABLE SubBestandnehmerSalden (SubBsObjNr INT, SubBsBeNr INT, SubBsSubBnNr INT, SubBsBuNr INT);
 CREATE TABLE HeSalden (HsObjNr INT, HsHeNr INT, HsBuNr INT);
@@ -556,12 +556,61 @@ ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarArt INT;
 ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarProz DOUBLE;
 ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarBetr CURRENCY;
 ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarBttoBetr CURRENCY;
--- veldeTor: erfasste und Vorrats-Überweisungen mit ihren Zusatztexten (UeSktoKz, UeIstValid und UeEmpfObjNr … kommen mit den Updates).
+-- veldeTor: erfasste und Vorrats-Überweisungen mit ihren Zusatztexten (UeSktoKz, UeIstValid und bei Überweisungen UeEmpfObjNr … kommen mit den Updates).
 CREATE TABLE Überweisungen (UeNr INT, UeAktivKz INT, UeDurchfMerkmal TEXT(30), UeZpflBankltz INT, UeZpflBankkonr DOUBLE, UeZpflBIC TEXT(11), UeZpflIBAN TEXT(34), UeDatum DATE, UeFälligDatum DATE, UeEmpfKreditNr INT, UeEmpfBankltz INT, UeEmpfBankkonr DOUBLE, UeEmpfName TEXT(50), UeEmpfBankkonrBez TEXT(50), UeEmpfBIC TEXT(11), UeEmpfIBAN TEXT(34), UeBetrag CURRENCY, UeKurztext TEXT(28), UeKundendaten TEXT(12), UeByteanzahl INT, UeButext1 TEXT(80), UeButext2 TEXT(80), UeVorratPerKz INT, UeVorratPaket TEXT(30), UeReNr TEXT(12), UeVorratNr INT, UeBuchArt INT, UeJournalNr INT, UeGegKtonr TEXT(10), UeKtonr TEXT(10), UeKreditKtoNr TEXT(10), UeSktoKonr TEXT(10), UeUstKonr TEXT(10), UeObnr INT, UeUstproz DOUBLE, UeUstBetrag CURRENCY, UeSktoproz DOUBLE, UeUstDirektEingabeKz INT, UeSktoBetrag CURRENCY, UeUmlEmpfKonr TEXT(10), UeUmlEmpfUstKonr TEXT(10), UeUmlEmpfUstKonrUstproz DOUBLE, UeUmlGemeinsProz DOUBLE, UeBelegNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (UeNr));
-CREATE TABLE VorrÜberweisungen (UeNr INT, UeAktivKz INT, UeDurchfMerkmal TEXT(30), UeZpflBankltz INT, UeZpflBankkonr DOUBLE, UeZpflBIC TEXT(11), UeZpflIBAN TEXT(34), UeDatum DATE, UeFälligDatum DATE, UeEmpfKreditNr INT, UeEmpfBankltz INT, UeEmpfBankkonr DOUBLE, UeEmpfName TEXT(50), UeEmpfBankkonrBez TEXT(50), UeEmpfBIC TEXT(11), UeEmpfIBAN TEXT(34), UeBetrag CURRENCY, UeKurztext TEXT(28), UeKundendaten TEXT(12), UeByteanzahl INT, UeButext1 TEXT(80), UeButext2 TEXT(80), UeVorratPerKz INT, UeVorratPaket TEXT(30), UeReNr TEXT(12), UeVorratNr INT, UeBuchArt INT, UeJournalNr INT, UeGegKtonr TEXT(10), UeKtonr TEXT(10), UeKreditKtoNr TEXT(10), UeSktoKonr TEXT(10), UeUstKonr TEXT(10), UeObnr INT, UeUstproz DOUBLE, UeUstBetrag CURRENCY, UeSktoproz DOUBLE, UeUstDirektEingabeKz INT, UeSktoBetrag CURRENCY, UeUmlEmpfKonr TEXT(10), UeUmlEmpfUstKonr TEXT(10), UeUmlEmpfUstKonrUstproz DOUBLE, UeUmlGemeinsProz DOUBLE, UeBelegNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (UeNr));
+CREATE TABLE VorrÜberweisungen (UeNr INT, UeAktivKz INT, UeDurchfMerkmal TEXT(30), UeZpflBankltz INT, UeZpflBankkonr DOUBLE, UeZpflBIC TEXT(11), UeZpflIBAN TEXT(34), UeDatum DATE, UeFälligDatum DATE, UeEmpfKreditNr INT, UeEmpfBankltz INT, UeEmpfBankkonr DOUBLE, UeEmpfName TEXT(50), UeEmpfBankkonrBez TEXT(50), UeEmpfBIC TEXT(11), UeEmpfIBAN TEXT(34), UeBetrag CURRENCY, UeKurztext TEXT(28), UeKundendaten TEXT(12), UeByteanzahl INT, UeButext1 TEXT(80), UeButext2 TEXT(80), UeVorratPerKz INT, UeVorratPaket TEXT(30), UeReNr TEXT(12), UeVorratNr INT, UeBuchArt INT, UeJournalNr INT, UeGegKtonr TEXT(10), UeKtonr TEXT(10), UeKreditKtoNr TEXT(10), UeSktoKonr TEXT(10), UeUstKonr TEXT(10), UeObnr INT, UeUstproz DOUBLE, UeUstBetrag CURRENCY, UeSktoproz DOUBLE, UeUstDirektEingabeKz INT, UeSktoBetrag CURRENCY, UeUmlEmpfKonr TEXT(10), UeUmlEmpfUstKonr TEXT(10), UeUmlEmpfUstKonrUstproz DOUBLE, UeUmlGemeinsProz DOUBLE, UeBelegNr INT, UeEmpfObjNr INT, UeEmpfBeNr INT, UeEmpfBnNr INT, UeEmpfHeNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (UeNr));
 CREATE TABLE ÜberwTexte (UtUeNr INT, UtTextNr INT, UtTextzeile TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (UtUeNr, UtTextNr));
 CREATE TABLE VorrÜberwTexte (UtUeNr INT, UtTextNr INT, UtTextzeile TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (UtUeNr, UtTextNr));
 -- hvwBkAbr: Kontenzuordnung der BK-Blöcke je Objekt (Mieter/Eigentümer, auslassen, Verrechnungs- und Saldokonto) und die Blockart der Ergebnisse.
 CREATE TABLE ObjKontenZuord (OkObjNr INT, OkPos INT, OkPosArt INT, OkPosAuslassen INT, OkKontoNr00v TEXT(10), OkKontoNr00s TEXT(10), CONSTRAINT PrimaerSchluessel PRIMARY KEY (OkObjNr, OkPos));
 ALTER TABLE AbrErgebnisse ADD COLUMN AbrBkBlockArt INT;
 ALTER TABLE AbrErgebnisse ADD COLUMN AbrVoUebernahmeDatum DATE;
+-- hvwHilfsprogramme: Tabellen, die das Löschen/Wiederherstellen von Objekt, Bestandseinheit, (Sub-)Bestandnehmer und Hauseigentümer mitnimmt (Stand 51; die Filterspalten).
+CREATE TABLE Darlehen (DaObjNr INT, DaDaNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (DaObjNr, DaDaNr));
+CREATE TABLE HeNachdrucke (HeNaObjNr INT, HeNaHonKz INT, HeNaObjStatus DATE, HeNaHonArt INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HeNaObjNr, HeNaHonKz, HeNaObjStatus, HeNaHonArt));
+CREATE TABLE ObjBkBlockTexte (OtObjNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (OtObjNr));
+CREATE TABLE BeAusstattung (ObjNr INT, BeNr INT, gueltigAb DATE, PRIMARY KEY (ObjNr, BeNr, gueltigAb));
+CREATE TABLE BeBkBlockSalden (BksObjNr INT, BksBeNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BksObjNr, BksBeNr));
+CREATE TABLE BeAbrSalden (AsObjNr INT, AsBeNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (AsObjNr, AsBeNr));
+CREATE TABLE Rechnungsnummern (REObjNr INT, REBeNr INT, REBnNr INT, REReNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (REObjNr, REBeNr, REBnNr, REReNr));
+CREATE TABLE SubBeWertsDaten (SubBeWsObjNr INT, SubBeWsBeNr INT, SubBeWsSubBnNr INT, SubBeWsPoNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubBeWsObjNr, SubBeWsBeNr, SubBeWsSubBnNr, SubBeWsPoNr));
+CREATE TABLE SubBeWertsBriefe1 (SubIvObjNr INT, SubIvBeNr INT, SubIvSubBnNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubIvObjNr, SubIvBeNr, SubIvSubBnNr));
+CREATE TABLE SubBeWertsBriefe2 (SubIv2ObjNr INT, SubIv2BeNr INT, SubIv2SubBnNr INT, SubIv2PoNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubIv2ObjNr, SubIv2BeNr, SubIv2SubBnNr, SubIv2PoNr));
+-- hvwHilfsprogramme (Monats-Überleitung rücksetzen): Datum und Monatsstatus der letzten Monats-Überleitung je Objekt.
+ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbDurchfDatum DATE;
+ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbStatusDatum DATE;
+-- hvwMonÜb (Monatswechsel): Kontozuordnung der Honorare im Objekt, erstes Restguthaben-Protokoll, Honorar-Nachdrucke (Stand 51).
+ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto18 TEXT(10);
+ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto19 TEXT(10);
+ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto20 TEXT(10);
+ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto21 TEXT(10);
+ALTER TABLE ObjDaten ADD COLUMN ObjErstesRestguthabenLogDatum DATE;
+ALTER TABLE HeNachdrucke ADD COLUMN HeNaProz REAL;
+ALTER TABLE HeNachdrucke ADD COLUMN HeNaBetrag CURRENCY;
+ALTER TABLE HeNachdrucke ADD COLUMN HeNaSumme CURRENCY;
+-- hvwHilfsprogramme: die Schlüssel der Buchungs-, Salden- und Postentabellen (Jet schreibt Änderungen über den CommandBuilder nur mit Schlüssel; vgl. Update 55, 108, 114), die das Löschen und Wiederherstellen kopiert und die Rollung ändert.
+CREATE TABLE BestandnehmerBuchungen_Neu (BbObjNr INT, BbBeNr INT, BbBnNr INT, BbDatum DATE, BbBelegNr INT, BbNr INT, BbBetrag CURRENCY, BbSH TEXT(1), BbText1 TEXT(80), BbText2 TEXT(80), BbGegKontoNr TEXT(12), BbJournalNr INT, BbJournalPlazierungNr INT, BbSHVorzeichen INT, BbArt TEXT(4), BbHerkunft INT, BbAusgabeNr INT, BbKorrKz TEXT(1), BbFremdWae CURRENCY, BbFremdWaeKZ TEXT(3), Zeitstempel DATE, BbKreisNr INT, BbLoeschPos INT, BbRollNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr)); INSERT INTO BestandnehmerBuchungen_Neu SELECT * FROM BestandnehmerBuchungen; DROP TABLE BestandnehmerBuchungen; ALTER TABLE BestandnehmerBuchungen_Neu RENAME TO BestandnehmerBuchungen;
+CREATE TABLE BestandnehmerSalden_Neu (BsObjNr INT, BsBeNr INT, BsBnNr INT, BsBuNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BsObjNr, BsBeNr, BsBnNr)); INSERT INTO BestandnehmerSalden_Neu SELECT * FROM BestandnehmerSalden; DROP TABLE BestandnehmerSalden; ALTER TABLE BestandnehmerSalden_Neu RENAME TO BestandnehmerSalden;
+CREATE TABLE HeBuchungen_Neu (HbObjNr INT, HbHeNr INT, HbDatum DATE, HbBelegNr INT, HbNr INT, HbBetrag CURRENCY, HbSH TEXT(1), HbText1 TEXT(80), HbText2 TEXT(80), HbGegKontoNr TEXT(10), HbBeiblKz TEXT(1), HbJournalNr INT, HbJournalPlazierungNr INT, HbArt TEXT(4), HbSHVorzeichen INT, HbKorrKz TEXT(1), HbAusgabeNr INT, Zeitstempel DATE, HbKreisNr INT, HbLoeschPos INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HbObjNr, HbHeNr, HbDatum, HbBelegNr, HbNr)); INSERT INTO HeBuchungen_Neu SELECT * FROM HeBuchungen; DROP TABLE HeBuchungen; ALTER TABLE HeBuchungen_Neu RENAME TO HeBuchungen;
+CREATE TABLE HeSalden_Neu (HsObjNr INT, HsHeNr INT, HsBuNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HsObjNr, HsHeNr)); INSERT INTO HeSalden_Neu SELECT * FROM HeSalden; DROP TABLE HeSalden; ALTER TABLE HeSalden_Neu RENAME TO HeSalden;
+CREATE TABLE ObjKanzleiSalden_Neu (SsJJ INT, SsObjNr INT, SsKontoNr TEXT(10), SsBuNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SsJJ, SsObjNr, SsKontoNr)); INSERT INTO ObjKanzleiSalden_Neu SELECT * FROM ObjKanzleiSalden; DROP TABLE ObjKanzleiSalden; ALTER TABLE ObjKanzleiSalden_Neu RENAME TO ObjKanzleiSalden;
+CREATE TABLE ObjEntgPoDaten_Neu (ObjPoObjNr INT, ObjPoNr INT, ObjPoAbDatum DATE, ObjPoBisDatum DATE, ObjPoPlazierungNr INT, ObjPoSchlPos INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (ObjPoObjNr, ObjPoNr, ObjPoAbDatum)); INSERT INTO ObjEntgPoDaten_Neu SELECT * FROM ObjEntgPoDaten; DROP TABLE ObjEntgPoDaten; ALTER TABLE ObjEntgPoDaten_Neu RENAME TO ObjEntgPoDaten;
+-- hvwHilfsprogramme (Objekt-Bankkontobezeichnungen ändern): die Kurzbezeichnung des Mietkontos.
+ALTER TABLE ObjDaten ADD COLUMN ObjMikoKurzBez TEXT(20);
+-- hvwHilfsprogramme (Bestandnehmernummern überprüfen): die Spalten, die das Nachtragen einer fehlenden Bestandnehmernummer vom Vorgänger übernimmt.
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnGeschlKz INT;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnSaldo CURRENCY;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnMahnanzahl INT;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnMahnStatus INT;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnStundbetr CURRENCY;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnStundDatum DATE;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnVersandAdressZS INT;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnAnzMahnDru INT;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnSteuerNr TEXT(20);
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnReferat TEXT(10);
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnFaNr INT;
+ALTER TABLE BestandnehmerDaten ADD COLUMN BnVoranmPeriode INT;
+-- norsaRia: Artikelstamm, Aufträge (Kopf AfDaten, Positionen AbDaten) mit Fakturen-, Lieferschein- und Journalnummer; AfAdrNr kommt mit Update 73.
+CREATE TABLE ArDaten (ArKey TEXT(10), ArKurztext TEXT(40), ArText1 TEXT(80), ArText2 TEXT(80), ArText3 TEXT(80), ArEinhCode INT, ArArtikelPreis CURRENCY, ArArtikelEinstPreis CURRENCY, ArRabatt INT, ArNeuArKey TEXT(10), ArKontoNr TEXT(10), ArKontoNrKred TEXT(10), CONSTRAINT PrimaerSchluessel PRIMARY KEY (ArKey));
+CREATE TABLE AfDaten (AfBelegArtCode INT, AfAuftrNr INT, AfRechNr INT, AfLetztAbKeyNr INT, AfAbAnzEcht INT, AfAdKeyNr TEXT(50), AfLieferschNr INT, AfPaketpreisCode INT, AfPaketpreis CURRENCY, AfVersandartCode INT, AfVersandartText1 TEXT(80), AfVersandartText2 TEXT(80), AfVersandartText3 TEXT(80), AfVersandartText4 TEXT(80), AfVersandartText5 TEXT(80), AfLieferDatum DATE, AfFakturenDatum DATE, AfStornoAuftrNr INT, AfStornoKz INT, AfStornoRechNr INT, AfStornoRechDatum DATE, AfAuftrArtCode INT, AfAbSummenpreis CURRENCY, AfRabatt CURRENCY, AfAbSummenrabatt CURRENCY, AfZahlBedingCode INT, AfBuchungsNr INT, AfBuchungsArt INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (AfBelegArtCode, AfAuftrNr));
+CREATE TABLE AbDaten (AbBelegArtCode INT, AbAuftrNr INT, AbKeyNr INT, AbFortlNr INT, AbArtikelNr TEXT(10), AbBestArtikelMenge CURRENCY, AbLieferArtikelMenge CURRENCY, AbArtikelPreis CURRENCY, AbArtikelEinstPreis CURRENCY, AbKurztext TEXT(80), AbRabattKz TEXT(1), AbStornoAuftrNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (AbBelegArtCode, AbAuftrNr, AbKeyNr));

@@ -1,0 +1,439 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Threading
+Imports hvwHilfsprogramme
+Imports hvwDBCon
+Imports Xunit
+
+' The utilities as the main window opens them (New, FormÖffnen into a tab; init(Info) runs there).
+Public Class HilfsprogrammeTests
+    Implements IDisposable
+    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadDoc = ordner & "\hvwdok.mdb",
+        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .DBVersion = 51, .NotifyService = New NotifyIcon}
+    Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+    Private ReadOnly host As New Form
+    ' Message boxes on screen: the answer the test gives, and what they said.
+    Private antwort As DialogResult = DialogResult.Yes
+    Private ReadOnly meldungen As New List(Of String)
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        AddHandler Application.Idle, AddressOf Antworten
+        ' Updates 52, 54, 74 and 91 of the program (lanvoVan) make the deletion log and tables that a deletion takes along;
+        ' the booking year's table as the program makes it.
+        Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency, BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer, BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));",
+            "CREATE TABLE ObjLoeschung( LoeObjNr INTEGER, LoeBeNr INTEGER, LoeDatum DATE, UserName text(80), ComputerName text(80), PRIMARY KEY( LoeDatum ))",
+            "ALTER TABLE ObjLoeschung ADD COLUMN LoeObjMonStatus DATE",
+            "ALTER TABLE ObjLoeschung ADD COLUMN LoeKz TEXT(5)",
+            "CREATE TABLE BeWertsDaten(BeWsObjNr LONG, BeWsBeNr LONG, BeWsPoNr LONG, BeWsVariante LONG, BeWsIndexArt LONG, BeWsPrfMon LONG, BeWsLtztIndex CURRENCY, BeWsLtztIndexDatum DATE, BeWsTlProz CURRENCY, BeWsBlKz LONG, PRIMARY KEY(BeWsObjNr,BeWsBeNr,BeWsPoNr));",
+            "CREATE TABLE HeHonorare (HEHObjNr LONG, HEHBkHonorarArt LONG, HEHTypBK LONG, HEHBkAbDatum DATE, HEHBkHonorarBetr CURRENCY, HEHHeHonorarArt LONG, HEHTypHe LONG, HEHHEAbDatum DATE, HEHHeHonorarProz CURRENCY, HEHObjHeHonorarBetr CURRENCY, HEHObjHeHonorarBttoBetr CURRENCY,  CONSTRAINT PrimaerSchluessel  PRIMARY KEY (HEHObjNr,  HEHBkHonorarArt, HEHTypBK, HEHBkAbDatum,  HEHHeHonorarArt, HEHTypHe, HEHHEAbDatum));")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RemoveHandler Application.Idle, AddressOf Antworten
+        host.Dispose()
+        Info.NotifyService.Dispose()
+    End Sub
+
+    Private Sub Antworten(sender As Object, e As EventArgs)
+        ' Other dialogs (InputBox) keep their proposal: OK.
+        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name <> "MessageBoxForm").ToArray
+            f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "OK")?.PerformClick()
+        Next
+        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm").ToArray
+            meldungen.Add(f.Text & ": " & String.Join(" ", f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
+            Dim knopf = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = antwort.ToString)
+            If knopf Is Nothing Then f.Close() Else knopf.PerformClick()
+        Next
+    End Sub
+
+    Private Sub Sql(ParamArray befehle() As String)
+        For Each befehl In befehle
+            mand.abfrageAusführen(befehl)
+        Next
+    End Sub
+
+    Private Function Wert(sql As String, Optional pfad As String = Nothing) As String
+        Using con As New hvwDBConNET With {.pfad = If(pfad, Info.HvDbPfadMand)}
+            Dim dt = con.abfrageAusführen(sql)
+            Return If(dt.Rows.Count = 0, Nothing, String.Join("|", dt.Rows(0).ItemArray))
+        End Using
+    End Function
+
+    ' The address register as updates 52, 87 and 108 of the program (lanvoVan) make it.
+    Private Sub Adressstamm(ParamArray adressen() As String)
+        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
+            "ALTER TABLE AdressStamm ADD COLUMN AdrSubBnSammelkonto TEXT(10)",
+            "CREATE TABLE AdressStamm_InaktiveAdr( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(25), ADRMobilNr text(25), ADRFaxNr text(25), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, AdrMergedWithAdrNr LONG, PRIMARY KEY(ADRNummer))",
+            "ALTER TABLE AdressStamm_InaktiveAdr ADD COLUMN AdrSubBnSammelkonto TEXT(10)")
+        Sql(adressen.Select(Function(a) "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol, AdrEndDatum) VALUES (" & a & ", 0, #12/31/2999#)").ToArray)
+    End Sub
+
+    ' The restore database beside the client database (a copy of it, as the program's updates keep it).
+    Private Function Restore() As String
+        Directory.CreateDirectory(Path.Combine(ordner, "restore"))
+        File.Copy(Path.Combine(ordner, "hv01.mdb"), Path.Combine(ordner, "restore", "hv01.mdb"))
+        Return ordner & "\restore\hv01.mdb"
+    End Function
+
+    Private Function Öffnen(Of T As quariRa.hvwStandardForm)(frm As T) As T
+        Dim tabForms As New TabControl
+        host.Controls.Add(tabForms)
+        host.Show()
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, frm.GetType.Name)
+        Return frm
+    End Function
+
+    Private Shared Function Feld(frm As Form, name As String) As Control
+        Return frm.Controls.Find(name, True)(0)
+    End Function
+
+    ' Raises a control's event as the user's action does (Leave, Validated).
+    Private Shared Sub Auslösen(c As Control, ereignis As String)
+        GetType(Control).GetMethod("On" & ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ' Types into the field and leaves it.
+    Private Shared Sub Eingeben(frm As Form, name As String, text As String)
+        Feld(frm, name).Text = text
+        Auslösen(Feld(frm, name), "Leave")
+    End Sub
+
+    ' The object with its units, tenants and owners goes into the restore database and comes back from there.
+    <Fact>
+    Public Sub Objekt_LoeschenUndWiederherstellen()
+        Dim rest = Restore()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjAnschrift, ObjPlz, ObjOrt, ObjHvStatusDatum) VALUES (1, 'Haus 1', 'Gasse 1', '1010', 'Wien', #4/1/2024#)",
+            "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjAnschrift, ObjPlz, ObjOrt, ObjHvStatusDatum) VALUES (2, 'Haus 2', 'Gasse 2', '1010', 'Wien', #4/1/2024#)",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 1, 'Gasse 1')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
+            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName) VALUES (1, 1, 'Maier')")
+        Using frm = Öffnen(New frmObjLöschen)
+            Eingeben(frm, "inpObjNr", "1")
+            Assert.Equal("Haus 1", Feld(frm, "lblName").Text)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM ObjDaten WHERE ObjNummer = 1"))
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM BestandnehmerDaten"))
+        Assert.Equal("1|1|Huber", Wert("SELECT BnObjNr, BnBeNr, BnName FROM BestandnehmerDaten", rest))
+        Assert.Equal("Maier", Wert("SELECT HeName FROM HauseigentümerDaten", rest))
+        Assert.Equal("1|0|OBJ", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
+        Using frm = Öffnen(New frmObjWiederherstellen)
+            Dim grid = CType(Feld(frm, "gridGeloeschteObjekte"), DataGridView)
+            Assert.Equal("1", grid.Rows(0).Cells(0).Value)
+            grid.ClearSelection()
+            grid.Rows(0).Selected = True
+            Assert.True(Feld(frm, "cmdStart").Enabled, String.Join(vbLf, meldungen))
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("1|1|Huber", Wert("SELECT BnObjNr, BnBeNr, BnName FROM BestandnehmerDaten"))
+        Assert.Equal("Haus 1", Wert("SELECT ObjBezeichnung FROM ObjDaten WHERE ObjNummer = 1"))
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM ObjDaten", rest))
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM ObjLoeschung"))
+        Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+    ' A unit goes with its tenants into the restore database (the other unit stays) and comes back while the
+    ' object's month status is the one logged at deletion.
+    <Fact>
+    Public Sub Bestandseinheit_LoeschenUndWiederherstellen()
+        Dim rest = Restore()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (1, 'Haus 1', #4/1/2024#)",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1', '1010', 'Wien')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 2, 'Gasse 1')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')")
+        Using frm = Öffnen(New frmBeLöschen)
+            Eingeben(frm, "inpObjNr", "1")
+            Eingeben(frm, "inpBeNr", "1")
+            Assert.Equal("Gasse 1 Tür: 1, 1010 Wien", Feld(frm, "lblAnschrift").Text)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("2", Wert("SELECT BeBeNr FROM BestandseinheitsDaten"))
+        Assert.Equal("Berger", Wert("SELECT BnName FROM BestandnehmerDaten"))
+        Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten", rest))
+        Using frm = Öffnen(New frmBeWiederherstellen)
+            Dim grid = CType(Feld(frm, "gridGeloeschteObjekte"), DataGridView)
+            grid.ClearSelection()
+            grid.Rows(0).Selected = True
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("2", Wert("SELECT COUNT(*) FROM BestandnehmerDaten"))
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM BestandseinheitsDaten", rest))
+        Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+
+    ' An owner goes into the restore database and comes back from there.
+    <Fact>
+    Public Sub Hauseigentuemer_LoeschenUndWiederherstellen()
+        Dim rest = Restore()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (1, 'Haus 1', #4/1/2024#)",
+            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeStrasse, HePlz, HeOrt) VALUES (1, 1, 'Maier', 'Weg 2', 1010, 'Wien')",
+            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName) VALUES (1, 2, 'Gruber')",
+            "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBetrag) VALUES (1, 1, #3/1/2024#, 100)")
+        Using frm = Öffnen(New frmHeLöschen)
+            Eingeben(frm, "inpObjNr", "1")
+            Eingeben(frm, "inpBeNr", "1")
+            Assert.Equal("Maier", Feld(frm, "lblName").Text)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("Gruber", Wert("SELECT HeName FROM HauseigentümerDaten"))
+        Assert.Equal("100", Wert("SELECT HbBetrag FROM HeBuchungen", rest))
+        Using frm = Öffnen(New frmHeWiederherstellen)
+            Dim grid = CType(Feld(frm, "gridGeloeschteObjekte"), DataGridView)
+            grid.ClearSelection()
+            grid.Rows(0).Selected = True
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("2", Wert("SELECT COUNT(*) FROM HauseigentümerDaten"))
+        Assert.Equal("100", Wert("SELECT HbBetrag FROM HeBuchungen"))
+        Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+
+    ' Only the tenant's data leaves the client database; the unit and its other tenant stay.
+    <Fact>
+    Public Sub Bestandnehmer_Loeschen()
+        Dim rest = Restore()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (1, 'Haus 1', #4/1/2024#)",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1', '1010', 'Wien')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 2, 'Berger')",
+            "INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBetrag) VALUES (1, 1, 1, #3/1/2024#, 50)")
+        Using frm = Öffnen(New frmBnLöschen)
+            Eingeben(frm, "inpObjNr", "1")
+            Eingeben(frm, "inpBeNr", "1")
+            Eingeben(frm, "inpBnNr", "1")
+            Assert.Equal("Huber", Feld(frm, "lblName").Text)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("Berger", Wert("SELECT BnName FROM BestandnehmerDaten"))
+        Assert.Equal("1", Wert("SELECT COUNT(*) FROM BestandseinheitsDaten"))
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM BestandnehmerBuchungen"))
+        Assert.Equal("Huber|50", Wert("SELECT BnName, BbBetrag FROM BestandnehmerDaten, BestandnehmerBuchungen", rest))
+        Assert.Equal("1|1|BN", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
+    End Sub
+
+    ' Only the sub-tenant's data leaves the client database.
+    <Fact>
+    Public Sub SubBestandnehmer_Loeschen()
+        Dim rest = Restore()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (1, 'Haus 1', #4/1/2024#)",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1', '1010', 'Wien')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
+            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 1, 'Klein')",
+            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 2, 'Lang')")
+        Using frm = Öffnen(New frmSubBnLöschen)
+            Eingeben(frm, "inpObjNr", "1")
+            Eingeben(frm, "inpBeNr", "1")
+            Eingeben(frm, "inpBnNr", "1")
+            Assert.Equal("Klein", Feld(frm, "lblName").Text)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("Lang", Wert("SELECT SubBnName FROM SubBestandnehmerDaten"))
+        Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten"))
+        Assert.Equal("Klein", Wert("SELECT SubBnName FROM SubBestandnehmerDaten", rest))
+        Assert.Equal("1|1|SUBBN", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
+    End Sub
+    ' All bookings of the journal in the booking year go (object, tenant and owner bookings); the journal is marked
+    ' deleted and no longer listed; the other journal stays.
+    <Fact>
+    Public Sub BuchungsJournal_Loeschen()
+        Sql("INSERT INTO BhJahresDaten (BhJahr, BhJournalNr, BhJournalÜbSpezifikation, BhJournalArt, BhJournaldatum) VALUES (2024, 5, 'Direktbuchung', 1, #3/1/2024#)",
+            "INSERT INTO BhJahresDaten (BhJahr, BhJournalNr, BhJournalÜbSpezifikation, BhJournalArt, BhJournaldatum) VALUES (2024, 6, 'Direktbuchung', 1, #3/2/2024#)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '2800', #3/1/2024#, 1, 1, 100, 'S', 5)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '4000', #3/1/2024#, 1, 1, 100, 'H', 5)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '2800', #3/2/2024#, 2, 1, 70, 'S', 6)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '4000', #3/2/2024#, 2, 1, 70, 'H', 6)",
+            "INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBetrag, BbJournalNr) VALUES (1, 1, 1, #3/1/2024#, 100, 5)",
+            "INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBetrag, BbJournalNr) VALUES (1, 1, 1, #3/1/2023#, 40, 5)",
+            "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBetrag, HbJournalNr) VALUES (1, 1, #3/1/2024#, 100, 5)")
+        Using frm = Öffnen(New frmBuJournalLöschen)
+            Eingeben(frm, "inpJournal", "5")
+            frm.tscmdOK.PerformClick()
+            Assert.Equal("6", CType(Feld(frm, "grdJournale"), DataGridView).Rows(0).Cells(1).Value.ToString)
+        End Using
+        Assert.Equal("6", Wert("SELECT DISTINCT BuJournalNr FROM ObjKanzleiBuchungen2024"))
+        Assert.Equal("40", Wert("SELECT BbBetrag FROM BestandnehmerBuchungen"))
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM HeBuchungen"))
+        Assert.StartsWith("Gelöscht am ", Wert("SELECT BhJournalÜbSpezifikation FROM BhJahresDaten WHERE BhJournalNr = 5"))
+        Assert.EndsWith(" Direktbuchung", Wert("SELECT BhJournalÜbSpezifikation FROM BhJahresDaten WHERE BhJournalNr = 5"))
+        Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+    ' The object's last month change is taken back: its bookings go, the journal is marked deleted, the object's month
+    ' status goes back one month and its last run is the month change before.
+    <Fact>
+    Public Sub MonatsUeberleitung_Ruecksetzen()
+        Info.Monatsstatus = #4/1/2024#
+        ' Update 79 of the program (lanvoVan) adds the time of the last run.
+        Sql("ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbDurchfZeit TEXT(8)",
+            "UPDATE AllgMandDaten SET MandMonStatusDatum = #4/1/2024#",
+            "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjHvStatusDatum, ObjGueltigAbDatum, ObjGueltigBisDatum, ObjLtztMonÜbVerarbDurchfDatum) VALUES (1, 'Gasse 1', #4/1/2024#, #1/1/2020#, #00:00:00#, #3/31/2024#)",
+            "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjHvStatusDatum, ObjGueltigAbDatum, ObjGueltigBisDatum) VALUES (2, 'Gasse 2', #4/1/2024#, #1/1/2020#, #00:00:00#)",
+            "INSERT INTO BhJahresDaten (BhJahr, BhJournalNr, BhJournalÜbSpezifikation, BhJournalArt, BhJournaldatum, BhJournalObjNr) VALUES (2024, 4, 'Monatswechsel 02.2024', 10, #2/29/2024#, 1)",
+            "INSERT INTO BhJahresDaten (BhJahr, BhJournalNr, BhJournalÜbSpezifikation, BhJournalArt, BhJournaldatum, BhJournalObjNr) VALUES (2024, 7, 'Monatswechsel 03.2024', 10, #3/31/2024#, 1)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '2000', #3/1/2024#, 1, 1, 500, 'S', 7)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '4000', #3/1/2024#, 1, 1, 500, 'H', 7)",
+            "INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBetrag, BbJournalNr) VALUES (1, 1, 1, #3/1/2024#, 500, 7)")
+        Using frm = Öffnen(New frmMonÜbLöschen)
+            Dim grid = CType(Feld(frm, "grdMonUebJournale"), DataGridView)
+            Assert.Equal("7|04.2024|03.2024", String.Join("|", grid.Rows(0).Cells(2).Value, grid.Rows(0).Cells(4).Value, grid.Rows(0).Cells(5).Value))
+            grid.Rows(0).Selected = True
+            frm.tscmdOK.PerformClick()
+        End Using
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM ObjKanzleiBuchungen2024"))
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM BestandnehmerBuchungen"))
+        Assert.StartsWith("Gelöscht am ", Wert("SELECT BhJournalÜbSpezifikation FROM BhJahresDaten WHERE BhJournalNr = 7"))
+        Assert.Equal("01.03.2024 00:00:00|01.03.2024 00:00:00|29.02.2024 00:00:00", Wert("SELECT ObjHvStatusDatum, ObjLtztMonÜbVerarbStatusDatum, ObjLtztMonÜbVerarbDurchfDatum FROM ObjDaten WHERE ObjNummer = 1"))
+        Assert.Equal({"Bitte Bestätigen Sie"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+    ' The rolled posting of the object's month status goes, with its charges; the original posting runs on again.
+    <Fact>
+    Public Sub Rollung_Zuruecksetzen()
+        ' Updates 52 and 67 of the program (lanvoVan) add the rolling columns.
+        Sql("ALTER TABLE Vorschreibungen ADD COLUMN VoRollNr LONG",
+            "ALTER TABLE ObjEntgPoDaten ADD COLUMN ObjPoRollOrigPoNr LONG",
+            "INSERT INTO ObjDaten (ObjNummer, ObjHvStatusDatum) VALUES (1, #3/1/2024#)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoRollOrigPoNr) VALUES (1, 101, #3/1/2024#, 1)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum, VoPoBnNr) VALUES (1, 1, 1, 100, #1/1/2024#, #2/29/2024#, 1)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum, VoPoBnNr, VoRollNr) VALUES (1, 1, 101, 100, #3/1/2024#, #12/31/2099#, 1, 1)")
+        Using frm = Öffnen(New frmRollungLöschen)
+            Feld(frm, "selObjNr").Text = "1"
+            Auslösen(Feld(frm, "selObjNr"), "Validated")
+            Assert.Equal("101 <-> 1", Feld(frm, "cmbPosten").Text)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM ObjEntgPoDaten"))
+        Assert.Equal("1|31.12.2099 00:00:00", Wert("SELECT VoPoNr, VoPoBisDatum FROM Vorschreibungen"))
+        Assert.Equal("1", Wert("SELECT COUNT(*) FROM Vorschreibungen"))
+        Assert.Equal({"Achtung!"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+    ' Tenants whose unit is missing are listed and deleted; the others stay.
+    <Fact>
+    Public Sub EinzelneBestandnehmer_PruefenUndLoeschen()
+        Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 1, 'Gasse 1')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')")
+        Using frm = Öffnen(New frmEinzelBnCheck)
+            Assert.Equal("Berger", CType(Feld(frm, "grdEinzelBn"), DataGridView).Rows(0).Cells("BnName").Value)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten"))
+        Assert.Equal("1", Wert("SELECT COUNT(*) FROM BestandnehmerDaten"))
+        Assert.Empty(meldungen)
+    End Sub
+    ' The objects on the chosen bank account get the new account names; an object on another account keeps its own.
+    <Fact>
+    Public Sub ObjektKontobezeichnungen_Aendern()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjMiIBAN, ObjMikoBezeich, ObjMikoKurzBez) VALUES (1, 'Gasse 1', 'AT611904300234573201', 'Alt', 'A')",
+            "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjMiIBAN, ObjMikoBezeich, ObjMikoKurzBez) VALUES (2, 'Gasse 2', 'AT611904300234573201', 'Alt', 'A')",
+            "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjMiIBAN, ObjMikoBezeich, ObjMikoKurzBez) VALUES (3, 'Gasse 3', 'AT483200000012345864', 'Anders', 'B')")
+        Using frm = Öffnen(New frmObjKontobezÄndern)
+            Dim konten = CType(Feld(frm, "cmbObjMiIbanListe"), ComboBox)
+            konten.SelectedItem = "AT611904300234573201"
+            Assert.Equal("Alt", Feld(frm, "inpKontoBezAlt").Text)
+            Feld(frm, "inpKontoBezNeu").Text = "Mietkonto Hausverwaltung"
+            Feld(frm, "inpKontoKurzBezNeu").Text = "MK HV"
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("Mietkonto Hausverwaltung|MK HV", Wert("SELECT ObjMikoBezeich, ObjMikoKurzBez FROM ObjDaten WHERE ObjNummer = 2"))
+        Assert.Equal("Anders|B", Wert("SELECT ObjMikoBezeich, ObjMikoKurzBez FROM ObjDaten WHERE ObjNummer = 3"))
+        Assert.Empty(meldungen)
+    End Sub
+    ' A gap in a unit's tenant numbers is reported and corrected: the tenant before it now moves out a day earlier.
+    <Fact>
+    Public Sub BestandnehmerNummern_Pruefen()
+        Sql("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 1, 'Huber', #1/1/2020#, #3/31/2024#)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 3, 'Berger', #4/1/2024#, #00:00:00#)")
+        Using frm = Öffnen(New frmBnNrCheck)
+            Feld(frm, "inpVonObjNr").Text = "1"
+            Feld(frm, "inpBisObjNr").Text = "1"
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("30.03.2024 00:00:00", Wert("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBnNr = 1"))
+        Assert.Contains("BN: 2 ist nicht existent", Assert.Single(meldungen))
+    End Sub
+    ' A difference between debit and credit of the booking year is evened out by a booking on the fictitious account
+    ' 999998 on the date the user confirms; the check then finds none.
+    <Fact>
+    Public Sub SollHaben_PruefenUndAngleichen()
+        Sql("INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '2800', #3/1/2024#, 1, 1, 100, 'S', 5)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '4000', #3/1/2024#, 1, 1, 90, 'H', 5)")
+        Using frm = Öffnen(New frmSHprüfen)
+            frm.tscmdOK.PerformClick()
+            Assert.Contains("Keine Differenz", Feld(frm, "lblErgebnisSH").Text)
+        End Using
+        Assert.Equal("0|999998|31.12.2024 00:00:00|1|10|H|99", Wert("SELECT BuObjNr, BuKontoNr, BuDatum, BuNr, BuBetrag, BuSH, BuHerkunft FROM ObjKanzleiBuchungen2024 WHERE BuKontoNr = '999998'"))
+        Assert.Equal("2024|0|999998|1", Wert("SELECT SsJJ, SsObjNr, SsKontoNr, SsBuNr FROM ObjKanzleiSalden"))
+        Assert.Equal({"ermittelte Soll-/Haben-Summen"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+    ' The client database is checked and compacted into a new file under its name; the old file stays beside it as
+    ' COPYhv01.mdb. The data are the same.
+    <Fact>
+    Public Sub Datenbank_ReparierenUndVerdichten()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung) VALUES (1, 'Haus 1')")
+        mand.schließen()
+        Using frm = Öffnen(New frmRepairDb)
+            CType(Feld(frm, "cmdMandDbVerarb"), Button).PerformClick()
+        End Using
+        Assert.True(File.Exists(Path.Combine(ordner, "COPYhv01.mdb")))
+        Assert.Equal("Haus 1", Wert("SELECT ObjBezeichnung FROM ObjDaten"))
+        Assert.Equal({"Erfolg"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+    ' All indexation settings of the units go.
+    <Fact>
+    Public Sub Wertsicherungseinstellungen_Zuruecksetzen()
+        Sql("INSERT INTO BeWertsDaten (BeWsObjNr, BeWsBeNr, BeWsPoNr, BeWsIndexArt) VALUES (1, 1, 1, 3)")
+        Using frm = Öffnen(New frmWertsicherungsdatenReset)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM BeWertsDaten"))
+        Assert.Equal({"Bestätigen"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+
+    ' A tenant without an address gets a new one in the register; a tenant's changed name goes into his address;
+    ' the changes are printed.
+    <Fact>
+    Public Sub Adressen_Synchronisieren()
+        Adressstamm("5, 'Huber', 'Gasse 1', 1010, 'Wien'")
+        Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1010', 'Wien')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 2, 'Gasse 1', '1010', 'Wien')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr) VALUES (1, 1, 1, 'Huber-Maier', 5)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr) VALUES (1, 2, 1, 'Berger', 999999)")
+        Using frm = Öffnen(New frmAktualisierAdressen)
+            CType(Feld(frm, "chkBnStamm"), CheckBox).Checked = True
+            frm.tscmdOK.PerformClick()
+        End Using
+        Assert.Equal("Huber-Maier", Wert("SELECT ADRName FROM AdressStamm WHERE ADRNummer = 5"))
+        Dim neu = Wert("SELECT AdrNr FROM BestandnehmerDaten WHERE BnBeNr = 2")
+        Assert.NotEqual("999999", neu)
+        Assert.Equal("Berger", Wert("SELECT ADRName FROM AdressStamm WHERE ADRNummer = " & neu))
+        Assert.Empty(meldungen)
+    End Sub
+
+    ' The addresses chosen beside the picked one are merged into it: their users point at it, they move to the
+    ' inactive addresses and leave the register.
+    <Fact>
+    Public Sub Adressen_Zusammenfuehren()
+        Adressstamm("5, 'Huber', 'Gasse 1', 1010, 'Wien'", "7, 'Anna Huber', 'Gasse 1', 1010, 'Wien'")
+        Sql("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr) VALUES (1, 1, 1, 'Anna Huber', 7)")
+        Dim auswahl As EventHandler = Sub()
+                                          Dim d = Application.OpenForms.OfType(Of hvwAuswahlhilfen.frmAdressen).FirstOrDefault(Function(f) f.Visible)
+                                          If d Is Nothing Then Return
+                                          d.ausgewählteObjNummer = 5
+                                          d.ausgewählterName = "Huber"
+                                          d.Close()
+                                      End Sub
+        AddHandler Application.Idle, auswahl
+        Using frm = Öffnen(New frmAdressenMerger)
+            CType(Feld(frm, "btnAdrWaehlen"), Button).PerformClick()
+            RemoveHandler Application.Idle, auswahl
+            Assert.Equal("7", CType(Feld(frm, "grdSimiliarNames"), DataGridView).Rows(0).Cells(0).Value.ToString)
+            CType(Feld(frm, "btnAddAll"), Button).PerformClick()
+            frm.tscmdOK.PerformClick()
+        End Using
+        Assert.Equal("5", Wert("SELECT AdrNr FROM BestandnehmerDaten"))
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM AdressStamm WHERE ADRNummer = 7"))
+        Assert.Equal("Anna Huber|5", Wert("SELECT ADRName, AdrMergedWithAdrNr FROM AdressStamm_InaktiveAdr"))
+        Assert.Empty(meldungen)
+    End Sub
+End Class

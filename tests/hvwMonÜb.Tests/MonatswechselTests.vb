@@ -1,0 +1,113 @@
+Imports System.Globalization
+Imports System.Threading
+Imports hvwDBCon
+Imports hvwMonÜb
+Imports Xunit
+
+' Monatswechsel buchen as the main window opens it, on a data folder made from the schema: object 1 in month 03.2024 with
+' unit 3, tenant Huber and the rent item (10 % VAT) to revenue account 4000.
+Public Class MonatswechselTests
+    Implements IDisposable
+    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadDoc = ordner & "\hvwdok.mdb",
+        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .Monatsstatus = #3/1/2024#, .AblaufDatum = #12/31/2099#, .NotifyService = New NotifyIcon}
+    Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+    Private ReadOnly host As New Form
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
+        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO KatSaetze (KatDatum, KatASatz) VALUES (#1/1/2020#, 4.47)")
+        ' The year's booking tables as "Neues Buchungsjahr erstellen" (hvwJahrÜb) and the fee table as update 74 (lanvoVan) create them.
+        For Each t In {"ObjKanzleiBuchungen2024 (", "SubObjKanzleiBuchungen2024 (BuSubObjNr long, "}
+            mand.abfrageAusführen("CREATE TABLE " & t & "BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
+                " BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer," &
+                " BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, " &
+                "CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
+        Next
+        mand.abfrageAusführen("CREATE TABLE HeHonorare (HEHObjNr LONG, HEHBkHonorarArt LONG, HEHTypBK LONG, HEHBkAbDatum DATE, HEHBkHonorarBetr CURRENCY, HEHHeHonorarArt LONG, HEHTypHe LONG, " &
+                              "HEHHEAbDatum DATE, HEHHeHonorarProz CURRENCY, HEHObjHeHonorarBetr CURRENCY, HEHObjHeHonorarBttoBetr CURRENCY)")
+        ' Update 52 of the program (lanvoVan) makes AdressStamm.
+        For Each befehl In {"CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
+                         "INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (7, 'Huber')",
+                         "UPDATE AllgMandDaten SET MandMonStatusDatum = #3/1/2024#",
+                         "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum, ObjMonÜbKz, ObjAuslSperr, ObjTypus, ObjBuKonto1) VALUES (1, 'Hauptstraße 1', #3/1/2024#, 0, 0, 0, '2300')",
+                         "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt, BeTypus, BeRestguth, BeAktuellBnNr) VALUES (1, 3, 0, 0, 0, 1)",
+                         "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnName2, BnMwstProzent, BnBezugsDatum, BnAuszugsDatum, AdrNr) VALUES (1, 3, 1, 'Huber', '', 10, #1/1/2020#, #12/30/1899#, 7)",
+                         "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoVorschreibKennz, PoÜbEmpfKonto10) VALUES (1, 'Miete', 99, 0, '0', '4000')",
+                         "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoPlazierungNr) VALUES (1, 1, #1/1/2020#, #12/31/2099#, 1)",
+                         "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum, VoPoBnNr) VALUES (1, 3, 1, 500, 10, #1/1/2024#, #12/31/2099#, 1)"}
+            mand.abfrageAusführen(befehl)
+        Next
+        Konto("4000", "Mieterlöse", 10, "3510")
+        Konto("3510", "Umsatzsteuer 10 %")
+        Konto("2300", "Bestandnehmer-Sammelkonto")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        host.Dispose()
+        Info.NotifyService.Dispose()
+    End Sub
+
+    Private Sub Konto(nr As String, bezeichnung As String, Optional ustProz As Integer = 0, Optional ustKto As String = "")
+        Dim t = mand.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm")
+        Dim r = t.NewRow
+        For Each c As DataColumn In t.Columns
+            r(c) = If(c.DataType Is GetType(String), "", If(c.DataType Is GetType(Date), #12/30/1899#, If(c.DataType Is GetType(Boolean), CObj(False), 0)))
+        Next
+        r("KontoJJ") = 2024 : r("KontoNr") = nr : r("KontoBezeichnung") = bezeichnung : r("KontoUstProz") = ustProz : r("KontoUstKtoNr") = ustKto : r("KontoTypus") = 1
+        t.Rows.Add(r)
+        mand.update()
+    End Sub
+
+    Private Function Zeilen(sql As String) As String()
+        Return mand.abfrageAusführen(sql).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
+    End Function
+
+    Private Function Starten() As frmMonÜb
+        Dim frm As New frmMonÜb, tabForms As New TabControl
+        host.Controls.Add(tabForms)
+        host.Show()
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, "Monatswechsel buchen")
+        CType(frm.Controls.Find("cmdStarten", True)(0), Button).PerformClick()
+        Return frm
+    End Function
+
+    Private Function Monatsstatus() As String
+        Return Zeilen("SELECT ObjHvStatusDatum FROM ObjDaten")(0) & "|" & Zeilen("SELECT MandMonStatusDatum FROM AllgMandDaten")(0)
+    End Function
+
+    <Fact>
+    Public Sub Monatswechsel_BuchtVorschreibungErlöseUndSammelbuchung_UndRücktDenMonatsstatusWeiter()
+        Dialoge.Beantworten("MessageBoxForm", "Yes")
+        Starten()
+        Assert.Equal({"1|3|1|550|S|*Vorschreibung 03.24|2300"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbText1, BbGegKontoNr FROM BestandnehmerBuchungen"))
+        Assert.Equal({"4000|500|H|2300|1", "3510|50|H|4000|61", "2300|550|S|DIVKTN|51"},
+                     Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuArt FROM ObjKanzleiBuchungen2024 ORDER BY BuNr"))
+        Assert.Equal({"10|Monatswechsel 03.2024"}, Zeilen("SELECT BhJournalArt, BhJournalÜbSpezifikation FROM BhJahresDaten"))
+        Assert.Equal("01.04.2024 00:00:00|01.04.2024 00:00:00", Monatsstatus())
+    End Sub
+
+    ' An account missing from the year's chart stops the check run: nothing is booked and the month stays.
+    <Fact>
+    Public Sub Monatswechsel_FehlendesErlöskonto_BuchtNichts()
+        mand.abfrageAusführen("DELETE FROM ObjKanzleiKontenstamm WHERE KontoNr = '4000'")
+        Dialoge.Beantworten("MessageBoxForm", "Cancel")
+        Starten()
+        Assert.Empty(Zeilen("SELECT * FROM ObjKanzleiBuchungen2024"))
+        Assert.Empty(Zeilen("SELECT * FROM BestandnehmerBuchungen"))
+        Assert.Equal("01.03.2024 00:00:00|01.03.2024 00:00:00", Monatsstatus())
+    End Sub
+
+    ' A vacant unit (tenant without address) books the rent's loss in debit to the item's vacancy account.
+    <Fact>
+    Public Sub Monatswechsel_Leerstehung_BuchtAufDasLeerstehungskonto()
+        mand.abfrageAusführen("UPDATE BestandnehmerDaten SET AdrNr = 0")
+        mand.abfrageAusführen("UPDATE AllgPostenDaten SET PoÜbLeerstKonto10 = '4900'")
+        Konto("4900", "Leerstehung", 10, "3510")
+        Dialoge.Beantworten("MessageBoxForm", "Yes")
+        Starten()
+        Assert.Equal({"4000|500|H", "3510|50|H", "4900|500|S", "3510|50|S"},
+                     Zeilen("SELECT BuKontoNr, BuBetrag, BuSH FROM ObjKanzleiBuchungen2024 WHERE BuArt <> 51 ORDER BY BuNr"))
+    End Sub
+End Class
