@@ -25,7 +25,8 @@ Partial Public Class frmBkAbr
     Private Sub frmBkAbr_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         err.DllName = "hvwBkAbr"
         Try
-            MenuBar.Visible = False
+            setMenu(False)
+            addMenuBarItem("mnuOptionen", "Optionen")
             ToolBar.Visible = False
             For Each con In {AbrCon, OSLCon, BSLCon, BlkCon, VoCon, PoCon, BuCon, KkCon, InstSlCon, BnCon, KkConAllg, ObjCon, TextCon, AeCon}
                 con.pfad = Info.HvDbPfadMand
@@ -71,6 +72,16 @@ Partial Public Class frmBkAbr
             err.ProgrammName = "frmBkAbr, in FormLoad"
             err.VbStandardFehler(ex)
         End Try
+    End Sub
+
+    ' "Optionen" öffnet die Einstellungen der BK-Abrechnung (frmOptionen); der nächste Lauf liest sie neu.
+    Private Sub MenuBar_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles MenuBar.ItemClicked
+        If e.ClickedItem.Name <> "mnuOptionen" Then Exit Sub
+        Using optionen As New frmOptionen
+            optionen.init(Info)
+            optionen.ShowDialog()
+        End Using
+        AeSelect()
     End Sub
 
     ''' <summary>

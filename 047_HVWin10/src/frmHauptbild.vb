@@ -366,11 +366,11 @@ Partial Public Class frmHauptbild
             con.pfad = Info.HvDbPfadMand
             Dim mand As DataRow = con.abfrageAusführen("SELECT * FROM AllgMandDaten").Rows(0)
             Info.Buchungsjahr = If(IsDBNull(mand("MandBuchJahr")), Year(Now), mand("MandBuchJahr"))
-            If Not IsDBNull(mand("MandMonStatusDatum")) Then Info.Monatsstatus = mand("MandMonStatusDatum")
+            Info.Monatsstatus = If(IsDBNull(mand("MandMonStatusDatum")), Nothing, mand("MandMonStatusDatum"))
             lblMandant.Text = "Mandant: " & Format(Info.MandantNummer, "00") & " " & mand("MandName").ToString
         End Using
         lblBuchungsJahr.Text = "Buchungsjahr: " & Info.Buchungsjahr
-        lblMonatsstatus.Text = "Monatsstatus: " & Format(Info.Monatsstatus, "MM.yyyy")
+        lblMonatsstatus.Text = If(Info.Monatsstatus = Nothing, "", "Monatsstatus: " & Format(Info.Monatsstatus, "MM.yyyy"))
     End Sub
 
     ' Name und Nummer des angemeldeten Benutzers; die Anmeldung kommt ins Eventlog des Mandanten.

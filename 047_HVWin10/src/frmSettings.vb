@@ -5,9 +5,12 @@ Public Class frmSettings
     Private ReadOnly EinstCon As New hvwDBCon.hvwDBConNET
     Private ReadOnly grdEinstellungen As New DataGridView With {.Name = "grdEinstellungen", .Dock = DockStyle.Fill, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False}
 
-    Private Sub frmSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Public Sub New()
         Controls.Add(grdEinstellungen)
         grdEinstellungen.BringToFront()
+    End Sub
+
+    Private Sub frmSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         EinstCon.pfad = Info.HvDbPfadMand
         grdEinstellungen.DataSource = EinstCon.abfrageAusführen("SELECT AllgEinstNr, AllgEinstText, AllgEinstWert FROM AllgEinstellungen ORDER BY AllgEinstNr")
         grdEinstellungen.Columns("AllgEinstNr").ReadOnly = True
@@ -16,6 +19,7 @@ Public Class frmSettings
 
     Public Overrides Sub tscmdSpeichern_Click(sender As Object, e As EventArgs)
         grdEinstellungen.EndEdit()
+        BindingContext(grdEinstellungen.DataSource).EndCurrentEdit()
         EinstCon.update()
     End Sub
 

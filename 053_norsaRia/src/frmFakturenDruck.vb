@@ -863,8 +863,8 @@ Public Class frmFakturenDruck
                     AbDaCon.schließen()
 
                     Dim adressNummer As Integer = 0
-                    If Not IsDBNull(AfData.Rows(BindingContext(AfData).Position).Item("AfAdrNr")) Then
-                        adressNummer = CInt(AfData.Rows(BindingContext(AfData).Position).Item("AfAdrNr"))
+                    If Not IsDBNull(afRow.Item("AfAdrNr")) Then
+                        adressNummer = CInt(afRow.Item("AfAdrNr"))
                     End If
                     Dim renadress As String = funktionen.getAdresse(adressNummer, Info, False, False)
                     'Names- und Adressbites wiederherstellen.
@@ -876,10 +876,10 @@ Public Class frmFakturenDruck
                 Next
                 fd.EndeDruckVerarbeitung(False)
                 fd.Finalize()
-                ' Pending edits on AfData are committed before AfCon.update so that they are
-                ' included in the write.
+                ' Pending edits on AfData are committed before AuftragAuswahl.DbUpdate, which saves the table
+                ' read by getTable, so that they are included in the write.
                 BindingContext(AfData).EndCurrentEdit() 'Speichern des Arrays in Faktura-Datei
-                AfCon.update()
+                AuftragAuswahl.DbUpdate()
             End With
             Exit Sub
 

@@ -129,7 +129,7 @@ Partial Class frmSollstellungen
         Me.inpVonMMJJJJ.AnzDezimalzahlen = 0
         Me.inpVonMMJJJJ.BearbNummer = 0
         Me.inpVonMMJJJJ.Fehlermeldungen = False
-        Me.inpVonMMJJJJ.FeldType = InputFeld.InputField.EFeldType.DatumTag
+        Me.inpVonMMJJJJ.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpVonMMJJJJ.KeinMinus = False
         Me.inpVonMMJJJJ.KeinTausendPkt = False
         Me.inpVonMMJJJJ.Location = New System.Drawing.Point(119, 198)
@@ -147,7 +147,7 @@ Partial Class frmSollstellungen
         Me.inpBisMMJJJJ.AnzDezimalzahlen = 0
         Me.inpBisMMJJJJ.BearbNummer = 0
         Me.inpBisMMJJJJ.Fehlermeldungen = False
-        Me.inpBisMMJJJJ.FeldType = InputFeld.InputField.EFeldType.DatumTag
+        Me.inpBisMMJJJJ.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpBisMMJJJJ.KeinMinus = False
         Me.inpBisMMJJJJ.KeinTausendPkt = False
         Me.inpBisMMJJJJ.Location = New System.Drawing.Point(119, 225)

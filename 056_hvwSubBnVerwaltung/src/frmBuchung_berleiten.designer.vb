@@ -64,7 +64,7 @@ Partial Class frmBuchungÜberleiten
         Me.inpDatumAb.AnzDezimalzahlen = 0
         Me.inpDatumAb.BearbNummer = 0
         Me.inpDatumAb.Fehlermeldungen = False
-        Me.inpDatumAb.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpDatumAb.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatumAb.KeinMinus = False
         Me.inpDatumAb.KeinTausendPkt = False
         Me.inpDatumAb.Location = New System.Drawing.Point(104, 148)
@@ -82,7 +82,7 @@ Partial Class frmBuchungÜberleiten
         Me.inpDatumBis.AnzDezimalzahlen = 0
         Me.inpDatumBis.BearbNummer = 0
         Me.inpDatumBis.Fehlermeldungen = False
-        Me.inpDatumBis.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpDatumBis.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatumBis.KeinMinus = False
         Me.inpDatumBis.KeinTausendPkt = False
         Me.inpDatumBis.Location = New System.Drawing.Point(104, 174)
@@ -145,7 +145,7 @@ Partial Class frmBuchungÜberleiten
         Me.inpDatum.AnzDezimalzahlen = 0
         Me.inpDatum.BearbNummer = 0
         Me.inpDatum.Fehlermeldungen = False
-        Me.inpDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpDatum.KeinMinus = False
         Me.inpDatum.KeinTausendPkt = False
         Me.inpDatum.Location = New System.Drawing.Point(415, 148)

@@ -67,7 +67,7 @@ Public Class frmBuchungÜberleiten
             inpDatum.Text = Now()
 
             'Berechtigungen überprüfen
-            If Info.Zugriffsrecht.SubBestandnehmer = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then nurLesen(Me)
+            If Info.Zugriffsrecht.SubBestandnehmer = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then funktionen.nurLesen(Me)
         Catch ex As Exception
             err.ProgrammName = "frmBuchungÜberleiten, in Form Load"
             err.VbStandardFehler(ex)
@@ -79,7 +79,7 @@ Public Class frmBuchungÜberleiten
         Dim UpdateNotwendig As Boolean
         ' The journal template is checked against the program and database versions; when an
         ' update is needed, nothing is posted.
-        UpdateNotwendig = ClientUpdateIstAlt(Info.ProgrammVersionClient,
+        UpdateNotwendig = funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient,
         Info.ProgrammVersionServer, Info.DBVersion,
         Info.HvDbPfadTemplate & "\Templates\BuJournal.lst", False)
         If UpdateNotwendig = True Then
@@ -200,7 +200,7 @@ Public Class frmBuchungÜberleiten
 
 
             'Daten für das Adressfeld als Listenvariablen eintragen
-            Dim dt As DataTable = MandSelect(Info)
+            Dim dt As DataTable = funktionen.MandSelect(Info)
             Info.ListLabel.Variables.Add("MandantName1", dt.Rows(0).Item("MandName"))
             Info.ListLabel.Variables.Add("MandantName2", dt.Rows(0).Item("MandName2"))
             Info.ListLabel.Variables.Add("MandantName3", dt.Rows(0).Item("MandName3"))
@@ -278,7 +278,7 @@ Public Class frmBuchungÜberleiten
             ' chkDate results 11 and 12 count as no match.
             Dim BnNr_Zwischen As Integer = -1
             For Each row As DataRow In BeData.Rows
-                Dim ChkErgebnis As Long = chkDate(row("BnBezugsdatum"), row("BnAuszugsdatum"), BuDatum, BuDatum)
+                Dim ChkErgebnis As Long = funktionen.chkDate(row("BnBezugsdatum"), row("BnAuszugsdatum"), BuDatum, BuDatum)
                 If ChkErgebnis = 11 Or ChkErgebnis = 12 Then
                 Else
                     BnNr_Zwischen = row("BnBnNr")
@@ -303,13 +303,13 @@ Public Class frmBuchungÜberleiten
             Else
                 Text1Verkürzt = Text1
             End If
-            lblProgress.Text = "Verarbeite Buchung: Sub-Bn:" & FormatObjBeBn(ObjNr, BeNr, BnNr, "/", 0) & "; Bn: " & FormatObjBeBn(ObjNr, BeNr, BnNr_Zwischen, "/", 0) & vbNewLine & CStr(BuDatum) & "  " & Text1Verkürzt & "  " & Format(Betrag, "##,##0.00") & "  " & KtoNr
+            lblProgress.Text = "Verarbeite Buchung: Sub-Bn:" & funktionen.FormatObjBeBn(ObjNr, BeNr, BnNr, "/", 0) & "; Bn: " & funktionen.FormatObjBeBn(ObjNr, BeNr, BnNr_Zwischen, "/", 0) & vbNewLine & CStr(BuDatum) & "  " & Text1Verkürzt & "  " & Format(Betrag, "##,##0.00") & "  " & KtoNr
             progBar.PerformStep()
             Application.DoEvents()
             'Buchungsjournal-Nr. entnehmen:
             '-------------------------------
             If JournalNrBereitsEntnommen = False Then
-                BuchJournalNr = JournalNrEntnahme(BuDatum.Year, Info)
+                BuchJournalNr = funktionen.JournalNrEntnahme(BuDatum.Year, Info)
                 ' Jahresdaten Nr schreiben
                 Dim dRowBhJD As DataRow = BhData.NewRow
                 With dRowBhJD
@@ -432,7 +432,7 @@ Public Class frmBuchungÜberleiten
             End If
             If SKto = Space(6) Or SKto = "" Then
                 'nicht definierte Abfragen werden auf das Sachkonto 999998 kontiert
-                MsgBox("in Objektstamm fehlt Definition des Bestandnehmer-Sammelkontos für das Objekt " & FormatObjBeBn(OoData.Rows(0)("ObjNummer"), 0, 0, "-", 0) & "." & vbCrLf & "Anstelle der fehlenden Kontonummer wird Kontonr 999998 verwendet.")
+                MsgBox("in Objektstamm fehlt Definition des Bestandnehmer-Sammelkontos für das Objekt " & funktionen.FormatObjBeBn(OoData.Rows(0)("ObjNummer"), 0, 0, "-", 0) & "." & vbCrLf & "Anstelle der fehlenden Kontonummer wird Kontonr 999998 verwendet.")
                 SKto = "999998"
             End If
             'Gegenkonto ist der Debitor oder Kreditor.

@@ -68,7 +68,7 @@ Partial Public Class frmSubBnStamm
                                  " INNER JOIN AdressStamm ON BestandnehmerDaten.AdrNr = AdressStamm.ADRNummer) " & _
                                  " INNER JOIN ObjDaten ON BestandseinheitsDaten.BeObjNr = ObjDaten.ObjNummer " & _
                                  " WHERE (BestandnehmerDaten.BnBezugsDatum <= DATEVALUE('" & Info.Monatsstatus & "') " & _
-                                 " AND BestandnehmerDaten.BnAuszugsDatum >= DATEVALUE('" & dhLastDayinMonth(Info.Monatsstatus) & "') " & _
+                                 " AND BestandnehmerDaten.BnAuszugsDatum >= DATEVALUE('" & funktionen.dhLastDayinMonth(Info.Monatsstatus) & "') " & _
                                  " AND BestandseinheitsDaten.BeArt <> 99 " & _
                                  " AND ObjDaten.ObjGueltigBisDatum >= DATEVALUE('" & Info.Monatsstatus & "')) " & _
                                  " OR (BestandnehmerDaten.BnAuszugsDatum = DATEVALUE('00:00:00') " & _
@@ -81,7 +81,7 @@ Partial Public Class frmSubBnStamm
                                                      " AND (BestandseinheitsDaten.BeBeNr = BestandnehmerDaten.BnBeNr)) " & _
                                                      " INNER JOIN AdressStamm ON BestandnehmerDaten.AdrNr = AdressStamm.ADRNummer) " & _
                                                      " INNER JOIN ObjDaten ON BestandseinheitsDaten.BeObjNr = ObjDaten.ObjNummer " & _
-                                                     " WHERE (BnAuszugsDatum <= DATEVALUE('" & dhLastDayinMonth(Info.Monatsstatus) & "') " & _
+                                                     " WHERE (BnAuszugsDatum <= DATEVALUE('" & funktionen.dhLastDayinMonth(Info.Monatsstatus) & "') " & _
                                                      "AND BnAuszugsDatum <> DATEVALUE('" & CDate("30.12.1899") & "')) " & _
                                                      " OR (ObjDaten.ObjGueltigBisDatum < DATEVALUE('" & Info.Monatsstatus & "')) OR BeArt = 99 " & _
                                                      " ORDER BY BnObjNr, BnBeNr, BnBnNr;"

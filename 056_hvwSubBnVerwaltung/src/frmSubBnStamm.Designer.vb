@@ -371,7 +371,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnUebergabeDatum.AnzDezimalzahlen = 0
         Me.inpSubBnUebergabeDatum.BearbNummer = 0
         Me.inpSubBnUebergabeDatum.Fehlermeldungen = False
-        Me.inpSubBnUebergabeDatum.FeldType = InputFeld.InputField.EFeldType.eDatumFeld
+        Me.inpSubBnUebergabeDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpSubBnUebergabeDatum.KeinMinus = False
         Me.inpSubBnUebergabeDatum.KeinTausendPkt = False
         Me.inpSubBnUebergabeDatum.Location = New System.Drawing.Point(130, 215)
@@ -420,7 +420,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnKuerzungsproz.AnzDezimalzahlen = 0
         Me.inpSubBnKuerzungsproz.BearbNummer = 0
         Me.inpSubBnKuerzungsproz.Fehlermeldungen = False
-        Me.inpSubBnKuerzungsproz.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubBnKuerzungsproz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubBnKuerzungsproz.KeinMinus = True
         Me.inpSubBnKuerzungsproz.KeinTausendPkt = True
         Me.inpSubBnKuerzungsproz.Location = New System.Drawing.Point(471, 263)
@@ -447,7 +447,7 @@ Partial Class frmSubBnStamm
         Me.inpSubPersNr.AnzDezimalzahlen = 0
         Me.inpSubPersNr.BearbNummer = 0
         Me.inpSubPersNr.Fehlermeldungen = False
-        Me.inpSubPersNr.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubPersNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubPersNr.KeinMinus = False
         Me.inpSubPersNr.KeinTausendPkt = False
         Me.inpSubPersNr.Location = New System.Drawing.Point(471, 240)
@@ -531,7 +531,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnFVText.AnzDezimalzahlen = 0
         Me.inpSubBnFVText.BearbNummer = 0
         Me.inpSubBnFVText.Fehlermeldungen = False
-        Me.inpSubBnFVText.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubBnFVText.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubBnFVText.KeinMinus = False
         Me.inpSubBnFVText.KeinTausendPkt = False
         Me.inpSubBnFVText.Location = New System.Drawing.Point(366, 290)
@@ -549,7 +549,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnFVBLZ.AnzDezimalzahlen = 0
         Me.inpSubBnFVBLZ.BearbNummer = 0
         Me.inpSubBnFVBLZ.Fehlermeldungen = False
-        Me.inpSubBnFVBLZ.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubBnFVBLZ.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubBnFVBLZ.KeinMinus = False
         Me.inpSubBnFVBLZ.KeinTausendPkt = False
         Me.inpSubBnFVBLZ.Location = New System.Drawing.Point(252, 319)
@@ -576,7 +576,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnBuergeName.AnzDezimalzahlen = 0
         Me.inpSubBnBuergeName.BearbNummer = 0
         Me.inpSubBnBuergeName.Fehlermeldungen = False
-        Me.inpSubBnBuergeName.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubBnBuergeName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubBnBuergeName.KeinMinus = False
         Me.inpSubBnBuergeName.KeinTausendPkt = False
         Me.inpSubBnBuergeName.Location = New System.Drawing.Point(252, 319)
@@ -603,7 +603,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnBefristungsDatum.AnzDezimalzahlen = 0
         Me.inpSubBnBefristungsDatum.BearbNummer = 0
         Me.inpSubBnBefristungsDatum.Fehlermeldungen = False
-        Me.inpSubBnBefristungsDatum.FeldType = InputFeld.InputField.EFeldType.eDatumFeld
+        Me.inpSubBnBefristungsDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpSubBnBefristungsDatum.KeinMinus = False
         Me.inpSubBnBefristungsDatum.KeinTausendPkt = False
         Me.inpSubBnBefristungsDatum.Location = New System.Drawing.Point(130, 319)
@@ -639,7 +639,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnKautionDatum.AnzDezimalzahlen = 0
         Me.inpSubBnKautionDatum.BearbNummer = 0
         Me.inpSubBnKautionDatum.Fehlermeldungen = False
-        Me.inpSubBnKautionDatum.FeldType = InputFeld.InputField.EFeldType.eDatumFeld
+        Me.inpSubBnKautionDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpSubBnKautionDatum.KeinMinus = False
         Me.inpSubBnKautionDatum.KeinTausendPkt = False
         Me.inpSubBnKautionDatum.Location = New System.Drawing.Point(430, 293)
@@ -685,7 +685,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnKautionBetrag.AnzDezimalzahlen = 2
         Me.inpSubBnKautionBetrag.BearbNummer = 0
         Me.inpSubBnKautionBetrag.Fehlermeldungen = False
-        Me.inpSubBnKautionBetrag.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubBnKautionBetrag.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubBnKautionBetrag.KeinMinus = True
         Me.inpSubBnKautionBetrag.KeinTausendPkt = False
         Me.inpSubBnKautionBetrag.Location = New System.Drawing.Point(130, 293)
@@ -703,7 +703,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnEMail.AnzDezimalzahlen = 0
         Me.inpSubBnEMail.BearbNummer = 0
         Me.inpSubBnEMail.Fehlermeldungen = False
-        Me.inpSubBnEMail.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubBnEMail.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubBnEMail.KeinMinus = False
         Me.inpSubBnEMail.KeinTausendPkt = False
         Me.inpSubBnEMail.Location = New System.Drawing.Point(130, 293)
@@ -732,7 +732,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnUID.AnzDezimalzahlen = 0
         Me.inpSubBnUID.BearbNummer = 0
         Me.inpSubBnUID.Fehlermeldungen = False
-        Me.inpSubBnUID.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubBnUID.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubBnUID.KeinMinus = False
         Me.inpSubBnUID.KeinTausendPkt = False
         Me.inpSubBnUID.Location = New System.Drawing.Point(130, 267)
@@ -849,7 +849,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnZahlungsziel.AnzDezimalzahlen = 0
         Me.inpSubBnZahlungsziel.BearbNummer = 0
         Me.inpSubBnZahlungsziel.Fehlermeldungen = False
-        Me.inpSubBnZahlungsziel.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubBnZahlungsziel.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubBnZahlungsziel.KeinMinus = True
         Me.inpSubBnZahlungsziel.KeinTausendPkt = True
         Me.inpSubBnZahlungsziel.Location = New System.Drawing.Point(83, 110)
@@ -876,7 +876,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnMahnanzahl.AnzDezimalzahlen = 0
         Me.inpSubBnMahnanzahl.BearbNummer = 0
         Me.inpSubBnMahnanzahl.Fehlermeldungen = False
-        Me.inpSubBnMahnanzahl.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubBnMahnanzahl.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubBnMahnanzahl.KeinMinus = True
         Me.inpSubBnMahnanzahl.KeinTausendPkt = True
         Me.inpSubBnMahnanzahl.Location = New System.Drawing.Point(232, 87)
@@ -903,7 +903,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnMahnstufe.AnzDezimalzahlen = 0
         Me.inpSubBnMahnstufe.BearbNummer = 0
         Me.inpSubBnMahnstufe.Fehlermeldungen = False
-        Me.inpSubBnMahnstufe.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubBnMahnstufe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubBnMahnstufe.KeinMinus = True
         Me.inpSubBnMahnstufe.KeinTausendPkt = True
         Me.inpSubBnMahnstufe.Location = New System.Drawing.Point(83, 87)
@@ -930,7 +930,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnStundDatum.AnzDezimalzahlen = 0
         Me.inpSubBnStundDatum.BearbNummer = 0
         Me.inpSubBnStundDatum.Fehlermeldungen = False
-        Me.inpSubBnStundDatum.FeldType = InputFeld.InputField.EFeldType.eMonatsJahrFeld
+        Me.inpSubBnStundDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpSubBnStundDatum.KeinMinus = False
         Me.inpSubBnStundDatum.KeinTausendPkt = False
         Me.inpSubBnStundDatum.Location = New System.Drawing.Point(83, 61)
@@ -957,7 +957,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnStundbetr.AnzDezimalzahlen = 2
         Me.inpSubBnStundbetr.BearbNummer = 0
         Me.inpSubBnStundbetr.Fehlermeldungen = False
-        Me.inpSubBnStundbetr.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubBnStundbetr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubBnStundbetr.KeinMinus = False
         Me.inpSubBnStundbetr.KeinTausendPkt = False
         Me.inpSubBnStundbetr.Location = New System.Drawing.Point(83, 38)
@@ -1060,7 +1060,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnKostenStelle.AnzDezimalzahlen = 0
         Me.inpSubBnKostenStelle.BearbNummer = 0
         Me.inpSubBnKostenStelle.Fehlermeldungen = False
-        Me.inpSubBnKostenStelle.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubBnKostenStelle.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubBnKostenStelle.KeinMinus = True
         Me.inpSubBnKostenStelle.KeinTausendPkt = True
         Me.inpSubBnKostenStelle.Location = New System.Drawing.Point(308, 214)
@@ -1096,7 +1096,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnAuszugsdatum.AnzDezimalzahlen = 0
         Me.inpSubBnAuszugsdatum.BearbNummer = 0
         Me.inpSubBnAuszugsdatum.Fehlermeldungen = False
-        Me.inpSubBnAuszugsdatum.FeldType = InputFeld.InputField.EFeldType.eDatumFeld
+        Me.inpSubBnAuszugsdatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpSubBnAuszugsdatum.KeinMinus = False
         Me.inpSubBnAuszugsdatum.KeinTausendPkt = False
         Me.inpSubBnAuszugsdatum.Location = New System.Drawing.Point(308, 191)
@@ -1123,7 +1123,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnBezugsdatum.AnzDezimalzahlen = 0
         Me.inpSubBnBezugsdatum.BearbNummer = 0
         Me.inpSubBnBezugsdatum.Fehlermeldungen = False
-        Me.inpSubBnBezugsdatum.FeldType = InputFeld.InputField.EFeldType.eDatumFeld
+        Me.inpSubBnBezugsdatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpSubBnBezugsdatum.KeinMinus = False
         Me.inpSubBnBezugsdatum.KeinTausendPkt = False
         Me.inpSubBnBezugsdatum.Location = New System.Drawing.Point(130, 191)
@@ -1160,7 +1160,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnName2.AnzDezimalzahlen = 0
         Me.inpSubBnName2.BearbNummer = 0
         Me.inpSubBnName2.Fehlermeldungen = False
-        Me.inpSubBnName2.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubBnName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubBnName2.KeinMinus = False
         Me.inpSubBnName2.KeinTausendPkt = False
         Me.inpSubBnName2.Location = New System.Drawing.Point(130, 62)
@@ -1179,7 +1179,7 @@ Partial Class frmSubBnStamm
         Me.inpSubBnName.AnzDezimalzahlen = 0
         Me.inpSubBnName.BearbNummer = 0
         Me.inpSubBnName.Fehlermeldungen = False
-        Me.inpSubBnName.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubBnName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubBnName.KeinMinus = False
         Me.inpSubBnName.KeinTausendPkt = False
         Me.inpSubBnName.Location = New System.Drawing.Point(130, 40)
@@ -1287,7 +1287,7 @@ Partial Class frmSubBnStamm
         Me.inpBeRestguth.AnzDezimalzahlen = 2
         Me.inpBeRestguth.BearbNummer = 0
         Me.inpBeRestguth.Fehlermeldungen = False
-        Me.inpBeRestguth.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpBeRestguth.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeRestguth.KeinMinus = False
         Me.inpBeRestguth.KeinTausendPkt = False
         Me.inpBeRestguth.Location = New System.Drawing.Point(565, 270)
@@ -1869,7 +1869,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandName2.AnzDezimalzahlen = 0
         Me.inpVersandName2.BearbNummer = 0
         Me.inpVersandName2.Fehlermeldungen = False
-        Me.inpVersandName2.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandName2.KeinMinus = False
         Me.inpVersandName2.KeinTausendPkt = False
         Me.inpVersandName2.Location = New System.Drawing.Point(128, 57)
@@ -1888,7 +1888,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandName.AnzDezimalzahlen = 0
         Me.inpVersandName.BearbNummer = 0
         Me.inpVersandName.Fehlermeldungen = False
-        Me.inpVersandName.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandName.KeinMinus = False
         Me.inpVersandName.KeinTausendPkt = False
         Me.inpVersandName.Location = New System.Drawing.Point(128, 35)
@@ -1917,7 +1917,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandOrt.AnzDezimalzahlen = 0
         Me.inpVersandOrt.BearbNummer = 0
         Me.inpVersandOrt.Fehlermeldungen = False
-        Me.inpVersandOrt.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandOrt.KeinMinus = False
         Me.inpVersandOrt.KeinTausendPkt = False
         Me.inpVersandOrt.Location = New System.Drawing.Point(128, 199)
@@ -1946,7 +1946,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandNationalitätSymb.AnzDezimalzahlen = 0
         Me.inpVersandNationalitätSymb.BearbNummer = 0
         Me.inpVersandNationalitätSymb.Fehlermeldungen = False
-        Me.inpVersandNationalitätSymb.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandNationalitätSymb.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandNationalitätSymb.KeinMinus = False
         Me.inpVersandNationalitätSymb.KeinTausendPkt = False
         Me.inpVersandNationalitätSymb.Location = New System.Drawing.Point(331, 176)
@@ -1975,7 +1975,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandPlz.AnzDezimalzahlen = 0
         Me.inpVersandPlz.BearbNummer = 0
         Me.inpVersandPlz.Fehlermeldungen = False
-        Me.inpVersandPlz.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandPlz.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandPlz.KeinMinus = False
         Me.inpVersandPlz.KeinTausendPkt = False
         Me.inpVersandPlz.Location = New System.Drawing.Point(128, 176)
@@ -2004,7 +2004,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandTuerNr.AnzDezimalzahlen = 0
         Me.inpVersandTuerNr.BearbNummer = 0
         Me.inpVersandTuerNr.Fehlermeldungen = False
-        Me.inpVersandTuerNr.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandTuerNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandTuerNr.KeinMinus = False
         Me.inpVersandTuerNr.KeinTausendPkt = False
         Me.inpVersandTuerNr.Location = New System.Drawing.Point(128, 153)
@@ -2033,7 +2033,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandStock.AnzDezimalzahlen = 0
         Me.inpVersandStock.BearbNummer = 0
         Me.inpVersandStock.Fehlermeldungen = False
-        Me.inpVersandStock.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandStock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandStock.KeinMinus = False
         Me.inpVersandStock.KeinTausendPkt = False
         Me.inpVersandStock.Location = New System.Drawing.Point(331, 130)
@@ -2062,7 +2062,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandStiege.AnzDezimalzahlen = 0
         Me.inpVersandStiege.BearbNummer = 0
         Me.inpVersandStiege.Fehlermeldungen = False
-        Me.inpVersandStiege.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandStiege.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandStiege.KeinMinus = False
         Me.inpVersandStiege.KeinTausendPkt = False
         Me.inpVersandStiege.Location = New System.Drawing.Point(234, 130)
@@ -2091,7 +2091,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandBlock.AnzDezimalzahlen = 0
         Me.inpVersandBlock.BearbNummer = 0
         Me.inpVersandBlock.Fehlermeldungen = False
-        Me.inpVersandBlock.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandBlock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandBlock.KeinMinus = False
         Me.inpVersandBlock.KeinTausendPkt = False
         Me.inpVersandBlock.Location = New System.Drawing.Point(128, 130)
@@ -2120,7 +2120,7 @@ Partial Class frmSubBnStamm
         Me.inpVersandStrasse.AnzDezimalzahlen = 0
         Me.inpVersandStrasse.BearbNummer = 0
         Me.inpVersandStrasse.Fehlermeldungen = False
-        Me.inpVersandStrasse.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpVersandStrasse.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandStrasse.KeinMinus = False
         Me.inpVersandStrasse.KeinTausendPkt = False
         Me.inpVersandStrasse.Location = New System.Drawing.Point(128, 107)
@@ -2228,7 +2228,7 @@ Partial Class frmSubBnStamm
         Me.inpSubEzIBAN.AnzDezimalzahlen = 0
         Me.inpSubEzIBAN.BearbNummer = 0
         Me.inpSubEzIBAN.Fehlermeldungen = False
-        Me.inpSubEzIBAN.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubEzIBAN.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubEzIBAN.KeinMinus = False
         Me.inpSubEzIBAN.KeinTausendPkt = False
         Me.inpSubEzIBAN.Location = New System.Drawing.Point(66, 147)
@@ -2255,7 +2255,7 @@ Partial Class frmSubBnStamm
         Me.inpSubEzBankKontoNr.AnzDezimalzahlen = 0
         Me.inpSubEzBankKontoNr.BearbNummer = 0
         Me.inpSubEzBankKontoNr.Fehlermeldungen = False
-        Me.inpSubEzBankKontoNr.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubEzBankKontoNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubEzBankKontoNr.KeinMinus = True
         Me.inpSubEzBankKontoNr.KeinTausendPkt = True
         Me.inpSubEzBankKontoNr.Location = New System.Drawing.Point(66, 126)
@@ -2282,7 +2282,7 @@ Partial Class frmSubBnStamm
         Me.inpSubEzBIC.AnzDezimalzahlen = 0
         Me.inpSubEzBIC.BearbNummer = 0
         Me.inpSubEzBIC.Fehlermeldungen = False
-        Me.inpSubEzBIC.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubEzBIC.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubEzBIC.KeinMinus = False
         Me.inpSubEzBIC.KeinTausendPkt = False
         Me.inpSubEzBIC.Location = New System.Drawing.Point(66, 103)
@@ -2309,7 +2309,7 @@ Partial Class frmSubBnStamm
         Me.inpSubEzBankltz.AnzDezimalzahlen = 0
         Me.inpSubEzBankltz.BearbNummer = 0
         Me.inpSubEzBankltz.Fehlermeldungen = False
-        Me.inpSubEzBankltz.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubEzBankltz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubEzBankltz.KeinMinus = True
         Me.inpSubEzBankltz.KeinTausendPkt = True
         Me.inpSubEzBankltz.Location = New System.Drawing.Point(66, 82)
@@ -2336,7 +2336,7 @@ Partial Class frmSubBnStamm
         Me.inpSubEzName.AnzDezimalzahlen = 0
         Me.inpSubEzName.BearbNummer = 0
         Me.inpSubEzName.Fehlermeldungen = False
-        Me.inpSubEzName.FeldType = InputFeld.InputField.EFeldType.AlphaNumerisch
+        Me.inpSubEzName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpSubEzName.KeinMinus = False
         Me.inpSubEzName.KeinTausendPkt = False
         Me.inpSubEzName.Location = New System.Drawing.Point(66, 59)
@@ -2363,7 +2363,7 @@ Partial Class frmSubBnStamm
         Me.inpSubEzBelegNr.AnzDezimalzahlen = 0
         Me.inpSubEzBelegNr.BearbNummer = 0
         Me.inpSubEzBelegNr.Fehlermeldungen = False
-        Me.inpSubEzBelegNr.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.inpSubEzBelegNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpSubEzBelegNr.KeinMinus = True
         Me.inpSubEzBelegNr.KeinTausendPkt = True
         Me.inpSubEzBelegNr.Location = New System.Drawing.Point(66, 36)
@@ -2501,7 +2501,7 @@ Partial Class frmSubBnStamm
         Me.SelSubBnNr.BearbNummer = 0
         Me.SelSubBnNr.Enabled = False
         Me.SelSubBnNr.Fehlermeldungen = False
-        Me.SelSubBnNr.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.SelSubBnNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelSubBnNr.KeinMinus = True
         Me.SelSubBnNr.KeinTausendPkt = True
         Me.SelSubBnNr.Location = New System.Drawing.Point(118, 81)
@@ -2519,7 +2519,7 @@ Partial Class frmSubBnStamm
         Me.SelBeNr.AnzDezimalzahlen = 0
         Me.SelBeNr.BearbNummer = 0
         Me.SelBeNr.Fehlermeldungen = False
-        Me.SelBeNr.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.SelBeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelBeNr.KeinMinus = True
         Me.SelBeNr.KeinTausendPkt = True
         Me.SelBeNr.Location = New System.Drawing.Point(71, 81)
@@ -2564,7 +2564,7 @@ Partial Class frmSubBnStamm
         Me.SelObjNr.AnzDezimalzahlen = 0
         Me.SelObjNr.BearbNummer = 0
         Me.SelObjNr.Fehlermeldungen = False
-        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.eZahlFeld
+        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelObjNr.KeinMinus = True
         Me.SelObjNr.KeinTausendPkt = True
         Me.SelObjNr.Location = New System.Drawing.Point(15, 81)

@@ -9,13 +9,16 @@ Public Class frmQrCodeGenerator
     Friend WithEvents cmdErstellen As New Button With {.Name = "cmdErstellen", .Text = "Erstellen", .Location = New Point(130, 150)}
     Friend WithEvents picQrCode As New PictureBox With {.Name = "picQrCode", .Location = New Point(360, 60), .Size = New Size(300, 400), .SizeMode = PictureBoxSizeMode.Zoom}
 
-    Private Sub frmQrCodeGenerator_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        err.DllName = "hvwQrCodeGenerator"
-        ToolBar.Visible = False
+    Public Sub New()
         Controls.AddRange({New Label With {.Text = "Objektnummer:", .Location = New Point(20, 63), .AutoSize = True},
                            New Label With {.Text = "Betrag:", .Location = New Point(20, 93), .AutoSize = True},
                            New Label With {.Text = "Zahlungsreferenz:", .Location = New Point(20, 123), .AutoSize = True},
                            inpObjNr, inpBetrag, inpZahlungsreferenz, cmdErstellen, picQrCode})
+    End Sub
+
+    Private Sub frmQrCodeGenerator_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        err.DllName = "hvwQrCodeGenerator"
+        ToolBar.Visible = False
     End Sub
 
     Private Sub cmdErstellen_Click(sender As Object, e As EventArgs) Handles cmdErstellen.Click

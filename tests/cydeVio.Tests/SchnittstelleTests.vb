@@ -1,4 +1,3 @@
-Imports System.ComponentModel
 Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
@@ -8,6 +7,8 @@ Imports hvwDBCon
 Imports quariRa
 Imports Xunit
 
+' The booking interfaces as the main window opens them (New, SchnittstArt/AuswahlArt, FormÖffnen) on a data folder made
+' from the schema; message boxes are confirmed and print dialogs answered.
 Public Class SchnittstelleTests
     Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
@@ -17,21 +18,25 @@ Public Class SchnittstelleTests
     Private ReadOnly host As New Form
     Private ReadOnly tabForms As New TabControl
     Private ReadOnly Meldungen As New List(Of String)
+    Private ReadOnly datei As String = ordner & "\export\buchungen.txt"
+
+    ' HVWin format: Objekt, Konto, JJMMTT, Beleg, Betrag in Cent, Vorzeichen, S/H, USt, Vorzeichen, USt-%, Textnr, 2 Texte, Gegenkonto, Reserve, Buchungsart.
+    Private Shared Function Satz(konto As String, cent As String, sh As String, ust As String, gegKonto As String) As String
+        Return "00012" & konto & "240331" & "00007" & cent.PadLeft(11, "0"c) & " +" & sh & ust.PadLeft(11, "0"c) & "+" & "00" & "000" & "Rechnung Huber".PadRight(40) & Space(40) & gegKonto & Space(5) & "00"
+    End Function
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         Info.NotifyService = New NotifyIcon
         Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
+        ' The year's booking table as "Neues Buchungsjahr erstellen" (hvwJahrÜb) creates it.
         Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
             " BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer," &
             " BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long," &
             " Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));",
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjGueltigAbDatum, ObjGueltigBisDatum) VALUES (12, 'Ring 12', '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '280000', 'Bank', 1, 0, '', 0)",
-            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '500000', 'Instandhaltung', 1, 20, '250000', 0)",
-            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '250000', 'Vorsteuer', 1, 0, '', 0)",
-            "DROP TABLE BhJahresDaten", "CREATE TABLE BhJahresDaten (BhJahr INT, BhJournalNr INT, BhJournaldatum DATE, BhJournalArt INT, BhJournalÜbSpezifikation TEXT(50), BhBuAusgabeNr INT, BhBuletzteAusgabeAuswahlDatum DATE, BhJahrMaxNr INT, BhJournalObjNr INT, BhJournalZeit TEXT(8), BhJournalObjSub INT, PRIMARY KEY (BhJahr, BhJournalNr))",
-            "DROP TABLE ObjKanzleiSalden", "CREATE TABLE ObjKanzleiSalden (SsJJ INT, SsObjNr INT, SsKontoNr TEXT(10), SsBuNr INT, PRIMARY KEY (SsJJ, SsObjNr, SsKontoNr))",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '500000', 'Personalaufwand', 1, 0, '', 0)",
             "UPDATE AllgMandDaten SET MandName = 'HV Muster', MandName2 = '', MandName3 = '', MandAnschrift = 'Ring 1', MandNation = '', MandPlz = '1010', MandOrt = 'Wien'")
         host.Controls.Add(tabForms)
         host.Show()
@@ -50,7 +55,6 @@ Public Class SchnittstelleTests
             CType(dlg.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
         Else
             Meldungen.Add(String.Join(" ", dlg.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(dlg)))))
-            Console.WriteLine("MSG " & Meldungen.Last)
             CType(dlg.Controls.Cast(Of Control).First(Function(c) c.Text = "Yes" Or c.Text = "OK"), Button).PerformClick()
         End If
     End Sub
@@ -65,48 +69,69 @@ Public Class SchnittstelleTests
         Return mand.abfrageAusführen(abfrage).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
     End Function
 
-    Private Shared Function Feld(frm As Form, name As String) As Control
-        Return frm.Controls.Find(name, True)(0)
-    End Function
+    Private Sub Buchung(konto As String, betrag As Integer, sh As String, gegKonto As String)
+        Sql("INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuUstBetrag, BuText1, BuText2, BuGegKontoNr, BuJournalNr, BuJournalPlazierungNr, BuArt, BuHerkunft, BuAusgabeNr) " &
+            "VALUES (12, '" & konto & "', '2024-03-31 00:00:00', 7, 1, " & betrag & ", '" & sh & "', 0, 'Rechnung Huber', '', '" & gegKonto & "', 1, 0, '1', 70, 0)")
+    End Sub
 
-    <Fact>
-    Public Sub ExportUndImport()
-        Sql("INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuUstBetrag, BuText1, BuText2, BuGegKontoNr, BuJournalNr, BuJournalPlazierungNr, BuArt, BuHerkunft, BuAusgabeNr) VALUES (12, '500000', '2024-03-31 00:00:00', 7, 1, 1000, 'S', 200, 'Rechnung Huber', '', '280000', 1, 0, '1', 70, 0)",
-            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuUstBetrag, BuText1, BuText2, BuGegKontoNr, BuJournalNr, BuJournalPlazierungNr, BuArt, BuHerkunft, BuAusgabeNr) VALUES (12, '280000', '2024-03-31 00:00:00', 7, 1, 1200, 'H', 0, 'Rechnung Huber', '', '500000', 1, 1, '2', 70, 0)",
-            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuUstBetrag, BuText1, BuText2, BuGegKontoNr, BuJournalNr, BuJournalPlazierungNr, BuArt, BuHerkunft, BuAusgabeNr) VALUES (12, '250000', '2024-03-31 00:00:00', 7, 1, 200, 'S', 0, 'Rechnung Huber', '', '280000', 1, 2, '61', 70, 0)")
-        Dim frm As New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Export}
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "Buchungsdatei exportieren")
-        Dim datei = ordner & "\export\buchungen.txt"
-        Feld(frm, "inpFileName").Text = datei
-        CType(Feld(frm, "DruckStarten"), Button).PerformClick()
-        Console.WriteLine(File.ReadAllText(datei))
-        For Each z In Zeilen("SELECT BuKontoNr, BuAusgabeNr FROM ObjKanzleiBuchungen2024") : Console.WriteLine(z) : Next
-        For Each f In Directory.GetFiles(ordner, "*.txt") : Console.WriteLine(f & vbLf & File.ReadAllText(f)) : Next
-        Sql("DELETE FROM ObjKanzleiBuchungen2024")
-        Dim imp As New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Import}
-        imp.funktionen.FormÖffnen(Info, tabForms, imp, "Buchungsdatei importieren")
-        Feld(imp, "inpFileName").Text = datei
-        CType(Feld(imp, "DruckStarten"), Button).PerformClick()
-        For Each z In Zeilen("SELECT * FROM ObjKanzleiBuchungen2024") : Console.WriteLine(z) : Next
+    Private Sub Starten(Of T As hvwStandardForm)(frm As T, titel As String, dateiFeld As String, Optional einstellen As Action(Of T) = Nothing)
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, titel)
+        frm.Controls.Find(dateiFeld, True)(0).Text = datei
+        If einstellen IsNot Nothing Then einstellen(frm)
+        CType(frm.Controls.Find(If(TypeOf frm Is frmBuSchnittstelle, "cmdOk", "DruckStarten"), True)(0), Button).PerformClick()
     End Sub
 
     <Fact>
-    Public Sub Lohn()
-        Dim z As New String(" "c, 150)
-        Dim zeile = z.ToCharArray()
-        Dim Setze = Sub(pos As Integer, wert As String)
-                        For i = 0 To wert.Length - 1 : zeile(pos - 1 + i) = wert(i) : Next
-                    End Sub
-        Setze(2, "00012") : Setze(15, "240331") : Setze(23, "00000001200,00") : Setze(40, "00000000000") : Setze(54, "00000000000") : Setze(65, "00") : Setze(68, "Lohn Maerz Hausbesorger ")
-        Setze(95, "500000  ") : Setze(106, "280000") : Setze(138, "00012")
-        Dim datei = ordner & "\slohn.txt"
+    Public Sub Export_SchreibtHVWinSaetzeUndVergibtDieExportnummer()
+        Buchung("500000", 1200, "S", "280000")
+        Buchung("280000", 1200, "H", "500000")
+        Starten(New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Export}, "Buchungsdatei exportieren", "inpFileName")
+        Assert.Equal({Satz("280000", "120000", "H", "0", "500000"), Satz("500000", "120000", "S", "0", "280000")}, File.ReadAllLines(datei).OrderBy(Function(z) z).ToArray())
+        Assert.Equal({"1", "1"}, Zeilen("SELECT BuAusgabeNr FROM ObjKanzleiBuchungen2024"))
+        Assert.Contains("1200;1200;;", File.ReadAllLines(Path.Combine(ordner, "Exportprotokoll.txt")))
+    End Sub
+
+    ' The HV7 format carries one text of 30 characters and an amount of 11 digits: 95 characters a line.
+    <Fact>
+    Public Sub Export_HV7FormatKuerztDenSatz()
+        Buchung("500000", 1200, "S", "280000")
+        Starten(New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Export}, "Buchungsdatei exportieren", "inpFileName",
+                Sub(f) CType(f.Controls.Find("optFormat1", True)(0), RadioButton).Checked = True)
+        Dim zeile = File.ReadAllLines(datei).Single()
+        Assert.Equal(95, zeile.Length)
+        Assert.Equal("000125000002403310000700000120000+S", zeile.Substring(0, 35))
+    End Sub
+
+    <Fact>
+    Public Sub Import_BuchtDieDateiMitJournalkopf()
+        Directory.CreateDirectory(ordner & "\export")
+        File.WriteAllLines(datei, {Satz("500000", "120000", "S", "0", "280000"), Satz("280000", "120000", "H", "0", "500000")})
+        Starten(New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Import}, "Buchungsdatei importieren", "inpFileName")
+        Assert.Equal({"280000|1200|H|500000|61", "500000|1200|S|280000|61"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuHerkunft FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Equal({"1|61"}, Zeilen("SELECT BhJournalNr, BhJournalArt FROM BhJahresDaten"))
+    End Sub
+
+    ' Soll and Haben that differ are balanced with a booking on the dummy account 999998.
+    <Fact>
+    Public Sub Import_GleichtSollHabenDifferenzAus()
+        Directory.CreateDirectory(ordner & "\export")
+        File.WriteAllLines(datei, {Satz("500000", "120000", "S", "0", "280000"), Satz("280000", "100000", "H", "0", "500000")})
+        Starten(New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Import}, "Buchungsdatei importieren", "inpFileName")
+        Assert.Equal({"200|H|DIVKTN"}, Zeilen("SELECT BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 WHERE BuKontoNr = '999998'"))
+    End Sub
+
+    <Fact>
+    Public Sub Lohnverrechnung_BuchtSLohnDateiMitGegenbuchung()
+        ' SLOHN line: object at 2, date JJMMTT at 15, Soll amount at 23 (14) with the decimal comma, text at 68, account at 95, contra account at 106.
+        Dim zeile = New String(" "c, 150).ToCharArray()
+        For Each teil In {"2|00012", "15|240331", "23|00000001200,00", "40|00000000000", "54|00000000000", "65|00", "68|Lohn Maerz Hausbesorger", "95|500000", "106|280000", "138|00012"}
+            teil.Split("|"c)(1).CopyTo(0, zeile, CInt(teil.Split("|"c)(0)) - 1, teil.Split("|"c)(1).Length)
+        Next
+        Directory.CreateDirectory(ordner & "\export")
         File.WriteAllText(datei, New String(zeile) & vbCrLf)
-        Dim frm As New frmBuSchnittstelle With {.AuswahlArt = frmBuSchnittstelle.EAuswahlArt.Lohnverrechnung}
-        frm.funktionen.FormÖffnen(Info, tabForms, frm, "Lohnverrechnungen buchen")
-        Feld(frm, "inpDateiName").Text = datei
-        CType(Feld(frm, "cmdOk"), Button).PerformClick()
-        For Each r In Zeilen("SELECT * FROM ObjKanzleiBuchungen2024") : Console.WriteLine(r) : Next
-        For Each r In Zeilen("SELECT * FROM BhJahresDaten") : Console.WriteLine(r) : Next
-        For Each f In Directory.GetFiles(ordner) : Console.WriteLine(f) : Next
+        Starten(New frmBuSchnittstelle With {.AuswahlArt = frmBuSchnittstelle.EAuswahlArt.Lohnverrechnung}, "Lohnverrechnungen buchen", "inpDateiName")
+        Assert.Equal({"280000|1200|H|500000", "500000|1200|S|280000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Equal({"75|Lohnverrechnungs-Sachbuchungen "}, Zeilen("SELECT BhJournalArt, BhJournalÜbSpezifikation FROM BhJahresDaten"))
+        Assert.True(File.Exists(Path.Combine(ordner, "BuJournal.txt")))
     End Sub
 End Class

@@ -188,6 +188,23 @@ Public Class BkAbrTests
         Assert.Empty(Ergebnisse(10))
     End Sub
 
+    ' Der Menüpunkt "Optionen" öffnet die Einstellungen; was dort gespeichert wird, gilt für den nächsten Lauf.
+    <Fact>
+    Public Sub Optionen_UstAutomatikGespeichert()
+        Using frm = Bk(True, False)
+            Dim antwort As EventHandler = Sub()
+                                              Dim opt = Application.OpenForms.OfType(Of frmOptionen).FirstOrDefault(Function(f) f.Visible)
+                                              If opt Is Nothing Then Return
+                                              CType(opt.Controls.Find("cmbEAbrUstAutomJN", True)(0), ComboBox).SelectedIndex = 1
+                                              CType(opt.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+                                          End Sub
+            AddHandler Application.Idle, antwort
+            Menü(frm, "mnuOptionen")
+            RemoveHandler Application.Idle, antwort
+        End Using
+        Assert.Equal({"1"}, Zeilen("SELECT AllgEinstWert FROM AllgEinstellungen WHERE AllgEinstNr = 133"))
+    End Sub
+
     ' Die Bildanzeige zeigt je Aufruf die Ergebnisse ihrer Abrechnungsart: BK-Einzel-, BK-Objekt- oder ÖNORM-Ergebnisse.
     <Fact>
     Public Sub ErgebnisBildanzeige_JeAbrechnungsart()

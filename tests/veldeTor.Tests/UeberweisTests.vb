@@ -222,6 +222,7 @@ Public Class UeberweisTests
         Klicken(frm, "cmdOk")
         Assert.Equal({"250000|200|S|280000", "280000|1200|H|500000", "500000|1000|S|280000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
         Assert.Equal({"1"}, Zeilen("SELECT UeJournalNr FROM Überweisungen"))
+        Assert.Equal({"1|70"}, Zeilen("SELECT BhJournalNr, BhJournalArt FROM BhJahresDaten"))
         Assert.Equal(4, File.ReadAllLines(Path.Combine(ordner, "BuJournal DirBu.txt")).SkipWhile(Function(z) Not z.StartsWith("JBuObjNr")).Count)
     End Sub
 
