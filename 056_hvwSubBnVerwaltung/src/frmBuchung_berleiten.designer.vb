@@ -164,9 +164,9 @@ Partial Class frmBuchungÜberleiten
         Me.BnAuswahl.AuftragJN = False
         Me.BnAuswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.Bestandnehmer
         Me.BnAuswahl.AuswahlNachAdrNr = False
-        Me.BnAuswahl.BeBezeichner = "BbBeNr"
+        Me.BnAuswahl.BeBezeichner = "SubBbBeNr"
         Me.BnAuswahl.BisDatumEnabled = False
-        Me.BnAuswahl.BnBezeichner = "BbBnNr"
+        Me.BnAuswahl.BnBezeichner = "SubBbSubBnNr"
         Me.BnAuswahl.DatumBezeichnerAb = ""
         Me.BnAuswahl.DatumBezeichnerBis = ""
         Me.BnAuswahl.DebitorKontoAuszug = False
@@ -174,7 +174,7 @@ Partial Class frmBuchungÜberleiten
         Me.BnAuswahl.KreditorKontoAuszug = False
         Me.BnAuswahl.Location = New System.Drawing.Point(12, 14)
         Me.BnAuswahl.Name = "BnAuswahl"
-        Me.BnAuswahl.ObjBezeichner = "BbObjNr"
+        Me.BnAuswahl.ObjBezeichner = "SubBbObjNr"
         Me.BnAuswahl.OrderParamter = ""
         Me.BnAuswahl.PerDatumBuchungsjahr = 0
         Me.BnAuswahl.SachkontenAlsBe = False

@@ -135,7 +135,7 @@ Public Class frmBuchungÜberleiten
             ' Rows already flagged as transferred are left out, so a second run over the same
             ' range posts nothing twice. The dates are inserted as text in the current culture's
             ' date format.
-            BnAuswahl.ZusatzParameter = " AND BbDatum >= datevalue('" & DatumVon & "') " & "AND BbDatum <= datevalue('" & DatumBis & "') " & "AND (BbUeberleitungKZ IS NULL OR BbUeberleitungKZ = 0)"
+            BnAuswahl.ZusatzParameter = " AND SubBbDatum >= datevalue('" & DatumVon & "') " & "AND SubBbDatum <= datevalue('" & DatumBis & "') " & "AND (SubBbUeberleitungKZ IS NULL OR SubBbUeberleitungKZ = 0)"
             SubBnData = BnAuswahl.getTable(Nothing, Nothing, Nothing)
 
             ' A null result ends the run without a message.
@@ -154,7 +154,7 @@ Public Class frmBuchungÜberleiten
             ObjNrZwi = -1
             For Each dRow As DataRow In SubBnData.Rows
                 Dim ObjNr As Integer
-                ObjNr = dRow("BbObjNr")
+                ObjNr = dRow("SubBbObjNr")
                 ' gesperrte Objekte überspringen (ohne Änderungen verbuchen zu dürfen, müssen diese Objekte übergelassen werden):
                 If GlobaleProperties.HvwProperties.hvwProperties.GesperrteObjekte Is Nothing Then
                     GlobaleProperties.HvwProperties.EinmaligErzeugen("", Info)
@@ -165,17 +165,17 @@ Public Class frmBuchungÜberleiten
 
                 ' Object data is reloaded only when the object number changes; it must match the
                 ' current row before the entries are posted.
-                If dRow("BbObjNr") <> ObjNrZwi Then
-                    ObjNrZwi = dRow("BbObjNr")
+                If dRow("SubBbObjNr") <> ObjNrZwi Then
+                    ObjNrZwi = dRow("SubBbObjNr")
                     ' Objektdaten lesen
-                    OoData = OoCon.abfrageAusführen("SELECT * FROM ObjDaten WHERE ObjNummer = " & dRow("BbObjNr"))
+                    OoData = OoCon.abfrageAusführen("SELECT * FROM ObjDaten WHERE ObjNummer = " & dRow("SubBbObjNr"))
                 End If
                 ' A failing row stops the loop and stays unflagged. Rows processed before it
                 ' remain flagged and posted, and the journal is still printed.
                 If Not BuchungsVerarbeitung(dRow) Then Exit For
 
                 ' Buchungen als verarbeitet kennzeichnen
-                dRow("BbUeberleitungKZ") = 1
+                dRow("SubBbUeberleitungKZ") = 1
 
                 'ist notwendig, da mehr als ein Datensatz geändert wird
                 BnAuswahl.DbUpdate()
@@ -258,14 +258,14 @@ Public Class frmBuchungÜberleiten
     Private Function BuchungsVerarbeitung(ByVal BuRow As System.Data.DataRow) As Boolean
         Try
             Dim SB_Row As DataRow = BuRow
-            Dim ObjNr As Integer = SB_Row("BbObjNr")
-            Dim BeNr As Integer = SB_Row("BbBeNr")
-            Dim BnNr As Integer = SB_Row("BbBnNr")
-            Dim BuDatum As Date = SB_Row("BbDatum")
-            Dim Betrag As Decimal = SB_Row("BbBetrag")
-            Dim KtoNr As String = SB_Row("BbGegKontoNr")
-            Dim Text1 As String = SB_Row("BbText1")
-            Dim SHKennzeichen As String = SB_Row("BbSH")
+            Dim ObjNr As Integer = SB_Row("SubBbObjNr")
+            Dim BeNr As Integer = SB_Row("SubBbBeNr")
+            Dim BnNr As Integer = SB_Row("SubBbSubBnNr")
+            Dim BuDatum As Date = SB_Row("SubBbDatum")
+            Dim Betrag As Decimal = SB_Row("SubBbBetrag")
+            Dim KtoNr As String = SB_Row("SubBbGegKontoNr")
+            Dim Text1 As String = SB_Row("SubBbText1")
+            Dim SHKennzeichen As String = SB_Row("SubBbSH")
 
             'BN_Nr aus Bestandnehmer-Stamm wird ermittelt:
             'wegen möglicher mehrfacher AdressÜbergaben muss der richtige Bn (passend zum Buchungsdatum)
@@ -361,8 +361,8 @@ Public Class frmBuchungÜberleiten
     ''' </summary>
     Private Sub GegenbuchungAusgeben(ByVal BuRow As System.Data.DataRow)
         Try
-            Dim AbfrageObjNr As Integer = BuRow("BbObjNr")
-            Dim GegenKonto As String = BuRow("BbGegKontoNr")
+            Dim AbfrageObjNr As Integer = BuRow("SubBbObjNr")
+            Dim GegenKonto As String = BuRow("SubBbGegKontoNr")
             Dim SKto As String
             If IsDBNull(OoData.Rows(0)("ObjBuKonto1")) Then
                 SKto = Nothing
@@ -379,16 +379,16 @@ Public Class frmBuchungÜberleiten
             'Gegenbuchung wird ausgegeben. SH wird umgedreht.
             Dim SH As String
             ' "S" becomes "H"; any other value becomes "S".
-            SH = IIf(BuRow("BbSH") = "S", "H", "S")
+            SH = IIf(BuRow("SubBbSH") = "S", "H", "S")
 
             Dim DRow As DataRow = BuData.NewRow
             With DRow
                 .Item("BuObjNr") = AbfrageObjNr
                 .Item("BuKontoNr") = GegenKonto
                 .Item("BuDatum") = inpDatum.Text
-                .Item("BuBelegNr") = BuRow("BbBelegNr")
+                .Item("BuBelegNr") = BuRow("SubBbBelegNr")
                 .Item("BuNr") = Buchungsnummer
-                .Item("BuBetrag") = BuRow("BbBetrag")
+                .Item("BuBetrag") = BuRow("SubBbBetrag")
                 .Item("BuSH") = SH
                 ' "H" gives sign 1 and anything else gives -1.
                 If .Item("BuSH") = "H" Then
@@ -441,13 +441,13 @@ Public Class frmBuchungÜberleiten
             'Sammelbuchung wird ausgegeben. SH bleibt gleich wie bei Sub-Bn
             Dim DRow As DataRow = BuData.NewRow
             With DRow
-                .Item("BuObjNr") = BuRow("BbObjNr")
+                .Item("BuObjNr") = BuRow("SubBbObjNr")
                 .Item("BuKontoNr") = SKto
                 .Item("BuDatum") = inpDatum.Text
-                .Item("BuBelegNr") = BuRow("BbBelegNr")
+                .Item("BuBelegNr") = BuRow("SubBbBelegNr")
                 .Item("BuNr") = Buchungsnummer
-                .Item("BuBetrag") = BuRow("BbBetrag")
-                .Item("BuSH") = BuRow("BbSH")
+                .Item("BuBetrag") = BuRow("SubBbBetrag")
+                .Item("BuSH") = BuRow("SubBbSH")
                 If .Item("BuSH") = "H" Then
                     .Item("BuSHVorzeichen") = 1
                 Else
@@ -456,7 +456,7 @@ Public Class frmBuchungÜberleiten
                 .Item("BuUstbetrag") = 0
                 .Item("BuText1") = "BN-Sammelbuchung"
                 .Item("BuText2") = ""
-                .Item("BuGegKontoNr") = BuRow("BbGegKontoNr")
+                .Item("BuGegKontoNr") = BuRow("SubBbGegKontoNr")
                 .Item("BuJournalNr") = BuchJournalNr
                 SB_JournalPlatzierungNr = SB_JournalPlatzierungNr + 1
                 .Item("BuJournalPlazierungNr") = SB_JournalPlatzierungNr
@@ -530,33 +530,33 @@ Public Class frmBuchungÜberleiten
             End If
             Dim DRow As DataRow = BbData.NewRow
             With DRow
-                .Item("BbObjNr") = BuRow("BbObjNr")
-                .Item("BbBeNr") = BuRow("BbBeNr")
+                .Item("BbObjNr") = BuRow("SubBbObjNr")
+                .Item("BbBeNr") = BuRow("SubBbBeNr")
                 .Item("BbBnNr") = BnNr
                 .Item("BbDatum") = inpDatum.Text
-                .Item("BbBelegNr") = BuRow("BbBelegNr")
+                .Item("BbBelegNr") = BuRow("SubBbBelegNr")
                 .Item("BbNr") = NeueBuNr
-                .Item("BbBetrag") = BuRow("BbBetrag")
-                .Item("BbSH") = BuRow("BbSH")
-                .Item("BbText1") = BuRow("BbText1")
-                .Item("BbText2") = BuRow("BbText2")
-                .Item("BbGegKontoNr") = BuRow("BbGegKontoNr")
+                .Item("BbBetrag") = BuRow("SubBbBetrag")
+                .Item("BbSH") = BuRow("SubBbSH")
+                .Item("BbText1") = BuRow("SubBbText1")
+                .Item("BbText2") = BuRow("SubBbText2")
+                .Item("BbGegKontoNr") = BuRow("SubBbGegKontoNr")
                 .Item("BbJournalNr") = BuchJournalNr
                 JournalPlatzierungNr += 1
                 .Item("BbJournalPlazierungNr") = JournalPlatzierungNr
-                .Item("BbSHVorzeichen") = BuRow("BbSHVorzeichen")
+                .Item("BbSHVorzeichen") = BuRow("SubBbSHVorzeichen")
                 .Item("BbArt") = 3
                 .Item("BbHerkunft") = 99
-                .Item("BbAusgabeNr") = BuRow("BbAusgabeNr")
-                .Item("BbKorrKz") = BuRow("BbKorrKz")
-                .Item("BbFremdWae") = BuRow("BbFremdWae")
-                .Item("BbFremdWaeKz") = BuRow("BbFremdWaeKz")
+                .Item("BbAusgabeNr") = BuRow("SubBbAusgabeNr")
+                .Item("BbKorrKz") = BuRow("SubBbKorrKz")
+                .Item("BbFremdWae") = BuRow("SubBbFremdWae")
+                .Item("BbFremdWaeKz") = BuRow("SubBbFremdWaeKz")
                 ' Timestamp, position and roll fields are copied from the sub-tenant entry
                 ' unchanged; only date, tenant number, booking number and journal fields are new.
-                .Item("Zeitstempel") = BuRow("Zeitstempel")
-                .Item("BbKreisNr") = BuRow("BbKreisNr")
-                .Item("BbLoeschPos") = BuRow("BbLoeschPos")
-                .Item("BbRollNr") = BuRow("BbRollNr")
+                .Item("Zeitstempel") = BuRow("SubZeitstempel")
+                .Item("BbKreisNr") = BuRow("SubBbKreisNr")
+                .Item("BbLoeschPos") = BuRow("SubBbLoeschPos")
+                .Item("BbRollNr") = BuRow("SubBbRollNr")
             End With
             BbData.Rows.Add(DRow)
             BbCon.update()

@@ -469,7 +469,7 @@ Partial Public Class frmSubBnStamm
         End If
     End Function
 
-    Private Sub cmbSubBnKautionErlagKz_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbSubBnKautionErlagKz_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbSubBnKautionErlagKz.SelectedIndexChanged
         ' Sonst. Objekt: kein Bürge wenn SVT Kaution(0), Kontokaution(1), Bankbuch(2), Nicht Einbehalten(-1), Fiskalvollmacht(3), mit Fiskalvollmacht Auszahlung an Partner(4), andere Bank(5)
         'Sonst. Obj: Bürge bei Kautionsform Bürgschaft(6)
         Select Case cmbSubBnKautionErlagKz.SelectedIndex

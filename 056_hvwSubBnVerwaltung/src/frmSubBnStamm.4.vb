@@ -301,21 +301,21 @@ Partial Public Class frmSubBnStamm
         Return True
     End Function
 
-    Private Sub mnuVoTeilen_Click(sender As Object, e As EventArgs)
+    Private Sub mnuVoTeilen_Click(sender As Object, e As EventArgs) Handles mnuVoTeilen.Click
         VorschreibungTeilen()
     End Sub
 
-    Private Sub mnuVonBis1_Click(sender As Object, e As EventArgs)
+    Private Sub mnuVonBis1_Click(sender As Object, e As EventArgs) Handles mnuVonBis1.Click
         VoKlick = True
         VoGridSelect()
     End Sub
 
-    Private Sub mnuVonBis2_Click(sender As Object, e As EventArgs)
+    Private Sub mnuVonBis2_Click(sender As Object, e As EventArgs) Handles mnuVonBis2.Click
         VoKlick = False
         VoGridSelect()
     End Sub
 
-    Private Sub mnuTeilungAufheben_Click(sender As Object, e As EventArgs)
+    Private Sub mnuTeilungAufheben_Click(sender As Object, e As EventArgs) Handles mnuTeilungAufheben.Click
         Try
             Dim time = Now
             BnVoCon.schließen()
@@ -389,7 +389,7 @@ Partial Public Class frmSubBnStamm
 
     End Sub
 
-    Private Sub mnuVersAdrAnlegen_Click(sender As Object, e As EventArgs)
+    Private Sub mnuVersAdrAnlegen_Click(sender As Object, e As EventArgs) Handles mnuVersAdrAnlegen.Click
         Dim frmBaseNeuAnlage As hvwNeuAnlagen.frmBaseNeuAnlage = getNeuAnlageForm(False, True, SelSubBnNr.Text)
         If IsNothing(frmBaseNeuAnlage) Then Exit Sub
         Dim ausgewdr = NeueBnAdresse(frmBaseNeuAnlage.bNeueAdrAnlegen)
@@ -405,7 +405,7 @@ Partial Public Class frmSubBnStamm
         Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Versandadresse erfolgreich angelegt.", Windows.Forms.ToolTipIcon.Info)
     End Sub
 
-    Private Sub mnuVersAdrLöschen_Click(sender As Object, e As EventArgs)
+    Private Sub mnuVersAdrLöschen_Click(sender As Object, e As EventArgs) Handles mnuVersAdrLöschen.Click
         Dim version = System.DBNull.Value
         ' The reference is cleared and saved before Adresse is set up to delete that address.
         SubBnData.Rows(SubBnDataPosition)("SubVersAdrNr") = version
@@ -426,7 +426,7 @@ Partial Public Class frmSubBnStamm
 
     End Sub
 
-    Private Sub mnuBankverbLöschen_Click(sender As Object, e As EventArgs)
+    Private Sub mnuBankverbLöschen_Click(sender As Object, e As EventArgs) Handles mnuBankverbLöschen.Click
         If EzData.Rows.Count = 0 Then Exit Sub
         InWechsel = True
         ' Only the first bank row is deleted. InWechsel stays True while saving and reloading.
@@ -438,7 +438,7 @@ Partial Public Class frmSubBnStamm
         InWechsel = False
     End Sub
 
-    Private Sub mnuBankverbAnlegen_Click(sender As Object, e As EventArgs)
+    Private Sub mnuBankverbAnlegen_Click(sender As Object, e As EventArgs) Handles mnuBankverbAnlegen.Click
         Dim NeueEzRow As DataRow = EzData.NewRow()
         Dim name As String = funktionen.getAdressName(SubBnData.Rows(SubBnDataPosition)("SubAdrNr"), Info, True, False, False)
         ' The name is cut to 40 characters, so a 45-character name keeps its first 40.
@@ -469,7 +469,7 @@ Partial Public Class frmSubBnStamm
 
     End Sub
 
-    Private Sub mnuSubBnVorschr_Click(sender As Object, e As EventArgs)
+    Private Sub mnuSubBnVorschr_Click(sender As Object, e As EventArgs) Handles mnuSubBnVorschr.Click
         Dim VoFrom As New frmBeVorschreibung
 
         Info.ObjektNummer = SelObjNr.Text
@@ -484,12 +484,12 @@ Partial Public Class frmSubBnStamm
         Info.SubBnNummer = 0
     End Sub
 
-    Private Sub mnuSubBnBildkonto_Click(sender As Object, e As EventArgs)
+    Private Sub mnuSubBnBildkonto_Click(sender As Object, e As EventArgs) Handles mnuSubBnBildkonto.Click
         Dim bildkontoform As New hvwBildkonten.frmBnBildkonto_NEU(Info, True, SelObjNr.Text, CDec(SelBeNr.Text), CInt(SelSubBnNr.Text))
         funktionen.FormÖffnen(Info, Me.Parent.Parent, bildkontoform, "Sub-Bestandnehmer Kontobewegungen Bildkonto", 50)
     End Sub
 
-    Private Sub mnuFaDaten_Click(sender As Object, e As EventArgs)
+    Private Sub mnuFaDaten_Click(sender As Object, e As EventArgs) Handles mnuFaDaten.Click
         Dim FaDtFrom As New frmBeFaDaten
 
         Info.ObjektNummer = SelObjNr.Text

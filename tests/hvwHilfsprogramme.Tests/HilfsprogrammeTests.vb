@@ -37,9 +37,10 @@ Public Class HilfsprogrammeTests
     End Sub
 
     Private Sub Antworten(sender As Object, e As EventArgs)
-        ' Other dialogs (InputBox) keep their proposal: OK.
+        ' The print dialog shows the preview; other dialogs (InputBox) keep their proposal: OK.
         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name <> "MessageBoxForm").ToArray
-            f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "OK")?.PerformClick()
+            Dim knopf = If(f.GetType.Name = "hvwPrintDialog", f.Controls.Find("cmdVorschau", True).FirstOrDefault, f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "OK"))
+            CType(knopf, Button)?.PerformClick()
         Next
         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm").ToArray
             meldungen.Add(f.Text & ": " & String.Join(" ", f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
@@ -394,6 +395,7 @@ Public Class HilfsprogrammeTests
     ' the changes are printed.
     <Fact>
     Public Sub Adressen_Synchronisieren()
+        Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Vorschau"))
         Adressstamm("5, 'Huber', 'Gasse 1', 1010, 'Wien'")
         Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1010', 'Wien')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 2, 'Gasse 1', '1010', 'Wien')",
@@ -407,6 +409,9 @@ Public Class HilfsprogrammeTests
         Dim neu = Wert("SELECT AdrNr FROM BestandnehmerDaten WHERE BnBeNr = 2")
         Assert.NotEqual("999999", neu)
         Assert.Equal("Berger", Wert("SELECT ADRName FROM AdressStamm WHERE ADRNummer = " & neu))
+        Dim druck = File.ReadAllText(Path.Combine(ordner, "Vorschau", "AdressenSync.txt"))
+        Assert.Contains("Huber-Maier", druck)
+        Assert.Contains("Berger", druck)
         Assert.Empty(meldungen)
     End Sub
 
@@ -435,5 +440,145 @@ Public Class HilfsprogrammeTests
         Assert.Equal("0", Wert("SELECT COUNT(*) FROM AdressStamm WHERE ADRNummer = 7"))
         Assert.Equal("Anna Huber|5", Wert("SELECT ADRName, AdrMergedWithAdrNr FROM AdressStamm_InaktiveAdr"))
         Assert.Empty(meldungen)
+    End Sub
+    ' Tenant and owner bookings of the year whose journal has no booking in the object bookkeeping are listed.
+    <Fact>
+    Public Sub BnHeBuchungen_Analysieren()
+        Sql("INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '2000', #3/1/2024#, 1, 1, 500, 'S', 5)",
+            "INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr, BbBetrag, BbJournalNr) VALUES (1, 1, 1, #3/1/2024#, 1, 1, 500, 5)",
+            "INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr, BbBetrag, BbJournalNr) VALUES (1, 1, 1, #4/1/2024#, 2, 1, 500, 9)",
+            "INSERT INTO BestandnehmerBuchungen (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr, BbBetrag, BbJournalNr) VALUES (1, 1, 1, #4/1/2023#, 3, 1, 500, 9)",
+            "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBelegNr, HbNr, HbBetrag, HbJournalNr) VALUES (1, 2, #4/1/2024#, 4, 1, 80, 9)")
+        Using frm = Öffnen(New frmBnHeBuchungsprüfer)
+            Assert.Equal("2024", Feld(frm, "inpBuJahr").Text)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+            Dim liste = CType(CType(Feld(frm, "grdErgebnis"), DataGridView).DataSource, DataTable)
+            Assert.Equal({"BN|1|1|1|9", "HE|1|2|0|9"}, liste.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r("Art"), r("ObjNr"), r("BeHeNr"), r("BnNr"), r("JournalNr"))))
+        End Using
+    End Sub
+
+    ' Charges of one posting whose periods overlap are listed, both of them; consecutive periods are not.
+    <Fact>
+    Public Sub Vorschreibungen_Analysieren()
+        Sql("INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 1, 100, #1/1/2024#, #3/31/2024#)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 1, 110, #3/1/2024#, #12/31/2099#)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 2, 20, #1/1/2024#, #2/29/2024#)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 2, 25, #3/1/2024#, #12/31/2099#)")
+        Using frm = Öffnen(New frmVoSatzCheck)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+            Dim liste = CType(CType(Feld(frm, "grdErgebnis"), DataGridView).DataSource, DataTable)
+            Assert.Equal({"1|100", "1|110"}, liste.Rows.Cast(Of DataRow).Select(Function(r) r("VoPoNr") & "|" & r("VoPoBetrag")))
+            Assert.Equal("2 Datensätze gefunden.", Feld(frm, "lblProgress").Text)
+        End Using
+    End Sub
+
+    ' Charges starting after the first of a month, ending before a month's last day or before they start are listed
+    ' with their fault.
+    <Fact>
+    Public Sub Vorschreibungsdatuemer_Analysieren()
+        Sql("INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 1, 100, #1/1/2024#, #2/29/2024#)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 2, 100, #1/15/2024#, #12/31/2099#)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 3, 100, #1/1/2024#, #3/30/2024#)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 4, 100, #3/1/2024#, #1/31/2024#)")
+        Using frm = Öffnen(New frmVoDatumCheck)
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+            Dim liste = CType(CType(Feld(frm, "grdErgebnis"), DataGridView).DataSource, DataTable)
+            Assert.Equal({"2|Ab-Datum nicht Monatserster", "3|Bis-Datum nicht Monatsletzter", "4|Bis-Datum vor Ab-Datum"}, liste.Rows.Cast(Of DataRow).Select(Function(r) r("VoPoNr") & "|" & r("Fehler")))
+        End Using
+    End Sub
+
+    ' A SEPA data carrier whose header counts or sums other than its transactions, or with a wrong IBAN check digit,
+    ' is reported; a correct collection is not.
+    <Fact>
+    Public Sub Normdatentraeger_Kontrollieren()
+        Dim datei = Path.Combine(ordner, "Einzug.xml")
+        File.WriteAllText(datei, "<?xml version=""1.0""?><Document xmlns=""urn:iso:std:iso:20022:tech:xsd:pain.008.001.02""><CstmrDrctDbtInitn>" &
+            "<GrpHdr><MsgId>1</MsgId><NbOfTxs>3</NbOfTxs><CtrlSum>150.00</CtrlSum></GrpHdr>" &
+            "<PmtInf><PmtInfId>EinzHV1-FRST</PmtInfId><NbOfTxs>2</NbOfTxs><CtrlSum>150.00</CtrlSum>" &
+            "<DrctDbtTxInf><InstdAmt Ccy=""EUR"">100.00</InstdAmt><Dbtr><Nm>Huber</Nm></Dbtr><DbtrAcct><Id><IBAN>AT611904300234573201</IBAN></Id></DbtrAcct></DrctDbtTxInf>" &
+            "<DrctDbtTxInf><InstdAmt Ccy=""EUR"">50.00</InstdAmt><Dbtr><Nm>Berger</Nm></Dbtr><DbtrAcct><Id><IBAN>AT611904300234573202</IBAN></Id></DbtrAcct></DrctDbtTxInf>" &
+            "</PmtInf></CstmrDrctDbtInitn></Document>")
+        Using frm = Öffnen(New frmNormdatCheck)
+            Feld(frm, "inpDatei").Text = datei
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+            Dim liste = CType(CType(Feld(frm, "grdErgebnis"), DataGridView).DataSource, DataTable)
+            Assert.Equal({"Dateikopf|Anzahl|3|2", "Berger|IBAN|AT611904300234573202|Prüfziffer falsch"}, liste.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+        End Using
+    End Sub
+    ' The chosen object goes with its tenants into the external client database (beside it its HV00.mdb) and is
+    ' locked here.
+    <Fact(Skip:="JetOleDb does not yet resolve Jet's external table [Datei;PWD=…].Tabelle that the copy statements use")>
+    Public Sub Objekt_Auslagern()
+        Dim extern = Datenordner.Anlegen()
+        File.Copy(Path.Combine(extern, "hv00.mdb"), Path.Combine(extern, "HV00.mdb"))
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjHvStatusDatum, ObjAuslSperr) VALUES (1, 'Gasse 1', #4/1/2024#, 0)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')")
+        Using frm = Öffnen(New frmObjAuslagern)
+            Eingeben(frm, "inpExterneDB", extern & "\hv01.mdb")
+            CType(Feld(frm, "grdIntern"), DataGridView).Rows(0).Selected = True
+            CType(Feld(frm, "cmdAuslagern"), Button).PerformClick()
+        End Using
+        Assert.Equal("Gasse 1|0", Wert("SELECT ObjAnschrift, ObjAuslSperr FROM ObjDaten", extern & "\hv01.mdb"))
+        Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten", extern & "\hv01.mdb"))
+        Assert.Equal("1", Wert("SELECT ObjAuslSperr FROM ObjDaten"))
+        Assert.Empty(meldungen)
+    End Sub
+    ' Deleting a settlement journal makes its results bookable again; deleting a collection journal makes its data
+    ' carrier bookable again; a month change journal is refused.
+    <Fact>
+    Public Sub BuchungsJournal_Loeschen_SetztAbrechnungUndEinzugZurueck()
+        Sql("INSERT INTO BhJahresDaten (BhJahr, BhJournalNr, BhJournalÜbSpezifikation, BhJournalArt) VALUES (2024, 7, 'He-Abrechnungs-Buchungen', 51)",
+            "INSERT INTO BhJahresDaten (BhJahr, BhJournalNr, BhJournalÜbSpezifikation, BhJournalArt) VALUES (2024, 8, 'Einzüge', 20)",
+            "INSERT INTO BhJahresDaten (BhJahr, BhJournalNr, BhJournalÜbSpezifikation, BhJournalArt) VALUES (2024, 9, 'Monatswechsel 03.2024', 10)",
+            "INSERT INTO AbrErgebnisse (AbrJahr, AbrArt, AbrObjNr, AbrHeBeNr, AbrBnBnNr, AbrPos, AbrFortlNr, AbrMwstProz, AbrErgBetrag, AbrJournalNr) VALUES (2024, 20, 1, 1, 0, 0, 1, 0, 80, 7)",
+            "INSERT INTO EinzugAusgabeVerbuchen (EvDateiname, EvJournalNrFirst, EvJournalNrNext) VALUES ('Einzug.xml', 8, -1)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '2000', #3/1/2024#, 1, 1, 500, 'S', 9)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuJournalNr) VALUES (1, '4000', #3/1/2024#, 1, 1, 500, 'H', 9)")
+        Using frm = Öffnen(New frmBuJournalLöschen)
+            For Each journal In {"7", "8", "9"}
+                Eingeben(frm, "inpJournal", journal)
+                frm.tscmdOK.PerformClick()
+            Next
+        End Using
+        Assert.Equal("0", Wert("SELECT AbrJournalNr FROM AbrErgebnisse"))
+        Assert.Equal("0|-1", Wert("SELECT EvJournalNrFirst, EvJournalNrNext FROM EinzugAusgabeVerbuchen"))
+        Assert.Equal("2", Wert("SELECT COUNT(*) FROM ObjKanzleiBuchungen2024"))
+        Assert.Equal({"Sicherheitsfrage", "Sicherheitsfrage", "Löschung nicht möglich."}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+
+    ' The last object of the client database is not deleted.
+    <Fact>
+    Public Sub Objekt_Loeschen_LetztesObjektBleibt()
+        Restore()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (1, 'Haus 1', #4/1/2024#)")
+        Using frm = Öffnen(New frmObjLöschen)
+            Eingeben(frm, "inpObjNr", "1")
+            Assert.True(Feld(frm, "lblEinzigesObjekt").Visible)
+            Assert.False(Feld(frm, "cmdStart").Enabled)
+        End Using
+        Assert.Equal("1", Wert("SELECT COUNT(*) FROM ObjDaten"))
+    End Sub
+
+    ' A deleted unit comes back only while its object stands at the month status of the deletion.
+    <Fact>
+    Public Sub Bestandseinheit_Wiederherstellen_NurImMonatDerLoeschung()
+        Dim rest = Restore()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (1, 'Haus 1', #4/1/2024#)",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 1, 'Gasse 1')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 2, 'Gasse 1')")
+        Using frm = Öffnen(New frmBeLöschen)
+            Eingeben(frm, "inpObjNr", "1")
+            Eingeben(frm, "inpBeNr", "1")
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Sql("UPDATE ObjDaten SET ObjHvStatusDatum = #5/1/2024#")
+        Using frm = Öffnen(New frmBeWiederherstellen)
+            Dim grid = CType(Feld(frm, "gridGeloeschteObjekte"), DataGridView)
+            grid.ClearSelection()
+            grid.Rows(0).Selected = True
+            Assert.False(Feld(frm, "cmdStart").Enabled)
+        End Using
+        Assert.Equal("1", Wert("SELECT COUNT(*) FROM BestandseinheitsDaten", rest))
+        Assert.Equal({"Sicherheitsfrage", "Wiederherstellung nicht möglich"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
 End Class

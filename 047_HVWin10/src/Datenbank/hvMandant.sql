@@ -616,3 +616,33 @@ CREATE TABLE AfDaten (AfBelegArtCode INT, AfAuftrNr INT, AfRechNr INT, AfLetztAb
 CREATE TABLE AbDaten (AbBelegArtCode INT, AbAuftrNr INT, AbKeyNr INT, AbFortlNr INT, AbArtikelNr TEXT(10), AbBestArtikelMenge CURRENCY, AbLieferArtikelMenge CURRENCY, AbArtikelPreis CURRENCY, AbArtikelEinstPreis CURRENCY, AbKurztext TEXT(80), AbRabattKz TEXT(1), AbStornoAuftrNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (AbBelegArtCode, AbAuftrNr, AbKeyNr));
 -- veldeTor/cydeVio: der Schlüssel der Journalköpfe (Jet schreibt über den CommandBuilder nur mit Schlüssel; clsStanBu und die Buchungsschnittstelle legen Journalköpfe an).
 CREATE TABLE BhJahresDaten_Neu (BhJahr INT, BhJournalNr INT, BhJournaldatum DATE, BhJournalArt INT, BhJournalÜbSpezifikation TEXT(50), BhBuAusgabeNr INT, BhBuletzteAusgabeAuswahlDatum DATE, BhJahrMaxNr INT, BhJournalObjNr INT, BhJournalZeit TEXT(8), BhJournalObjSub INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BhJahr, BhJournalNr)); INSERT INTO BhJahresDaten_Neu (BhJahr, BhJournalNr, BhJournaldatum, BhJournalArt, BhJournalÜbSpezifikation, BhBuAusgabeNr, BhBuletzteAusgabeAuswahlDatum, BhJahrMaxNr, BhJournalObjNr, BhJournalZeit, BhJournalObjSub) SELECT BhJahr, BhJournalNr, BhJournaldatum, BhJournalArt, BhJournalÜbSpezifikation, BhBuAusgabeNr, BhBuletzteAusgabeAuswahlDatum, BhJahrMaxNr, BhJournalObjNr, BhJournalZeit, BhJournalObjSub FROM BhJahresDaten; DROP TABLE BhJahresDaten; ALTER TABLE BhJahresDaten_Neu RENAME TO BhJahresDaten;
+-- hvwSubBnVerwaltung: Sub-Bestandnehmerstamm (Neuanlage, Mahnung, FA-Daten), Bankverbindung und Wertsicherung je Sub-Bestandnehmer, Teilung der Sub-Vorschreibung; die Überleitung kennzeichnet Sub-Bn-Buchungen (Schlüssel wie Update 55).
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnGeschlKz INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnSaldo CURRENCY;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMahngebKz INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMahnanzahl INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnAnzMahnDru INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMahnStatus INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnStundBetr CURRENCY;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnStundDatum DATE;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnVersandAdressZS INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN Subaktpas BIT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnZahlungsziel INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnVorsteuerkuerzung INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnRwBlKz INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnSteuerNr TEXT(20);
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnReferat TEXT(10);
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnFaNr INT;
+ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnVoranmPeriode INT;
+DROP TABLE SubBnBankVerbind;
+CREATE TABLE SubBnBankVerbind (SubEzBankltz INT, SubEzBIC TEXT(11), SubEzObjNr INT, SubEzBeNr INT, SubEzSubBnNr INT, SubEzEinzugKz INT, SubEzIBAN TEXT(34), SubEzName TEXT(80), SubEzBelegNr INT, SubEzBankKontoNr TEXT(20), SubEzNummer TEXT(14), SubEzSignatur DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubEzObjNr, SubEzBeNr, SubEzSubBnNr));
+ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoÄndArt INT;
+ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoLogDatum DATE;
+ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsVariante INT;
+ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsIndexArt INT;
+ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsPrfMon INT;
+ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsLtztIndex CURRENCY;
+ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsLtztIndexDatum DATE;
+ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsTlProz CURRENCY;
+ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsBlKz INT;
+CREATE TABLE SubBestandnehmerBuchungen_Neu (SubBbObjNr INT, SubBbBeNr INT, SubBbSubBnNr INT, SubBbDatum DATE, SubBbBelegNr INT, SubBbNr INT, SubBbBetrag CURRENCY, SubBbSH TEXT(1), SubBbText1 TEXT(80), SubBbText2 TEXT(80), SubBbGegKontoNr TEXT(10), SubBbShVorzeichen INT, SubBbJournalNr INT, SubBbJournalPlazierungNr INT, SubBbArt TEXT(4), SubBbHerkunft INT, SubBbAusgabeNr INT, SubBbKorrKz TEXT(1), SubBbFremdWae CURRENCY, SubBbFremdWaeKZ TEXT(3), SubZeitstempel DATE, SubBbKreisNr INT, SubBbLoeschPos INT, SubBbRollNr INT, SubBbUeberleitungKZ INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubBbObjNr, SubBbBeNr, SubBbSubBnNr, SubBbDatum, SubBbBelegNr, SubBbNr)); INSERT INTO SubBestandnehmerBuchungen_Neu SELECT * FROM SubBestandnehmerBuchungen; DROP TABLE SubBestandnehmerBuchungen; ALTER TABLE SubBestandnehmerBuchungen_Neu RENAME TO SubBestandnehmerBuchungen;

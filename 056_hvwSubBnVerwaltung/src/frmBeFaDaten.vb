@@ -7,6 +7,8 @@ Public Class frmBeFaDaten
     Private ObjNr As Integer
     Private BeNr As Integer
     Private BnNr As Integer
+    ' "Sub", wenn der Sub-Bestandnehmerstamm die Daten eines Sub-Bestandnehmers (Info.SubBnNummer) zeigt
+    Private Sub_ As String = ""
 
     Private FaData As DataTable
     Private FaCon As New hvwDBCon.hvwDBConNET
@@ -38,10 +40,14 @@ Public Class frmBeFaDaten
             ObjNr = Info.ObjektNummer
             BeNr = Info.BeNummer
             BnNr = Info.BnNummer
+            If Info.SubBnNummer > 0 Then
+                Sub_ = "Sub"
+                BnNr = Info.SubBnNummer
+            End If
 
             BnCon.Pfad = Info.HvDbPfadMand
-            BnData = BnCon.abfrageAusführen("SELECT * FROM BestandnehmerDaten WHERE BnObjNr = " & _
-                                            ObjNr & " AND BnBeNr = " & BeNr & " AND BnBnNr = " & _
+            BnData = BnCon.abfrageAusführen("SELECT * FROM " & Sub_ & "BestandnehmerDaten WHERE " & Sub_ & "BnObjNr = " & _
+                                            ObjNr & " AND " & Sub_ & "BnBeNr = " & BeNr & " AND " & If(Sub_ = "", "BnBnNr", "SubBnSubBnNr") & " = " & _
                                             BnNr)
 
 
@@ -63,27 +69,27 @@ Public Class frmBeFaDaten
 
             With inpBnReferat
                 .DataBindings.Clear()
-                .DataBindings.Add("Text", BnData, "BnReferat")
+                .DataBindings.Add("Text", BnData, Sub_ & "BnReferat")
             End With
 
             With inpBnSteuerNr
                 .DataBindings.Clear()
-                .DataBindings.Add("Text", BnData, "BnSteuerNr")
+                .DataBindings.Add("Text", BnData, Sub_ & "BnSteuerNr")
             End With
 
             'cmb-selected Index herausfinden
 
-            If IsDBNull(BnData.Rows(0).Item("BnFaNr")) Then
+            If IsDBNull(BnData.Rows(0).Item(Sub_ & "BnFaNr")) Then
                 cmbFaNr.SelectedIndex = 0
             Else
-                cmbFaNr.SelectedIndex = CInt(BnData.Rows(0).Item("BnFaNr"))
+                cmbFaNr.SelectedIndex = CInt(BnData.Rows(0).Item(Sub_ & "BnFaNr"))
             End If
 
             ' Set last so its enable state wins; index 0 disables the tax fields.
-            If IsDBNull(BnData.Rows(0).Item("BnVoranmPeriode")) Then
+            If IsDBNull(BnData.Rows(0).Item(Sub_ & "BnVoranmPeriode")) Then
                 cmbVoranmPeriode.SelectedIndex = 0
             Else
-                cmbVoranmPeriode.SelectedIndex = CInt(BnData.Rows(0).Item("BnVoranmPeriode"))
+                cmbVoranmPeriode.SelectedIndex = CInt(BnData.Rows(0).Item(Sub_ & "BnVoranmPeriode"))
             End If
 
         Catch ex As Exception
@@ -132,14 +138,14 @@ Public Class frmBeFaDaten
 
         ' The period is saved as its item position (0 to 3), so the designer items must keep their
         ' order.
-        BnData.Rows(0).Item("BnVoranmPeriode") = cmbVoranmPeriode.SelectedIndex
+        BnData.Rows(0).Item(Sub_ & "BnVoranmPeriode") = cmbVoranmPeriode.SelectedIndex
 
 
     End Sub
 
     Private Sub cmbFaNr_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFaNr.SelectedIndexChanged
 
-        BnData.Rows(0).Item("BnFaNr") = cmbFaNr.SelectedIndex
+        BnData.Rows(0).Item(Sub_ & "BnFaNr") = cmbFaNr.SelectedIndex
 
     End Sub
 

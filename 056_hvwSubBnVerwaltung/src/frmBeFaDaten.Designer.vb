@@ -63,7 +63,7 @@ Partial Class frmBeFaDaten
         Me.inpBnSteuerNr.AnzDezimalzahlen = 0
         Me.inpBnSteuerNr.BearbNummer = 0
         Me.inpBnSteuerNr.Fehlermeldungen = False
-        Me.inpBnSteuerNr.FeldType = InputFeld.InputField.EFeldType.FtZahl
+        Me.inpBnSteuerNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnSteuerNr.KeinMinus = False
         Me.inpBnSteuerNr.KeinTausendPkt = False
         Me.inpBnSteuerNr.Location = New System.Drawing.Point(103, 33)
@@ -80,7 +80,7 @@ Partial Class frmBeFaDaten
         Me.inpBnReferat.AnzDezimalzahlen = 0
         Me.inpBnReferat.BearbNummer = 0
         Me.inpBnReferat.Fehlermeldungen = False
-        Me.inpBnReferat.FeldType = InputFeld.InputField.EFeldType.FtZahlganz
+        Me.inpBnReferat.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnReferat.KeinMinus = True
         Me.inpBnReferat.KeinTausendPkt = True
         Me.inpBnReferat.Location = New System.Drawing.Point(242, 33)
