@@ -81,7 +81,7 @@ Partial Class frmDarlehenStamm
         Me.inpDaDarlNr.AnzDezimalzahlen = 0
         Me.inpDaDarlNr.BearbNummer = 0
         Me.inpDaDarlNr.Fehlermeldungen = False
-        Me.inpDaDarlNr.FeldType = InputFeld.InputField.EFeldType.FTextfeld
+        Me.inpDaDarlNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpDaDarlNr.KeinMinus = False
         Me.inpDaDarlNr.KeinTausendPkt = False
         Me.inpDaDarlNr.Location = New System.Drawing.Point(128, 72)
@@ -98,7 +98,7 @@ Partial Class frmDarlehenStamm
         Me.inpDaBezeich.AnzDezimalzahlen = 0
         Me.inpDaBezeich.BearbNummer = 0
         Me.inpDaBezeich.Fehlermeldungen = False
-        Me.inpDaBezeich.FeldType = InputFeld.InputField.EFeldType.FTextfeld
+        Me.inpDaBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpDaBezeich.KeinMinus = False
         Me.inpDaBezeich.KeinTausendPkt = False
         Me.inpDaBezeich.Location = New System.Drawing.Point(128, 95)
@@ -142,7 +142,7 @@ Partial Class frmDarlehenStamm
         Me.inpFaellig1.AnzDezimalzahlen = 0
         Me.inpFaellig1.BearbNummer = 0
         Me.inpFaellig1.Fehlermeldungen = False
-        Me.inpFaellig1.FeldType = InputFeld.InputField.EFeldType.FTextfeld
+        Me.inpFaellig1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFaellig1.KeinMinus = False
         Me.inpFaellig1.KeinTausendPkt = False
         Me.inpFaellig1.Location = New System.Drawing.Point(128, 145)
@@ -159,7 +159,7 @@ Partial Class frmDarlehenStamm
         Me.inpFaellig2.AnzDezimalzahlen = 0
         Me.inpFaellig2.BearbNummer = 0
         Me.inpFaellig2.Fehlermeldungen = False
-        Me.inpFaellig2.FeldType = InputFeld.InputField.EFeldType.FTextfeld
+        Me.inpFaellig2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpFaellig2.KeinMinus = False
         Me.inpFaellig2.KeinTausendPkt = False
         Me.inpFaellig2.Location = New System.Drawing.Point(187, 145)
@@ -194,7 +194,7 @@ Partial Class frmDarlehenStamm
         Me.inpDaUrsprungsDarl.AnzDezimalzahlen = 2
         Me.inpDaUrsprungsDarl.BearbNummer = 0
         Me.inpDaUrsprungsDarl.Fehlermeldungen = False
-        Me.inpDaUrsprungsDarl.FeldType = InputFeld.InputField.EFeldType.FDecWert
+        Me.inpDaUrsprungsDarl.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpDaUrsprungsDarl.KeinMinus = True
         Me.inpDaUrsprungsDarl.KeinTausendPkt = False
         Me.inpDaUrsprungsDarl.Location = New System.Drawing.Point(128, 171)
@@ -211,7 +211,7 @@ Partial Class frmDarlehenStamm
         Me.inpDaRestKapital.AnzDezimalzahlen = 2
         Me.inpDaRestKapital.BearbNummer = 0
         Me.inpDaRestKapital.Fehlermeldungen = False
-        Me.inpDaRestKapital.FeldType = InputFeld.InputField.EFeldType.FDecWert
+        Me.inpDaRestKapital.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpDaRestKapital.KeinMinus = True
         Me.inpDaRestKapital.KeinTausendPkt = False
         Me.inpDaRestKapital.Location = New System.Drawing.Point(128, 197)

@@ -40,7 +40,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei1.AnzDezimalzahlen = 0
         Me.inpObjFrei1.BearbNummer = 0
         Me.inpObjFrei1.Fehlermeldungen = False
-        Me.inpObjFrei1.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei1.KeinMinus = False
         Me.inpObjFrei1.KeinTausendPkt = False
         Me.inpObjFrei1.Location = New System.Drawing.Point(12, 24)
@@ -57,7 +57,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei2.AnzDezimalzahlen = 0
         Me.inpObjFrei2.BearbNummer = 0
         Me.inpObjFrei2.Fehlermeldungen = False
-        Me.inpObjFrei2.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei2.KeinMinus = False
         Me.inpObjFrei2.KeinTausendPkt = False
         Me.inpObjFrei2.Location = New System.Drawing.Point(12, 46)
@@ -74,7 +74,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei3.AnzDezimalzahlen = 0
         Me.inpObjFrei3.BearbNummer = 0
         Me.inpObjFrei3.Fehlermeldungen = False
-        Me.inpObjFrei3.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei3.KeinMinus = False
         Me.inpObjFrei3.KeinTausendPkt = False
         Me.inpObjFrei3.Location = New System.Drawing.Point(12, 68)
@@ -91,7 +91,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei4.AnzDezimalzahlen = 0
         Me.inpObjFrei4.BearbNummer = 0
         Me.inpObjFrei4.Fehlermeldungen = False
-        Me.inpObjFrei4.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei4.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei4.KeinMinus = False
         Me.inpObjFrei4.KeinTausendPkt = False
         Me.inpObjFrei4.Location = New System.Drawing.Point(12, 90)
@@ -108,7 +108,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei5.AnzDezimalzahlen = 0
         Me.inpObjFrei5.BearbNummer = 0
         Me.inpObjFrei5.Fehlermeldungen = False
-        Me.inpObjFrei5.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei5.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei5.KeinMinus = False
         Me.inpObjFrei5.KeinTausendPkt = False
         Me.inpObjFrei5.Location = New System.Drawing.Point(12, 112)
@@ -125,7 +125,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei6.AnzDezimalzahlen = 0
         Me.inpObjFrei6.BearbNummer = 0
         Me.inpObjFrei6.Fehlermeldungen = False
-        Me.inpObjFrei6.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei6.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei6.KeinMinus = False
         Me.inpObjFrei6.KeinTausendPkt = False
         Me.inpObjFrei6.Location = New System.Drawing.Point(12, 134)
@@ -142,7 +142,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei7.AnzDezimalzahlen = 0
         Me.inpObjFrei7.BearbNummer = 0
         Me.inpObjFrei7.Fehlermeldungen = False
-        Me.inpObjFrei7.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei7.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei7.KeinMinus = False
         Me.inpObjFrei7.KeinTausendPkt = False
         Me.inpObjFrei7.Location = New System.Drawing.Point(12, 156)
@@ -159,7 +159,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei8.AnzDezimalzahlen = 0
         Me.inpObjFrei8.BearbNummer = 0
         Me.inpObjFrei8.Fehlermeldungen = False
-        Me.inpObjFrei8.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei8.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei8.KeinMinus = False
         Me.inpObjFrei8.KeinTausendPkt = False
         Me.inpObjFrei8.Location = New System.Drawing.Point(12, 178)
@@ -176,7 +176,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei9.AnzDezimalzahlen = 0
         Me.inpObjFrei9.BearbNummer = 0
         Me.inpObjFrei9.Fehlermeldungen = False
-        Me.inpObjFrei9.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei9.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei9.KeinMinus = False
         Me.inpObjFrei9.KeinTausendPkt = False
         Me.inpObjFrei9.Location = New System.Drawing.Point(12, 200)
@@ -193,7 +193,7 @@ Partial Class frmFreieVerw
         Me.inpObjFrei10.AnzDezimalzahlen = 0
         Me.inpObjFrei10.BearbNummer = 0
         Me.inpObjFrei10.Fehlermeldungen = False
-        Me.inpObjFrei10.FeldType = InputFeld.InputField.EFeldType.Textfeld
+        Me.inpObjFrei10.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei10.KeinMinus = False
         Me.inpObjFrei10.KeinTausendPkt = False
         Me.inpObjFrei10.Location = New System.Drawing.Point(12, 222)

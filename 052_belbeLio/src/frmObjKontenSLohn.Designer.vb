@@ -61,7 +61,7 @@ Partial Class frmObjKontenSLohn
         Me.inpObjBuKonto11.AnzDezimalzahlen = 0
         Me.inpObjBuKonto11.BearbNummer = 0
         Me.inpObjBuKonto11.Fehlermeldungen = False
-        Me.inpObjBuKonto11.FeldType = InputFeld.InputField.EFeldType.Integ4
+        Me.inpObjBuKonto11.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto11.KeinMinus = False
         Me.inpObjBuKonto11.KeinTausendPkt = False
         Me.inpObjBuKonto11.Location = New System.Drawing.Point(139, 150)
@@ -96,7 +96,7 @@ Partial Class frmObjKontenSLohn
         Me.inpObjBuKonto8.AnzDezimalzahlen = 0
         Me.inpObjBuKonto8.BearbNummer = 0
         Me.inpObjBuKonto8.Fehlermeldungen = False
-        Me.inpObjBuKonto8.FeldType = InputFeld.InputField.EFeldType.Integ4
+        Me.inpObjBuKonto8.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto8.KeinMinus = False
         Me.inpObjBuKonto8.KeinTausendPkt = False
         Me.inpObjBuKonto8.Location = New System.Drawing.Point(139, 128)
@@ -131,7 +131,7 @@ Partial Class frmObjKontenSLohn
         Me.inpObjBuKonto7.AnzDezimalzahlen = 0
         Me.inpObjBuKonto7.BearbNummer = 0
         Me.inpObjBuKonto7.Fehlermeldungen = False
-        Me.inpObjBuKonto7.FeldType = InputFeld.InputField.EFeldType.Integ4
+        Me.inpObjBuKonto7.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto7.KeinMinus = False
         Me.inpObjBuKonto7.KeinTausendPkt = False
         Me.inpObjBuKonto7.Location = New System.Drawing.Point(139, 106)
@@ -166,7 +166,7 @@ Partial Class frmObjKontenSLohn
         Me.inpObjBuKonto13.AnzDezimalzahlen = 0
         Me.inpObjBuKonto13.BearbNummer = 0
         Me.inpObjBuKonto13.Fehlermeldungen = False
-        Me.inpObjBuKonto13.FeldType = InputFeld.InputField.EFeldType.Integ4
+        Me.inpObjBuKonto13.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto13.KeinMinus = False
         Me.inpObjBuKonto13.KeinTausendPkt = False
         Me.inpObjBuKonto13.Location = New System.Drawing.Point(139, 84)
@@ -201,7 +201,7 @@ Partial Class frmObjKontenSLohn
         Me.inpObjBuKonto12.AnzDezimalzahlen = 0
         Me.inpObjBuKonto12.BearbNummer = 0
         Me.inpObjBuKonto12.Fehlermeldungen = False
-        Me.inpObjBuKonto12.FeldType = InputFeld.InputField.EFeldType.Integ4
+        Me.inpObjBuKonto12.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto12.KeinMinus = False
         Me.inpObjBuKonto12.KeinTausendPkt = False
         Me.inpObjBuKonto12.Location = New System.Drawing.Point(139, 62)
@@ -236,7 +236,7 @@ Partial Class frmObjKontenSLohn
         Me.inpObjBuKonto30.AnzDezimalzahlen = 0
         Me.inpObjBuKonto30.BearbNummer = 0
         Me.inpObjBuKonto30.Fehlermeldungen = False
-        Me.inpObjBuKonto30.FeldType = InputFeld.InputField.EFeldType.Integ4
+        Me.inpObjBuKonto30.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto30.KeinMinus = False
         Me.inpObjBuKonto30.KeinTausendPkt = False
         Me.inpObjBuKonto30.Location = New System.Drawing.Point(139, 18)

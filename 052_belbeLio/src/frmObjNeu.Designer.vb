@@ -54,7 +54,7 @@ Partial Class frmObjNeu
         Me.inpObjNr.AnzDezimalzahlen = 0
         Me.inpObjNr.BearbNummer = 0
         Me.inpObjNr.Fehlermeldungen = False
-        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Empty
+        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjNr.KeinMinus = True
         Me.inpObjNr.KeinTausendPkt = True
         Me.inpObjNr.Location = New System.Drawing.Point(162, 45)
@@ -72,7 +72,7 @@ Partial Class frmObjNeu
         Me.inpGültigAb.AnzDezimalzahlen = 0
         Me.inpGültigAb.BearbNummer = 0
         Me.inpGültigAb.Fehlermeldungen = False
-        Me.inpGültigAb.FeldType = InputFeld.InputField.EFeldType.Monat
+        Me.inpGültigAb.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpGültigAb.KeinMinus = False
         Me.inpGültigAb.KeinTausendPkt = False
         Me.inpGültigAb.Location = New System.Drawing.Point(162, 71)

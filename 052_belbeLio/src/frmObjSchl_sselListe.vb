@@ -140,7 +140,7 @@ Public Class frmObjSchlüsselListe
 
 L0:
         err.ProgrammName = "belbeLio, in ObjBeSchlüsselSummeBilden"
-        If err.VbStandardFehler() Then Exit Function
+        err.VbStandardFehler()
     End Function
 
     'Sub zum Bilden des Schlüsselnamens im Datagridview

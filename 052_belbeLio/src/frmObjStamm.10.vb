@@ -25,7 +25,7 @@ Partial Public Class frmObjStamm
         Me.inpObjVersich2.AnzDezimalzahlen = 0
         Me.inpObjVersich2.BearbNummer = 0
         Me.inpObjVersich2.Fehlermeldungen = False
-        Me.inpObjVersich2.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjVersich2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjVersich2.KeinMinus = False
         Me.inpObjVersich2.KeinTausendPkt = False
         Me.inpObjVersich2.Location = New System.Drawing.Point(106, 41)
@@ -52,7 +52,7 @@ Partial Public Class frmObjStamm
         Me.inpObjVersich1.AnzDezimalzahlen = 0
         Me.inpObjVersich1.BearbNummer = 0
         Me.inpObjVersich1.Fehlermeldungen = False
-        Me.inpObjVersich1.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjVersich1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjVersich1.KeinMinus = False
         Me.inpObjVersich1.KeinTausendPkt = False
         Me.inpObjVersich1.Location = New System.Drawing.Point(106, 20)
@@ -138,7 +138,7 @@ Partial Public Class frmObjStamm
         Me.inpObjReferat.AnzDezimalzahlen = 0
         Me.inpObjReferat.BearbNummer = 0
         Me.inpObjReferat.Fehlermeldungen = False
-        Me.inpObjReferat.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.inpObjReferat.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjReferat.KeinMinus = True
         Me.inpObjReferat.KeinTausendPkt = True
         Me.inpObjReferat.Location = New System.Drawing.Point(298, 64)
@@ -201,7 +201,7 @@ Partial Public Class frmObjStamm
         Me.inpObjSteuerNr.AnzDezimalzahlen = 0
         Me.inpObjSteuerNr.BearbNummer = 0
         Me.inpObjSteuerNr.Fehlermeldungen = False
-        Me.inpObjSteuerNr.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjSteuerNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjSteuerNr.KeinMinus = False
         Me.inpObjSteuerNr.KeinTausendPkt = False
         Me.inpObjSteuerNr.Location = New System.Drawing.Point(165, 64)
@@ -290,7 +290,7 @@ Partial Public Class frmObjStamm
         Me.inpObjHbDienstwSachbezNtto.BearbNummer = 0
         Me.inpObjHbDienstwSachbezNtto.Enabled = False
         Me.inpObjHbDienstwSachbezNtto.Fehlermeldungen = False
-        Me.inpObjHbDienstwSachbezNtto.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.inpObjHbDienstwSachbezNtto.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjHbDienstwSachbezNtto.KeinMinus = False
         Me.inpObjHbDienstwSachbezNtto.KeinTausendPkt = False
         Me.inpObjHbDienstwSachbezNtto.Location = New System.Drawing.Point(133, 100)
@@ -308,7 +308,7 @@ Partial Public Class frmObjStamm
         Me.inpObjBefrDatumVermerk.AnzDezimalzahlen = 0
         Me.inpObjBefrDatumVermerk.BearbNummer = 0
         Me.inpObjBefrDatumVermerk.Fehlermeldungen = False
-        Me.inpObjBefrDatumVermerk.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjBefrDatumVermerk.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBefrDatumVermerk.KeinMinus = False
         Me.inpObjBefrDatumVermerk.KeinTausendPkt = False
         Me.inpObjBefrDatumVermerk.Location = New System.Drawing.Point(133, 74)
@@ -335,7 +335,7 @@ Partial Public Class frmObjStamm
         Me.inpObjSammelObjNr.AnzDezimalzahlen = 0
         Me.inpObjSammelObjNr.BearbNummer = 0
         Me.inpObjSammelObjNr.Fehlermeldungen = False
-        Me.inpObjSammelObjNr.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.inpObjSammelObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjSammelObjNr.KeinMinus = True
         Me.inpObjSammelObjNr.KeinTausendPkt = True
         Me.inpObjSammelObjNr.Location = New System.Drawing.Point(133, 22)
@@ -353,7 +353,7 @@ Partial Public Class frmObjStamm
         Me.inpObjBefrDatum.AnzDezimalzahlen = 0
         Me.inpObjBefrDatum.BearbNummer = 0
         Me.inpObjBefrDatum.Fehlermeldungen = False
-        Me.inpObjBefrDatum.FeldType = InputFeld.InputField.EFeldType.Monat
+        Me.inpObjBefrDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpObjBefrDatum.KeinMinus = False
         Me.inpObjBefrDatum.KeinTausendPkt = False
         Me.inpObjBefrDatum.Location = New System.Drawing.Point(133, 48)
@@ -389,7 +389,7 @@ Partial Public Class frmObjStamm
         Me.hilfDruckart.AnzDezimalzahlen = 0
         Me.hilfDruckart.BearbNummer = 0
         Me.hilfDruckart.Fehlermeldungen = False
-        Me.hilfDruckart.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.hilfDruckart.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.hilfDruckart.KeinMinus = True
         Me.hilfDruckart.KeinTausendPkt = True
         Me.hilfDruckart.Location = New System.Drawing.Point(881, 11)
@@ -433,7 +433,7 @@ Partial Public Class frmObjStamm
         Me.inpObjHeHeNr.AnzDezimalzahlen = 0
         Me.inpObjHeHeNr.BearbNummer = 0
         Me.inpObjHeHeNr.Fehlermeldungen = False
-        Me.inpObjHeHeNr.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.inpObjHeHeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjHeHeNr.KeinMinus = True
         Me.inpObjHeHeNr.KeinTausendPkt = True
         Me.inpObjHeHeNr.Location = New System.Drawing.Point(179, 22)
@@ -460,7 +460,7 @@ Partial Public Class frmObjStamm
         Me.inpObjHeObjNr.AnzDezimalzahlen = 0
         Me.inpObjHeObjNr.BearbNummer = 0
         Me.inpObjHeObjNr.Fehlermeldungen = False
-        Me.inpObjHeObjNr.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.inpObjHeObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjHeObjNr.KeinMinus = True
         Me.inpObjHeObjNr.KeinTausendPkt = True
         Me.inpObjHeObjNr.Location = New System.Drawing.Point(108, 22)
@@ -522,7 +522,7 @@ Partial Public Class frmObjStamm
         Me.inpObjMikoCreditorID.AnzDezimalzahlen = 0
         Me.inpObjMikoCreditorID.BearbNummer = 0
         Me.inpObjMikoCreditorID.Fehlermeldungen = False
-        Me.inpObjMikoCreditorID.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjMikoCreditorID.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjMikoCreditorID.KeinMinus = False
         Me.inpObjMikoCreditorID.KeinTausendPkt = False
         Me.inpObjMikoCreditorID.Location = New System.Drawing.Point(141, 178)
@@ -549,7 +549,7 @@ Partial Public Class frmObjStamm
         Me.inpObjMiBIC.AnzDezimalzahlen = 0
         Me.inpObjMiBIC.BearbNummer = 0
         Me.inpObjMiBIC.Fehlermeldungen = False
-        Me.inpObjMiBIC.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjMiBIC.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjMiBIC.KeinMinus = False
         Me.inpObjMiBIC.KeinTausendPkt = False
         Me.inpObjMiBIC.Location = New System.Drawing.Point(141, 152)
@@ -576,7 +576,7 @@ Partial Public Class frmObjStamm
         Me.inpObjMiIBAN.AnzDezimalzahlen = 0
         Me.inpObjMiIBAN.BearbNummer = 0
         Me.inpObjMiIBAN.Fehlermeldungen = False
-        Me.inpObjMiIBAN.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjMiIBAN.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjMiIBAN.KeinMinus = False
         Me.inpObjMiIBAN.KeinTausendPkt = False
         Me.inpObjMiIBAN.Location = New System.Drawing.Point(141, 126)
@@ -603,7 +603,7 @@ Partial Public Class frmObjStamm
         Me.inpObjMikoBankltz.AnzDezimalzahlen = 0
         Me.inpObjMikoBankltz.BearbNummer = 0
         Me.inpObjMikoBankltz.Fehlermeldungen = False
-        Me.inpObjMikoBankltz.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.inpObjMikoBankltz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjMikoBankltz.KeinMinus = True
         Me.inpObjMikoBankltz.KeinTausendPkt = True
         Me.inpObjMikoBankltz.Location = New System.Drawing.Point(141, 100)
@@ -630,7 +630,7 @@ Partial Public Class frmObjStamm
         Me.inpObjMiKontoNr.AnzDezimalzahlen = 0
         Me.inpObjMiKontoNr.BearbNummer = 0
         Me.inpObjMiKontoNr.Fehlermeldungen = False
-        Me.inpObjMiKontoNr.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.inpObjMiKontoNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjMiKontoNr.KeinMinus = True
         Me.inpObjMiKontoNr.KeinTausendPkt = True
         Me.inpObjMiKontoNr.Location = New System.Drawing.Point(141, 74)
@@ -657,7 +657,7 @@ Partial Public Class frmObjStamm
         Me.inpObjMikoBezeich.AnzDezimalzahlen = 0
         Me.inpObjMikoBezeich.BearbNummer = 0
         Me.inpObjMikoBezeich.Fehlermeldungen = False
-        Me.inpObjMikoBezeich.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjMikoBezeich.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjMikoBezeich.KeinMinus = False
         Me.inpObjMikoBezeich.KeinTausendPkt = False
         Me.inpObjMikoBezeich.Location = New System.Drawing.Point(141, 22)
@@ -675,7 +675,7 @@ Partial Public Class frmObjStamm
         Me.inpObjMikoKurzbez.AnzDezimalzahlen = 0
         Me.inpObjMikoKurzbez.BearbNummer = 0
         Me.inpObjMikoKurzbez.Fehlermeldungen = False
-        Me.inpObjMikoKurzbez.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjMikoKurzbez.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjMikoKurzbez.KeinMinus = False
         Me.inpObjMikoKurzbez.KeinTausendPkt = False
         Me.inpObjMikoKurzbez.Location = New System.Drawing.Point(141, 48)
@@ -753,7 +753,7 @@ Partial Public Class frmObjStamm
         Me.inpObjOrt.AnzDezimalzahlen = 0
         Me.inpObjOrt.BearbNummer = 0
         Me.inpObjOrt.Fehlermeldungen = False
-        Me.inpObjOrt.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjOrt.KeinMinus = False
         Me.inpObjOrt.KeinTausendPkt = False
         Me.inpObjOrt.Location = New System.Drawing.Point(108, 133)
@@ -780,7 +780,7 @@ Partial Public Class frmObjStamm
         Me.inpObjNationalitätSymb.AnzDezimalzahlen = 0
         Me.inpObjNationalitätSymb.BearbNummer = 0
         Me.inpObjNationalitätSymb.Fehlermeldungen = False
-        Me.inpObjNationalitätSymb.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjNationalitätSymb.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjNationalitätSymb.KeinMinus = False
         Me.inpObjNationalitätSymb.KeinTausendPkt = False
         Me.inpObjNationalitätSymb.Location = New System.Drawing.Point(281, 107)
@@ -807,7 +807,7 @@ Partial Public Class frmObjStamm
         Me.inpObjPlz.AnzDezimalzahlen = 0
         Me.inpObjPlz.BearbNummer = 0
         Me.inpObjPlz.Fehlermeldungen = False
-        Me.inpObjPlz.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.inpObjPlz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjPlz.KeinMinus = True
         Me.inpObjPlz.KeinTausendPkt = True
         Me.inpObjPlz.Location = New System.Drawing.Point(108, 107)
@@ -843,7 +843,7 @@ Partial Public Class frmObjStamm
         Me.inpObjAnschrift.AnzDezimalzahlen = 0
         Me.inpObjAnschrift.BearbNummer = 0
         Me.inpObjAnschrift.Fehlermeldungen = False
-        Me.inpObjAnschrift.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjAnschrift.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjAnschrift.KeinMinus = False
         Me.inpObjAnschrift.KeinTausendPkt = False
         Me.inpObjAnschrift.Location = New System.Drawing.Point(108, 81)
@@ -870,7 +870,7 @@ Partial Public Class frmObjStamm
         Me.inpObjBezeichnung.AnzDezimalzahlen = 0
         Me.inpObjBezeichnung.BearbNummer = 0
         Me.inpObjBezeichnung.Fehlermeldungen = False
-        Me.inpObjBezeichnung.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjBezeichnung.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBezeichnung.KeinMinus = False
         Me.inpObjBezeichnung.KeinTausendPkt = False
         Me.inpObjBezeichnung.Location = New System.Drawing.Point(108, 55)
@@ -1071,7 +1071,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFaNr.BearbNummer = 0
         Me.inpObjFaNr.Enabled = False
         Me.inpObjFaNr.Fehlermeldungen = False
-        Me.inpObjFaNr.FeldType = InputFeld.InputField.EFeldType.GanzeDezZahl
+        Me.inpObjFaNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjFaNr.KeinMinus = True
         Me.inpObjFaNr.KeinTausendPkt = True
         Me.inpObjFaNr.Location = New System.Drawing.Point(122, 64)

@@ -50,7 +50,7 @@ Partial Class frmObjStamm
         Me.inpObjHeHonorarBttoBetr.AnzDezimalzahlen = 2
         Me.inpObjHeHonorarBttoBetr.BearbNummer = 0
         Me.inpObjHeHonorarBttoBetr.Fehlermeldungen = False
-        Me.inpObjHeHonorarBttoBetr.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpObjHeHonorarBttoBetr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjHeHonorarBttoBetr.KeinMinus = True
         Me.inpObjHeHonorarBttoBetr.KeinTausendPkt = False
         Me.inpObjHeHonorarBttoBetr.Location = New System.Drawing.Point(273, 52)
@@ -73,7 +73,7 @@ Partial Class frmObjStamm
         Me.inpObjHeHonorarProz.AnzDezimalzahlen = 2
         Me.inpObjHeHonorarProz.BearbNummer = 0
         Me.inpObjHeHonorarProz.Fehlermeldungen = False
-        Me.inpObjHeHonorarProz.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpObjHeHonorarProz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjHeHonorarProz.KeinMinus = True
         Me.inpObjHeHonorarProz.KeinTausendPkt = True
         Me.inpObjHeHonorarProz.Location = New System.Drawing.Point(159, 52)
@@ -103,7 +103,7 @@ Partial Class frmObjStamm
         Me.inpObjHeHonorarBetr.AnzDezimalzahlen = 2
         Me.inpObjHeHonorarBetr.BearbNummer = 0
         Me.inpObjHeHonorarBetr.Fehlermeldungen = False
-        Me.inpObjHeHonorarBetr.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpObjHeHonorarBetr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjHeHonorarBetr.KeinMinus = True
         Me.inpObjHeHonorarBetr.KeinTausendPkt = False
         Me.inpObjHeHonorarBetr.Location = New System.Drawing.Point(88, 52)
@@ -201,7 +201,7 @@ Partial Class frmObjStamm
         Me.inpObjBKHonorarBetr.AnzDezimalzahlen = 2
         Me.inpObjBKHonorarBetr.BearbNummer = 0
         Me.inpObjBKHonorarBetr.Fehlermeldungen = False
-        Me.inpObjBKHonorarBetr.FeldType = InputFeld.InputField.EFeldType.Zahl
+        Me.inpObjBKHonorarBetr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjBKHonorarBetr.KeinMinus = False
         Me.inpObjBKHonorarBetr.KeinTausendPkt = False
         Me.inpObjBKHonorarBetr.Location = New System.Drawing.Point(88, 47)
@@ -486,7 +486,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto32.AnzDezimalzahlen = 0
         Me.inpObjBuKonto32.BearbNummer = 0
         Me.inpObjBuKonto32.Fehlermeldungen = False
-        Me.inpObjBuKonto32.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto32.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto32.KeinMinus = False
         Me.inpObjBuKonto32.KeinTausendPkt = False
         Me.inpObjBuKonto32.Location = New System.Drawing.Point(186, 391)
@@ -516,7 +516,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto17.AnzDezimalzahlen = 0
         Me.inpObjBuKonto17.BearbNummer = 0
         Me.inpObjBuKonto17.Fehlermeldungen = False
-        Me.inpObjBuKonto17.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto17.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto17.KeinMinus = False
         Me.inpObjBuKonto17.KeinTausendPkt = False
         Me.inpObjBuKonto17.Location = New System.Drawing.Point(186, 369)
@@ -546,7 +546,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto16.AnzDezimalzahlen = 0
         Me.inpObjBuKonto16.BearbNummer = 0
         Me.inpObjBuKonto16.Fehlermeldungen = False
-        Me.inpObjBuKonto16.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto16.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto16.KeinMinus = False
         Me.inpObjBuKonto16.KeinTausendPkt = False
         Me.inpObjBuKonto16.Location = New System.Drawing.Point(186, 347)
@@ -576,7 +576,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto33.AnzDezimalzahlen = 0
         Me.inpObjBuKonto33.BearbNummer = 0
         Me.inpObjBuKonto33.Fehlermeldungen = False
-        Me.inpObjBuKonto33.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto33.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto33.KeinMinus = False
         Me.inpObjBuKonto33.KeinTausendPkt = False
         Me.inpObjBuKonto33.Location = New System.Drawing.Point(186, 325)
@@ -606,7 +606,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto31.AnzDezimalzahlen = 0
         Me.inpObjBuKonto31.BearbNummer = 0
         Me.inpObjBuKonto31.Fehlermeldungen = False
-        Me.inpObjBuKonto31.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto31.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto31.KeinMinus = False
         Me.inpObjBuKonto31.KeinTausendPkt = False
         Me.inpObjBuKonto31.Location = New System.Drawing.Point(186, 303)
@@ -636,7 +636,7 @@ Partial Class frmObjStamm
         Me.inpObjKostenStelle.AnzDezimalzahlen = 0
         Me.inpObjKostenStelle.BearbNummer = 0
         Me.inpObjKostenStelle.Fehlermeldungen = False
-        Me.inpObjKostenStelle.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjKostenStelle.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjKostenStelle.KeinMinus = False
         Me.inpObjKostenStelle.KeinTausendPkt = False
         Me.inpObjKostenStelle.Location = New System.Drawing.Point(186, 281)
@@ -666,7 +666,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto29.AnzDezimalzahlen = 0
         Me.inpObjBuKonto29.BearbNummer = 0
         Me.inpObjBuKonto29.Fehlermeldungen = False
-        Me.inpObjBuKonto29.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto29.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto29.KeinMinus = False
         Me.inpObjBuKonto29.KeinTausendPkt = False
         Me.inpObjBuKonto29.Location = New System.Drawing.Point(186, 259)
@@ -696,7 +696,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto25.AnzDezimalzahlen = 0
         Me.inpObjBuKonto25.BearbNummer = 0
         Me.inpObjBuKonto25.Fehlermeldungen = False
-        Me.inpObjBuKonto25.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto25.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto25.KeinMinus = False
         Me.inpObjBuKonto25.KeinTausendPkt = False
         Me.inpObjBuKonto25.Location = New System.Drawing.Point(186, 237)
@@ -726,7 +726,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto24.AnzDezimalzahlen = 0
         Me.inpObjBuKonto24.BearbNummer = 0
         Me.inpObjBuKonto24.Fehlermeldungen = False
-        Me.inpObjBuKonto24.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto24.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto24.KeinMinus = False
         Me.inpObjBuKonto24.KeinTausendPkt = False
         Me.inpObjBuKonto24.Location = New System.Drawing.Point(186, 215)
@@ -756,7 +756,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto19.AnzDezimalzahlen = 0
         Me.inpObjBuKonto19.BearbNummer = 0
         Me.inpObjBuKonto19.Fehlermeldungen = False
-        Me.inpObjBuKonto19.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto19.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto19.KeinMinus = False
         Me.inpObjBuKonto19.KeinTausendPkt = False
         Me.inpObjBuKonto19.Location = New System.Drawing.Point(186, 193)
@@ -786,7 +786,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto18.AnzDezimalzahlen = 0
         Me.inpObjBuKonto18.BearbNummer = 0
         Me.inpObjBuKonto18.Fehlermeldungen = False
-        Me.inpObjBuKonto18.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto18.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto18.KeinMinus = False
         Me.inpObjBuKonto18.KeinTausendPkt = False
         Me.inpObjBuKonto18.Location = New System.Drawing.Point(186, 171)
@@ -816,7 +816,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto21.AnzDezimalzahlen = 0
         Me.inpObjBuKonto21.BearbNummer = 0
         Me.inpObjBuKonto21.Fehlermeldungen = False
-        Me.inpObjBuKonto21.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto21.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto21.KeinMinus = False
         Me.inpObjBuKonto21.KeinTausendPkt = False
         Me.inpObjBuKonto21.Location = New System.Drawing.Point(186, 149)
@@ -846,7 +846,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto20.AnzDezimalzahlen = 0
         Me.inpObjBuKonto20.BearbNummer = 0
         Me.inpObjBuKonto20.Fehlermeldungen = False
-        Me.inpObjBuKonto20.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto20.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto20.KeinMinus = False
         Me.inpObjBuKonto20.KeinTausendPkt = False
         Me.inpObjBuKonto20.Location = New System.Drawing.Point(186, 127)
@@ -876,7 +876,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto5.AnzDezimalzahlen = 0
         Me.inpObjBuKonto5.BearbNummer = 0
         Me.inpObjBuKonto5.Fehlermeldungen = False
-        Me.inpObjBuKonto5.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto5.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto5.KeinMinus = False
         Me.inpObjBuKonto5.KeinTausendPkt = False
         Me.inpObjBuKonto5.Location = New System.Drawing.Point(186, 105)
@@ -906,7 +906,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto4.AnzDezimalzahlen = 0
         Me.inpObjBuKonto4.BearbNummer = 0
         Me.inpObjBuKonto4.Fehlermeldungen = False
-        Me.inpObjBuKonto4.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto4.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto4.KeinMinus = False
         Me.inpObjBuKonto4.KeinTausendPkt = False
         Me.inpObjBuKonto4.Location = New System.Drawing.Point(186, 83)
@@ -936,7 +936,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto3.AnzDezimalzahlen = 0
         Me.inpObjBuKonto3.BearbNummer = 0
         Me.inpObjBuKonto3.Fehlermeldungen = False
-        Me.inpObjBuKonto3.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto3.KeinMinus = False
         Me.inpObjBuKonto3.KeinTausendPkt = False
         Me.inpObjBuKonto3.Location = New System.Drawing.Point(186, 61)
@@ -966,7 +966,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto2.AnzDezimalzahlen = 0
         Me.inpObjBuKonto2.BearbNummer = 0
         Me.inpObjBuKonto2.Fehlermeldungen = False
-        Me.inpObjBuKonto2.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto2.KeinMinus = False
         Me.inpObjBuKonto2.KeinTausendPkt = False
         Me.inpObjBuKonto2.Location = New System.Drawing.Point(186, 39)
@@ -996,7 +996,7 @@ Partial Class frmObjStamm
         Me.inpObjBuKonto1.AnzDezimalzahlen = 0
         Me.inpObjBuKonto1.BearbNummer = 0
         Me.inpObjBuKonto1.Fehlermeldungen = False
-        Me.inpObjBuKonto1.FeldType = InputFeld.InputField.EFeldType.Konto
+        Me.inpObjBuKonto1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBuKonto1.KeinMinus = False
         Me.inpObjBuKonto1.KeinTausendPkt = False
         Me.inpObjBuKonto1.Location = New System.Drawing.Point(186, 17)

@@ -229,7 +229,7 @@ Partial Public Class frmObjStamm
             ' With a filter set and no match, the list switches to all objects through the toolbar
             ' handler. That handler is sent the first entry of toolbar item 17, so moving that
             ' button makes the DirectCast fail or passes another item.
-            If OoData.Rows.Count = 0 And currentInaktAnzeige <> InaktiveAnzeige.Alle Then
+            If OoData.Rows.Count = 0 And currentInaktAnzeige <> InaktiveAnzeige.alleAnzeigen Then
                 MsgBox("Es konnten keine " & IIf(currentInaktAnzeige = InaktiveAnzeige.nurAktive, " aktiven ", " inaktiven ") & " Objekte gefunden werden." & vbCrLf &
                     "Es werden nun alle Objekte angezeigt.", vbInformation, "Filter zurückgesetzt")
 
@@ -484,7 +484,7 @@ Partial Public Class frmObjStamm
                 '---------------------------------------------------------------------------------------------
                 If grdObjVorschr.Rows(R).Cells(5).Value.ToString.Length > 0 Then
                     If grdObjVorschr.Rows(R).Cells(5).Value.ToString <> "var" Then
-                        If Not VarPoIstImObjMonstat(ObjMonatsstatus, funktionen.GetPoVarIndex(grdObjVorschr.Rows(R).Cells(5).Value.ToString)) Then
+                        If Not funktionen.VarPoIstImObjMonstat(ObjMonatsstatus, funktionen.GetPoVarIndex(grdObjVorschr.Rows(R).Cells(5).Value.ToString)) Then
                             grdObjVorschr.Rows(R).Cells(2).Style.BackColor = System.Drawing.ColorTranslator.FromHtml("&HC0C0C0")
                             grdObjVorschr.Rows(R).Cells(3).Style.BackColor = System.Drawing.ColorTranslator.FromHtml("&HC0C0C0")
                             grdObjVorschr.Rows(R).Cells(4).Style.BackColor = System.Drawing.ColorTranslator.FromHtml("&HC0C0C0")

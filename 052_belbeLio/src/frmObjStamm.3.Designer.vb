@@ -102,7 +102,7 @@ Partial Class frmObjStamm
         Me.inpObjAllgAufteilSchlNr.AnzDezimalzahlen = 0
         Me.inpObjAllgAufteilSchlNr.BearbNummer = 0
         Me.inpObjAllgAufteilSchlNr.Fehlermeldungen = False
-        Me.inpObjAllgAufteilSchlNr.FeldType = InputFeld.InputField.EFeldType.K_Ganzzahl
+        Me.inpObjAllgAufteilSchlNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjAllgAufteilSchlNr.KeinMinus = True
         Me.inpObjAllgAufteilSchlNr.KeinTausendPkt = True
         Me.inpObjAllgAufteilSchlNr.Location = New System.Drawing.Point(143, 80)
@@ -120,7 +120,7 @@ Partial Class frmObjStamm
         Me.inpObjAnteileSchlNr.AnzDezimalzahlen = 0
         Me.inpObjAnteileSchlNr.BearbNummer = 0
         Me.inpObjAnteileSchlNr.Fehlermeldungen = False
-        Me.inpObjAnteileSchlNr.FeldType = InputFeld.InputField.EFeldType.K_Ganzzahl
+        Me.inpObjAnteileSchlNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjAnteileSchlNr.KeinMinus = True
         Me.inpObjAnteileSchlNr.KeinTausendPkt = True
         Me.inpObjAnteileSchlNr.Location = New System.Drawing.Point(143, 54)
@@ -138,7 +138,7 @@ Partial Class frmObjStamm
         Me.inpObjNutzflSchlNr.AnzDezimalzahlen = 0
         Me.inpObjNutzflSchlNr.BearbNummer = 0
         Me.inpObjNutzflSchlNr.Fehlermeldungen = False
-        Me.inpObjNutzflSchlNr.FeldType = InputFeld.InputField.EFeldType.K_Ganzzahl
+        Me.inpObjNutzflSchlNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjNutzflSchlNr.KeinMinus = True
         Me.inpObjNutzflSchlNr.KeinTausendPkt = True
         Me.inpObjNutzflSchlNr.Location = New System.Drawing.Point(143, 28)
@@ -720,7 +720,7 @@ Partial Class frmObjStamm
         Me.inpObjDarlDatum.AnzDezimalzahlen = 0
         Me.inpObjDarlDatum.BearbNummer = 0
         Me.inpObjDarlDatum.Fehlermeldungen = False
-        Me.inpObjDarlDatum.FeldType = InputFeld.InputField.EFeldType.K_datTag_mon_jahr
+        Me.inpObjDarlDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpObjDarlDatum.KeinMinus = False
         Me.inpObjDarlDatum.KeinTausendPkt = False
         Me.inpObjDarlDatum.Location = New System.Drawing.Point(166, 19)
@@ -738,7 +738,7 @@ Partial Class frmObjStamm
         Me.inpObjVerwaltDatum.AnzDezimalzahlen = 0
         Me.inpObjVerwaltDatum.BearbNummer = 0
         Me.inpObjVerwaltDatum.Fehlermeldungen = False
-        Me.inpObjVerwaltDatum.FeldType = InputFeld.InputField.EFeldType.K_datTag_mon_jahr
+        Me.inpObjVerwaltDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpObjVerwaltDatum.KeinMinus = False
         Me.inpObjVerwaltDatum.KeinTausendPkt = False
         Me.inpObjVerwaltDatum.Location = New System.Drawing.Point(166, 45)
@@ -790,7 +790,7 @@ Partial Class frmObjStamm
         Me.inpObjEinlagez.AnzDezimalzahlen = 0
         Me.inpObjEinlagez.BearbNummer = 0
         Me.inpObjEinlagez.Fehlermeldungen = False
-        Me.inpObjEinlagez.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjEinlagez.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjEinlagez.KeinMinus = False
         Me.inpObjEinlagez.KeinTausendPkt = False
         Me.inpObjEinlagez.Location = New System.Drawing.Point(85, 14)
@@ -808,7 +808,7 @@ Partial Class frmObjStamm
         Me.inpObjKatGem.AnzDezimalzahlen = 0
         Me.inpObjKatGem.BearbNummer = 0
         Me.inpObjKatGem.Fehlermeldungen = False
-        Me.inpObjKatGem.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjKatGem.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjKatGem.KeinMinus = False
         Me.inpObjKatGem.KeinTausendPkt = False
         Me.inpObjKatGem.Location = New System.Drawing.Point(85, 40)
@@ -826,7 +826,7 @@ Partial Class frmObjStamm
         Me.inpObjGrundParz.AnzDezimalzahlen = 0
         Me.inpObjGrundParz.BearbNummer = 0
         Me.inpObjGrundParz.Fehlermeldungen = False
-        Me.inpObjGrundParz.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjGrundParz.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjGrundParz.KeinMinus = False
         Me.inpObjGrundParz.KeinTausendPkt = False
         Me.inpObjGrundParz.Location = New System.Drawing.Point(85, 66)
@@ -878,7 +878,7 @@ Partial Class frmObjStamm
         Me.inpObjBescheid.AnzDezimalzahlen = 0
         Me.inpObjBescheid.BearbNummer = 0
         Me.inpObjBescheid.Fehlermeldungen = False
-        Me.inpObjBescheid.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjBescheid.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjBescheid.KeinMinus = False
         Me.inpObjBescheid.KeinTausendPkt = False
         Me.inpObjBescheid.Location = New System.Drawing.Point(151, 19)
@@ -918,7 +918,7 @@ Partial Class frmObjStamm
         Me.inpObjEinhWertNeuDatum.AnzDezimalzahlen = 0
         Me.inpObjEinhWertNeuDatum.BearbNummer = 0
         Me.inpObjEinhWertNeuDatum.Fehlermeldungen = False
-        Me.inpObjEinhWertNeuDatum.FeldType = InputFeld.InputField.EFeldType.K_datTag_mon_jahr
+        Me.inpObjEinhWertNeuDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpObjEinhWertNeuDatum.KeinMinus = False
         Me.inpObjEinhWertNeuDatum.KeinTausendPkt = False
         Me.inpObjEinhWertNeuDatum.Location = New System.Drawing.Point(108, 39)
@@ -945,7 +945,7 @@ Partial Class frmObjStamm
         Me.inpObjEinhWertNeu.AnzDezimalzahlen = 2
         Me.inpObjEinhWertNeu.BearbNummer = 0
         Me.inpObjEinhWertNeu.Fehlermeldungen = False
-        Me.inpObjEinhWertNeu.FeldType = InputFeld.InputField.EFeldType.K_Ganzzahl
+        Me.inpObjEinhWertNeu.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjEinhWertNeu.KeinMinus = False
         Me.inpObjEinhWertNeu.KeinTausendPkt = False
         Me.inpObjEinhWertNeu.Location = New System.Drawing.Point(66, 13)
@@ -1016,7 +1016,7 @@ Partial Class frmObjStamm
         Me.inpObjAfaProz.AnzDezimalzahlen = 2
         Me.inpObjAfaProz.BearbNummer = 0
         Me.inpObjAfaProz.Fehlermeldungen = False
-        Me.inpObjAfaProz.FeldType = InputFeld.InputField.EFeldType.K_Ganzzahl
+        Me.inpObjAfaProz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjAfaProz.KeinMinus = True
         Me.inpObjAfaProz.KeinTausendPkt = True
         Me.inpObjAfaProz.Location = New System.Drawing.Point(107, 65)
@@ -1043,7 +1043,7 @@ Partial Class frmObjStamm
         Me.inpObjEinhWertAltDatum.AnzDezimalzahlen = 0
         Me.inpObjEinhWertAltDatum.BearbNummer = 0
         Me.inpObjEinhWertAltDatum.Fehlermeldungen = False
-        Me.inpObjEinhWertAltDatum.FeldType = InputFeld.InputField.EFeldType.K_datTag_mon_jahr
+        Me.inpObjEinhWertAltDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpObjEinhWertAltDatum.KeinMinus = False
         Me.inpObjEinhWertAltDatum.KeinTausendPkt = False
         Me.inpObjEinhWertAltDatum.Location = New System.Drawing.Point(107, 39)
@@ -1070,7 +1070,7 @@ Partial Class frmObjStamm
         Me.inpObjEinhWertAlt.AnzDezimalzahlen = 2
         Me.inpObjEinhWertAlt.BearbNummer = 0
         Me.inpObjEinhWertAlt.Fehlermeldungen = False
-        Me.inpObjEinhWertAlt.FeldType = InputFeld.InputField.EFeldType.K_Ganzzahl
+        Me.inpObjEinhWertAlt.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpObjEinhWertAlt.KeinMinus = False
         Me.inpObjEinhWertAlt.KeinTausendPkt = False
         Me.inpObjEinhWertAlt.Location = New System.Drawing.Point(65, 13)
@@ -1097,7 +1097,7 @@ Partial Class frmObjStamm
         Me.inpObjBescheidDatum.AnzDezimalzahlen = 0
         Me.inpObjBescheidDatum.BearbNummer = 0
         Me.inpObjBescheidDatum.Fehlermeldungen = False
-        Me.inpObjBescheidDatum.FeldType = InputFeld.InputField.EFeldType.K_datTag_mon_jahr
+        Me.inpObjBescheidDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpObjBescheidDatum.KeinMinus = False
         Me.inpObjBescheidDatum.KeinTausendPkt = False
         Me.inpObjBescheidDatum.Location = New System.Drawing.Point(415, 23)
@@ -1140,7 +1140,7 @@ Partial Class frmObjStamm
         Me.inpObjFreiVerw4.AnzDezimalzahlen = 0
         Me.inpObjFreiVerw4.BearbNummer = 0
         Me.inpObjFreiVerw4.Fehlermeldungen = False
-        Me.inpObjFreiVerw4.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjFreiVerw4.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFreiVerw4.KeinMinus = False
         Me.inpObjFreiVerw4.KeinTausendPkt = False
         Me.inpObjFreiVerw4.Location = New System.Drawing.Point(106, 178)
@@ -1158,7 +1158,7 @@ Partial Class frmObjStamm
         Me.inpObjFreiVerw3.AnzDezimalzahlen = 0
         Me.inpObjFreiVerw3.BearbNummer = 0
         Me.inpObjFreiVerw3.Fehlermeldungen = False
-        Me.inpObjFreiVerw3.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjFreiVerw3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFreiVerw3.KeinMinus = False
         Me.inpObjFreiVerw3.KeinTausendPkt = False
         Me.inpObjFreiVerw3.Location = New System.Drawing.Point(106, 157)
@@ -1194,7 +1194,7 @@ Partial Class frmObjStamm
         Me.inpObjFreiVerw2.AnzDezimalzahlen = 0
         Me.inpObjFreiVerw2.BearbNummer = 0
         Me.inpObjFreiVerw2.Fehlermeldungen = False
-        Me.inpObjFreiVerw2.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjFreiVerw2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFreiVerw2.KeinMinus = False
         Me.inpObjFreiVerw2.KeinTausendPkt = False
         Me.inpObjFreiVerw2.Location = New System.Drawing.Point(106, 136)
@@ -1221,7 +1221,7 @@ Partial Class frmObjStamm
         Me.inpObjFreiVerw1.AnzDezimalzahlen = 0
         Me.inpObjFreiVerw1.BearbNummer = 0
         Me.inpObjFreiVerw1.Fehlermeldungen = False
-        Me.inpObjFreiVerw1.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjFreiVerw1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFreiVerw1.KeinMinus = False
         Me.inpObjFreiVerw1.KeinTausendPkt = False
         Me.inpObjFreiVerw1.Location = New System.Drawing.Point(106, 115)
@@ -1248,7 +1248,7 @@ Partial Class frmObjStamm
         Me.inpObjVersich4.AnzDezimalzahlen = 0
         Me.inpObjVersich4.BearbNummer = 0
         Me.inpObjVersich4.Fehlermeldungen = False
-        Me.inpObjVersich4.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjVersich4.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjVersich4.KeinMinus = False
         Me.inpObjVersich4.KeinTausendPkt = False
         Me.inpObjVersich4.Location = New System.Drawing.Point(106, 83)
@@ -1275,7 +1275,7 @@ Partial Class frmObjStamm
         Me.inpObjVersich3.AnzDezimalzahlen = 0
         Me.inpObjVersich3.BearbNummer = 0
         Me.inpObjVersich3.Fehlermeldungen = False
-        Me.inpObjVersich3.FeldType = InputFeld.InputField.EFeldType.K_Text
+        Me.inpObjVersich3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjVersich3.KeinMinus = False
         Me.inpObjVersich3.KeinTausendPkt = False
         Me.inpObjVersich3.Location = New System.Drawing.Point(106, 62)

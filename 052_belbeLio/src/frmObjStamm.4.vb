@@ -75,7 +75,7 @@ Partial Public Class frmObjStamm
                         ' The previous row is closed at the end of the month before the status
                         ' date, so the new row's validity follows without a gap. A status date
                         ' in March closes it on the last day of February.
-                        vorhSchlRows(0)!BeSchlBisDatum = dhLastDayinMonth(DateAdd(DateInterval.Month, -1, schlDatum))
+                        vorhSchlRows(0)!BeSchlBisDatum = funktionen.dhLastDayinMonth(DateAdd(DateInterval.Month, -1, schlDatum))
                     End If
 
                     Dim schl As New BeSchluessel With {
@@ -127,7 +127,7 @@ Partial Public Class frmObjStamm
                     ' closed and continued by a new row with the same amount.
                     BeSchlChkData.Rows(i)!BeSchlAutoNeuKalk = 6
                 Else
-                    BeSchlChkData.Rows(i)!BeSchlBisDatum = dhLastDayinMonth(DateAdd(DateInterval.Month, -1, schlDatum))
+                    BeSchlChkData.Rows(i)!BeSchlBisDatum = funktionen.dhLastDayinMonth(DateAdd(DateInterval.Month, -1, schlDatum))
 
                     Dim schlBetrag As Decimal = BeSchlChkData.Rows(i)!BeSchlBetrag
                     Dim beNr As Integer = BeSchlChkData.Rows(i)!BeSchlBeNr

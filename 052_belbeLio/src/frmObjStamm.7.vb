@@ -198,15 +198,15 @@ Partial Public Class frmObjStamm
             If Not SubBn Then
                 VorschrData = VorschrCon.abfrageAusführen("SELECT * FROM Vorschreibungen WHERE VoPoObjNr = " & CLng(SelObjNr.Text) & " AND VoPoBeNr = " & CInt(BeData.Rows(BeCounter).Item("BeBeNr")) & " AND VoPoNr = " & CInt(grdObjVorschr.Rows(grdRowIndex).Cells(1).Value) & " " & _
                                                        " AND ((VoPoBisDatum BETWEEN DATEVALUE('" & dateKalkAb & "')" & _
-                                                       " AND DATEVALUE('" & dhLastDayinMonth(dateKalkAb) & "'))" & _
-                                                       " OR VoPoBisDatum > DATEVALUE('" & dhLastDayinMonth(dateKalkAb) & "'))")
+                                                       " AND DATEVALUE('" & funktionen.dhLastDayinMonth(dateKalkAb) & "'))" & _
+                                                       " OR VoPoBisDatum > DATEVALUE('" & funktionen.dhLastDayinMonth(dateKalkAb) & "'))")
             Else
                 SubVorschrData = SubVorschrCon.abfrageAusführen("SELECT * FROM SubVorschreibungen " & _
                                                         "WHERE SubVoPoObjNr = " & CInt(SelObjNr.Text) & " AND SubVoPoBeNr = " & CInt(BeData.Rows(BeCounter).Item("BeBeNr")) & _
                                                         " AND SubVoPoNr = " & CInt(grdObjVorschr.Rows(grdRowIndex).Cells(1).Value) & " " & _
                                                         " AND ((SubVoPoBisDatum BETWEEN DATEVALUE('" & dateKalkAb & "')" & _
-                                                        " AND DATEVALUE('" & dhLastDayinMonth(dateKalkAb) & "'))" & _
-                                                        " OR SubVoPoBisDatum > DATEVALUE('" & dhLastDayinMonth(dateKalkAb) & "'))")
+                                                        " AND DATEVALUE('" & funktionen.dhLastDayinMonth(dateKalkAb) & "'))" & _
+                                                        " OR SubVoPoBisDatum > DATEVALUE('" & funktionen.dhLastDayinMonth(dateKalkAb) & "'))")
             End If
 
             If IstBKPosten(grdObjVorschr.Rows(grdRowIndex).Cells(1).Value) Then

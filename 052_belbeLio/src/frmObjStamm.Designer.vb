@@ -723,7 +723,7 @@ Partial Public Class frmObjStamm
         Me.inpObjZinslTextWEG.AnzDezimalzahlen = 0
         Me.inpObjZinslTextWEG.BearbNummer = 0
         Me.inpObjZinslTextWEG.Fehlermeldungen = False
-        Me.inpObjZinslTextWEG.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjZinslTextWEG.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjZinslTextWEG.KeinMinus = False
         Me.inpObjZinslTextWEG.KeinTausendPkt = False
         Me.inpObjZinslTextWEG.Location = New System.Drawing.Point(48, 50)
@@ -741,7 +741,7 @@ Partial Public Class frmObjStamm
         Me.inpObjZinslTextMRG.AnzDezimalzahlen = 0
         Me.inpObjZinslTextMRG.BearbNummer = 0
         Me.inpObjZinslTextMRG.Fehlermeldungen = False
-        Me.inpObjZinslTextMRG.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjZinslTextMRG.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjZinslTextMRG.KeinMinus = False
         Me.inpObjZinslTextMRG.KeinTausendPkt = False
         Me.inpObjZinslTextMRG.Location = New System.Drawing.Point(48, 24)
@@ -789,7 +789,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei10.AnzDezimalzahlen = 0
         Me.inpObjFrei10.BearbNummer = 0
         Me.inpObjFrei10.Fehlermeldungen = False
-        Me.inpObjFrei10.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei10.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei10.KeinMinus = False
         Me.inpObjFrei10.KeinTausendPkt = False
         Me.inpObjFrei10.Location = New System.Drawing.Point(6, 220)
@@ -817,7 +817,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei9.AnzDezimalzahlen = 0
         Me.inpObjFrei9.BearbNummer = 0
         Me.inpObjFrei9.Fehlermeldungen = False
-        Me.inpObjFrei9.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei9.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei9.KeinMinus = False
         Me.inpObjFrei9.KeinTausendPkt = False
         Me.inpObjFrei9.Location = New System.Drawing.Point(6, 198)
@@ -835,7 +835,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei8.AnzDezimalzahlen = 0
         Me.inpObjFrei8.BearbNummer = 0
         Me.inpObjFrei8.Fehlermeldungen = False
-        Me.inpObjFrei8.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei8.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei8.KeinMinus = False
         Me.inpObjFrei8.KeinTausendPkt = False
         Me.inpObjFrei8.Location = New System.Drawing.Point(6, 176)
@@ -853,7 +853,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei7.AnzDezimalzahlen = 0
         Me.inpObjFrei7.BearbNummer = 0
         Me.inpObjFrei7.Fehlermeldungen = False
-        Me.inpObjFrei7.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei7.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei7.KeinMinus = False
         Me.inpObjFrei7.KeinTausendPkt = False
         Me.inpObjFrei7.Location = New System.Drawing.Point(6, 154)
@@ -871,7 +871,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei6.AnzDezimalzahlen = 0
         Me.inpObjFrei6.BearbNummer = 0
         Me.inpObjFrei6.Fehlermeldungen = False
-        Me.inpObjFrei6.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei6.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei6.KeinMinus = False
         Me.inpObjFrei6.KeinTausendPkt = False
         Me.inpObjFrei6.Location = New System.Drawing.Point(6, 132)
@@ -889,7 +889,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei5.AnzDezimalzahlen = 0
         Me.inpObjFrei5.BearbNummer = 0
         Me.inpObjFrei5.Fehlermeldungen = False
-        Me.inpObjFrei5.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei5.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei5.KeinMinus = False
         Me.inpObjFrei5.KeinTausendPkt = False
         Me.inpObjFrei5.Location = New System.Drawing.Point(6, 110)
@@ -907,7 +907,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei4.AnzDezimalzahlen = 0
         Me.inpObjFrei4.BearbNummer = 0
         Me.inpObjFrei4.Fehlermeldungen = False
-        Me.inpObjFrei4.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei4.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei4.KeinMinus = False
         Me.inpObjFrei4.KeinTausendPkt = False
         Me.inpObjFrei4.Location = New System.Drawing.Point(6, 88)
@@ -925,7 +925,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei3.AnzDezimalzahlen = 0
         Me.inpObjFrei3.BearbNummer = 0
         Me.inpObjFrei3.Fehlermeldungen = False
-        Me.inpObjFrei3.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei3.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei3.KeinMinus = False
         Me.inpObjFrei3.KeinTausendPkt = False
         Me.inpObjFrei3.Location = New System.Drawing.Point(6, 66)
@@ -943,7 +943,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei2.AnzDezimalzahlen = 0
         Me.inpObjFrei2.BearbNummer = 0
         Me.inpObjFrei2.Fehlermeldungen = False
-        Me.inpObjFrei2.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei2.KeinMinus = False
         Me.inpObjFrei2.KeinTausendPkt = False
         Me.inpObjFrei2.Location = New System.Drawing.Point(6, 44)
@@ -961,7 +961,7 @@ Partial Public Class frmObjStamm
         Me.inpObjFrei1.AnzDezimalzahlen = 0
         Me.inpObjFrei1.BearbNummer = 0
         Me.inpObjFrei1.Fehlermeldungen = False
-        Me.inpObjFrei1.FeldType = InputFeld.InputField.EFeldType.LangerText
+        Me.inpObjFrei1.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjFrei1.KeinMinus = False
         Me.inpObjFrei1.KeinTausendPkt = False
         Me.inpObjFrei1.Location = New System.Drawing.Point(6, 22)
@@ -1014,7 +1014,7 @@ Partial Public Class frmObjStamm
         Me.inpObjGueltigBisDatum.AnzDezimalzahlen = 0
         Me.inpObjGueltigBisDatum.BearbNummer = 0
         Me.inpObjGueltigBisDatum.Fehlermeldungen = False
-        Me.inpObjGueltigBisDatum.FeldType = InputFeld.InputField.EFeldType.MonatsdatumMMJJJJ
+        Me.inpObjGueltigBisDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpObjGueltigBisDatum.KeinMinus = False
         Me.inpObjGueltigBisDatum.KeinTausendPkt = False
         Me.inpObjGueltigBisDatum.Location = New System.Drawing.Point(166, 138)
@@ -1032,7 +1032,7 @@ Partial Public Class frmObjStamm
         Me.inpObjGueltigAbDatum.AnzDezimalzahlen = 0
         Me.inpObjGueltigAbDatum.BearbNummer = 0
         Me.inpObjGueltigAbDatum.Fehlermeldungen = False
-        Me.inpObjGueltigAbDatum.FeldType = InputFeld.InputField.EFeldType.MonatsdatumMMJJJJ
+        Me.inpObjGueltigAbDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpObjGueltigAbDatum.KeinMinus = False
         Me.inpObjGueltigAbDatum.KeinTausendPkt = False
         Me.inpObjGueltigAbDatum.Location = New System.Drawing.Point(166, 112)
@@ -1068,7 +1068,7 @@ Partial Public Class frmObjStamm
         Me.inpObjHvStatusDatum.AnzDezimalzahlen = 0
         Me.inpObjHvStatusDatum.BearbNummer = 0
         Me.inpObjHvStatusDatum.Fehlermeldungen = False
-        Me.inpObjHvStatusDatum.FeldType = InputFeld.InputField.EFeldType.MonatsdatumMMJJJJ
+        Me.inpObjHvStatusDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpObjHvStatusDatum.KeinMinus = False
         Me.inpObjHvStatusDatum.KeinTausendPkt = False
         Me.inpObjHvStatusDatum.Location = New System.Drawing.Point(166, 22)

@@ -76,7 +76,7 @@ Partial Class frmReAnschrift
         Me.inpObjReName.AnzDezimalzahlen = 0
         Me.inpObjReName.BearbNummer = 0
         Me.inpObjReName.Fehlermeldungen = False
-        Me.inpObjReName.FeldType = InputFeld.InputField.EFeldType.TextFeld
+        Me.inpObjReName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjReName.KeinMinus = False
         Me.inpObjReName.KeinTausendPkt = False
         Me.inpObjReName.Location = New System.Drawing.Point(119, 82)
@@ -94,7 +94,7 @@ Partial Class frmReAnschrift
         Me.inpObjReStr.AnzDezimalzahlen = 0
         Me.inpObjReStr.BearbNummer = 0
         Me.inpObjReStr.Fehlermeldungen = False
-        Me.inpObjReStr.FeldType = InputFeld.InputField.EFeldType.TextFeld
+        Me.inpObjReStr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjReStr.KeinMinus = False
         Me.inpObjReStr.KeinTausendPkt = False
         Me.inpObjReStr.Location = New System.Drawing.Point(119, 111)
@@ -122,7 +122,7 @@ Partial Class frmReAnschrift
         Me.inpObjRePost.AnzDezimalzahlen = 0
         Me.inpObjRePost.BearbNummer = 0
         Me.inpObjRePost.Fehlermeldungen = False
-        Me.inpObjRePost.FeldType = InputFeld.InputField.EFeldType.DezimalFeld
+        Me.inpObjRePost.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjRePost.KeinMinus = True
         Me.inpObjRePost.KeinTausendPkt = True
         Me.inpObjRePost.Location = New System.Drawing.Point(119, 138)
@@ -150,7 +150,7 @@ Partial Class frmReAnschrift
         Me.inpObjReOrt.AnzDezimalzahlen = 0
         Me.inpObjReOrt.BearbNummer = 0
         Me.inpObjReOrt.Fehlermeldungen = False
-        Me.inpObjReOrt.FeldType = InputFeld.InputField.EFeldType.TextFeld
+        Me.inpObjReOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjReOrt.KeinMinus = False
         Me.inpObjReOrt.KeinTausendPkt = False
         Me.inpObjReOrt.Location = New System.Drawing.Point(239, 138)
@@ -178,7 +178,7 @@ Partial Class frmReAnschrift
         Me.inpObjUID.AnzDezimalzahlen = 0
         Me.inpObjUID.BearbNummer = 0
         Me.inpObjUID.Fehlermeldungen = False
-        Me.inpObjUID.FeldType = InputFeld.InputField.EFeldType.TextFeld
+        Me.inpObjUID.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjUID.KeinMinus = False
         Me.inpObjUID.KeinTausendPkt = False
         Me.inpObjUID.Location = New System.Drawing.Point(119, 166)

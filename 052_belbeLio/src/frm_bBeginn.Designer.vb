@@ -54,7 +54,7 @@ Partial Class frmÜbBeginn
         Me.inpÜbObjNr.AnzDezimalzahlen = 0
         Me.inpÜbObjNr.BearbNummer = CType(0, Short)
         Me.inpÜbObjNr.Fehlermeldungen = False
-        Me.inpÜbObjNr.FeldType = InputFeld.InputField.EFeldType.ganzeZahl
+        Me.inpÜbObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpÜbObjNr.KeinMinus = True
         Me.inpÜbObjNr.KeinTausendPkt = True
         Me.inpÜbObjNr.Location = New System.Drawing.Point(235, 255)

@@ -13,8 +13,7 @@ Public Class HilfsprogrammeTests
         .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .DBVersion = 51, .NotifyService = New NotifyIcon}
     Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
     Private ReadOnly host As New Form
-    ' Message boxes on screen: the answer the test gives, and what they said.
-    Private antwort As DialogResult = DialogResult.Yes
+    ' What the message boxes said (each answered Yes, or closed).
     Private ReadOnly meldungen As New List(Of String)
 
     Public Sub New()
@@ -44,7 +43,7 @@ Public Class HilfsprogrammeTests
         Next
         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm").ToArray
             meldungen.Add(f.Text & ": " & String.Join(" ", f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
-            Dim knopf = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = antwort.ToString)
+            Dim knopf = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Yes")
             If knopf Is Nothing Then f.Close() Else knopf.PerformClick()
         Next
     End Sub
