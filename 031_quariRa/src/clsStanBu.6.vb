@@ -414,8 +414,6 @@ Partial Public Class clsStanBu
                     End If
                 End With
             End If
-            ' OoData must hold at least one row; otherwise the exception path returns True.
-            With OoData.Rows(0)
 
                 BuchungsSatz = BuchungsSatz + Format(StBWork.obj, "00000")
                 ' Unlike the other variants, the year here is always 20xx, so "240305" gives 2024.
@@ -479,7 +477,6 @@ Partial Public Class clsStanBu
                 BuchungsSatz = BuchungsSatz + "61"          '92 BuBelegArt allgemeine Buchung
                 SollKtoSatz = SollKtoSatz + "61"          '92 BuBelegArt allgemeine Buchung
                 StBWork.BuArt = "61"
-            End With
 
             BuchungsInputSatz = BuchungsSatz
 

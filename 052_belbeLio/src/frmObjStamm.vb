@@ -282,7 +282,7 @@ Inherits quariRa.hvwStandardForm
     Private _heHonorarTyp As HonorarTyp
 
     ' Dictionary für die Überprüfung, ob man die Buchungskontensätze verändert hat
-    Private _dictObjBuKonten As Dictionary(Of Integer, ZustandKontonummer)
+    Private _dictObjBuKonten As New Dictionary(Of Integer, ZustandKontonummer)
 
     ' Bei #Neu vor auf #Vorher: in Reiter HONORARE
 

@@ -75,13 +75,14 @@ Friend Module Jet
         For Each m As Match In Regex.Matches(sql, "\bLIKE\s+\x01(\d+)\x02", I)
             texte(CInt(m.Groups(1).Value)) = text(m.Groups(1)).Replace("*"c, "%"c)
         Next
-        ' Table IN 'file': the table of another file, attached under its path.
-        sql = Regex.Replace(sql, "(\[[^\]]+\]|\w+)\s+IN\s+\x01(\d+)\x02",
-            Function(m)
-                Dim datei = Dateipfad(text(m.Groups(2)).Trim("'"c).Replace("''", "'"))
-                dateien.Add(datei)
-                Return "[" & datei & "]." & m.Groups(1).Value
-            End Function, I)
+        ' Table IN 'file' or [file;PWD=…].Table: the table of another file, attached under its path.
+        Dim anhängen As Func(Of String, String) =
+            Function(pfad)
+                dateien.Add(Dateipfad(pfad))
+                Return "[" & Dateipfad(pfad) & "]."
+            End Function
+        sql = Regex.Replace(sql, "(\[[^\]]+\]|\w+)\s+IN\s+\x01(\d+)\x02", Function(m) anhängen(text(m.Groups(2)).Trim("'"c).Replace("''", "'")) & m.Groups(1).Value, I)
+        sql = Regex.Replace(sql, "\[([^\];]+);[^\]]*\]\.", Function(m) anhängen(m.Groups(1).Value))
         sql = Regex.Replace(sql, "^\s*SELECT\b(.*?)\bINTO\s+(\[[^\]]+\]\.\S+|\S+)\s+(?=FROM\b)", "CREATE TABLE $2 AS SELECT$1 ", I Or RegexOptions.Singleline)
         sql = Regex.Replace(sql, "\bDELETE\s+\*\s+FROM\b", "DELETE FROM", I)
         ' TRANSFORM agg(x) SELECT … PIVOT col IN (a, b): a column a and b each, agg(x) over the rows whose col has that value.

@@ -72,14 +72,26 @@ Public Class OleDbConnection
             angehängt.Add(datei)
         Next
         ' Jet reads names regardless of case, umlauts too; SQLite only for A to Z.
-        If Not Regex.IsMatch(sql, "[äöüÄÖÜ]") Then Return sql
-        Dim namen As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-        Using c As New SqliteCommand("SELECT DISTINCT p.name FROM sqlite_master m, pragma_table_info(m.name) p WHERE m.type = 'table'", Sqlite), r = c.ExecuteReader()
-            While r.Read()
-                namen(r.GetString(0)) = r.GetString(0)
-            End While
-        End Using
-        Return Regex.Replace(sql, "\w*[äöüÄÖÜ]\w*", Function(m) If(namen.ContainsKey(m.Value), namen(m.Value), m.Value))
+        If Regex.IsMatch(sql, "[äöüÄÖÜ]") Then
+            Dim namen As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+            Using c As New SqliteCommand("SELECT DISTINCT p.name FROM sqlite_master m, pragma_table_info(m.name) p WHERE m.type = 'table'", Sqlite), r = c.ExecuteReader()
+                While r.Read()
+                    namen(r.GetString(0)) = r.GetString(0)
+                End While
+            End Using
+            sql = Regex.Replace(sql, "\w*[äöüÄÖÜ]\w*", Function(m) If(namen.ContainsKey(m.Value), namen(m.Value), m.Value))
+        End If
+        ' INSERT INTO t SELECT … without a column list: Jet fills the columns named as the selected ones, SQLite by
+        ' their place; so the selected names become the column list. A select that fails is left to fail as it runs.
+        Dim einfügen = Regex.Match(sql, "^(\s*INSERT\s+INTO\s+(?:\[[^\]]*\]\.)?[^\s(]+)(\s+SELECT\b[\s\S]*?);?\s*$", RegexOptions.IgnoreCase)
+        If Not einfügen.Success Then Return sql
+        Try
+            Using c As New SqliteCommand("SELECT * FROM (" & einfügen.Groups(2).Value & ") LIMIT 0", Sqlite), r = c.ExecuteReader()
+                Return einfügen.Groups(1).Value & " (" & String.Join(", ", Enumerable.Range(0, r.FieldCount).Select(Function(n) "[" & r.GetName(n) & "]")) & ")" & einfügen.Groups(2).Value
+            End Using
+        Catch ex As SqliteException
+            Return sql
+        End Try
     End Function
 
     ' A table's columns as DDL ("[name] type, …"); "" where the table is missing.

@@ -84,6 +84,28 @@ Public Class hvwDBConTests
     End Sub
 
     <Fact>
+    Public Sub InsertInEineAndereDatei_InKlammernMitPasswort()
+        Dim arbeit As New hvwDBConNET With {.pfad = ordner & "\hv00.mdb"}
+        For Each db In {con, arbeit}
+            db.abfrageAusführen("CREATE TABLE BestandnehmerSalden (BsObjNr LONG, BsSaldo CURRENCY)")
+        Next
+        con.abfrageAusführen("INSERT INTO BestandnehmerSalden VALUES (1, 10)")
+        con.abfrageAusführen(" INSERT INTO [" & ordner & "\hv00.mdb;PWD=DB_PASSWORD_PLACEHOLDER;].BestandnehmerSalden " & " SELECT * FROM BestandnehmerSalden WHERE BsObjNr = 1")
+        Assert.Equal(10, CDbl(arbeit.abfrageAusführen("SELECT BsSaldo FROM BestandnehmerSalden").Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub InsertSelect_OhneSpaltenliste_NachNamen()
+        mand.abfrageAusführen("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 1, 'Huber', #1/1/2020#, #3/31/2024#)")
+        mand.abfrageAusführen("INSERT INTO BestandnehmerDaten SELECT BnObjNr, BnBeNr, 2 as BnBnNr, BnName, BnName2, BnAnredeSymbol, BnGeschlKz, DateValue('31.03.2024') as BNBezugsDatum, datevalue('31.03.2024') as BNAuszugsdatum," &
+            " BnBefristungsDatum, BnSaldo, BnMahnKz, BnMahngebKz, BnMahnstufe, BnMahnanzahl, BnLetztesMahnDatum, BnMahnStatus, BnLetzterMahnSaldo, BnStundbetr, BnStundDatum," &
+            " BnVorschreibArtSymbol, BnVersandAdressZS, BnAnzMahnDru, BnKautionBetrag, BnKautionErlagKz, BnKautionDatum, BnMwstProzent, BnMwstAusweis, BnUID, PersNr, aktpas, BnBuergeName, BnFVBLZ, BnFVText," &
+            " BnSteuerNr, BnReferat, BnFaNr, BnVoranmPeriode FROM BestandnehmerDaten WHERE BNObjNr=1 AND BNBeNr=1 AND BNBNNr=1")
+        Dim neu = mand.abfrageAusführen("SELECT BnName, BnBezugsDatum, BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBnNr = 2").Rows(0)
+        Assert.Equal({"Huber", "31.03.2024", "31.03.2024"}, neu.ItemArray.Select(Function(w) CStr(w)))
+    End Sub
+
+    <Fact>
     Public Sub AlterColumn_IstOhneWirkung()
         con.verbinden()
         Dim befehl As New JetOleDb.OleDbCommand("ALTER TABLE AllgEinstellungen ALTER COLUMN AllgEinstWert Text(255)", con.OLEconnection)

@@ -506,7 +506,7 @@ Public Class HilfsprogrammeTests
     End Sub
     ' The chosen object goes with its tenants into the external client database (beside it its HV00.mdb) and is
     ' locked here.
-    <Fact(Skip:="JetOleDb does not yet resolve Jet's external table [Datei;PWD=…].Tabelle that the copy statements use")>
+    <Fact>
     Public Sub Objekt_Auslagern()
         Dim extern = Datenordner.Anlegen()
         File.Copy(Path.Combine(extern, "hv00.mdb"), Path.Combine(extern, "HV00.mdb"))
