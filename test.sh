@@ -1,17 +1,18 @@
 #!/usr/bin/env bash
-# Builds every project in HVW.sln and runs the tests under Mono (Windows Forms needs a display: one Xvfb for the run).
+# Builds every project in HVW.sln and runs the tests under Mono (Windows Forms needs a display: one Xvfb for the run,
+# kept from resetting between the test processes, so that none finds it gone for a moment).
 # Each test project runs in a process of its own, with a time limit.
 set -uo pipefail
 cd "$(dirname "$0")"
 dotnet build HVW.sln -nologo -v q -clp:ErrorsOnly || exit 1
 export MONO_IOMAP=all
 rm -rf tests/results && mkdir -p tests/results
-xvfb-run -a bash -c '
+xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" bash -c '
   runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
   rc=0
   for proj in $(grep -o "tests\\\\[^\"]*\.Tests\.vbproj" HVW.sln | tr "\\\\" "/"); do
     name=$(basename "$proj" .vbproj)
-    timeout 900 mono "$runner" "$(dirname "$proj")/bin/Debug/$name.dll" -noappdomain -xml "tests/results/$name.xml" || { rc=1; echo "$name: failed or timed out"; }
+    timeout 900 mono "$runner" "$(dirname "$proj")/bin/Debug/$name.dll" -noappdomain -parallel none -xml "tests/results/$name.xml" || { rc=1; echo "$name: failed or timed out"; }
   done
   exit $rc'
 rc=$?

@@ -1,4 +1,4 @@
-Imports System.Globalization
+﻿Imports System.Globalization
 Imports System.Threading
 Public Class InputField
     Inherits System.Windows.Forms.TextBox
@@ -458,10 +458,19 @@ Public Property BearbNummer() As Integer
         ' The forms save in their Leave handlers through EndCurrentEdit, which under Mono does not
         ' take the typed value into the row first (as .NET does): write it before Leave is raised.
         ' A value the column can't take stays in the field, as with .NET's validation.
+        ' Mono's Binding reads no thousands separators ("100.000,00"): such a number is written as .NET would.
         For Each b As Binding In DataBindings
             Try
                 b.WriteValue()
             Catch ex As Exception
+                Dim zahl As Decimal
+                If Decimal.TryParse(Text, Globalization.NumberStyles.Number, Globalization.CultureInfo.CurrentCulture, zahl) Then
+                    Try
+                        Dim feld = b.BindingManagerBase.GetItemProperties()(b.BindingMemberInfo.BindingField)
+                        feld.SetValue(b.BindingManagerBase.Current, Convert.ChangeType(zahl, If(Nullable.GetUnderlyingType(feld.PropertyType), feld.PropertyType)))
+                    Catch
+                    End Try
+                End If
             End Try
         Next
         MyBase.OnLeave(e)

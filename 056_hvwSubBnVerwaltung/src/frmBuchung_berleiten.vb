@@ -578,7 +578,7 @@ Public Class frmBuchungÜberleiten
 
     ''' <summary>
     ''' Increments the booking counter of the main tenant's balance row. When no row exists, a new
-    ''' one is stored with BsBuNr 0 and the call returns -1. On an error it also returns -1.
+    ''' one is stored with BsBuNr 1 and the call returns 1. On an error it returns -1.
     ''' </summary>
     Private Function BS_SaldensatzLesen(ByVal AbfrageObjNr As Integer, ByVal AbfrageBeNr As Integer, ByVal AbfrageBnNr As Integer) As Integer
         BS_Select(AbfrageObjNr, AbfrageBeNr, AbfrageBnNr)
@@ -588,7 +588,8 @@ Public Class frmBuchungÜberleiten
                 'falls kein Datensatz wird ein neuer Satz angefügt
                 Dim DRow As DataRow = BsData.NewRow
                 With DRow
-                    .Item("BsBuNr") = 0
+                    .Item("BsBuNr") = 1
+                    BuNr = 1
                     .Item("bSObjNr") = AbfrageObjNr
                     .Item("BsBeNr") = AbfrageBeNr
                     .Item("BsBnNr") = AbfrageBnNr

@@ -244,11 +244,11 @@ Partial Public Class frmSubBnStamm
 #Region "Vorschreibung"
 
     ''' <summary>
-    ''' Die Vorschreibung der Bestandseinheit im Objekt-Monatsstatus, nach Posten geordnet.
+    ''' Die Vorschreibung der Bestandseinheit ab dem Bezugsdatum des neuen Sub-Bestandnehmers, nach Posten und Beginn geordnet.
     ''' </summary>
     Private Sub VoSelectBn(ByVal ObjNr As Integer, ByVal BeNr As Integer)
         BnVoData = BnVoCon.abfrageAusführen("SELECT * FROM Vorschreibungen WHERE VoPoBnNr = 0 AND VoPoObjNr = " & ObjNr & " AND VoPoBeNr = " & BeNr &
-                                            " AND DateValue('" & VerglMonStatus & "') BETWEEN VoPoAbDatum AND VoPoBisDatum ORDER BY VoPoNr, VoPoAbDatum")
+                                            " AND VoPoBisDatum >= DateValue('" & NeuBezugsDatum & "') ORDER BY VoPoNr, VoPoAbDatum")
     End Sub
 
     ''' <summary>

@@ -109,6 +109,65 @@ Public Class SubBnTests
         Assert.Equal("2", Wert("SELECT BeAktuellSubBnNr FROM BestandseinheitsDaten"))
         Assert.Equal("550", Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen WHERE SubVoPoAbDatum = '2024-03-01 00:00:00'"))
         Assert.Equal("2", frm.Controls.Find("SelSubBnNr", True)(0).Text)
-        Console.WriteLine("DBG " & String.Join(vbLf, meldungen))
+    End Sub
+
+    ' Transfer: the open sub-tenant bookings of the date range go to the tenant valid on their date (Bn 2, who moved in
+    ' on 1 March, not Bn 1 before him) with the next number of his balance row, each with the object's collective and
+    ' counter entry in one new journal, and are flagged. A booking already transferred or outside the range stays.
+    <Fact>
+    Public Sub BuchungÜberleiten_OffeneBuchungenDesZeitraums()
+        Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
+            " BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer," &
+            " BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long," &
+            " Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));",
+            "UPDATE BestandnehmerDaten SET BnAuszugsDatum = '2024-02-29 00:00:00'",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, AdrNr, BnBezugsDatum, BnAuszugsDatum) VALUES (12, 3, 2, 7, '2024-03-01 00:00:00', '1899-12-30 00:00:00')",
+            "INSERT INTO SubBestandnehmerBuchungen (SubBbObjNr, SubBbBeNr, SubBbSubBnNr, SubBbDatum, SubBbBelegNr, SubBbNr, SubBbBetrag, SubBbSH, SubBbText1, SubBbText2, SubBbGegKontoNr, SubBbShVorzeichen, SubBbUeberleitungKZ) VALUES " &
+            "(12, 3, 1, '2024-03-05 00:00:00', 71, 1, 550, 'H', 'Miete März', '', '280000', 1, 0), (12, 3, 1, '2024-02-05 00:00:00', 70, 1, 550, 'H', 'Miete Februar', '', '280000', 1, 1), " &
+            "(12, 3, 1, '2024-04-05 00:00:00', 72, 1, 550, 'H', 'Miete April', '', '280000', 1, 0)")
+        Dim frm = Öffnen(New hvwSubBnVerwaltung.frmBuchungÜberleiten, "Sub-Bestandnehmerbuchungen überleiten")
+        frm.Controls.Find("inpDatumAb", True)(0).Text = "01.02.2024"
+        frm.Controls.Find("inpDatumBis", True)(0).Text = "31.03.2024"
+        frm.Controls.Find("inpDatum", True)(0).Text = "15.03.2024"
+        Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
+        dialoge("hvwPrintDialog") = Sub(d) CType(d.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
+        CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+        Assert.Equal("2|1|71|550|H|3|99|1", Wert("SELECT BbBnNr, BbNr, BbBelegNr, BbBetrag, BbSH, BbArt, BbHerkunft, BbJournalNr FROM BestandnehmerBuchungen"))
+        Assert.Equal({"200000|H|280000|51", "280000|S|200000|2"}, mand.abfrageAusführen("SELECT BuKontoNr, BuSH, BuGegKontoNr, BuArt FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+        Assert.Equal("1|1|0", Wert("SELECT SUM(SubBbBelegNr = 71 AND SubBbUeberleitungKZ = 1), SUM(SubBbBelegNr = 70 AND SubBbUeberleitungKZ = 1), SUM(SubBbBelegNr = 72 AND SubBbUeberleitungKZ = 1) FROM SubBestandnehmerBuchungen"))
+        Assert.Equal("Sub-Bestandnehmerbuchungsüberleitung", Wert("SELECT BhJournalÜbSpezifikation FROM BhJahresDaten WHERE BhJournalNr = 1"))
+        Assert.Contains("12;280000;15.03.2024 00:00:00;71;1;550;S;", IO.File.ReadAllText(IO.Path.Combine(ordner, "BuJournal.txt")))
+    End Sub
+
+    ' First sub-tenant of a unit whose tenant changes in the object's month: the user picks how the split prescription
+    ' is taken over. Cancelling opens nothing; "Teil-Vorschreibung des einziehenden Bestandnehmers" starts the sub-tenant on
+    ' the incoming tenant's move-in day with his VAT rate and takes the unit's prescription from that day: operating costs
+    ' (kind 11) with their amounts, other items at 0.
+    <Fact>
+    Public Sub SubBnNeuanlage_GeteilterMonat()
+        Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt, BeAktuellBnNr) VALUES (12, 4, 1, 2)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, AdrNr, BnBezugsDatum, BnAuszugsDatum, BnMwstProzent) VALUES (12, 4, 1, 7, '2020-01-01 00:00:00', '2024-03-15 00:00:00', 10), (12, 4, 2, 7, '2024-03-16 00:00:00', '1899-12-30 00:00:00', 20)",
+            "INSERT INTO AllgPostenDaten (PoNr, PoBezeichnung, PoMwstProz, PoArtKennz, PoIndexKennz) VALUES (2, 'Betriebskosten', 10, 11, 0)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES " &
+            "(12, 4, 0, 1, 290.32, 10, '2024-03-01 00:00:00', '2024-03-15 00:00:00'), (12, 4, 0, 1, 600, 10, '2024-03-16 00:00:00', '2099-12-31 00:00:00'), " &
+            "(12, 4, 0, 2, 38.71, 10, '2024-03-01 00:00:00', '2024-03-15 00:00:00'), (12, 4, 0, 2, 80, 10, '2024-03-16 00:00:00', '2099-12-31 00:00:00')")
+        Info.ObjektNummer = 12 : Info.BeNummer = 4 : Info.BnNummer = 2
+        Dim frm = Öffnen(New hvwSubBnVerwaltung.frmSubBnStamm With {.addNew = True}, "Subbestandnehmerstamm")
+        dialoge("frmUebernahmeVoGeteilt") = Sub(d) CType(d.CancelButton, Button).PerformClick()
+        frm.tscmdNeu.PerformClick()
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM SubBestandnehmerDaten WHERE SubBnBeNr = 4"))
+        dialoge("frmUebernahmeVoGeteilt") = Sub(d)
+                                                d.Controls.OfType(Of RadioButton).First(Function(r) r.Text.StartsWith("Teil-Vorschreibung des einziehenden")).Checked = True
+                                                CType(d.AcceptButton, Button).PerformClick()
+                                            End Sub
+        dialoge("frmBaseNeuAnlage") = Sub(d) CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+        dialoge("frmAuswahlNeu") = Sub(d)
+                                       Dim grd = CType(d.Controls.Find("grdObjekte", True)(0), DataGridView)
+                                       grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Nummer").Value) = 8).Cells(0)
+                                       CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+                                   End Sub
+        frm.tscmdNeu.PerformClick()
+        Assert.Equal("1|8|16.03.2024 00:00:00|20", Wert("SELECT SubBnSubBnNr, SubAdrNr, SubBnBezugsDatum, SubBnMwstProzent FROM SubBestandnehmerDaten WHERE SubBnBeNr = 4"))
+        Assert.Equal({"1|0|16.03.2024 00:00:00", "2|80|16.03.2024 00:00:00"}, mand.abfrageAusführen("SELECT SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum FROM SubVorschreibungen WHERE SubVoPoBeNr = 4 ORDER BY SubVoPoNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
     End Sub
 End Class
