@@ -174,8 +174,8 @@ Public Class frmDarlehenStamm
                 Exit Sub
             End If
 
-            SelDarlehen.Text = DarlData.Rows(DataPosition).Item("DaDaNr")
             SelObj.Text = DarlData.Rows(DataPosition).Item("DaObjNr")
+            SelDarlehen.Text = DarlData.Rows(DataPosition).Item("DaDaNr")
 
             ' Day and month are joined with dots, for example 15 and 3 give "15.3.".
             inpFaellig1.Text = DarlData.Rows(DataPosition).Item("DaFällig1TT") & "." & DarlData.Rows(DataPosition).Item("DaFällig1MM") & "."

@@ -2985,4 +2985,9 @@ Public Class hvwVoAktualisieren
         BetragBnZukunft = 3
     End Enum
 
+    ' Werte wie in VoAenderungsArten (Update76).
+    Public Enum VoVeraenderungsart As Integer
+        VoRueckgaengigBeendigung = 33
+    End Enum
+
 End Class

@@ -212,7 +212,7 @@ Partial Class frmBeAusstattung
         Me.inpanzAbstellplatz.AnzDezimalzahlen = 0
         Me.inpanzAbstellplatz.BearbNummer = 0
         Me.inpanzAbstellplatz.Fehlermeldungen = False
-        Me.inpanzAbstellplatz.FeldType = InputFeld.InputField.EFeldType.iNumerisch
+        Me.inpanzAbstellplatz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzAbstellplatz.KeinMinus = True
         Me.inpanzAbstellplatz.KeinTausendPkt = True
         Me.inpanzAbstellplatz.Location = New System.Drawing.Point(249, 65)
@@ -238,7 +238,7 @@ Partial Class frmBeAusstattung
         Me.inpanzWC.AnzDezimalzahlen = 0
         Me.inpanzWC.BearbNummer = 0
         Me.inpanzWC.Fehlermeldungen = False
-        Me.inpanzWC.FeldType = InputFeld.InputField.EFeldType.iNumerisch
+        Me.inpanzWC.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzWC.KeinMinus = True
         Me.inpanzWC.KeinTausendPkt = True
         Me.inpanzWC.Location = New System.Drawing.Point(249, 42)
@@ -264,7 +264,7 @@ Partial Class frmBeAusstattung
         Me.inpanzKueche.AnzDezimalzahlen = 0
         Me.inpanzKueche.BearbNummer = 0
         Me.inpanzKueche.Fehlermeldungen = False
-        Me.inpanzKueche.FeldType = InputFeld.InputField.EFeldType.iNumerisch
+        Me.inpanzKueche.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzKueche.KeinMinus = True
         Me.inpanzKueche.KeinTausendPkt = True
         Me.inpanzKueche.Location = New System.Drawing.Point(249, 19)
@@ -290,7 +290,7 @@ Partial Class frmBeAusstattung
         Me.inpanzKabinette.AnzDezimalzahlen = 0
         Me.inpanzKabinette.BearbNummer = 0
         Me.inpanzKabinette.Fehlermeldungen = False
-        Me.inpanzKabinette.FeldType = InputFeld.InputField.EFeldType.iNumerisch
+        Me.inpanzKabinette.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzKabinette.KeinMinus = True
         Me.inpanzKabinette.KeinTausendPkt = True
         Me.inpanzKabinette.Location = New System.Drawing.Point(99, 65)
@@ -316,7 +316,7 @@ Partial Class frmBeAusstattung
         Me.inpanzBad.AnzDezimalzahlen = 0
         Me.inpanzBad.BearbNummer = 0
         Me.inpanzBad.Fehlermeldungen = False
-        Me.inpanzBad.FeldType = InputFeld.InputField.EFeldType.iNumerisch
+        Me.inpanzBad.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzBad.KeinMinus = True
         Me.inpanzBad.KeinTausendPkt = True
         Me.inpanzBad.Location = New System.Drawing.Point(99, 42)
@@ -342,7 +342,7 @@ Partial Class frmBeAusstattung
         Me.inpanzZimmer.AnzDezimalzahlen = 0
         Me.inpanzZimmer.BearbNummer = 0
         Me.inpanzZimmer.Fehlermeldungen = False
-        Me.inpanzZimmer.FeldType = InputFeld.InputField.EFeldType.iNumerisch
+        Me.inpanzZimmer.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzZimmer.KeinMinus = True
         Me.inpanzZimmer.KeinTausendPkt = True
         Me.inpanzZimmer.Location = New System.Drawing.Point(99, 19)
@@ -661,7 +661,7 @@ Partial Class frmBeAusstattung
         Me.inpanzAuto.AnzDezimalzahlen = 0
         Me.inpanzAuto.BearbNummer = 0
         Me.inpanzAuto.Fehlermeldungen = False
-        Me.inpanzAuto.FeldType = InputFeld.InputField.EFeldType.iNumerisch
+        Me.inpanzAuto.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzAuto.KeinMinus = True
         Me.inpanzAuto.KeinTausendPkt = True
         Me.inpanzAuto.Location = New System.Drawing.Point(51, 19)
@@ -696,7 +696,7 @@ Partial Class frmBeAusstattung
         Me.inpgueltigAb.AnzDezimalzahlen = 0
         Me.inpgueltigAb.BearbNummer = 0
         Me.inpgueltigAb.Fehlermeldungen = False
-        Me.inpgueltigAb.FeldType = InputFeld.InputField.EFeldType.iDatum_MMJJJJ
+        Me.inpgueltigAb.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpgueltigAb.KeinMinus = False
         Me.inpgueltigAb.KeinTausendPkt = False
         Me.inpgueltigAb.Location = New System.Drawing.Point(114, 71)
@@ -952,7 +952,7 @@ Partial Class frmBeAusstattung
         Me.inpbildPfad.AnzDezimalzahlen = 0
         Me.inpbildPfad.BearbNummer = 0
         Me.inpbildPfad.Fehlermeldungen = False
-        Me.inpbildPfad.FeldType = InputFeld.InputField.EFeldType.iFreierText
+        Me.inpbildPfad.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpbildPfad.KeinMinus = False
         Me.inpbildPfad.KeinTausendPkt = False
         Me.inpbildPfad.Location = New System.Drawing.Point(44, 19)

@@ -53,7 +53,7 @@ Partial Class frmBeNeu
         Me.inpObjNr.AnzDezimalzahlen = 0
         Me.inpObjNr.BearbNummer = 0
         Me.inpObjNr.Fehlermeldungen = False
-        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Kein
+        Me.inpObjNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpObjNr.KeinMinus = True
         Me.inpObjNr.KeinTausendPkt = True
         Me.inpObjNr.Location = New System.Drawing.Point(89, 76)
@@ -79,7 +79,7 @@ Partial Class frmBeNeu
         Me.inpBeNr.AnzDezimalzahlen = 0
         Me.inpBeNr.BearbNummer = 0
         Me.inpBeNr.Fehlermeldungen = False
-        Me.inpBeNr.FeldType = InputFeld.InputField.EFeldType.Kein
+        Me.inpBeNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBeNr.KeinMinus = True
         Me.inpBeNr.KeinTausendPkt = True
         Me.inpBeNr.Location = New System.Drawing.Point(151, 76)
@@ -176,7 +176,7 @@ Partial Class frmBeNeu
         Me.inpBnNr.BearbNummer = 0
         Me.inpBnNr.Enabled = False
         Me.inpBnNr.Fehlermeldungen = False
-        Me.inpBnNr.FeldType = InputFeld.InputField.EFeldType.Kein
+        Me.inpBnNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBnNr.KeinMinus = True
         Me.inpBnNr.KeinTausendPkt = True
         Me.inpBnNr.Location = New System.Drawing.Point(205, 76)

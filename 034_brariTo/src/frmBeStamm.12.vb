@@ -341,12 +341,12 @@ Partial Public Class frmBeStamm
                 If Not IsNothing(ToolBar.Items.Item("mnuPeriodenauswahl")) Then
                     ' The label covers the whole month, for example month 03 reads from 01.03
                     ' to 31.03 of the chosen year.
-                    ToolBar.Items.Item("mnuPeriodenauswahl").Text = "Periodenauswahl von 01." & Format(VerglMonStatus, "MM.yyyy") & " - " & Format(dhLastDayinMonth(VerglMonStatus), "dd.MM.yyyy")
+                    ToolBar.Items.Item("mnuPeriodenauswahl").Text = "Periodenauswahl von 01." & Format(VerglMonStatus, "MM.yyyy") & " - " & Format(funktionen.dhLastDayinMonth(VerglMonStatus), "dd.MM.yyyy")
                     ToolBar.Items.Item("mnuPeriodenauswahl").Visible = True
                 Else
                     Dim oLabelMnu As New ToolStripLabel
                     oLabelMnu.Name = "mnuPeriodenauswahl"
-                    oLabelMnu.Text = "Periodenauswahl von 01." & Format(VerglMonStatus, "MM.yyyy") & " - " & Format(dhLastDayinMonth(VerglMonStatus), "dd.MM.yyyy")
+                    oLabelMnu.Text = "Periodenauswahl von 01." & Format(VerglMonStatus, "MM.yyyy") & " - " & Format(funktionen.dhLastDayinMonth(VerglMonStatus), "dd.MM.yyyy")
                     oLabelMnu.ForeColor = Color.Red
                     ToolBar.Items.Add(oLabelMnu)
                 End If

@@ -295,7 +295,7 @@ Partial Public Class frmBeStamm
             If BnCheckData.Rows.Count > 0 Then
                 Dim i As Integer
                 For i = 0 To BnCheckData.Rows.Count - 1
-                    If BnCheckData.Rows(i).Item("BnBezugsDatum").ToString > dhLastDayinMonth(VerglMonStatus) Then
+                    If BnCheckData.Rows(i).Item("BnBezugsDatum").ToString > funktionen.dhLastDayinMonth(VerglMonStatus) Then
 
                         Exit For
                     End If
@@ -425,12 +425,12 @@ Partial Public Class frmBeStamm
             If tmpZeitVon < lblObjMonStat.Text Then
                 'add vorschreibung. dh, den alten verstümmeln und einen neuen kreieren
                 addMonatZuBuchung = True
-                tmpZeitBis = dhLastDayinMonth(DateAdd(DateInterval.Month, -1, lblObjMonStat.Text))
+                tmpZeitBis = funktionen.dhLastDayinMonth(DateAdd(DateInterval.Month, -1, CDate(lblObjMonStat.Text)))
             End If
 
             ' Variable one-off items may span only one month. The user can either cut the end back
             ' to the last day of the start month or abort.
-            If grdVorschr.Rows(rowIndex).Cells(3).Value = "var" AndAlso dhLastDayinMonth(tmpZeitVon) <> tmpZeitBis Then
+            If grdVorschr.Rows(rowIndex).Cells(3).Value = "var" AndAlso funktionen.dhLastDayinMonth(tmpZeitVon) <> tmpZeitBis Then
                 If MsgBox("Sie wollen einen variablen Einmalposten für einen längeren Zeitraum als 1 Monat kalkulieren. Dies ist (derzeit) nicht möglich." & vbCrLf & _
                         "Bestätigen Sie diese Meldung mit JA um das Kalkulations-Ende auf den letzten Tag des Kalkaltions-Start anzupassen. " & _
                         "Klicken Sie auf NEIN um den Kalkulations-Vorgang abzubrechen.", MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical,
@@ -438,8 +438,8 @@ Partial Public Class frmBeStamm
 
                 ' The corrected end is written back to the grid so the success balloon shows the
                 ' period actually used.
-                grdVorschr.Rows(rowIndex).Cells(14).Value = dhLastDayinMonth(tmpZeitVon)
-                tmpZeitBis = dhLastDayinMonth(tmpZeitVon)
+                grdVorschr.Rows(rowIndex).Cells(14).Value = funktionen.dhLastDayinMonth(tmpZeitVon)
+                tmpZeitBis = funktionen.dhLastDayinMonth(tmpZeitVon)
             End If
 
             Dim tmpObjNr As Integer = SelObjNr.Text
@@ -483,7 +483,7 @@ Partial Public Class frmBeStamm
 
 
                 'diesen Neubetrag an die VO-AusgleichsBuchung anschliessen
-                hvwVofunc.NeueVoPeriode(tmpZeitVon, dhLastDayinMonth(tmpZeitVon), BuBetragAlt, tmpObjNr, tmpBeNr, tmpPoNrNeu, 31, -1, tmpZeitVonAlt, tmpZeitBisAlt, tmpPoNr, 0, 0, Date.MinValue)
+                hvwVofunc.NeueVoPeriode(tmpZeitVon, funktionen.dhLastDayinMonth(tmpZeitVon), BuBetragAlt, tmpObjNr, tmpBeNr, tmpPoNrNeu, 31, -1, tmpZeitVonAlt, tmpZeitBisAlt, tmpPoNr, 0, 0, Date.MinValue)
             End If
 
             'Wenn es die Prozedur eines vom Eigentümer vorgeschriebenen Betrages ist, ob dieser dann auch beim Sub-Bestandnehmer
@@ -516,7 +516,7 @@ Partial Public Class frmBeStamm
                         Dim SubVoBuBetragAlt As Decimal = SubVoFNNt - SubVoFNAlt
 
                         'diesen Neubetrag an die VO-AusgleichsBuchung anschliessen
-                        hvwVofunc.NeueVoPeriode(tmpZeitVon, dhLastDayinMonth(tmpZeitVon), SubVoBuBetragAlt, tmpObjNr, tmpBeNr, tmpPoNrNeu,
+                        hvwVofunc.NeueVoPeriode(tmpZeitVon, funktionen.dhLastDayinMonth(tmpZeitVon), SubVoBuBetragAlt, tmpObjNr, tmpBeNr, tmpPoNrNeu,
                                                 41, -1, tmpZeitVonAlt, tmpZeitBisAlt, tmpPoNr, 0, 0, Date.MinValue)
 
                     End If

@@ -246,7 +246,7 @@ Partial Class frmBeStamm
         Try
             Dim frmAnruf As quariRa.frmAnruflisten = New quariRa.frmAnruflisten
             frmAnruf.bNeuerAnruf = True
-            frmAnruf.init(Me.Info, Me.BnData.Rows(Me.DataPositionBn).Item("AdrNr"), quariRa.frmAnruflisten.AufrufArt.AufrufBestandnehmerStamm, -1)
+            frmAnruf.init(Me.Info, Me.BnData.Rows(Me.DataPositionBn).Item("AdrNr"), quariRa.frmAnruflisten.AufrufArt.BeBn, -1)
             frmAnruf.ShowDialog()
             frmAnruf.Dispose()
             frmAnruf = Nothing
@@ -262,7 +262,7 @@ Partial Class frmBeStamm
         Try
             Dim frmAnruf As quariRa.frmAnruflisten = New quariRa.frmAnruflisten
             frmAnruf.bNeuerAnruf = False
-            frmAnruf.init(Me.Info, Me.BnData.Rows(Me.DataPositionBn).Item("AdrNr"), quariRa.frmAnruflisten.AufrufArt.AufrufBestandnehmerStamm, -1)
+            frmAnruf.init(Me.Info, Me.BnData.Rows(Me.DataPositionBn).Item("AdrNr"), quariRa.frmAnruflisten.AufrufArt.BeBn, -1)
             frmAnruf.ShowDialog()
             frmAnruf.Dispose()
             frmAnruf = Nothing

@@ -149,13 +149,13 @@ Partial Public Class frmBeStamm
             Case 1
                 For zelle As Integer = 0 To grdVorschr.Rows.Count - 1
                     grdVorschr.Rows(zelle).Cells(colVonDatum.Name).Value = myDate
-                    grdVorschr.Rows(zelle).Cells(colBisDatum.Name).Value = dhLastDayinMonth(myDate)
+                    grdVorschr.Rows(zelle).Cells(colBisDatum.Name).Value = funktionen.dhLastDayinMonth(myDate)
                 Next
             Case 2
                 ' Three months back for the start, and the month before for the end. For a month
                 ' date of 01.05 the start is 01.02 and the end is dhLastDayinMonth of 01.04.
                 Dim dtStartDatum As Date = DateAdd(DateInterval.Month, -3, myDate)
-                Dim dtEndeDatum As Date = dhLastDayinMonth(DateAdd(DateInterval.Month, -1, myDate))
+                Dim dtEndeDatum As Date = funktionen.dhLastDayinMonth(DateAdd(DateInterval.Month, -1, myDate))
 
 
                 Dim vkDatum As New VoKalkDatum(Info)
@@ -605,7 +605,7 @@ Partial Public Class frmBeStamm
 
 
             'Daten für Outlook adden
-            If OutlookSyncActive(Info) Then
+            If funktionen.OutlookSyncActive(Info) Then
 
 
                 Dim strStartDatum As String = strTerminDatum & " 08:00:00"
@@ -613,7 +613,7 @@ Partial Public Class frmBeStamm
 
                 ' This is reached only when the database write succeeded.
                 Dim vorOut As New TermineToOutlook(Info)
-                Dim strTempPfad As String = GetTempSpacePfadEndsWBackslash(Info.HvDbPfadMand, True)
+                Dim strTempPfad As String = funktionen.GetTempSpacePfadEndsWBackslash(Info.HvDbPfadMand, True)
                 If vorOut.TerminErstellen(CDate(strTerminDatum), "08:00", "17:00", strTerminName, TeText, TeOrt, True, strTempPfad, 5) Then
                 End If
 

@@ -36,7 +36,7 @@ Partial Class frmBeStamm
         Me.inpBeStock.AnzDezimalzahlen = 0
         Me.inpBeStock.BearbNummer = 0
         Me.inpBeStock.Fehlermeldungen = False
-        Me.inpBeStock.FeldType = InputFeld.InputField.EFeldType.INP_FELD_ZAHLFELD
+        Me.inpBeStock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBeStock.KeinMinus = False
         Me.inpBeStock.KeinTausendPkt = False
         Me.inpBeStock.Location = New System.Drawing.Point(314, 42)
@@ -63,7 +63,7 @@ Partial Class frmBeStamm
         Me.inpBeStiege.AnzDezimalzahlen = 0
         Me.inpBeStiege.BearbNummer = 0
         Me.inpBeStiege.Fehlermeldungen = False
-        Me.inpBeStiege.FeldType = InputFeld.InputField.EFeldType.INP_FELD_ZAHLFELD
+        Me.inpBeStiege.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBeStiege.KeinMinus = False
         Me.inpBeStiege.KeinTausendPkt = False
         Me.inpBeStiege.Location = New System.Drawing.Point(217, 42)
@@ -90,7 +90,7 @@ Partial Class frmBeStamm
         Me.inpBeBlock.AnzDezimalzahlen = 0
         Me.inpBeBlock.BearbNummer = 0
         Me.inpBeBlock.Fehlermeldungen = False
-        Me.inpBeBlock.FeldType = InputFeld.InputField.EFeldType.INP_FELD_ZAHLFELD
+        Me.inpBeBlock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBeBlock.KeinMinus = False
         Me.inpBeBlock.KeinTausendPkt = False
         Me.inpBeBlock.Location = New System.Drawing.Point(109, 42)
@@ -117,7 +117,7 @@ Partial Class frmBeStamm
         Me.inpBeStrasse.AnzDezimalzahlen = 0
         Me.inpBeStrasse.BearbNummer = 0
         Me.inpBeStrasse.Fehlermeldungen = False
-        Me.inpBeStrasse.FeldType = InputFeld.InputField.EFeldType.INP_FELD_ZAHLFELD
+        Me.inpBeStrasse.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBeStrasse.KeinMinus = False
         Me.inpBeStrasse.KeinTausendPkt = False
         Me.inpBeStrasse.Location = New System.Drawing.Point(109, 19)
@@ -253,7 +253,7 @@ Partial Class frmBeStamm
         Me.inpBeRestguth.AnzDezimalzahlen = 2
         Me.inpBeRestguth.BearbNummer = 0
         Me.inpBeRestguth.Fehlermeldungen = False
-        Me.inpBeRestguth.FeldType = InputFeld.InputField.EFeldType.INP_FELD_WAEHRUNG
+        Me.inpBeRestguth.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeRestguth.KeinMinus = False
         Me.inpBeRestguth.KeinTausendPkt = False
         Me.inpBeRestguth.Location = New System.Drawing.Point(688, 270)
@@ -1032,7 +1032,7 @@ Partial Class frmBeStamm
         Me.inpADRTelefonNr.AnzDezimalzahlen = 0
         Me.inpADRTelefonNr.BearbNummer = 0
         Me.inpADRTelefonNr.Fehlermeldungen = False
-        Me.inpADRTelefonNr.FeldType = InputFeld.InputField.EFeldType.INP_FELD_ZAHLFELD
+        Me.inpADRTelefonNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpADRTelefonNr.KeinMinus = False
         Me.inpADRTelefonNr.KeinTausendPkt = False
         Me.inpADRTelefonNr.Location = New System.Drawing.Point(12, 154)
@@ -1073,7 +1073,7 @@ Partial Class frmBeStamm
         Me.inpBnHKKundenNr.AnzDezimalzahlen = 0
         Me.inpBnHKKundenNr.BearbNummer = 0
         Me.inpBnHKKundenNr.Fehlermeldungen = False
-        Me.inpBnHKKundenNr.FeldType = InputFeld.InputField.EFeldType.INP_FELD_ZAHLFELD
+        Me.inpBnHKKundenNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBnHKKundenNr.KeinMinus = False
         Me.inpBnHKKundenNr.KeinTausendPkt = False
         Me.inpBnHKKundenNr.Location = New System.Drawing.Point(115, 19)
@@ -1207,7 +1207,7 @@ Partial Class frmBeStamm
         Me.inpBnBefristungsDatum.AnzDezimalzahlen = 0
         Me.inpBnBefristungsDatum.BearbNummer = 0
         Me.inpBnBefristungsDatum.Fehlermeldungen = False
-        Me.inpBnBefristungsDatum.FeldType = InputFeld.InputField.EFeldType.INP_FELD_DATUMSFELD
+        Me.inpBnBefristungsDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpBnBefristungsDatum.KeinMinus = False
         Me.inpBnBefristungsDatum.KeinTausendPkt = False
         Me.inpBnBefristungsDatum.Location = New System.Drawing.Point(104, 46)
@@ -1225,7 +1225,7 @@ Partial Class frmBeStamm
         Me.inpBnKautionBetrag.AnzDezimalzahlen = 2
         Me.inpBnKautionBetrag.BearbNummer = 0
         Me.inpBnKautionBetrag.Fehlermeldungen = False
-        Me.inpBnKautionBetrag.FeldType = InputFeld.InputField.EFeldType.INP_FELD_WAEHRUNG
+        Me.inpBnKautionBetrag.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnKautionBetrag.KeinMinus = True
         Me.inpBnKautionBetrag.KeinTausendPkt = False
         Me.inpBnKautionBetrag.Location = New System.Drawing.Point(104, 12)

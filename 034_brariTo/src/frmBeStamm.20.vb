@@ -72,7 +72,7 @@ Partial Public Class frmBeStamm
             Dim neueVoPeriodeBisDat As DateTime = CDate((lblDatumLetzteRate.Text))
 
             ' Stretched to the month's last day so the final instalment month is billed in full.
-            neueVoPeriodeBisDat = dhLastDayinMonth(neueVoPeriodeBisDat)
+            neueVoPeriodeBisDat = funktionen.dhLastDayinMonth(neueVoPeriodeBisDat)
 
             'Evt.  VO vorhandene Zeilen löschen!
             If bnRatenzahlung.SetVoPoAbDatum > "01.01.1900" And bnRatenzahlung.SetVoPoBisDatum > "01.01.1900" Then
@@ -139,7 +139,7 @@ Partial Public Class frmBeStamm
 
                 ' Positions are assumed to run 1..n without gaps; the new line takes the next one.
                 Dim rowCount = lvRatenbriefText.Items.Count + 1
-                AddRatenzTexteFürBn(Info.HvDbPfadMand, SelObjNr.Text, SelBeNr.Text, SelBnNr.Text, textNr, rowCount)
+                funktionen.AddRatenzTexteFürBn(Info.HvDbPfadMand, SelObjNr.Text, SelBeNr.Text, SelBnNr.Text, textNr, rowCount)
                 Dim newItem As New ListViewItem(rowCount.ToString)
                 newItem.SubItems.Add(ausgewählterText)
                 newItem.SubItems.Add(titel)
@@ -168,7 +168,7 @@ Partial Public Class frmBeStamm
             If Me.lvRatenbriefText.SelectedItems.Count = 0 Then Exit Sub
             ' The first column holds the stored position, which identifies the row to remove.
             Dim zeile = CInt(Me.lvRatenbriefText.SelectedItems(0).Text)
-            RemoveRatenzTexteFürBn(Info.HvDbPfadMand, SelObjNr.Text, SelBeNr.Text, SelBnNr.Text, zeile)
+            funktionen.RemoveRatenzTexteFürBn(Info.HvDbPfadMand, SelObjNr.Text, SelBeNr.Text, SelBnNr.Text, zeile)
             Me.lvRatenbriefText.SelectedItems(0).Remove()
             ' Reloaded from the database so the list shows the positions as stored after the
             ' removal.
@@ -190,7 +190,7 @@ Partial Public Class frmBeStamm
             Me.lvRatenbriefText.Items.Clear()
             If SelObjNr.Text.Length = 0 OrElse SelBeNr.Text.Length = 0 OrElse SelBnNr.Text.Length = 0 Then Exit Sub
 
-            ratenzTextDaten = GetRatenzTextTable(Info.HvDbPfadMand, SelObjNr.Text, SelBeNr.Text, SelBnNr.Text)
+            ratenzTextDaten = funktionen.GetRatenzTextTable(Info.HvDbPfadMand, SelObjNr.Text, SelBeNr.Text, SelBnNr.Text)
             If ratenzTextDaten Is Nothing Then Exit Sub
 
 

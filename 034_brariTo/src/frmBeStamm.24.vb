@@ -20,12 +20,6 @@ Partial Public Class frmBeStamm
 
 #Region "Enumerationen und Strukturen"
 
-    Enum InaktiveAnzeige As Integer
-        alleAnzeigen
-        nurAktive
-        nurInaktive
-    End Enum
-
     Private Structure Posten
         Dim PostenMwst As Integer
         Dim PostenBez As String

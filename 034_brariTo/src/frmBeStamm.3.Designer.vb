@@ -15,7 +15,7 @@ Partial Class frmBeStamm
         Me.inpBnKautionDatum.AnzDezimalzahlen = 0
         Me.inpBnKautionDatum.BearbNummer = 0
         Me.inpBnKautionDatum.Fehlermeldungen = False
-        Me.inpBnKautionDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpBnKautionDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpBnKautionDatum.KeinMinus = False
         Me.inpBnKautionDatum.KeinTausendPkt = False
         Me.inpBnKautionDatum.Location = New System.Drawing.Point(404, 12)
@@ -51,7 +51,7 @@ Partial Class frmBeStamm
         Me.inpBnBuergeName.AnzDezimalzahlen = 0
         Me.inpBnBuergeName.BearbNummer = 0
         Me.inpBnBuergeName.Fehlermeldungen = False
-        Me.inpBnBuergeName.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpBnBuergeName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBnBuergeName.KeinMinus = False
         Me.inpBnBuergeName.KeinTausendPkt = False
         Me.inpBnBuergeName.Location = New System.Drawing.Point(250, 38)
@@ -87,7 +87,7 @@ Partial Class frmBeStamm
         Me.inpBnFVText.AnzDezimalzahlen = 0
         Me.inpBnFVText.BearbNummer = 0
         Me.inpBnFVText.Fehlermeldungen = False
-        Me.inpBnFVText.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpBnFVText.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBnFVText.KeinMinus = False
         Me.inpBnFVText.KeinTausendPkt = False
         Me.inpBnFVText.Location = New System.Drawing.Point(250, 66)
@@ -115,7 +115,7 @@ Partial Class frmBeStamm
         Me.inpBnFVBLZ.AnzDezimalzahlen = 0
         Me.inpBnFVBLZ.BearbNummer = 0
         Me.inpBnFVBLZ.Fehlermeldungen = False
-        Me.inpBnFVBLZ.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpBnFVBLZ.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBnFVBLZ.KeinMinus = False
         Me.inpBnFVBLZ.KeinTausendPkt = False
         Me.inpBnFVBLZ.Location = New System.Drawing.Point(250, 38)
@@ -150,7 +150,7 @@ Partial Class frmBeStamm
         Me.inpBnUebergabeDatum.AnzDezimalzahlen = 0
         Me.inpBnUebergabeDatum.BearbNummer = 0
         Me.inpBnUebergabeDatum.Fehlermeldungen = False
-        Me.inpBnUebergabeDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpBnUebergabeDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpBnUebergabeDatum.KeinMinus = False
         Me.inpBnUebergabeDatum.KeinTausendPkt = False
         Me.inpBnUebergabeDatum.Location = New System.Drawing.Point(98, 76)
@@ -168,7 +168,7 @@ Partial Class frmBeStamm
         Me.inpBnBezugsdatum.AnzDezimalzahlen = 0
         Me.inpBnBezugsdatum.BearbNummer = 0
         Me.inpBnBezugsdatum.Fehlermeldungen = False
-        Me.inpBnBezugsdatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpBnBezugsdatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpBnBezugsdatum.KeinMinus = False
         Me.inpBnBezugsdatum.KeinTausendPkt = False
         Me.inpBnBezugsdatum.Location = New System.Drawing.Point(97, 19)
@@ -195,7 +195,7 @@ Partial Class frmBeStamm
         Me.inpBnAuszugsdatum.AnzDezimalzahlen = 0
         Me.inpBnAuszugsdatum.BearbNummer = 0
         Me.inpBnAuszugsdatum.Fehlermeldungen = False
-        Me.inpBnAuszugsdatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpBnAuszugsdatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpBnAuszugsdatum.KeinMinus = False
         Me.inpBnAuszugsdatum.KeinTausendPkt = False
         Me.inpBnAuszugsdatum.Location = New System.Drawing.Point(97, 43)
@@ -372,7 +372,7 @@ Partial Class frmBeStamm
         Me.inpBnUID.AnzDezimalzahlen = 0
         Me.inpBnUID.BearbNummer = 0
         Me.inpBnUID.Fehlermeldungen = False
-        Me.inpBnUID.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpBnUID.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBnUID.KeinMinus = False
         Me.inpBnUID.KeinTausendPkt = False
         Me.inpBnUID.Location = New System.Drawing.Point(67, 63)
@@ -432,7 +432,7 @@ Partial Class frmBeStamm
         Me.inpBnEMail.AnzDezimalzahlen = 0
         Me.inpBnEMail.BearbNummer = 0
         Me.inpBnEMail.Fehlermeldungen = False
-        Me.inpBnEMail.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpBnEMail.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBnEMail.KeinMinus = False
         Me.inpBnEMail.KeinTausendPkt = False
         Me.inpBnEMail.Location = New System.Drawing.Point(265, 465)
@@ -526,7 +526,7 @@ Partial Class frmBeStamm
         Me.inpBnZahlungsziel.AnzDezimalzahlen = 0
         Me.inpBnZahlungsziel.BearbNummer = 0
         Me.inpBnZahlungsziel.Fehlermeldungen = False
-        Me.inpBnZahlungsziel.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpBnZahlungsziel.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnZahlungsziel.KeinMinus = True
         Me.inpBnZahlungsziel.KeinTausendPkt = True
         Me.inpBnZahlungsziel.Location = New System.Drawing.Point(83, 110)
@@ -553,7 +553,7 @@ Partial Class frmBeStamm
         Me.inpBnMahnanzahl.AnzDezimalzahlen = 0
         Me.inpBnMahnanzahl.BearbNummer = 0
         Me.inpBnMahnanzahl.Fehlermeldungen = False
-        Me.inpBnMahnanzahl.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpBnMahnanzahl.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnMahnanzahl.KeinMinus = True
         Me.inpBnMahnanzahl.KeinTausendPkt = True
         Me.inpBnMahnanzahl.Location = New System.Drawing.Point(232, 87)
@@ -580,7 +580,7 @@ Partial Class frmBeStamm
         Me.inpBnMahnstufe.AnzDezimalzahlen = 0
         Me.inpBnMahnstufe.BearbNummer = 0
         Me.inpBnMahnstufe.Fehlermeldungen = False
-        Me.inpBnMahnstufe.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpBnMahnstufe.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnMahnstufe.KeinMinus = True
         Me.inpBnMahnstufe.KeinTausendPkt = True
         Me.inpBnMahnstufe.Location = New System.Drawing.Point(83, 87)
@@ -607,7 +607,7 @@ Partial Class frmBeStamm
         Me.inpBnStundDatum.AnzDezimalzahlen = 0
         Me.inpBnStundDatum.BearbNummer = 0
         Me.inpBnStundDatum.Fehlermeldungen = False
-        Me.inpBnStundDatum.FeldType = InputFeld.InputField.EFeldType.MonatJahr
+        Me.inpBnStundDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpBnStundDatum.KeinMinus = False
         Me.inpBnStundDatum.KeinTausendPkt = False
         Me.inpBnStundDatum.Location = New System.Drawing.Point(83, 61)
@@ -634,7 +634,7 @@ Partial Class frmBeStamm
         Me.inpBnStundbetr.AnzDezimalzahlen = 2
         Me.inpBnStundbetr.BearbNummer = 0
         Me.inpBnStundbetr.Fehlermeldungen = False
-        Me.inpBnStundbetr.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.inpBnStundbetr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnStundbetr.KeinMinus = False
         Me.inpBnStundbetr.KeinTausendPkt = False
         Me.inpBnStundbetr.Location = New System.Drawing.Point(83, 38)
@@ -708,7 +708,7 @@ Partial Class frmBeStamm
         Me.inpBnName2.AnzDezimalzahlen = 0
         Me.inpBnName2.BearbNummer = 0
         Me.inpBnName2.Fehlermeldungen = False
-        Me.inpBnName2.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpBnName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBnName2.KeinMinus = False
         Me.inpBnName2.KeinTausendPkt = False
         Me.inpBnName2.Location = New System.Drawing.Point(130, 62)
@@ -727,7 +727,7 @@ Partial Class frmBeStamm
         Me.inpBnName.AnzDezimalzahlen = 0
         Me.inpBnName.BearbNummer = 0
         Me.inpBnName.Fehlermeldungen = False
-        Me.inpBnName.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpBnName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpBnName.KeinMinus = False
         Me.inpBnName.KeinTausendPkt = False
         Me.inpBnName.Location = New System.Drawing.Point(130, 40)
@@ -958,7 +958,7 @@ Partial Class frmBeStamm
         Me.inpVersandName2.AnzDezimalzahlen = 0
         Me.inpVersandName2.BearbNummer = 0
         Me.inpVersandName2.Fehlermeldungen = False
-        Me.inpVersandName2.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandName2.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandName2.KeinMinus = False
         Me.inpVersandName2.KeinTausendPkt = False
         Me.inpVersandName2.Location = New System.Drawing.Point(128, 57)
@@ -977,7 +977,7 @@ Partial Class frmBeStamm
         Me.inpVersandName.AnzDezimalzahlen = 0
         Me.inpVersandName.BearbNummer = 0
         Me.inpVersandName.Fehlermeldungen = False
-        Me.inpVersandName.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandName.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandName.KeinMinus = False
         Me.inpVersandName.KeinTausendPkt = False
         Me.inpVersandName.Location = New System.Drawing.Point(128, 35)
@@ -1006,7 +1006,7 @@ Partial Class frmBeStamm
         Me.inpVersandOrt.AnzDezimalzahlen = 0
         Me.inpVersandOrt.BearbNummer = 0
         Me.inpVersandOrt.Fehlermeldungen = False
-        Me.inpVersandOrt.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandOrt.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandOrt.KeinMinus = False
         Me.inpVersandOrt.KeinTausendPkt = False
         Me.inpVersandOrt.Location = New System.Drawing.Point(128, 199)
@@ -1035,7 +1035,7 @@ Partial Class frmBeStamm
         Me.inpVersandNationalitätSymb.AnzDezimalzahlen = 0
         Me.inpVersandNationalitätSymb.BearbNummer = 0
         Me.inpVersandNationalitätSymb.Fehlermeldungen = False
-        Me.inpVersandNationalitätSymb.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandNationalitätSymb.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandNationalitätSymb.KeinMinus = False
         Me.inpVersandNationalitätSymb.KeinTausendPkt = False
         Me.inpVersandNationalitätSymb.Location = New System.Drawing.Point(331, 176)
@@ -1064,7 +1064,7 @@ Partial Class frmBeStamm
         Me.inpVersandPlz.AnzDezimalzahlen = 0
         Me.inpVersandPlz.BearbNummer = 0
         Me.inpVersandPlz.Fehlermeldungen = False
-        Me.inpVersandPlz.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandPlz.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandPlz.KeinMinus = False
         Me.inpVersandPlz.KeinTausendPkt = False
         Me.inpVersandPlz.Location = New System.Drawing.Point(128, 176)
@@ -1093,7 +1093,7 @@ Partial Class frmBeStamm
         Me.inpVersandTuerNr.AnzDezimalzahlen = 0
         Me.inpVersandTuerNr.BearbNummer = 0
         Me.inpVersandTuerNr.Fehlermeldungen = False
-        Me.inpVersandTuerNr.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandTuerNr.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandTuerNr.KeinMinus = False
         Me.inpVersandTuerNr.KeinTausendPkt = False
         Me.inpVersandTuerNr.Location = New System.Drawing.Point(128, 153)
@@ -1122,7 +1122,7 @@ Partial Class frmBeStamm
         Me.inpVersandStock.AnzDezimalzahlen = 0
         Me.inpVersandStock.BearbNummer = 0
         Me.inpVersandStock.Fehlermeldungen = False
-        Me.inpVersandStock.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandStock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandStock.KeinMinus = False
         Me.inpVersandStock.KeinTausendPkt = False
         Me.inpVersandStock.Location = New System.Drawing.Point(331, 130)
@@ -1151,7 +1151,7 @@ Partial Class frmBeStamm
         Me.inpVersandStiege.AnzDezimalzahlen = 0
         Me.inpVersandStiege.BearbNummer = 0
         Me.inpVersandStiege.Fehlermeldungen = False
-        Me.inpVersandStiege.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandStiege.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandStiege.KeinMinus = False
         Me.inpVersandStiege.KeinTausendPkt = False
         Me.inpVersandStiege.Location = New System.Drawing.Point(234, 130)
@@ -1180,7 +1180,7 @@ Partial Class frmBeStamm
         Me.inpVersandBlock.AnzDezimalzahlen = 0
         Me.inpVersandBlock.BearbNummer = 0
         Me.inpVersandBlock.Fehlermeldungen = False
-        Me.inpVersandBlock.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandBlock.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandBlock.KeinMinus = False
         Me.inpVersandBlock.KeinTausendPkt = False
         Me.inpVersandBlock.Location = New System.Drawing.Point(128, 130)
@@ -1209,7 +1209,7 @@ Partial Class frmBeStamm
         Me.inpVersandStrasse.AnzDezimalzahlen = 0
         Me.inpVersandStrasse.BearbNummer = 0
         Me.inpVersandStrasse.Fehlermeldungen = False
-        Me.inpVersandStrasse.FeldType = InputFeld.InputField.EFeldType.sonstigerText
+        Me.inpVersandStrasse.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpVersandStrasse.KeinMinus = False
         Me.inpVersandStrasse.KeinTausendPkt = False
         Me.inpVersandStrasse.Location = New System.Drawing.Point(128, 107)

@@ -130,7 +130,7 @@ Partial Class frmBeStamm
         Me.inpbildPfad.AnzDezimalzahlen = 0
         Me.inpbildPfad.BearbNummer = 0
         Me.inpbildPfad.Fehlermeldungen = False
-        Me.inpbildPfad.FeldType = InputFeld.InputField.EFeldType.FtDatei
+        Me.inpbildPfad.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpbildPfad.KeinMinus = False
         Me.inpbildPfad.KeinTausendPkt = False
         Me.inpbildPfad.Location = New System.Drawing.Point(44, 19)
@@ -328,7 +328,7 @@ Partial Class frmBeStamm
         Me.inpanzAuto.AnzDezimalzahlen = 0
         Me.inpanzAuto.BearbNummer = 0
         Me.inpanzAuto.Fehlermeldungen = False
-        Me.inpanzAuto.FeldType = InputFeld.InputField.EFeldType.FtInteger
+        Me.inpanzAuto.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzAuto.KeinMinus = True
         Me.inpanzAuto.KeinTausendPkt = True
         Me.inpanzAuto.Location = New System.Drawing.Point(51, 19)
@@ -636,7 +636,7 @@ Partial Class frmBeStamm
         Me.inpanzAbstellplatz.AnzDezimalzahlen = 0
         Me.inpanzAbstellplatz.BearbNummer = 0
         Me.inpanzAbstellplatz.Fehlermeldungen = False
-        Me.inpanzAbstellplatz.FeldType = InputFeld.InputField.EFeldType.FtInteger
+        Me.inpanzAbstellplatz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzAbstellplatz.KeinMinus = True
         Me.inpanzAbstellplatz.KeinTausendPkt = True
         Me.inpanzAbstellplatz.Location = New System.Drawing.Point(249, 65)
@@ -663,7 +663,7 @@ Partial Class frmBeStamm
         Me.inpanzWC.AnzDezimalzahlen = 0
         Me.inpanzWC.BearbNummer = 0
         Me.inpanzWC.Fehlermeldungen = False
-        Me.inpanzWC.FeldType = InputFeld.InputField.EFeldType.FtInteger
+        Me.inpanzWC.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzWC.KeinMinus = True
         Me.inpanzWC.KeinTausendPkt = True
         Me.inpanzWC.Location = New System.Drawing.Point(249, 42)
@@ -690,7 +690,7 @@ Partial Class frmBeStamm
         Me.inpanzKueche.AnzDezimalzahlen = 0
         Me.inpanzKueche.BearbNummer = 0
         Me.inpanzKueche.Fehlermeldungen = False
-        Me.inpanzKueche.FeldType = InputFeld.InputField.EFeldType.FtInteger
+        Me.inpanzKueche.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzKueche.KeinMinus = True
         Me.inpanzKueche.KeinTausendPkt = True
         Me.inpanzKueche.Location = New System.Drawing.Point(249, 19)
@@ -717,7 +717,7 @@ Partial Class frmBeStamm
         Me.inpanzKabinette.AnzDezimalzahlen = 0
         Me.inpanzKabinette.BearbNummer = 0
         Me.inpanzKabinette.Fehlermeldungen = False
-        Me.inpanzKabinette.FeldType = InputFeld.InputField.EFeldType.FtInteger
+        Me.inpanzKabinette.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzKabinette.KeinMinus = True
         Me.inpanzKabinette.KeinTausendPkt = True
         Me.inpanzKabinette.Location = New System.Drawing.Point(99, 65)
@@ -744,7 +744,7 @@ Partial Class frmBeStamm
         Me.inpanzBad.AnzDezimalzahlen = 0
         Me.inpanzBad.BearbNummer = 0
         Me.inpanzBad.Fehlermeldungen = False
-        Me.inpanzBad.FeldType = InputFeld.InputField.EFeldType.FtInteger
+        Me.inpanzBad.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzBad.KeinMinus = True
         Me.inpanzBad.KeinTausendPkt = True
         Me.inpanzBad.Location = New System.Drawing.Point(99, 42)
@@ -771,7 +771,7 @@ Partial Class frmBeStamm
         Me.inpanzZimmer.AnzDezimalzahlen = 0
         Me.inpanzZimmer.BearbNummer = 0
         Me.inpanzZimmer.Fehlermeldungen = False
-        Me.inpanzZimmer.FeldType = InputFeld.InputField.EFeldType.FtInteger
+        Me.inpanzZimmer.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpanzZimmer.KeinMinus = True
         Me.inpanzZimmer.KeinTausendPkt = True
         Me.inpanzZimmer.Location = New System.Drawing.Point(99, 19)
@@ -900,7 +900,7 @@ Partial Class frmBeStamm
         Me.inpEzNummer.BearbNummer = 0
         Me.inpEzNummer.Enabled = False
         Me.inpEzNummer.Fehlermeldungen = False
-        Me.inpEzNummer.FeldType = InputFeld.InputField.EFeldType.FtDatei
+        Me.inpEzNummer.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpEzNummer.KeinMinus = False
         Me.inpEzNummer.KeinTausendPkt = False
         Me.inpEzNummer.Location = New System.Drawing.Point(84, 231)
@@ -928,7 +928,7 @@ Partial Class frmBeStamm
         Me.inpEzSignatur.BearbNummer = 0
         Me.inpEzSignatur.Enabled = False
         Me.inpEzSignatur.Fehlermeldungen = False
-        Me.inpEzSignatur.FeldType = InputFeld.InputField.EFeldType.FtDatum
+        Me.inpEzSignatur.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpEzSignatur.KeinMinus = False
         Me.inpEzSignatur.KeinTausendPkt = False
         Me.inpEzSignatur.Location = New System.Drawing.Point(84, 261)

@@ -253,7 +253,7 @@ Partial Public Class frmBeStamm
             'Load Banken in BaData BaSuche sowie Array Banken
             BaSelect()
 
-            MaData = quariRa.funktionen.MandSelect(Info)
+            MaData = funktionen.MandSelect(Info)
 
             Mand_Buchungs_Kz = MaData
             With Mand_Buchungs_Kz
@@ -498,7 +498,7 @@ Partial Public Class frmBeStamm
         Dim Unterbrechung As Boolean
         ' The check window runs from the status month's first day to its last.
         Dim MonStat As Date = VerglMonStatus
-        Dim lastMonStat As Date = quariRa.funktionen.dhLastDayinMonth(MonStat)
+        Dim lastMonStat As Date = funktionen.dhLastDayinMonth(MonStat)
         Try
             Dim objNr As Long = CLng(SelObjNr.Text)
             Dim beNr As Long = CLng(SelBeNr.Text)
@@ -531,7 +531,7 @@ Partial Public Class frmBeStamm
             Unterteilt = False
             Dim vonDatum0, bisDatum0, vonDatum1, bisDatum1 As Date
             vonDatum0 = CDate(VerglMonStatus)
-            bisDatum0 = quariRa.funktionen.dhLastDayinMonth(CDate(VerglMonStatus))
+            bisDatum0 = funktionen.dhLastDayinMonth(CDate(VerglMonStatus))
             vonDatum1 = vonDatum0
             bisDatum1 = bisDatum0
             ' These are the schedule lines with VoPoBnNr=0 covering the month's first or last day.
@@ -560,7 +560,7 @@ Partial Public Class frmBeStamm
                 ' part. Only the first such pair is used.
                 If Voponr = VoData.Rows(Counter).Item("VoPoNr") _
                     And poAbDatum1 <> poAbDatum2 _
-                    And poAbDatum2 <= quariRa.funktionen.dhLastDayinMonth(CDate(VerglMonStatus)) Then
+                    And poAbDatum2 <= funktionen.dhLastDayinMonth(CDate(VerglMonStatus)) Then
                     Unterteilt = True
                     If poAbDatum1 < poAbDatum2 Then
                         vonDatum0 = CDate(VerglMonStatus)
@@ -612,7 +612,7 @@ Partial Public Class frmBeStamm
                     Me.mnuTeilungAufheben.Enabled = Unterbrechung
                 Else
                     '20.08.2013
-                    bisDatum1 = quariRa.funktionen.dhLastDayinMonth(DateValue(CStr(VerglMonStatus)))
+                    bisDatum1 = funktionen.dhLastDayinMonth(DateValue(CStr(VerglMonStatus)))
                     VoData = VoCon.abfrageAusführen("SELECT * FROM Vorschreibungen " & _
                     " WHERE VoPoBnNr=0 and VoPoObjNr = " & objNr & " and VoPoBenr = " & beNr & " and " & _
                     "VoPoAbdatum = DateValue('" & vonDatum1 & "') and VoPoBisDatum >= DateValue('" & bisDatum1 & "') ORDER BY voponr")

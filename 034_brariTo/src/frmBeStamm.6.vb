@@ -396,7 +396,7 @@ Partial Public Class frmBeStamm
             BeData = BeCon.abfrageAusführen("SELECT * FROM BestandseinheitsDaten " & sucheInaktive & " ORDER BY BeObjNr, BeBeNr ASC")
             ' An empty filtered result runs the handler of the first entry in toolbar item 17's
             ' drop-down, as if it had been clicked. Afterwards BeData is used as it then stands.
-            If BeData.Rows.Count = 0 And Not currentInaktAnzeige = InaktiveAnzeige.alle Then
+            If BeData.Rows.Count = 0 And Not currentInaktAnzeige = InaktiveAnzeige.alleAnzeigen Then
                 MsgBox("Es konnten keine " & IIf(currentInaktAnzeige = InaktiveAnzeige.nurAktive, " aktiven ", " inaktiven ") & " Bestandseinheiten gefunden werden." & vbCrLf &
                        "Es werden nun alle Bestandseinheiten angezeigt.",
                        MsgBoxStyle.Information, "Filter zurückgesetzt")

@@ -298,7 +298,7 @@ Partial Public Class frmBeStamm
                     ' TextBoxes in these containers are cast to InputField. A plain TextBox would
                     ' make the cast throw, and the catch would then skip binding for every control
                     ' not yet processed.
-                    If CType(ctl, InputFeld.InputField).FeldType = InputFeld.InputField.EFeldType.ZEIT Or CType(ctl, InputFeld.InputField).FeldType = InputFeld.InputField.EFeldType.TELEFON Then
+                    If CType(ctl, InputFeld.InputField).FeldType.ToString = "ZEIT" Or CType(ctl, InputFeld.InputField).FeldType.ToString = "TELEFON" Then
                         ' ZEIT and TELEFON fields write to the row on every property change rather
                         ' than on validation. They pass "00:00:00" as the null value.
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3), False, DataSourceUpdateMode.OnPropertyChanged, "00:00:00")
@@ -315,7 +315,7 @@ Partial Public Class frmBeStamm
             For Each ctl As Control In grpEinAuszug.Controls
                 If TypeOf ctl Is TextBox Then
                     ctl.DataBindings.Clear()
-                    If CType(ctl, InputFeld.InputField).FeldType = InputFeld.InputField.EFeldType.ZEIT Or CType(ctl, InputFeld.InputField).FeldType = InputFeld.InputField.EFeldType.TELEFON Then
+                    If CType(ctl, InputFeld.InputField).FeldType.ToString = "ZEIT" Or CType(ctl, InputFeld.InputField).FeldType.ToString = "TELEFON" Then
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3), False, DataSourceUpdateMode.OnPropertyChanged, "00:00:00")
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     Else
@@ -338,7 +338,7 @@ Partial Public Class frmBeStamm
             For Each ctl As Control In grpKaution.Controls
                 If TypeOf ctl Is TextBox Then
                     ctl.DataBindings.Clear()
-                    If CType(ctl, InputFeld.InputField).FeldType = InputFeld.InputField.EFeldType.ZEIT Or CType(ctl, InputFeld.InputField).FeldType = InputFeld.InputField.EFeldType.TELEFON Then
+                    If CType(ctl, InputFeld.InputField).FeldType.ToString = "ZEIT" Or CType(ctl, InputFeld.InputField).FeldType.ToString = "TELEFON" Then
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3), False, DataSourceUpdateMode.OnPropertyChanged, "00:00:00")
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     Else
@@ -367,7 +367,7 @@ Partial Public Class frmBeStamm
             For Each ctl As Control In grpMahnung.Controls
                 If TypeOf ctl Is TextBox Then
                     ctl.DataBindings.Clear()
-                    If CType(ctl, InputFeld.InputField).FeldType = InputFeld.InputField.EFeldType.ZEIT Or CType(ctl, InputFeld.InputField).FeldType = InputFeld.InputField.EFeldType.TELEFON Then
+                    If CType(ctl, InputFeld.InputField).FeldType.ToString = "ZEIT" Or CType(ctl, InputFeld.InputField).FeldType.ToString = "TELEFON" Then
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3), False, DataSourceUpdateMode.OnPropertyChanged, "00:00:00")
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     Else

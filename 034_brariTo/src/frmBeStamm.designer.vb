@@ -545,7 +545,7 @@ Partial Class frmBeStamm
         Me.SelObjNr.BackColor = System.Drawing.Color.PaleGreen
         Me.SelObjNr.BearbNummer = 0
         Me.SelObjNr.Fehlermeldungen = False
-        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.Numerisch
+        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelObjNr.KeinMinus = True
         Me.SelObjNr.KeinTausendPkt = True
         Me.SelObjNr.Location = New System.Drawing.Point(16, 30)
@@ -564,7 +564,7 @@ Partial Class frmBeStamm
         Me.SelBeNr.BackColor = System.Drawing.Color.PaleGreen
         Me.SelBeNr.BearbNummer = 0
         Me.SelBeNr.Fehlermeldungen = False
-        Me.SelBeNr.FeldType = InputFeld.InputField.EFeldType.Numerisch
+        Me.SelBeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelBeNr.KeinMinus = True
         Me.SelBeNr.KeinTausendPkt = True
         Me.SelBeNr.Location = New System.Drawing.Point(72, 30)
@@ -583,7 +583,7 @@ Partial Class frmBeStamm
         Me.SelBnNr.BackColor = System.Drawing.Color.PaleGreen
         Me.SelBnNr.BearbNummer = 0
         Me.SelBnNr.Fehlermeldungen = False
-        Me.SelBnNr.FeldType = InputFeld.InputField.EFeldType.Numerisch
+        Me.SelBnNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelBnNr.KeinMinus = True
         Me.SelBnNr.KeinTausendPkt = True
         Me.SelBnNr.Location = New System.Drawing.Point(119, 30)
@@ -834,7 +834,7 @@ Partial Class frmBeStamm
         Me.inpBeLtztIndexDatum.AnzDezimalzahlen = 0
         Me.inpBeLtztIndexDatum.BearbNummer = 0
         Me.inpBeLtztIndexDatum.Fehlermeldungen = False
-        Me.inpBeLtztIndexDatum.FeldType = InputFeld.InputField.EFeldType.MonatJahr
+        Me.inpBeLtztIndexDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpBeLtztIndexDatum.KeinMinus = False
         Me.inpBeLtztIndexDatum.KeinTausendPkt = False
         Me.inpBeLtztIndexDatum.Location = New System.Drawing.Point(220, 91)
@@ -910,7 +910,7 @@ Partial Class frmBeStamm
         Me.inpBeTlProz.AnzDezimalzahlen = 2
         Me.inpBeTlProz.BearbNummer = 0
         Me.inpBeTlProz.Fehlermeldungen = False
-        Me.inpBeTlProz.FeldType = InputFeld.InputField.EFeldType.Numerisch
+        Me.inpBeTlProz.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeTlProz.KeinMinus = True
         Me.inpBeTlProz.KeinTausendPkt = True
         Me.inpBeTlProz.Location = New System.Drawing.Point(92, 114)
@@ -937,7 +937,7 @@ Partial Class frmBeStamm
         Me.inpBeLtztIndex.AnzDezimalzahlen = 2
         Me.inpBeLtztIndex.BearbNummer = 0
         Me.inpBeLtztIndex.Fehlermeldungen = False
-        Me.inpBeLtztIndex.FeldType = InputFeld.InputField.EFeldType.Numerisch
+        Me.inpBeLtztIndex.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeLtztIndex.KeinMinus = False
         Me.inpBeLtztIndex.KeinTausendPkt = False
         Me.inpBeLtztIndex.Location = New System.Drawing.Point(92, 91)
@@ -964,7 +964,7 @@ Partial Class frmBeStamm
         Me.inpBeWsPrfMon.AnzDezimalzahlen = 0
         Me.inpBeWsPrfMon.BearbNummer = 0
         Me.inpBeWsPrfMon.Fehlermeldungen = False
-        Me.inpBeWsPrfMon.FeldType = InputFeld.InputField.EFeldType.Numerisch
+        Me.inpBeWsPrfMon.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBeWsPrfMon.KeinMinus = True
         Me.inpBeWsPrfMon.KeinTausendPkt = True
         Me.inpBeWsPrfMon.Location = New System.Drawing.Point(92, 68)

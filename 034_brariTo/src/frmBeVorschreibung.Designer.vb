@@ -72,7 +72,7 @@ Partial Class frmBeVorschreibung
         Me.SelBnNr.AnzDezimalzahlen = 0
         Me.SelBnNr.BearbNummer = 0
         Me.SelBnNr.Fehlermeldungen = False
-        Me.SelBnNr.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.SelBnNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelBnNr.KeinMinus = True
         Me.SelBnNr.KeinTausendPkt = True
         Me.SelBnNr.Location = New System.Drawing.Point(118, 27)
@@ -90,7 +90,7 @@ Partial Class frmBeVorschreibung
         Me.SelBeNr.AnzDezimalzahlen = 0
         Me.SelBeNr.BearbNummer = 0
         Me.SelBeNr.Fehlermeldungen = False
-        Me.SelBeNr.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.SelBeNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelBeNr.KeinMinus = True
         Me.SelBeNr.KeinTausendPkt = True
         Me.SelBeNr.Location = New System.Drawing.Point(71, 27)
@@ -135,7 +135,7 @@ Partial Class frmBeVorschreibung
         Me.SelObjNr.AnzDezimalzahlen = 0
         Me.SelObjNr.BearbNummer = 0
         Me.SelObjNr.Fehlermeldungen = False
-        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.Ganzzahl
+        Me.SelObjNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.SelObjNr.KeinMinus = True
         Me.SelObjNr.KeinTausendPkt = True
         Me.SelObjNr.Location = New System.Drawing.Point(15, 27)
@@ -162,7 +162,7 @@ Partial Class frmBeVorschreibung
         Me.inpVorVonDatum2.AnzDezimalzahlen = 0
         Me.inpVorVonDatum2.BearbNummer = 0
         Me.inpVorVonDatum2.Fehlermeldungen = False
-        Me.inpVorVonDatum2.FeldType = InputFeld.InputField.EFeldType.Datum_MM_YYYY
+        Me.inpVorVonDatum2.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpVorVonDatum2.KeinMinus = False
         Me.inpVorVonDatum2.KeinTausendPkt = False
         Me.inpVorVonDatum2.Location = New System.Drawing.Point(48, 53)
@@ -188,7 +188,7 @@ Partial Class frmBeVorschreibung
         Me.inpVorBisDatum2.AnzDezimalzahlen = 0
         Me.inpVorBisDatum2.BearbNummer = 0
         Me.inpVorBisDatum2.Fehlermeldungen = False
-        Me.inpVorBisDatum2.FeldType = InputFeld.InputField.EFeldType.Datum_MM_YYYY
+        Me.inpVorBisDatum2.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpVorBisDatum2.KeinMinus = False
         Me.inpVorBisDatum2.KeinTausendPkt = False
         Me.inpVorBisDatum2.Location = New System.Drawing.Point(171, 53)

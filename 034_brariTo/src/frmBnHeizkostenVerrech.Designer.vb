@@ -82,7 +82,7 @@ Partial Class frmBnHeizkostenVerrech
         Me.inpObjHzBeginnDatum.BearbNummer = 0
         Me.inpObjHzBeginnDatum.Enabled = False
         Me.inpObjHzBeginnDatum.Fehlermeldungen = False
-        Me.inpObjHzBeginnDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjHzBeginnDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpObjHzBeginnDatum.KeinMinus = False
         Me.inpObjHzBeginnDatum.KeinTausendPkt = False
         Me.inpObjHzBeginnDatum.Location = New System.Drawing.Point(168, 137)
@@ -100,7 +100,7 @@ Partial Class frmBnHeizkostenVerrech
         Me.inpObjHzEndeDatum.BearbNummer = 0
         Me.inpObjHzEndeDatum.Enabled = False
         Me.inpObjHzEndeDatum.Fehlermeldungen = False
-        Me.inpObjHzEndeDatum.FeldType = InputFeld.InputField.EFeldType.Datum
+        Me.inpObjHzEndeDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpObjHzEndeDatum.KeinMinus = False
         Me.inpObjHzEndeDatum.KeinTausendPkt = False
         Me.inpObjHzEndeDatum.Location = New System.Drawing.Point(168, 172)
@@ -197,7 +197,7 @@ Partial Class frmBnHeizkostenVerrech
         Me.inpBnHKAbnehmerNr.AnzDezimalzahlen = 0
         Me.inpBnHKAbnehmerNr.BearbNummer = 0
         Me.inpBnHKAbnehmerNr.Fehlermeldungen = False
-        Me.inpBnHKAbnehmerNr.FeldType = InputFeld.InputField.EFeldType.numerisch
+        Me.inpBnHKAbnehmerNr.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnHKAbnehmerNr.KeinMinus = True
         Me.inpBnHKAbnehmerNr.KeinTausendPkt = True
         Me.inpBnHKAbnehmerNr.Location = New System.Drawing.Point(483, 197)
@@ -235,7 +235,7 @@ Partial Class frmBnHeizkostenVerrech
         Me.inpBnHKTechemOrdnungsbegriff.AnzDezimalzahlen = 0
         Me.inpBnHKTechemOrdnungsbegriff.BearbNummer = 0
         Me.inpBnHKTechemOrdnungsbegriff.Fehlermeldungen = False
-        Me.inpBnHKTechemOrdnungsbegriff.FeldType = InputFeld.InputField.EFeldType.numerisch
+        Me.inpBnHKTechemOrdnungsbegriff.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnHKTechemOrdnungsbegriff.KeinMinus = True
         Me.inpBnHKTechemOrdnungsbegriff.KeinTausendPkt = True
         Me.inpBnHKTechemOrdnungsbegriff.Location = New System.Drawing.Point(168, 211)
@@ -253,7 +253,7 @@ Partial Class frmBnHeizkostenVerrech
         Me.inpBnHKTechemKundenOrdnungsbegriff.AnzDezimalzahlen = 0
         Me.inpBnHKTechemKundenOrdnungsbegriff.BearbNummer = 0
         Me.inpBnHKTechemKundenOrdnungsbegriff.Fehlermeldungen = False
-        Me.inpBnHKTechemKundenOrdnungsbegriff.FeldType = InputFeld.InputField.EFeldType.numerisch
+        Me.inpBnHKTechemKundenOrdnungsbegriff.FeldType = InputFeld.InputField.EFeldType.Betrag
         Me.inpBnHKTechemKundenOrdnungsbegriff.KeinMinus = True
         Me.inpBnHKTechemKundenOrdnungsbegriff.KeinTausendPkt = True
         Me.inpBnHKTechemKundenOrdnungsbegriff.Location = New System.Drawing.Point(168, 250)

@@ -33,7 +33,7 @@ Partial Class frmPeriode
         Me.inpAuswahl.AnzDezimalzahlen = 0
         Me.inpAuswahl.BearbNummer = 0
         Me.inpAuswahl.Fehlermeldungen = False
-        Me.inpAuswahl.FeldType = InputFeld.InputField.EFeldType.hvFtDatum
+        Me.inpAuswahl.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpAuswahl.KeinMinus = False
         Me.inpAuswahl.KeinTausendPkt = False
         Me.inpAuswahl.Location = New System.Drawing.Point(154, 12)

@@ -55,7 +55,7 @@ Partial Class frmSAP
     Me.inpPersNr.AnzDezimalzahlen = 0
     Me.inpPersNr.BearbNummer = 0
     Me.inpPersNr.Fehlermeldungen = False
-    Me.inpPersNr.FeldType = InputFeld.InputField.EFeldType.Nr
+    Me.inpPersNr.FeldType = InputFeld.InputField.EFeldType.Betrag
     Me.inpPersNr.KeinMinus = False
     Me.inpPersNr.KeinTausendPkt = False
     Me.inpPersNr.Location = New System.Drawing.Point(129, 96)
@@ -73,7 +73,7 @@ Partial Class frmSAP
     Me.inpBnKuerzungsproz.AnzDezimalzahlen = 0
     Me.inpBnKuerzungsproz.BearbNummer = 0
     Me.inpBnKuerzungsproz.Fehlermeldungen = False
-    Me.inpBnKuerzungsproz.FeldType = InputFeld.InputField.EFeldType.Nummer
+    Me.inpBnKuerzungsproz.FeldType = InputFeld.InputField.EFeldType.Betrag
     Me.inpBnKuerzungsproz.KeinMinus = True
     Me.inpBnKuerzungsproz.KeinTausendPkt = True
     Me.inpBnKuerzungsproz.Location = New System.Drawing.Point(129, 124)
@@ -119,7 +119,7 @@ Partial Class frmSAP
     Me.inpBnKostenStelle.AnzDezimalzahlen = 0
     Me.inpBnKostenStelle.BearbNummer = 0
     Me.inpBnKostenStelle.Fehlermeldungen = False
-    Me.inpBnKostenStelle.FeldType = InputFeld.InputField.EFeldType.Nummer
+    Me.inpBnKostenStelle.FeldType = InputFeld.InputField.EFeldType.Betrag
     Me.inpBnKostenStelle.KeinMinus = True
     Me.inpBnKostenStelle.KeinTausendPkt = True
     Me.inpBnKostenStelle.Location = New System.Drawing.Point(129, 153)

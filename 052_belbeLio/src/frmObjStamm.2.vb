@@ -423,8 +423,6 @@ Partial Public Class frmObjStamm
             OpData.Columns("Neuer Betrag").SetOrdinal(10)
             OpData.Columns("K-Art").SetOrdinal(11)
 
-            grdObjVorschr.DataSource = OpData
-
             ' korrespondierende Spalten der DataSource zuweisen 
             colPoPlatzNr.DataPropertyName = "ObjPoPlazierungNr"
             colPoNr.DataPropertyName = "ObjPoNr"
@@ -438,6 +436,7 @@ Partial Public Class frmObjStamm
             colBisDatum.DataPropertyName = "Bis-Datum"
             colNeuerBetrag.DataPropertyName = "Neuer Betrag"
             colKalkArtVO.DataPropertyName = "K-Art"
+            grdObjVorschr.DataSource = OpData
 
             For I As Integer = 0 To OpData.Rows.Count - 1
                 OpData.Rows(I)("SchlüsselKurzbezeichnung") = SchlüsselKurzNameBilden(OpData.Rows(I)("ObjPoSchlPos"))

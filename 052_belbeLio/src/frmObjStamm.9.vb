@@ -404,11 +404,11 @@ Partial Public Class frmObjStamm
         ' Keeping the same type is always allowed.
         If derzeitigerTyp = neuerTyp Then
             Return True
-        ElseIf derzeitigerTyp = 4 Or 1 Then
+        ElseIf derzeitigerTyp = 4 Or neuerTyp = 4 Then
 
             Return (Me.ObjMonatsstatus.Month = 1)
 
-        ElseIf derzeitigerTyp = 3 Or 1 Then
+        ElseIf derzeitigerTyp = 3 Or neuerTyp = 3 Then
 
             Return Me.ObjMonatsstatus.Month = 1 Or Me.ObjMonatsstatus.Month = 7
 

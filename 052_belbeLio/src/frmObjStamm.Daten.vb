@@ -318,13 +318,16 @@ Partial Public Class frmObjStamm
 #Region "Posten"
 
     Private Function PostenNameBilden(ByVal poNr As Integer) As String
-        Dim rw() As DataRow = PoData.Select("PoNr = " & poNr)
-        Return If(rw.Length = 0, "", rw(0)("PoBezeichnung").ToString)
+        Return PostenFeld(poNr, "PoBezeichnung")
     End Function
 
     Private Function PostenMwstBilden(ByVal poNr As Integer) As String
+        Return PostenFeld(poNr, "PoMwstProz")
+    End Function
+
+    Private Function PostenFeld(ByVal poNr As Integer, ByVal spalte As String) As String
         Dim rw() As DataRow = PoData.Select("PoNr = " & poNr)
-        Return If(rw.Length = 0, "", rw(0)("PoMwstProz").ToString)
+        Return If(rw.Length = 0, "", rw(0)(spalte).ToString)
     End Function
 
     ' Summe der Vorschreibungen des Postens im Objekt für den Auswahlmonat
@@ -417,6 +420,7 @@ Partial Public Class frmObjStamm
             EditVoToolStrip(False)
             EditGridAnsicht(0)
             VorschrData = Nothing
+            If PoData Is Nothing Then LoadPosten()
             OpSelect()
         Catch ex As Exception
             err.ProgrammName = "frmObjStamm, in DatensatzÄndern"

@@ -32,3 +32,5 @@ CREATE TABLE Felddefinitionen (DefNr INT, DefBezeichnung TEXT(50), DefSatzLaenge
 CREATE TABLE Exportfelder (DefNr INT, FNr INT, FZUeberschrift TEXT(50), FFeld TEXT(50), FTabelle TEXT(50), FTyp TEXT(1), FLen INT, FAusrichtung TEXT(2), FNachkomma INT, FVorzeichen TEXT(1), FKomma BIT, FAuffuell TEXT(1), FSumme BIT, FTausenderpunkt BIT, Dezimaltrennzeichen TEXT(1), FFreierText TEXT(255), CONSTRAINT PrimaerSchluessel PRIMARY KEY (DefNr, FNr));
 -- hvwInternetExport: Zugang zum Internetportal (Datenbankserver über ODBC, FTP-Server für die Dokumente, Adresse der Seite); die Passwörter verschlüsselt wie die der Mail-Einstellungen.
 CREATE TABLE InternetExportSettings (IESQLProvider TEXT(50), IESQLHost TEXT(100), IESQLPort TEXT(10), IESQLUser TEXT(50), IESQLPasswort TEXT(255), IESQLDatabase TEXT(255), IEHost TEXT(100), IEUser TEXT(50), IEPasswort TEXT(255), IEWebpage TEXT(255));
+-- brariTo (Be/Bn-Stamm): BIC-Verzeichnis, wie Update 41 es anlegt.
+CREATE TABLE AllgBICDaten (BICBankleitz INT, BICName TEXT(80), BICPlz INT, BICOrt TEXT(40), BICLand TEXT(5), BICCode TEXT(11), CONSTRAINT PrimaerSchluessel PRIMARY KEY (BICBankleitz));
