@@ -446,7 +446,7 @@ Partial Public Class frmBeStamm
                 .BnRückstand = LadeRückstandBn()
             }
 
-            If bnRatenzDaten.Rows(0)("RzdIntervall") > cmbRatenintervall.Items.Count - 1 Then Throw New IndexOutOfRangeException("Intervall darf nicht größer als der COMBOBOX ITEMS COUNT sein !")
+            If bnRatenzDaten.Rows(0)("RzdIntervall") > cmbRatenintervall.Items.Count Then Throw New IndexOutOfRangeException("Intervall darf nicht größer als der COMBOBOX ITEMS COUNT sein !")
             ' RzdIntervall is stored 1-based, so the combo index is the value minus one.
             cmbRatenintervall.SelectedIndex = bnRatenzDaten.Rows(0)("RzdIntervall") - 1
 

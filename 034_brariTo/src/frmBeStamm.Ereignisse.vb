@@ -139,8 +139,12 @@ Partial Public Class frmBeStamm
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Der Schlüsselanteil geht beim Betreten gleich in den Bearbeitungsmodus (wie im Wertsicherungs-Grid).
+    ''' </summary>
     Private Sub grdBeSchl_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles grdBeSchl.CellEnter
-        grdBeSchl.Rows(e.RowIndex).Cells(e.ColumnIndex).ReadOnly = e.ColumnIndex <> colSchlBetrag.Index OrElse InPeriodenAuswahl
+        If Info.Zugriffsrecht.BeBnStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Or InPeriodenAuswahl Then Exit Sub
+        If e.ColumnIndex = colSchlBetrag.Index Then grdBeSchl.BeginEdit(True)
     End Sub
 
     Private Sub grdBeSchl_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles grdBeSchl.CellBeginEdit

@@ -113,12 +113,13 @@ Partial Public Class frmBeStamm
     End Sub
 
     Private Sub inpBnDatum_Enter(sender As Object, e As EventArgs) Handles inpBnBezugsdatum.Enter, inpBnAuszugsdatum.Enter
-        CType(sender, Control).Tag = CType(sender, Control).Text
+        Dim datum As Date = If(IsDate(CType(sender, Control).Text), CDate(CType(sender, Control).Text), DateValue("30.12.1899"))
+        If sender Is inpBnBezugsdatum Then AltBezugsDatum = datum Else AltAuszugsDatum = datum
     End Sub
 
     ''' <summary>
-    ''' Ein Auszugsdatum vor dem Bezugsdatum wird abgewiesen (EinAuszugsEingabeFehler) und das Feld auf den Wert
-    ''' beim Betreten zurückgesetzt.
+    ''' Ein Auszugsdatum vor dem Bezugsdatum wird abgewiesen (EinAuszugsEingabeFehler); das Feld erhält wieder den
+    ''' Wert beim Betreten.
     ''' </summary>
     Private Sub DatumCheck(sender As Object, e As EventArgs) Handles inpBnBezugsdatum.Leave, inpBnAuszugsdatum.Leave
         EinAuszugsEingabeFehler = False
@@ -127,8 +128,12 @@ Partial Public Class frmBeStamm
         If auszug <= DateValue("01.01.1900") OrElse auszug >= bezug Then Exit Sub
         EinAuszugsEingabeFehler = True
         MsgBox("Das Auszugsdatum darf nicht vor dem Bezugsdatum (" & bezug.ToShortDateString & ") liegen.", MsgBoxStyle.Exclamation, "Datum ungültig")
-        Dim feld As Control = CType(sender, Control)
-        If feld.Tag IsNot Nothing Then feld.Text = feld.Tag.ToString
+        If sender Is inpBnBezugsdatum Then
+            BnData.Rows(DataPositionBn)("BnBezugsDatum") = AltBezugsDatum
+        Else
+            BnData.Rows(DataPositionBn)("BnAuszugsDatum") = AltAuszugsDatum
+        End If
+        CType(sender, Control).DataBindings("Text").ReadValue()
     End Sub
 
 End Class

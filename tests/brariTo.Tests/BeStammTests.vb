@@ -1,0 +1,92 @@
+Imports Xunit
+
+' The unit and tenant master (Bestandseinheiten/-nehmerstamm) as the main window opens it.
+Public Class BeStammTests
+    Inherits Basis
+
+    Private Function Stamm() As brariTo.frmBeStamm
+        Return Öffnen(New brariTo.frmBeStamm, "Be/Bn-Stamm")
+    End Function
+
+    Private Shared Sub Tab(frm As Form, index As Integer)
+        CType(Feld(frm, "TabControl"), TabControl).SelectedIndex = index
+        Application.DoEvents()
+    End Sub
+
+    ' The first unit shows with its tenant and the month's charges (gross, net at the item's 10 %); a changed
+    ' street is saved when the field is left.
+    <Fact>
+    Public Sub BeBnStamm_ZeigtEinheitUndBestandnehmer_SpeichertGeändertesFeld()
+        Dim frm = Stamm()
+        Assert.Equal("3", Feld(frm, "SelBeNr").Text)
+        Assert.Equal("1", Feld(frm, "SelBnNr").Text)
+        Assert.StartsWith("Huber", Feld(frm, "lblBnName").Text)
+        Assert.Equal("03.2024", Feld(frm, "lblObjMonStat").Text)
+        Tab(frm, 1)
+        Dim grid = CType(Feld(frm, "grdVorschr"), DataGridView)
+        Assert.Equal("Hauptmietzins|500,00", grid.Rows(0).Cells(2).Value & "|" & grid.Rows(0).Cells(6).Value)
+        Assert.Equal("454,55", Feld(frm, "lblVoNetto").Text)
+        Tab(frm, 0)
+        Eingeben(frm, "inpBeStrasse", "Ring 12/Stiege 2", "inpBeOrt")
+        Assert.Equal("Ring 12/Stiege 2", Werte("SELECT BeStrasse FROM BestandseinheitsDaten WHERE BeBeNr = 3"))
+        Assert.Empty(meldungen)
+    End Sub
+
+    ' Paging moves to the next unit; a unit number that does not exist restores the last valid one.
+    <Fact>
+    Public Sub Blättern_UndSuche_UngültigeNummerStelltZurück()
+        Dim frm = Stamm()
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("4", Feld(frm, "SelBeNr").Text)
+        Eingeben(frm, "SelBeNr", "9", "SelObjNr")
+        Assert.Equal("4", Feld(frm, "SelBeNr").Text)
+        Eingeben(frm, "SelBeNr", "3", "SelObjNr")
+        Assert.Equal("3", Feld(frm, "SelBeNr").Text)
+    End Sub
+
+    ' An instalment agreement starts with the tenant's arrears; 12 months at 5 % give an annuity of 102,73, which
+    ' becomes charge item 989 from the start month on, and the instalment letter prints with the agreement's values.
+    <Fact>
+    Public Sub Ratenvereinbarung_AnlegenBerechnenUndBriefDrucken()
+        Dim frm = Stamm()
+        Tab(frm, 9)
+        Menü(frm, "mnuRatenzAnlegen").PerformClick()
+        Assert.Equal("1.200,00", Feld(frm, "inpRzdGesamtkapital").Text)
+        Eingeben(frm, "inpRzdLaufzeitInMonate", "12", "inpRzdZinssatz")
+        Eingeben(frm, "inpRzdZinssatz", "5", "inpRzdGesamtkapital")
+        Assert.Equal("102,73 € / 1.232,76 €", Feld(frm, "lblIntervallsRate").Text & " / " & Feld(frm, "lblGesamtbetragInklZinsen").Text)
+        Assert.Equal("01.03.2024 00:00:00,1,12,1200,5", Werte("SELECT RzdAbDatum, RzdIntervall, RzdLaufzeitInMonate, RzdGesamtkapital, RzdZinssatz FROM RatenzahlungsDaten"))
+        Assert.Equal("102,73,01.03.2024 00:00:00,28.02.2025 00:00:00", Werte("SELECT VoPoBetrag, VoPoAbDatum, VoPoBisDatum FROM Vorschreibungen WHERE VoPoNr = 989"))
+        Menü(frm, "mnuRatenvereinbarungDrucken").PerformClick()
+        Assert.Contains("in 12 monatlichen Raten zu je EUR 102,73, jeweils spätestens bis zum 5. des Monats, beginnend mit dem 01.03.2024", DruckText("Ratenbrief.txt", "ObjNr;"))
+    End Sub
+
+    ' A new tenant follows the current one: without a move-out date it is asked for (31.03.2024), the new tenant
+    ' (an existing address) moves in the day after and becomes the unit's current tenant.
+    <Fact>
+    Public Sub BnNeuanlage_NachAbgefragtemAuszugsdatum()
+        Dim frm = Stamm()
+        dialoge("Form") = Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+        dialoge("frmBeNeu") = Sub(d) CType(Feld(d, "cmdOK"), Button).PerformClick()
+        dialoge("frmAuswahlNeu") = Sub(d)
+                                       Dim grd = CType(Feld(d, "grdObjekte"), DataGridView)
+                                       grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Nummer").Value) = 7).Cells(0)
+                                       CType(Feld(d, "cmdOK"), Button).PerformClick()
+                                   End Sub
+        Menü(frm, "mnuBnNeu").PerformClick()
+        Assert.Equal("1,31.03.2024 00:00:00 / 2,30.12.1899 00:00:00", Werte("SELECT BnBnNr, BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBeNr = 3 ORDER BY BnBnNr"))
+        Assert.Equal("7,01.04.2024 00:00:00,10", Werte("SELECT AdrNr, BnBezugsDatum, BnMwstProzent FROM BestandnehmerDaten WHERE BnBeNr = 3 AND BnBnNr = 2"))
+        Assert.Equal("2", Werte("SELECT BeAktuellBnNr FROM BestandseinheitsDaten WHERE BeBeNr = 3"))
+        Assert.Equal("2", Feld(frm, "SelBnNr").Text)
+    End Sub
+
+    ' A move-out date before the move-in date is refused and the field goes back to its value.
+    <Fact>
+    Public Sub Auszugsdatum_VorBezugsdatum_WirdAbgewiesen()
+        Dim frm = Stamm()
+        Tab(frm, 4)
+        Eingeben(frm, "inpBnAuszugsdatum", "31.12.2019", "inpBnBezugsdatum")
+        Assert.Contains("nicht vor dem Bezugsdatum", String.Join(" ", meldungen))
+        Assert.Equal("30.12.1899 00:00:00", Werte("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBeNr = 3"))
+    End Sub
+End Class
