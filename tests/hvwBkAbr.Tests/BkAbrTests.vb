@@ -21,9 +21,9 @@ Public Class BkAbrTests
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
         Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjHvStatusDatum, ObjAllgAufteilSchlNr, ObjAuslSperr, ObjBuKonto1) VALUES (12, 'Hauptstraße 1', '1010', 'Wien', '2024-12-01 00:00:00', 1, 0, '2000')",
             "INSERT INTO AllgSchluesselDaten (SchlNummer, SchlKurzBezeich, SchlAnzDezimalen) VALUES (10, 'BKS', 2)",
-            "INSERT INTO ObjSchlDaten VALUES (12, 1, 10, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
+            "INSERT INTO ObjSchlDaten (ObjSchlObjNr, ObjSchlPos, ObjSchlSchlNr, ObjSchlAbDatum, ObjSchlBisDatum) VALUES (12, 1, 10, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
             "INSERT INTO AbrPosBkBlöcke (BkBlockPos, BkBlockText, BkBlockSchlPos, BkAntAnReserven, BkBlockArt, BkBlockUebPosten) VALUES (1001, 'Wasser', 1, 0, 0, 40)",
-            "INSERT INTO ObjKontenZuord VALUES (12, 1001, 1, 0, '5500', '5600')",
+            "INSERT INTO ObjKontenZuord (OkObjNr, OkPos, OkPosArt, OkPosAuslassen, OkKontoNr00v, OkKontoNr00s) VALUES (12, 1001, 1, 0, '5500', '5600')",
             "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz) VALUES (40, 'BK-Nachverr.', 99)",
             "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoSchlPos) VALUES (12, 40, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 1)",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoBkENAbrDef, KontoBkBlockPos, KontoBkEinnAusgPos, KontoAbrUstProz, KontoAbrSchlPos, KontoBkAbrVerdichtKz) VALUES (2024, '4000', 'Wasser', 1, 1001, 1, 10, 1, 0)",
@@ -101,7 +101,7 @@ Public Class BkAbrTests
     ' Die Eigentümer rechnen die WEG-Konten ab: ein Instandhaltungsblock mit 2.000,00 Kosten nach demselben Schlüssel.
     Private Sub EigentümerKonten()
         Sql("INSERT INTO AbrPosBkBlöcke (BkBlockPos, BkBlockText, BkBlockSchlPos, BkAntAnReserven, BkBlockArt, BkBlockUebPosten) VALUES (2001, 'Instandhaltung', 1, 1, 1, 0)",
-            "INSERT INTO ObjKontenZuord VALUES (12, 2001, 2, 0, '5510', '5610')",
+            "INSERT INTO ObjKontenZuord (OkObjNr, OkPos, OkPosArt, OkPosAuslassen, OkKontoNr00v, OkKontoNr00s) VALUES (12, 2001, 2, 0, '5510', '5610')",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoBkENAbrDef, KontoBkBlockPos, KontoBkEinnAusgPos, KontoAbrUstProz, KontoAbrSchlPos, KontoBkAbrVerdichtKz) VALUES (2024, '4800', 'Reparaturen', 2, 2001, 1, 20, 1, 0)",
             "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuSHVorzeichen, BuArt, BuHerkunft, BuText1) VALUES (12, '4800', '2024-05-02 00:00:00', 3, 1, 2000, 'S', -1, '10', 1, 'Dach')")
     End Sub

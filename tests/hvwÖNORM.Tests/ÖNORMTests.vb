@@ -21,8 +21,8 @@ Public Class ÖNORMTests
         Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjHvStatusDatum, ObjAllgAufteilSchlNr, ObjNutzflSchlNr, ObjAnteileSchlNr, ObjTypus) VALUES (12, 'Hauptstraße 1', '1010', 'Wien', '2024-12-31 00:00:00', 1, 2, 0, 0)",
             "INSERT INTO AllgSchluesselDaten (SchlNummer, SchlKurzBezeich, SchlAnzDezimalen) VALUES (10, 'BKS', 2)",
             "INSERT INTO AllgSchluesselDaten (SchlNummer, SchlKurzBezeich, SchlAnzDezimalen) VALUES (11, 'Nfl', 2)",
-            "INSERT INTO ObjSchlDaten VALUES (12, 1, 10, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
-            "INSERT INTO ObjSchlDaten VALUES (12, 2, 11, '2000-01-01 00:00:00', '2099-12-31 00:00:00')")
+            "INSERT INTO ObjSchlDaten (ObjSchlObjNr, ObjSchlPos, ObjSchlSchlNr, ObjSchlAbDatum, ObjSchlBisDatum) VALUES (12, 1, 10, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
+            "INSERT INTO ObjSchlDaten (ObjSchlObjNr, ObjSchlPos, ObjSchlSchlNr, ObjSchlAbDatum, ObjSchlBisDatum) VALUES (12, 2, 11, '2000-01-01 00:00:00', '2099-12-31 00:00:00')")
         For Each be In {"1, 'Maier', 60, 80", "2, 'Huber', 40, 70"}
             Dim t = be.Split(","c)
             Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeStrasse, BeTuerNr, BePlz, BeOrt, BeTypus) VALUES (12, " & t(0) & ", 1, 'Hauptstraße 1', '" & t(0) & "', '1010', 'Wien', 1)",
@@ -134,11 +134,14 @@ Public Class ÖNORMTests
     End Sub
 
     ' A unit's result goes into its prescription, sign turned, under the object's result post for its VAT rate.
-    <Fact(Skip:="hvwDBConNET.datenBankErstellen (WorkDBanlegen) finds no ADOX.Catalog on Mono: Type.GetTypeFromProgID throws there")>
+    <Fact>
     Public Sub ErgebnisInVorschreibung_UnterDemPostenDesMwstSatzes()
         Info.Monatsstatus = #12/31/2024#
         Ergebnis(15, 1, 0, 10, "60")
-        Sql("INSERT INTO AllgPostenDaten (PoNr, PoBezeichnung, PoArtKennz, PoMwstProz) VALUES (40, 'BK-Ergebnis 10%', 32, 10)",
+        ' Update 76 of the program (lanvoVan) adds the log date to the prescriptions.
+        Sql("ALTER TABLE Vorschreibungen ADD COLUMN VoPoLogDatum DATE", "UPDATE AllgPostenDaten SET PoMwstProz = 10, PoVarKz = 0",
+            "UPDATE BestandnehmerDaten SET BnBezugsDatum = #1/1/2000#, BnAuszugsDatum = #00:00:00#",
+            "INSERT INTO AllgPostenDaten (PoNr, PoBezeichnung, PoArtKennz, PoMwstProz, PoVarKz) VALUES (40, 'BK-Ergebnis 10%', 32, 10, 0)",
             "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum) VALUES (12, 40, '2000-01-01 00:00:00', '2099-12-31 00:00:00')")
         Using frm = Öffnen(New frmBkAbrVorschr)
             frm.Controls.Find("inpBkDurchfJahr", True)(0).Text = "2024"
