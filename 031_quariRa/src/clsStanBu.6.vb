@@ -330,9 +330,9 @@ Partial Public Class clsStanBu
             End Select
             'Buchungsdatum
             StBWork = New clsStanBu.StanBuchSatz
-            ' Columns 10 to 20 are read as a whole number and padded to 15 digits, so
-            ' "00000123456" becomes "000000000123456". Non-numeric text ends in the Catch.
-            StBWork.Betrag = Format(CLng(Mid(BuchungsInputSatz, 10, 11)), "000000000000000")
+            ' Columns 10 to 20 are read as a whole number and padded to the record's 11 digits.
+            ' Non-numeric text ends in the Catch.
+            StBWork.Betrag = Format(CLng(Mid(BuchungsInputSatz, 10, 11)), "00000000000")
             ' Only case 4 below sets Konto and GegKonto. Cases 1 to 3 set nothing, and other
             ' values set Fehler while processing continues.
             Ups = CInt(Mid(BuchungsInputSatz, 3, 2))
@@ -347,7 +347,7 @@ Partial Public Class clsStanBu
             ' Mid on a Date goes through its string form in the current culture. This branch
             ' expects dd.MM.yyyy, so "05.03.2024" gives Mid(9,2)="24", Mid(4,2)="03" and
             ' Mid(1,2)="05", which makes "240305" (YYMMDD).
-            If Len(Str(VerbuchungsDatum)) = 9 Then 'Monat steht zweistellig drin.
+            If Len(CStr(VerbuchungsDatum)) = 9 Then 'Monat steht zweistellig drin.
                 StBWork.datum = Mid(VerbuchungsDatum, 7, 2) & Mid(VerbuchungsDatum, 4, 2) & Mid(VerbuchungsDatum, 1, 2)
             Else
                 StBWork.datum = Mid(VerbuchungsDatum, 9, 2) & Mid(VerbuchungsDatum, 4, 2) & Mid(VerbuchungsDatum, 1, 2)
@@ -415,7 +415,7 @@ Partial Public Class clsStanBu
                 End With
             End If
 
-                BuchungsSatz = BuchungsSatz + Format(StBWork.obj, "00000")
+                BuchungsSatz = BuchungsSatz + Format(CLng(StBWork.obj), "00000")
                 ' Unlike the other variants, the year here is always 20xx, so "240305" gives 2024.
                 PrüfBuJJJJ = CInt("20" + Mid(StBWork.datum, 1, 2))
                 ' The counter account must exist in that year, otherwise nothing is posted or
@@ -428,7 +428,7 @@ Partial Public Class clsStanBu
                     Return True
                 Else
                     If KkData.Rows(0).Item("KontoTypus") = 1 Then   'Sachkonto
-                        SollKtoSatz = SollKtoSatz & Format(StBWork.obj, "00000")
+                        SollKtoSatz = SollKtoSatz & Format(CLng(StBWork.obj), "00000")
                     Else
                         SollKtoSatz = SollKtoSatz & "00000"  'DatenQuelle, 
                     End If

@@ -134,4 +134,18 @@ Public Class SchnittstelleTests
         Assert.Equal({"75|Lohnverrechnungs-Sachbuchungen "}, Zeilen("SELECT BhJournalArt, BhJournalÜbSpezifikation FROM BhJahresDaten"))
         Assert.True(File.Exists(Path.Combine(ordner, "BuJournal.txt")))
     End Sub
+    <Fact>
+    Public Sub Hausbesorger_BuchtÜberweisungAufDieKontenDesObjekts()
+        ' Transfer line: record type 10 at 1, Ups 04 at 3 (the object's accounts 8 and 30), S/H 0 at 5, amount in cent at 10 (11), object at 58, text at 63.
+        Sql("UPDATE ObjDaten SET ObjBuKonto8 = '500000', ObjBuKonto30 = '280000' WHERE ObjNummer = 12")
+        Directory.CreateDirectory(ordner & "\export")
+        File.WriteAllText(datei, "10040    00000120000" & Space(37) & "00012" & "Lohn Hausbesorger".PadRight(40) & vbCrLf)
+        Starten(New frmBuSchnittstelle With {.AuswahlArt = frmBuSchnittstelle.EAuswahlArt.Hausbesorger}, "Hausbesorger-Überweisungen buchen", "inpDateiName",
+                Sub(f)
+                    f.Controls.Find("inpVerbuchungsDatum", True)(0).Text = "15.04.2024"
+                    f.Controls.Find("inpBelegNr", True)(0).Text = "9"
+                End Sub)
+        Assert.Equal({"280000|1200|H|500000|9", "500000|1200|S|280000|9"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuBelegNr FROM ObjKanzleiBuchungen2024 WHERE BuDatum = '2024-04-15 00:00:00' ORDER BY BuKontoNr"))
+        Assert.Equal({"76"}, Zeilen("SELECT BhJournalArt FROM BhJahresDaten"))
+    End Sub
 End Class

@@ -82,6 +82,18 @@ Public Class ListenTests
         Assert.Contains("00012;Hauptstraße 1, 1010 Wien;Versammlung Haus 12;3; Maier", File.ReadAllText(Path.Combine(ordner, "Unterschriften_Hoch Liste.txt")))
     End Sub
 
+    ' The attendance list carries the signature column but no Ja/Nein votes.
+    <Fact>
+    Public Sub Anwesenheitsliste_OhneAbstimmungsspalten()
+        Using frm As New frmNamensliste With {.Art = frmNamensliste.FormArt.AnwesenheitenListe}
+            Öffnen(frm)
+            Drucken(frm)
+        End Using
+        Dim liste = Gedruckt("Anwesenheit_Quer Liste")
+        Assert.Contains("ObjNr;ObjName;ObjText;Tür;Bestandnehmer;Anmerkungen;Unterschrift", liste)
+        Assert.Contains("00012;Hauptstraße 1, 1010 Wien;;3; Maier", liste)
+    End Sub
+
     ' The tenant list with phone numbers uses its own template and takes the mobile number where there is no landline.
     <Fact>
     Public Sub Bestandnehmerliste_MitTelefonnummer()
