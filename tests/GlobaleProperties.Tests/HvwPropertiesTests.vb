@@ -7,8 +7,7 @@ Public Class HvwPropertiesTests
     Public Sub EinmaligErzeugen_LiestDieGesperrtenObjekteDesBenutzersImMandanten()
         Dim allg = IO.Path.Combine(Datenordner.Anlegen(), "hv00.mdb")
         Dim con As New hvwDBCon.hvwDBConNET With {.pfad = allg}
-        ' Tabelle wie Update 86
-        con.abfrageAusführen("CREATE TABLE UserObjSperre (UserNr LONG, UserMandant LONG, UserObjektNrSperre LONG, CONSTRAINT PrimaerSchluessel PRIMARY KEY (UserNr, UserMandant, UserObjektNrSperre));")
+        ' UserObjSperre legt Update 86 an.
         For Each zeile In {"3, 1, 10", "3, 1, 12", "3, 2, 20", "4, 1, 30"}
             con.abfrageAusführen("INSERT INTO UserObjSperre VALUES (" & zeile & ")")
         Next

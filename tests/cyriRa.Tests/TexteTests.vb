@@ -45,7 +45,7 @@ Public Class TexteTests
         Assert.StartsWith("Standardtext.", frm.Controls.Find("txtText", True)(0).Text)
         frm.Controls.Find("txtText", True)(0).Text = "Bitte zahlen Sie binnen 14 Tagen."
         frm.tscmdSpeichern.PerformClick()
-        Assert.Equal({"Mahnstufe1|0|Bitte zahlen Sie binnen 14 Tagen."}, Werte("SELECT TxtArt, TxtObjNr, TxtText FROM TexteSys"))
+        Assert.Equal({"Mahnstufe1|0|Bitte zahlen Sie binnen 14 Tagen."}, Werte("SELECT TxtArt, TxtObjNr, TxtText FROM TexteSys WHERE TxtArt = 'Mahnstufe1'"))
     End Sub
 
     ' Only objects that have a text of this type are offered, after the standard text.
@@ -66,8 +66,7 @@ Public Class TexteTests
     ' default body and subject there.
     <Fact>
     Public Sub EmailVorlagen_LegenFehlendeVorlagenImVorlagenordnerAn()
-        mand.abfrageAusführen("CREATE TABLE EmailVorlagen (MailVorlagenID LONG, MailVorlagenName TEXT(100), MailVorlagenPfad TEXT(255), MailVorlagenText TEXT(255), MailVorlagenTextZeitraum TEXT(255), MailVorlagenBetreff TEXT(255), MailVorlagenBetreffZeitraum TEXT(255), MailVorlagenGeschlecht LONG, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (MailVorlagenID));")
-        mand.abfrageAusführen("CREATE TABLE EmailSignaturen (MailSignID LONG, MailSignName TEXT(255), MailSignPfad TEXT(255), MailSignDateiname TEXT(255), MailSignIsDefault BIT, MailSignIsFromOutlook BIT, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (MailSignID));")
+        mand.abfrageAusführen("DELETE FROM EmailVorlagen")
         mand.abfrageAusführen("INSERT INTO EmailVorlagen VALUES (1, 'Allgemein', 'X:\weg', 'Text.htm', 'TextZeitraum.htm', 'Betreff.htm', 'BetreffZeitraum.htm', 0)")
         Öffnen(New Global.cyriRa.frmEmailTemplates)
         Dim vorlagen = ordner & "\Templates\MailTemplates"
@@ -79,7 +78,6 @@ Public Class TexteTests
     ' A new additional text gets the next number after the highest.
     <Fact>
     Public Sub ZusatzTexte_NeuerTextNachDerHöchstenNummer()
-        mand.abfrageAusführen("CREATE TABLE TexteSysZusatztexte (TxtZusVoNr LONG, TxtZusVoArt TEXT(25), TxtZusVoObjNr LONG,  TxtZusVoText TEXT(180),  CONSTRAINT PrimaerSchluessel  PRIMARY KEY (TxtZusVoNr));")
         mand.abfrageAusführen("INSERT INTO TexteSysZusatztexte VALUES (1, 'Heizung', 0, 'Heizkosten')")
         mand.abfrageAusführen("INSERT INTO TexteSysZusatztexte VALUES (5, 'Lift', 0, 'Liftkosten')")
         Dim frm = Öffnen(New Global.cyriRa.frmZusatzTexte)
@@ -90,7 +88,7 @@ Public Class TexteTests
 
     <Fact>
     Public Sub RatenbriefTexte_NeuerTextNachDerHöchstenNummer()
-        mand.abfrageAusführen("CREATE TABLE TexteSysRatenvereinbarung  (TxtRzNr LONG, TxtRzTitel TEXT(50), TxtRzObjNr LONG,  TxtRzText MEMO, TxtRzEbene INTEGER,  CONSTRAINT PrimaerSchluessel  PRIMARY KEY (TxtRzNr));")
+        mand.abfrageAusführen("DELETE FROM TexteSysRatenvereinbarung")
         mand.abfrageAusführen("INSERT INTO TexteSysRatenvereinbarung VALUES (2, 'Einleitung', 0, 'Sehr geehrte', 1)")
         Dim frm = Öffnen(New Global.cyriRa.frmRatenbriefTexte)
         frm.tscmdNeu.PerformClick()
@@ -100,7 +98,6 @@ Public Class TexteTests
     ' A logo for all objects of the client, and the setting that prints it.
     <Fact>
     Public Sub Firmenlogo_SpeichertBildUndEinstellung()
-        mand.abfrageAusführen("CREATE TABLE Firmenlogos (BriefKopfID LONG, BriefKopfMandNr LONG, BriefKopfObjNr LONG,  BriefKopfPfad TEXT(255), BriefKopfDateiname TEXT(255),  BriefKopfBildFullPfad Text(255),  BriefKopfBildAlign LONG,  BriefKopfBildXPosition LONG, BriefKopfBildYPosition LONG,  CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BriefKopfID));")
         Dim frm = Öffnen(New Global.cyriRa.frmBriefkopf)
         frm.tscmdNeu.PerformClick()
         Dim grd = CType(frm.Controls.Find("grdBriefkopf", True)(0), DataGridView)

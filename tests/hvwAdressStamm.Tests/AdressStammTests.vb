@@ -19,11 +19,7 @@ Public Class AdressStammTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         AddHandler Application.Idle, AddressOf Antworten
         ' Updates 52, 81 and 108 of the program (lanvoVan) make the table and the rows 0 and 999999.
-        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "ALTER TABLE AdressStamm ADD COLUMN AdrSubBnSammelkonto TEXT(10)",
-            "INSERT INTO AdressStamm VALUES(0,'Leerstand', '', '', 'keine Adresse zugeordnet', '', 0, '', '', '', '', '', '', '', '', '', '', 0, #12/31/2999#, '')",
-            "INSERT INTO AdressStamm VALUES(999999,'keine Adressnummer hinterlegt', '', '', 'keine Adresse zugeordnet', '', 0, '', '', '', '', '', '', '', '', '', '', 0, #12/31/2999#, '')",
-            "INSERT INTO AdressStamm VALUES(5,'Huber', 'Anna', '', 'Ringstraße 5', 'A', 1010, 'Wien', '3', '', '', '', '01 555', '', '', 'huber@example.at', '', 2, #12/31/2999#, '')",
+        Sql("INSERT INTO AdressStamm VALUES(5,'Huber', 'Anna', '', 'Ringstraße 5', 'A', 1010, 'Wien', '3', '', '', '', '01 555', '', '', 'huber@example.at', '', 2, #12/31/2999#, '')",
             "INSERT INTO AdressStamm VALUES(7,'Maier', '', '', 'Hauptstraße 1', 'A', 4020, 'Linz', '', '', '', '', '', '', '', '', '', 1, #12/31/2999#, '')")
     End Sub
 

@@ -4,11 +4,8 @@ Public Class hvwAllgErrorTests
 
     <Fact>
     Public Sub VoErrorToDataBase_SchreibtDenFehlerInsEventLogDesMandanten()
+        ' The client's EventLog, with its first entry 0, comes from update 52 of the program (lanvoVan).
         Dim mand = IO.Path.Combine(Datenordner.Anlegen(), "hv01.mdb")
-        Dim con As New hvwDBCon.hvwDBConNET With {.pfad = mand}
-        con.abfrageAusführen("CREATE TABLE EventLog( EventNr INTEGER, EventUserNr INTEGER, EventUserName text(80), EventDatum text(25), EventProgramm text(80), EventType text(10), PRIMARY KEY( EventNr ))")
-        con.abfrageAusführen("INSERT INTO EventLog VALUES( 0, 0, 'BeginEvent', '01.01.2024 - 00:00:00', 'BeginEvent', 'BeginEvent')")
-        con.schließen()
         Dim info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadMand = mand, .UserNr = 5}
         info.AllgError.init(info)
 

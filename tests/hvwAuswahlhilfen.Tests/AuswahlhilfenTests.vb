@@ -92,8 +92,6 @@ Public Class AuswahlhilfenTests
     <Fact>
     Public Sub GespeicherterStandardfilter_GehtDemAufrufVor()
         Dim allg As New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
-        allg.abfrageAusführen("CREATE TABLE AuswahlhilfeFilter (FormID LONG, FilterID LONG, FilterTextID LONG, IstDefault YESNO, ComboIndex LONG, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (FormID, FilterID));")
-        allg.abfrageAusführen("CREATE TABLE AuswahlhilfeUserEinstellugnen (UserNr LONG, FormID LONG, FilterDefaultID LONG, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (UserNr, FormID));")
         allg.abfrageAusführen("INSERT INTO AuswahlhilfeFilter VALUES (82,2,17,0,2)")
         allg.abfrageAusführen("INSERT INTO AuswahlhilfeUserEinstellugnen VALUES (1,82,2)")
         Using dlg As New frmObjekte
@@ -105,14 +103,13 @@ Public Class AuswahlhilfenTests
         End Using
     End Sub
 
-    ' AdressStamm as the program's update 52 makes it (the columns the dialogs read).
+    ' Two addresses in the AdressStamm that the program's update 52 makes.
     Private Sub AdressenAnlegen()
-        mand.abfrageAusführen("CREATE TABLE AdressStamm (ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), AdrEndDatum DATE, PRIMARY KEY(ADRNummer))")
-        mand.abfrageAusführen("INSERT INTO AdressStamm VALUES (5, 'Huber', '', '', 'Ringstraße 5', 1010, 'Wien', '3', '', '', '', #12/31/2024#)")
-        mand.abfrageAusführen("INSERT INTO AdressStamm VALUES (6, 'Maier', '', '', 'Hauptstraße 1', 4020, 'Linz', '1', '', '', '', #00:00:00#)")
+        mand.abfrageAusführen("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRName3, ADRStrasse, ADRPLZ, ADROrt, ADRTuerNr, ADRStock, ADRStiege, ADRBlock, AdrEndDatum) VALUES (5, 'Huber', '', '', 'Ringstraße 5', 1010, 'Wien', '3', '', '', '', #12/31/2024#)")
+        mand.abfrageAusführen("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRName3, ADRStrasse, ADRPLZ, ADROrt, ADRTuerNr, ADRStock, ADRStiege, ADRBlock, AdrEndDatum) VALUES (6, 'Maier', '', '', 'Hauptstraße 1', 4020, 'Linz', '1', '', '', '', #00:00:00#)")
     End Sub
 
-    ' Date columns are shown as dd.MM.yyyy; Jet's zero date (30.12.1899) as "N/A".
+    ' Date columns are shown as dd.MM.yyyy; Jet's zero date (30.12.1899) as "N/A" (address 0, "Leerstand", comes with update 52).
     <Fact>
     Public Sub Adressen_DatumAlsText_NulldatumAlsNA()
         AdressenAnlegen()
@@ -120,7 +117,7 @@ Public Class AuswahlhilfenTests
             dlg.init(Info, True, 0, 0)
             Dim daten As String() = Nothing
             Zeigen(dlg, Sub(d) daten = d.getGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Name").Value & " " & r.Cells("AdrEndDatum").Value)).ToArray())
-            Assert.Equal({"Huber 31.12.2024", "Maier N/A"}, daten)
+            Assert.Equal({"Huber 31.12.2024", "Leerstand 31.12.2999", "Maier N/A"}, daten)
             Assert.Equal(5, dlg.ausgewählteObjNummer)
             Assert.Equal("Huber", dlg.ausgewählterName)
         End Using

@@ -132,7 +132,6 @@ Public Class BaStammTests
     <Fact>
     Public Sub Bankleitzahl_GeaenderterBicGehtInDieBankverbindungen()
         allg.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaBezeich, BaBIC) VALUES (20111, 'Erste Bank', 'GIBAATWW')")
-        mand.abfrageAusführen("CREATE TABLE BankverbindungProBn (BnBankObjNr LONG, BnBankBeNr LONG, BnBankBnNr LONG, BnBankIBAN TEXT(36), BnBankBIC TEXT(11), BnBankAuftraggeber TEXT(255), CONSTRAINT PrimaerSchluessel PRIMARY KEY (BnBankObjNr, BnBankBeNr, BnBankBnNr, BnBankIBAN));")
         mand.abfrageAusführen("INSERT INTO BnBankVerbind (EzObjNr, EzBeNr, EzBnNr, EzBankltz, EzBIC) VALUES (12, 1, 1, 20111, 'ALT'), (12, 2, 1, 32000, 'RLNWATWW')")
         mand.abfrageAusführen("INSERT INTO BankverbindungProBn (BnBankObjNr, BnBankBeNr, BnBankBnNr, BnBankIBAN, BnBankBIC) VALUES (12, 1, 1, 'AT1', 'ALT')")
         mand.abfrageAusführen("INSERT INTO AdDaten (AdNr, AdArtCode, AdBlz, AdBIC) VALUES (5, 1, '20111', 'ALT')")

@@ -21,11 +21,9 @@ Public Class ListenTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         ' The forms' errors go to the error report instead of a message box that would wait for a person.
         Info.AllgError.autoMail = True
-        Sql("INSERT INTO AllgEinstellungen VALUES (665, '" & ordner & "', 'Temp')",
+        Sql("UPDATE AllgEinstellungen SET AllgEinstWert = '" & ordner & "' WHERE AllgEinstNr = 665",
             "UPDATE AllgMandDaten SET MandName = 'Hausverwaltung Berger', MandIndBezKurz1 = 'VPI 2020', MandDVR = 0, MandNation = '', MandPlz = 1010, MandOrt = 'Wien'",
             "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjAnschrift, ObjPlz, ObjOrt, ObjGueltigBisDatum, ObjHvStatusDatum, ObjMonÜbKz) VALUES (12, 'Haus', 'Hauptstraße 1', '1010', 'Wien', '2099-12-31 00:00:00', '2024-03-01 00:00:00', 0)",
-            "CREATE TABLE AdressStamm(ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), " &
-            "ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
             "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2) VALUES (7, 'Maier', 'Anna')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeTuerNr, BeArt, BeFreiesFeld) VALUES (12, 1, 1, '3', 0, '')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr, BnAnredeSymbol) VALUES (12, 1, 1, 'Maier', 7, 0)",
@@ -73,7 +71,7 @@ Public Class ListenTests
     ' The object's own list text comes before the standard text.
     <Fact>
     Public Sub Unterschriftenliste_DrucktJedenBestandnehmerMitTür()
-        Sql("INSERT INTO TexteSys (TxtArt, TxtObjNr, TxtText) VALUES ('Namenslisten', 0, 'Standard')",
+        Sql("UPDATE TexteSys SET TxtText = 'Standard' WHERE TxtArt = 'Namenslisten' AND TxtObjNr = 0",
             "INSERT INTO TexteSys (TxtArt, TxtObjNr, TxtText) VALUES ('Namenslisten', 12, 'Versammlung Haus 12')")
         Using frm As New frmNamensliste With {.Art = frmNamensliste.FormArt.UnterschriftenListeHoch}
             Öffnen(frm)
@@ -112,7 +110,6 @@ Public Class ListenTests
         Sql("UPDATE ObjDaten SET ObjMikoBankltz = 32000, ObjMiKontoNr = '1234567'",
             "UPDATE BestandnehmerDaten SET BnBezugsDatum = '2020-01-01 00:00:00', BnAuszugsDatum = '1899-12-30 00:00:00', BnMwstProzent = 10, BnMwstAusweis = 1",
             "UPDATE BestandseinheitsDaten SET BeRestguth = 0",
-            "ALTER TABLE BnBankVerbind ADD COLUMN EzErwuenschtAm LONG",
             "INSERT INTO BnBankVerbind (EzObjNr, EzBeNr, EzBnNr, EzEinzugKz, EzName, EzIBAN, EzBIC, EzBelegNr, EzErwuenschtAm) VALUES (12, 1, 1, 1, 'Maier Anna', 'AT483200000012345864', 'RLNWATWW', 4, 0)",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
         Using frm As New frmEzListe
@@ -143,9 +140,7 @@ Public Class ListenTests
     ' The value protection of each tenant's item, with the client's name of the index.
     <Fact>
     Public Sub Indexdaten_DrucktDieWertsicherung()
-        Sql("CREATE TABLE BeWertsDaten(BeWsObjNr LONG, BeWsBeNr LONG, BeWsPoNr LONG, BeWsVariante LONG, BeWsIndexArt LONG, BeWsPrfMon LONG, BeWsLtztIndex CURRENCY, BeWsLtztIndexDatum DATE, BeWsTlProz CURRENCY, BeWsBlKz LONG, PRIMARY KEY(BeWsObjNr,BeWsBeNr,BeWsPoNr));",
-            "ALTER TABLE BeWertsDaten ADD COLUMN BeWsLimitBetr CURRENCY",
-            "INSERT INTO BeWertsDaten VALUES (12, 1, 1, 1, 1, 3, 105.4, '2024-03-01 00:00:00', 5, 0, 10)",
+        Sql("INSERT INTO BeWertsDaten (BeWsObjNr, BeWsBeNr, BeWsPoNr, BeWsVariante, BeWsIndexArt, BeWsPrfMon, BeWsLtztIndex, BeWsLtztIndexDatum, BeWsTlProz, BeWsBlKz, BeWsLimitBetr) VALUES (12, 1, 1, 1, 1, 3, 105.4, '2024-03-01 00:00:00', 5, 0, 10)",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
         Using frm As New frmIndexDaten
             Öffnen(frm)
@@ -172,7 +167,7 @@ Public Class ListenTests
     <Fact>
     Public Sub Stammblatt_DrucktBestandnehmerUndPosten()
         Sql("UPDATE ObjDaten SET ObjTypus = 0, ObjNutzflSchlNr = 1",
-            "INSERT INTO BeSchlDaten VALUES (12, 1, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 75.5)",
+            "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, 1, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 75.5)",
             "UPDATE BestandnehmerDaten SET BnBezugsDatum = '2020-01-01 00:00:00', BnAuszugsDatum = '1899-12-30 00:00:00', BnMwstProzent = 10, BnMwstAusweis = 1, BnVorschreibArtSymbol = 1, BnKautionBetrag = 0, BnKautionErlagKz = 0, BnKautionDatum = '1899-12-30 00:00:00'",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
         Using frm As New frmStammblatt

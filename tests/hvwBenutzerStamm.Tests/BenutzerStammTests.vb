@@ -3,8 +3,8 @@ Imports System.Threading
 Imports hvwDBCon
 Imports Xunit
 
-' Der Benutzerstamm, geöffnet wie im Hauptfenster (New, FormÖffnen). Die Benutzertabellen legt lanvoVans Update 52
-' (UserSettings Update 68, UserObjSperre Update 86) an: hier mit deren eigenen Anweisungen.
+' Der Benutzerstamm, geöffnet wie im Hauptfenster (New, FormÖffnen). Die Benutzertabellen mit dem ersten Benutzer 1001 und
+' den Programmen jeder Gruppe legt lanvoVans Update 52 an (UserSettings Update 68, UserObjSperre Update 86).
 Public Class BenutzerStammTests
     Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
@@ -14,15 +14,6 @@ Public Class BenutzerStammTests
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
-        allg.abfrageAusführen("CREATE TABLE UserPermissions( UserNr INTEGER, UserProgrammName varchar(80), UserProgrammGruppe varchar(10), UserBerechtigung text(12), PRIMARY KEY( UserNr, UserProgrammName, UserProgrammGruppe))")
-        allg.abfrageAusführen("ALTER TABLE UserPermissions ADD COLUMN UserListenIndex INTEGER")
-        allg.abfrageAusführen("CREATE TABLE UserDaten( UserNr INTEGER, UserName text(80), UserPass text(255), UserMandanten text(255), UserGueltigBis DATE DEFAULT '31.12.2099', UserAnrede text(5), UserStrasse text(100), UserLand text(40), UserPLZ INTEGER, UserOrt text(40), UserTelefonNr text(25), UserMobilNr text(25), UserFaxNr text(25), UserEmail text(100), UserKZ text(4), UserAbteilung text(40), UserPersNr INTEGER, UserSprache text(40), PRIMARY KEY(UserNr))")
-        allg.abfrageAusführen("CREATE TABLE UserSettings (UserNr LONG,  UserEinstNr LONG, UserEinstText TEXT(255), UserEinstWert TEXT(255),  CONSTRAINT PrimaerSchluessel  PRIMARY KEY (UserNr, UserEinstNr))")
-        allg.abfrageAusführen("CREATE TABLE UserObjSperre (UserNr LONG, UserMandant LONG, UserObjektNrSperre LONG, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (UserNr, UserMandant, UserObjektNrSperre));")
-        allg.abfrageAusführen("INSERT INTO UserDaten VALUES(1001, 'H', '0216', ',1,2,3,4,5,6,7,8,9,10,11,12,', '31.12.2099', '0', NULL, 'Österreich', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 'Deutsch')")
-        allg.abfrageAusführen("INSERT INTO UserPermissions VALUES(0, 'Benutzerstamm', 'admin', 'Vollzugriff', 0)")
-        allg.abfrageAusführen("INSERT INTO UserPermissions VALUES(0, 'Firmenstamm', 'admin', 'Vollzugriff', 1)")
-        allg.abfrageAusführen("INSERT INTO UserPermissions VALUES(0, 'Objektstamm', 'stamm', 'Vollzugriff', 2)")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -114,7 +105,9 @@ Public Class BenutzerStammTests
         Using frm = Öffnen()
             CType(Feld(frm, "radAdmin"), RadioButton).PerformClick()
             CType(Feld(frm, "optNurLesen"), RadioButton).Checked = True
-            Assert.Equal({"Benutzerstamm|Nur Lesen", "Firmenstamm|Nur Lesen"}, Werte("SELECT UserProgrammName, UserBerechtigung FROM UserPermissions WHERE UserNr = 1001 ORDER BY UserProgrammName"))
+            Dim gruppe = Werte("SELECT UserProgrammName FROM UserPermissions WHERE UserNr = 0 AND UserProgrammGruppe = 'admin' ORDER BY UserProgrammName")
+            Assert.Contains("Firmenstamm", gruppe)
+            Assert.Equal(gruppe.Select(Function(n) n & "|Nur Lesen"), Werte("SELECT UserProgrammName, UserBerechtigung FROM UserPermissions WHERE UserNr = 1001 ORDER BY UserProgrammName"))
         End Using
     End Sub
 

@@ -136,9 +136,8 @@ Public Class BildkontenTests
     ' In the sub-administration the object number is the address number of the sub-landlord.
     <Fact>
     Public Sub SubVerwaltung_AdressnummerAlsObjekt()
-        Sql("CREATE TABLE SubObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency, BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuSubObjNr long)",
-            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoAbschlArt) VALUES (2024, '4000', 'Mieterlöse', 1)",
-            "INSERT INTO SubObjKanzleiBuchungen2024 VALUES (77, '4000', '2024-06-01 00:00:00', 5, 1, 400, 'H', 0, 'Sammelbuchung', '', '2000', 12)")
+        Sql("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoAbschlArt) VALUES (2024, '4000', 'Mieterlöse', 1)",
+            "INSERT INTO SubObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuUstBetrag, BuText1, BuText2, BuGegKontoNr, BuSubObjNr) VALUES (77, '4000', '2024-06-01 00:00:00', 5, 1, 400, 'H', 0, 'Sammelbuchung', '', '2000', 12)")
         Using frm As New frmSubSachkontenBildkonto(Info, 77)
             Dim grd = Zeigen(frm, ktoNr:=4000)
             Assert.Equal({"Sammelbuchung"}, Spalte(grd, "colText"))

@@ -34,15 +34,13 @@ Public Class BkAbrTests
             " Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));",
             "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuSHVorzeichen, BuArt, BuHerkunft, BuText1) VALUES (12, '4000', '2024-03-01 00:00:00', 1, 1, 1000, 'S', -1, '10', 1, 'Wasserwerk')",
             "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuSHVorzeichen, BuArt, BuHerkunft, BuText1) VALUES (12, '4500', '2024-06-30 00:00:00', 2, 1, 900, 'H', 1, '10', 1, 'Akonto')")
-        ' Updates 52 and 108 of the program (lanvoVan) make AdressStamm.
-        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "INSERT INTO AdressStamm VALUES(1, 'Maier', '', '', 'Hauptstraße 1', 'A', 1010, 'Wien', '1', '', '', '', '', '', '', '', '', 1, #12/31/2999#)",
-            "INSERT INTO AdressStamm VALUES(2, 'Huber', '', '', 'Hauptstraße 1', 'A', 1010, 'Wien', '2', '', '', '', '', '', '', '', '', 2, #12/31/2999#)")
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRName3, ADRStrasse, ADRNation, ADRPLZ, ADROrt, ADRTuerNr, ADRStock, ADRStiege, ADRBlock, ADRTelefonNr, ADRMobilNr, ADRFaxNr, ADREmail, ADRHomepage, AdrAnredeSymbol, AdrEndDatum) VALUES (1, 'Maier', '', '', 'Hauptstraße 1', 'A', 1010, 'Wien', '1', '', '', '', '', '', '', '', '', 1, #12/31/2999#)",
+            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRName3, ADRStrasse, ADRNation, ADRPLZ, ADROrt, ADRTuerNr, ADRStock, ADRStiege, ADRBlock, ADRTelefonNr, ADRMobilNr, ADRFaxNr, ADREmail, ADRHomepage, AdrAnredeSymbol, AdrEndDatum) VALUES (2, 'Huber', '', '', 'Hauptstraße 1', 'A', 1010, 'Wien', '2', '', '', '', '', '', '', '', '', 2, #12/31/2999#)")
         For Each be In {"1, 'Maier', 60", "2, 'Huber', 40"}
             Dim t = be.Split(","c)
             Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeStrasse, BeTuerNr, BePlz, BeOrt, BeTypus, BeArt, BeGueltigAbDatum) VALUES (12, " & t(0) & ", 1, 'Hauptstraße 1', '" & t(0) & "', '1010', 'Wien', 1, 1, '2000-01-01 00:00:00')",
                 "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnName2, BnMwstProzent, BnBezugsDatum, BnAuszugsDatum, BnEmailVersandJN, AdrNr, BnVorschreibArtSymbol) VALUES (12, " & t(0) & ", 1, " & t(1) & ", '', 10, '2000-01-01 00:00:00', '1899-12-30 00:00:00', 0, " & t(0) & ", 1)",
-                "INSERT INTO BeSchlDaten VALUES (12, " & t(0) & ", 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', " & t(2) & ")")
+                "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, " & t(0) & ", 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', " & t(2) & ")")
         Next
     End Sub
 
@@ -290,9 +288,7 @@ Public Class BkAbrTests
     <Fact>
     Public Sub ErgebnisInVorschreibung_UnterDemPostenDesMwstSatzes()
         Ergebnis(10, 1, 1001, 10, "-60")
-        ' Update 76 of the program (lanvoVan) adds the log date to the prescriptions.
-        Sql("ALTER TABLE Vorschreibungen ADD COLUMN VoPoLogDatum DATE",
-            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoArtKennz, PoMwstProz, PoVarKz) VALUES (41, 'BK-Ergebnis 10%', 32, 10, 0)",
+        Sql("INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoArtKennz, PoMwstProz, PoVarKz) VALUES (41, 'BK-Ergebnis 10%', 32, 10, 0)",
             "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum) VALUES (12, 41, '2000-01-01 00:00:00', '2099-12-31 00:00:00')")
         Using frm As New frmBkAbrVorschr
             Öffnen(frm)

@@ -66,7 +66,6 @@ Public Class hvwDBConTests
     <Fact>
     Public Sub DeleteSternFrom()
         mand.abfrageAusführen("INSERT INTO AllgEinstellungen VALUES (690, '1', 'bleibt')")
-        mand.abfrageAusführen("INSERT INTO AllgEinstellungen VALUES (500, '0', 'weg')")
         mand.abfrageAusführen("DELETE * FROM AllgEinstellungen WHERE AllgEinstNr <> 690")
         Assert.Equal(690, mand.abfrageAusführen("SELECT AllgEinstNr FROM AllgEinstellungen").Rows(0)(0))
     End Sub

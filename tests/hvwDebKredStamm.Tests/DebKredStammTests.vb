@@ -19,10 +19,7 @@ Public Class DebKredStammTests
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         AddHandler Application.Idle, AddressOf Benutzer
-        ' Updates 52 and 108 of the program (lanvoVan) make AdressStamm.
-        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "ALTER TABLE AdressStamm ADD COLUMN AdrSubBnSammelkonto TEXT(10)",
-            "INSERT INTO AdressStamm VALUES(7,'Maier', '', '', 'Hauptstraße 1', 'A', 4020, 'Linz', '', '', '', '', '', '', '', '', '', 1, #12/31/2999#, '')",
+        Sql("INSERT INTO AdressStamm VALUES(7,'Maier', '', '', 'Hauptstraße 1', 'A', 4020, 'Linz', '', '', '', '', '', '', '', '', '', 1, #12/31/2999#, '')",
             "INSERT INTO AdDaten (AdNr, AdArtCode, AdrNr, AdName, AdEinzugCode, AdSoftwartIntervallHV, AdSoftwartIntervallHB, AdMahnUnterdrücken, AdAnmerkungSymbol, AdAnrKz, AdKontoTypus) VALUES (4711, 2, 7, 'Maier', 1, 0, 0, 0, 0, 1, 0)")
     End Sub
 

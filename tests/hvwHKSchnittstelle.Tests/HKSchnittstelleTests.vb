@@ -21,12 +21,8 @@ Public Class HKSchnittstelleTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
         Call New RegReader.RegReader().RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDokPath", ordner & "\Dok\", "REG_SZ")
-        For Each u As lanvoVan.Update In {New lanvoVan.Update69, New lanvoVan.Update73}
-            u.init(Info)
-            u.update()
-        Next
-        Sql(mand, "CREATE TABLE AdressStamm(ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), " &
-            "ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
+        ' Update 69 set the interface's folders under the document folder of its run; here they follow the test's (HVWDokPath).
+        Sql(mand, "DELETE FROM AllgEinstellungen WHERE AllgEinstNr IN (403, 404)",
             "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRStrasse, ADRPLZ, ADROrt) VALUES (7, 'Maier', 'Anna', 'Gasse 3', 1020, 'Wien')",
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt) VALUES (12, 'Hauptstraße 1', '1010', 'Wien')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr) VALUES (12, 1)",

@@ -61,7 +61,7 @@ Public Class HeHonorarTests
     <Fact>
     Public Sub Honorarrechnung_FesterBetragMitUst()
         Objekt(12, 3, "0", "100", "0")
-        Sql("INSERT INTO TexteSys (TxtNr, TxtArt, TxtObjNr, TxtText) VALUES (1, 'HonRechnungen', 0, 'Allgemein'), (2, 'HonRechnungen', 12, 'Verwaltung Haus 12')")
+        Sql("INSERT INTO TexteSys (TxtNr, TxtArt, TxtObjNr, TxtText) VALUES (11, 'HonRechnungen', 0, 'Allgemein'), (12, 'HonRechnungen', 12, 'Verwaltung Haus 12')")
         Assert.Collection(Drucken(), Sub(z) Assert.StartsWith("0012;Eigentümer 12;06.2024;100,00;100,00;100,00;20%;20,00;120,00;Verwaltung Haus 12;Honorarrechnung", z))
     End Sub
 

@@ -18,14 +18,7 @@ Public Class HeStammTests
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         AddHandler Application.Idle, AddressOf Meldung
-        ' Tables and columns of the program's updates 52, 53, 57, 66, 71 and 72 (lanvoVan).
-        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "ALTER TABLE HauseigentümerDaten ADD COLUMN HeVersteuerungsKz INTEGER",
-            "ALTER TABLE HauseigentümerDaten ADD COLUMN HeEmailVersandJN LONG",
-            "ALTER TABLE HeBeiblJahresDaten ADD COLUMN HeInstJahre LONG",
-            "ALTER TABLE HeBeiblJahresDaten ADD COLUMN HeInstAnfJahr LONG",
-            "CREATE TABLE Anruflisten  (AnrufID LONG, AnrufBetreff TEXT(255), AnrufAdrNr LONG, AnrufBetreuer TEXT(255), AnrufDatum DATE, AnrufBeginn DATE, AnrufEnde DATE, AnrufKommentar MEMO, AnrufObjNr LONG, AnrufAufrufArt LONG, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (AnrufID));",
-            "INSERT INTO AdressStamm VALUES(7,'Maier', '', '', 'Hauptstraße 1', 'A', 4020, 'Linz', '', '', '', '', '', '', '', 'maier@example.at', '', 1, #12/31/2999#)",
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRName3, ADRStrasse, ADRNation, ADRPLZ, ADROrt, ADRTuerNr, ADRStock, ADRStiege, ADRBlock, ADRTelefonNr, ADRMobilNr, ADRFaxNr, ADREmail, ADRHomepage, AdrAnredeSymbol, AdrEndDatum) VALUES (7,'Maier', '', '', 'Hauptstraße 1', 'A', 4020, 'Linz', '', '', '', '', '', '', '', 'maier@example.at', '', 1, #12/31/2999#)",
             "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjLtztBeiblJahr) VALUES (1, 'Haus 1', 2023)",
             "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, AdrNr, HeFinanzamtskz, HeAfaArt, HeEmailVersandJN, HeAnredeSymbol) VALUES (1, 1, 'Huber', 0, 0, 0, 0, 0)",
             "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, AdrNr, HeFinanzamtskz, HeAfaArt, HeEmailVersandJN, HeAnredeSymbol) VALUES (1, 2, 'Berger', 0, 0, 0, 0, 0)")

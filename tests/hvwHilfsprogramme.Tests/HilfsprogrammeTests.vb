@@ -10,7 +10,7 @@ Public Class HilfsprogrammeTests
     Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
     Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadDoc = ordner & "\hvwdok.mdb",
-        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .DBVersion = 51, .NotifyService = New NotifyIcon}
+        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .DBVersion = 117, .NotifyService = New NotifyIcon}
     Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
     Private ReadOnly host As New Form
     ' What the message boxes said (each answered Yes, or closed).
@@ -19,14 +19,8 @@ Public Class HilfsprogrammeTests
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         AddHandler Application.Idle, AddressOf Antworten
-        ' Updates 52, 54, 74 and 91 of the program (lanvoVan) make the deletion log and tables that a deletion takes along;
-        ' the booking year's table as the program makes it.
-        Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency, BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer, BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));",
-            "CREATE TABLE ObjLoeschung( LoeObjNr INTEGER, LoeBeNr INTEGER, LoeDatum DATE, UserName text(80), ComputerName text(80), PRIMARY KEY( LoeDatum ))",
-            "ALTER TABLE ObjLoeschung ADD COLUMN LoeObjMonStatus DATE",
-            "ALTER TABLE ObjLoeschung ADD COLUMN LoeKz TEXT(5)",
-            "CREATE TABLE BeWertsDaten(BeWsObjNr LONG, BeWsBeNr LONG, BeWsPoNr LONG, BeWsVariante LONG, BeWsIndexArt LONG, BeWsPrfMon LONG, BeWsLtztIndex CURRENCY, BeWsLtztIndexDatum DATE, BeWsTlProz CURRENCY, BeWsBlKz LONG, PRIMARY KEY(BeWsObjNr,BeWsBeNr,BeWsPoNr));",
-            "CREATE TABLE HeHonorare (HEHObjNr LONG, HEHBkHonorarArt LONG, HEHTypBK LONG, HEHBkAbDatum DATE, HEHBkHonorarBetr CURRENCY, HEHHeHonorarArt LONG, HEHTypHe LONG, HEHHEAbDatum DATE, HEHHeHonorarProz CURRENCY, HEHObjHeHonorarBetr CURRENCY, HEHObjHeHonorarBttoBetr CURRENCY,  CONSTRAINT PrimaerSchluessel  PRIMARY KEY (HEHObjNr,  HEHBkHonorarArt, HEHTypBK, HEHBkAbDatum,  HEHHeHonorarArt, HEHTypHe, HEHHEAbDatum));")
+        ' The booking year's table as the program makes it.
+        Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency, BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer, BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -61,12 +55,8 @@ Public Class HilfsprogrammeTests
         End Using
     End Function
 
-    ' The address register as updates 52, 87 and 108 of the program (lanvoVan) make it.
+    ' Addresses in the address register that update 52 of the program (lanvoVan) makes.
     Private Sub Adressstamm(ParamArray adressen() As String)
-        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "ALTER TABLE AdressStamm ADD COLUMN AdrSubBnSammelkonto TEXT(10)",
-            "CREATE TABLE AdressStamm_InaktiveAdr( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(25), ADRMobilNr text(25), ADRFaxNr text(25), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, AdrMergedWithAdrNr LONG, PRIMARY KEY(ADRNummer))",
-            "ALTER TABLE AdressStamm_InaktiveAdr ADD COLUMN AdrSubBnSammelkonto TEXT(10)")
         Sql(adressen.Select(Function(a) "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol, AdrEndDatum) VALUES (" & a & ", 0, #12/31/2999#)").ToArray)
     End Sub
 
@@ -264,9 +254,7 @@ Public Class HilfsprogrammeTests
     <Fact>
     Public Sub MonatsUeberleitung_Ruecksetzen()
         Info.Monatsstatus = #4/1/2024#
-        ' Update 79 of the program (lanvoVan) adds the time of the last run.
-        Sql("ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbDurchfZeit TEXT(8)",
-            "UPDATE AllgMandDaten SET MandMonStatusDatum = #4/1/2024#",
+        Sql("UPDATE AllgMandDaten SET MandMonStatusDatum = #4/1/2024#",
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjHvStatusDatum, ObjGueltigAbDatum, ObjGueltigBisDatum, ObjLtztMonÜbVerarbDurchfDatum) VALUES (1, 'Gasse 1', #4/1/2024#, #1/1/2020#, #00:00:00#, #3/31/2024#)",
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjHvStatusDatum, ObjGueltigAbDatum, ObjGueltigBisDatum) VALUES (2, 'Gasse 2', #4/1/2024#, #1/1/2020#, #00:00:00#)",
             "INSERT INTO BhJahresDaten (BhJahr, BhJournalNr, BhJournalÜbSpezifikation, BhJournalArt, BhJournaldatum, BhJournalObjNr) VALUES (2024, 4, 'Monatswechsel 02.2024', 10, #2/29/2024#, 1)",
@@ -289,10 +277,7 @@ Public Class HilfsprogrammeTests
     ' The rolled posting of the object's month status goes, with its charges; the original posting runs on again.
     <Fact>
     Public Sub Rollung_Zuruecksetzen()
-        ' Updates 52 and 67 of the program (lanvoVan) add the rolling columns.
-        Sql("ALTER TABLE Vorschreibungen ADD COLUMN VoRollNr LONG",
-            "ALTER TABLE ObjEntgPoDaten ADD COLUMN ObjPoRollOrigPoNr LONG",
-            "INSERT INTO ObjDaten (ObjNummer, ObjHvStatusDatum) VALUES (1, #3/1/2024#)",
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjHvStatusDatum) VALUES (1, #3/1/2024#)",
             "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoRollOrigPoNr) VALUES (1, 101, #3/1/2024#, 1)",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum, VoPoBnNr) VALUES (1, 1, 1, 100, #1/1/2024#, #2/29/2024#, 1)",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum, VoPoBnNr, VoRollNr) VALUES (1, 1, 101, 100, #3/1/2024#, #12/31/2099#, 1, 1)")

@@ -27,8 +27,7 @@ Public Class InternetExportTests
         Dim reg As New RegReader.RegReader
         reg.RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDATPath", ordner & "\", "REG_SZ")
         reg.RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDokPath", ordner & "\Dok\", "REG_SZ")
-        For Each befehl In {"CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-                            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (10, 'Huber Anna', 'Hauptstraße 1', 1010, 'Wien')",
+        For Each befehl In {"INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (10, 'Huber Anna', 'Hauptstraße 1', 1010, 'Wien')",
                             "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (11, 'Maier Karl', 'Hauptstraße 1', 1010, 'Wien')",
                             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt) VALUES (1, 'Hauptstraße 1', '1010', 'Wien')",
                             "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, AdrNr) VALUES (1, 1, 10)",
@@ -102,7 +101,7 @@ Public Class InternetExportTests
         Dim port = FreierPort()
         ftpServer = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -w -d """ & ftpOrdner & """ -u hv -P ftpgeheim") With {.UseShellExecute = False, .RedirectStandardError = True})
         WarteAufPort(port)
-        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO InternetExportSettings VALUES ('SQLite3', 'localhost', '0', 'hv', '" & Verschlüsselt("sqlgeheim") & "', '" & portal & "', 'localhost:" & port & "', 'hv', '" & Verschlüsselt("ftpgeheim") & "', 'portal.example')")
+        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("UPDATE InternetExportSettings SET IESQLProvider = 'SQLite3', IESQLHost = 'localhost', IESQLPort = 0, IESQLUser = 'hv', IESQLPasswort = '" & Verschlüsselt("sqlgeheim") & "', IESQLDatabase = '" & portal & "', IEHost = 'localhost:" & port & "', IEUser = 'hv', IEPasswort = '" & Verschlüsselt("ftpgeheim") & "', IEWebpage = 'portal.example'")
         Dim dok = Directory.CreateDirectory(Path.Combine(ordner, "Dok", "1", "1", "HE", "1"))
         File.WriteAllText(Path.Combine(dok.FullName, "Abrechnung.pdf"), "PDF")
 

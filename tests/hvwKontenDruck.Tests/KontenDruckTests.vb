@@ -22,8 +22,6 @@ Public Class KontenDruckTests
         Info.AllgError.autoMail = True
         Sql("UPDATE AllgMandDaten SET MandName = 'Hausverwaltung Berger', MandDVR = 0, MandNation = '', MandPlz = 1010, MandOrt = 'Wien'",
             "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjAnschrift, ObjPlz, ObjOrt) VALUES (12, 'Haus', 'Hauptstraße 1', '1010', 'Wien')",
-            "CREATE TABLE AdressStamm(ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), " &
-            "ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
             "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRStrasse, ADRPLZ, ADROrt) VALUES (7, 'Maier', 'Anna', 'Gasse 3', 1020, 'Wien')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeAktuellSubBnNr, BeArt) VALUES (12, 1, 2, 1, 0)",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr, BnMahnstufe) VALUES (12, 1, 2, 'Maier', 7, 1)")
@@ -229,8 +227,7 @@ Public Class KontenDruckTests
     ' In the sub-administration the number is the landlord's address, and its name heads the statement.
     <Fact>
     Public Sub SubverwaltungKontoauszug_MitAdressname()
-        Sql("CREATE TABLE SubObjKanzleiSalden  (SsJJ LONG, SsObjNr LONG, SsKontoNr TEXT(10), SsBuNr LONG, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (SsJJ, SsObjNr, SsKontoNr));",
-            "INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (12, 'Vermieterin Kurz')")
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (12, 'Vermieterin Kurz')")
         Sachkonto("SubObjKanzleiBuchungen", "SubObjKanzleiSalden")
         Using frm As New frmSachkonten With {.sachKontenDruckArt = frmSachkonten.SachkontenArt.SubVerwaltung}
             Öffnen(frm)

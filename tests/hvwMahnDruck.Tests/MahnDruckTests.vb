@@ -20,14 +20,9 @@ Public Class MahnDruckTests
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         Info.AllgError.autoMail = True
-        ' AdressStamm and Firmenlogos with the statements of the program's database updates (52, 92).
-        Sql("CREATE TABLE AdressStamm(ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), " &
-            "ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "CREATE TABLE Firmenlogos (BriefKopfID LONG, BriefKopfMandNr LONG, BriefKopfObjNr LONG, BriefKopfPfad TEXT(255), BriefKopfDateiname TEXT(255), BriefKopfBildFullPfad Text(255), " &
-            "BriefKopfBildAlign LONG, BriefKopfBildXPosition LONG, BriefKopfBildYPosition LONG, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BriefKopfID));",
-            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (7, 'Maier Anna', 'Hauptstraße 1', 1010, 'Wien')",
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (7, 'Maier Anna', 'Hauptstraße 1', 1010, 'Wien')",
             "UPDATE AllgMandDaten SET MandMahnSpesen = 5",
-            "INSERT INTO TexteSys (TxtNr, TxtArt, TxtObjNr, TxtText) VALUES (1, 'Mahnstufe1', 0, 'Standard'), (2, 'Mahnstufe1', 12, 'Bitte zahlen Sie'), (3, 'Mahnstufe3', 0, 'Letzte Mahnung'), (4, 'MahnFixtext', 0, 'Fixteil')")
+            "INSERT INTO TexteSys (TxtNr, TxtArt, TxtObjNr, TxtText) VALUES (11, 'Mahnstufe1', 0, 'Standard'), (12, 'Mahnstufe1', 12, 'Bitte zahlen Sie'), (13, 'Mahnstufe3', 0, 'Letzte Mahnung'), (14, 'MahnFixtext', 0, 'Fixteil')")
         Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
     End Sub
 

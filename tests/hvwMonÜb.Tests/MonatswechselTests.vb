@@ -18,18 +18,14 @@ Public Class MonatswechselTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
         Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO KatSaetze (KatDatum, KatASatz) VALUES (#1/1/2020#, 4.47)")
-        ' The year's booking tables as "Neues Buchungsjahr erstellen" (hvwJahrÜb) and the fee table as update 74 (lanvoVan) create them.
-        For Each t In {"ObjKanzleiBuchungen2024 (", "SubObjKanzleiBuchungen2024 (BuSubObjNr long, "}
+        ' The year's booking table as "Neues Buchungsjahr erstellen" (hvwJahrÜb) creates it (the sub-administration's comes with update 108).
+        For Each t In {"ObjKanzleiBuchungen2024 ("}
             mand.abfrageAusführen("CREATE TABLE " & t & "BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
                 " BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer," &
                 " BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, " &
                 "CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
         Next
-        mand.abfrageAusführen("CREATE TABLE HeHonorare (HEHObjNr LONG, HEHBkHonorarArt LONG, HEHTypBK LONG, HEHBkAbDatum DATE, HEHBkHonorarBetr CURRENCY, HEHHeHonorarArt LONG, HEHTypHe LONG, " &
-                              "HEHHEAbDatum DATE, HEHHeHonorarProz CURRENCY, HEHObjHeHonorarBetr CURRENCY, HEHObjHeHonorarBttoBetr CURRENCY)")
-        ' Update 52 of the program (lanvoVan) makes AdressStamm.
-        For Each befehl In {"CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-                         "INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (7, 'Huber')",
+        For Each befehl In {"INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (7, 'Huber')",
                          "UPDATE AllgMandDaten SET MandMonStatusDatum = #3/1/2024#",
                          "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum, ObjMonÜbKz, ObjAuslSperr, ObjTypus, ObjBuKonto1) VALUES (1, 'Hauptstraße 1', #3/1/2024#, 0, 0, 0, '2300')",
                          "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt, BeTypus, BeRestguth, BeAktuellBnNr) VALUES (1, 3, 0, 0, 0, 1)",

@@ -16,9 +16,6 @@ Public Class NeueAdresseTests
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         AddHandler Application.Idle, AddressOf Dialog
-        ' Updates 52 and 108 of the program (lanvoVan) make AdressStamm.
-        mand.abfrageAusführen("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))")
-        mand.abfrageAusführen("ALTER TABLE AdressStamm ADD COLUMN AdrSubBnSammelkonto TEXT(10)")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -57,11 +54,12 @@ Public Class NeueAdresseTests
         Assert.True(strasseGesperrt)
     End Sub
 
-    ' Cancelling the new address (and confirming) returns nothing and removes the address again.
+    ' Cancelling the new address (and confirming) returns nothing and removes the address again (0 and 999999 are the
+    ' placeholders of updates 52 and 81).
     <Fact>
     Public Sub NeueAdresse_Abbruch_GibtNichtsUndLoeschtSie()
         benutzer = Sub(d) d.tscmdAbbruch.PerformClick()
         Assert.Null(mdlNeueAdresse.NeueAdresseAnlegen(Info, Nothing, frmBaseNeuAnlage.StammKz.Kreditor, True, False, -1))
-        Assert.Equal(0, mand.abfrageAusführen("SELECT * FROM AdressStamm").Rows.Count)
+        Assert.Equal(0, mand.abfrageAusführen("SELECT * FROM AdressStamm WHERE ADRNummer BETWEEN 1 AND 999998").Rows.Count)
     End Sub
 End Class

@@ -58,7 +58,7 @@ Public Class PoSlStammTests
             inp.Text = "Lift"
             inp.DataBindings(0).WriteValue()
             frm.tscmdSpeichern_Click(Nothing, Nothing)
-            Assert.Equal({"1|Hauptmiete|99|1|9999", "5|Lift|99|1|9999"}, Zeilen("SELECT PoNr, PoBezeichnung, PoMwstProz, PoArtKennz, PoBkBlockPos FROM AllgPostenDaten ORDER BY PoNr"))
+            Assert.Equal({"1|Hauptmiete|99|1|9999", "5|Lift|99|1|9999"}, Zeilen("SELECT PoNr, PoBezeichnung, PoMwstProz, PoArtKennz, PoBkBlockPos FROM AllgPostenDaten WHERE PoNr < 989 ORDER BY PoNr"))
         End Using
     End Sub
 
@@ -75,20 +75,19 @@ Public Class PoSlStammTests
             frm.tscmdNextDS_Click(Nothing, Nothing)
             Beantworten("MessageBoxForm", "Yes")
             frm.tscmdLoeschen_Click(Nothing, Nothing)
-            Assert.Equal({"1"}, Zeilen("SELECT PoNr FROM AllgPostenDaten"))
+            Assert.Equal({"1"}, Zeilen("SELECT PoNr FROM AllgPostenDaten WHERE PoNr < 989"))
             Assert.Equal("1", Text(frm, "SelPoNr"))
         End Using
     End Sub
 
-    ' Items 989 to 999 are the program's own: shown, but not to be edited.
+    ' Items 989 to 999 are the program's own (updates 67 and 99 make them): shown, but not to be edited.
     <Fact>
     Public Sub Posten_989Bis999NurLesen()
         Posten(988, "Eigener")
-        Posten(990, "Intern")
         Using frm = Öffnen(Of frmPoStamm)()
             Assert.True(frm.Controls.Find("inpPoBezeichnung", True)(0).Enabled)
             frm.tscmdNextDS_Click(Nothing, Nothing)
-            Assert.Equal("990", Text(frm, "SelPoNr"))
+            Assert.Equal("989", Text(frm, "SelPoNr"))
             Assert.False(frm.Controls.Find("inpPoBezeichnung", True)(0).Enabled)
             Assert.False(frm.tscmdLoeschen.Enabled)
         End Using

@@ -21,9 +21,7 @@ Public Class SubBnTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         Info.NotifyService = New NotifyIcon
         Info.Zugriffsrecht.SubBestandnehmer = hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff
-        ' AdressStamm as the program's update 52 creates it.
-        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol) VALUES (7, 'Huber', 'Anna', 'Ring 12/3', 1010, 'Wien', 1)",
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol) VALUES (7, 'Huber', 'Anna', 'Ring 12/3', 1010, 'Wien', 1)",
             "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol) VALUES (8, 'Maier', 'Karl', 'Gasse 1', 1020, 'Wien', 0)",
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjHvStatusDatum, ObjGueltigAbDatum, ObjGueltigBisDatum, ObjBuKonto1) VALUES (12, 'Ring 12', '1010', 'Wien', '2024-03-01 00:00:00', '2000-01-01 00:00:00', '2099-12-31 00:00:00', '200000')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt, BeAktuellBnNr, BeAktuellSubBnNr) VALUES (12, 3, 1, 1, 1)",

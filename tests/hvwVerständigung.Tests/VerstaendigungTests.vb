@@ -24,12 +24,8 @@ Public Class VerstaendigungTests
         Dim reg As New RegReader.RegReader
         reg.RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDATPath", ordner & "\", "REG_SZ")
         reg.RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDokPath", ordner & "\Dok", "REG_SZ")
-        ' Updates 52, 66 and 67 of the program (lanvoVan) and the update that makes the extra texts.
-        Sql("INSERT INTO AllgEinstellungen VALUES (665, '" & ordner & "', 'Temp')",
-            "CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "CREATE TABLE EmailProtokoll (EmProAdrNr LONG,  EmProObjNr LONG, EmProBeNr LONG, EmProBnNr LONG,  EmProBnName TEXT(80), EmProMail TEXT (100), EmProSendeDatum DATE, EmProDateiName Text(255),  CONSTRAINT PrimaerSchluessel  PRIMARY KEY (EmProAdrNr, EmProSendeDatum, EmProDateiName))",
-            "ALTER TABLE EmailProtokoll ADD COLUMN EmProAdressArt LONG",
-            "INSERT INTO AdressStamm VALUES(7, 'Maier', '', '', 'Hauptstraße 1', 'A', 4020, 'Linz', '', '', '', '', '', '', '', 'maier@example.at', '', 1, #12/31/2999#)",
+        Sql("UPDATE AllgEinstellungen SET AllgEinstWert = '" & ordner & "' WHERE AllgEinstNr = 665",
+            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRName3, ADRStrasse, ADRNation, ADRPLZ, ADROrt, ADRTuerNr, ADRStock, ADRStiege, ADRBlock, ADRTelefonNr, ADRMobilNr, ADRFaxNr, ADREmail, ADRHomepage, AdrAnredeSymbol, AdrEndDatum) VALUES (7, 'Maier', '', '', 'Hauptstraße 1', 'A', 4020, 'Linz', '', '', '', '', '', '', '', 'maier@example.at', '', 1, #12/31/2999#)",
             "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjTypus, ObjHvStatusDatum, ObjMiKontoNr, ObjMikoBankltz, ObjMiIBAN, ObjMiBIC) VALUES (1, 'Haus 1', 0, #3/1/2024#, '12345', '20111', 'AT611904300234573201', 'BKAUATWW')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeTypus, BeArt, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 3, 0, 0, 'Gasse 2', '4', '4020', 'Linz')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr, BnBezugsDatum, BnAuszugsDatum, BnMwstProzent, BnMwstAusweis, BnVorschreibArtSymbol, BnEmailVersandJN) VALUES (1, 3, 1, 'Maier', 7, #1/1/2020#, #12/31/2999#, 10, 1, 1, 1)",
@@ -100,8 +96,8 @@ Public Class VerstaendigungTests
     ' The reprint of the e-mail log lists what went out in the chosen month.
     <Fact>
     Public Sub EmailProtokollNachdrucken_DrucktDieMailsDesMonats()
-        Sql("INSERT INTO EmailProtokoll VALUES (7, 1, 3, 1, 'Maier', 'maier@example.at', #3/5/2024#, 'Verst_0001-0003-01_03_2024.pdf', 3)",
-            "INSERT INTO EmailProtokoll VALUES (7, 1, 3, 1, 'Maier', 'maier@example.at', #5/5/2024#, 'Verst_0001-0003-01_05_2024.pdf', 3)")
+        Sql("INSERT INTO EmailProtokoll (EmProAdrNr, EmProObjNr, EmProBeNr, EmProBnNr, EmProBnName, EmProMail, EmProSendeDatum, EmProDateiName, EmProAdressArt) VALUES (7, 1, 3, 1, 'Maier', 'maier@example.at', #3/5/2024#, 'Verst_0001-0003-01_03_2024.pdf', 3)",
+            "INSERT INTO EmailProtokoll (EmProAdrNr, EmProObjNr, EmProBeNr, EmProBnNr, EmProBnName, EmProMail, EmProSendeDatum, EmProDateiName, EmProAdressArt) VALUES (7, 1, 3, 1, 'Maier', 'maier@example.at', #5/5/2024#, 'Verst_0001-0003-01_05_2024.pdf', 3)")
         Using frm = Öffnen(New hvwVerständigung.frmEmailProtokollDruck, "Email-Protokoll nachdrucken")
             CType(Feld(frm, "rdMonAuswahl"), RadioButton).Checked = True
             Feld(frm, "inpMonAuswahl").Text = "15.03.2024"

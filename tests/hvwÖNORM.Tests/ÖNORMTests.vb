@@ -27,8 +27,8 @@ Public Class ÖNORMTests
             Dim t = be.Split(","c)
             Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeStrasse, BeTuerNr, BePlz, BeOrt, BeTypus) VALUES (12, " & t(0) & ", 1, 'Hauptstraße 1', '" & t(0) & "', '1010', 'Wien', 1)",
                 "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnName2, BnMwstProzent) VALUES (12, " & t(0) & ", 1, " & t(1) & ", '', 10)",
-                "INSERT INTO BeSchlDaten VALUES (12, " & t(0) & ", 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', " & t(2) & ")",
-                "INSERT INTO BeSchlDaten VALUES (12, " & t(0) & ", 2, '2000-01-01 00:00:00', '2099-12-31 00:00:00', " & t(3) & ")")
+                "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, " & t(0) & ", 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', " & t(2) & ")",
+                "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, " & t(0) & ", 2, '2000-01-01 00:00:00', '2099-12-31 00:00:00', " & t(3) & ")")
         Next
         Sql("INSERT INTO AbrPosBkAbr VALUES (100, 0, 'I. Betriebskosten')", "INSERT INTO AbrPosBkAbr VALUES (100, 1, 'Wasser')",
             "INSERT INTO AbrPosBkBlöcke (BkBlockPos, BkBlockText, BkBlockSchlPos, BkAntAnReserven) VALUES (1, 'Wasser und Abwasser', 1, 0)",

@@ -21,8 +21,7 @@ Public Class ZahlscheinTests
         Info.AllgError.autoMail = True
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
         ' Objekt 1 mit Mietkonto; Bestandseinheit 1 mit Mieterin Huber (Adresse 10): Miete 500,- netto zu 10 % ab 2020.
-        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol) VALUES (10, 'Huber Anna', 'Hauptstraße 1', 1010, 'Wien', 2)",
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol) VALUES (10, 'Huber Anna', 'Hauptstraße 1', 1010, 'Wien', 2)",
             "UPDATE AllgMandDaten SET MandName2 = 'Hausverwaltung', MandName3 = '', MandAnschrift = 'Ring 1, 1010 Wien', MandMonStatusDatum = '2024-03-01 00:00:00', MandDVR = 0, MandAnr2 = 'Sehr geehrte Frau'",
             "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum, ObjMiIBAN, ObjMiBIC, ObjMikoBezeich, ObjUID) VALUES (1, 'Hauptstraße 1', '2024-03-01 00:00:00', 'AT611904300234573201', 'BKAUATWW', 'HV Mietkonto', 'ATU11111111')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeTypus, BeArt, BeStrasse, BeTuerNr) VALUES (1, 1, 0, 1, 'Hauptstraße 1', '3')",
@@ -30,8 +29,6 @@ Public Class ZahlscheinTests
             "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoArtKennz, PoAbDatum, PoBisDatum) VALUES (1, 'Miete', 10, 0, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
             "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoPlazierungNr, ObjPoSchlPos) VALUES (1, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 1, 0)",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
-        ' Update 52 legt die Druckjustierung in der allgemeinen Datenbank an.
-        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("CREATE TABLE AllgDruckEinstellungen(DruckFormularName varchar(80), DruckDrucker varchar(80), DruckEinstellung varchar(80), DruckEinstWert DOUBLE, PRIMARY KEY(DruckFormularName,DruckDrucker,DruckEinstellung))")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

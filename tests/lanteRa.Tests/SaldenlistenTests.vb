@@ -20,7 +20,7 @@ Public Class SaldenlistenTests
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         Info.NotifyService = New NotifyIcon
-        Sql("INSERT INTO AllgEinstellungen VALUES (665, '" & ordner & "', 'Temp')",
+        Sql("UPDATE AllgEinstellungen SET AllgEinstWert = '" & ordner & "' WHERE AllgEinstNr = 665",
             "UPDATE AllgMandDaten SET MandName2 = '', MandName3 = '', MandAnschrift = 'Ring 1', MandNation = '', MandPlz = '1010', MandOrt = 'Wien'")
         Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
     End Sub
@@ -70,11 +70,9 @@ Public Class SaldenlistenTests
             "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuSHVorzeichen, BuArt) VALUES (12, '4000', '2024-03-15 00:00:00', 2, 1, 700, 'H', -1, '10')")
     End Sub
 
-    ' lanvoVan's update 52 creates the address table.
+    ' An address in the address table that lanvoVan's update 52 creates.
     Private Sub Adressen()
-        Sql("CREATE TABLE AdressStamm(ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), " &
-                "ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (7, 'Maier', 'Gasse 3', 1020, 'Wien')")
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt) VALUES (7, 'Maier', 'Gasse 3', 1020, 'Wien')")
     End Sub
 
     <Fact>
@@ -91,10 +89,8 @@ Public Class SaldenlistenTests
     <Fact>
     Public Sub SubverwaltungSaldenliste_ListetDieKontenJeAdresse()
         Adressen()
-        ' lanvoVan's update 108 creates the sub administration's tables.
-        Sql("CREATE TABLE SubObjKanzleiSalden  (SsJJ LONG, SsObjNr LONG, SsKontoNr TEXT(10), SsBuNr LONG, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (SsJJ, SsObjNr, SsKontoNr));",
-            "CREATE TABLE SubObjKanzleiBuchungen2024(BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency, BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer, BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, BuSubObjNr long, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));",
-            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung) VALUES (2024, '4000', 'Mieterlöse')",
+        ' The sub administration's tables come with lanvoVan's update 108.
+        Sql("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung) VALUES (2024, '4000', 'Mieterlöse')",
             "INSERT INTO SubObjKanzleiSalden (SsObjNr, SsJJ, SsKontoNr) VALUES (7, 2024, '4000')",
             "INSERT INTO SubObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuSHVorzeichen, BuArt) VALUES (7, '4000', '2024-03-15 00:00:00', 2, 1, 300, 'H', -1, '10')")
         Using frm As New frmSachkonten With {.sachKontenDruckArt = frmSachkonten.SachkontenArt.SubVerwaltung}

@@ -6,7 +6,7 @@ Imports Xunit
 ' on a data folder made from the schema (client database at update version 51).
 Public Class UpdateTests
     Implements IDisposable
-    Private ReadOnly ordner As String = Datenordner.Anlegen()
+    Private ReadOnly ordner As String = Datenordner.Anlegen(stand51:=True)
     Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb",
         .HvDbPfadDoc = ordner & "\hvwdok.mdb", .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .MandantNummer = 1, .UserNr = 1001, .Buchungsjahr = 2024}
     Private Bericht As String = ""

@@ -28,10 +28,7 @@ Public Class NorsaRiaTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
         AddHandler Application.Idle, antworten
-        ' Update 73 of the program (lanvoVan) adds the address number to the orders, updates 52 and 108 make AdressStamm.
-        Sql("ALTER TABLE AfDaten ADD COLUMN AfAdrNr LONG",
-            "CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "INSERT INTO AdressStamm VALUES(1, 'Maier', '', '', 'Hauptstraße 1', 'A', 1010, 'Wien', '1', '', '', '', '', '', '', '', '', 1, #12/31/2999#)",
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRName3, ADRStrasse, ADRNation, ADRPLZ, ADROrt, ADRTuerNr, ADRStock, ADRStiege, ADRBlock, ADRTelefonNr, ADRMobilNr, ADRFaxNr, ADREmail, ADRHomepage, AdrAnredeSymbol, AdrEndDatum) VALUES (1, 'Maier', '', '', 'Hauptstraße 1', 'A', 1010, 'Wien', '1', '', '', '', '', '', '', '', '', 1, #12/31/2999#)",
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjHvStatusDatum, ObjBuKonto1) VALUES (12, 'Hauptstraße 1', '1010', 'Wien', '2024-12-01 00:00:00', '2000')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr) VALUES (12, 1, 1)",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnMwstProzent, AdrNr) VALUES (12, 1, 1, 'Maier', 20, 1)",
@@ -142,7 +139,7 @@ Public Class NorsaRiaTests
     <Fact>
     Public Sub Fakturendruck_JederAuftragSeineAnschrift()
         Auftrag()
-        Sql("INSERT INTO AdressStamm VALUES(2, 'Huber', '', '', 'Ringstraße 5', 'A', 1010, 'Wien', '', '', '', '', '', '', '', '', '', 2, #12/31/2999#)",
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRName3, ADRStrasse, ADRNation, ADRPLZ, ADROrt, ADRTuerNr, ADRStock, ADRStiege, ADRBlock, ADRTelefonNr, ADRMobilNr, ADRFaxNr, ADREmail, ADRHomepage, AdrAnredeSymbol, AdrEndDatum) VALUES (2, 'Huber', '', '', 'Ringstraße 5', 'A', 1010, 'Wien', '', '', '', '', '', '', '', '', '', 2, #12/31/2999#)",
             "INSERT INTO AfDaten (AfBelegArtCode, AfAuftrNr, AfRechNr, AfAdKeyNr, AfLieferschNr, AfPaketpreis, AfVersandartText1, AfVersandartText2, AfLieferDatum, AfFakturenDatum, AfStornoAuftrNr, AfStornoKz, AfAbSummenpreis, AfRabatt, AfBuchungsArt, AfAdrNr)" &
             " VALUES (1, 2, 0, '0', 0, 0, '', '', '2024-03-06 00:00:00', '1899-12-30 00:00:00', 0, 0, 100, 0, 0, 2)",
             "INSERT INTO AbDaten VALUES (1, 2, 1, 1, 'W1', 1, 1, 100, 60, '', '', 0)")

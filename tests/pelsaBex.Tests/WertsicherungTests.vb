@@ -23,15 +23,6 @@ Public Class WertsicherungTests
         Info.AllgError.autoMail = True
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
         Dim status = "'" & monatsstatus.ToString("yyyy-MM-dd") & " 00:00:00'"
-        ' Tabellen und Spalten, die lanvoVans Updates (ab 52) anlegen, mit deren Anweisungen
-        Sql("CREATE TABLE AdressStamm( ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), ADRTuerNr text(10), ADRStock text(10), ADRStiege text(10), ADRBlock text(10), ADRTelefonNr text(30), ADRMobilNr text(30), ADRFaxNr text(60), ADREmail text(100), ADRHomepage text(255),AdrAnredeSymbol LONG, AdrEndDatum DATE, PRIMARY KEY(ADRNummer))",
-            "CREATE TABLE BeWertsDaten(BeWsObjNr LONG, BeWsBeNr LONG, BeWsPoNr LONG, BeWsVariante LONG, BeWsIndexArt LONG, BeWsPrfMon LONG, BeWsLtztIndex CURRENCY, BeWsLtztIndexDatum DATE, BeWsTlProz CURRENCY, BeWsBlKz LONG, PRIMARY KEY(BeWsObjNr,BeWsBeNr,BeWsPoNr));",
-            "ALTER TABLE BeWertsDaten ADD COLUMN BeWsLimitBetr CURRENCY", "ALTER TABLE BeWertsDaten ADD COLUMN BeWsLetzteWS DATE",
-            "ALTER TABLE BeWertsDaten ADD COLUMN BeWsUebernahmeInVo DATE;", "ALTER TABLE BeWertsDaten ADD COLUMN BeWsLaufObjStatus DATE;", "ALTER TABLE BeWertsDaten ADD COLUMN BeWsZeitstempel DATE;",
-            "ALTER TABLE BeWertsBriefe1 ADD COLUMN IvPoNr LONG", "ALTER TABLE BeWertsBriefe1 ADD COLUMN IvLetzteWsDatum DATE",
-            "ALTER TABLE BeWertsBriefe2 ADD COLUMN Iv2PoAbDatum DATE; ", "ALTER TABLE BeWertsBriefe2 ADD COLUMN Iv2PoBisdatum DATE; ",
-            "ALTER TABLE Vorschreibungen ADD COLUMN VoRollNr LONG", "ALTER TABLE Vorschreibungen ADD COLUMN VoPoRollungAb DATE", "ALTER TABLE Vorschreibungen ADD COLUMN VoPoRollungBis DATE",
-            "ALTER TABLE Vorschreibungen ADD COLUMN VoPoLogDatum DATE", "ALTER TABLE Vorschreibungen ADD COLUMN VoPoRestore BIT")
         ' Objekt 1, Einheit 1 (Kategorie A) mit Mieterin Huber: Miete 500,- netto zu 10 %, wertgesichert nach Indexart 2 (zuletzt 100,0)
         Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol) VALUES (10, 'Huber Anna', 'Hauptstraße 1', 1010, 'Wien', 2)",
             "UPDATE AllgMandDaten SET MandName2 = 'Hausverwaltung', MandAnschrift = 'Ring 1, 1010 Wien', MandMonStatusDatum = " & status & ", MandDVR = 0, MandIndBezLang2 = 'VPI 2020'",
@@ -162,7 +153,7 @@ Public Class WertsicherungTests
     <Fact>
     Public Sub Verstaendigung_BriefJeEinheit()
         Verarbeiten(True)
-        Sql("INSERT INTO AllgEinstellungen VALUES (665, '" & ordner & "', 'Temp')")
+        Sql("UPDATE AllgEinstellungen SET AllgEinstWert = '" & ordner & "' WHERE AllgEinstNr = 665")
         Dim verst = Öffnen(New frmVerständigung)
         Feld(Of TextBox)(verst, "txtVon0").Text = "1"
         Drucken(verst, "DruckStarten")
@@ -181,7 +172,7 @@ Public Class WertsicherungTests
         Dim neu = "'" & monatsstatus.AddMonths(-1).ToString("yyyy-MM-dd") & " 00:00:00'"
         Sql("UPDATE BeWertsDaten SET BeWsVariante = 3", "UPDATE BestandseinheitsDaten SET BeLetzteWs = '" & monatsstatus.ToString("yyyy-MM-dd") & " 00:00:00'",
             "INSERT INTO BeWertsBriefe1 (IvObjNr, IvBeNr, IvMrgTypus, IvIndexArt, IvKategorie, IvNeuIndexDatum, IvNutzfl, IvNichtWertgEntg00, IvNichtWertgEntg10, IvNichtWertgEntg20, IvPoNr) VALUES (1, 1, 3, 2, 'A', " & neu & ", 60, 0, 0, 0, 1)",
-            "INSERT INTO BeWertsBriefe2 (Iv2ObjNr, Iv2BeNr, Iv2PoNr, Iv2PoBetragAlt, Iv2PoBetragNeu, Iv2PoMwstProzent, Iv2PoIndexKennz, Iv2PoArtKennz, Iv2PoInfoKennz) VALUES (1, 1, 1, 380, 405, 10, 1, '1', 0)")
+            "INSERT INTO BeWertsBriefe2 (Iv2ObjNr, Iv2BeNr, Iv2PoNr, Iv2PoAbDatum, Iv2PoBetragAlt, Iv2PoBetragNeu, Iv2PoMwstProzent, Iv2PoIndexKennz, Iv2PoArtKennz, Iv2PoInfoKennz) VALUES (1, 1, 1, '2020-01-01 00:00:00', 380, 405, 10, 1, '1', 0)")
         Dim verst = Öffnen(New frmVerständigung)
         Feld(Of TextBox)(verst, "txtVon0").Text = "1"
         Drucken(verst, "DruckStarten")
@@ -195,7 +186,6 @@ Public Class WertsicherungTests
     <Fact>
     Public Sub Verstaendigung_ZahlscheineMitNeuemBetrag()
         Verarbeiten(True)
-        allg.abfrageAusführen("CREATE TABLE AllgDruckEinstellungen(DruckFormularName varchar(80), DruckDrucker varchar(80), DruckEinstellung varchar(80), DruckEinstWert DOUBLE, PRIMARY KEY(DruckFormularName,DruckDrucker,DruckEinstellung))")
         Dim verst = Öffnen(New frmVerständigung)
         Drucken(verst, "cmdWertsZahlsDirektdruck")
         Assert.Null(Info.AllgError.ErrorReport)

@@ -21,7 +21,7 @@ Public Class PrintDialogTests
         Info.ListLabel.SetDataBinding(liste, "Tabelle")
         Info.ListLabel.AutoProjectFile = ordner & "\Templates\Mieterliste.lst"
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Vorschau"))
-        Call New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}.abfrageAusführen("INSERT INTO AllgEinstellungen VALUES (665, '" & ordner & "', 'Temp')")
+        Call New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}.abfrageAusführen("UPDATE AllgEinstellungen SET AllgEinstWert = '" & ordner & "' WHERE AllgEinstNr = 665")
         Call New RegReader.RegReader().RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\HVWDokPath", ordner & "\Dok", "REG_SZ")
     End Sub
 

@@ -46,14 +46,11 @@ Public Class RegelnTests
         Assert.Equal({"S", "Miete März", "Top 3"}, {stanBu.PrüfBuSH, stanBu.PrüfBuText1_lang, stanBu.PrüfBuText2_lang})
     End Sub
 
+    ' The IBAN structures that update 101 of the program (lanvoVan) stores, one a country, ordered by country code.
     <Fact>
     Public Sub IbanListe_JeLandNachKuerzelGeordnet()
-        Dim allg As New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
-        allg.abfrageAusführen("CREATE TABLE IBANStrukturen (IbanLand Text(255), IbanCode Text(2), IbanSepaJN BYTE, IbanLaenge BYTE, IbanBeispiel Text(50), CONSTRAINT PrimaerSchluessel PRIMARY KEY (IbanCode));")
-        allg.abfrageAusführen("INSERT INTO IBANStrukturen VALUES('Österreich','AT',1,20,'AT483200000012345864')")
-        allg.abfrageAusführen("INSERT INTO IBANStrukturen VALUES('Andorra','AD',0,24,'AD1400080001001234567890')")
         Dim liste = IbanCreator.CreateIbanListe(Info.HvDbPfadAllg).ToList()
-        Assert.Equal({"AD", "AT"}, liste.Select(Function(i) i.Länderkürzel))
-        Assert.Equal({"Österreich", "20", "AT483200000012345864"}, {liste(1).LänderBezeichnung, liste(1).Stellen, liste(1).Beispiel})
+        Assert.Equal({"AD", "AE", "AL", "AT"}, liste.Take(4).Select(Function(i) i.Länderkürzel))
+        Assert.Equal({"Österreich", "20", "AT483200000012345864"}, {liste(3).LänderBezeichnung, liste(3).Stellen, liste(3).Beispiel})
     End Sub
 End Class

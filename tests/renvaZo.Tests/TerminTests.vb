@@ -19,12 +19,9 @@ Public Class TerminTests
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
-        ' What lanvoVan's update 52 adds, with its own statements.
+        ' The first user, whom lanvoVan's update 52 makes, is Huber.
         Dim allg As New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
-        allg.abfrageAusführen("CREATE TABLE UserDaten( UserNr INTEGER, UserName text(80), UserPass text(255), UserMandanten text(255), UserGueltigBis DATE DEFAULT '31.12.2099', UserAnrede text(5), UserStrasse text(100), UserLand text(40), UserPLZ INTEGER, UserOrt text(40), UserTelefonNr text(25), UserMobilNr text(25), UserFaxNr text(25), UserEmail text(100), UserKZ text(4), UserAbteilung text(40), UserPersNr INTEGER, UserSprache text(40), PRIMARY KEY(UserNr))")
-        allg.abfrageAusführen("INSERT INTO UserDaten (UserNr, UserName) VALUES (1001, 'Huber')")
-        mand.abfrageAusführen("ALTER TABLE Termine ADD COLUMN TeOrt text(80)")
-        mand.abfrageAusführen("CREATE TABLE TerminDokument( TeDokNr INTEGER, TeNr INTEGER, TeDokPfad text(255), PRIMARY KEY(TeDokNr,TeNr));")
+        allg.abfrageAusführen("UPDATE UserDaten SET UserName = 'Huber' WHERE UserNr = 1001")
         Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
     End Sub
 

@@ -2,13 +2,9 @@ Imports Xunit
 
 Public Class EventLogTests
 
-    ' EventLog so, wie es die Updates 52, 67 und 76 anlegen.
+    ' EventLog legt Update 52 mit dem ersten Eintrag 0 an (die Spalten der Vorschreibungsänderungen kommen mit 67 und 76).
     Private Shared Function MandantMitEventLog() As String
-        Dim mand = IO.Path.Combine(Datenordner.Anlegen(), "hv01.mdb")
-        Dim con As New hvwDBCon.hvwDBConNET With {.pfad = mand}
-        con.abfrageAusführen("CREATE TABLE EventLog( EventNr INTEGER, EventUserNr INTEGER, EventUserName text(80), EventDatum text(25), EventProgramm text(80), EventType text(10), EventMandNr LONG, EventVoUpdateID LONG, EventVoDatum DATE, PRIMARY KEY( EventNr ))")
-        con.schließen()
-        Return mand
+        Return IO.Path.Combine(Datenordner.Anlegen(), "hv01.mdb")
     End Function
 
     <Fact>
@@ -18,10 +14,10 @@ Public Class EventLogTests
         log.addEvent(3, "Maier", "Objektstamm", 2)
         log.addVoEvent(3, "PC/maier", "Betrag geändert", 2, 7)
 
-        Dim rows = New hvwDBCon.hvwDBConNET With {.pfad = mand}.abfrageAusführen("SELECT * FROM EventLog ORDER BY EventNr").Rows
+        Dim rows = New hvwDBCon.hvwDBConNET With {.pfad = mand}.abfrageAusführen("SELECT * FROM EventLog WHERE EventNr > 0 ORDER BY EventNr").Rows
         Assert.Equal(2, rows.Count)
-        Assert.Equal({"0", "3", "Maier", "Objektstamm", "Öffnen", "2"}, {rows(0)("EventNr").ToString, rows(0)("EventUserNr").ToString, rows(0)("EventUserName"), rows(0)("EventProgramm"), rows(0)("EventType"), rows(0)("EventMandNr").ToString})
-        Assert.Equal(1, CInt(rows(1)("EventNr")))
+        Assert.Equal({"1", "3", "Maier", "Objektstamm", "Öffnen", "2"}, {rows(0)("EventNr").ToString, rows(0)("EventUserNr").ToString, rows(0)("EventUserName"), rows(0)("EventProgramm"), rows(0)("EventType"), rows(0)("EventMandNr").ToString})
+        Assert.Equal(2, CInt(rows(1)("EventNr")))
         Assert.Equal(7, CInt(rows(1)("EventVoUpdateID")))
         ' EventVoDatum trifft VoPoLogDatum (ganze Sekunden) und ist der Zeitpunkt aus EventDatum.
         Dim voDatum As Date = rows(1)("EventVoDatum")

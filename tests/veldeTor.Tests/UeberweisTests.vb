@@ -27,13 +27,7 @@ Public Class UeberweisTests
         Dim allg As New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
         allg.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich, BaBezeich, BaBIC, BaAbsenderKz, BaEmpfaengerKz) VALUES (20111, 'Erste Bank', 'Erste Bank der oesterreichischen Sparkassen', 'GIBAATWWXXX', 'HV Muster', 'Erste')")
         allg.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich, BaBezeich, BaBIC) VALUES (32000, 'Raiffeisen', 'Raiffeisenlandesbank', 'RLNWATWWXXX')")
-        ' Columns and tables that the database updates add (lanvoVan), with their own statements.
-        Sql("ALTER TABLE Überweisungen ADD COLUMN UeSktoKz INTEGER", "ALTER TABLE VorrÜberweisungen ADD COLUMN UeSktoKz INTEGER",
-            "ALTER TABLE Überweisungen ADD COLUMN UeIstValid BYTE;", "ALTER TABLE VorrÜberweisungen ADD COLUMN UeIstValid BYTE;",
-            "ALTER TABLE Überweisungen ADD COLUMN UeEmpfObjNr LONG", "ALTER TABLE Überweisungen ADD COLUMN UeEmpfBeNr LONG",
-            "ALTER TABLE Überweisungen ADD COLUMN UeEmpfBnNr LONG", "ALTER TABLE Überweisungen ADD COLUMN UeEmpfHeNr LONG",
-            "CREATE TABLE AdressStamm(ADRNummer LONG, ADRName text(80), ADRName2 text(80), ADRName3 text(80), ADRStrasse text(100), ADRNation text(40), ADRPLZ INTEGER, ADROrt text(40), PRIMARY KEY(ADRNummer))",
-            "INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (7, 'Installateur Huber')",
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (7, 'Installateur Huber')",
             "INSERT INTO AdDaten (AdNr, AdArtCode, AdrNr, AdKontoTypus, AdBankKto, AdBlz, AdIBAN, AdBIC, AdKontoNr) VALUES (300001, 2, 7, 0, '12345864', '32000', 'AT483200000012345864', 'RLNWATWWXXX', '500000')",
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjGueltigAbDatum, ObjGueltigBisDatum) VALUES (12, 'Ring 12', '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
             "INSERT INTO ÜberwBankdaten (BkNr, BkBankBlz, BkKonr, BkObnr, BkKurzbezeich, BkBezeich, BkIBAN, BkBIC) VALUES (234573201, 20111, '280000', 12, 'Hausbank', 'HV Ring 12', 'AT611904300234573201', 'GIBAATWWXXX')",

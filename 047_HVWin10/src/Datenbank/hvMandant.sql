@@ -1,712 +1,108 @@
 -- hvNN.mdb, one per client (hv01.mdb: client 1); written as hv00.sql. Version 51 is the state before lanvoVan's
 -- update 52 (HVWin10's own tables), which the program's update runs from.
-CREATE TABLE AllgMandDaten (MandNummer INT, MandName TEXT(50), MandVersionsNr INT, MandVersionsNrHVWin10 INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (MandNummer));
-INSERT INTO AllgMandDaten VALUES (1, 'Mandant 1', 51, 51);
-CREATE TABLE AllgEinstellungen (AllgEinstNr INT, AllgEinstWert TEXT(50), AllgEinstText TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (AllgEinstNr));
-CREATE TABLE ObjDaten (ObjNummer INT, ObjBezeichnung TEXT(50), ObjAnschrift TEXT(50), ObjPlz TEXT(10), ObjOrt TEXT(50), ObjHvStatusDatum DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (ObjNummer));
-CREATE TABLE BestandnehmerDaten (BnObjNr INT, BnBeNr INT, BnBnNr INT, BnName TEXT(80), BnName2 TEXT(80), BnBezugsDatum DATE, BnAuszugsDatum DATE, BnMahnstufe INT, BnLetztesMahnDatum DATE, BnLetzterMahnSaldo CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BnObjNr, BnBeNr, BnBnNr));
-CREATE TABLE BestandnehmerBuchungen (BbObjNr INT, BbBeNr INT, BbBnNr INT, BbDatum DATE, BbJournalNr INT, BbBelegNr INT, BbNr INT, BbBetrag CURRENCY, BbSH TEXT(1), BbText1 TEXT(80), BbText2 TEXT(80), BbGegKontoNr TEXT(10));
-CREATE TABLE SubBestandnehmerDaten (SubBnObjNr INT, SubBnBeNr INT, SubBnSubBnNr INT, SubBnName TEXT(80), SubBnName2 TEXT(80), SubBnBezugsDatum DATE, SubBnAuszugsDatum DATE, SubBnMahnstufe INT, SubBnLetztesMahnDatum DATE, SubBnLetzterMahnSaldo CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubBnObjNr, SubBnBeNr, SubBnSubBnNr));
-CREATE TABLE SubBestandnehmerBuchungen (SubBbObjNr INT, SubBbBeNr INT, SubBbSubBnNr INT, SubBbDatum DATE, SubBbBelegNr INT, SubBbNr INT, SubBbBetrag CURRENCY, SubBbSH TEXT(1), SubBbText1 TEXT(80), SubBbText2 TEXT(80), SubBbGegKontoNr TEXT(10));
-CREATE TABLE HauseigentümerDaten (HeObjNr INT, HeHeNr INT, HeName TEXT(80), HeName2 TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (HeObjNr, HeHeNr));
-CREATE TABLE HeBuchungen (HbObjNr INT, HbHeNr INT, HbDatum DATE, HbBelegNr INT, HbNr INT, HbBetrag CURRENCY, HbSH TEXT(1), HbText1 TEXT(80), HbText2 TEXT(80), HbGegKontoNr TEXT(10), HbBeiblKz TEXT(1));
-CREATE TABLE AdDaten (AdNr INT, AdArtCode INT, AdrNr INT, AdName TEXT(80), AdName2 TEXT(80), AdAnschrift TEXT(80), AdPlz TEXT(10), AdOrt TEXT(40), CONSTRAINT PrimaerSchluessel PRIMARY KEY (AdArtCode, AdNr));
-CREATE TABLE DebitorenBuchungen (DbObjNr INT, DbKontoNr INT, DbDatum DATE, DbBelegNr INT, DbNr INT, DbBetrag CURRENCY, DbSH TEXT(1), DbText1 TEXT(80), DbText2 TEXT(80), DbGegKontoNr TEXT(10));
-CREATE TABLE KreditorenBuchungen (KbObjNr INT, KbKontoNr INT, KbDatum DATE, KbBelegNr INT, KbNr INT, KbBetrag CURRENCY, KbSH TEXT(1), KbText1 TEXT(80), KbText2 TEXT(80), KbGegKontoNr TEXT(10));
-CREATE TABLE ObjKanzleiKontenstamm (KontoJJ INT, KontoNr TEXT(10), KontoBezeichnung TEXT(80), KontoAbschlArt INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (KontoJJ, KontoNr));
-CREATE TABLE BestandseinheitsDaten (BeObjNr INT, BeBeNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BeObjNr, BeBeNr));
-ALTER TABLE BestandnehmerDaten ADD COLUMN AdrNr INT;
--- The selection dialogs (hvwAuswahlhilfen) list these columns too.
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoTypus INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoUstProz DOUBLE;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoUstKtoNr TEXT(10);
-ALTER TABLE AdDaten ADD COLUMN AdKontoTypus INT;
-ALTER TABLE AdDaten ADD COLUMN AdBankKto TEXT(20);
-ALTER TABLE AdDaten ADD COLUMN AdBankKtoBezeich TEXT(50);
-ALTER TABLE AdDaten ADD COLUMN AdBlz TEXT(10);
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnBefristungsDatum DATE;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeStrasse TEXT(80);
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeTuerNr TEXT(10);
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BePlz TEXT(10);
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeOrt TEXT(40);
-ALTER TABLE AdDaten ADD COLUMN AdIBAN TEXT(34);
-ALTER TABLE AdDaten ADD COLUMN AdBIC TEXT(11);
-ALTER TABLE BestandnehmerDaten ADD COLUMN PersNr TEXT(20);
--- quariRa: VoKalkDatum narrows a calculation to the dates in which object, unit and fee position are valid.
-ALTER TABLE ObjDaten ADD COLUMN ObjGueltigAbDatum DATE;
-ALTER TABLE ObjDaten ADD COLUMN ObjGueltigBisDatum DATE;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeArt INT;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeGueltigAbDatum DATE;
-CREATE TABLE ObjEntgPoDaten (ObjPoObjNr INT, ObjPoNr INT, ObjPoAbDatum DATE, ObjPoBisDatum DATE);
--- hvwHauptMzResStamm: Hauptmietzinsreserve-/EHB-Jahressummen je Objekt und das letzte Verarbeitungsjahr.
-ALTER TABLE ObjDaten ADD COLUMN ObjLtztHmzresJahr INT;
-CREATE TABLE ObjHmzResJahresSummen (HmzObjNr INT, HmzJahr INT, HmzHMZOhneEHB CURRENCY, HmzVereinnEHB CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HmzObjNr, HmzJahr));
 -- Anreden des Mandanten (Mandantenstamm; Adressstamm und Druck lesen sie ab der Spalte MandAnr0 bzw. MandAnrKurz0 der Reihe nach).
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr0 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr1 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr2 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr3 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr4 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr5 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr6 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr7 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr8 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr9 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr10 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr11 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr12 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr13 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr14 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr15 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr16 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr17 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr18 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr19 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnr20 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz0 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz1 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz2 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz3 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz4 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz5 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz6 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz7 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz8 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz9 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz10 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz11 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz12 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz13 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz14 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz15 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz16 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz17 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz18 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz19 TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnrKurz20 TEXT(20);
+-- ixtaVik (Zahlscheindruck): Mandant, Objekt-Mietkonto, Bestandseinheit, Bestandnehmer mit Versandadresse und Bankverbindung, Vorschreibungen, Mwst-Sätze und Texte.
+-- welvoVik: Mandantenstamm (Anschrift, Steuer, Bank, Buchhaltung, Konten, Kurzbezeichnungen der Indizes).
+-- lanvoVan: update 53 lets the user assign the client's salutations (one each: man, woman, company, couple, none).
+-- Der Mandant sitzt in Österreich (Zinsliste und Briefe stellen das Länderkennzeichen vor die Postleitzahl).
+-- hvwHeAbr: Optionen der Hauseigentümer-Abrechnung (He-Teil, Saldovorträge) und die Konten der He-Abrechnung im Objektstamm.
+CREATE TABLE AllgMandDaten (MandNummer INT, MandName TEXT(50), MandVersionsNr INT, MandVersionsNrHVWin10 INT, MandAnr0 TEXT(50), MandAnr1 TEXT(50), MandAnr2 TEXT(50), MandAnr3 TEXT(50), MandAnr4 TEXT(50), MandAnr5 TEXT(50), MandAnr6 TEXT(50), MandAnr7 TEXT(50), MandAnr8 TEXT(50), MandAnr9 TEXT(50), MandAnr10 TEXT(50), MandAnr11 TEXT(50), MandAnr12 TEXT(50), MandAnr13 TEXT(50), MandAnr14 TEXT(50), MandAnr15 TEXT(50), MandAnr16 TEXT(50), MandAnr17 TEXT(50), MandAnr18 TEXT(50), MandAnr19 TEXT(50), MandAnr20 TEXT(50), MandAnrKurz0 TEXT(20), MandAnrKurz1 TEXT(20), MandAnrKurz2 TEXT(20), MandAnrKurz3 TEXT(20), MandAnrKurz4 TEXT(20), MandAnrKurz5 TEXT(20), MandAnrKurz6 TEXT(20), MandAnrKurz7 TEXT(20), MandAnrKurz8 TEXT(20), MandAnrKurz9 TEXT(20), MandAnrKurz10 TEXT(20), MandAnrKurz11 TEXT(20), MandAnrKurz12 TEXT(20), MandAnrKurz13 TEXT(20), MandAnrKurz14 TEXT(20), MandAnrKurz15 TEXT(20), MandAnrKurz16 TEXT(20), MandAnrKurz17 TEXT(20), MandAnrKurz18 TEXT(20), MandAnrKurz19 TEXT(20), MandAnrKurz20 TEXT(20), MandMonStatusDatum DATE, MandName2 TEXT(50), MandName3 TEXT(50), MandAnschrift TEXT(80), MandDVR INT, MandIndBezLang1 TEXT(50), MandIndBezLang2 TEXT(50), MandIndBezLang3 TEXT(50), MandIndBezLang4 TEXT(50), MandIndBezLang5 TEXT(50), MandIndBezLang6 TEXT(50), MandIndBezLang7 TEXT(50), MandIndBezLang8 TEXT(50), MandIndBezLang9 TEXT(50), MandIndBezLang10 TEXT(50), MandIndBezLang11 TEXT(50), MandIndBezLang12 TEXT(50), MandIndBezLang13 TEXT(50), MandIndBezLang14 TEXT(50), MandIndBezLang15 TEXT(50), MandIndBezLang16 TEXT(50), MandIndBezLang17 TEXT(50), MandIndBezLang18 TEXT(50), MandIndBezLang19 TEXT(50), MandIndBezLang20 TEXT(50), MandPlz INT, MandOrt TEXT(50), MandNation TEXT(5), MandTelefonNr TEXT(30), MandFaxNr TEXT(30), MandBagatellBetrag CURRENCY, MandMahnSpesen CURRENCY, MandUID TEXT(20), MandSteuerNr TEXT(20), MandFaNr INT DEFAULT 0, MandReferat TEXT(10), MandMiEinktoBlz INT, MandMiKontoNr TEXT(20), MandMikoBezeich TEXT(50), MandMikoKurzbez TEXT(20), MandCreditorID TEXT(35), MandBuchJahr INT, MandVoranmPeriode INT DEFAULT 0, MandDebitSammelKoNr TEXT(10), MandKreditSammelKoNr TEXT(10), MandKonto7 TEXT(10), MandKonto8 TEXT(10), MandKonto11 TEXT(10), MandKonto12 TEXT(10), MandKonto13 TEXT(10), MandKonto30 TEXT(10), MandIndBezKurz1 TEXT(10), MandIndBezKurz2 TEXT(10), MandIndBezKurz3 TEXT(10), MandIndBezKurz4 TEXT(10), MandIndBezKurz5 TEXT(10), MandIndBezKurz6 TEXT(10), MandIndBezKurz7 TEXT(10), MandIndBezKurz8 TEXT(10), MandIndBezKurz9 TEXT(10), MandIndBezKurz10 TEXT(10), MandIndBezKurz11 TEXT(10), MandIndBezKurz12 TEXT(10), MandIndBezKurz13 TEXT(10), MandIndBezKurz14 TEXT(10), MandIndBezKurz15 TEXT(10), MandIndBezKurz16 TEXT(10), MandIndBezKurz17 TEXT(10), MandIndBezKurz18 TEXT(10), MandIndBezKurz19 TEXT(10), MandIndBezKurz20 TEXT(10), MwstSatz0 CURRENCY, MwstSatz1 CURRENCY, MwstSatz2 CURRENCY, MandHeAufteil INT, MandHeKeinSv INT, MandHeKeinSvAuswVorm INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (MandNummer));
+INSERT INTO AllgMandDaten (MandNummer, MandName, MandVersionsNr, MandVersionsNrHVWin10, MandAnr0, MandAnr1, MandAnr2, MandAnr3, MandAnr4, MandAnrKurz0, MandAnrKurz1, MandAnrKurz2, MandAnrKurz3, MandAnrKurz4, MandNation, MandFaNr, MandVoranmPeriode, MwstSatz0, MwstSatz1, MwstSatz2) VALUES (1, 'Mandant 1', 51, 51, 'Herrn', 'Frau', 'Firma', 'Frau und Herrn', 'Familie', 'Hr.', 'Fr.', 'Fa.', 'Fr.u.Hr.', 'Fam.', 'A', 0, 0, 0, 10, 20);
+CREATE TABLE AllgEinstellungen (AllgEinstNr INT, AllgEinstWert TEXT(50), AllgEinstText TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (AllgEinstNr));
+-- quariRa: VoKalkDatum narrows a calculation to the dates in which object, unit and fee position are valid.
+-- hvwHauptMzResStamm: Hauptmietzinsreserve-/EHB-Jahressummen je Objekt und das letzte Verarbeitungsjahr.
+-- lanteRa: Saldenlisten (Sammelobjekte), Bilanz/GuV.
+-- dalvaTor: Zinsliste (Listentexte je Objekt, Kostenstellen, Übergabedatum; die Sub-Bestandnehmer haben dieselben Spalten).
+-- obtaVia: Beiblatt zur Einkommensteuererklärung (Einheitswert und AfA des Objekts, Verteilung der Aufwände, aufgelöste Rücklagen, Instandsetzungsjahre je Eigentümer).
+-- teldeVel: print choice of an object for the VAT return's XML export (update 17).
+-- ixveRex: Objekte, deren Buchungen der Fenrivex-Export übernimmt.
+-- hvwHeHonorar: das Hauseigentümer-Honorar im Objektstamm (Art 1 % der Brutto-Vorschreibungen, 2 % des Bruttobetrags, 3 Betrag).
+-- hvwHilfsprogramme (Monats-Überleitung rücksetzen): Datum und Monatsstatus der letzten Monats-Überleitung je Objekt.
+-- hvwMonÜb (Monatswechsel): Kontozuordnung der Honorare im Objekt, erstes Restguthaben-Protokoll, Honorar-Nachdrucke (Stand 51).
+-- hvwHilfsprogramme (Objekt-Bankkontobezeichnungen ändern): die Kurzbezeichnung des Mietkontos.
+-- belbeLio (Objektstamm): die Felder der Registerkarten, Schlüsselsummen, freie Texte und die BK-Kontenzuordnung je Blockposition und Art.
+CREATE TABLE ObjDaten (ObjNummer INT, ObjBezeichnung TEXT(50), ObjAnschrift TEXT(50), ObjPlz TEXT(10), ObjOrt TEXT(50), ObjHvStatusDatum DATE, ObjGueltigAbDatum DATE, ObjGueltigBisDatum DATE, ObjLtztHmzresJahr INT, ObjMikoBankltz INT, ObjMiBIC TEXT(11), ObjNutzflSchlNr INT, ObjMiIBAN TEXT(30), ObjMikoBezeich TEXT(80), ObjUID TEXT(20), ObjReName TEXT(80), ObjRePost TEXT(10), ObjReOrt TEXT(40), ObjReStr TEXT(80), ObjAllgAufteilSchlNr INT, ObjAnteileSchlNr INT, ObjTypus INT, ObjAuslSperr INT, ObjMonÜbKz INT, ObjLtztBeiblJahr INT, ObjBuKonto1 TEXT(10), ObjBuKonto3 TEXT(10), ObjBuKonto4 TEXT(10), ObjBuKonto5 TEXT(10), ObjBuKonto29 TEXT(10), ObjBuKonto33 TEXT(10), ObjMiKontoNr TEXT(30), ObjSammelObjNr INT, ObjVoranmPeriode INT, ObjFaNr INT, ObjSteuerNr TEXT(20), ObjReferat TEXT(10), ObjHeObjNr INT, ObjHeHeNr INT, ObjNationalitätSymb TEXT(5), ObjZinslTextMRG TEXT(30), ObjZinslTextWEG TEXT(30), ObjKostenStelle INT, ObjBuKonto16 TEXT(10), ObjBuKonto17 TEXT(10), ObjEinhWertAlt CURRENCY, ObjEinhWertAltDatum DATE, ObjAfaProz DOUBLE, ObjGrossrepNeu INT, ObjInstandsNeu INT, ObjInstandhNeu INT, ObjHerstaufwNeu INT, ObjMikoCreditorID TEXT(80), ObjDruckAuswahl INT, ObjHeHonorarArt INT, ObjHeHonorarProz DOUBLE, ObjHeHonorarBetr CURRENCY, ObjHeHonorarBttoBetr CURRENCY, ObjLtztMonÜbVerarbDurchfDatum DATE, ObjLtztMonÜbVerarbStatusDatum DATE, ObjBuKonto18 TEXT(10), ObjBuKonto19 TEXT(10), ObjBuKonto20 TEXT(10), ObjBuKonto21 TEXT(10), ObjMikoKurzBez TEXT(20), ObjHbDienstwSachbezNtto CURRENCY, ObjHbDienstwSachbezMwProz INT, ObjBefrDatumVermerk TEXT(50), ObjBefrDatum DATE, ObjBescheid TEXT(30), ObjBescheidDatum DATE, ObjEinhWertNeu CURRENCY, ObjEinhWertNeuDatum DATE, ObjFreiVerw1 TEXT(50), ObjFreiVerw2 TEXT(50), ObjFreiVerw3 TEXT(50), ObjFreiVerw4 TEXT(50), ObjVersich1 TEXT(50), ObjVersich2 TEXT(50), ObjVersich3 TEXT(50), ObjVersich4 TEXT(50), ObjBuKonto2 TEXT(10), ObjBuKonto7 TEXT(10), ObjBuKonto8 TEXT(10), ObjBuKonto11 TEXT(10), ObjBuKonto12 TEXT(10), ObjBuKonto13 TEXT(10), ObjBuKonto24 TEXT(10), ObjBuKonto25 TEXT(10), ObjBuKonto30 TEXT(10), ObjBuKonto31 TEXT(10), ObjBuKonto32 TEXT(10), ObjEinlagez TEXT(20), ObjKatGem TEXT(50), ObjGrundParz TEXT(50), ObjDarlDatum DATE, ObjVerwaltDatum DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (ObjNummer));
+-- hvwMahnDruck: Mahngebühr JN und "bei Guthaben oder Nullsaldo Mahnstufe 0-stellen" je Bestandnehmer.
+-- hvwKontenDruck: Zahlungsziel of a tenant (frmBnKonten, "Zahlungsziel / Erwünscht-Am berücksichtigen").
+-- hvwHilfsprogramme (Bestandnehmernummern überprüfen): die Spalten, die das Nachtragen einer fehlenden Bestandnehmernummer vom Vorgänger übernimmt.
+-- brariTo: Vorsteuerkürzung des Bestandnehmers (Update 43).
+CREATE TABLE BestandnehmerDaten (BnObjNr INT, BnBeNr INT, BnBnNr INT, BnName TEXT(80), BnName2 TEXT(80), BnBezugsDatum DATE, BnAuszugsDatum DATE, BnMahnstufe INT, BnLetztesMahnDatum DATE, BnLetzterMahnSaldo CURRENCY, BnBefristungsDatum DATE, PersNr TEXT(20), aktpas BIT, BnKautionBetrag CURRENCY, BnKautionDatum DATE, BnKautionErlagKz INT, BnFvBlz TEXT(10), BnFvText TEXT(80), BnBuergeName TEXT(80), BNUID TEXT(20), BnAnredeSymbol INT, BnMahnKz INT, BnMwstProzent INT, BnMwstAusweis INT, BnVorschreibArtSymbol INT, BnEmail TEXT(100), BnKuerzungsproz INT, BnRwBlKz INT, BnEmailVersandJN BIT DEFAULT 0, BnMahngebKz INT, BnMahnstufeNullStellen BIT DEFAULT 0, BnUebergabeDatum DATE, BnKostenStelle INT, BnZahlungsziel INT, BnGeschlKz INT, BnSaldo CURRENCY, BnMahnanzahl INT, BnMahnStatus INT, BnStundbetr CURRENCY, BnStundDatum DATE, BnVersandAdressZS INT, BnAnzMahnDru INT, BnSteuerNr TEXT(20), BnReferat TEXT(10), BnFaNr INT, BnVoranmPeriode INT, BnVorsteuerkuerzung INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BnObjNr, BnBeNr, BnBnNr));
+-- hvwHilfsprogramme: die Schlüssel der Buchungs-, Salden- und Postentabellen (Jet schreibt Änderungen über den CommandBuilder nur mit Schlüssel; vgl. Update 55, 108, 114), die das Löschen und Wiederherstellen kopiert und die Rollung ändert.
+CREATE TABLE BestandnehmerBuchungen (BbObjNr INT, BbBeNr INT, BbBnNr INT, BbDatum DATE, BbBelegNr INT, BbNr INT, BbBetrag CURRENCY, BbSH TEXT(1), BbText1 TEXT(80), BbText2 TEXT(80), BbGegKontoNr TEXT(12), BbJournalNr INT, BbJournalPlazierungNr INT, BbSHVorzeichen INT, BbArt TEXT(4), BbHerkunft INT, BbAusgabeNr INT, BbKorrKz TEXT(1), BbFremdWae CURRENCY, BbFremdWaeKZ TEXT(3), Zeitstempel DATE, BbKreisNr INT, BbLoeschPos INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr));
+-- hvwAdressStamm: die Adresse (AdressStamm, vom Programm angelegt) wird in die Stammsätze übernommen, die sie verwenden.
+-- hvwHeStamm: Hauseigentümerstamm (Felder des Formulars, Steuer-/Afa-Angaben) und die Beiblatt-Jahreszeilen je Objekt und Hauseigentümer.
+CREATE TABLE HauseigentümerDaten (HeObjNr INT, HeHeNr INT, HeName TEXT(80), HeName2 TEXT(80), HeBankltz INT, HeBIC TEXT(11), HeStrasse TEXT(80), HeBlock TEXT(10), HeStiege TEXT(10), HeStock TEXT(10), HeTürnr TEXT(10), HePlz INT, HeOrt TEXT(40), HeNationalitätSymb TEXT(5), HeAnredeSymbol INT, HeTelefonNr TEXT(30), HeEMail TEXT(100), HeFinanzamtskz INT, HeUID TEXT(20), HeSteuerNr TEXT(20), HeReferat TEXT(20), HeSammHeObjNr INT, HeSammHeHeNr INT, HeAbDatum DATE, HeBisDatum DATE, HeAnteile DOUBLE, HeAnteileBruchZähler INT, HeAnteileBruchNenner INT, HeKontoBezeich TEXT(50), HeBankKontoNr DOUBLE, HeIBAN TEXT(34), HeAfaArt INT, HeDirektAfaBetr CURRENCY, HeAfaProz DOUBLE, HeGrundantProz DOUBLE, HeRestNutzJahre INT, HeKaufpreis CURRENCY, HeNeueGrossrepJN INT, HeNeueInstandsJN INT, HeNeueRücklJN INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HeObjNr, HeHeNr));
+CREATE TABLE HeBuchungen (HbObjNr INT, HbHeNr INT, HbDatum DATE, HbBelegNr INT, HbNr INT, HbBetrag CURRENCY, HbSH TEXT(1), HbText1 TEXT(80), HbText2 TEXT(80), HbGegKontoNr TEXT(10), HbBeiblKz TEXT(1), HbJournalNr INT, HbJournalPlazierungNr INT, HbArt TEXT(4), HbSHVorzeichen INT, HbKorrKz TEXT(1), HbAusgabeNr INT, Zeitstempel DATE, HbKreisNr INT, HbLoeschPos INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HbObjNr, HbHeNr, HbDatum, HbBelegNr, HbNr));
+-- hvwDebKredStamm: Debitoren- und Kreditorenstamm (AdDaten), Mahn- und Wartungsdaten.
+CREATE TABLE AdDaten (AdNr INT, AdArtCode INT, AdName TEXT(80), AdName2 TEXT(80), AdAnschrift TEXT(80), AdPlz TEXT(10), AdOrt TEXT(40), AdKontoTypus INT, AdBankKto TEXT(20), AdBankKtoBezeich TEXT(50), AdBlz TEXT(10), AdIBAN TEXT(34), AdBIC TEXT(11), AdName3 TEXT(80), AdNationalitätSymb TEXT(5), AdAnrKz INT, AdTelefonNr TEXT(30), AdTelefonNr2 TEXT(30), AdTelefaxNr TEXT(30), AdEMailAdr TEXT(100), AdKontoNr TEXT(10), AdEinzugCode INT, AdAnmerkungSymbol INT, AdTelefonNr3 TEXT(30), AdTelefonNr4 TEXT(30), AdTelefonNr5 TEXT(30), AdTelefaxNr2 TEXT(30), AdVersandZa INT, AdZustext8 TEXT(80), AdZustext9 TEXT(80), AdMahnstufe INT, AdMahnHäufigkt INT, AdMahnUnterdrücken INT, AdLtztMahndatum DATE, AdLtztMahnBewegBisDatum DATE, AdLtztMahnSaldo CURRENCY, AdSoftwartIntervallHV INT, AdSoftwartVonDatumHv DATE, AdSoftwartBisDatumHv DATE, AdSoftwartMonBetrHv CURRENCY, AdSoftwartAnmerkungHV TEXT(80), AdSoftwartIntervallHB INT, AdSoftwartVonDatumHB DATE, AdSoftwartBisDatumHB DATE, AdSoftwartMonBetrHB CURRENCY, AdSoftwartAnmerkungHB TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (AdArtCode, AdNr));
+CREATE TABLE DebitorenBuchungen (DbObjNr INT, DbKontoNr INT, DbDatum DATE, DbBelegNr INT, DbNr INT, DbBetrag CURRENCY, DbSH TEXT(1), DbText1 TEXT(80), DbText2 TEXT(80), DbGegKontoNr TEXT(10), DbJournalNr INT, DbJournalPlazierungNr INT, DbSHVorzeichen INT, DbArt TEXT(4), DbAusgabeNr INT, DbRechNr TEXT(20), DbAusglCode TEXT(20), DbKorrKz TEXT(1), DbKreisNr INT, DbLoeschPos INT);
+CREATE TABLE KreditorenBuchungen (KbObjNr INT, KbKontoNr INT, KbDatum DATE, KbBelegNr INT, KbNr INT, KbBetrag CURRENCY, KbVorstBetrag CURRENCY, KbSH TEXT(1), KbText1 TEXT(80), KbText2 TEXT(80), KbGegKontoNr TEXT(12), KbJournalNr INT, KbJournalPlazierungNr INT, KbSHVorzeichen INT, KbArt TEXT(4), KbAusgabeNr INT, KbRechNr TEXT(20), KbAusglCode TEXT(20), KbKorrKz TEXT(1), KbNettoZahlung CURRENCY, KbKreisNr INT, KbLoeschPos INT);
+-- The selection dialogs (hvwAuswahlhilfen) list these columns too.
+-- hvwKontenStamm (Sachkontenstamm): the account's settings for the statements, balance sheet and interfaces.
+CREATE TABLE ObjKanzleiKontenstamm (KontoJJ INT, KontoNr TEXT(10), KontoBezeichnung TEXT(80), KontoAbschlArt INT, KontoTypus INT, KontoUstProz DOUBLE, KontoUstKtoNr TEXT(10), KontoVoranmPos INT, KontoHeEinnAusgPos INT, KontoHeAbrVerdichtKz INT, KontoBkENAbrDef INT, KontoBkEinnAusgPos INT, KontoBkBlockPos INT, KontoBkAbrVerdichtKz INT, KontoAbrSchlPos INT, KontoAbrUstProz INT, KontoÖNORMAbrPos_I_II_III INT, KontoÖNORMAbrPos_ABC INT, KontoSBKGuvKontoNr TEXT(10), KontoEbkKontoNr TEXT(10), KontoStornoDatum DATE, KontoAnmerkung1 TEXT(80), KontoAnmerkung2 TEXT(80), KontoBkEinnUstProz INT, KontoÖNORMAbrBlockPos INT, KontoÖNORMAbrKontenArt INT, KontoBeiblPos INT, KontoBeiblVerdichtKz INT, KontoHmzresPos INT, KontoHmzresVerdichtKz INT, KontoErhbeitrPos INT, KontoErhbeitrVerdichtKz INT, KontoZusatzdatenJN INT, KontoPos1 INT, KontoPos2 INT, KontoPos3 INT, KontoBilPosAktPass INT, KontoBilPosABC TEXT(5), KontoBilPosRöm TEXT(5), KontoBilPosArab TEXT(5), KontoBilPosABCklein TEXT(5), KontoSachKtNr TEXT(20), KontoBuchArt TEXT(10), KontoHVSperre TEXT(1), KontoVerdichtKZ TEXT(1), KontoSAPKtNr TEXT(20), KontoSAPKtNr2 TEXT(20), KontoPVAKz INT, KontoPVAZusatz BIT, KontoVSTKuerz INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (KontoJJ, KontoNr));
+-- pelsaBex (Wertsicherung): Wertsicherungsstand der Einheit, Briefdaten der Verständigung (BeWertsBriefe1 je Einheit, BeWertsBriefe2 je Posten; Stand vor Update 80), Indexbezeichnungen.
+-- brariTo (Be/Bn-Stamm): Ursprungskategorie der Bestandseinheit; Anruflisten (Aufrufart 2 = Be/Bn).
+CREATE TABLE BestandseinheitsDaten (BeObjNr INT, BeBeNr INT, BeStrasse TEXT(80), BeTuerNr TEXT(10), BePlz TEXT(10), BeOrt TEXT(40), BeArt INT, BeGueltigAbDatum DATE, BeTypus INT, BeKategorie TEXT(1), BeStiege TEXT(10), BeBlock TEXT(10), BeStock TEXT(10), BeNationalitätSymb TEXT(5), BeRestguth CURRENCY, BeTelefonNr TEXT(30), BeAktuellBnNr INT, BeLetzteWs DATE, BeWsPrfMon INT, BeWsLimitBetr CURRENCY, BeMrgTypus INT, BeIndexArt INT, BeEhbJn INT, BeLtztIndex CURRENCY, BeLtztIndexDatum DATE, BeTlProz CURRENCY, BeFreiesFeld TEXT(80), BeUrKategorie TEXT(1), CONSTRAINT PrimaerSchluessel PRIMARY KEY (BeObjNr, BeBeNr));
+CREATE TABLE ObjEntgPoDaten (ObjPoObjNr INT, ObjPoNr INT, ObjPoAbDatum DATE, ObjPoBisDatum DATE, ObjPoPlazierungNr INT, ObjPoSchlPos INT, ObjPoBetrag CURRENCY, ObjPoNeuBetrag CURRENCY, ObjPoNullsetzKz TEXT(1), ObjPoPrüfAbDatum DATE, ObjPoPrüfBisDatum DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (ObjPoObjNr, ObjPoNr, ObjPoAbDatum));
+CREATE TABLE ObjHmzResJahresSummen (HmzObjNr INT, HmzJahr INT, HmzHMZOhneEHB CURRENCY, HmzVereinnEHB CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HmzObjNr, HmzJahr));
 CREATE TABLE Termine (TENr INT, TEName TEXT(50), TEObjNr INT, TEBeNr INT, TEBnNr INT, TEBenutzer TEXT(50), TEBeginnDatum DATE, TEBeginnUhrzeit DATE, TEEndeDatum DATE, TEEndeUhrzeit DATE, TEErfassungsDatum DATE, TEErfassungsUhrzeit DATE, TEErledigt BIT, Dokumentname TEXT(50), TEErinnerung BIT, TEErinnerungsDatum DATE, TEErinnerungsUhrzeit DATE, TEErinnerungstext TEXT, TEArt INT, TEProjektNr INT, TEMandNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (TENr));
 -- hvwBaStamm: Buchungstexte, Bank-Kontodaten der Überweisungen, und die Bankverbindungen, in die ein geänderter BIC geht.
 CREATE TABLE TeTexte (TeNr INT, TeArt INT, TeText1 TEXT(80), TeText2 TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (TeNr));
 CREATE TABLE ÜberwBankdaten (BkNr INT, BkBankBlz INT, BkKonr TEXT(10), BkObnr INT, BkKurzbezeich TEXT(30), BkBezeich TEXT(80), BkIBAN TEXT(34), BkBIC TEXT(11), CONSTRAINT PrimaerSchluessel PRIMARY KEY (BkNr));
-CREATE TABLE BnBankVerbind (EzObjNr INT, EzBeNr INT, EzBnNr INT, EzBankltz INT, EzBIC TEXT(11), CONSTRAINT PrimaerSchluessel PRIMARY KEY (EzObjNr, EzBeNr, EzBnNr));
-CREATE TABLE SubBnBankVerbind (SubEzBankltz INT, SubEzBIC TEXT(11));
-ALTER TABLE ObjDaten ADD COLUMN ObjMikoBankltz INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjMiBIC TEXT(11);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeBankltz INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeBIC TEXT(11);
+-- hvwEinzAusgabe: Einzugsdaten der Bestandnehmer (SEPA-Mandat) und verbuchte Einzugsdatenträger.
+CREATE TABLE BnBankVerbind (EzObjNr INT, EzBeNr INT, EzBnNr INT, EzBankltz INT, EzBIC TEXT(11), EzEinzugKz INT, EzIBAN TEXT(34), EzName TEXT(80), EzBelegNr INT, EzBankKontoNr TEXT(20), EzNummer TEXT(14), EzSignatur DATE, EzErstEinzug DATE, EzLetzterEinzug DATE, EzErsteinzugMonstat DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (EzObjNr, EzBeNr, EzBnNr));
 -- rennoTec: Postenliste, Leerstehungsliste, Sachkontenliste, Kautionsdatenliste und die NORVAREL-Auswertungen.
-CREATE TABLE AllgPostenDaten (PoNr INT, PoKurzBezeich TEXT(20), PoMwstProz INT, PoVarKz INT, PoÜbEmpfKonto00 TEXT(10), PoÜbEmpfKonto10 TEXT(10), PoÜbEmpfKonto20 TEXT(10), PoÜbLeerstKonto00 TEXT(10), PoÜbLeerstKonto10 TEXT(10), PoÜbLeerstKonto20 TEXT(10), CONSTRAINT PrimaerSchluessel PRIMARY KEY (PoNr));
-CREATE TABLE BeSchlDaten (BeSchlObjNr INT, BeSchlBeNr INT, BeSchlSchlPos INT, BeSchlAbDatum DATE, BeSchlBisDatum DATE, BeSchlBetrag CURRENCY);
+-- hvwPoSlStamm: Posten- und Schlüsselstamm; Vorschreibungen und Schlüsselzuordnungen sperren das Löschen.
+CREATE TABLE AllgPostenDaten (PoNr INT, PoKurzBezeich TEXT(20), PoMwstProz INT, PoVarKz INT, PoIndexKennz INT, PoArtKennz INT, PoBkBlockPos INT, PoÜbEmpfKonto00 TEXT(10), PoÜbEmpfKonto10 TEXT(10), PoÜbEmpfKonto20 TEXT(10), PoÜbLeerstKonto00 TEXT(10), PoÜbLeerstKonto10 TEXT(10), PoÜbLeerstKonto20 TEXT(10), PoVorschreibKennz TEXT(1), PoAbDatum DATE, PoBisDatum DATE, Lohncode TEXT(10), PoBezeichnung2 TEXT(80), PoÜbEmpfKonto15 TEXT(10), PoÜbLeerstKonto15 TEXT(10), PoGruppenNr INT, PoÜbEmpfKonto07 TEXT(10), PoÜbLeerstKonto07 TEXT(10), PoÜbEmpfKonto19 TEXT(10), PoÜbLeerstKonto19 TEXT(10), PoUeberleitung BIT, PoBezeichnung TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (PoNr));
+CREATE TABLE BeSchlDaten (BeSchlObjNr INT, BeSchlBeNr INT, BeSchlSchlPos INT, BeSchlAbDatum DATE, BeSchlBisDatum DATE, BeSchlBetrag CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum));
 CREATE TABLE AbrPosBkAbr (AbrPosBkPos1 INT, AbrPosBkPos2 INT, AbrPosBkPosText TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (AbrPosBkPos1, AbrPosBkPos2));
-CREATE TABLE AbrPosBkBlöcke (BkBlockPos INT, BkBlockText TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (BkBlockPos));
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoVoranmPos INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoHeEinnAusgPos INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoHeAbrVerdichtKz INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBkENAbrDef INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBkEinnAusgPos INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBkBlockPos INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBkAbrVerdichtKz INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoAbrSchlPos INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoAbrUstProz INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoÖNORMAbrPos_I_II_III INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoÖNORMAbrPos_ABC INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoSBKGuvKontoNr TEXT(10);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoEbkKontoNr TEXT(10);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoStornoDatum DATE;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeTypus INT;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeKategorie TEXT(1);
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeStiege TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjNutzflSchlNr INT;
-ALTER TABLE AllgMandDaten ADD COLUMN MandMonStatusDatum DATE;
-ALTER TABLE BestandnehmerDaten ADD COLUMN aktpas BIT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnKautionBetrag CURRENCY;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnKautionDatum DATE;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnKautionErlagKz INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnFvBlz TEXT(10);
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnFvText TEXT(80);
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnBuergeName TEXT(80);
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubAdrNr INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnKautionBetrag CURRENCY;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnKautionDatum DATE;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnKautionErlagKz INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnFvBlz TEXT(10);
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnFvText TEXT(80);
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnBuergeName TEXT(80);
--- hvwKontenStamm (Sachkontenstamm): the account's settings for the statements, balance sheet and interfaces.
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoAnmerkung1 TEXT(80);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoAnmerkung2 TEXT(80);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBkEinnUstProz INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoÖNORMAbrBlockPos INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoÖNORMAbrKontenArt INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBeiblPos INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBeiblVerdichtKz INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoHmzresPos INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoHmzresVerdichtKz INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoErhbeitrPos INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoErhbeitrVerdichtKz INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoZusatzdatenJN INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoPos1 INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoPos2 INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoPos3 INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBilPosAktPass INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBilPosABC TEXT(5);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBilPosRöm TEXT(5);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBilPosArab TEXT(5);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBilPosABCklein TEXT(5);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoSachKtNr TEXT(20);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBuchArt TEXT(10);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoHVSperre TEXT(1);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoVerdichtKZ TEXT(1);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoSAPKtNr TEXT(20);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoSAPKtNr2 TEXT(20);
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoPVAKz INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoPVAZusatz BIT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoVSTKuerz INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoEstgPflichtig INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoRechtsbereich INT;
-ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoBmdBuchungsSymbol TEXT(10);
-CREATE TABLE ObjKanzleiSalden (SSObjNr INT, SSJJ INT, SSKontoNr TEXT(10));
 -- elroFen: BK-Blöcke, ÖNORM-Abrechnungspositionen, Bilanzpositionen (HV7 und Bilanz/GuV).
-ALTER TABLE AbrPosBkBlöcke ADD COLUMN BkBlockSchlPos INT;
-ALTER TABLE AbrPosBkBlöcke ADD COLUMN BkAntAnReserven INT;
-ALTER TABLE AbrPosBkBlöcke ADD COLUMN BkBlockArt INT;
-ALTER TABLE AbrPosBkBlöcke ADD COLUMN BkBlockUebPosten INT;
-ALTER TABLE AbrPosBkBlöcke ADD COLUMN BkBlockABC INT;
-ALTER TABLE AbrPosBkBlöcke ADD COLUMN BkRechtsbereich INT;
+CREATE TABLE AbrPosBkBlöcke (BkBlockPos INT, BkBlockText TEXT(80), BkBlockSchlPos INT, BkAntAnReserven INT, BkBlockArt INT, BkBlockUebPosten INT, BkBlockABC INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BkBlockPos));
+CREATE TABLE ObjKanzleiSalden (SsJJ INT, SsObjNr INT, SsKontoNr TEXT(10), SsBuNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SsJJ, SsObjNr, SsKontoNr));
 CREATE TABLE BilanzPos (BilPosAktPass INT, BilPosABC TEXT(5), BilPosRöm TEXT(5), BilPosArab TEXT(5), BilPosABCklein TEXT(5), BilPosText TEXT(120), CONSTRAINT PrimaerSchluessel PRIMARY KEY (BilPosAktPass, BilPosABC, BilPosRöm, BilPosArab, BilPosABCklein));
 CREATE TABLE BilanzPosHV7 (BilHv7Pos1 INT, BilHv7Pos2 INT, BilHv7Pos3 INT, BilHv7PosText TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (BilHv7Pos1, BilHv7Pos2, BilHv7Pos3));
--- hvwPoSlStamm: Posten- und Schlüsselstamm; Vorschreibungen und Schlüsselzuordnungen sperren das Löschen.
-ALTER TABLE AllgPostenDaten ADD COLUMN PoBezeichnung TEXT(80);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoBezeichnung2 TEXT(80);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoIndexKennz INT;
-ALTER TABLE AllgPostenDaten ADD COLUMN PoArtKennz INT;
-ALTER TABLE AllgPostenDaten ADD COLUMN PoBkBlockPos INT;
-ALTER TABLE AllgPostenDaten ADD COLUMN PoVorschreibKennz TEXT(1);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoAbDatum DATE;
-ALTER TABLE AllgPostenDaten ADD COLUMN PoBisDatum DATE;
-ALTER TABLE AllgPostenDaten ADD COLUMN Lohncode TEXT(10);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoÜbEmpfKonto07 TEXT(10);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoÜbEmpfKonto15 TEXT(10);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoÜbEmpfKonto19 TEXT(10);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoÜbLeerstKonto07 TEXT(10);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoÜbLeerstKonto15 TEXT(10);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoÜbLeerstKonto19 TEXT(10);
-ALTER TABLE AllgPostenDaten ADD COLUMN PoGruppenNr INT;
-ALTER TABLE AllgPostenDaten ADD COLUMN PoUeberleitung BIT;
-ALTER TABLE AllgPostenDaten ADD COLUMN PoRechtsbereich INT;
 CREATE TABLE Postengruppe (PoGruppenNr INT, PoGruppenBezeichnung TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (PoGruppenNr));
-CREATE TABLE Vorschreibungen (VoPoNr INT, VoPoBetrag CURRENCY);
-CREATE TABLE AllgSchluesselDaten (SchlNummer INT, SchlKurzBezeich TEXT(10), SchlLangBezeich TEXT(50), SchlAnzDezimalen INT, SchlAbDatum DATE, SchlBisDatum DATE, SchlAnzDezimalenVorher INT, SchlAnzDezimalZuletztGeändert DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SchlNummer));
-CREATE TABLE ObjSchlDaten (ObjSchlObjNr INT, ObjSchlPos INT, ObjSchlSchlNr INT);
--- ixtaVik (Zahlscheindruck): Mandant, Objekt-Mietkonto, Bestandseinheit, Bestandnehmer mit Versandadresse und Bankverbindung, Vorschreibungen, Mwst-Sätze und Texte.
-ALTER TABLE AllgMandDaten ADD COLUMN MandName2 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandName3 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandAnschrift TEXT(80);
-ALTER TABLE AllgMandDaten ADD COLUMN MandDVR INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjMiIBAN TEXT(30);
-ALTER TABLE ObjDaten ADD COLUMN ObjMikoBezeich TEXT(80);
-ALTER TABLE ObjDaten ADD COLUMN ObjUID TEXT(20);
-ALTER TABLE ObjDaten ADD COLUMN ObjReName TEXT(80);
-ALTER TABLE ObjDaten ADD COLUMN ObjRePost TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjReOrt TEXT(40);
-ALTER TABLE ObjDaten ADD COLUMN ObjReStr TEXT(80);
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeBlock TEXT(10);
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeStock TEXT(10);
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeNationalitätSymb TEXT(5);
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeRestguth CURRENCY;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BNUID TEXT(20);
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnAnredeSymbol INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnMahnKz INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnMwstProzent INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnMwstAusweis INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnVorschreibArtSymbol INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN VersAdrNr INT;
-CREATE TABLE VersandAdressen (VersandObjNr INT, VersandBeNr INT, VersandBnNr INT, VersandName TEXT(80), VersandName2 TEXT(80), VersandStrasse TEXT(80), VersandTuerNr TEXT(10), VersandPlz TEXT(10), VersandOrt TEXT(40), VersandBlock TEXT(10), VersandStiege TEXT(10), VersandStock TEXT(10), VersandNationalitätSymb TEXT(5), CONSTRAINT PrimaerSchluessel PRIMARY KEY (VersandObjNr, VersandBeNr, VersandBnNr));
-ALTER TABLE BnBankVerbind ADD COLUMN EzEinzugKz INT;
-ALTER TABLE BnBankVerbind ADD COLUMN EzIBAN TEXT(34);
-ALTER TABLE Vorschreibungen ADD COLUMN VoPoObjNr INT;
-ALTER TABLE Vorschreibungen ADD COLUMN VoPoBeNr INT;
-ALTER TABLE Vorschreibungen ADD COLUMN VoPoBnNr INT;
-ALTER TABLE Vorschreibungen ADD COLUMN VoPoMwstProzent INT;
-ALTER TABLE Vorschreibungen ADD COLUMN VoPoAbDatum DATE;
-ALTER TABLE Vorschreibungen ADD COLUMN VoPoBisDatum DATE;
-ALTER TABLE ObjEntgPoDaten ADD COLUMN ObjPoPlazierungNr INT;
-ALTER TABLE ObjEntgPoDaten ADD COLUMN ObjPoSchlPos INT;
-ALTER TABLE ObjSchlDaten ADD COLUMN ObjSchlAbDatum DATE;
-ALTER TABLE ObjSchlDaten ADD COLUMN ObjSchlBisDatum DATE;
+CREATE TABLE Vorschreibungen (VoPoObjNr INT, VoPoBeNr INT, VoPoNr INT, VoPoBetrag CURRENCY, VoPoMwstProzent INT, VoPoÄndArt INT, VoPoAbDatum DATE, VoPoBisDatum DATE, VoPoBnNr INT, VoPoFremdWKz TEXT(3), VoPoFremdWBetrag CURRENCY, VoPoFremdWAenderDatum DATE, VoAenderungsDatum DATE, VoPoUeberleitungsBetrag CURRENCY, VoBereitsVerbucht INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBnNr));
+-- Update 55 gives SubVorschreibungen (the columns of Vorschreibungen) its column VoSubBn and key; update 58 rebuilds it.
+CREATE TABLE SubVorschreibungen (VoPoObjNr INT, VoPoBeNr INT, VoPoNr INT, VoPoBetrag CURRENCY, VoPoMwstProzent INT, VoPoÄndArt INT, VoPoAbDatum DATE, VoPoBisDatum DATE, VoPoBnNr INT, VoPoFremdWKz TEXT(3), VoPoFremdWBetrag CURRENCY, VoPoFremdWAenderDatum DATE, VoAenderungsDatum DATE, VoPoUeberleitungsBetrag CURRENCY, VoBereitsVerbucht INT);
+CREATE TABLE AllgSchluesselDaten (SchlNummer INT, SchlKurzBezeich TEXT(10), SchlLangBezeich TEXT(50), SchlAnzDezimalen INT, SchlAbDatum DATE, SchlBisDatum DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SchlNummer));
+CREATE TABLE ObjSchlDaten (ObjSchlObjNr INT, ObjSchlPos INT, ObjSchlSchlNr INT, ObjSchlAbDatum DATE, ObjSchlBisDatum DATE, ObjSchlSumme CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (ObjSchlObjNr, ObjSchlPos, ObjSchlAbDatum));
+CREATE TABLE VersandAdressen (VersandObjNr INT, VersandBeNr INT, VersandBnNr INT, VersandName TEXT(80), VersandName2 TEXT(80), VersandStrasse TEXT(80), VersandTuerNr TEXT(10), VersandPlz TEXT(10), VersandOrt TEXT(40), VersandBlock TEXT(10), VersandStiege TEXT(10), VersandStock TEXT(10), VersandNationalitätSymb TEXT(5), VersandName3 TEXT(80), VersandAnrede INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (VersandObjNr, VersandBeNr, VersandBnNr));
 CREATE TABLE AllgMwstDaten (MwstSatz0 CURRENCY, MwstSatz1 CURRENCY, MwstSatz2 CURRENCY, MwstSatz3 CURRENCY, MwstSatz4 CURRENCY, MwstSatz5 CURRENCY, MwstSatz6 CURRENCY, MwstSatz7 CURRENCY, MwstSatz8 CURRENCY, MwstSatz9 CURRENCY, MwstValidFrom DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (MwstValidFrom));
-INSERT INTO AllgMwstDaten VALUES (0, 10, 20, 15, 5, 7, 19, 12, 0, 0, '1899-12-30 00:00:00');
+INSERT INTO AllgMwstDaten (MwstSatz0, MwstSatz1, MwstSatz2, MwstSatz3, MwstSatz4, MwstSatz5, MwstSatz6, MwstSatz7, MwstSatz8, MwstSatz9, MwstValidFrom) VALUES (0, 10, 20, 15, 5, 7, 19, 12, 0, 0, '1899-12-30 00:00:00');
 CREATE TABLE TexteSys (TxtNr INTEGER, TxtArt TEXT(30), TxtObjNr INT, TxtText LONGTEXT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (TxtNr));
--- hvwAdressStamm: die Adresse (AdressStamm, vom Programm angelegt) wird in die Stammsätze übernommen, die sie verwenden.
-ALTER TABLE HauseigentümerDaten ADD COLUMN AdrNr INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeStrasse TEXT(80);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeBlock TEXT(10);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeStiege TEXT(10);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeStock TEXT(10);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeTürnr TEXT(10);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HePlz INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeOrt TEXT(40);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeNationalitätSymb TEXT(5);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeAnredeSymbol INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeTelefonNr TEXT(30);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeEMail TEXT(100);
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnEmail TEXT(100);
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeTelefonNr TEXT(30);
-ALTER TABLE AdDaten ADD COLUMN AdName3 TEXT(80);
-ALTER TABLE AdDaten ADD COLUMN AdNationalitätSymb TEXT(5);
-ALTER TABLE AdDaten ADD COLUMN AdAnrKz INT;
-ALTER TABLE AdDaten ADD COLUMN AdTelefonNr TEXT(30);
-ALTER TABLE AdDaten ADD COLUMN AdTelefonNr2 TEXT(30);
-ALTER TABLE AdDaten ADD COLUMN AdTelefaxNr TEXT(30);
-ALTER TABLE AdDaten ADD COLUMN AdEMailAdr TEXT(100);
-ALTER TABLE VersandAdressen ADD COLUMN VersandName3 TEXT(80);
-ALTER TABLE VersandAdressen ADD COLUMN VersandAnrede INT;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbShVorzeichen INT;
--- hvwDebKredStamm: Debitoren- und Kreditorenstamm (AdDaten), Mahn- und Wartungsdaten.
-ALTER TABLE AdDaten ADD COLUMN AdKontoNr TEXT(10);
-ALTER TABLE AdDaten ADD COLUMN AdEinzugCode INT;
-ALTER TABLE AdDaten ADD COLUMN AdAnmerkungSymbol INT;
-ALTER TABLE AdDaten ADD COLUMN AdTelefonNr3 TEXT(30);
-ALTER TABLE AdDaten ADD COLUMN AdTelefonNr4 TEXT(30);
-ALTER TABLE AdDaten ADD COLUMN AdTelefonNr5 TEXT(30);
-ALTER TABLE AdDaten ADD COLUMN AdTelefaxNr2 TEXT(30);
-ALTER TABLE AdDaten ADD COLUMN AdVersandZa INT;
-ALTER TABLE AdDaten ADD COLUMN AdZustext8 TEXT(80);
-ALTER TABLE AdDaten ADD COLUMN AdZustext9 TEXT(80);
-ALTER TABLE AdDaten ADD COLUMN AdMahnstufe INT;
-ALTER TABLE AdDaten ADD COLUMN AdMahnHäufigkt INT;
-ALTER TABLE AdDaten ADD COLUMN AdMahnUnterdrücken INT;
-ALTER TABLE AdDaten ADD COLUMN AdLtztMahndatum DATE;
-ALTER TABLE AdDaten ADD COLUMN AdLtztMahnBewegBisDatum DATE;
-ALTER TABLE AdDaten ADD COLUMN AdLtztMahnSaldo CURRENCY;
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartIntervallHV INT;
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartVonDatumHv DATE;
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartBisDatumHv DATE;
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartMonBetrHv CURRENCY;
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartAnmerkungHV TEXT(80);
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartIntervallHB INT;
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartVonDatumHB DATE;
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartBisDatumHB DATE;
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartMonBetrHB CURRENCY;
-ALTER TABLE AdDaten ADD COLUMN AdSoftwartAnmerkungHB TEXT(80);
--- pelsaBex (Wertsicherung): Wertsicherungsstand der Einheit, Briefdaten der Verständigung (BeWertsBriefe1 je Einheit, BeWertsBriefe2 je Posten; Stand vor Update 80), Indexbezeichnungen.
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeAktuellBnNr INT;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeAktuellSubBnNr INT;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeLetzteWs DATE;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeWsPrfMon INT;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeWsLimitBetr CURRENCY;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeMrgTypus INT;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeIndexArt INT;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeEhbJn INT;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeLtztIndex CURRENCY;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeLtztIndexDatum DATE;
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeTlProz CURRENCY;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnKuerzungsproz INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnRwBlKz INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnEmailVersandJN BIT DEFAULT 0;
-ALTER TABLE ObjDaten ADD COLUMN ObjAllgAufteilSchlNr INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjAnteileSchlNr INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjTypus INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjAuslSperr INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjMonÜbKz INT;
-ALTER TABLE Vorschreibungen ADD COLUMN VoPoÄndArt INT;
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang1 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang2 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang3 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang4 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang5 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang6 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang7 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang8 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang9 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang10 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang11 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang12 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang13 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang14 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang15 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang16 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang17 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang18 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang19 TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezLang20 TEXT(50);
 CREATE TABLE BeWertsBriefe1 (IvObjNr INT, IvBeNr INT, IvMrgTypus INT, IvIndexArt INT, IvWsPrfMon INT, IvLtztIndex CURRENCY, IvLtztIndexDatum DATE, IvNeuIndex CURRENCY, IvKategorie TEXT(1), IvTlProz CURRENCY, IvNeuIndexDatum DATE, IvNeuProz CURRENCY, IvNutzfl CURRENCY, IvNichtWertgEntg00 CURRENCY, IvNichtWertgEntg10 CURRENCY, IvNichtWertgEntg20 CURRENCY, IvNichtWertgEntgMwst10 CURRENCY, IvNichtWertgEntgMwst20 CURRENCY, IvNachvVonDatum DATE, IvNachvBisDatum DATE, IvNachvBetr00 CURRENCY, IvNachvBetr10 CURRENCY, IvNachvBetr20 CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (IvObjNr, IvBeNr));
 CREATE TABLE BeWertsBriefe2 (Iv2ObjNr INT, Iv2BeNr INT, Iv2PoNr INT, Iv2PoBetragAlt CURRENCY, Iv2PoBetragNeu CURRENCY, Iv2PoMwstProzent INT, Iv2PoIndexKennz INT, Iv2PoArtKennz TEXT(2), Iv2PoInfoKennz INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (Iv2ObjNr, Iv2BeNr, Iv2PoNr));
--- welvoVik: Mandantenstamm (Anschrift, Steuer, Bank, Buchhaltung, Konten, Kurzbezeichnungen der Indizes).
-ALTER TABLE AllgMandDaten ADD COLUMN MandPlz INT;
-ALTER TABLE AllgMandDaten ADD COLUMN MandOrt TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandNation TEXT(5);
-ALTER TABLE AllgMandDaten ADD COLUMN MandTelefonNr TEXT(30);
-ALTER TABLE AllgMandDaten ADD COLUMN MandFaxNr TEXT(30);
-ALTER TABLE AllgMandDaten ADD COLUMN MandBagatellBetrag CURRENCY;
-ALTER TABLE AllgMandDaten ADD COLUMN MandMahnSpesen CURRENCY;
-ALTER TABLE AllgMandDaten ADD COLUMN MandUID TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandSteuerNr TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandFaNr INT DEFAULT 0;
-ALTER TABLE AllgMandDaten ADD COLUMN MandReferat TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandMiEinktoBlz INT;
-ALTER TABLE AllgMandDaten ADD COLUMN MandMiKontoNr TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandMikoBezeich TEXT(50);
-ALTER TABLE AllgMandDaten ADD COLUMN MandMikoKurzbez TEXT(20);
-ALTER TABLE AllgMandDaten ADD COLUMN MandCreditorID TEXT(35);
-ALTER TABLE AllgMandDaten ADD COLUMN MandBuchJahr INT;
-ALTER TABLE AllgMandDaten ADD COLUMN MandVoranmPeriode INT DEFAULT 0;
-ALTER TABLE AllgMandDaten ADD COLUMN MandDebitSammelKoNr TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandKreditSammelKoNr TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandKonto7 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandKonto8 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandKonto11 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandKonto12 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandKonto13 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandKonto30 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz1 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz2 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz3 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz4 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz5 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz6 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz7 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz8 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz9 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz10 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz11 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz12 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz13 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz14 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz15 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz16 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz17 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz18 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz19 TEXT(10);
-ALTER TABLE AllgMandDaten ADD COLUMN MandIndBezKurz20 TEXT(10);
 -- hvwÖNORM: Abrechnungsergebnisse (AbrArt 15 Kurzfassung je Mwst-Satz, 14 Objektabrechnung und 17 Rücklagen je Block).
 CREATE TABLE AbrErgebnisse (AbrJahr INT, AbrArt INT, AbrUnterArt INT, AbrObjNr INT, AbrHeBeNr INT, AbrBnBnNr INT, AbrPos INT, AbrFortlNr INT, AbrMwstProz INT, AbrErgBetrag CURRENCY, AbrErgSH TEXT(1), AbrVonDatum DATE, AbrBisDatum DATE, AbrDurchfDatum DATE, AbrJournalNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (AbrJahr, AbrArt, AbrObjNr, AbrHeBeNr, AbrBnBnNr, AbrPos, AbrFortlNr, AbrMwstProz));
--- hvwHeStamm: Hauseigentümerstamm (Felder des Formulars, Steuer-/Afa-Angaben) und die Beiblatt-Jahreszeilen je Objekt und Hauseigentümer.
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeFinanzamtskz INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeUID TEXT(20);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeSteuerNr TEXT(20);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeReferat TEXT(20);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeSammHeObjNr INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeSammHeHeNr INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeAbDatum DATE;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeBisDatum DATE;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeAnteile DOUBLE;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeAnteileBruchZähler INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeAnteileBruchNenner INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeKontoBezeich TEXT(50);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeBankKontoNr DOUBLE;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeIBAN TEXT(34);
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeAfaArt INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeDirektAfaBetr CURRENCY;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeAfaProz DOUBLE;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeGrundantProz DOUBLE;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeRestNutzJahre INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeKaufpreis CURRENCY;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeNeueGrossrepJN INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeNeueInstandsJN INT;
-ALTER TABLE HauseigentümerDaten ADD COLUMN HeNeueRücklJN INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjLtztBeiblJahr INT;
 CREATE TABLE ObjBeiblJahresSummen (BeiblObjNr INT, BeiblAufwArt INT, BeiblJahr INT, BeiblBetrag CURRENCY, BeiblAfaJahre INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BeiblObjNr, BeiblAufwArt, BeiblJahr));
-CREATE TABLE HeBeiblJahresDaten (HeBeiblObjNr INT, HeBeiblHeNr INT, HeBeiblAufwArt INT, HeBeiblJahr INT, HeBeiblBetrag CURRENCY, HeBeiblJN TEXT(1), CONSTRAINT PrimaerSchluessel PRIMARY KEY (HeBeiblObjNr, HeBeiblHeNr, HeBeiblAufwArt, HeBeiblJahr));
--- prileVex (Direktbuchen, Buchungsjournal): the program inserts booking, balance and journal rows without a column list,
--- so these tables follow the column order of its INSERTs (frmDirektbuchen, DbHandler).
-DROP TABLE BestandnehmerBuchungen;
-CREATE TABLE BestandnehmerBuchungen (BbObjNr INT, BbBeNr INT, BbBnNr INT, BbDatum DATE, BbBelegNr INT, BbNr INT, BbBetrag CURRENCY, BbSH TEXT(1), BbText1 TEXT(80), BbText2 TEXT(80), BbGegKontoNr TEXT(12), BbJournalNr INT, BbJournalPlazierungNr INT, BbSHVorzeichen INT, BbArt TEXT(4), BbHerkunft INT, BbAusgabeNr INT, BbKorrKz TEXT(1), BbFremdWae CURRENCY, BbFremdWaeKZ TEXT(3), Zeitstempel DATE, BbKreisNr INT, BbLoeschPos INT, BbRollNr INT);
-DROP TABLE KreditorenBuchungen;
-CREATE TABLE KreditorenBuchungen (KbObjNr INT, KbKontoNr INT, KbDatum DATE, KbBelegNr INT, KbNr INT, KbBetrag CURRENCY, KbVorstBetrag CURRENCY, KbSH TEXT(1), KbText1 TEXT(80), KbText2 TEXT(80), KbGegKontoNr TEXT(12), KbJournalNr INT, KbJournalPlazierungNr INT, KbSHVorzeichen INT, KbArt TEXT(4), KbAusgabeNr INT, KbRechNr TEXT(20), KbAusglCode TEXT(20), KbKorrKz TEXT(1), KbNettoZahlung CURRENCY, KbKreisNr INT, KbLoeschPos INT);
-DROP TABLE ObjKanzleiSalden;
-CREATE TABLE ObjKanzleiSalden (SsJJ INT, SsObjNr INT, SsKontoNr TEXT(10), SsBuNr INT);
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbJournalNr INT;
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbJournalPlazierungNr INT;
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbSHVorzeichen INT;
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbArt TEXT(4);
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbAusgabeNr INT;
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbRechNr TEXT(20);
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbAusglCode TEXT(20);
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbKorrKz TEXT(1);
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbKreisNr INT;
-ALTER TABLE DebitorenBuchungen ADD COLUMN DbLoeschPos INT;
-ALTER TABLE HeBuchungen ADD COLUMN HbJournalNr INT;
-ALTER TABLE HeBuchungen ADD COLUMN HbJournalPlazierungNr INT;
-ALTER TABLE HeBuchungen ADD COLUMN HbArt TEXT(4);
-ALTER TABLE HeBuchungen ADD COLUMN HbSHVorzeichen INT;
-ALTER TABLE HeBuchungen ADD COLUMN HbKorrKz TEXT(1);
-ALTER TABLE HeBuchungen ADD COLUMN HbAusgabeNr INT;
-ALTER TABLE HeBuchungen ADD COLUMN Zeitstempel DATE;
-ALTER TABLE HeBuchungen ADD COLUMN HbKreisNr INT;
-ALTER TABLE HeBuchungen ADD COLUMN HbLoeschPos INT;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbJournalNr INT;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbJournalPlazierungNr INT;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbArt TEXT(4);
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbHerkunft INT;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbAusgabeNr INT;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbKorrKz TEXT(1);
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbFremdWae CURRENCY;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbFremdWaeKZ TEXT(3);
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubZeitstempel DATE;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbKreisNr INT;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbLoeschPos INT;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbRollNr INT;
-ALTER TABLE SubBestandnehmerBuchungen ADD COLUMN SubBbUeberleitungKZ INT;
-CREATE TABLE BhJahresDaten (BhJahr INT, BhJournalNr INT, BhJournaldatum DATE, BhJournalArt INT, BhJournalÜbSpezifikation TEXT(50), BhBuAusgabeNr INT, BhBuletzteAusgabeAuswahlDatum DATE, BhJahrMaxNr INT, BhJournalObjNr INT, BhJournalZeit TEXT(8), BhJournalObjSub INT);
-CREATE TABLE BestandnehmerSalden (BsObjNr INT, BsBeNr INT, BsBnNr INT, BsBuNr INT);
-CREATE TABLE SubBestandnehmerSalden (SubBsObjNr INT, SubBsBeNr INT, SubBsSubBnNr INT, SubBsBuNr INT);
-CREATE TABLE HeSalden (HsObjNr INT, HsHeNr INT, HsBuNr INT);
+CREATE TABLE HeBeiblJahresDaten (HeBeiblObjNr INT, HeBeiblHeNr INT, HeBeiblAufwArt INT, HeBeiblJahr INT, HeBeiblBetrag CURRENCY, HeBeiblJN TEXT(1), HeBeiblBetrag2 CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HeBeiblObjNr, HeBeiblHeNr, HeBeiblAufwArt, HeBeiblJahr));
+-- veldeTor/cydeVio: der Schlüssel der Journalköpfe (Jet schreibt über den CommandBuilder nur mit Schlüssel; clsStanBu und die Buchungsschnittstelle legen Journalköpfe an).
+CREATE TABLE BhJahresDaten (BhJahr INT, BhJournalNr INT, BhJournaldatum DATE, BhJournalArt INT, BhJournalÜbSpezifikation TEXT(50), BhBuAusgabeNr INT, BhBuletzteAusgabeAuswahlDatum DATE, BhJahrMaxNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BhJahr, BhJournalNr));
+CREATE TABLE BestandnehmerSalden (BsObjNr INT, BsBeNr INT, BsBnNr INT, BsBuNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BsObjNr, BsBeNr, BsBnNr));
+CREATE TABLE HeSalden (HsObjNr INT, HsHeNr INT, HsBuNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HsObjNr, HsHeNr));
 CREATE TABLE DebitorenSalden (DsObjNr INT, DsKontoNr INT, DsBuNr INT);
 CREATE TABLE KreditorenSalden (KsObjNr INT, KsKontoNr INT, KsBuNr INT);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto1 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto3 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto4 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto5 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto29 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto33 TEXT(10);
--- lanvoVan: update 53 lets the user assign the client's salutations (one each: man, woman, company, couple, none).
-UPDATE AllgMandDaten SET MandAnr0 = 'Herrn', MandAnrKurz0 = 'Hr.', MandAnr1 = 'Frau', MandAnrKurz1 = 'Fr.', MandAnr2 = 'Firma', MandAnrKurz2 = 'Fa.', MandAnr3 = 'Frau und Herrn', MandAnrKurz3 = 'Fr.u.Hr.', MandAnr4 = 'Familie', MandAnrKurz4 = 'Fam.' WHERE MandNummer = 1;
--- Vorschreibungen in Jets Spaltenfolge (Stand 51): hvwVoAktualisieren fügt Zeilen ohne Spaltenliste ein.
-DROP TABLE Vorschreibungen;
-CREATE TABLE Vorschreibungen (VoPoObjNr INT, VoPoBeNr INT, VoPoNr INT, VoPoBetrag CURRENCY, VoPoMwstProzent INT, VoPoÄndArt INT, VoPoAbDatum DATE, VoPoBisDatum DATE, VoPoBnNr INT, VoPoFremdWKz TEXT(3), VoPoFremdWBetrag CURRENCY, VoPoFremdWAenderDatum DATE, VoAenderungsDatum DATE, VoPoUeberleitungsBetrag CURRENCY, VoBereitsVerbucht INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoAbDatum, VoPoBnNr));
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeFreiesFeld TEXT(80);
-ALTER TABLE BnBankVerbind ADD COLUMN EzName TEXT(80);
-ALTER TABLE BnBankVerbind ADD COLUMN EzBelegNr INT;
-ALTER TABLE BnBankVerbind ADD COLUMN EzBankKontoNr TEXT(20);
-ALTER TABLE ObjDaten ADD COLUMN ObjMiKontoNr TEXT(30);
-ALTER TABLE AllgMandDaten ADD COLUMN MwstSatz0 CURRENCY;
-ALTER TABLE AllgMandDaten ADD COLUMN MwstSatz1 CURRENCY;
-ALTER TABLE AllgMandDaten ADD COLUMN MwstSatz2 CURRENCY;
-UPDATE AllgMandDaten SET MwstSatz0 = 0, MwstSatz1 = 10, MwstSatz2 = 20;
 CREATE TABLE BeFreieVerwendung (FrObjNr INT, FrBeNr INT, FrTextNr INT, FrText TEXT(100), CONSTRAINT PrimaerSchluessel PRIMARY KEY (FrObjNr, FrBeNr, FrTextNr));
--- hvwVerständigung: die Verständigung der Sub-Bestandnehmer (Vorschreibungen und Versandadressen je Sub-Bestandnehmer).
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBNUID TEXT(20);
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnAnredeSymbol INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMahnKz INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMwstProzent INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMwstAusweis INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubVersAdrNr INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnVorschreibArtSymbol INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnEmailVersandJN INT;
-ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzObjNr INT;
-ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzBeNr INT;
-ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzSubBnNr INT;
-ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzEinzugKz INT;
-ALTER TABLE SubBnBankVerbind ADD COLUMN SubEzIBAN TEXT(34);
-CREATE TABLE SubVersandAdressen (SubVersandObjNr INT, SubVersandBeNr INT, SubVersandSubBnNr INT, SubVersandName TEXT(80), SubVersandName2 TEXT(80), SubVersandStrasse TEXT(80), SubVersandTuerNr TEXT(10), SubVersandPlz TEXT(10), SubVersandOrt TEXT(40), SubVersandBlock TEXT(10), SubVersandStiege TEXT(10), SubVersandStock TEXT(10), SubVersandNationalitätSymb TEXT(5), CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubVersandObjNr, SubVersandBeNr, SubVersandSubBnNr));
-CREATE TABLE SubVorschreibungen (SubVoPoObjNr INT, SubVoPoBeNr INT, SubVoPoNr INT, SubVoPoBetrag CURRENCY, SubVoPoMwstProzent INT, SubVoPoAbDatum DATE, SubVoPoBisDatum DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum));
--- hvwMahnDruck: Mahngebühr JN und "bei Guthaben oder Nullsaldo Mahnstufe 0-stellen" je Bestandnehmer.
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnMahngebKz INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnMahnstufeNullStellen BIT DEFAULT 0;
--- lanteRa: Saldenlisten (Sammelobjekte), Bilanz/GuV.
-ALTER TABLE ObjDaten ADD COLUMN ObjSammelObjNr INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjVoranmPeriode INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjFaNr INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjSteuerNr TEXT(20);
-ALTER TABLE ObjDaten ADD COLUMN ObjReferat TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjHeObjNr INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjHeHeNr INT;
--- dalvaTor: Zinsliste (Listentexte je Objekt, Kostenstellen, Übergabedatum; die Sub-Bestandnehmer haben dieselben Spalten).
-ALTER TABLE ObjDaten ADD COLUMN ObjNationalitätSymb TEXT(5);
-ALTER TABLE ObjDaten ADD COLUMN ObjZinslTextMRG TEXT(30);
-ALTER TABLE ObjDaten ADD COLUMN ObjZinslTextWEG TEXT(30);
-ALTER TABLE ObjDaten ADD COLUMN ObjKostenStelle INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnUebergabeDatum DATE;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnKostenStelle INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnKuerzungsproz INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnBefristungsDatum DATE;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnUebergabeDatum DATE;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubPersNr TEXT(20);
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnKostenStelle INT;
--- Der Mandant sitzt in Österreich (Zinsliste und Briefe stellen das Länderkennzeichen vor die Postleitzahl).
-UPDATE AllgMandDaten SET MandNation = 'A' WHERE MandNummer = 1;
--- hvwHeAbr: Optionen der Hauseigentümer-Abrechnung (He-Teil, Saldovorträge) und die Konten der He-Abrechnung im Objektstamm.
-ALTER TABLE AllgMandDaten ADD COLUMN MandHeAufteil INT;
-ALTER TABLE AllgMandDaten ADD COLUMN MandHeKeinSv INT;
-ALTER TABLE AllgMandDaten ADD COLUMN MandHeKeinSvAuswVorm INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto16 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto17 TEXT(10);
-ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoFremdWKz TEXT(3);
-ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoFremdWBetrag CURRENCY;
--- obtaVia: Beiblatt zur Einkommensteuererklärung (Einheitswert und AfA des Objekts, Verteilung der Aufwände, aufgelöste Rücklagen, Instandsetzungsjahre je Eigentümer).
-ALTER TABLE ObjDaten ADD COLUMN ObjEinhWertAlt CURRENCY;
-ALTER TABLE ObjDaten ADD COLUMN ObjEinhWertAltDatum DATE;
-ALTER TABLE ObjDaten ADD COLUMN ObjAfaProz DOUBLE;
-ALTER TABLE ObjDaten ADD COLUMN ObjGrossrepNeu INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjInstandsNeu INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjInstandhNeu INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjHerstaufwNeu INT;
-ALTER TABLE HeBeiblJahresDaten ADD COLUMN HeBeiblBetrag2 CURRENCY;
-ALTER TABLE HeBeiblJahresDaten ADD COLUMN HeInstJahre INT;
-ALTER TABLE HeBeiblJahresDaten ADD COLUMN HeInstAnfJahr INT;
--- hvwKontenDruck: Zahlungsziel of a tenant (frmBnKonten, "Zahlungsziel / Erwünscht-Am berücksichtigen").
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnZahlungsziel INT;
--- hvwEinzAusgabe: Einzugsdaten der Bestandnehmer (SEPA-Mandat) und verbuchte Einzugsdatenträger.
-ALTER TABLE BnBankVerbind ADD COLUMN EzNummer TEXT(14);
-ALTER TABLE BnBankVerbind ADD COLUMN EzSignatur DATE;
-ALTER TABLE BnBankVerbind ADD COLUMN EzErstEinzug DATE;
-ALTER TABLE BnBankVerbind ADD COLUMN EzLetzterEinzug DATE;
-ALTER TABLE BnBankVerbind ADD COLUMN EzErsteinzugMonstat DATE;
-ALTER TABLE ObjDaten ADD COLUMN ObjMikoCreditorID TEXT(80);
-CREATE TABLE EinzugAusgabeVerbuchen (EvDateiname TEXT(255), EvJournalNrFirst INT, EvJournalNrNext INT, PRIMARY KEY(EvDateiname));
--- teldeVel: print choice of an object for the VAT return's XML export (update 17).
-ALTER TABLE ObjDaten ADD COLUMN ObjDruckAuswahl INT;
--- ixveRex: Objekte, deren Buchungen der Fenrivex-Export übernimmt.
-ALTER TABLE ObjDaten ADD COLUMN ObjBmdExport INT;
--- hvwInternetExport: die Zugänge der Hauseigentümer und Bestandnehmer zum Internetportal (Benutzer = Lizenz, Mandant, Adressnummer).
-CREATE TABLE Internet_Users (IUAdressNr TEXT(10), IUPasswort TEXT(20), IUName TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (IUAdressNr));
--- hvwHeHonorar: das Hauseigentümer-Honorar im Objektstamm (Art 1 % der Brutto-Vorschreibungen, 2 % des Bruttobetrags, 3 Betrag).
-ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarArt INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarProz DOUBLE;
-ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarBetr CURRENCY;
-ALTER TABLE ObjDaten ADD COLUMN ObjHeHonorarBttoBetr CURRENCY;
+CREATE TABLE EinzugAusgabeVerbuchen (EvDateiname TEXT(255), EvJournalNrFirst INT, EvJournalNrNext INT, PRIMARY KEY (EvDateiname));
 -- veldeTor: erfasste und Vorrats-Überweisungen mit ihren Zusatztexten (UeSktoKz, UeIstValid und bei Überweisungen UeEmpfObjNr … kommen mit den Updates).
 CREATE TABLE Überweisungen (UeNr INT, UeAktivKz INT, UeDurchfMerkmal TEXT(30), UeZpflBankltz INT, UeZpflBankkonr DOUBLE, UeZpflBIC TEXT(11), UeZpflIBAN TEXT(34), UeDatum DATE, UeFälligDatum DATE, UeEmpfKreditNr INT, UeEmpfBankltz INT, UeEmpfBankkonr DOUBLE, UeEmpfName TEXT(50), UeEmpfBankkonrBez TEXT(50), UeEmpfBIC TEXT(11), UeEmpfIBAN TEXT(34), UeBetrag CURRENCY, UeKurztext TEXT(28), UeKundendaten TEXT(12), UeByteanzahl INT, UeButext1 TEXT(80), UeButext2 TEXT(80), UeVorratPerKz INT, UeVorratPaket TEXT(30), UeReNr TEXT(12), UeVorratNr INT, UeBuchArt INT, UeJournalNr INT, UeGegKtonr TEXT(10), UeKtonr TEXT(10), UeKreditKtoNr TEXT(10), UeSktoKonr TEXT(10), UeUstKonr TEXT(10), UeObnr INT, UeUstproz DOUBLE, UeUstBetrag CURRENCY, UeSktoproz DOUBLE, UeUstDirektEingabeKz INT, UeSktoBetrag CURRENCY, UeUmlEmpfKonr TEXT(10), UeUmlEmpfUstKonr TEXT(10), UeUmlEmpfUstKonrUstproz DOUBLE, UeUmlGemeinsProz DOUBLE, UeBelegNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (UeNr));
 CREATE TABLE VorrÜberweisungen (UeNr INT, UeAktivKz INT, UeDurchfMerkmal TEXT(30), UeZpflBankltz INT, UeZpflBankkonr DOUBLE, UeZpflBIC TEXT(11), UeZpflIBAN TEXT(34), UeDatum DATE, UeFälligDatum DATE, UeEmpfKreditNr INT, UeEmpfBankltz INT, UeEmpfBankkonr DOUBLE, UeEmpfName TEXT(50), UeEmpfBankkonrBez TEXT(50), UeEmpfBIC TEXT(11), UeEmpfIBAN TEXT(34), UeBetrag CURRENCY, UeKurztext TEXT(28), UeKundendaten TEXT(12), UeByteanzahl INT, UeButext1 TEXT(80), UeButext2 TEXT(80), UeVorratPerKz INT, UeVorratPaket TEXT(30), UeReNr TEXT(12), UeVorratNr INT, UeBuchArt INT, UeJournalNr INT, UeGegKtonr TEXT(10), UeKtonr TEXT(10), UeKreditKtoNr TEXT(10), UeSktoKonr TEXT(10), UeUstKonr TEXT(10), UeObnr INT, UeUstproz DOUBLE, UeUstBetrag CURRENCY, UeSktoproz DOUBLE, UeUstDirektEingabeKz INT, UeSktoBetrag CURRENCY, UeUmlEmpfKonr TEXT(10), UeUmlEmpfUstKonr TEXT(10), UeUmlEmpfUstKonrUstproz DOUBLE, UeUmlGemeinsProz DOUBLE, UeBelegNr INT, UeEmpfObjNr INT, UeEmpfBeNr INT, UeEmpfBnNr INT, UeEmpfHeNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (UeNr));
 CREATE TABLE ÜberwTexte (UtUeNr INT, UtTextNr INT, UtTextzeile TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (UtUeNr, UtTextNr));
 CREATE TABLE VorrÜberwTexte (UtUeNr INT, UtTextNr INT, UtTextzeile TEXT(80), CONSTRAINT PrimaerSchluessel PRIMARY KEY (UtUeNr, UtTextNr));
 -- hvwBkAbr: Kontenzuordnung der BK-Blöcke je Objekt (Mieter/Eigentümer, auslassen, Verrechnungs- und Saldokonto) und die Blockart der Ergebnisse.
-CREATE TABLE ObjKontenZuord (OkObjNr INT, OkPos INT, OkPosArt INT, OkPosAuslassen INT, OkKontoNr00v TEXT(10), OkKontoNr00s TEXT(10), CONSTRAINT PrimaerSchluessel PRIMARY KEY (OkObjNr, OkPos));
-ALTER TABLE AbrErgebnisse ADD COLUMN AbrBkBlockArt INT;
-ALTER TABLE AbrErgebnisse ADD COLUMN AbrVoUebernahmeDatum DATE;
+CREATE TABLE ObjKontenZuord (OkObjNr INT, OkPos INT, OkPos2 INT, OkPosArt INT, OkKontoNr00v TEXT(10), OkKontoNr00s TEXT(10), OkBetrag CURRENCY, OkBetrag2 CURRENCY, OkAbrVonDatum DATE, OkAbrBisDatum DATE, OkKontoNr10v TEXT(10), OkKontoNr10s TEXT(10), OkKontoNr20v TEXT(10), OkKontoNr20s TEXT(10), OkKontoNr99v TEXT(10), OkKontoNr99s TEXT(10), CONSTRAINT PrimaerSchluessel PRIMARY KEY (OkObjNr, OkPos, OkPos2, OkPosArt));
 -- hvwHilfsprogramme: Tabellen, die das Löschen/Wiederherstellen von Objekt, Bestandseinheit, (Sub-)Bestandnehmer und Hauseigentümer mitnimmt (Stand 51; die Filterspalten).
-CREATE TABLE Darlehen (DaObjNr INT, DaDaNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (DaObjNr, DaDaNr));
-CREATE TABLE HeNachdrucke (HeNaObjNr INT, HeNaHonKz INT, HeNaObjStatus DATE, HeNaHonArt INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HeNaObjNr, HeNaHonKz, HeNaObjStatus, HeNaHonArt));
+-- hvwDarlehenStamm: Darlehensstamm (Spalten wie im Update 5 angelegt).
+CREATE TABLE Darlehen (DaObjNr INT, DaDaNr INT, DaDarlNr TEXT(20), DaFällig1MM INT, DaFällig1TT INT, DaFällig2MM INT, DaFällig2TT INT, DaUrsprungsdarl CURRENCY, DaRestkapital CURRENCY, DaPoNr INT, DaBezeich TEXT(30), CONSTRAINT PrimaerSchluessel PRIMARY KEY (DaObjNr, DaDaNr));
+CREATE TABLE HeNachdrucke (HeNaObjNr INT, HeNaHonKz INT, HeNaObjStatus DATE, HeNaHonArt INT, HeNaProz REAL, HeNaBetrag CURRENCY, HeNaSumme CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HeNaObjNr, HeNaHonKz, HeNaObjStatus, HeNaHonArt));
 CREATE TABLE ObjBkBlockTexte (OtObjNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (OtObjNr));
 CREATE TABLE BeAusstattung (ObjNr INT, BeNr INT, gueltigAb DATE, PRIMARY KEY (ObjNr, BeNr, gueltigAb));
 CREATE TABLE BeBkBlockSalden (BksObjNr INT, BksBeNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BksObjNr, BksBeNr));
 CREATE TABLE BeAbrSalden (AsObjNr INT, AsBeNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (AsObjNr, AsBeNr));
 CREATE TABLE Rechnungsnummern (REObjNr INT, REBeNr INT, REBnNr INT, REReNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (REObjNr, REBeNr, REBnNr, REReNr));
-CREATE TABLE SubBeWertsDaten (SubBeWsObjNr INT, SubBeWsBeNr INT, SubBeWsSubBnNr INT, SubBeWsPoNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubBeWsObjNr, SubBeWsBeNr, SubBeWsSubBnNr, SubBeWsPoNr));
-CREATE TABLE SubBeWertsBriefe1 (SubIvObjNr INT, SubIvBeNr INT, SubIvSubBnNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubIvObjNr, SubIvBeNr, SubIvSubBnNr));
-CREATE TABLE SubBeWertsBriefe2 (SubIv2ObjNr INT, SubIv2BeNr INT, SubIv2SubBnNr INT, SubIv2PoNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubIv2ObjNr, SubIv2BeNr, SubIv2SubBnNr, SubIv2PoNr));
--- hvwHilfsprogramme (Monats-Überleitung rücksetzen): Datum und Monatsstatus der letzten Monats-Überleitung je Objekt.
-ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbDurchfDatum DATE;
-ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbStatusDatum DATE;
--- hvwMonÜb (Monatswechsel): Kontozuordnung der Honorare im Objekt, erstes Restguthaben-Protokoll, Honorar-Nachdrucke (Stand 51).
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto18 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto19 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto20 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto21 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjErstesRestguthabenLogDatum DATE;
-ALTER TABLE HeNachdrucke ADD COLUMN HeNaProz REAL;
-ALTER TABLE HeNachdrucke ADD COLUMN HeNaBetrag CURRENCY;
-ALTER TABLE HeNachdrucke ADD COLUMN HeNaSumme CURRENCY;
--- hvwHilfsprogramme: die Schlüssel der Buchungs-, Salden- und Postentabellen (Jet schreibt Änderungen über den CommandBuilder nur mit Schlüssel; vgl. Update 55, 108, 114), die das Löschen und Wiederherstellen kopiert und die Rollung ändert.
-CREATE TABLE BestandnehmerBuchungen_Neu (BbObjNr INT, BbBeNr INT, BbBnNr INT, BbDatum DATE, BbBelegNr INT, BbNr INT, BbBetrag CURRENCY, BbSH TEXT(1), BbText1 TEXT(80), BbText2 TEXT(80), BbGegKontoNr TEXT(12), BbJournalNr INT, BbJournalPlazierungNr INT, BbSHVorzeichen INT, BbArt TEXT(4), BbHerkunft INT, BbAusgabeNr INT, BbKorrKz TEXT(1), BbFremdWae CURRENCY, BbFremdWaeKZ TEXT(3), Zeitstempel DATE, BbKreisNr INT, BbLoeschPos INT, BbRollNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr)); INSERT INTO BestandnehmerBuchungen_Neu SELECT * FROM BestandnehmerBuchungen; DROP TABLE BestandnehmerBuchungen; ALTER TABLE BestandnehmerBuchungen_Neu RENAME TO BestandnehmerBuchungen;
-CREATE TABLE BestandnehmerSalden_Neu (BsObjNr INT, BsBeNr INT, BsBnNr INT, BsBuNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BsObjNr, BsBeNr, BsBnNr)); INSERT INTO BestandnehmerSalden_Neu SELECT * FROM BestandnehmerSalden; DROP TABLE BestandnehmerSalden; ALTER TABLE BestandnehmerSalden_Neu RENAME TO BestandnehmerSalden;
-CREATE TABLE HeBuchungen_Neu (HbObjNr INT, HbHeNr INT, HbDatum DATE, HbBelegNr INT, HbNr INT, HbBetrag CURRENCY, HbSH TEXT(1), HbText1 TEXT(80), HbText2 TEXT(80), HbGegKontoNr TEXT(10), HbBeiblKz TEXT(1), HbJournalNr INT, HbJournalPlazierungNr INT, HbArt TEXT(4), HbSHVorzeichen INT, HbKorrKz TEXT(1), HbAusgabeNr INT, Zeitstempel DATE, HbKreisNr INT, HbLoeschPos INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HbObjNr, HbHeNr, HbDatum, HbBelegNr, HbNr)); INSERT INTO HeBuchungen_Neu SELECT * FROM HeBuchungen; DROP TABLE HeBuchungen; ALTER TABLE HeBuchungen_Neu RENAME TO HeBuchungen;
-CREATE TABLE HeSalden_Neu (HsObjNr INT, HsHeNr INT, HsBuNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (HsObjNr, HsHeNr)); INSERT INTO HeSalden_Neu SELECT * FROM HeSalden; DROP TABLE HeSalden; ALTER TABLE HeSalden_Neu RENAME TO HeSalden;
-CREATE TABLE ObjKanzleiSalden_Neu (SsJJ INT, SsObjNr INT, SsKontoNr TEXT(10), SsBuNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SsJJ, SsObjNr, SsKontoNr)); INSERT INTO ObjKanzleiSalden_Neu SELECT * FROM ObjKanzleiSalden; DROP TABLE ObjKanzleiSalden; ALTER TABLE ObjKanzleiSalden_Neu RENAME TO ObjKanzleiSalden;
-CREATE TABLE ObjEntgPoDaten_Neu (ObjPoObjNr INT, ObjPoNr INT, ObjPoAbDatum DATE, ObjPoBisDatum DATE, ObjPoPlazierungNr INT, ObjPoSchlPos INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (ObjPoObjNr, ObjPoNr, ObjPoAbDatum)); INSERT INTO ObjEntgPoDaten_Neu SELECT * FROM ObjEntgPoDaten; DROP TABLE ObjEntgPoDaten; ALTER TABLE ObjEntgPoDaten_Neu RENAME TO ObjEntgPoDaten;
--- hvwHilfsprogramme (Objekt-Bankkontobezeichnungen ändern): die Kurzbezeichnung des Mietkontos.
-ALTER TABLE ObjDaten ADD COLUMN ObjMikoKurzBez TEXT(20);
--- hvwHilfsprogramme (Bestandnehmernummern überprüfen): die Spalten, die das Nachtragen einer fehlenden Bestandnehmernummer vom Vorgänger übernimmt.
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnGeschlKz INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnSaldo CURRENCY;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnMahnanzahl INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnMahnStatus INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnStundbetr CURRENCY;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnStundDatum DATE;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnVersandAdressZS INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnAnzMahnDru INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnSteuerNr TEXT(20);
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnReferat TEXT(10);
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnFaNr INT;
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnVoranmPeriode INT;
 -- norsaRia: Artikelstamm, Aufträge (Kopf AfDaten, Positionen AbDaten) mit Fakturen-, Lieferschein- und Journalnummer; AfAdrNr kommt mit Update 73.
 CREATE TABLE ArDaten (ArKey TEXT(10), ArKurztext TEXT(40), ArText1 TEXT(80), ArText2 TEXT(80), ArText3 TEXT(80), ArEinhCode INT, ArArtikelPreis CURRENCY, ArArtikelEinstPreis CURRENCY, ArRabatt INT, ArNeuArKey TEXT(10), ArKontoNr TEXT(10), ArKontoNrKred TEXT(10), CONSTRAINT PrimaerSchluessel PRIMARY KEY (ArKey));
 CREATE TABLE AfDaten (AfBelegArtCode INT, AfAuftrNr INT, AfRechNr INT, AfLetztAbKeyNr INT, AfAbAnzEcht INT, AfAdKeyNr TEXT(50), AfLieferschNr INT, AfPaketpreisCode INT, AfPaketpreis CURRENCY, AfVersandartCode INT, AfVersandartText1 TEXT(80), AfVersandartText2 TEXT(80), AfVersandartText3 TEXT(80), AfVersandartText4 TEXT(80), AfVersandartText5 TEXT(80), AfLieferDatum DATE, AfFakturenDatum DATE, AfStornoAuftrNr INT, AfStornoKz INT, AfStornoRechNr INT, AfStornoRechDatum DATE, AfAuftrArtCode INT, AfAbSummenpreis CURRENCY, AfRabatt CURRENCY, AfAbSummenrabatt CURRENCY, AfZahlBedingCode INT, AfBuchungsNr INT, AfBuchungsArt INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (AfBelegArtCode, AfAuftrNr));
 CREATE TABLE AbDaten (AbBelegArtCode INT, AbAuftrNr INT, AbKeyNr INT, AbFortlNr INT, AbArtikelNr TEXT(10), AbBestArtikelMenge CURRENCY, AbLieferArtikelMenge CURRENCY, AbArtikelPreis CURRENCY, AbArtikelEinstPreis CURRENCY, AbKurztext TEXT(80), AbRabattKz TEXT(1), AbStornoAuftrNr INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (AbBelegArtCode, AbAuftrNr, AbKeyNr));
--- veldeTor/cydeVio: der Schlüssel der Journalköpfe (Jet schreibt über den CommandBuilder nur mit Schlüssel; clsStanBu und die Buchungsschnittstelle legen Journalköpfe an).
-CREATE TABLE BhJahresDaten_Neu (BhJahr INT, BhJournalNr INT, BhJournaldatum DATE, BhJournalArt INT, BhJournalÜbSpezifikation TEXT(50), BhBuAusgabeNr INT, BhBuletzteAusgabeAuswahlDatum DATE, BhJahrMaxNr INT, BhJournalObjNr INT, BhJournalZeit TEXT(8), BhJournalObjSub INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BhJahr, BhJournalNr)); INSERT INTO BhJahresDaten_Neu (BhJahr, BhJournalNr, BhJournaldatum, BhJournalArt, BhJournalÜbSpezifikation, BhBuAusgabeNr, BhBuletzteAusgabeAuswahlDatum, BhJahrMaxNr, BhJournalObjNr, BhJournalZeit, BhJournalObjSub) SELECT BhJahr, BhJournalNr, BhJournaldatum, BhJournalArt, BhJournalÜbSpezifikation, BhBuAusgabeNr, BhBuletzteAusgabeAuswahlDatum, BhJahrMaxNr, BhJournalObjNr, BhJournalZeit, BhJournalObjSub FROM BhJahresDaten; DROP TABLE BhJahresDaten; ALTER TABLE BhJahresDaten_Neu RENAME TO BhJahresDaten;
--- hvwSubBnVerwaltung: Sub-Bestandnehmerstamm (Neuanlage, Mahnung, FA-Daten), Bankverbindung und Wertsicherung je Sub-Bestandnehmer, Teilung der Sub-Vorschreibung; die Überleitung kennzeichnet Sub-Bn-Buchungen (Schlüssel wie Update 55).
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnGeschlKz INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnSaldo CURRENCY;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMahngebKz INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMahnanzahl INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnAnzMahnDru INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnMahnStatus INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnStundBetr CURRENCY;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnStundDatum DATE;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnVersandAdressZS INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN Subaktpas BIT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnZahlungsziel INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnVorsteuerkuerzung INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnRwBlKz INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnSteuerNr TEXT(20);
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnReferat TEXT(10);
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnFaNr INT;
-ALTER TABLE SubBestandnehmerDaten ADD COLUMN SubBnVoranmPeriode INT;
-DROP TABLE SubBnBankVerbind;
-CREATE TABLE SubBnBankVerbind (SubEzBankltz INT, SubEzBIC TEXT(11), SubEzObjNr INT, SubEzBeNr INT, SubEzSubBnNr INT, SubEzEinzugKz INT, SubEzIBAN TEXT(34), SubEzName TEXT(80), SubEzBelegNr INT, SubEzBankKontoNr TEXT(20), SubEzNummer TEXT(14), SubEzSignatur DATE, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubEzObjNr, SubEzBeNr, SubEzSubBnNr));
-ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoÄndArt INT;
-ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoLogDatum DATE;
-ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsVariante INT;
-ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsIndexArt INT;
-ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsPrfMon INT;
-ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsLtztIndex CURRENCY;
-ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsLtztIndexDatum DATE;
-ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsTlProz CURRENCY;
-ALTER TABLE SubBeWertsDaten ADD COLUMN SubBeWsBlKz INT;
-CREATE TABLE SubBestandnehmerBuchungen_Neu (SubBbObjNr INT, SubBbBeNr INT, SubBbSubBnNr INT, SubBbDatum DATE, SubBbBelegNr INT, SubBbNr INT, SubBbBetrag CURRENCY, SubBbSH TEXT(1), SubBbText1 TEXT(80), SubBbText2 TEXT(80), SubBbGegKontoNr TEXT(10), SubBbShVorzeichen INT, SubBbJournalNr INT, SubBbJournalPlazierungNr INT, SubBbArt TEXT(4), SubBbHerkunft INT, SubBbAusgabeNr INT, SubBbKorrKz TEXT(1), SubBbFremdWae CURRENCY, SubBbFremdWaeKZ TEXT(3), SubZeitstempel DATE, SubBbKreisNr INT, SubBbLoeschPos INT, SubBbRollNr INT, SubBbUeberleitungKZ INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (SubBbObjNr, SubBbBeNr, SubBbSubBnNr, SubBbDatum, SubBbBelegNr, SubBbNr)); INSERT INTO SubBestandnehmerBuchungen_Neu SELECT * FROM SubBestandnehmerBuchungen; DROP TABLE SubBestandnehmerBuchungen; ALTER TABLE SubBestandnehmerBuchungen_Neu RENAME TO SubBestandnehmerBuchungen;
--- belbeLio (Objektstamm): die Felder der Registerkarten, Schlüsselsummen, freie Texte und die BK-Kontenzuordnung je Blockposition und Art.
-ALTER TABLE ObjDaten ADD COLUMN ObjHbDienstwSachbezNtto CURRENCY;
-ALTER TABLE ObjDaten ADD COLUMN ObjHbDienstwSachbezMwProz INT;
-ALTER TABLE ObjDaten ADD COLUMN ObjBefrDatumVermerk TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjBefrDatum DATE;
-ALTER TABLE ObjDaten ADD COLUMN ObjBescheid TEXT(30);
-ALTER TABLE ObjDaten ADD COLUMN ObjBescheidDatum DATE;
-ALTER TABLE ObjDaten ADD COLUMN ObjEinhWertNeu CURRENCY;
-ALTER TABLE ObjDaten ADD COLUMN ObjEinhWertNeuDatum DATE;
-ALTER TABLE ObjDaten ADD COLUMN ObjFreiVerw1 TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjFreiVerw2 TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjFreiVerw3 TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjFreiVerw4 TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjVersich1 TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjVersich2 TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjVersich3 TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjVersich4 TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto2 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto7 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto8 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto11 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto12 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto13 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto24 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto25 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto30 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto31 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjBuKonto32 TEXT(10);
-ALTER TABLE ObjDaten ADD COLUMN ObjEinlagez TEXT(20);
-ALTER TABLE ObjDaten ADD COLUMN ObjKatGem TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjGrundParz TEXT(50);
-ALTER TABLE ObjDaten ADD COLUMN ObjDarlDatum DATE;
-ALTER TABLE ObjDaten ADD COLUMN ObjVerwaltDatum DATE;
-ALTER TABLE ObjSchlDaten ADD COLUMN ObjSchlSumme CURRENCY;
 CREATE TABLE ObjFreieVerwendung (FrObjNr INT, FrTextNr INT, FrText TEXT(100), CONSTRAINT PrimaerSchluessel PRIMARY KEY (FrObjNr, FrTextNr));
-CREATE TABLE ObjKontenZuord_Neu (OkObjNr INT, OkPos INT, OkPos2 INT, OkPosArt INT, OkKontoNr00v TEXT(10), OkKontoNr00s TEXT(10), OkBetrag CURRENCY, OkBetrag2 CURRENCY, OkAbrVonDatum DATE, OkAbrBisDatum DATE, OkPosAuslassen INT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (OkObjNr, OkPos, OkPos2, OkPosArt)); INSERT INTO ObjKontenZuord_Neu (OkObjNr, OkPos, OkPos2, OkPosArt, OkKontoNr00v, OkKontoNr00s, OkPosAuslassen) SELECT OkObjNr, OkPos, 0, OkPosArt, OkKontoNr00v, OkKontoNr00s, OkPosAuslassen FROM ObjKontenZuord; DROP TABLE ObjKontenZuord; ALTER TABLE ObjKontenZuord_Neu RENAME TO ObjKontenZuord;
--- hvwDarlehenStamm: Darlehensstamm (Spalten wie im Update 5 angelegt).
-ALTER TABLE Darlehen ADD COLUMN DaDarlNr TEXT(20);
-ALTER TABLE Darlehen ADD COLUMN DaFällig1MM INT;
-ALTER TABLE Darlehen ADD COLUMN DaFällig1TT INT;
-ALTER TABLE Darlehen ADD COLUMN DaFällig2MM INT;
-ALTER TABLE Darlehen ADD COLUMN DaFällig2TT INT;
-ALTER TABLE Darlehen ADD COLUMN DaUrsprungsdarl CURRENCY;
-ALTER TABLE Darlehen ADD COLUMN DaRestkapital CURRENCY;
-ALTER TABLE Darlehen ADD COLUMN DaPoNr INT;
-ALTER TABLE Darlehen ADD COLUMN DaBezeich TEXT(30);
-CREATE TABLE BeSchlDaten_Neu (BeSchlObjNr INT, BeSchlBeNr INT, BeSchlSchlPos INT, BeSchlAbDatum DATE, BeSchlBisDatum DATE, BeSchlBetrag CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum)); INSERT INTO BeSchlDaten_Neu SELECT * FROM BeSchlDaten; DROP TABLE BeSchlDaten; ALTER TABLE BeSchlDaten_Neu RENAME TO BeSchlDaten;
-CREATE TABLE ObjSchlDaten_Neu (ObjSchlObjNr INT, ObjSchlPos INT, ObjSchlSchlNr INT, ObjSchlAbDatum DATE, ObjSchlBisDatum DATE, ObjSchlSumme CURRENCY, CONSTRAINT PrimaerSchluessel PRIMARY KEY (ObjSchlObjNr, ObjSchlPos, ObjSchlAbDatum)); INSERT INTO ObjSchlDaten_Neu SELECT * FROM ObjSchlDaten; DROP TABLE ObjSchlDaten; ALTER TABLE ObjSchlDaten_Neu RENAME TO ObjSchlDaten;
-ALTER TABLE ObjEntgPoDaten ADD COLUMN ObjPoBetrag CURRENCY;
-ALTER TABLE ObjEntgPoDaten ADD COLUMN ObjPoNeuBetrag CURRENCY;
-ALTER TABLE ObjEntgPoDaten ADD COLUMN ObjPoNullsetzKz TEXT(1);
-ALTER TABLE ObjEntgPoDaten ADD COLUMN ObjPoPrüfAbDatum DATE;
-ALTER TABLE ObjEntgPoDaten ADD COLUMN ObjPoPrüfBisDatum DATE;
-ALTER TABLE ObjKontenZuord ADD COLUMN OkKontoNr10v TEXT(10);
-ALTER TABLE ObjKontenZuord ADD COLUMN OkKontoNr10s TEXT(10);
-ALTER TABLE ObjKontenZuord ADD COLUMN OkKontoNr20v TEXT(10);
-ALTER TABLE ObjKontenZuord ADD COLUMN OkKontoNr20s TEXT(10);
-ALTER TABLE ObjKontenZuord ADD COLUMN OkKontoNr99v TEXT(10);
-ALTER TABLE ObjKontenZuord ADD COLUMN OkKontoNr99s TEXT(10);
--- brariTo (Be/Bn-Stamm): Ursprungskategorie der Bestandseinheit; Anruflisten (Aufrufart 2 = Be/Bn).
-ALTER TABLE BestandseinheitsDaten ADD COLUMN BeUrKategorie TEXT(1);
-CREATE TABLE AnrufListen (AnrufID INT, AnrufAufrufArt INT, AnrufAdrNr INT, AnrufObjNr INT, AnrufBetreff TEXT(255), AnrufBetreuer TEXT(50), AnrufDatum DATE, AnrufBeginn DATE, AnrufEnde DATE, AnrufKommentar LONGTEXT, CONSTRAINT PrimaerSchluessel PRIMARY KEY (AnrufID));
--- brariTo: Vorsteuerkürzung des Bestandnehmers (Update 43).
-ALTER TABLE BestandnehmerDaten ADD COLUMN BnVorsteuerkuerzung INT;
