@@ -1,4 +1,4 @@
-Imports System.Globalization
+﻿Imports System.Globalization
 Imports System.Threading
 Imports hvwDBCon
 Imports Xunit
@@ -36,6 +36,10 @@ Public Class SubBnTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         RemoveHandler Application.Idle, AddressOf Dialog
+        ' The dialogs the forms showed and never disposed are finalized while their owner still stands
+        ' (under Mono a finalized dialog whose owner is gone fails in its layout and ends the process).
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         host.Dispose()
         Info.NotifyService.Dispose()
     End Sub
