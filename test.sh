@@ -12,9 +12,14 @@ xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" bash -c '
   rc=0
   for proj in $(grep -o "tests\\\\[^\"]*\.Tests\.vbproj" HVW.sln | tr "\\\\" "/"); do
     name=$(basename "$proj" .vbproj)
-    timeout 900 mono "$runner" "$(dirname "$proj")/bin/Debug/$name.dll" -noappdomain -parallel none -xml "tests/results/$name.xml" || { rc=1; echo "$name: failed or timed out"; }
+    timeout 900 mono "$runner" "$(dirname "$proj")/bin/Debug/$name.dll" -noappdomain -parallel none -xml "tests/results/$name.xml" || { rc=1; echo "$name: failed or timed out"; echo "$name" >> tests/results/abgebrochen; }
   done
   exit $rc'
 rc=$?
-cat tests/results/*.xml 2>/dev/null | grep -o '<assembly [^>]*' | awk '{ match($0, / passed="[0-9]+"/); p += substr($0, RSTART + 9, RLENGTH - 10); match($0, / failed="[0-9]+"/); f += substr($0, RSTART + 9, RLENGTH - 10); match($0, / errors="[0-9]+"/); f += substr($0, RSTART + 9, RLENGTH - 10) } END { print p + 0 " passed, " f + 0 " failed" }'
+# A project whose process failed counts as one failure where its results (if any) name none.
+died=0
+for name in $(cat tests/results/abgebrochen 2>/dev/null); do
+  grep -qsE '<assembly [^>]* (failed|errors)="[1-9]' "tests/results/$name.xml" || died=$((died + 1))
+done
+cat tests/results/*.xml 2>/dev/null | grep -o '<assembly [^>]*' | awk -v died=$died '{ match($0, / passed="[0-9]+"/); p += substr($0, RSTART + 9, RLENGTH - 10); match($0, / failed="[0-9]+"/); f += substr($0, RSTART + 9, RLENGTH - 10); match($0, / errors="[0-9]+"/); f += substr($0, RSTART + 9, RLENGTH - 10) } END { print p + 0 " passed, " f + died " failed" }'
 exit $rc

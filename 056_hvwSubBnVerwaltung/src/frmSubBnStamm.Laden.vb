@@ -356,7 +356,7 @@ Partial Public Class frmSubBnStamm
 
     ''' <summary>
     ''' Der Neuanlage-Dialog für einen neuen Sub-Bestandnehmer (Nummern aus der gewählten Bestandseinheit) oder eine
-    ''' Versandadresse des angezeigten; Nothing bei Abbruch.
+    ''' Versandadresse des angezeigten, geschlossen und freigegeben (die Aufrufer lesen nur die Wahl); Nothing bei Abbruch.
     ''' </summary>
     Private Function getNeuAnlageForm(ByVal bNeuerSubBn As Boolean, ByVal bVersand As Boolean, ByVal SubBnNr As Integer) As hvwNeuAnlagen.frmBaseNeuAnlage
         Dim frm As New hvwNeuAnlagen.frmBaseNeuAnlage
@@ -368,10 +368,8 @@ Partial Public Class frmSubBnStamm
         frm.NeueBeNr = If(bNeuerSubBn, Bedata.Rows(0)("BeBeNr"), CInt(SelBeNr.Text))
         frm.NeueBnNr = SubBnNr
         frm.ShowDialog()
-        If frm.bAbbruchDurchBenutzer Then
-            frm.Dispose()
-            Return Nothing
-        End If
+        frm.Dispose()
+        If frm.bAbbruchDurchBenutzer Then Return Nothing
         Return frm
     End Function
 

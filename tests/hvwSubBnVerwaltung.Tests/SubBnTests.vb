@@ -16,6 +16,8 @@ Public Class SubBnTests
     Private ReadOnly meldungen As New List(Of String)
     ' What the user does in the next dialog of that type (by class name).
     Private ReadOnly dialoge As New Dictionary(Of String, Action(Of Form))
+    ' The dialogs the forms showed, disposed before their owner.
+    Private ReadOnly gezeigt As New List(Of Form)
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
@@ -36,16 +38,16 @@ Public Class SubBnTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         RemoveHandler Application.Idle, AddressOf Dialog
-        ' The dialogs the forms showed and never disposed are finalized while their owner still stands
-        ' (under Mono a finalized dialog whose owner is gone fails in its layout and ends the process).
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
+        For Each f In gezeigt
+            f.Dispose()
+        Next
         host.Dispose()
         Info.NotifyService.Dispose()
     End Sub
 
     Private Sub Dialog(sender As Object, e As EventArgs)
         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal And x.Visible).ToArray
+            If Not gezeigt.Contains(f) Then gezeigt.Add(f)
             If f.GetType.Name = "MessageBoxForm" Then
                 meldungen.Add(String.Join(" ", f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) fi.GetValue(f))))
                 f.Controls.OfType(Of Button).First(Function(b) b.Text = "Yes" Or b.Text = "OK").PerformClick()
