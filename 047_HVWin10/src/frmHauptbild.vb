@@ -403,7 +403,7 @@ Partial Public Class frmHauptbild
         funktionen.BenutzerRechteFehler(text, tabForms)
     End Sub
 
-    ' Schließt das Formular des Tabs und den Tab; False, wenn das Formular offen bleibt.
+    ' Schließt das Formular des Tabs und den Tab, der nun gewählte Tab wird gezeigt; False, wenn das Formular offen bleibt.
     Private Function TabSchließen(tab As TabPage) As Boolean
         For Each frm In tab.Controls.OfType(Of Form)().ToList()
             frm.Close()
@@ -414,6 +414,9 @@ Partial Public Class frmHauptbild
             tabForms.Visible = False
             background.Visible = True
             lblFormName.Text = ""
+        Else
+            tabForms.SelectedTab.Show()
+            tabForms_Selected(tabForms, New TabControlEventArgs(tabForms.SelectedTab, tabForms.SelectedIndex, TabControlAction.Selected))
         End If
         Return True
     End Function
