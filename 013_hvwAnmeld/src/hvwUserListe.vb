@@ -52,6 +52,34 @@ Public Class hvwUserListe
 
         End Try
     End Sub
+    ' An- und Abmeldung: der Benutzer Info.UserNr kommt mit seinem Namen in UserDaten, die CheckUserListe auflistet.
+    Public Sub UserAnmelden(name As String)
+        UserAbmelden()
+        UserDatenÄndern("INSERT INTO UserDaten (Nummer, Name) VALUES (?, ?)", Info.UserNr, name)
+    End Sub
+
+    Public Sub UserAbmelden()
+        UserDatenÄndern("DELETE FROM UserDaten WHERE Nummer = ?", Info.UserNr)
+    End Sub
+
+    Private Sub UserDatenÄndern(abfrage As String, ParamArray werte() As Object)
+        Try
+            If UsrConn.provider = "SQLNCLI10" Then Exit Sub
+            UserDB_Chk()
+            UsrConn.verbinden()
+            Using cmd As New JetOleDb.OleDbCommand(abfrage, UsrConn.OLEconnection)
+                For Each wert In werte
+                    cmd.Parameters.Add(New JetOleDb.OleDbParameter("?", wert))
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+            UsrConn.schließen()
+        Catch ex As Exception
+            err.ProgrammName = "hvwUserListe, in UserDatenÄndern"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
     Public Sub UserDB_Chk()
         Try
 

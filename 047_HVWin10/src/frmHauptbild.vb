@@ -373,7 +373,7 @@ Partial Public Class frmHauptbild
         lblMonatsstatus.Text = If(Info.Monatsstatus = Nothing, "", "Monatsstatus: " & Format(Info.Monatsstatus, "MM.yyyy"))
     End Sub
 
-    ' Name und Nummer des angemeldeten Benutzers; die Anmeldung kommt ins Eventlog des Mandanten.
+    ' Name und Nummer des angemeldeten Benutzers; die Anmeldung kommt ins Eventlog des Mandanten und in die Benutzerliste.
     Private Sub BenutzerAnmelden()
         Using con As New hvwDBCon.hvwDBConNET
             con.pfad = Info.HvDbPfadAllg
@@ -382,6 +382,9 @@ Partial Public Class frmHauptbild
         lblUsrNr.Text = "Nr. " & Info.UserNr
         eventLog = New selreDex.EventLog(Info)
         eventLog.addEvent(Info.UserNr, Trim(lblUser.Text.Substring(5)), "Anmeldung", Info.MandantNummer)
+        usrLst = New hvwUserListe
+        usrLst.UserListeInit(Info)
+        usrLst.UserAnmelden(Trim(lblUser.Text.Substring(5)))
     End Sub
 
     Private Sub frmHauptbild_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -389,6 +392,7 @@ Partial Public Class frmHauptbild
             e.Cancel = True
         ElseIf eventLog IsNot Nothing Then
             eventLog.removeEvent(Info.UserNr, Trim(lblUser.Text.Substring(5)), "Abmeldung", Info.MandantNummer)
+            usrLst.UserAbmelden()
         End If
     End Sub
 #End Region

@@ -200,6 +200,9 @@ Public Class frmWechsel
                 ' das rausgschmissene (oder nie gehabte) Haupt.berechtigungenSetzen( )
                 berechtigungenSetzen(number, Info)
 
+                Dim userListe As New hvwUserListe
+                userListe.UserListeInit(Info)
+                userListe.UserAbmelden()
                 Info.UserNr = number
 
                 Me.Close()

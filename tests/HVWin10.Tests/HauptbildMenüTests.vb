@@ -1,8 +1,32 @@
 Imports System.Reflection
 Imports Xunit
 
-' The main window's tabs, as the program joins them.
+' The main window's user list and its tabs, as the program joins them.
 Partial Public Class HauptbildTests
+    Private anmeldenAls As String = "1001"
+
+    ' hvUser.mdb beside hv00.mdb holds each logged-in user once: written at the login, exchanged at a user change,
+    ' removed when the window closes.
+    <Fact>
+    Public Sub Benutzerliste_NenntDenAngemeldeten_AuchNachDemBenutzerwechsel()
+        Dim info = Starten()
+        ' A client change logs in again: the row stays one.
+        Aufrufen("BenutzerAnmelden")
+        Assert.Equal({"1001 H"}, Angemeldet())
+        Call New hvwDBCon.hvwDBConNET With {.pfad = info.HvDbPfadAllg}.abfrageAusführen(
+            "INSERT INTO UserDaten (UserNr, UserName, UserPass, UserMandanten) VALUES (1002, 'Zweiter', '0216', ',1,')")
+        anmeldenAls = "1002"
+        Aufrufen("Wechseln_Click", Mitglied("mnuItemBenutzerWechseln"), EventArgs.Empty)
+        Assert.Equal({"1002 Zweiter"}, Angemeldet())
+        Aufrufen("frmHauptbild_FormClosing", frm, New FormClosingEventArgs(CloseReason.UserClosing, False))
+        Assert.Empty(Angemeldet())
+    End Sub
+
+    Private Function Angemeldet() As String()
+        Dim daten = New hvwDBCon.hvwDBConNET With {.pfad = ordner & "\hvUser.mdb"}.abfrageAusführen("SELECT Nummer, Name FROM UserDaten")
+        Return daten.Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString() & " " & r(1).ToString()).ToArray()
+    End Function
+
     ' Closing the selected first of three tabs shows the tab that is selected then, with its caption.
     <Fact>
     Public Sub TabSchließen_ZeigtDenNunGewähltenTab()

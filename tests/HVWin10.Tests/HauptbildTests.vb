@@ -37,7 +37,7 @@ Public Class HauptbildTests
             Select Case f.GetType().Name
                 Case "frmUpdate" : f.BeginInvoke(Sub() Klicken(f, "cmdStart"))
                 Case "frmWechsel"
-                    f.Controls.Find("inpNeueEinstellung", True)(0).Text = "1001"
+                    f.Controls.Find("inpNeueEinstellung", True)(0).Text = anmeldenAls
                     f.Controls.Find("inpPasswort", True)(0).Text = "h"
                     f.BeginInvoke(Sub() Klicken(f, "cmdOk"))
                 Case "frmAnredenZuordnung" : f.BeginInvoke(Sub() Klicken(f, "btnSave"))
