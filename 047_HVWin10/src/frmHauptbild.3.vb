@@ -28,6 +28,16 @@ Partial Public Class frmHauptbild
 
             ' Check if there is a treenode at the point where the mouse was clicked
             If tn Is Nothing Then Exit Sub
+            KnotenÖffnen(tn)
+        Catch ex As Exception
+            AllgError.ProgrammName = "hvwHauptbild, in lstStamm_MouseDown"
+            AllgError.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    ' Öffnet das Formular zur Beschriftung eines Baumknotens; das Menü (SLohn) geht denselben Weg.
+    Private Sub KnotenÖffnen(tn As TreeNode)
+        Try
 
             ' These are group nodes that only structure the trees. They leave before the Select
             ' Case, so they neither raise the not-implemented message nor reach the event log or

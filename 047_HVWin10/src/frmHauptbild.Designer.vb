@@ -84,21 +84,23 @@ Partial Class frmHauptbild
         UpdateHerunterladenToolStripMenuItem = New ToolStripMenuItem("Update herunterladen")
         ÜberToolStripMenuItem = New ToolStripMenuItem("Über")
         HvwHauptToolStripMenuItem = New ToolStripMenuItem("HVWin10")
+        DATASERVICEHausverwaltungssystemeToolStripMenuItem = New ToolStripMenuItem("DATASERVICE Hausverwaltungssysteme")
         txtZeit = New ToolStripMenuItem(Format(Now, "dd.MM.yyyy")) With {.Alignment = ToolStripItemAlignment.Right}
         TerminverwaltungToolStripMenuItem = New ToolStripMenuItem("Terminverwaltung") With {.Name = "TerminverwaltungToolStripMenuItem"}
         DokumentenverwaltungToolStripMenuItem = New ToolStripMenuItem("Dokumentenverwaltung") With {.Name = "DokumentenverwaltungToolStripMenuItem"}
         tsmnuQrCodeErstellen = New ToolStripMenuItem("QR-Code erstellen")
+        SLohnToolStripMenuItem = New ToolStripMenuItem("SLohn") With {.Name = "SLohnToolStripMenuItem"}
         DateiToolStripMenuItem.DropDownItems.AddRange({MandantWechselnToolStripMenuItem, BuchungsjahrWechselnToolStripMenuItem, mnuItemBenutzerWechseln, ToolStripSeparator1, ProgrammNeustartenToolStripMenuItem, ProgrammBeendenToolStripMenuItem})
         AnsichtToolStripMenuItem.DropDownItems.AddRange({AktuelleDatenbankToolStripMenuItem, ProgEinstAnzeigToolStripMenuItem})
         OptionenToolStripMenuItem.DropDownItems.Add(EinstellungenToolStripMenuItem)
         AdministrationToolStripMenuItem.DropDownItems.AddRange({EventlogToolStripMenuItem, BenutzerauflistungToolStripMenuItem})
-        ÜberToolStripMenuItem.DropDownItems.Add(HvwHauptToolStripMenuItem)
+        ÜberToolStripMenuItem.DropDownItems.AddRange({HvwHauptToolStripMenuItem, DATASERVICEHausverwaltungssystemeToolStripMenuItem})
         HilfeToolStripMenuItem.DropDownItems.AddRange({DatenbankUpdatesEinspielenToolStripMenuItem, UpdateHerunterladenToolStripMenuItem, ÜberToolStripMenuItem})
         mnuMain = New MenuStrip With {.Name = "mnuMain"}
         mnuMain.Items.AddRange({DateiToolStripMenuItem, AnsichtToolStripMenuItem, OptionenToolStripMenuItem, AdministrationToolStripMenuItem, HilfeToolStripMenuItem, txtZeit})
         ' Die Stammformulare suchen dieses Menü unter seinem Namen und klicken Items(1), die Dokumentenverwaltung.
         mnuProgramme = New MenuStrip With {.Name = "mnuProgramme"}
-        mnuProgramme.Items.AddRange({TerminverwaltungToolStripMenuItem, DokumentenverwaltungToolStripMenuItem, tsmnuQrCodeErstellen})
+        mnuProgramme.Items.AddRange({TerminverwaltungToolStripMenuItem, DokumentenverwaltungToolStripMenuItem, tsmnuQrCodeErstellen, SLohnToolStripMenuItem})
 
         lblVersion = New ToolStripStatusLabel("Version " & InternVersion)
         lblMandant = New ToolStripStatusLabel()

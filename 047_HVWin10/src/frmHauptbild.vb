@@ -516,7 +516,7 @@ Partial Public Class frmHauptbild
         If Not DatenbankAktualisieren() Then MsgBox("Die Datenbank ist auf dem neuesten Stand.", MsgBoxStyle.Information, "Update")
     End Sub
 
-    Private Sub HvwHauptToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HvwHauptToolStripMenuItem.Click
+    Private Sub HvwHauptToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HvwHauptToolStripMenuItem.Click, DATASERVICEHausverwaltungssystemeToolStripMenuItem.Click
         Using frm As New frmAbout
             frm.init(Info)
         End Using
@@ -526,6 +526,11 @@ Partial Public Class frmHauptbild
         renvaZo = New renvaZo.frmTerminVerwaltung
         renvaZo.Init(Info)
         renvaZo.Show()
+    End Sub
+
+    ' SLohn öffnet die Lohnverrechnung wie der Knoten "Lohnverrechnungen buchen" der Objektbuchhaltung.
+    Private Sub SLohnToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SLohnToolStripMenuItem.Click
+        KnotenÖffnen(New TreeNode("Lohnverrechnungen buchen"))
     End Sub
 
     ' Die Datumsanzeige öffnet die Termin-Erinnerungen des Tages.

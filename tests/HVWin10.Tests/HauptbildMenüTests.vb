@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports Xunit
 
-' The main window's user list and its tabs, as the program joins them.
+' The main window's user list, its tabs and the menu items SLohn and DATASERVICE, as the program joins them.
 Partial Public Class HauptbildTests
     Private anmeldenAls As String = "1001"
 
@@ -43,5 +43,28 @@ Partial Public Class HauptbildTests
         Aufrufen("FormSchließen_Click", Nothing, EventArgs.Empty)
         Assert.Equal("QR-Code erstellen", CType(Mitglied("lblFormName"), Label).Text)
         Assert.True(tabForms.SelectedTab.Controls(0).Visible)
+    End Sub
+
+    ' DATASERVICE Hausverwaltungssysteme (Hilfe > Über) shows the about window, SLohn opens "Lohnverrechnungen buchen".
+    <Fact>
+    Public Sub DataserviceUndSLohn_ZeigenInfoUndÖffnenDieLohnverrechnung()
+        Dim info = Starten()
+        Dim about As String = Nothing
+        AddHandler Uhr.Tick, Sub()
+                                 For Each f In Application.OpenForms.OfType(Of HVWin10.frmAbout)().ToList()
+                                     about = f.Text
+                                     f.Close()
+                                 Next
+                             End Sub
+        Dim dataservice As ToolStripMenuItem = Mitglied("DATASERVICEHausverwaltungssystemeToolStripMenuItem")
+        Assert.Equal("Über", dataservice.OwnerItem.Text)
+        dataservice.PerformClick()
+        Assert.StartsWith("Info ", about)
+        Dim slohn As ToolStripMenuItem = Mitglied("SLohnToolStripMenuItem")
+        Assert.Same(Mitglied("mnuProgramme"), slohn.Owner)
+        slohn.PerformClick()
+        Dim lohn = Assert.IsType(Of cydeVio.frmBuSchnittstelle)(CType(Mitglied("tabForms"), TabControl).TabPages("Lohnverrechnungen buchen").Controls(0))
+        Assert.Equal(cydeVio.frmBuSchnittstelle.EAuswahlArt.Lohnverrechnung, lohn.AuswahlArt)
+        Assert.Equal({"Anmeldung", "Lohnverrechnungen buchen"}, Geöffnet(info.HvDbPfadMand))
     End Sub
 End Class
