@@ -373,7 +373,7 @@ Partial Public Class frmHauptbild
         lblMonatsstatus.Text = If(Info.Monatsstatus = Nothing, "", "Monatsstatus: " & Format(Info.Monatsstatus, "MM.yyyy"))
     End Sub
 
-    ' Name und Nummer des angemeldeten Benutzers; die Anmeldung kommt ins Eventlog des Mandanten.
+    ' Name und Nummer des angemeldeten Benutzers; die Anmeldung kommt ins Eventlog des Mandanten und in die Benutzerliste.
     Private Sub BenutzerAnmelden()
         Using con As New hvwDBCon.hvwDBConNET
             con.pfad = Info.HvDbPfadAllg
@@ -382,6 +382,9 @@ Partial Public Class frmHauptbild
         lblUsrNr.Text = "Nr. " & Info.UserNr
         eventLog = New selreDex.EventLog(Info)
         eventLog.addEvent(Info.UserNr, Trim(lblUser.Text.Substring(5)), "Anmeldung", Info.MandantNummer)
+        usrLst = New hvwUserListe
+        usrLst.UserListeInit(Info)
+        usrLst.UserAnmelden(Trim(lblUser.Text.Substring(5)))
     End Sub
 
     Private Sub frmHauptbild_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -389,6 +392,7 @@ Partial Public Class frmHauptbild
             e.Cancel = True
         ElseIf eventLog IsNot Nothing Then
             eventLog.removeEvent(Info.UserNr, Trim(lblUser.Text.Substring(5)), "Abmeldung", Info.MandantNummer)
+            usrLst.UserAbmelden()
         End If
     End Sub
 #End Region
@@ -403,7 +407,7 @@ Partial Public Class frmHauptbild
         funktionen.BenutzerRechteFehler(text, tabForms)
     End Sub
 
-    ' Schließt das Formular des Tabs und den Tab; False, wenn das Formular offen bleibt.
+    ' Schließt das Formular des Tabs und den Tab, der nun gewählte Tab wird gezeigt; False, wenn das Formular offen bleibt.
     Private Function TabSchließen(tab As TabPage) As Boolean
         For Each frm In tab.Controls.OfType(Of Form)().ToList()
             frm.Close()
@@ -414,6 +418,9 @@ Partial Public Class frmHauptbild
             tabForms.Visible = False
             background.Visible = True
             lblFormName.Text = ""
+        Else
+            tabForms.SelectedTab.Show()
+            tabForms_Selected(tabForms, New TabControlEventArgs(tabForms.SelectedTab, tabForms.SelectedIndex, TabControlAction.Selected))
         End If
         Return True
     End Function
@@ -509,7 +516,7 @@ Partial Public Class frmHauptbild
         If Not DatenbankAktualisieren() Then MsgBox("Die Datenbank ist auf dem neuesten Stand.", MsgBoxStyle.Information, "Update")
     End Sub
 
-    Private Sub HvwHauptToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HvwHauptToolStripMenuItem.Click
+    Private Sub HvwHauptToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HvwHauptToolStripMenuItem.Click, DATASERVICEHausverwaltungssystemeToolStripMenuItem.Click
         Using frm As New frmAbout
             frm.init(Info)
         End Using
@@ -519,6 +526,11 @@ Partial Public Class frmHauptbild
         renvaZo = New renvaZo.frmTerminVerwaltung
         renvaZo.Init(Info)
         renvaZo.Show()
+    End Sub
+
+    ' SLohn öffnet die Lohnverrechnung wie der Knoten "Lohnverrechnungen buchen" der Objektbuchhaltung.
+    Private Sub SLohnToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SLohnToolStripMenuItem.Click
+        KnotenÖffnen(New TreeNode("Lohnverrechnungen buchen"))
     End Sub
 
     ' Die Datumsanzeige öffnet die Termin-Erinnerungen des Tages.
