@@ -133,7 +133,7 @@ Partial Public Class frmBeStamm
                 BaSelect(0)
             End If
 
-            If Banken.Length = 0 Then
+            If Banken Is Nothing OrElse Banken.Length = 0 Then
                 PruefeBanken = False
                 Exit Function
             End If

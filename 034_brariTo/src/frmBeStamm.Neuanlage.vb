@@ -1,7 +1,7 @@
 Imports hvwNeuAnlagen
 
 ''' <summary>
-''' Neuanlage eines Bestandnehmers (auch Leerstand) und Prüfung der Ein-/Auszugsdaten.
+''' Neuanlage einer Bestandseinheit, eines Bestandnehmers (auch Leerstand) und Prüfung der Ein-/Auszugsdaten.
 ''' </summary>
 Partial Public Class frmBeStamm
 
@@ -108,6 +108,58 @@ Partial Public Class frmBeStamm
             Info.NotifyService.ShowBalloonTip(5000, "Bestandnehmer neueröffnet", "Bestandnehmer " & Format(objNr, "00000") & " " & Format(beNr, "0000") & " " & SelBnNr.Text & " ab " & bnEinzug.ToShortDateString & " eröffnet.", ToolTipIcon.Info)
         Catch ex As Exception
             err.ProgrammName = "frmBeStamm, in mnuBnNeu_Click"
+            err.VbStandardFehler(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Neue Bestandseinheit (vorgeschlagen: nächste Nummer des gewählten Objekts) mit ihrem ersten Bestandnehmer, der
+    ''' ab dem Objektstatus einzieht; das Objekt muss bestehen, die Bestandseinheit darf es noch nicht.
+    ''' </summary>
+    Public Overrides Sub tscmdNeu_Click(sender As Object, e As EventArgs)
+        Try
+            Dim objNr As Integer = Val(SelObjNr.Text)
+            Dim letzteBeNr As Object = BeData.Compute("MAX(BeBeNr)", "BeObjNr = " & objNr)
+            Using frm As New frmBeNeu With {.adrArt = frmBeNeu.AdressArt.BE, .NeuObjNr = objNr, .NeuBeNr = If(IsDBNull(letzteBeNr), 0, CInt(letzteBeNr)) + 1}
+                frm.ShowDialog()
+                If frm.NeuObjNr < 0 Then Exit Sub
+                Dim objekt() As DataRow = OoCon.abfrageAusführen("SELECT * FROM ObjDaten").Select("ObjNummer = " & frm.NeuObjNr)
+                If objekt.Length = 0 Then
+                    MsgBox("Objektnummer " & frm.NeuObjNr & " ist nicht vorhanden.", MsgBoxStyle.Exclamation, "falsche Objektnummer")
+                    Exit Sub
+                End If
+                If frm.NeuBeNr <= 0 OrElse BeExistsAlready(BeData, frm.NeuObjNr, frm.NeuBeNr) Then
+                    MsgBox("Die Bestandseinheit " & Format(frm.NeuObjNr, "00000") & " " & Format(frm.NeuBeNr, "0000") & " ist bereits vorhanden oder ungültig.", MsgBoxStyle.Exclamation, "falsche Bestandseinheit")
+                    Exit Sub
+                End If
+                Dim adresse As DataRow = If(frm.bNeuerBn,
+                    mdlNeueAdresse.NeueAdresseAnlegen(Info, Nothing, frmBaseNeuAnlage.StammKz.Be, True, False, -1),
+                    mdlNeueAdresse.VorhandeneAdresseZuweisen(Info, Nothing, False))
+                If adresse Is Nothing OrElse adresse("ADRNummer") <= 0 Then Exit Sub
+                Dim neueBe As DataRow = BeData.NewRow
+                For Each spalte As DataColumn In BeData.Columns
+                    neueBe(spalte) = If(spalte.DataType Is GetType(Date), CObj(DateValue("30.12.1899")), If(spalte.DataType Is GetType(String), CObj(""), 0))
+                Next
+                neueBe("BeObjNr") = frm.NeuObjNr
+                neueBe("BeBeNr") = frm.NeuBeNr
+                neueBe("BeAktuellBnNr") = 1
+                neueBe("BeGueltigAbDatum") = objekt(0)("ObjHvStatusDatum")
+                BeData.Rows.Add(neueBe)
+                BeCon.update()
+                DataPositionBe = BeData.Rows.IndexOf(neueBe)
+                BnSelect()
+                Dim neuerBn As DataRow = InitBn(BnData, adresse, frm.NeuObjNr, frm.NeuBeNr, CDate(objekt(0)("ObjHvStatusDatum")), Info.SAPExport, 1, 0, DateValue("30.12.1899"))
+                If neuerBn Is Nothing Then Exit Sub
+                BnData.Rows.Add(neuerBn)
+                BnCon.update()
+                SetEnabled(Me, True)
+                SelObjNr.Text = frm.NeuObjNr
+                SelBeNr.Text = frm.NeuBeNr
+                DatensatzSuchenBe()
+                Info.NotifyService.ShowBalloonTip(5000, "Bestandseinheit neueröffnet", "Bestandseinheit " & Format(frm.NeuObjNr, "00000") & " " & Format(frm.NeuBeNr, "0000") & " mit Bestandnehmer 01 eröffnet.", ToolTipIcon.Info)
+            End Using
+        Catch ex As Exception
+            err.ProgrammName = "frmBeStamm, in tscmdNeu_Click"
             err.VbStandardFehler(ex)
         End Try
     End Sub
