@@ -686,6 +686,10 @@ Partial Public Class frmHeStamm
         End Try
     End Sub
 
+    Public Overrides Sub tscmdSpeichern_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Call DatenSpeichern()
+    End Sub
+
     Private Sub cmdBlzAuswahlhilfe_Click(sender As Object, e As EventArgs) Handles cmdBlzAuswahlhilfe.Click
         Try
             BlzAuswahl = New hvwAuswahlhilfen.frmBankleitzahlen
