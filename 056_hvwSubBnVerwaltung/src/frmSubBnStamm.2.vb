@@ -324,6 +324,7 @@ Partial Public Class frmSubBnStamm
                             Me.BindingContext(SubBnData).Position = SubBnDataPosition
                         End If
                         DatabindingSetzen()
+                        SetEnabled(Me, True)
                         DatensatzÄndern(False, False)
 
 
