@@ -189,7 +189,7 @@ Partial Class welvoVik
     End Function
 
     Private Function Eingabe(behälter As Control, beschriftung As String, name As String, Optional typ As InputFeld.InputField.EFeldType = InputFeld.InputField.EFeldType.Text) As InputFeld.InputField
-        Return Zeile(behälter, beschriftung, New InputFeld.InputField With {.Name = name, .FeldType = typ, .Width = 250})
+        Return Zeile(behälter, beschriftung, New InputFeld.InputField With {.Name = name, .FeldType = typ, .AnzDezimalzahlen = If(typ = InputFeld.InputField.EFeldType.Betrag, 2, 0), .Width = 250})
     End Function
 
     Private Function Kurz(name As String) As InputFeld.InputField
