@@ -48,7 +48,12 @@ Public Class frmArtikelstamm
         For Each spalte As DataColumn In ArData.Columns
             neu(spalte) = If(spalte.DataType Is GetType(String), CObj(""), 0)
         Next
-        neu("ArKey") = "NEU"
+        ' Jeder noch nicht umbenannte neue Artikel bekommt einen eigenen Code (NEU1, NEU2, ...).
+        Dim nr As Integer = 1
+        While ArData.Select("ArKey = 'NEU" & nr & "'").Length > 0
+            nr += 1
+        End While
+        neu("ArKey") = "NEU" & nr
         ArData.Rows.Add(neu)
         grdArtikel.CurrentCell = grdArtikel.Rows(grdArtikel.Rows.Count - 1).Cells(0)
     End Sub
