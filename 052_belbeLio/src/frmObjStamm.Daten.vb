@@ -619,6 +619,42 @@ Partial Public Class frmObjStamm
         AutoRefresh()
     End Sub
 
+    ' Dokumentenverwaltung des Objekts: über das Programme-Menü des Hauptbilds, mit den Nummern des Objekts.
+    Public Overrides Sub tscmdDokuVerwaltung(ByVal sender As Object, ByVal e As System.EventArgs)
+        If IsNothing(ParentForm) OrElse Not IsNumeric(SelObjNr.Text) Then Exit Sub
+        Dim hauptMenu As MenuStrip = ParentForm.Controls("mnuProgramme")
+        If IsNothing(hauptMenu) Then Exit Sub
+        Info.ObjektNummer = CInt(SelObjNr.Text) : Info.BeNummer = 0 : Info.BnNummer = 0 : Info.HeNummer = 0 : Info.AdressNummer = 0
+        hauptMenu.Items(1).Tag = "Stammaufruf"
+        hauptMenu.Items(1).PerformClick()
+    End Sub
+
+    ' Neuer Termin mit der Objektnummer und -anschrift als Betreff.
+    Public Overrides Sub tscmdTerminVerwaltung(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Not IsNumeric(SelObjNr.Text) Then Exit Sub
+        Dim outlookSync As Boolean = funktionen.OutlookSyncActive(Info)
+        Dim tempSpacePfad As String = If(outlookSync, funktionen.GetTempSpacePfadEndsWBackslash(Info.HvDbPfadMand, True), "")
+        If renvaZo.TerminVerwalter.TerminVonExternErstellen(funktionen.FormatObjBeBn(CInt(SelObjNr.Text)) & " / " & inpObjAnschrift.Text, Info, outlookSync, tempSpacePfad, -1) Then LoadTerminverwaltung()
+    End Sub
+
+    Public Overrides Sub tsMenuItemNeuerAnruf_Click(ByVal sender As Object, ByVal e As EventArgs)
+        AnruflisteÖffnen(True)
+        CheckAnruflisten()
+    End Sub
+
+    Public Overrides Sub tsMenuItemAnrufeVerwalten_Click(ByVal sender As Object, ByVal e As EventArgs)
+        AnruflisteÖffnen(False)
+    End Sub
+
+    ' Die Anrufliste der Objekte (AufrufArt Obj) beim gewählten Objekt, mit einem neuen Anruf oder zum Verwalten.
+    Private Sub AnruflisteÖffnen(ByVal neuerAnruf As Boolean)
+        If Not IsNumeric(SelObjNr.Text) Then Exit Sub
+        Using frmAnruf As New quariRa.frmAnruflisten With {.bNeuerAnruf = neuerAnruf}
+            frmAnruf.init(Info, -1, quariRa.frmAnruflisten.AufrufArt.Obj, CInt(SelObjNr.Text))
+            frmAnruf.ShowDialog()
+        End Using
+    End Sub
+
 #End Region
 
 End Class
