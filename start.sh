@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
-# Starts the program: makes the data folder (hv00.mdb, hv01.mdb, hvwdok.mdb from the schema) when it is
-# missing, points the program's registry settings at it and starts HVWin10.exe there under Mono (under Xvfb
+# Starts the program: makes the data folder (hv00.mdb, hv01.mdb, hvwdok.mdb from the schema, and its TEMP folder)
+# when it is missing, points the program's registry settings at it and starts HVWin10.exe there under Mono (under Xvfb
 # when no display is set).
 # Usage: ./start.sh [data folder]   (default: ./hvwdaten)
 set -euo pipefail
@@ -11,10 +11,14 @@ if [ ! -f "$exe" ]; then
   exit 1
 fi
 daten="${1:-hvwdaten}"
-mkdir -p "$daten"
+schema="$top/047_HVWin10/src/Datenbank"
+mkdir -p "$daten/TEMP"
+neu=$([ -f "$daten/hv01.mdb" ] || echo ja)
 for datei in hv00:hv00 hv01:hvMandant hvwdok:hvwdok; do
-  [ -f "$daten/${datei%%:*}.mdb" ] || sqlite3 "$daten/${datei%%:*}.mdb" < "$top/047_HVWin10/src/Datenbank/${datei#*:}.sql"
+  [ -f "$daten/${datei%%:*}.mdb" ] || sqlite3 "$daten/${datei%%:*}.mdb" < "$schema/${datei#*:}.sql"
 done
+# A new client database books in the current year.
+[ -z "$neu" ] || sed "s/@Jahr/$(date +%Y)/g; s/@Monat/$(date +%m)/g" "$schema/hvBuchungsjahr.sql" | sqlite3 "$daten/hv01.mdb"
 daten="$(cd "$daten" && pwd)"
 # The program reads its data folder, print templates and database type from the registry
 # (HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName); Mono keeps HKCU in ~/.mono/registry.

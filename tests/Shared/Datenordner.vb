@@ -5,24 +5,28 @@ Imports System.Security.Cryptography
 Imports System.Threading
 
 ' Test helper for every part's tests: makes a data folder as start.sh does (hv00.mdb, hv01.mdb and hvwdok.mdb,
-' each made by plain sqlite3 from the schema in 047_HVWin10/src/Datenbank, at update version 51), and brings it
+' each made by plain sqlite3 from the schema in 047_HVWin10/src/Datenbank, at update version 51, and TEMP), and brings it
 ' to the newest version as the program's start does (lanvoVan's frmUpdate). The updated folder is made once per
 ' schema and build and kept in the temp folder; each call gets a copy of it.
 Public Module Datenordner
     Public Function Anlegen(Optional stand51 As Boolean = False, <CallerFilePath> Optional hier As String = "") As String
         Dim schema = Path.Combine(Path.GetDirectoryName(hier), "..", "..", "047_HVWin10", "src", "Datenbank")
         Dim ordner = Path.Combine(Path.GetTempPath(), "hvwdaten-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(ordner)
+        Directory.CreateDirectory(Path.Combine(ordner, "TEMP"))
         Dim dateien = {"hv00:hv00", "hv01:hvMandant", "hvwdok:hvwdok"}.Select(Function(d) d.Split(":"c))
         If stand51 Then
-            For Each teil In dateien
-                Using sqlite = Process.Start(New ProcessStartInfo("sqlite3", """" & Path.Combine(ordner, teil(0) & ".mdb") & """ "".read '" & Path.Combine(schema, teil(1) & ".sql") & "'""") With {.UseShellExecute = False})
+            ' The new client database books in the current year: hvBuchungsjahr.sql with the year and month put in.
+            Dim buchungsjahr = Path.Combine(ordner, "hvBuchungsjahr.sql")
+            File.WriteAllText(buchungsjahr, File.ReadAllText(Path.Combine(schema, "hvBuchungsjahr.sql")).Replace("@Jahr", Now.Year).Replace("@Monat", Now.ToString("MM")))
+            For Each teil In dateien.Select(Function(d) {d(0), Path.Combine(schema, d(1) & ".sql")}).Append({"hv01", buchungsjahr})
+                Using sqlite = Process.Start(New ProcessStartInfo("sqlite3", """" & Path.Combine(ordner, teil(0) & ".mdb") & """ "".read '" & teil(1) & "'""") With {.UseShellExecute = False})
                     sqlite.WaitForExit()
                 End Using
             Next
+            File.Delete(buchungsjahr)
             Return ordner
         End If
-        Dim kennung = String.Concat(MD5.Create().ComputeHash(dateien.SelectMany(Function(teil) File.ReadAllBytes(Path.Combine(schema, teil(1) & ".sql"))).Concat(
+        Dim kennung = Now.ToString("yyyyMM") & String.Concat(MD5.Create().ComputeHash(dateien.Select(Function(teil) teil(1)).Append("hvBuchungsjahr").SelectMany(Function(name) File.ReadAllBytes(Path.Combine(schema, name & ".sql"))).Concat(
             {GetType(lanvoVan.frmUpdate), GetType(JetOleDb.OleDbConnection), GetType(hvwDBCon.hvwDBConNET)}.SelectMany(Function(t) t.Assembly.ManifestModule.ModuleVersionId.ToByteArray())).ToArray()).Select(Function(b) b.ToString("x2")))
         Dim stand = Path.Combine(Path.GetTempPath(), "hvwdaten-stand-" & kennung)
         If Not Directory.Exists(stand) Then
