@@ -76,9 +76,8 @@ Public Class frmBaStamm
             Me.lblBezeichnung.DataBindings.Clear()
             Me.lblBezeichnung.DataBindings.Add("Text", BAData, "BaBezeich")
 
-            ' Shows the first row. On an empty table Rows(0) throws, and the error goes to
-            ' err.VbStandardFehler.
-            DatensatzGeändert()
+            ' Shows the first row; an empty table shows none.
+            If BAData.Rows.Count > 0 Then DatensatzGeändert()
             If Info.Zugriffsrecht.BLZStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then
                 funktionen.nurLesen(Me)
 
@@ -237,7 +236,7 @@ Public Class frmBaStamm
     End Sub
 
     Private Sub inpBLZ_Enter(sender As Object, e As EventArgs) Handles SelBLZ.Enter
-        altBLZ = CType(Me.SelBLZ.Text, Integer)
+        altBLZ = Val(Me.SelBLZ.Text)
 
     End Sub
 
@@ -265,6 +264,9 @@ Public Class frmBaStamm
             Dim gesuchteBLZ As Integer
             If BLZ <> 0 Then
                 gesuchteBLZ = BLZ
+            ElseIf Me.SelBLZ.Text = "" Then
+                ' An empty table shows no code.
+                Exit Sub
             Else
                 ' BLZ 0 means "take the code from the combo"; Neu rejects 0 as a code anyway.
                 gesuchteBLZ = CType(Me.SelBLZ.Text, Integer)
@@ -313,7 +315,7 @@ Public Class frmBaStamm
 
         Try
 
-            altBLZ = Me.SelBLZ.Text
+            altBLZ = Val(Me.SelBLZ.Text)
 
             Dim BLZ As Integer
             Dim inputBLZ As String = hvwMsgBox.inputMessage("Bitte geben Sie die Bankleitzahl an, die Sie anlegen möchten.", InputFeld.InputField.EFeldType.Betrag, 10, "Neue Bankleitzahl anlegen", "", True, True, "")

@@ -67,7 +67,7 @@ Public Class frmFaStamm
                               System.Windows.Forms.ToolTipIcon.Info)
 
                 SelNummer.Enabled = False
-                ' -1 marks an empty table; DatenSatzÄndern and the delete both index rows by
+                ' -1 marks an empty table: DatenSatzÄndern then shows no row; the delete indexes rows by
                 ' DataPosition.
                 DataPosition = -1
             Else
@@ -110,6 +110,7 @@ Public Class frmFaStamm
 
     Private Sub DatenSatzÄndern()
         Try
+            If DataPosition < 0 Then Exit Sub
             SelNummer.Text = FaData.Rows(DataPosition)!FaNummer
         Catch ex As Exception
             err.ProgrammName = "frmFaStamm, in DatenSatzÄndern"
