@@ -265,6 +265,8 @@ Public Class frmBkBlockPosStamm
     Private Sub DatenSatzÄndern()
         Dim aktSchluPos As Integer
         Try
+            ' An empty table shows no row.
+            If BkData.Rows.Count = 0 Then Exit Sub
             SelBkPos.Text = BkData.Rows(DataPosition)("BkBlockPos")
 
             ' A missing posting number is treated as 0, which selects "0 - Keine Definition".

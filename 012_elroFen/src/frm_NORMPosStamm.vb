@@ -118,6 +118,8 @@ Public Class frmÖNORMPosStamm
     End Sub
     Private Sub DatenSatzÄndern()
         Try
+            ' An empty table shows no row.
+            If PosData.Rows.Count = 0 Then Exit Sub
             ' Numbers are shown with three digits, so 3 becomes "003".
             SelPos1.Text = Format(CLng(PosData.Rows(DataPosition).Item("AbrPosBkPos1")), "000")
             SelPos2.Text = Format(CLng(PosData.Rows(DataPosition).Item("AbrPosBkPos2")), "000")
