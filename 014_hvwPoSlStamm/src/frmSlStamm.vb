@@ -336,7 +336,8 @@ Public Class frmSlStamm
     Public Overrides Sub tscmdNeu_Click(sender As Object, e As System.EventArgs)
         ' Neue Schlüsselnummer hinzufügen
         Try
-            Dim x As Integer = CInt(SelSlNr.Items.Item(SelSlNr.Items.Count - 1)) + 1
+            ' The number after the last key, 1 for the first one.
+            Dim x As Integer = If(SelSlNr.Items.Count = 0, 0, CInt(SelSlNr.Items.Item(SelSlNr.Items.Count - 1))) + 1
             If x > 99999 Then x = 0
 
             ' InputBox zeigen in welcher eine neue Schlüssel Nummer eingegeben werden kann. (05.01.2009)
