@@ -222,62 +222,7 @@ Partial Public Class frmKontenStamm
                         End If
                     End With
                 Else
-
-                    neuerKnStRecord.Item("KontoJJ") = AuswahlBuJahr
-                    neuerKnStRecord.Item("KontoNr") = sachkontenNummer
-                    neuerKnStRecord.Item("KontoBezeichnung") = "Sachkonto-Nr " & sachkontenNummer
-                    neuerKnStRecord.Item("KontoAnmerkung1") = ""
-                    neuerKnStRecord.Item("KontoAnmerkung2") = ""
-                    neuerKnStRecord.Item("KontoTypus") = 0
-                    neuerKnStRecord.Item("KontoUstProz") = 0
-                    neuerKnStRecord.Item("KontoUstKtoNr") = ""
-                    neuerKnStRecord.Item("KontoBkENAbrDef") = 0
-                    neuerKnStRecord.Item("KontoBkBlockPos") = 0
-                    neuerKnStRecord.Item("KontoBkEinnAusgPos") = 0
-                    neuerKnStRecord.Item("KontoBkAbrVerdichtKz") = 0
-                    neuerKnStRecord.Item("KontoAbrSchlPos") = 0
-                    neuerKnStRecord.Item("KontoAbrUstProz") = 0
-                    neuerKnStRecord.Item("KontoBkEinnUstProz") = 0
-                    neuerKnStRecord.Item("KontoÖNORMAbrPos_I_II_III") = 0
-                    neuerKnStRecord.Item("KontoÖNORMAbrPos_ABC") = 0
-                    neuerKnStRecord.Item("KontoÖNORMAbrBlockPos") = 0
-                    neuerKnStRecord.Item("KontoÖNORMAbrKontenArt") = 0
-                    neuerKnStRecord.Item("KontoHeEinnAusgPos") = 0
-                    neuerKnStRecord.Item("KontoHeAbrVerdichtKz") = 0
-                    neuerKnStRecord.Item("KontoBeiblPos") = 0
-                    neuerKnStRecord.Item("KontoBeiblVerdichtKz") = 0
-                    neuerKnStRecord.Item("KontoHmzresPos") = 0
-                    neuerKnStRecord.Item("KontoHmzresVerdichtKz") = 0
-                    neuerKnStRecord.Item("KontoErhbeitrPos") = 0
-                    neuerKnStRecord.Item("KontoErhbeitrVerdichtKz") = 0
-                    neuerKnStRecord.Item("KontoVoranmPos") = 0
-                    neuerKnStRecord.Item("KontoAbschlArt") = 0
-                    neuerKnStRecord.Item("KontoSbkGuvKontoNr") = ""
-                    neuerKnStRecord.Item("KontoEbkKontoNr") = ""
-                    ' A fixed date is written so the Storno date column is not left null on a
-                    ' new empty account.
-                    neuerKnStRecord.Item("KontoStornoDatum") = CDate("30.12.1899")
-                    neuerKnStRecord.Item("KontoZusatzdatenJN") = 0
-                    neuerKnStRecord.Item("KontoPos1") = 0
-                    neuerKnStRecord.Item("KontoPos2") = 0
-                    neuerKnStRecord.Item("KontoPos3") = 0
-                    neuerKnStRecord.Item("KontoBilPosAktPass") = 0
-                    neuerKnStRecord.Item("KontoBilPosABC") = ""
-                    neuerKnStRecord.Item("KontoBilPosRöm") = ""
-                    neuerKnStRecord.Item("KontoBilPosArab") = ""
-                    neuerKnStRecord.Item("KontoBilPosABCklein") = ""
-                    neuerKnStRecord.Item("KontoSachKtNr") = ""
-                    neuerKnStRecord.Item("KontoBuchArt") = ""
-                    neuerKnStRecord.Item("KontoHVSperre") = ""
-                    neuerKnStRecord.Item("KontoVerdichtKZ") = ""
-                    neuerKnStRecord.Item("KontoSAPKtNr") = ""
-                    neuerKnStRecord.Item("KontoSAPKtNr2") = ""
-                    neuerKnStRecord.Item("KontoPVAKz") = 0
-                    neuerKnStRecord.Item("KontoPVAZusatz") = False
-                    neuerKnStRecord.Item("KontoVSTKuerz") = 0
-                    neuerKnStRecord.Item("KontoEstgPflichtig") = 0
-                    neuerKnStRecord.Item("KontoRechtsbereich") = 0
-                    neuerKnStRecord.Item("KontoBmdBuchungsSymbol") = ""
+                    neuerKnStRecord = LeererKontenstammsatz(sachkontenNummer)
                 End If
 
                 KntoData.Rows.Add(neuerKnStRecord)
@@ -307,6 +252,69 @@ Partial Public Class frmKontenStamm
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' A new account of the chosen year with every setting at its "keine Definition" value, not yet added to KntoData.
+    ''' </summary>
+    Private Function LeererKontenstammsatz(ByVal sachkontenNummer As String) As DataRow
+        Dim neuerKnStRecord = KntoData.NewRow
+        neuerKnStRecord.Item("KontoJJ") = AuswahlBuJahr
+        neuerKnStRecord.Item("KontoNr") = sachkontenNummer
+        neuerKnStRecord.Item("KontoBezeichnung") = "Sachkonto-Nr " & sachkontenNummer
+        neuerKnStRecord.Item("KontoAnmerkung1") = ""
+        neuerKnStRecord.Item("KontoAnmerkung2") = ""
+        neuerKnStRecord.Item("KontoTypus") = 0
+        neuerKnStRecord.Item("KontoUstProz") = 0
+        neuerKnStRecord.Item("KontoUstKtoNr") = ""
+        neuerKnStRecord.Item("KontoBkENAbrDef") = 0
+        neuerKnStRecord.Item("KontoBkBlockPos") = 0
+        neuerKnStRecord.Item("KontoBkEinnAusgPos") = 0
+        neuerKnStRecord.Item("KontoBkAbrVerdichtKz") = 0
+        neuerKnStRecord.Item("KontoAbrSchlPos") = 0
+        neuerKnStRecord.Item("KontoAbrUstProz") = 0
+        neuerKnStRecord.Item("KontoBkEinnUstProz") = 0
+        neuerKnStRecord.Item("KontoÖNORMAbrPos_I_II_III") = 0
+        neuerKnStRecord.Item("KontoÖNORMAbrPos_ABC") = 0
+        neuerKnStRecord.Item("KontoÖNORMAbrBlockPos") = 0
+        neuerKnStRecord.Item("KontoÖNORMAbrKontenArt") = 0
+        neuerKnStRecord.Item("KontoHeEinnAusgPos") = 0
+        neuerKnStRecord.Item("KontoHeAbrVerdichtKz") = 0
+        neuerKnStRecord.Item("KontoBeiblPos") = 0
+        neuerKnStRecord.Item("KontoBeiblVerdichtKz") = 0
+        neuerKnStRecord.Item("KontoHmzresPos") = 0
+        neuerKnStRecord.Item("KontoHmzresVerdichtKz") = 0
+        neuerKnStRecord.Item("KontoErhbeitrPos") = 0
+        neuerKnStRecord.Item("KontoErhbeitrVerdichtKz") = 0
+        neuerKnStRecord.Item("KontoVoranmPos") = 0
+        neuerKnStRecord.Item("KontoAbschlArt") = 0
+        neuerKnStRecord.Item("KontoSbkGuvKontoNr") = ""
+        neuerKnStRecord.Item("KontoEbkKontoNr") = ""
+        ' A fixed date is written so the Storno date column is not left null on a
+        ' new empty account.
+        neuerKnStRecord.Item("KontoStornoDatum") = CDate("30.12.1899")
+        neuerKnStRecord.Item("KontoZusatzdatenJN") = 0
+        neuerKnStRecord.Item("KontoPos1") = 0
+        neuerKnStRecord.Item("KontoPos2") = 0
+        neuerKnStRecord.Item("KontoPos3") = 0
+        neuerKnStRecord.Item("KontoBilPosAktPass") = 0
+        neuerKnStRecord.Item("KontoBilPosABC") = ""
+        neuerKnStRecord.Item("KontoBilPosRöm") = ""
+        neuerKnStRecord.Item("KontoBilPosArab") = ""
+        neuerKnStRecord.Item("KontoBilPosABCklein") = ""
+        neuerKnStRecord.Item("KontoSachKtNr") = ""
+        neuerKnStRecord.Item("KontoBuchArt") = ""
+        neuerKnStRecord.Item("KontoHVSperre") = ""
+        neuerKnStRecord.Item("KontoVerdichtKZ") = ""
+        neuerKnStRecord.Item("KontoSAPKtNr") = ""
+        neuerKnStRecord.Item("KontoSAPKtNr2") = ""
+        neuerKnStRecord.Item("KontoPVAKz") = 0
+        neuerKnStRecord.Item("KontoPVAZusatz") = False
+        neuerKnStRecord.Item("KontoVSTKuerz") = 0
+        neuerKnStRecord.Item("KontoEstgPflichtig") = 0
+        neuerKnStRecord.Item("KontoRechtsbereich") = 0
+        neuerKnStRecord.Item("KontoBmdBuchungsSymbol") = ""
+        Return neuerKnStRecord
+    End Function
 
     Public Overrides Sub tscmdLoeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try

@@ -259,6 +259,11 @@ Partial Class frmKontenStamm
                     SelKtoNr.AutoCompleteCustomSource.Clear()
                     SelKtoNr.Enabled = False
 
+                    Dim verrechnungskonto As DataRow = LeererKontenstammsatz("999998")
+                    verrechnungskonto("KontoBezeichnung") = "internes Verrechnungskonto"
+                    KntoData.Rows.Add(verrechnungskonto)
+                    KntoCon.update()
+                    KntoSelect()            'rekursiv, mit dem Verrechnungskonto
                     Exit Sub
                 Else
                     SelKtoNr.Enabled = True
