@@ -122,7 +122,7 @@ Public Class frmKontoauszug
             Dim druckIndex As Integer = ÜbergabeTabelle.Rows.Count
             lblProgress.Text = "Verarbeite Konto " & String.Join("-", schlüssel)
             Application.DoEvents()
-            Dim soll, haben As Decimal
+            Dim soll As Decimal = 0, haben As Decimal = 0
             Dim vortrag As Boolean = False
             For Each buchung As DataRow In buchungen.Rows
                 Dim betrag As Decimal = buchung(p & "Betrag")

@@ -38,7 +38,7 @@ Public Class frmHmzRes
                 Dim ObjNr As Integer = ObjRow("ObjNummer")
                 Dim Liegenschaft As String = ObjRow("ObjAnschrift") & ", " & ObjRow("ObjPlz") & " " & ObjRow("ObjOrt")
                 Dim Zeilen As New List(Of Object())
-                Dim HmzJahr, EhbJahr As Decimal
+                Dim HmzJahr As Decimal = 0, EhbJahr As Decimal = 0
                 For Each b As DataRow In Abfragen(HmzCon, "SELECT KontoNr, KontoBezeichnung, KontoHmzresPos, KontoHmzresVerdichtKz, BuDatum, BuText1, IIf(BuSH = 'H', BuBetrag, -BuBetrag) AS Betrag" &
                         " FROM ObjKanzleiKontenstamm INNER JOIN ObjKanzleiBuchungen" & Jahr & " ON ObjKanzleiKontenstamm.KontoNr = ObjKanzleiBuchungen" & Jahr & ".BuKontoNr" &
                         " WHERE KontoJJ = ? AND KontoHmzresPos > 0 AND BuObjNr = ? ORDER BY KontoHmzresPos, KontoNr, BuDatum, BuNr", Jahr, ObjNr).Rows

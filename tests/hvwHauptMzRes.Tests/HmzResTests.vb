@@ -75,6 +75,20 @@ Public Class HmzResTests
                       "Konto;2024;50;4500;EHB;01.05.2024;EHB Mai;0,00;150,00;2.650,00"}, Drucken(2024))
     End Sub
 
+    ' Each object's year starts at zero: the second object's reserve holds nothing of the first's.
+    <Fact>
+    Public Sub Abrechnung_JeObjektEigeneJahressumme()
+        Buchungsjahr(2024)
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt) VALUES (13, 'Nebengasse 13', '1020', 'Wien')",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoHmzresPos, KontoHmzresVerdichtKz) VALUES (2024, '4000', 'Hauptmietzins', 1, 1), (2024, '7000', 'Reparatur', 25, 1)",
+            "INSERT INTO ObjKanzleiBuchungen2024 (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr, BuBetrag, BuSH, BuText1) VALUES (12, '4000', '2024-01-05 00:00:00', 1, 1, 1200, 'H', 'Miete'), (12, '7000', '2024-04-01 00:00:00', 2, 1, 300, 'S', 'Dach')," &
+            " (13, '4000', '2024-01-05 00:00:00', 3, 1, 2000, 'H', 'Miete'), (13, '7000', '2024-04-01 00:00:00', 4, 1, 500, 'S', 'Dach')",
+            "INSERT INTO ObjHmzResJahresSummen (HmzObjNr, HmzJahr, HmzHMZOhneEHB, HmzVereinnEHB) VALUES (12, 2023, 1000, 200)")
+        Dim druck = Drucken(2024)
+        Assert.Contains("Jahr;2024;;;;;;840,00;0,00;2.040,00", druck)
+        Assert.Contains("Jahr;2024;;;;;;1.400,00;0,00;1.400,00", druck)
+    End Sub
+
     ' Year sums before 2002 are in schillings and count converted to euro.
     <Fact>
     Public Sub Abrechnung_VorjahreVor2002InSchilling()

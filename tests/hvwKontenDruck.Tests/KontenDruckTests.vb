@@ -196,6 +196,26 @@ Public Class KontenDruckTests
         Assert.DoesNotContain(zeilen, Function(z) z.Contains("Huber"))
     End Sub
 
+    ' Each account's totals start at zero: the second owner's statement carries nothing over from the first.
+    <Fact>
+    Public Sub HauseigentümerKontoauszug_SummenJeKonto()
+        Sql("INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, AdrNr) VALUES (12, 1, 'Maier', 7), (13, 1, 'Huber', 7)",
+            "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBelegNr, HbNr, HbBetrag, HbSH, HbText1, HbJournalNr) VALUES (12, 1, '2024-03-01 00:00:00', 4, 1, 900, 'H', 'Akonto', 6)," &
+            " (12, 1, '2024-03-05 00:00:00', 5, 1, 250, 'S', 'Spesen', 6), (13, 1, '2024-03-02 00:00:00', 6, 1, 777, 'H', 'Akonto Huber', 6)")
+        Using frm As New frmHeKonten
+            Öffnen(frm)
+            Feld(frm, "txtVon0", "12")
+            Feld(frm, "txtBis0", "13")
+            Feld(frm, "txtVon1", "1")
+            Feld(frm, "txtBis1", "1")
+            Drucken(frm)
+        End Using
+        Dim zeilen = Gedruckt("Kontoauszug Hauseigentümer")
+        Assert.Contains("Anna;Gasse 3;1020  Wien;250;900;-650", zeilen)
+        Assert.Contains("Anna;Gasse 3;1020  Wien;0;777;-777", zeilen)
+        Assert.DoesNotContain(zeilen, Function(z) z.Contains("Saldovortrag"))
+    End Sub
+
     ' The year's booking tables as "Neues Buchungsjahr erstellen" (hvwJahrÜb) creates them, and one expense account of object 12.
     Private Sub Sachkonto(Optional tabelle As String = "ObjKanzleiBuchungen", Optional salden As String = "ObjKanzleiSalden")
         Sql("CREATE TABLE " & tabelle & "2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
