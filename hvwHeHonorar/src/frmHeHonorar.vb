@@ -56,7 +56,7 @@ Public Class frmHeHonorar
                 Dim Mwst As Decimal = Math.Round(Netto * MwstProz / 100, 2)
                 Dim He As DataTable = Abfragen(HonCon, "SELECT * FROM HauseigentümerDaten WHERE HeObjNr = ? ORDER BY HeHeNr", ObjNr)
                 Dim Empfänger As String = ""
-                If He.Rows.Count > 0 Then Empfänger = If(Betrag(He.Rows(0)("AdrNr")) > 0, funktionen.getAnschriftMehrzeilig(He.Rows(0)("AdrNr"), Info), Trim(He.Rows(0)("HeName") & " " & He.Rows(0)("HeName2")))
+                If He.Rows.Count > 0 Then Empfänger = If(Betrag(He.Rows(0)("AdrNr")) > 0, funktionen.getAdressName(He.Rows(0)("AdrNr"), Info) & vbCrLf & funktionen.getAnschriftMehrzeilig(He.Rows(0)("AdrNr"), Info), Trim(He.Rows(0)("HeName") & " " & He.Rows(0)("HeName2")))
                 Dim Zeile As DataRow = ÜbergabeTabelle.NewRow
                 funktionen.SetObjAnschrift(Zeile, ObjRow, ÜbergabeTabelle.Rows.Count, "Honorarrechnung")
                 Zeile.ItemArray = New Object() {funktionen.FormatierteObjNr(ObjNr), Empfänger, Format(Monat, "MM.yyyy"), Format(Basis, "#,##0.00"), Format(Prozent, "0.00"), Format(Netto, "#,##0.00"),

@@ -65,6 +65,15 @@ Public Class HeHonorarTests
         Assert.Collection(Drucken(), Sub(z) Assert.StartsWith("0012;Eigentümer 12;06.2024;100,00;100,00;100,00;20%;20,00;120,00;Verwaltung Haus 12;Honorarrechnung", z))
     End Sub
 
+    ' An owner with an address number is addressed by its name, street and town.
+    <Fact>
+    Public Sub Honorarrechnung_EmpfängerAusDerAdresse()
+        Objekt(12, 3, "0", "100", "0")
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRName2, ADRStrasse, ADRPLZ, ADROrt) VALUES (7, 'Maier', 'Anna', 'Gasse 3', 1020, 'Wien')",
+            "UPDATE HauseigentümerDaten SET AdrNr = 7")
+        Assert.StartsWith("0012;Maier" & vbCrLf & "Anna" & vbCrLf & "Gasse 3" & vbCrLf & "1020 Wien;06.2024;", String.Join(vbCrLf, Drucken()))
+    End Sub
+
     ' The percentage applies to the object's gross prescriptions valid in the month (kind 1) or to the entered gross amount
     ' (kind 2); objects without a fee are left out.
     <Fact>
