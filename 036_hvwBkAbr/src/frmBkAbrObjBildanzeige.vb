@@ -93,7 +93,6 @@ Public Class frmBkAbrObjBildanzeige
 
             End If
 
-            gridErgebnisse.DataSource = AbrData
             colObjNr.DataPropertyName = AbrData.Columns("AbrObjNr").ColumnName
             colHeNr.DataPropertyName = AbrData.Columns("AbrHeBeNr").ColumnName
             colJahr.DataPropertyName = AbrData.Columns("AbrJahr").ColumnName
@@ -103,6 +102,7 @@ Public Class frmBkAbrObjBildanzeige
             colPerBis.DataPropertyName = AbrData.Columns("AbrBisDatum").ColumnName
             colDatum.DataPropertyName = AbrData.Columns("AbrDurchfDatum").ColumnName
             colJNr.DataPropertyName = AbrData.Columns("AbrJournalNr").ColumnName
+            gridErgebnisse.DataSource = AbrData
 
             ' Columns the grid takes over from the table keep their "Abr…" names and are hidden,
             ' so only the designer's col… columns show and size to their content.

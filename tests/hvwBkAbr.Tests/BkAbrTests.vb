@@ -203,20 +203,21 @@ Public Class BkAbrTests
         Assert.Equal({"1"}, Zeilen("SELECT AllgEinstWert FROM AllgEinstellungen WHERE AllgEinstNr = 133"))
     End Sub
 
-    ' Die Bildanzeige zeigt je Aufruf die Ergebnisse ihrer Abrechnungsart: BK-Einzel-, BK-Objekt- oder ÖNORM-Ergebnisse.
+    ' Die Bildanzeige zeigt je Aufruf die Ergebnisse ihrer Abrechnungsart: BK-Einzel-, BK-Objekt- oder ÖNORM-Ergebnisse, in ihren Spalten.
     <Fact>
     Public Sub ErgebnisBildanzeige_JeAbrechnungsart()
         Ergebnis(10, 1, 1001, 10, "-60")
         Ergebnis(10, 2, 1001, 10, "-40")
         Ergebnis(9, 0, 1001, 0, "-100")
         Ergebnis(15, 1, 0, 10, "25")
-        For Each fall In {(AbrArt.keine, "2"), (AbrArt.BkKurzVerw, "1"), (AbrArt.ÖNORM, "1")}
+        For Each fall In {(AbrArt.keine, "2", -60D), (AbrArt.BkKurzVerw, "1", -100D), (AbrArt.ÖNORM, "1", 25D)}
             Using frm As New frmBkAbrEinzelBildanzeige
                 frm.init(fall.Item1)
                 Öffnen(frm)
                 frm.Controls.Find("inpBuchJahr", True)(0).Text = "2024"
                 CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
                 Assert.Equal(fall.Item2, frm.Controls.Find("lblAnz", True)(0).Text)
+                Assert.Equal(fall.Item3, CDec(CType(frm.Controls.Find("gridErgebnisse", True)(0), DataGridView).Rows(0).Cells("colSaldo").Value))
             End Using
         Next
     End Sub
