@@ -736,7 +736,7 @@ Partial Public Class frmAllgBuSchnittstelle
                             BuRec = New BuchungsRecord
                             With BuRec
                                 .ObjNr = tmpRecord.Substring(0, 5)
-                                .KtNr = tmpRecord.Substring(5, 6)
+                                .KtNr = Trim(tmpRecord.Substring(5, 6))
                                 .datum = New GepacktesDatum
                                 .datum.Jahr = tmpRecord.Substring(11, 2)
                                 .datum.Monat = tmpRecord.Substring(13, 2)
@@ -751,7 +751,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                 .BuTextNr = tmpRecord.Substring(50, 3)
                                 .BuText1 = tmpRecord.Substring(53, 40)
                                 .BuText2 = tmpRecord.Substring(93, 40)
-                                .GegKtNr = tmpRecord.Substring(133, 6)
+                                .GegKtNr = Trim(tmpRecord.Substring(133, 6))
                                 .Reserve = tmpRecord.Substring(139, 5)
                                 .BuArt = tmpRecord.Substring(144, 2)
                             End With
@@ -760,7 +760,7 @@ Partial Public Class frmAllgBuSchnittstelle
                             HV7BuRec = New HV7BuchungsRecord
                             With HV7BuRec
                                 .ObjNr = tmpRecord.Substring(0, 5)
-                                .KtNr = tmpRecord.Substring(5, 6)
+                                .KtNr = Trim(tmpRecord.Substring(5, 6))
                                 .datum = New GepacktesDatum
                                 .datum.Jahr = tmpRecord.Substring(11, 2)
                                 .datum.Monat = tmpRecord.Substring(13, 2)
@@ -774,7 +774,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                 .UstProzent = tmpRecord.Substring(47, 2)
                                 .BuTextNr = tmpRecord.Substring(49, 3)
                                 .BuText = tmpRecord.Substring(52, 30)
-                                .GegKtNr = tmpRecord.Substring(82, 6)
+                                .GegKtNr = Trim(tmpRecord.Substring(82, 6))
                                 .Reserve = tmpRecord.Substring(88, 5)
                                 .BuArt = tmpRecord.Substring(93, 2)
                             End With

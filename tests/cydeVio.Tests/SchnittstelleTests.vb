@@ -37,6 +37,7 @@ Public Class SchnittstelleTests
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjGueltigAbDatum, ObjGueltigBisDatum) VALUES (12, 'Ring 12', '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '280000', 'Bank', 1, 0, '', 0)",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '500000', 'Personalaufwand', 1, 0, '', 0)",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '2800', 'Kassa', 1, 0, '', 0), (2024, '5000', 'Lohn', 1, 0, '', 0)",
             "UPDATE AllgMandDaten SET MandName = 'HV Muster', MandName2 = '', MandName3 = '', MandAnschrift = 'Ring 1', MandNation = '', MandPlz = '1010', MandOrt = 'Wien'")
         host.Controls.Add(tabForms)
         host.Show()
@@ -102,12 +103,14 @@ Public Class SchnittstelleTests
         Assert.Equal("000125000002403310000700000120000+S", zeile.Substring(0, 35))
     End Sub
 
+    ' Accounts shorter than the record's six places are booked and counted without the blanks that fill the place.
     <Fact>
     Public Sub Import_BuchtDieDateiMitJournalkopf()
         Directory.CreateDirectory(ordner & "\export")
-        File.WriteAllLines(datei, {Satz("500000", "120000", "S", "0", "280000"), Satz("280000", "120000", "H", "0", "500000")})
+        File.WriteAllLines(datei, {Satz("5000  ", "120000", "S", "0", "2800  "), Satz("2800  ", "120000", "H", "0", "5000  ")})
         Starten(New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Import}, "Buchungsdatei importieren", "inpFileName")
-        Assert.Equal({"280000|1200|H|500000|61", "500000|1200|S|280000|61"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuHerkunft FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Equal({"2800|1200|H|5000|61", "5000|1200|S|2800|61"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuHerkunft FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Equal({"2800", "5000"}, Zeilen("SELECT SsKontoNr FROM ObjKanzleiSalden ORDER BY SsKontoNr"))
         Assert.Equal({"1|61"}, Zeilen("SELECT BhJournalNr, BhJournalArt FROM BhJahresDaten"))
     End Sub
 
