@@ -407,7 +407,7 @@ Partial Public Class clsStanBu
 			End If
 
 			PrüfBuObnr = Mid(BuchungsInputSatz, 1, 5)
-			BuchKontoNr = Mid(BuchungsInputSatz, 6, 6)
+			BuchKontoNr = Trim(Mid(BuchungsInputSatz, 6, 6))
 			PrüfBuTextNr = Mid(BuchungsInputSatz, 50, 3)
 			PrüfBuArt = Mid(BuchungsInputSatz, 99, 2)
 			BuchGegKontoNr = Mid(BuchungsInputSatz, 83, 6)

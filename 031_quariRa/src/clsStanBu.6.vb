@@ -434,8 +434,8 @@ Partial Public Class clsStanBu
                     End If
                 End If
 
-                BuchungsSatz = BuchungsSatz + StBWork.Konto     '# Konto
-                SollKtoSatz = SollKtoSatz & StBWork.GegKonto
+                BuchungsSatz = BuchungsSatz + LSet(StBWork.Konto, 6)     '# Konto
+                SollKtoSatz = SollKtoSatz & LSet(StBWork.GegKonto, 6)
                 BuchungsSatz = BuchungsSatz + StBWork.datum      '6 BuchDatum Tag
                 SollKtoSatz = SollKtoSatz & StBWork.datum
                 BuchungsSatz = BuchungsSatz + Format(BuchBelegNr, "00000") '7
@@ -468,8 +468,8 @@ Partial Public Class clsStanBu
                 ' The text is cut to 29 characters behind the "*" marker.
                 BuchungsSatz = BuchungsSatz + "*" + Left(StBWork.Text, 29)    '* = kurztext!     '38 Bubetext
                 SollKtoSatz = SollKtoSatz + "*" + Left(StBWork.Text, 29)    '* = kurztext!     '38 Bubetext
-                BuchungsSatz = BuchungsSatz + StBWork.GegKonto      '81 kontonummer
-                SollKtoSatz = SollKtoSatz + StBWork.Konto      '81 kontonummer
+                BuchungsSatz = BuchungsSatz + LSet(StBWork.GegKonto, 6)      '81 kontonummer
+                SollKtoSatz = SollKtoSatz + LSet(StBWork.Konto, 6)      '81 kontonummer
                 BuchungsSatz = BuchungsSatz + "00000"       '86 BuBelegnummer
                 SollKtoSatz = SollKtoSatz + "00000"       '86 BuBelegnummer
                 StBWork.Skonto = "00000"
@@ -546,7 +546,7 @@ Partial Public Class clsStanBu
             KkExistent = False
             Using myKKOle As New hvwDBCon.hvwDBConNET
                 myKKOle.pfad = Info.HvDbPfadMand
-                KkData = myKKOle.abfrageAusführen("SELECT *  FROM ObjKanzleiKontenstamm WHERE KontoNr = '" & Replace(SelectKoNr, "'", "''") & "' AND KontoJJ = " & PrüfBuJJJJ)
+                KkData = myKKOle.abfrageAusführen("SELECT *  FROM ObjKanzleiKontenstamm WHERE KontoNr = '" & Replace(Trim(SelectKoNr), "'", "''") & "' AND KontoJJ = " & PrüfBuJJJJ)
             End Using
             With KkData.Rows
                 If .Count > 0 Then KkExistent = True

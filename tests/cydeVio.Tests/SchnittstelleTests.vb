@@ -127,20 +127,20 @@ Public Class SchnittstelleTests
     Public Sub Lohnverrechnung_BuchtSLohnDateiMitGegenbuchung()
         ' SLOHN line: object at 2, date JJMMTT at 15, Soll amount at 23 (14) with the decimal comma, text at 68, account at 95, contra account at 106.
         Dim zeile = New String(" "c, 150).ToCharArray()
-        For Each teil In {"2|00012", "15|240331", "23|00000001200,00", "40|00000000000", "54|00000000000", "65|00", "68|Lohn Maerz Hausbesorger", "95|500000", "106|280000", "138|00012"}
+        For Each teil In {"2|00012", "15|240331", "23|00000001200,00", "40|00000000000", "54|00000000000", "65|00", "68|Lohn Maerz Hausbesorger", "95|5000  ", "106|2800  ", "138|00012"}
             teil.Split("|"c)(1).CopyTo(0, zeile, CInt(teil.Split("|"c)(0)) - 1, teil.Split("|"c)(1).Length)
         Next
         Directory.CreateDirectory(ordner & "\export")
         File.WriteAllText(datei, New String(zeile) & vbCrLf)
         Starten(New frmBuSchnittstelle With {.AuswahlArt = frmBuSchnittstelle.EAuswahlArt.Lohnverrechnung}, "Lohnverrechnungen buchen", "inpDateiName")
-        Assert.Equal({"280000|1200|H|500000", "500000|1200|S|280000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Equal({"2800|1200|H|5000", "5000|1200|S|2800"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
         Assert.Equal({"75|Lohnverrechnungs-Sachbuchungen "}, Zeilen("SELECT BhJournalArt, BhJournalÜbSpezifikation FROM BhJahresDaten"))
         Assert.True(File.Exists(Path.Combine(ordner, "BuJournal.txt")))
     End Sub
     <Fact>
     Public Sub Hausbesorger_BuchtÜberweisungAufDieKontenDesObjekts()
         ' Transfer line: record type 10 at 1, Ups 04 at 3 (the object's accounts 8 and 30), S/H 0 at 5, amount in cent at 10 (11), object at 58, text at 63.
-        Sql("UPDATE ObjDaten SET ObjBuKonto8 = '500000', ObjBuKonto30 = '280000' WHERE ObjNummer = 12")
+        Sql("UPDATE ObjDaten SET ObjBuKonto8 = '5000', ObjBuKonto30 = '2800' WHERE ObjNummer = 12")
         Directory.CreateDirectory(ordner & "\export")
         File.WriteAllText(datei, "10040    00000120000" & Space(37) & "00012" & "Lohn Hausbesorger".PadRight(40) & vbCrLf)
         Starten(New frmBuSchnittstelle With {.AuswahlArt = frmBuSchnittstelle.EAuswahlArt.Hausbesorger}, "Hausbesorger-Überweisungen buchen", "inpDateiName",
@@ -148,7 +148,7 @@ Public Class SchnittstelleTests
                     f.Controls.Find("inpVerbuchungsDatum", True)(0).Text = "15.04.2024"
                     f.Controls.Find("inpBelegNr", True)(0).Text = "9"
                 End Sub)
-        Assert.Equal({"280000|1200|H|500000|9", "500000|1200|S|280000|9"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuBelegNr FROM ObjKanzleiBuchungen2024 WHERE BuDatum = '2024-04-15 00:00:00' ORDER BY BuKontoNr"))
+        Assert.Equal({"2800|1200|H|5000|9", "5000|1200|S|2800|9"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuBelegNr FROM ObjKanzleiBuchungen2024 WHERE BuDatum = '2024-04-15 00:00:00' ORDER BY BuKontoNr"))
         Assert.Equal({"76"}, Zeilen("SELECT BhJournalArt FROM BhJahresDaten"))
     End Sub
 End Class
