@@ -1874,10 +1874,12 @@ Public Class frmSollstellungen
             JbData = JbCon.abfrageAusführen("SELECT * FROM Journalbuchungen")
             BuDataRec = JbData.NewRow
             With BuDataRec
-                ' Finds the booking just written through BuJournalNr and NeueBuNr, so NeueBuNr
-                ' must still hold that entry's number. With no match, the method returns and no
-                ' journal row is written.
-                BuData = BuCon.abfrageAusführen("SELECT * FROM ObjKanzleiBuchungen" & Year(AfRow!affakturendatum) & " WHERE BuJournalNr = " & BuchJournalNr & " AND BuNr = " & NeueBuNr)
+                ' Finds the booking just written (the last row of BuData) through BuJournalNr,
+                ' NeueBuNr, its object and its account: booking numbers repeat across an object's
+                ' accounts. With no match, the method returns and no journal row is written.
+                With BuData.Rows(BuData.Rows.Count - 1)
+                    BuData = BuCon.abfrageAusführen("SELECT * FROM ObjKanzleiBuchungen" & Year(AfRow!affakturendatum) & " WHERE BuJournalNr = " & BuchJournalNr & " AND BuNr = " & NeueBuNr & " AND BuObjNr = " & !BuObjNr & " AND BuKontoNr = '" & !BuKontoNr & "'")
+                End With
 
                 If BuData.Rows.Count > 0 Then
                 Else

@@ -194,17 +194,25 @@ Public Class NorsaRiaTests
             " BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer," &
             " BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long," &
             " Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
-        Sql("INSERT INTO ObjKanzleiSalden VALUES (2024, 12, '2000', 10)", "INSERT INTO ObjKanzleiSalden VALUES (2024, 12, '3500', 20)")
+        ' Eine zweite Faktura an den Bestandnehmer 13/1/1: 1 Stück Wartung zu 100,00.
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjHvStatusDatum, ObjBuKonto1) VALUES (13, 'Nebengasse 13', '1020', 'Wien', '2024-12-01 00:00:00', '2000')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr) VALUES (13, 1, 1)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnMwstProzent, AdrNr) VALUES (13, 1, 1, 'Maier', 20, 1)",
+            "INSERT INTO AfDaten (AfBelegArtCode, AfAuftrNr, AfRechNr, AfLetztAbKeyNr, AfAbAnzEcht, AfAdKeyNr, AfLieferschNr, AfPaketpreisCode, AfPaketpreis, AfVersandartCode, AfVersandartText1, AfVersandartText2, AfLieferDatum, AfFakturenDatum, AfStornoAuftrNr, AfStornoKz, AfStornoRechNr, AfStornoRechDatum, AfAuftrArtCode, AfAbSummenpreis, AfRabatt, AfAbSummenrabatt, AfZahlBedingCode, AfBuchungsNr, AfBuchungsArt, AfAdrNr)" &
+            " VALUES (1, 2, 18, 1, 1, '00013000101', 0, 0, 0, 0, 'zahlbar sofort', '', '2024-03-06 00:00:00', '2024-03-11 00:00:00', 0, 0, 0, '1899-12-30 00:00:00', 0, 100, 0, 0, 0, 0, 2, 1)",
+            "INSERT INTO AbDaten VALUES (1, 2, 1, 1, 'W1', 1, 1, 100, 60, 'Filter getauscht', '', 0)")
         Using frm = Öffnen(New frmSollstellungen)
             Feld(frm, "inpBelegNr").Text = "5"
             Feld(frm, "inpVonMMJJJJ").Text = "03.2024"
             Feld(frm, "inpBisMMJJJJ").Text = "03.2024"
             Drucken(Sub() CType(Feld(frm, "cmdOk"), Button).PerformClick(), "BuJournal")
         End Using
-        Assert.Equal({"Bitte bestätigen Sie, daß die ausgewählten Sollstellungsbuchungen durchgeführt werden sollen:"}, meldungen.Select(Function(m) m.Trim))
-        Assert.Equal({"1"}, Zeilen("SELECT AfBuchungsNr FROM AfDaten"))
-        Assert.Equal({"12/1/1/300/S/8000/1"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbGegKontoNr, BbJournalNr FROM BestandnehmerBuchungen"))
-        Assert.Equal({"2000/240/H", "3500/60/H", "8000/300/S"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.All(meldungen, Sub(m) Assert.Equal("Bitte bestätigen Sie, daß die ausgewählten Sollstellungsbuchungen durchgeführt werden sollen:", m.Trim))
+        Assert.Equal({"1", "1"}, Zeilen("SELECT AfBuchungsNr FROM AfDaten"))
+        Assert.Equal({"12/1/1/300/S/8000/1", "13/1/1/100/S/8000/1"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbGegKontoNr, BbJournalNr FROM BestandnehmerBuchungen ORDER BY BbObjNr"))
+        Assert.Equal({"12/2000/240/H", "12/3500/60/H", "12/8000/300/S", "13/2000/80/H", "13/3500/20/H", "13/8000/100/S"}, Zeilen("SELECT BuObjNr, BuKontoNr, BuBetrag, BuSH FROM ObjKanzleiBuchungen2024 ORDER BY BuObjNr, BuKontoNr"))
+        ' Das Journal hält jede Buchung einmal, auch wo sich Buchungsnummern über die Konten eines Objekts wiederholen.
+        Assert.Equal({"12/000101/300", "12/2000/300", "12/3500/60", "12/8000/300", "13/000101/100", "13/2000/100", "13/3500/20", "13/8000/100"}, Zeilen("SELECT JBuObjNr, JBuKontoNr, JBuBetrag FROM JournalBuchungen ORDER BY JBuObjNr, JBuKontoNr"))
     End Sub
 
     ' Im Artikelstamm wird ein neuer Artikel angelegt und gespeichert.
