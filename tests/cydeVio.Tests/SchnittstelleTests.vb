@@ -37,6 +37,7 @@ Public Class SchnittstelleTests
             "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjGueltigAbDatum, ObjGueltigBisDatum) VALUES (12, 'Ring 12', '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '280000', 'Bank', 1, 0, '', 0)",
             "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '500000', 'Personalaufwand', 1, 0, '', 0)",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '2800', 'Kassa', 1, 0, '', 0), (2024, '5000', 'Lohn', 1, 0, '', 0)",
             "UPDATE AllgMandDaten SET MandName = 'HV Muster', MandName2 = '', MandName3 = '', MandAnschrift = 'Ring 1', MandNation = '', MandPlz = '1010', MandOrt = 'Wien'")
         host.Controls.Add(tabForms)
         host.Show()
@@ -102,12 +103,14 @@ Public Class SchnittstelleTests
         Assert.Equal("000125000002403310000700000120000+S", zeile.Substring(0, 35))
     End Sub
 
+    ' Accounts shorter than the record's six places are booked and counted without the blanks that fill the place.
     <Fact>
     Public Sub Import_BuchtDieDateiMitJournalkopf()
         Directory.CreateDirectory(ordner & "\export")
-        File.WriteAllLines(datei, {Satz("500000", "120000", "S", "0", "280000"), Satz("280000", "120000", "H", "0", "500000")})
+        File.WriteAllLines(datei, {Satz("5000  ", "120000", "S", "0", "2800  "), Satz("2800  ", "120000", "H", "0", "5000  ")})
         Starten(New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Import}, "Buchungsdatei importieren", "inpFileName")
-        Assert.Equal({"280000|1200|H|500000|61", "500000|1200|S|280000|61"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuHerkunft FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Equal({"2800|1200|H|5000|61", "5000|1200|S|2800|61"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuHerkunft FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Equal({"2800", "5000"}, Zeilen("SELECT SsKontoNr FROM ObjKanzleiSalden ORDER BY SsKontoNr"))
         Assert.Equal({"1|61"}, Zeilen("SELECT BhJournalNr, BhJournalArt FROM BhJahresDaten"))
     End Sub
 
@@ -124,20 +127,20 @@ Public Class SchnittstelleTests
     Public Sub Lohnverrechnung_BuchtSLohnDateiMitGegenbuchung()
         ' SLOHN line: object at 2, date JJMMTT at 15, Soll amount at 23 (14) with the decimal comma, text at 68, account at 95, contra account at 106.
         Dim zeile = New String(" "c, 150).ToCharArray()
-        For Each teil In {"2|00012", "15|240331", "23|00000001200,00", "40|00000000000", "54|00000000000", "65|00", "68|Lohn Maerz Hausbesorger", "95|500000", "106|280000", "138|00012"}
+        For Each teil In {"2|00012", "15|240331", "23|00000001200,00", "40|00000000000", "54|00000000000", "65|00", "68|Lohn Maerz Hausbesorger", "95|5000  ", "106|2800  ", "138|00012"}
             teil.Split("|"c)(1).CopyTo(0, zeile, CInt(teil.Split("|"c)(0)) - 1, teil.Split("|"c)(1).Length)
         Next
         Directory.CreateDirectory(ordner & "\export")
         File.WriteAllText(datei, New String(zeile) & vbCrLf)
         Starten(New frmBuSchnittstelle With {.AuswahlArt = frmBuSchnittstelle.EAuswahlArt.Lohnverrechnung}, "Lohnverrechnungen buchen", "inpDateiName")
-        Assert.Equal({"280000|1200|H|500000", "500000|1200|S|280000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Equal({"2800|1200|H|5000", "5000|1200|S|2800"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
         Assert.Equal({"75|Lohnverrechnungs-Sachbuchungen "}, Zeilen("SELECT BhJournalArt, BhJournalÜbSpezifikation FROM BhJahresDaten"))
         Assert.True(File.Exists(Path.Combine(ordner, "BuJournal.txt")))
     End Sub
     <Fact>
     Public Sub Hausbesorger_BuchtÜberweisungAufDieKontenDesObjekts()
         ' Transfer line: record type 10 at 1, Ups 04 at 3 (the object's accounts 8 and 30), S/H 0 at 5, amount in cent at 10 (11), object at 58, text at 63.
-        Sql("UPDATE ObjDaten SET ObjBuKonto8 = '500000', ObjBuKonto30 = '280000' WHERE ObjNummer = 12")
+        Sql("UPDATE ObjDaten SET ObjBuKonto8 = '5000', ObjBuKonto30 = '2800' WHERE ObjNummer = 12")
         Directory.CreateDirectory(ordner & "\export")
         File.WriteAllText(datei, "10040    00000120000" & Space(37) & "00012" & "Lohn Hausbesorger".PadRight(40) & vbCrLf)
         Starten(New frmBuSchnittstelle With {.AuswahlArt = frmBuSchnittstelle.EAuswahlArt.Hausbesorger}, "Hausbesorger-Überweisungen buchen", "inpDateiName",
@@ -145,7 +148,7 @@ Public Class SchnittstelleTests
                     f.Controls.Find("inpVerbuchungsDatum", True)(0).Text = "15.04.2024"
                     f.Controls.Find("inpBelegNr", True)(0).Text = "9"
                 End Sub)
-        Assert.Equal({"280000|1200|H|500000|9", "500000|1200|S|280000|9"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuBelegNr FROM ObjKanzleiBuchungen2024 WHERE BuDatum = '2024-04-15 00:00:00' ORDER BY BuKontoNr"))
+        Assert.Equal({"2800|1200|H|5000|9", "5000|1200|S|2800|9"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuBelegNr FROM ObjKanzleiBuchungen2024 WHERE BuDatum = '2024-04-15 00:00:00' ORDER BY BuKontoNr"))
         Assert.Equal({"76"}, Zeilen("SELECT BhJournalArt FROM BhJahresDaten"))
     End Sub
 End Class
