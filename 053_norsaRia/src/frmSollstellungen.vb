@@ -1874,12 +1874,14 @@ Public Class frmSollstellungen
             JbData = JbCon.abfrageAusführen("SELECT * FROM Journalbuchungen")
             BuDataRec = JbData.NewRow
             With BuDataRec
-                ' Finds the booking just written (the last row of BuData) through BuJournalNr,
-                ' NeueBuNr, its object and its account: booking numbers repeat across an object's
-                ' accounts. With no match, the method returns and no journal row is written.
-                With BuData.Rows(BuData.Rows.Count - 1)
-                    BuData = BuCon.abfrageAusführen("SELECT * FROM ObjKanzleiBuchungen" & Year(AfRow!affakturendatum) & " WHERE BuJournalNr = " & BuchJournalNr & " AND BuNr = " & NeueBuNr & " AND BuObjNr = " & !BuObjNr & " AND BuKontoNr = '" & !BuKontoNr & "'")
-                End With
+                ' Finds the booking just written (the last row of BuData) through BuJournalNr and
+                ' NeueBuNr, and keeps only the rows of its object and account: booking numbers repeat
+                ' across an object's accounts. With no match, the method returns and no journal row is written.
+                Dim geschrieben As DataRow = BuData.Rows(BuData.Rows.Count - 1)
+                BuData = BuCon.abfrageAusführen("SELECT * FROM ObjKanzleiBuchungen" & Year(AfRow!affakturendatum) & " WHERE BuJournalNr = " & BuchJournalNr & " AND BuNr = " & NeueBuNr)
+                For Each andere As DataRow In BuData.Select("BuObjNr <> " & geschrieben!BuObjNr & " OR BuKontoNr <> '" & geschrieben!BuKontoNr & "'")
+                    BuData.Rows.Remove(andere)
+                Next
 
                 If BuData.Rows.Count > 0 Then
                 Else
