@@ -6,7 +6,7 @@ Public Class hvwIndexStamm
     Private IxCon As New hvwDBCon.hvwDBConNET
     Private IxData As DataTable
     Private MaData As DataTable
-    Friend WithEvents grdIndex As New DataGridView With {.Dock = DockStyle.Fill, .Name = "grdIndex"}
+    Friend WithEvents grdIndex As New DataGridView With {.Dock = DockStyle.Fill, .Name = "grdIndex", .AllowUserToAddRows = False}
 
     Public Overrides Sub DatenbankenSchließen()
         IxCon.schließen()
@@ -17,9 +17,10 @@ Public Class hvwIndexStamm
             MyBase.init(nf)
             err.DllName = "hvwIndexStamm"
             Text = "Indexstamm"
-            ' Nur Speichern bleibt; neue Monate und Werte trägt man im Raster ein.
+            ' Neu und Speichern bleiben; Neu legt eine Zeile an, Monat und Werte trägt man im Raster ein (die Neuzeile
+            ' des Rasters verliert unter Mono die erste getippte Zeile).
             userRechteAufsForm = Info.Zugriffsrecht.IndexStamm
-            SetToolstrip("0,1,3,4,5,6,7,8,9,10,11,", "0,1,3,4,5,6,7,8,9,10,11,14,15,17,18,")
+            SetToolstrip("1,3,4,5,6,7,8,9,10,11,", "1,3,4,5,6,7,8,9,10,11,14,15,17,18,")
             Controls.Add(grdIndex)
             grdIndex.BringToFront()
             Using MaCon As New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
@@ -40,6 +41,13 @@ Public Class hvwIndexStamm
         For i As Integer = 1 To 20
             If MaData.Rows.Count > 0 AndAlso Trim(MaData.Rows(0)("MandIndBezKurz" & i).ToString) <> "" Then grdIndex.Columns("AllgIndex" & i).HeaderText = MaData.Rows(0)("MandIndBezKurz" & i)
         Next
+    End Sub
+
+    ' Eine neue Zeile am Ende des Rasters; die Eingabe beginnt in ihrem Datum.
+    Public Overrides Sub tscmdNeu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        IxData.Rows.Add(IxData.NewRow())
+        grdIndex.CurrentCell = grdIndex.Rows(grdIndex.Rows.Count - 1).Cells("AllgIndDatum")
+        grdIndex.Focus()
     End Sub
 
     Public Overrides Sub tscmdSpeichern_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

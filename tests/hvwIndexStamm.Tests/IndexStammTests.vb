@@ -35,22 +35,28 @@ Public Class IndexStammTests
         Return CType(frm.Controls.Find("grdIndex", True)(0), DataGridView)
     End Function
 
-    ' Ein geänderter Wert und ein neuer Monat werden gespeichert; die Spalte trägt den Namen der Indexart.
+    ' Ein Wert wird im Raster überschrieben, zwei neue Monate werden mit Neu angelegt und eingetippt, wie der Benutzer
+    ' es tut; die Spalte trägt den Namen der Indexart.
     <Fact>
-    Public Sub Indexwerte_AendernUndNeuerMonat()
+    Public Sub Indexwerte_AendernUndNeueMonateEintippen()
         Using frm = Öffnen()
-            Assert.Equal("VPI 2010", Raster(frm).Columns("AllgIndex2").HeaderText)
             Dim grd = Raster(frm)
+            Assert.Equal("VPI 2010", grd.Columns("AllgIndex2").HeaderText)
+            grd.Focus()
             grd.CurrentCell = grd.Rows(0).Cells("AllgIndex2")
-            grd.CurrentCell.Value = 121
-            Dim neu = CType(grd.DataSource, DataTable).Rows.Add()
-            neu("AllgIndDatum") = #2/1/2024#
-            neu("AllgIndex2") = 122.3
+            Tippen(grd, "121")
+            Drücken(grd, Keys.Return)
+            For Each monat In {"01.01.2026", "01.02.2026"}
+                frm.tscmdNeu.PerformClick()
+                Tippen(grd, monat)
+                Drücken(grd, Keys.Tab)
+                Tippen(grd, If(monat = "01.01.2026", "110,5", "111,2"))
+                Drücken(grd, Keys.Return)
+            Next
             frm.tscmdSpeichern.PerformClick()
         End Using
-        Dim werte = allg.abfrageAusführen("SELECT AllgIndDatum, AllgIndex2 FROM AllgIndexTabelle ORDER BY AllgIndDatum").Rows.Cast(Of DataRow)
-        Assert.Equal({#1/1/2024#, #2/1/2024#}, werte.Select(Function(r) CDate(r(0))))
-        Assert.Equal({121D, 122.3D}, werte.Select(Function(r) CDec(r(1))))
+        Dim werte = allg.abfrageAusführen("SELECT AllgIndDatum, AllgIndex1, AllgIndex2 FROM AllgIndexTabelle ORDER BY AllgIndDatum").Rows.Cast(Of DataRow)
+        Assert.Equal({"01.01.2024||121", "01.01.2026|110,5|", "01.02.2026|111,2|"}, werte.Select(Function(r) CDate(r(0)).ToString("dd.MM.yyyy") & "|" & r(1).ToString() & "|" & r(2).ToString()))
     End Sub
 
     ' Mit Lesezugriff ist das Raster gesperrt und Speichern abgeschaltet.
