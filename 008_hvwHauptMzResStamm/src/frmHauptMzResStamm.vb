@@ -377,7 +377,8 @@ Public Class frmHauptMzResStamm
     End Sub
 
     Private Sub SelObjNr_Leave(sender As System.Object, e As System.EventArgs) Handles SelObjNr.Leave
-        DatenSatzSuchen()
+        'Mono gibt den Fokus am Ende jeder Grid-Eingabe kurz an dieses Feld: neu gesucht wird nur eine geänderte Nummer
+        If SelObjNr.Text <> CStr(altNr) Then DatenSatzSuchen()
 
     End Sub
 
@@ -414,8 +415,8 @@ Public Class frmHauptMzResStamm
             Me.BindingContext.Item(HmzData).EndCurrentEdit()
             HmzCon.update()
 
-            'Summe & Co neu setzen
-            DatenSatzÄndern()
+            'Summe & Co neu setzen, erst wenn das Grid die Eingabe abgeschlossen hat
+            BeginInvoke(New MethodInvoker(AddressOf DatenSatzÄndern))
 
         Catch ex As Exception
             err.ProgrammName = "frmHauptMzResStamm, in CellValueChanged"

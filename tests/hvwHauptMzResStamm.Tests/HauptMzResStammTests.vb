@@ -99,15 +99,20 @@ Public Class HauptMzResStammTests
         End Using
     End Sub
 
-    ' An amount typed into the grid is stored for that year.
+    ' Amounts typed into two year rows, each ended with Return, are stored for those years and the sums follow.
     <Fact>
-    Public Sub BetragImGrid_WirdGespeichert()
+    Public Sub BetraegeEintippen_JeJahrGespeichert()
         Using frm = Öffnen()
             Dim grd = CType(frm.Controls.Find("grdHmzJahre", True)(0), DataGridView)
+            grd.Focus()
+            grd.CurrentCell = grd.Rows(1).Cells("colHmzOhneEHB")
+            Tippen(grd, "1200,50")
+            Drücken(grd, Keys.Return)
             grd.CurrentCell = grd.Rows(2).Cells("colHmzOhneEHB")
-            grd.CurrentCell.Value = "2500"
-            Assert.Equal(2500D, CDec(mand.abfrageAusführen("SELECT HmzHMZOhneEHB FROM ObjHmzResJahresSummen WHERE HmzObjNr = 12 AND HmzJahr = 2024").Rows(0)(0)))
-            Assert.Equal("4.750,50", Text(frm, "lblSummeMit"))
+            Tippen(grd, "1300")
+            Drücken(grd, Keys.Return)
+            Assert.Equal({"2001;13760,3", "2023;1200,5", "2024;1300"}, mand.abfrageAusführen("SELECT HmzJahr, HmzHMZOhneEHB FROM ObjHmzResJahresSummen WHERE HmzObjNr = 12 ORDER BY HmzJahr").Rows.Cast(Of DataRow).Select(Function(r) r(0) & ";" & r(1)))
+            Assert.Equal("3.751,00", Text(frm, "lblSummeMit"))
         End Using
     End Sub
 End Class
