@@ -50,9 +50,11 @@ Public Class frmBeiblattStamm
         SumData.Columns("BeiblObjNr").DefaultValue = ObjNr
     End Sub
 
-    ' A new year row of the chosen object, to be filled in the grid.
+    ' A new year row of the chosen object, to be filled in the grid: typing starts in its year.
     Public Overrides Sub tscmdNeu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         SumData.Rows.Add(SumData.NewRow())
+        grdJahresSummen.CurrentCell = grdJahresSummen.Rows(grdJahresSummen.Rows.Count - 1).Cells(0)
+        grdJahresSummen.Focus()
     End Sub
 
     Public Overrides Sub tscmdSpeichern_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

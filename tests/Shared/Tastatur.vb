@@ -1,27 +1,34 @@
 Imports System.Reflection
 
-' Test helper: keys as Mono's message loop hands them to the control that has the keyboard (while a grid cell is
-' edited, the grid's editing control): WM_KEYDOWN through PreProcessMessage (Tab, Return …) and on to WndProc, then
-' for a character WM_CHAR; the queue is worked off after each key.
+' Test helper: keys as Mono's message loop hands them to the control of the window that has the focus (while a grid
+' cell is edited, the grid's editing control): WM_KEYDOWN through PreProcessMessage (Tab, Return …) and on to
+' WndProc, then for a character WM_CHAR; the queue is worked off after each key. With no control focused, the key is
+' lost, as it would be.
 Public Module Tastatur
     Private ReadOnly FensterProzedur As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
 
-    Public Sub Tippen(ctl As Control, text As String)
+    Public Sub Tippen(fenster As Control, text As String)
         For Each zeichen In text
-            Senden(ctl, &H100, If(zeichen = ","c, Keys.Oemcomma, If(zeichen = "."c, Keys.OemPeriod, If(zeichen = "-"c, Keys.OemMinus, CType(AscW(Char.ToUpper(zeichen)), Keys)))))
-            Senden(ctl, &H102, AscW(zeichen))
+            Senden(fenster, &H100, If(zeichen = ","c, Keys.Oemcomma, If(zeichen = "."c, Keys.OemPeriod, If(zeichen = "-"c, Keys.OemMinus, CType(AscW(Char.ToUpper(zeichen)), Keys)))))
+            Senden(fenster, &H102, AscW(zeichen))
         Next
     End Sub
 
-    Public Sub Drücken(ctl As Control, taste As Keys)
-        Senden(ctl, &H100, taste)
+    Public Sub Drücken(fenster As Control, taste As Keys)
+        Senden(fenster, &H100, taste)
     End Sub
 
-    Private Sub Senden(ctl As Control, nachricht As Integer, wert As Integer)
-        Dim grd = TryCast(ctl, DataGridView)
-        Dim ziel As Control = If(grd IsNot Nothing AndAlso grd.EditingControl IsNot Nothing, grd.EditingControl, ctl)
-        Dim m = Message.Create(ziel.Handle, nachricht, New IntPtr(wert), IntPtr.Zero)
-        If Not ziel.PreProcessMessage(m) Then FensterProzedur.Invoke(ziel, {m})
+    Private Function Fokus(ctl As Control) As Control
+        If ctl.Focused Then Return ctl
+        Return ctl.Controls.Cast(Of Control).Select(Function(c) Fokus(c)).FirstOrDefault(Function(c) c IsNot Nothing)
+    End Function
+
+    Private Sub Senden(fenster As Control, nachricht As Integer, wert As Integer)
+        Dim ziel = Fokus(fenster)
+        If ziel IsNot Nothing Then
+            Dim m = Message.Create(ziel.Handle, nachricht, New IntPtr(wert), IntPtr.Zero)
+            If Not ziel.PreProcessMessage(m) Then FensterProzedur.Invoke(ziel, {m})
+        End If
         Application.DoEvents()
     End Sub
 End Module

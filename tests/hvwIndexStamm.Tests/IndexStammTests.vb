@@ -44,14 +44,14 @@ Public Class IndexStammTests
             Assert.Equal("VPI 2010", grd.Columns("AllgIndex2").HeaderText)
             grd.Focus()
             grd.CurrentCell = grd.Rows(0).Cells("AllgIndex2")
-            Tippen(grd, "121")
-            Drücken(grd, Keys.Return)
+            Tippen(frm, "121")
+            Drücken(frm, Keys.Return)
             For Each monat In {"01.01.2026", "01.02.2026"}
                 frm.tscmdNeu.PerformClick()
-                Tippen(grd, monat)
-                Drücken(grd, Keys.Tab)
-                Tippen(grd, If(monat = "01.01.2026", "110,5", "111,2"))
-                Drücken(grd, Keys.Return)
+                Tippen(frm, monat)
+                Drücken(frm, Keys.Tab)
+                Tippen(frm, If(monat = "01.01.2026", "110,5", "111,2"))
+                Drücken(frm, Keys.Return)
             Next
             frm.tscmdSpeichern.PerformClick()
         End Using

@@ -40,26 +40,52 @@ Public Class BeiblattStammTests
         Return mand.abfrageAusführen(sql).Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)).ToArray()
     End Function
 
-    ' Objekt 2 gewählt: es zeigt nur seine Jahreszeilen; das Beiblattjahr und eine mit Neu angelegte
-    ' Herstellaufwand-Zeile werden für Objekt 2 gespeichert.
+    ' Objekt 2 gewählt: es zeigt nur seine Jahreszeilen; das Beiblattjahr und zwei mit Neu angelegte und eingetippte
+    ' Jahreszeilen werden für Objekt 2 gespeichert.
     <Fact>
-    Public Sub Objekt_JahrUndJahreszeileSpeichern()
+    Public Sub Objekt_JahrUndJahreszeilenEintippen()
         Dim frm = Öffnen()
-        Feld(Of ComboBox)(frm, "SelObjNr").SelectedIndex = 1
-        Dim grd = Feld(Of DataGridView)(frm, "grdJahresSummen")
-        Dim zeilen = CType(grd.DataSource, DataView)
+        Dim objekt = Feld(Of ComboBox)(frm, "SelObjNr")
+        objekt.Focus()
+        objekt.SelectedIndex = 1
+        Dim zeilen = CType(Feld(Of DataGridView)(frm, "grdJahresSummen").DataSource, DataView)
         Assert.Equal(0, zeilen.Count)
         Dim jahr = Feld(Of Control)(frm, "inpObjLtztBeiblJahr")
         Assert.Equal("2022", jahr.Text)
         jahr.Text = "2024"
         GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(jahr, {EventArgs.Empty})
-        frm.ToolBar.Items("tscmdNeu").PerformClick()
-        Dim neu = zeilen(0)
-        neu("BeiblJahr") = 2024 : neu("BeiblAufwArt") = 4 : neu("BeiblBetrag") = 3000 : neu("BeiblAfaJahre") = 15
+        For Each zeile In {"2024|4|3000|15", "2025|2|1234,56|10"}
+            frm.ToolBar.Items("tscmdNeu").PerformClick()
+            Dim werte = zeile.Split("|"c)
+            For i = 0 To 3
+                Tippen(frm, werte(i))
+                Drücken(frm, If(i < 3, Keys.Tab, Keys.Return))
+            Next
+        Next
         frm.ToolBar.Items("tscmdSpeichern").PerformClick()
         Assert.Null(Info.AllgError.ErrorReport)
         Assert.Equal({"1;2023", "2;2024"}, Tabelle("SELECT ObjNummer, ObjLtztBeiblJahr FROM ObjDaten ORDER BY ObjNummer"))
-        Assert.Equal({"1;3;2023;1000;10", "2;4;2024;3000;15"}, Tabelle("SELECT * FROM ObjBeiblJahresSummen ORDER BY BeiblObjNr"))
+        Assert.Equal({"1;3;2023;1000;10", "2;4;2024;3000;15", "2;2;2025;1234,56;10"}, Tabelle("SELECT * FROM ObjBeiblJahresSummen ORDER BY BeiblObjNr, BeiblJahr"))
+    End Sub
+
+    ' Eine mit Neu angelegte und leer gelassene Jahreszeile hat weder Aufwandsart noch Jahr, ihren Schlüssel: Speichern
+    ' weist sie mit einer Meldung ab.
+    <Fact>
+    Public Sub LeereJahreszeile_MitMeldungAbgewiesen()
+        Dim frm = Öffnen()
+        Dim meldungen As New List(Of String)
+        Dim antworten As EventHandler = Sub()
+                                            For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray()
+                                                meldungen.Add(f.Text)
+                                                f.Close()
+                                            Next
+                                        End Sub
+        AddHandler Application.Idle, antworten
+        frm.ToolBar.Items("tscmdNeu").PerformClick()
+        frm.ToolBar.Items("tscmdSpeichern").PerformClick()
+        RemoveHandler Application.Idle, antworten
+        Assert.Equal({"Fehler"}, meldungen)
+        Assert.Equal({"1;3;2023;1000;10"}, Tabelle("SELECT * FROM ObjBeiblJahresSummen"))
     End Sub
 
     ' Mit Lesezugriff lassen sich die Jahreszeilen nicht ändern.
