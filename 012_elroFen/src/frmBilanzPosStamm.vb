@@ -1171,8 +1171,9 @@ Public Class frmBilanzPosStamm
         Try
 
             ' EndCurrentEdit pushes the pending edit from the bound inpBilPosText into the current
-            ' row. Without it, the last typed text would still be in the edit and PosCon.update
-            ' would not write it.
+            ' row (under Mono it doesn't: the field writes it first). Without it, the last typed
+            ' text would still be in the edit and PosCon.update would not write it.
+            inpBilPosText.DataBindings("Text").WriteValue()
             Me.BindingContext.Item(PosData).EndCurrentEdit()
             PosCon.update()
 
@@ -1421,6 +1422,10 @@ Public Class frmBilanzPosStamm
             ' position 0, and the view is rebuilt with the new row in its sorted place.
             PosSelect()
 
+            ' The name field takes the focus before the new row is looked up: leaving the combo box or a
+            ' code field searches on its level alone, and the name typed next belongs to the new row.
+            inpBilPosText.Focus()
+
             ' Row still belongs to the replaced table. Only its code values are read, so that
             ' DatensatzSuchen_ABCklein can find the reloaded copy.
             With Row
@@ -1434,6 +1439,8 @@ Public Class frmBilanzPosStamm
 
                 DatensatzSuchen_ABCklein()
             End With
+            ' "Neue Position" is overwritten by the name typed.
+            inpBilPosText.SelectAll()
 
 
         Catch ex As Exception
