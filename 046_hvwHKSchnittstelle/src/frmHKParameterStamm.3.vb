@@ -550,6 +550,9 @@ Partial Public Class frmHKParameterStamm
             Me.BindingContext(HKFaData).Position = hkRow.Item("HKFFAHvNr") - 1
             FillHkSatzArtData()
             FillHkFirmenCombo()
+            ' Showing the new row replaced the name selected when the field took the focus: it is selected again for
+            ' overtyping.
+            Me.inpHKFFAHvName.SelectAll()
 
 
         Catch ex As Exception
@@ -605,6 +608,9 @@ Partial Public Class frmHKParameterStamm
             System.Windows.Forms.Application.DoEvents()
             FillHkSatzArtCombo()
             FillHkSatzArtAllData()
+            ' Showing the new row replaced the name selected in NeuAnlageAnzeigeSatzArt: it is selected again for
+            ' overtyping.
+            Me.inpHKSABezeichnung.SelectAll()
 
         Catch ex As Exception
             err.ProgrammName = "frmHKParameterStamm, in NeueHkSatzArt"
