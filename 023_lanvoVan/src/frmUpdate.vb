@@ -97,6 +97,7 @@ Public Class frmUpdate
 
         ' Only the first row of AllgMandDaten is read, so the table needs at least one row.
         dbVersion = CInt(rs.Rows(0)(0))
+        Info.DBVersion = dbVersion
         DBCon.schließen()
     End Sub
     Private Sub frmUpdate_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

@@ -10,7 +10,7 @@ Public Class HilfsprogrammeTests
     Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
     Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadDoc = ordner & "\hvwdok.mdb",
-        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .DBVersion = 117, .NotifyService = New NotifyIcon}
+        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .NotifyService = New NotifyIcon}
     Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
     Private ReadOnly host As New Form
     ' What the message boxes said (each answered Yes, or closed).
@@ -19,6 +19,11 @@ Public Class HilfsprogrammeTests
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         AddHandler Application.Idle, AddressOf Antworten
+        ' The start checks the database's version (no update is due here); the delete and restore jobs compare it.
+        Using update As New lanvoVan.frmUpdate(Info)
+            update.init(Info)
+            update.checkUpdate()
+        End Using
         ' The booking year's table as the program makes it.
         Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency, BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer, BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
     End Sub
