@@ -206,7 +206,8 @@ Public Class SubBestandnehmerTablesCollector
         _tablesAndFilters.Add("SubBeWertsDaten", _subBestandnehmer.SetFilter("SubBeWs"))
     End Sub
     Private Sub Vorschreibungen()
-        _tablesAndFilters.Add("SubVorschreibungen", _subBestandnehmer.SetFilter("SubVoPo"))
+        ' SubVorschreibungen are kept per unit (update 58 drops SubVoPoSubBnNr), so the unit's filter selects them.
+        _tablesAndFilters.Add("SubVorschreibungen", New Bestandseinheit(_subBestandnehmer.ObjNr, _subBestandnehmer.BeNr).SetFilter("SubVoPo"))
     End Sub
     Private Sub WertsicherungsBriefe2()
         _tablesAndFilters.Add("SubBeWertsBriefe2", _subBestandnehmer.SetFilter("SubIv2"))

@@ -208,7 +208,7 @@ Public Class HilfsprogrammeTests
         Assert.Equal("1|1|BN", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
     End Sub
 
-    ' Only the sub-tenant's data leaves the client database.
+    ' Only the sub-tenant's data leaves the client database, with the sub-tenant charges of its unit.
     <Fact>
     Public Sub SubBestandnehmer_Loeschen()
         Dim rest = Restore()
@@ -216,7 +216,9 @@ Public Class HilfsprogrammeTests
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1', '1010', 'Wien')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
             "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 1, 'Klein')",
-            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 2, 'Lang')")
+            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 2, 'Lang')",
+            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum) VALUES (1, 1, 1, 100, #1/1/2024#)",
+            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum) VALUES (1, 2, 1, 200, #1/1/2024#)")
         Using frm = Öffnen(New frmSubBnLöschen)
             Eingeben(frm, "inpObjNr", "1")
             Eingeben(frm, "inpBeNr", "1")
@@ -228,6 +230,9 @@ Public Class HilfsprogrammeTests
         Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten"))
         Assert.Equal("Klein", Wert("SELECT SubBnName FROM SubBestandnehmerDaten", rest))
         Assert.Equal("1|1|SUBBN", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
+        Assert.Equal("200", Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen"))
+        Assert.Equal("100", Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen", rest))
+        Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
     ' All bookings of the journal in the booking year go (object, tenant and owner bookings); the journal is marked
     ' deleted and no longer listed; the other journal stays.
