@@ -103,11 +103,11 @@ Partial Class frmHauptbild
         lblVersion = New ToolStripStatusLabel("Version " & InternVersion)
         lblMandant = New ToolStripStatusLabel()
         lblBuchungsJahr = New ToolStripStatusLabel()
-        lblMonatsstatus = New ToolStripStatusLabel()
+        lblMonatsstatus = New ToolStripStatusLabel With {.Name = "lblMonatsstatus"}
         lblUser = New ToolStripStatusLabel()
         lblUsrNr = New ToolStripStatusLabel()
         lblLiz = New ToolStripStatusLabel()
-        strpVersion = New StatusStrip()
+        strpVersion = New StatusStrip With {.Name = "strpVersion"}
         strpVersion.Items.AddRange({lblVersion, lblMandant, lblBuchungsJahr, lblMonatsstatus, lblUser, lblUsrNr, lblLiz})
 
         lstStamm = New TreeView() : lstDrucke = New TreeView() : lstObjBu = New TreeView() : lstBnBu = New TreeView() : lstHeBu = New TreeView()
