@@ -38,7 +38,7 @@ Public Class Hauseigentuemer
         _exchanger.ExchangeData(HeTablesCollector.TablesAndFilters)
         ' Removes the log entry from the destination, the database the records return to. HeNr is
         ' matched against LoeBeNr because Delete logs it in that position.
-        DbHandler.DeleteLog(_exchanger.DestinationDbPfad, " WHERE LoeObjNr = " & ObjNr & " AND LoeBeNr = " & HeNr)
+        DbHandler.DeleteLog(_exchanger.DestinationDbPfad, " WHERE LoeObjNr = " & ObjNr & " AND LoeBeNr = " & HeNr & " AND LoeKz = 'HE'")
     End Sub
     ''' <summary>
     ''' Fixed text, whatever the owner numbers are.

@@ -214,7 +214,8 @@ Public Class Bestandseinheit
     Public Sub Restore(_exchanger As DataExchanger) Implements IDatenObjekt.Restore
         BeTablesCollector = New BestandseinheitsTablesCollector(Me)
         _exchanger.ExchangeData(BeTablesCollector.TablesAndFilters)
-        DbHandler.DeleteLog(_exchanger.DestinationDbPfad, SetFilter("Loe"))
+        ' Owners are logged with their number in LoeBeNr too (LoeKz 'HE'); their rows stay for their own restore.
+        DbHandler.DeleteLog(_exchanger.DestinationDbPfad, SetFilter("Loe") & " AND LoeKz <> 'HE'")
     End Sub
     Public Function GetNameVonDatenObjekt() As String Implements IDatenObjekt.GetNameVonDatenObjekt
         Return "Bestandseinheit nicht existent"

@@ -137,7 +137,8 @@ Public Class HilfsprogrammeTests
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1', '1010', 'Wien')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 2, 'Gasse 1')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
-            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')")
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')",
+            "INSERT INTO ObjLoeschung (LoeObjNr, LoeBeNr, LoeDatum, LoeKz) VALUES (1, 1, #1/2/2024#, 'HE')")
         Using frm = Öffnen(New frmBeLöschen)
             Eingeben(frm, "inpObjNr", "1")
             Eingeben(frm, "inpBeNr", "1")
@@ -155,6 +156,7 @@ Public Class HilfsprogrammeTests
         End Using
         Assert.Equal("2", Wert("SELECT COUNT(*) FROM BestandnehmerDaten"))
         Assert.Equal("0", Wert("SELECT COUNT(*) FROM BestandseinheitsDaten", rest))
+        Assert.Equal("1|1|HE", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
         Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
 
@@ -165,7 +167,8 @@ Public Class HilfsprogrammeTests
         Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (1, 'Haus 1', #4/1/2024#)",
             "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeStrasse, HePlz, HeOrt) VALUES (1, 1, 'Maier', 'Weg 2', 1010, 'Wien')",
             "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName) VALUES (1, 2, 'Gruber')",
-            "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBetrag) VALUES (1, 1, #3/1/2024#, 100)")
+            "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBetrag) VALUES (1, 1, #3/1/2024#, 100)",
+            "INSERT INTO ObjLoeschung (LoeObjNr, LoeBeNr, LoeDatum, LoeKz) VALUES (1, 1, #1/2/2024#, 'BE')")
         Using frm = Öffnen(New frmHeLöschen)
             Eingeben(frm, "inpObjNr", "1")
             Eingeben(frm, "inpBeNr", "1")
@@ -182,6 +185,7 @@ Public Class HilfsprogrammeTests
         End Using
         Assert.Equal("2", Wert("SELECT COUNT(*) FROM HauseigentümerDaten"))
         Assert.Equal("100", Wert("SELECT HbBetrag FROM HeBuchungen"))
+        Assert.Equal("1|1|BE", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
         Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
 
