@@ -156,7 +156,7 @@ Public Class frmBnNrCheck
                         ' The new row copies every other column from the previous tenant of the
                         ' same unit and uses tmpNow as both move-in and move-out date. It is not
                         ' added to ObjData, so the loop never sees it.
-                        Me.ObjCon.abfrageAusführen(InsertSel)
+                        Me.DelCon.abfrageAusführen(InsertSel)
 
                         anzBnKorrekturen += 1
                     End If

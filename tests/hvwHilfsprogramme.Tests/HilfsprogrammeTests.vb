@@ -338,18 +338,24 @@ Public Class HilfsprogrammeTests
         Assert.Equal("Anders|B", Wert("SELECT ObjMikoBezeich, ObjMikoKurzBez FROM ObjDaten WHERE ObjNummer = 3"))
         Assert.Empty(meldungen)
     End Sub
-    ' A gap in a unit's tenant numbers is reported and corrected: the tenant before it now moves out a day earlier.
+    ' A gap in a unit's tenant numbers is reported and corrected, in each object: the tenant before it now moves out a
+    ' day earlier, and the missing number moves in and out on the day he moved out.
     <Fact>
     Public Sub BestandnehmerNummern_Pruefen()
         Sql("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 1, 'Huber', #1/1/2020#, #3/31/2024#)",
-            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 3, 'Berger', #4/1/2024#, #00:00:00#)")
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 3, 'Berger', #4/1/2024#, #00:00:00#)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (2, 1, 1, 'Gruber', #1/1/2020#, #5/31/2024#)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (2, 1, 3, 'Wolf', #6/1/2024#, #00:00:00#)")
         Using frm = Öffnen(New frmBnNrCheck)
             Feld(frm, "inpVonObjNr").Text = "1"
-            Feld(frm, "inpBisObjNr").Text = "1"
+            Feld(frm, "inpBisObjNr").Text = "2"
             CType(Feld(frm, "cmdStart"), Button).PerformClick()
         End Using
-        Assert.Equal("30.03.2024 00:00:00", Wert("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBnNr = 1"))
-        Assert.Contains("BN: 2 ist nicht existent", Assert.Single(meldungen))
+        Assert.Equal("30.03.2024 00:00:00", Wert("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnObjNr = 1 AND BnBnNr = 1"))
+        Assert.Equal("30.05.2024 00:00:00", Wert("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnObjNr = 2 AND BnBnNr = 1"))
+        Assert.Equal("Gruber|31.05.2024 00:00:00|31.05.2024 00:00:00", Wert("SELECT BnName, BnBezugsDatum, BnAuszugsDatum FROM BestandnehmerDaten WHERE BnObjNr = 2 AND BnBnNr = 2"))
+        Assert.Equal(2, meldungen.Count)
+        Assert.All(meldungen, Sub(m) Assert.Contains("BN: 2 ist nicht existent", m))
     End Sub
     ' A difference between debit and credit of the booking year is evened out by a booking on the fictitious account
     ' 999998 on the date the user confirms; the check then finds none.
