@@ -10,7 +10,7 @@ Public Class HilfsprogrammeTests
     Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
     Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadDoc = ordner & "\hvwdok.mdb",
-        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .DBVersion = 117, .NotifyService = New NotifyIcon}
+        .HvDbPfadTemp = ordner & "\", .HvDbPfadTemplate = Datenordner.Vorlagen(), .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .NotifyService = New NotifyIcon}
     Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
     Private ReadOnly host As New Form
     ' What the message boxes said (each answered Yes, or closed).
@@ -19,6 +19,11 @@ Public Class HilfsprogrammeTests
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         AddHandler Application.Idle, AddressOf Antworten
+        ' The start checks the database's version (no update is due here); the delete and restore jobs compare it.
+        Using update As New lanvoVan.frmUpdate(Info)
+            update.init(Info)
+            update.checkUpdate()
+        End Using
         ' The booking year's table as the program makes it.
         Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency, BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer, BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
     End Sub
@@ -132,7 +137,8 @@ Public Class HilfsprogrammeTests
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1', '1010', 'Wien')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 2, 'Gasse 1')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
-            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')")
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')",
+            "INSERT INTO ObjLoeschung (LoeObjNr, LoeBeNr, LoeDatum, LoeKz) VALUES (1, 1, #1/2/2024#, 'HE')")
         Using frm = Öffnen(New frmBeLöschen)
             Eingeben(frm, "inpObjNr", "1")
             Eingeben(frm, "inpBeNr", "1")
@@ -150,6 +156,7 @@ Public Class HilfsprogrammeTests
         End Using
         Assert.Equal("2", Wert("SELECT COUNT(*) FROM BestandnehmerDaten"))
         Assert.Equal("0", Wert("SELECT COUNT(*) FROM BestandseinheitsDaten", rest))
+        Assert.Equal("1|1|HE", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
         Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
 
@@ -160,7 +167,8 @@ Public Class HilfsprogrammeTests
         Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (1, 'Haus 1', #4/1/2024#)",
             "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeStrasse, HePlz, HeOrt) VALUES (1, 1, 'Maier', 'Weg 2', 1010, 'Wien')",
             "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName) VALUES (1, 2, 'Gruber')",
-            "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBetrag) VALUES (1, 1, #3/1/2024#, 100)")
+            "INSERT INTO HeBuchungen (HbObjNr, HbHeNr, HbDatum, HbBetrag) VALUES (1, 1, #3/1/2024#, 100)",
+            "INSERT INTO ObjLoeschung (LoeObjNr, LoeBeNr, LoeDatum, LoeKz) VALUES (1, 1, #1/2/2024#, 'BE')")
         Using frm = Öffnen(New frmHeLöschen)
             Eingeben(frm, "inpObjNr", "1")
             Eingeben(frm, "inpBeNr", "1")
@@ -177,6 +185,7 @@ Public Class HilfsprogrammeTests
         End Using
         Assert.Equal("2", Wert("SELECT COUNT(*) FROM HauseigentümerDaten"))
         Assert.Equal("100", Wert("SELECT HbBetrag FROM HeBuchungen"))
+        Assert.Equal("1|1|BE", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
         Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
 
@@ -203,7 +212,7 @@ Public Class HilfsprogrammeTests
         Assert.Equal("1|1|BN", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
     End Sub
 
-    ' Only the sub-tenant's data leaves the client database.
+    ' Only the sub-tenant's data leaves the client database, with the sub-tenant charges of its unit.
     <Fact>
     Public Sub SubBestandnehmer_Loeschen()
         Dim rest = Restore()
@@ -211,7 +220,9 @@ Public Class HilfsprogrammeTests
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1', '1010', 'Wien')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
             "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 1, 'Klein')",
-            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 2, 'Lang')")
+            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 2, 'Lang')",
+            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum) VALUES (1, 1, 1, 100, #1/1/2024#)",
+            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum) VALUES (1, 2, 1, 200, #1/1/2024#)")
         Using frm = Öffnen(New frmSubBnLöschen)
             Eingeben(frm, "inpObjNr", "1")
             Eingeben(frm, "inpBeNr", "1")
@@ -223,6 +234,9 @@ Public Class HilfsprogrammeTests
         Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten"))
         Assert.Equal("Klein", Wert("SELECT SubBnName FROM SubBestandnehmerDaten", rest))
         Assert.Equal("1|1|SUBBN", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
+        Assert.Equal("200", Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen"))
+        Assert.Equal("100", Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen", rest))
+        Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
     ' All bookings of the journal in the booking year go (object, tenant and owner bookings); the journal is marked
     ' deleted and no longer listed; the other journal stays.
@@ -324,18 +338,24 @@ Public Class HilfsprogrammeTests
         Assert.Equal("Anders|B", Wert("SELECT ObjMikoBezeich, ObjMikoKurzBez FROM ObjDaten WHERE ObjNummer = 3"))
         Assert.Empty(meldungen)
     End Sub
-    ' A gap in a unit's tenant numbers is reported and corrected: the tenant before it now moves out a day earlier.
+    ' A gap in a unit's tenant numbers is reported and corrected, in each object: the tenant before it now moves out a
+    ' day earlier, and the missing number moves in and out on the day he moved out.
     <Fact>
     Public Sub BestandnehmerNummern_Pruefen()
         Sql("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 1, 'Huber', #1/1/2020#, #3/31/2024#)",
-            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 3, 'Berger', #4/1/2024#, #00:00:00#)")
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 3, 'Berger', #4/1/2024#, #00:00:00#)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (2, 1, 1, 'Gruber', #1/1/2020#, #5/31/2024#)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnBezugsDatum, BnAuszugsDatum) VALUES (2, 1, 3, 'Wolf', #6/1/2024#, #00:00:00#)")
         Using frm = Öffnen(New frmBnNrCheck)
             Feld(frm, "inpVonObjNr").Text = "1"
-            Feld(frm, "inpBisObjNr").Text = "1"
+            Feld(frm, "inpBisObjNr").Text = "2"
             CType(Feld(frm, "cmdStart"), Button).PerformClick()
         End Using
-        Assert.Equal("30.03.2024 00:00:00", Wert("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBnNr = 1"))
-        Assert.Contains("BN: 2 ist nicht existent", Assert.Single(meldungen))
+        Assert.Equal("30.03.2024 00:00:00", Wert("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnObjNr = 1 AND BnBnNr = 1"))
+        Assert.Equal("30.05.2024 00:00:00", Wert("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnObjNr = 2 AND BnBnNr = 1"))
+        Assert.Equal("Gruber|31.05.2024 00:00:00|31.05.2024 00:00:00", Wert("SELECT BnName, BnBezugsDatum, BnAuszugsDatum FROM BestandnehmerDaten WHERE BnObjNr = 2 AND BnBnNr = 2"))
+        Assert.Equal(2, meldungen.Count)
+        Assert.All(meldungen, Sub(m) Assert.Contains("BN: 2 ist nicht existent", m))
     End Sub
     ' A difference between debit and credit of the booking year is evened out by a booking on the fictitious account
     ' 999998 on the date the user confirms; the check then finds none.
