@@ -428,6 +428,9 @@ Public Class frmÜberwBuchen
                         Gesamtsumme = CDec(.Item("Betragssumme"))
                 If Not IsDBNull(.Item("Sktosumme")) Then _
                         Skontosumme = CDec(.Item("Sktosumme"))
+                ' Skonto wird auf das Skontokonto der Objekte (Einstellung 87) gebucht.
+                If Skontosumme <> 0 Then _
+                        clsStanbu.AeSkontoKontoNr = quariRa.AllgMethoden.GetValueAllgEinstellung(87, Info.HvDbPfadMand) & ""
                 If Not IsDBNull(.Item("Anzahl")) Then _
                         UeAnzahl = CLng(.Item("Anzahl"))
                 If Not IsDBNull(.Item("MinDatum")) Then _

@@ -269,11 +269,12 @@ Partial Public Class frmÜberweis
 
             For Each Changr As Control In grpUeErfasssen.Controls
                 If TypeOf Changr Is TextBox Then
-                    ' The invoice amount and the discount field are skipped here. The invoice
-                    ' amount is bound separately to UeBetrag below, and the discount is read from
-                    ' the row by SktoNettoBetragBildenAnzeigen.
+                    ' The invoice amount, the discount field and the transfer amount are skipped
+                    ' here. The invoice amount is bound separately to UeBetrag below; the discount
+                    ' and the transfer amount are shown from the row by AnzeigeBetragsFelder.
                     If Changr.Name = inpUeRechnugsBetr.Name Then Continue For
                     If Changr.Name = inpUeSktoProz.Name Then Continue For
+                    If Changr.Name = inpUeBetrag.Name Then Continue For
 
                     Changr.DataBindings.Clear()
                     Changr.DataBindings.Add("Text", UeData, Changr.Name.Substring(3))

@@ -78,35 +78,22 @@ Partial Public Class frmÜberweis
             ' Suppresses the Validating handler while the fields are filled from the row. The
             ' Catch resets it too, so an error cannot leave validation switched off.
             bNoValidateEvent = True
+            'UeBetrag ist der Rechnungsbetrag; der Überw.-Betrag wird aus ihm und dem Skonto errechnet
+            inpUeRechnugsBetr.Text = UeData.Rows(DataPositionUe).Item("UeBetrag")
+            inpUeBetrag.Text = inpUeRechnugsBetr.Text
             If (UeData.Rows(DataPositionUe).Item("UeSktoProz") = 0) And
                 (UeData.Rows(DataPositionUe).Item("UeSktoBetrag") = 0) Then
-                inpUeRechnugsBetr.Text = UeData.Rows(DataPositionUe).Item("UeBetrag")
                 inpUeSktoProz.Text = "0,00"
             Else
-                'Rückrechnung von Überw.-Text auf Rechnungsbetrag und SktoProzent und Aufbereitung von Betragsfelder in Inputfeldern
-                'und Aufbereitung Betragsfelder in Dataset (Inputfelder --> SktoBetrag, Überw.Betrag (mit MWST), MWST, Stoort
-                Dim dblSkto As Decimal
-                dblSkto = 0
                 If UeData.Rows(DataPositionUe).Item("UeSktoKz") = 0 Then
-                    Dim RechnungsBetrag As Decimal = 100 - CDec(UeData.Rows(DataPositionUe).Item("UeSktoProz"))
-                    ' Percentage mode rebuilds the invoice as UeBetrag * 100 / (100 - p), e.g. 980
-                    ' / 98 * 2 + 980 = 1000. CalculateSktoToUeBetr rejects entries above 99.9 %,
-                    ' so for those the divisor stays at least 0.1.
-                    dblSkto = CDec(UeData.Rows(DataPositionUe).Item("UeBetrag")) / RechnungsBetrag
-                    dblSkto = dblSkto * CDec(UeData.Rows(DataPositionUe).Item("UeSktoProz"))
-                    dblSkto = dblSkto + CDec(UeData.Rows(DataPositionUe).Item("UeBetrag"))
-                    ' Formats and parses back to round the invoice amount to cents.
-                    dblSkto = CDec(Format(dblSkto, "0.00"))
-                    inpUeRechnugsBetr.Text = dblSkto.ToString
                     inpUeSktoProz.Text = CDec(UeData.Rows(DataPositionUe).Item("UeSktoProz")).ToString
                 Else
-                    ' Amount mode: UeSktoBetrag is negative, so 975 - (-25) = 1000. The percent
-                    ' field then shows -25, which the calculation treats as an amount again.
-                    dblSkto = CDec(UeData.Rows(DataPositionUe).Item("UeBetrag")) - CDec(UeData.Rows(DataPositionUe).Item("UeSktoBetrag"))
-                    dblSkto = Math.Round(dblSkto, 2)
-                    inpUeRechnugsBetr.Text = dblSkto.ToString
+                    ' Amount mode: the percent field shows the negative amount, e.g. -25, which the
+                    ' calculation treats as an amount again.
                     inpUeSktoProz.Text = CStr(CDec(UeData.Rows(DataPositionUe).Item("UeSktoBetrag")))
                 End If
+                SktoBetrag = CDec(inpUeSktoProz.Text)
+                CalculateSktoToUeBetr(False)
             End If
             bNoValidateEvent = False
         Catch ex As Exception
@@ -150,7 +137,7 @@ Partial Public Class frmÜberweis
             inpUeUstBetrag.Text = MwstNeuRechnen().ToString
             If bUpdateDatabase Then
                 If CDec(inpUeSktoProz.Text) < 0 Then
-                    UeData.Rows(DataPositionUe).Item("UeBetrag") = CDec(inpUeBetrag.Text)
+                    UeData.Rows(DataPositionUe).Item("UeBetrag") = CDec(inpUeRechnugsBetr.Text)
                     UeData.Rows(DataPositionUe).Item("UeSktoBetrag") = CDec(inpUeSktoProz.Text)
                     UeData.Rows(DataPositionUe).Item("UeSktoKz") = 1
                     Dim RechnungsBetrag As Decimal = CDec(inpUeRechnugsBetr.Text) / 100
@@ -161,7 +148,7 @@ Partial Public Class frmÜberweis
                     UeData.Rows(DataPositionUe).Item("UeSktoProz") = RechnungsBetrag
                 Else
 
-                    UeData.Rows(DataPositionUe).Item("UeBetrag") = CDec(inpUeBetrag.Text)
+                    UeData.Rows(DataPositionUe).Item("UeBetrag") = CDec(inpUeRechnugsBetr.Text)
                     UeData.Rows(DataPositionUe).Item("UeSktoProz") = CDec(inpUeSktoProz.Text)
                     UeData.Rows(DataPositionUe).Item("UeSktoKz") = 0
                     ' The discount is stored as a negative amount in both modes, e.g. (1000 - 980)
@@ -198,7 +185,7 @@ Partial Public Class frmÜberweis
             SktoBetrag = Math.Round(SktoBetrag, 2)
             inpUeBetrag.Text = SktoBetrag.ToString
             inpUeUstBetrag.Text = MwstNeuRechnen().ToString
-            If bUpdateDatabase Then UeData.Rows(DataPositionUe).Item("UeBetrag") = CDec(inpUeBetrag.Text)
+            If bUpdateDatabase Then UeData.Rows(DataPositionUe).Item("UeBetrag") = CDec(inpUeRechnugsBetr.Text)
             Return False
         Catch ex As Exception
             err.ProgrammName = "frmÜberweis, in CalculateUeBetrToSkto"

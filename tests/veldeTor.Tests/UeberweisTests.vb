@@ -138,10 +138,26 @@ Public Class UeberweisTests
         Dim frm = NeueUeberweisung()
         Eingeben(frm, "inpUeSktoProz", "2")
         frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
-        Assert.Equal({"1176|2|-24|0"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
+        Assert.Equal({"1200|2|-24|0"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
         Eingeben(frm, "inpUeSktoProz", "-50")
         frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
-        Assert.Equal({"1150|4,17|-50|1"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
+        Assert.Equal({"1200|4,17|-50|1"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
+    End Sub
+
+    ' UeBetrag is the invoice: the form, the views and the payment file take the discount off it once.
+    <Fact>
+    Public Sub Erfassen_SkontoWirdEinmalAbgezogen()
+        Dim frm = NeueUeberweisung()
+        Eingeben(frm, "inpUeSktoProz", "2")
+        CType(Feld(frm, "inpUeDatum"), DateTimePicker).Value = #3/15/2024#
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Dim wieder = Oeffnen(New frmÜberweis With {.bBeginnMitNeuer = False}, "Überweisungen erfassen, ändern (neu geöffnet)")
+        Assert.Equal({"1.200,00", "1.176,00"}, {Feld(wieder, "inpUeRechnugsBetr").Text, Feld(wieder, "inpUeBetrag").Text})
+        Assert.Equal("1.176,00", Feld(Oeffnen(New frmBildanzeige, "Erfasste Überweisungen Bildanzeige"), "lblÜberweisSummeNetto").Text)
+        Dim ausgabe = Oeffnen(New frmÜberwAusgabe)
+        Feld(ausgabe, "inpBankltz").Text = "20111"
+        Klicken(ausgabe, "cmdOk")
+        Assert.Equal("00000117600", File.ReadAllLines(Directory.GetFiles(ordner, "UV*.txt").Single())(1).Substring(5, 11))
     End Sub
 
     <Fact>
@@ -203,21 +219,41 @@ Public Class UeberweisTests
         Assert.Contains(Meldungen, Function(m) m.Contains("Wahrscheinlich Mehrfachabruf"))
     End Sub
 
-    <Fact>
-    Public Sub Buchen_BuchtAusgegebenesPaketUndDrucktJournal()
-        ' The year's booking table as "Neues Buchungsjahr erstellen" (hvwJahrÜb) creates it.
+    ' The year's booking table as "Neues Buchungsjahr erstellen" (hvwJahrÜb) creates it.
+    Private Sub Buchungstabelle()
         Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
             " BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer," &
             " BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long," &
             " Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
-        Ueberweisung(12, 1, "UE150548.txt")
+    End Sub
+
+    Private Sub Buchen()
         Dim frm = Oeffnen(New frmÜberwBuchen)
         Feld(frm, "inpVerbuchungsDatum").Text = "31.03.2024"
         Klicken(frm, "cmdOk")
+    End Sub
+
+    <Fact>
+    Public Sub Buchen_BuchtAusgegebenesPaketUndDrucktJournal()
+        Buchungstabelle()
+        Ueberweisung(12, 1, "UE150548.txt")
+        Buchen()
         Assert.Equal({"250000|200|S|280000", "280000|1200|H|500000", "500000|1000|S|280000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
         Assert.Equal({"1"}, Zeilen("SELECT UeJournalNr FROM Überweisungen"))
         Assert.Equal({"1|70"}, Zeilen("SELECT BhJournalNr, BhJournalArt FROM BhJahresDaten"))
         Assert.Equal(4, File.ReadAllLines(Path.Combine(ordner, "BuJournal DirBu.txt")).SkipWhile(Function(z) Not z.StartsWith("JBuObjNr")).Count)
+    End Sub
+
+    ' A creditor transfer at 2 %: the discount goes to the discount account of setting 87, less its VAT.
+    <Fact>
+    Public Sub Buchen_SkontoAufSkontokonto()
+        Buchungstabelle()
+        Ueberweisung(12, 1, "UE150548.txt")
+        Sql("UPDATE Überweisungen SET UeBuchArt = 1, UeKreditKtoNr = '300001', UeUstBetrag = 0, UeSktoproz = 2",
+            "UPDATE AllgMandDaten SET MandKreditSammelKoNr = '330000'",
+            "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoTypus, KontoUstProz, KontoUstKtoNr, KontoVoranmPos) VALUES (2024, '330000', 'Kreditoren', 0, 0, '', 0)")
+        Buchen()
+        Assert.Equal({"580000|20|4|H"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuUstBetrag, BuSH FROM ObjKanzleiBuchungen2024 WHERE BuKontoNr = '580000'"))
     End Sub
 
     <Fact>
