@@ -186,10 +186,9 @@ Public Class frmExportfelderDefinieren
             Dim buTablePraefix As String = cmbBuchungsTabelle.Text
             Dim feldName As String = ""
 
-            ' Sachbuchungen are read from the previous calendar year's table, whose name ends in
-            ' Now.Year - 1.
+            ' Sachbuchungen are read from the booking year's table, whose name ends in the year.
             If buTablePraefix = "Sachbuchungen" Then
-                buTablePraefix = "ObjKanzleibuchungen" & (Now.Year - 1).ToString
+                buTablePraefix = "ObjKanzleibuchungen" & Info.Buchungsjahr.ToString
                 feldName = "BuObjNr"
                 ' The dictionaries are created once and never cleared, so column types collect
                 ' across reloads. The ContainsKey checks below keep repeated reloads from adding a
@@ -1046,9 +1045,9 @@ Public Class frmExportfelderDefinieren
         Dim adoxCat As New ADOX.Catalog
         Dim adoxCon As New ADODB.Connection
 
-        ' Uses the same Now.Year - 1 suffix as GetColumnsHvwTabelle, so the length comes from the
+        ' Uses the same year suffix as GetColumnsHvwTabelle, so the length comes from the
         ' table whose columns were listed.
-        If tableName.StartsWith("ObjKanzlei") Then tableName &= (Now.Year - 1).ToString
+        If tableName.StartsWith("ObjKanzlei") Then tableName &= Info.Buchungsjahr.ToString
 
         Dim conStr As String = exportFeldCon.OLEconnection.ConnectionString
 

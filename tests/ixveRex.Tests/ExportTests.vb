@@ -21,10 +21,8 @@ Public Class ExportTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
         Info.AllgError.autoMail = True
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Druck"))
-        For Each jahr In {2024, Now.Year - 1}
-            ' Die Jahrestabelle, wie der Jahreswechsel sie anlegt
-            mand.abfrageAusführen("CREATE TABLE ObjKanzleiBuchungen" & jahr & " (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency, BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer, BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
-        Next
+        ' Die Jahrestabelle des Buchungsjahres, wie der Jahreswechsel sie anlegt: der Datenordner ist im ersten Buchungsjahr
+        mand.abfrageAusführen("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency, BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer, BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long, Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
         mand.abfrageAusführen("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung) VALUES (1, 'Hauptstraße 1')")
         Buchung("7000", "2024-03-01", 12, 1000, "S", "Wasser")
         Buchung("4000", "2024-12-15", 13, 250.5, "H", "Miete Dezember")
