@@ -1,15 +1,15 @@
 Imports System.Globalization
 Imports System.IO
 Imports System.Net
-Imports System.Net.Sockets
 Imports System.Threading
 Imports hvwDBCon
 Imports hvwInternetExport
 Imports Xunit
 
 ' Export ins Internet, wie das Hauptfenster es öffnet: Huber (Adresse 10) ist Eigentümerin von Objekt 1, Maier (11)
-' Mieter von Einheit 1 darin. Das Internetportal ist hier eine SQLite-Datenbank hinter dem SQLite3-ODBC-Treiber und ein
-' FTP-Server (pyftpdlib) auf diesem Rechner, beide über die Einstellungen (InternetExportSettings) angesprochen.
+' Mieter von Einheit 1 darin. Das Internetportal ist hier ein MariaDB-Server (Datenbank hvwportal, Benutzer hv) hinter
+' seinem ODBC-Treiber und ein FTP-Server (pyftpdlib, Port 2121, Benutzer hv) auf diesem Rechner, wie .ci/run und das
+' README sie starten; beide werden über die Einstellungen (InternetExportSettings) angesprochen.
 Public Class InternetExportTests
     Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
@@ -18,7 +18,6 @@ Public Class InternetExportTests
         .MandantNummer = 1, .UserNr = 1001, .Buchungsjahr = 2024, .NotifyService = New NotifyIcon}
     Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
     Private ReadOnly host As New Form
-    Private ftpServer As Process
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
@@ -40,7 +39,6 @@ Public Class InternetExportTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         host.Dispose()
-        If ftpServer IsNot Nothing Then ftpServer.Kill()
     End Sub
 
     Private Function Öffnen() As frmExportMain
@@ -64,12 +62,6 @@ Public Class InternetExportTests
     Private Shared Function Verschlüsselt(text As String) As String
         Return String.Concat(text.Select(Function(c) (AscW(c) * 3).ToString("0000")))
     End Function
-
-    Private Shared Sub Sqlite(datei As String, sql As String)
-        Using p = Process.Start(New ProcessStartInfo("sqlite3", """" & datei & """ """ & sql & """") With {.UseShellExecute = False})
-            p.WaitForExit()
-        End Using
-    End Sub
 
     ' Wählt die Adressen aus und fügt sie als Internet-Benutzer hinzu: Benutzer aus Lizenz, Mandant und Adresse, ein
     ' Passwort aus acht Buchstaben und Ziffern.
@@ -95,15 +87,10 @@ Public Class InternetExportTests
     ' Dokumente der Einheiten auf den FTP-Server und druckt die Zugangsdaten der neuen Benutzer.
     <Fact>
     Public Sub Export_UebertraegtBenutzerBuchungenUndDokumente()
-        Dim portal = Path.Combine(ordner, "portal.db")
-        Sqlite(portal, ".read '" & Path.GetFullPath(Path.Combine(Datenordner.Vorlagen(), "..", "Datenbank", "internetportal.sql")) & "'")
-        Dim ftpOrdner = Directory.CreateDirectory(Path.Combine(ordner, "ftp")).FullName
-        Dim port = FreierPort()
-        ftpServer = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -w -d """ & ftpOrdner & """ -u hv -P ftpgeheim") With {.UseShellExecute = False, .RedirectStandardError = True})
-        WarteAufPort(port)
-        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("UPDATE InternetExportSettings SET IESQLProvider = 'SQLite3', IESQLHost = 'localhost', IESQLPort = 0, IESQLUser = 'hv', IESQLPasswort = '" & Verschlüsselt("sqlgeheim") & "', IESQLDatabase = '" & portal & "', IEHost = 'localhost:" & port & "', IEUser = 'hv', IEPasswort = '" & Verschlüsselt("ftpgeheim") & "', IEWebpage = 'portal.example'")
+        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("UPDATE InternetExportSettings SET IESQLProvider = 'MariaDB Unicode', IESQLHost = 'localhost', IESQLPort = 3306, IESQLUser = 'hv', IESQLPasswort = '" & Verschlüsselt("sqlgeheim") & "', IESQLDatabase = 'hvwportal', IEHost = 'localhost:2121', IEUser = 'hv', IEPasswort = '" & Verschlüsselt("ftpgeheim") & "', IEWebpage = 'portal.example'")
         Dim dok = Directory.CreateDirectory(Path.Combine(ordner, "Dok", "1", "1", "HE", "1"))
-        File.WriteAllText(Path.Combine(dok.FullName, "Abrechnung.pdf"), "PDF")
+        Dim inhalt = "PDF " & Guid.NewGuid().ToString()
+        File.WriteAllText(Path.Combine(dok.FullName, "Abrechnung.pdf"), inhalt)
 
         Dim frm = Öffnen()
         BenutzerHinzufügen(frm)
@@ -124,39 +111,22 @@ Public Class InternetExportTests
         Dim passwort = mand.abfrageAusführen("SELECT IUPasswort FROM Internet_Users WHERE IUAdressNr = '0000010010'").Rows(0)(0).ToString
         Using md5 = System.Security.Cryptography.MD5.Create()
             Dim hash = String.Concat(md5.ComputeHash(System.Text.Encoding.ASCII.GetBytes(passwort)).Select(Function(b) b.ToString("x2")))
-            Assert.Equal({hash}, Abfrage(portal, "SELECT pwd FROM internet_users WHERE username = '0000010010'"))
+            Assert.Equal({hash}, Abfrage("SELECT pwd FROM internet_users WHERE username = '0000010010'"))
         End Using
         Assert.Equal({"0000010010|1|HE|1|Hauptstraße 1, 1010 Wien", "0000010011|1|1|1|Hauptstraße 1, Bestandseinh. 1, 1010 Wien"},
-                     Abfrage(portal, "SELECT username, o, be, bn, anschrift FROM internet_userbestandseinheiten ORDER BY username"))
-        Assert.Equal({"1|1|1|550|S|Miete März", "1|HE|1|300|H|Einzahlung"}, Abfrage(portal, "SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbText1 FROM internet_buchungen ORDER BY BbBeNr"))
-        Assert.Equal("PDF", File.ReadAllText(Path.Combine(ftpOrdner, "HVW", "1", "1", "HE", "1", "Abrechnung.pdf")))
+                     Abfrage("SELECT CONCAT_WS('|', username, o, be, bn, anschrift) FROM internet_userbestandseinheiten ORDER BY username"))
+        Assert.Equal({"1|1|1|550.0000|S|Miete März", "1|HE|1|300.0000|H|Einzahlung"}, Abfrage("SELECT CONCAT_WS('|', BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbText1) FROM internet_buchungen ORDER BY BbBeNr"))
+        Using ftp As New WebClient With {.Credentials = New NetworkCredential("hv", "ftpgeheim")}
+            Assert.Equal(inhalt, ftp.DownloadString("ftp://localhost:2121/HVW/1/1/HE/1/Abrechnung.pdf"))
+        End Using
         Assert.Equal({"0000010010", "0000010011"}, CType(Info.ListLabel.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("User"))).OrderBy(Function(u) u))
     End Sub
 
-    Private Shared Function Abfrage(datei As String, sql As String) As String()
-        Using p = Process.Start(New ProcessStartInfo("sqlite3", """" & datei & """ """ & sql & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+    Private Shared Function Abfrage(sql As String) As String()
+        Using p = Process.Start(New ProcessStartInfo("mariadb", "-u hv -psqlgeheim -N -B hvwportal -e """ & sql & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Dim ausgabe = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
             Return ausgabe.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         End Using
     End Function
-
-    Private Shared Function FreierPort() As Integer
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        FreierPort = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-    End Function
-
-    Private Shared Sub WarteAufPort(port As Integer)
-        For i = 1 To 100
-            Try
-                Using c As New TcpClient("127.0.0.1", port)
-                    Return
-                End Using
-            Catch ex As SocketException
-                Thread.Sleep(100)
-            End Try
-        Next
-    End Sub
 End Class
