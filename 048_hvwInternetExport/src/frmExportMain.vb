@@ -226,7 +226,7 @@ Public Class frmExportMain
             Dim SQLHost As String = settingData.Rows(0).Item("IESQLHost")
             Dim SQLPort As String = settingData.Rows(0).Item("IESQLPort")
             Dim SQLUser As String = settingData.Rows(0).Item("IESQLUser")
-            Dim SqlPasswort As String = Decrypter(settingData.Rows(0).Item("IESQLPasswort"))
+            Dim SqlPasswort As String = funktionen.Decrypter(settingData.Rows(0).Item("IESQLPasswort"))
             Dim SQLDatabase As String = settingData.Rows(0).Item("IESQLDatabase")
 
             Dim ConnString As String = BuildConnectionString(SQLProvider, SQLHost, SQLPort, SQLUser, SqlPasswort, SQLDatabase)
@@ -504,7 +504,7 @@ Public Class frmExportMain
             Application.DoEvents()
             Dim Host As String = settingData.Rows(0).Item("IEHost")
             Dim User As String = settingData.Rows(0).Item("IEUser")
-            Dim Pass As String = Decrypter(settingData.Rows(0).Item("IEPasswort"))
+            Dim Pass As String = funktionen.Decrypter(settingData.Rows(0).Item("IEPasswort"))
 
             Dim ftpS As New FTP(Host, User, Pass)
             ftpS.LogToConsole()
