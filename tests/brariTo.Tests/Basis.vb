@@ -103,6 +103,15 @@ Public MustInherit Class Basis
         Return frm.Controls.Find(name, True)(0)
     End Function
 
+    ' In the next address choice the existing address nr is taken.
+    Protected Sub AdresseWählen(nr As Integer)
+        dialoge("frmAuswahlNeu") = Sub(d)
+                                       Dim grd = CType(Feld(d, "grdObjekte"), DataGridView)
+                                       grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Nummer").Value) = nr).Cells(0)
+                                       CType(Feld(d, "cmdOK"), Button).PerformClick()
+                                   End Sub
+    End Sub
+
     Protected Shared Function Menü(frm As Form, name As String) As ToolStripItem
         Return CType(frm.GetType.GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm), ToolStripItem)
     End Function

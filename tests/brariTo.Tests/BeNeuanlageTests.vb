@@ -10,11 +10,7 @@ Public Class BeNeuanlageTests
     Public Sub NeueBestandseinheit_MitErstemBestandnehmer()
         Dim frm = Öffnen(New brariTo.frmBeStamm, "Be/Bn-Stamm")
         dialoge("frmBeNeu") = Sub(d) CType(Feld(d, "cmdOK"), Button).PerformClick()
-        dialoge("frmAuswahlNeu") = Sub(d)
-                                       Dim grd = CType(Feld(d, "grdObjekte"), DataGridView)
-                                       grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Nummer").Value) = 7).Cells(0)
-                                       CType(Feld(d, "cmdOK"), Button).PerformClick()
-                                   End Sub
+        AdresseWählen(7)
         frm.tscmdNeu.PerformClick()
         Assert.Equal("12,5,1", Werte("SELECT BeObjNr, BeBeNr, BeAktuellBnNr FROM BestandseinheitsDaten WHERE BeBeNr = 5"))
         Assert.Equal("1,7,01.03.2024 00:00:00", Werte("SELECT BnBnNr, AdrNr, BnBezugsDatum FROM BestandnehmerDaten WHERE BnBeNr = 5"))

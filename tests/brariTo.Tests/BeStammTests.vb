@@ -68,11 +68,7 @@ Public Class BeStammTests
         Dim frm = Stamm()
         dialoge("Form") = Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
         dialoge("frmBeNeu") = Sub(d) CType(Feld(d, "cmdOK"), Button).PerformClick()
-        dialoge("frmAuswahlNeu") = Sub(d)
-                                       Dim grd = CType(Feld(d, "grdObjekte"), DataGridView)
-                                       grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Nummer").Value) = 7).Cells(0)
-                                       CType(Feld(d, "cmdOK"), Button).PerformClick()
-                                   End Sub
+        AdresseWählen(7)
         Menü(frm, "mnuBnNeu").PerformClick()
         Assert.Equal("1,31.03.2024 00:00:00 / 2,30.12.1899 00:00:00", Werte("SELECT BnBnNr, BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBeNr = 3 ORDER BY BnBnNr"))
         Assert.Equal("7,01.04.2024 00:00:00,10", Werte("SELECT AdrNr, BnBezugsDatum, BnMwstProzent FROM BestandnehmerDaten WHERE BnBeNr = 3 AND BnBnNr = 2"))

@@ -6,12 +6,7 @@ Partial Public Class SubBnTests
     Public Sub ErsterSubBn_NachNeuBearbeitbar()
         Sql("DELETE FROM SubBestandnehmerDaten")
         Info.ObjektNummer = 12 : Info.BeNummer = 3 : Info.BnNummer = 1
-        dialoge("frmBaseNeuAnlage") = Sub(d) CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
-        dialoge("frmAuswahlNeu") = Sub(d)
-                                       Dim grd = CType(d.Controls.Find("grdObjekte", True)(0), DataGridView)
-                                       grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Nummer").Value) = 8).Cells(0)
-                                       CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
-                                   End Sub
+        VorhandeneAdresse(8)
         Dim frm = Öffnen(New hvwSubBnVerwaltung.frmSubBnStamm With {.addNew = True}, "Subbestandnehmerstamm")
         frm.tscmdNeu.PerformClick()
         Dim feld = Function(name As String) frm.Controls.Find(name, True)(0)

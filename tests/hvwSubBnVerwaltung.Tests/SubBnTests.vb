@@ -69,6 +69,16 @@ Public Class SubBnTests
         Return String.Join("|", mand.abfrageAusführen(abfrage).Rows(0).ItemArray.Select(Function(o) Convert.ToString(o)))
     End Function
 
+    ' The next new sub-tenant gets the existing address nr: the new-address dialog is confirmed and nr chosen.
+    Private Sub VorhandeneAdresse(nr As Integer)
+        dialoge("frmBaseNeuAnlage") = Sub(d) CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+        dialoge("frmAuswahlNeu") = Sub(d)
+                                       Dim grd = CType(d.Controls.Find("grdObjekte", True)(0), DataGridView)
+                                       grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Nummer").Value) = nr).Cells(0)
+                                       CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+                                   End Sub
+    End Sub
+
     Private Function Öffnen(Of T As quariRa.hvwStandardForm)(frm As T, caption As String) As T
         Dim f As New quariRa.quariRa
         f.FormÖffnen(Info, tabForms, frm, caption)
@@ -101,12 +111,7 @@ Public Class SubBnTests
     Public Sub SubBnNeuanlage_NachAuszugDesVorigen()
         Sql("UPDATE SubBestandnehmerDaten SET SubBnAuszugsDatum = '2024-02-29 00:00:00'")
         Info.ObjektNummer = 12 : Info.BeNummer = 3 : Info.BnNummer = 1
-        dialoge("frmBaseNeuAnlage") = Sub(d) CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
-        dialoge("frmAuswahlNeu") = Sub(d)
-                                       Dim grd = CType(d.Controls.Find("grdObjekte", True)(0), DataGridView)
-                                       grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Nummer").Value) = 7).Cells(0)
-                                       CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
-                                   End Sub
+        VorhandeneAdresse(7)
         Dim frm = Öffnen(New hvwSubBnVerwaltung.frmSubBnStamm With {.addNew = True}, "Subbestandnehmerstamm")
         frm.tscmdNeu.PerformClick()
         Assert.Equal("7|01.03.2024 00:00:00|10|1", Wert("SELECT SubAdrNr, SubBnBezugsDatum, SubBnMwstProzent, SubBnMahnKz FROM SubBestandnehmerDaten WHERE SubBnSubBnNr = 2"))
@@ -164,12 +169,7 @@ Public Class SubBnTests
                                                 d.Controls.OfType(Of RadioButton).First(Function(r) r.Text.StartsWith("Teil-Vorschreibung des einziehenden")).Checked = True
                                                 CType(d.AcceptButton, Button).PerformClick()
                                             End Sub
-        dialoge("frmBaseNeuAnlage") = Sub(d) CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
-        dialoge("frmAuswahlNeu") = Sub(d)
-                                       Dim grd = CType(d.Controls.Find("grdObjekte", True)(0), DataGridView)
-                                       grd.CurrentCell = grd.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Nummer").Value) = 8).Cells(0)
-                                       CType(d.Controls.Find("cmdOK", True)(0), Button).PerformClick()
-                                   End Sub
+        VorhandeneAdresse(8)
         frm.tscmdNeu.PerformClick()
         Assert.Equal("1|8|16.03.2024 00:00:00|20", Wert("SELECT SubBnSubBnNr, SubAdrNr, SubBnBezugsDatum, SubBnMwstProzent FROM SubBestandnehmerDaten WHERE SubBnBeNr = 4"))
         Assert.Equal({"1|0|16.03.2024 00:00:00", "2|80|16.03.2024 00:00:00"}, mand.abfrageAusführen("SELECT SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum FROM SubVorschreibungen WHERE SubVoPoBeNr = 4 ORDER BY SubVoPoNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
