@@ -398,29 +398,29 @@ Partial Public Class frmExport
                                         Case 2 'dd.mmmm.yyyy
                                             s$(j%) = Format(CDate(s(j%)), "dd.MMMM.yyyy")
                                         Case 3
-                                            s$(j%) = Format(CDate(s(j%)), "dd\/MM\/yyyy\")
+                                            s$(j%) = Format(CDate(s(j%)), "dd\/MM\/yyyy")
                                         Case 4
                                             s$(j%) = Format(CDate(s(j%)), "dddd, dd.MMMM.yyyy")
                                         Case 5
-                                            s$(j%) = Format(CDate(s(j%)), "dd\-MM\-yyyy\")
+                                            s$(j%) = Format(CDate(s(j%)), "dd\-MM\-yyyy")
                                         Case 6
                                             s$(j%) = Format(CDate(s(j%)), "MMMM.dd.yyyy")
                                         Case 7
                                             s$(j%) = Format(CDate(s(j%)), "dddd, MMMM.dd.yyyy")
                                         Case 8
-                                            s$(j%) = Format(CDate(s(j%)), "MMMM\-dd\-yyyy\")
+                                            s$(j%) = Format(CDate(s(j%)), "MMMM\-dd\-yyyy")
                                         Case 9
-                                            s$(j%) = Format(CDate(s(j%)), "dd\/MMMM\/yyyy\")
+                                            s$(j%) = Format(CDate(s(j%)), "dd\/MMMM\/yyyy")
                                         Case 10
-                                            s$(j%) = Format(CDate(s(j%)), "MMMM\/dd\/yyyy\")
+                                            s$(j%) = Format(CDate(s(j%)), "MMMM\/dd\/yyyy")
                                         Case 11
                                             s$(j%) = Format(CDate(s(j%)), "dd.MMMM.yy")
                                         Case 12
                                             s$(j%) = Format(CDate(s(j%)), "dd.MM.yy")
                                         Case 13
-                                            s$(j%) = Format(CDate(s(j%)), "dd\-MM\-yy\")
+                                            s$(j%) = Format(CDate(s(j%)), "dd\-MM\-yy")
                                         Case 14
-                                            s$(j%) = Format(CDate(s(j%)), "dd\/MM\/yy\")
+                                            s$(j%) = Format(CDate(s(j%)), "dd\/MM\/yy")
                                         Case 15
                                             s$(j%) = Format(CDate(s(j%)), "yyyyMMdd")
                                     End Select

@@ -86,6 +86,17 @@ Public Class ExportTests
         Assert.Equal({"BuObjNr;BuKontoNr;BuBetrag;BuSH;BuBelegNr", "1;7000;1000,00+;1;12", "1;4000;250,50-;2;13"}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.csv"))
     End Sub
 
+    ' Ein Datumsfeld, das "BMD Exportfelder definieren" dem Exportsatz anfügt (FLen 10, das Datumsformat 10), schreibt der
+    ' Export als Monat/Tag/Jahr.
+    <Fact>
+    Public Sub BmdExport_DatumsfeldAusDenExportfeldern()
+        Dim spalten = Feld(Of ListBox)(Öffnen(New frmExportfelderDefinieren), "lstBuchungsTabFelder")
+        spalten.SelectedItem = "BuDatum"
+        Auslösen(spalten, "DoubleClick")
+        Exportieren()
+        Assert.Equal({"000017000  0000100000+1000012März/01/2024", "000014000  0000025050-2000013Dezember/15/2024"}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.dat"))
+    End Sub
+
     ' Öffnet den BMD-Export, wählt Objekt 1 und den Exportsatz und startet den Export; im Druckdialog wird gedruckt.
     Private Sub Exportieren()
         Dim frm = Öffnen(New frmExport)
