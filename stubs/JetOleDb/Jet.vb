@@ -29,7 +29,7 @@ Friend Module Jet
         {"not a database", "Nicht erkennbares Datenbankformat '{0}'."},
         {"unable to open", "Die Datei '{0}' wurde nicht gefunden."}}
 
-    Friend Function Übersetzen(sql As String, dateien As List(Of String), spalten As Func(Of String, String)) As String
+    Friend Function Übersetzen(sql As String, dateien As List(Of String), spalten As Func(Of String, String), anlage As Func(Of String, String)) As String
         ' String literals ('…', or Jet's "…") are set aside, so that the rules see only the statement's own words.
         Dim texte As New List(Of String)
         sql = Regex.Replace(sql, "'(?:[^']|'')*'|""(?:[^""]|"""")*""",
@@ -89,10 +89,20 @@ Friend Module Jet
         sql = Regex.Replace(sql, "^\s*TRANSFORM\s+(\w+)\s*\(\s*\[?(\w+)\]?\s*\)\s*SELECT\b(.*?)\s+FROM\b(.*?)\s*\bPIVOT\s+(\w+)\s+IN\s*\(([^)]*)\)\s*$",
             Function(m) "SELECT" & m.Groups(3).Value & String.Concat(m.Groups(6).Value.Split(","c).Select(Function(w) ", " & m.Groups(1).Value & "(CASE WHEN " &
                 m.Groups(5).Value & " = '" & w.Trim() & "' THEN " & m.Groups(2).Value & " END) AS " & w.Trim())) & " FROM" & m.Groups(4).Value, I Or RegexOptions.Singleline)
-        ' A SQLite file has no password, and its text columns no length to widen.
-        sql = Regex.Replace(sql, "^\s*ALTER\s+(DATABASE\s+PASSWORD|TABLE\s+\S+\s+ALTER\s+COLUMN)\b.*", ";", I Or RegexOptions.Singleline)
+        ' A SQLite file has no password.
+        sql = Regex.Replace(sql, "^\s*ALTER\s+DATABASE\s+PASSWORD\b.*", ";", I Or RegexOptions.Singleline)
         If Regex.IsMatch(sql, "^\s*(CREATE|ALTER)\s+TABLE\b", I) Then
             sql = Regex.Replace(sql, "\b(LONG|INTEGER|BYTE|SINGLE)\b", Function(m) Typen(m.Value), I)
+        End If
+        ' Jet gives a column a new type or length in place; SQLite writes the table anew from its own CREATE TABLE (anlage:
+        ' "CREATE TABLE …;\n", then its CREATE INDEX statements) with the column's new type, so that the table keeps its
+        ' key, defaults, indexes and rows.
+        r = Regex.Match(sql, "^\s*ALTER\s+TABLE\s+(\S+)\s+ALTER\s+COLUMN\s+\[?(\w+)\]?\s+(.+?)\s*;?\s*$", I)
+        If r.Success Then
+            Dim t = r.Groups(1).Value, neu = "[" & t.Trim("["c, "]"c) & "_neu]", teile = anlage(t).Split({";" & vbLf}, 2, StringSplitOptions.None)
+            Dim felder = Regex.Replace(Regex.Match(teile(0), "\((.*)\)", RegexOptions.Singleline).Groups(1).Value,
+                "((?:^|,)\s*[\[""`]?" & r.Groups(2).Value & "[\]""`]?\s+)\w+(\s*\([^)]*\))?", "${1}" & r.Groups(3).Value, I)
+            sql = "DROP TABLE IF EXISTS " & neu & "; " & Neuanlage(neu, t, felder, "") & "; DROP TABLE " & t & "; ALTER TABLE " & neu & " RENAME TO " & t & "; " & teile.Last
         End If
         ' #m/d/yyyy# and #hh:mm:ss# (a time alone is on Jet's day zero, 30.12.1899).
         sql = Regex.Replace(sql, "#([^#]+)#", Function(m) "'" & JetDatum(m.Groups(1).Value).ToString(DatumFormat) & "'")

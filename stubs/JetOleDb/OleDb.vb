@@ -63,7 +63,7 @@ Public Class OleDbConnection
     ''' <summary>Translates a statement and attaches the files that its IN 'file' clauses name.</summary>
     Friend Function Übersetzt(sql As String) As String
         Dim dateien As New List(Of String)
-        sql = Jet.Übersetzen(sql, dateien, AddressOf Spalten)
+        sql = Jet.Übersetzen(sql, dateien, AddressOf Spalten, AddressOf Anlage)
         For Each datei In dateien.Where(Function(d) Not angehängt.Contains(d))
             Using c As New SqliteCommand("ATTACH DATABASE @datei AS [" & datei & "]", Sqlite)
                 c.Parameters.Add(New SqliteParameter("@datei", datei))
@@ -106,6 +106,15 @@ Public Class OleDbConnection
             End Using
         End Using
         Return String.Join(", ", liste)
+    End Function
+
+    ' A table's CREATE TABLE, then its CREATE INDEX statements, each ending in ";" and a line break; "" where the table
+    ' is missing.
+    Private Function Anlage(tabelle As String) As String
+        Using c As New SqliteCommand("SELECT group_concat(sql || ';' || char(10), '') FROM (SELECT sql FROM sqlite_master WHERE tbl_name = @t COLLATE NOCASE AND sql IS NOT NULL ORDER BY type = 'index')", Sqlite)
+            c.Parameters.Add(New SqliteParameter("@t", tabelle.Trim("["c, "]"c)))
+            Return If(TryCast(c.ExecuteScalar(), String), "")
+        End Using
     End Function
 
     Public Function GetSchema(art As String, restrictions As String()) As DataTable

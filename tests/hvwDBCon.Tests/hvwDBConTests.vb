@@ -104,11 +104,21 @@ Public Class hvwDBConTests
         Assert.Equal({"Huber", "31.03.2024", "31.03.2024"}, neu.ItemArray.Select(Function(w) CStr(w)))
     End Sub
 
+    ' ALTER COLUMN gives the column its new length, so that a longer value reads back into a DataTable as DbAccessor reads
+    ' it; the table keeps its rows, default, index and key (the CommandBuilder writes by it).
     <Fact>
-    Public Sub AlterColumn_IstOhneWirkung()
-        con.verbinden()
-        Dim befehl As New JetOleDb.OleDbCommand("ALTER TABLE AllgEinstellungen ALTER COLUMN AllgEinstWert Text(255)", con.OLEconnection)
-        Assert.Equal(0, befehl.ExecuteNonQuery())
+    Public Sub AlterColumn_Verbreitert_ZeilenSchluesselUndIndexBleiben()
+        Dim lang As New String("w"c, 60)
+        con.abfrageAusführen("CREATE TABLE AllgEinstellungen (AllgEinstNr LONG, AllgEinstWert TEXT(50), AllgEinstText TEXT(80) DEFAULT 'Text', CONSTRAINT PrimaerSchluessel PRIMARY KEY (AllgEinstNr))")
+        con.abfrageAusführen("CREATE INDEX Wert ON AllgEinstellungen (AllgEinstWert)")
+        con.abfrageAusführen("INSERT INTO AllgEinstellungen (AllgEinstNr, AllgEinstWert) VALUES (385, 'kurz')")
+        con.abfrageAusführen("ALTER TABLE AllgEinstellungen ALTER COLUMN AllgEinstWert Text(255)")
+        con.abfrageAusführen("SELECT * FROM AllgEinstellungen").Rows(0)("AllgEinstWert") = lang
+        Assert.True(con.update())
+        Dim gelesen As New DataTable
+        gelesen.Load(New JetOleDb.OleDbCommand("SELECT * FROM AllgEinstellungen", con.OLEconnection).ExecuteReader())
+        Assert.Equal({"385", lang, "Text"}, gelesen.Rows(0).ItemArray.Select(Function(w) CStr(w)))
+        Assert.Equal(1L, Wert("SELECT count(*) FROM sqlite_master WHERE name = 'AllgEinstellungen.Wert'"))
     End Sub
 
     <Fact>

@@ -148,12 +148,14 @@ Public Class WertsicherungTests
         Assert.Equal({"00002;" & alt.ToString("MM.yyyy")}, Gedruckt("AndererMonatsstatus", "ObjNr", "ObjHvStatusDatum"))
     End Sub
 
-    ' Die Verständigung nach der Verarbeitung: ein Brief je Einheit mit altem und neuem Betrag und der neuen Bruttosumme,
-    ' gedruckt und als PDF der Einheit abgelegt.
+    ' Die Verständigung nach der Verarbeitung, beim zweiten Öffnen (das erste legt den Text der Dauerrechnung an, länger als
+    ' die ursprünglichen 50 Zeichen): ein Brief je Einheit mit altem und neuem Betrag und der neuen Bruttosumme, gedruckt
+    ' und als PDF der Einheit abgelegt.
     <Fact>
     Public Sub Verstaendigung_BriefJeEinheit()
         Verarbeiten(True)
         Sql("UPDATE AllgEinstellungen SET AllgEinstWert = '" & ordner & "' WHERE AllgEinstNr = 665")
+        Öffnen(New frmVerständigung).Close()
         Dim verst = Öffnen(New frmVerständigung)
         Feld(Of TextBox)(verst, "txtVon0").Text = "1"
         Drucken(verst, "DruckStarten")
