@@ -206,8 +206,8 @@ Public Class SubBestandnehmerTablesCollector
         _tablesAndFilters.Add("SubBeWertsDaten", _subBestandnehmer.SetFilter("SubBeWs"))
     End Sub
     Private Sub Vorschreibungen()
-        ' SubVorschreibungen are kept per unit (update 58 drops SubVoPoSubBnNr), so the unit's filter selects them.
-        _tablesAndFilters.Add("SubVorschreibungen", New Bestandseinheit(_subBestandnehmer.ObjNr, _subBestandnehmer.BeNr).SetFilter("SubVoPo"))
+        ' SubVorschreibungen are kept per unit (update 58 drops SubVoPoSubBnNr): they go with the unit (SubBnNr 0), not with one sub-tenant.
+        If _subBestandnehmer.SubBnNr = 0 Then _tablesAndFilters.Add("SubVorschreibungen", _subBestandnehmer.SetFilter("SubVoPo"))
     End Sub
     Private Sub WertsicherungsBriefe2()
         _tablesAndFilters.Add("SubBeWertsBriefe2", _subBestandnehmer.SetFilter("SubIv2"))

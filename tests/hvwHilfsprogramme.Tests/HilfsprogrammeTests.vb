@@ -138,6 +138,7 @@ Public Class HilfsprogrammeTests
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 2, 'Gasse 1')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')",
+            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum) VALUES (1, 1, 1, 100, #1/1/2024#)",
             "INSERT INTO ObjLoeschung (LoeObjNr, LoeBeNr, LoeDatum, LoeKz) VALUES (1, 1, #1/2/2024#, 'HE')")
         Using frm = Öffnen(New frmBeLöschen)
             Eingeben(frm, "inpObjNr", "1")
@@ -148,6 +149,7 @@ Public Class HilfsprogrammeTests
         Assert.Equal("2", Wert("SELECT BeBeNr FROM BestandseinheitsDaten"))
         Assert.Equal("Berger", Wert("SELECT BnName FROM BestandnehmerDaten"))
         Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten", rest))
+        Assert.Equal("100", Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen", rest))
         Using frm = Öffnen(New frmBeWiederherstellen)
             Dim grid = CType(Feld(frm, "gridGeloeschteObjekte"), DataGridView)
             grid.ClearSelection()
@@ -212,7 +214,7 @@ Public Class HilfsprogrammeTests
         Assert.Equal("1|1|BN", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
     End Sub
 
-    ' Only the sub-tenant's data leaves the client database, with the sub-tenant charges of its unit.
+    ' Only the sub-tenant's data leaves the client database; the sub-tenant charges of its unit stay for the one that remains.
     <Fact>
     Public Sub SubBestandnehmer_Loeschen()
         Dim rest = Restore()
@@ -221,8 +223,7 @@ Public Class HilfsprogrammeTests
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
             "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 1, 'Klein')",
             "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName) VALUES (1, 1, 2, 'Lang')",
-            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum) VALUES (1, 1, 1, 100, #1/1/2024#)",
-            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum) VALUES (1, 2, 1, 200, #1/1/2024#)")
+            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum) VALUES (1, 1, 1, 100, #1/1/2024#)")
         Using frm = Öffnen(New frmSubBnLöschen)
             Eingeben(frm, "inpObjNr", "1")
             Eingeben(frm, "inpBeNr", "1")
@@ -234,8 +235,8 @@ Public Class HilfsprogrammeTests
         Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten"))
         Assert.Equal("Klein", Wert("SELECT SubBnName FROM SubBestandnehmerDaten", rest))
         Assert.Equal("1|1|SUBBN", Wert("SELECT LoeObjNr, LoeBeNr, LoeKz FROM ObjLoeschung"))
-        Assert.Equal("200", Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen"))
-        Assert.Equal("100", Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen", rest))
+        Assert.Equal("100", Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen"))
+        Assert.Null(Wert("SELECT SubVoPoBetrag FROM SubVorschreibungen", rest))
         Assert.Equal({"Sicherheitsfrage"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
     ' All bookings of the journal in the booking year go (object, tenant and owner bookings); the journal is marked
