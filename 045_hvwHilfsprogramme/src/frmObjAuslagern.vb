@@ -1783,14 +1783,9 @@ Public Class frmObjAuslagern
             HvDbDrivePathName = ExtObjCon.pfad
             HvDbDrivePathNameNeu = IntObjCon.pfad
 
-            ' Strips the file name. Reversing puts the last "\" first, Mid drops everything up to
-            ' and including it, and reversing again leaves the folder. Example:
-            ' "D:\Daten\Mand01.mdb" gives "D:\Daten" and then "D:\Daten\HV00.mdb". If the path has
-            ' no "\", InStr returns 0 and the whole path is kept, with "\HV00.mdb" appended.
-            HvDbDrivePathNameAllg = StrReverse(HvDbDrivePathName)
-            HvDbDrivePathNameAllg = Mid(HvDbDrivePathNameAllg, InStr(HvDbDrivePathNameAllg, "\") + 1)
-            HvDbDrivePathNameAllg = StrReverse(HvDbDrivePathNameAllg)
-            HvDbDrivePathNameAllg = HvDbDrivePathNameAllg & "\HV00.mdb"
+            ' The hv00.mdb in the external file's folder. Example: "D:\Daten\Mand01.mdb" gives
+            ' "D:\Daten\hv00.mdb".
+            HvDbDrivePathNameAllg = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(HvDbDrivePathName), "hv00.mdb")
 
             HvDbDrivePathNameAllgNeu = Info.HvDbPfadAllg
 
@@ -1856,10 +1851,7 @@ Public Class frmObjAuslagern
 
             ' Same folder derivation as in Auslagern, here applied to the external file, which is
             ' the source on the return trip.
-            HvDbDrivePathNameAllgNeu = StrReverse(HvDbDrivePathNameNeu)
-            HvDbDrivePathNameAllgNeu = Mid(HvDbDrivePathNameAllgNeu, InStr(HvDbDrivePathNameAllgNeu, "\") + 1)
-            HvDbDrivePathNameAllgNeu = StrReverse(HvDbDrivePathNameAllgNeu)
-            HvDbDrivePathNameAllgNeu = HvDbDrivePathNameAllgNeu & "\HV00.mdb"
+            HvDbDrivePathNameAllgNeu = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(HvDbDrivePathNameNeu), "hv00.mdb")
 
             HvDbDrivePathNameAllg = Info.HvDbPfadAllg
             Dbs = New hvwDBCon.hvwDBConNET

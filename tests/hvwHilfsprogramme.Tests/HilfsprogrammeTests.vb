@@ -510,22 +510,25 @@ Public Class HilfsprogrammeTests
             Assert.Equal({"Dateikopf|Anzahl|3|2", "Berger|IBAN|AT611904300234573202|Prüfziffer falsch"}, liste.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
         End Using
     End Sub
-    ' The chosen object goes with its tenants into the external client database (beside it its HV00.mdb) and is
-    ' locked here.
+    ' The chosen object goes with its tenants into the external client database (beside it its hv00.mdb; the path as
+    ' the file dialog gives it) and is locked here; played back, it is free here again.
     <Fact>
-    Public Sub Objekt_Auslagern()
+    Public Sub Objekt_AuslagernUndRueckspielen()
         Dim extern = Datenordner.Anlegen()
-        File.Copy(Path.Combine(extern, "hv00.mdb"), Path.Combine(extern, "HV00.mdb"))
         Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjHvStatusDatum, ObjAuslSperr) VALUES (1, 'Gasse 1', #4/1/2024#, 0)",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')")
         Using frm = Öffnen(New frmObjAuslagern)
-            Eingeben(frm, "inpExterneDB", extern & "\hv01.mdb")
+            Eingeben(frm, "inpExterneDB", Path.Combine(extern, "hv01.mdb"))
             CType(Feld(frm, "grdIntern"), DataGridView).Rows(0).Selected = True
             CType(Feld(frm, "cmdAuslagern"), Button).PerformClick()
+            Assert.Equal("Gasse 1|0", Wert("SELECT ObjAnschrift, ObjAuslSperr FROM ObjDaten", extern & "\hv01.mdb"))
+            Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten", extern & "\hv01.mdb"))
+            Assert.Equal("1", Wert("SELECT ObjAuslSperr FROM ObjDaten"))
+            Sql("UPDATE BestandnehmerDaten SET BnName = 'Gelöscht'")
+            CType(Feld(frm, "grdExtern"), DataGridView).Rows(0).Selected = True
+            CType(Feld(frm, "cndRueckspielen"), Button).PerformClick()
         End Using
-        Assert.Equal("Gasse 1|0", Wert("SELECT ObjAnschrift, ObjAuslSperr FROM ObjDaten", extern & "\hv01.mdb"))
-        Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten", extern & "\hv01.mdb"))
-        Assert.Equal("1", Wert("SELECT ObjAuslSperr FROM ObjDaten"))
+        Assert.Equal("Huber|0", Wert("SELECT BnName, ObjAuslSperr FROM BestandnehmerDaten, ObjDaten"))
         Assert.Empty(meldungen)
     End Sub
     ' Deleting a settlement journal makes its results bookable again; deleting a collection journal makes its data
