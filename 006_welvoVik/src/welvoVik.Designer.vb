@@ -169,7 +169,7 @@ Partial Class welvoVik
         lblLöhneAngestellte = Daneben(inpMandKonto11, New Label With {.Name = "lblLöhneAngestellte", .AutoSize = True})
 
         For i As Integer = 1 To 20
-            Daneben(Eingabe(tabIndexBez, "Index " & i, "inpMandIndBezKurz" & i), New InputFeld.InputField With {.Name = "inpMandIndBezLang" & i, .FeldType = InputFeld.InputField.EFeldType.Text, .Width = 300})
+            Daneben(Eingabe(tabIndexBez, "Index " & i, "inpMandIndBezKurz" & i), New InputFeld.InputField With {.Name = "inpMandIndBezLang" & i, .FeldType = InputFeld.InputField.EFeldType.Text, .MaxWert = 50, .Width = 300})
         Next
 
         Controls.Add(TabControl1)
@@ -189,11 +189,11 @@ Partial Class welvoVik
     End Function
 
     Private Function Eingabe(behälter As Control, beschriftung As String, name As String, Optional typ As InputFeld.InputField.EFeldType = InputFeld.InputField.EFeldType.Text) As InputFeld.InputField
-        Return Zeile(behälter, beschriftung, New InputFeld.InputField With {.Name = name, .FeldType = typ, .AnzDezimalzahlen = If(typ = InputFeld.InputField.EFeldType.Betrag, 2, 0), .Width = 250})
+        Return Zeile(behälter, beschriftung, New InputFeld.InputField With {.Name = name, .FeldType = typ, .AnzDezimalzahlen = If(typ = InputFeld.InputField.EFeldType.Betrag, 2, 0), .MaxWert = If(typ = InputFeld.InputField.EFeldType.Betrag, 10, 80), .Width = 250})
     End Function
 
     Private Function Kurz(name As String) As InputFeld.InputField
-        Return New InputFeld.InputField With {.Name = name, .FeldType = InputFeld.InputField.EFeldType.Text, .Width = 100}
+        Return New InputFeld.InputField With {.Name = name, .FeldType = InputFeld.InputField.EFeldType.Text, .MaxWert = 20, .Width = 100}
     End Function
 
     ' Setzt das Steuerelement in die nächste freie Zeile; eine Gruppe wächst mit.

@@ -35,8 +35,8 @@ Public Class MandantenstammTests
         Return frm.Controls.Find(name, True)(0)
     End Function
 
-    ' Wie ein Benutzer: die Karteiseite wählen, ins Feld, tippen, mit Tab (am Ende der Seite Umschalt+Tab) hinaus.
-    Private Shared Sub Eingeben(frm As Form, name As String, text As String)
+    ' Wie ein Benutzer: die Karteiseite wählen, ins Feld, tippen (mit der Tastatur, wo gesagt), mit Tab (am Ende der Seite Umschalt+Tab) hinaus.
+    Private Shared Sub Eingeben(frm As Form, name As String, text As String, Optional tastatur As Boolean = False)
         Dim f = Feld(frm, name)
         Dim seite = f.Parent
         While Not TypeOf seite Is TabPage
@@ -44,7 +44,7 @@ Public Class MandantenstammTests
         End While
         CType(Feld(frm, "TabControl1"), TabControl).SelectedTab = seite
         f.Focus()
-        f.Text = text
+        If tastatur Then Tippen(frm, text) Else f.Text = text
         frm.SelectNextControl(f, True, True, True, True)
         If f.Focused Then frm.SelectNextControl(f, False, True, True, True)
     End Sub
