@@ -36,4 +36,17 @@ Public Class BeNeuanlageTests
         Eingeben(frm, "inpEzBIC", "BKAUATWW", "inpEzIBAN")
         Assert.Empty(meldungen)
     End Sub
+
+    ' The Bankleitzahl that a known BIC fills in is shown with the bank's name and stored with the bank connection.
+    <Fact>
+    Public Sub Bic_FülltBankleitzahl_DieGespeichertWird()
+        Call New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaBezeich, BaKurzBezeich, BaBIC) VALUES (12000, 'UniCredit Bank Austria', 'Bank Austria', 'BKAUATWW')")
+        Dim frm = Öffnen(New brariTo.frmBeStamm, "Be/Bn-Stamm")
+        CType(Feld(frm, "TabControl"), TabControl).SelectedIndex = 6
+        Application.DoEvents()
+        Menü(frm, "mnuBankverbAnlegen").PerformClick()
+        Eingeben(frm, "inpEzBIC", "BKAUATWW", "inpEzIBAN")
+        Assert.Equal({"12000", "Bank Austria"}, {Feld(frm, "inpEzBankltz").Text, Feld(frm, "lblBankName").Text})
+        Assert.Equal("12000,BKAUATWW", Werte("SELECT EzBankltz, EzBIC FROM BnBankVerbind"))
+    End Sub
 End Class
