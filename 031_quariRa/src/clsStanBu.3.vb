@@ -414,9 +414,9 @@ Partial Public Class clsStanBu
 			PrüfBuBeleg = Mid(BuchungsInputSatz, 18, 5)
 			PrüfBuRechNr = Mid(BuchungsInputSatz, 261, 12)
 
-			' The discount is the amount times the rate divided by 100. For example, 1000.00
-			' at 3.00 percent gives 30.00. A zero rate gives no discount.
-			SkontoBetr = IIf(PrüfSktoProz = 0, 0, Format(PrüfBuBetr * PrüfSktoProz / 100, "0.00"))
+			' The discount is the amount paid before discount (net plus VAT) times the rate divided
+			' by 100. For example, 1000.00 at 3.00 percent gives 30.00. A zero rate gives no discount.
+			SkontoBetr = IIf(PrüfSktoProz = 0, 0, Format((PrüfBuBetr + PrüfBuUstBetr) * PrüfSktoProz / 100, "0.00"))
 			' A discount with no VAT rate needs a rate from the user. Cancelling the box
 			' yields an empty string, CDec throws, and Fehler is set.
 			If SkontoBetr <> 0 And PrüfBuUstProz = 0 Then

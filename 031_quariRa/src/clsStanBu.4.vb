@@ -186,6 +186,14 @@ Partial Public Class clsStanBu
             ' main row is already stored when they run.
             If UstbuchungenZuGenerieren Then Call UstbuchungGenerieren(BuchungsInputSatz)
             If GegenbuchungenZuGenerieren Then Call GegenbuchungGenerieren(BuchungsInputSatz, SelectKoNr)
+            ' The discount that the counter booking leaves out goes to the discount account with its
+            ' VAT share, as for creditors; their counter account is the booked account.
+            If PrüfSktoProz > 0 And SkontobuchungenZuGenerieren Then
+                SkontoText80 = "Skonto, " & PrüfBuText1_lang
+                KreditorenSammelKontoNr = SelectKoNr
+                Call SkontoErtragsbuchungGenerieren(BuchungsInputSatz)
+                If SkontoMwstBetr <> 0 Then Call SkontoUstbuchungGenerieren(BuchungsInputSatz)
+            End If
 
         Catch ex As Exception
             err.ProgrammName = "clsStanBu, in SachbuchungenEchtverbuchen"

@@ -256,6 +256,17 @@ Public Class UeberweisTests
         Assert.Equal({"580000|20|4|H"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuUstBetrag, BuSH FROM ObjKanzleiBuchungen2024 WHERE BuKontoNr = '580000'"))
     End Sub
 
+    ' An object transfer at 2 %: the bank pays the invoice less the discount, which goes with its VAT share to the
+    ' discount account of setting 87.
+    <Fact>
+    Public Sub Buchen_ObjektSkontoAufSkontokonto()
+        Buchungstabelle()
+        Ueberweisung(6, 1, "UE150548.txt")
+        Sql("UPDATE Überweisungen SET UeSktoproz = 2")
+        Buchen()
+        Assert.Equal({"250000|100|0|S", "250000|2|0|H", "280000|588|0|H", "500000|500|100|S", "580000|10|2|H"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuUstBetrag, BuSH FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr, BuSH DESC"))
+    End Sub
+
     <Fact>
     Public Sub Ausgabe_SchreibtDatentraegerUndSepaDateiUndMarkiertDieUeberweisungen()
         Ueberweisung(1)
