@@ -144,7 +144,6 @@ Partial Public Class frmÜberweis
                     ' Back-calculates the percentage from the amount, e.g. 25 / (1000 / 100) =
                     ' 2.50; UeSktoKz = 1 marks the row as amount-based.
                     RechnungsBetrag = (CDec(inpUeSktoProz.Text) * -1) / RechnungsBetrag
-                    RechnungsBetrag = Math.Round(RechnungsBetrag, 2)
                     UeData.Rows(DataPositionUe).Item("UeSktoProz") = RechnungsBetrag
                 Else
 
