@@ -52,17 +52,15 @@ Public Class frmObjSchlüsselListe
         ObjSchlData.Columns.Add("SchlPosBezeichnung")
         ObjSchlData.Columns.Add("SchlSummeBerechnet")
 
-        Me.grdObjSchlDaten.DataSource = ObjSchlData
-
-        ' With no keys, the grid stays bound to the empty table, and the column mapping and hiding
-        ' are skipped.
-        If ObjSchlData.Rows.Count = 0 Then
-            Exit Sub
-        End If
-
         Me.colSchlüssel.DataPropertyName = "ObjSchlPos"
         Me.colSchlBezeichnung.DataPropertyName = "SchlPosBezeichnung"
         Me.colSchlSumme.DataPropertyName = "SchlSummeBerechnet"
+        Me.grdObjSchlDaten.DataSource = ObjSchlData
+
+        ' With no keys, the grid stays bound to the empty table, and the hiding is skipped.
+        If ObjSchlData.Rows.Count = 0 Then
+            Exit Sub
+        End If
 
         ' This hides every column generated from the table. Only columns whose name contains "col"
         ' stay visible, and the designer columns do.

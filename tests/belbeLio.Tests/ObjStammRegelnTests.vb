@@ -176,4 +176,31 @@ Partial Public Class ObjStammTests
             Assert.Equal("1|1|0", Zeile("SELECT ObjSchlPos, ObjSchlSchlNr, ObjSchlSumme FROM ObjSchlDaten WHERE ObjSchlObjNr = 7"))
         End Using
     End Sub
+
+    ' Items take the key picked in the object's key list: when added ("Postenzeile hinzufügen") and through the Auswahlhilfe.
+    <Fact>
+    Public Sub Posten_SchluesselAusDerSchluesselliste()
+        Daten()
+        Sql("INSERT INTO AllgSchluesselDaten (SchlNummer, SchlKurzBezeich, SchlLangBezeich, SchlAbDatum, SchlBisDatum) VALUES (2, 'ANT', 'Anteile', '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
+            "INSERT INTO ObjSchlDaten (ObjSchlObjNr, ObjSchlPos, ObjSchlSchlNr, ObjSchlAbDatum, ObjSchlBisDatum, ObjSchlSumme, ObjSchlAutoNeuKalk, ObjSchlAltVonSchlüssel, ObjSchlAltKalkArt, ObjSchlAltBetrag) VALUES (1, 2, 2, '2020-01-01 00:00:00', '2099-12-31 00:00:00', 0, 0, 0, 0, 0)",
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoBezeichnung, PoMwstProz, PoVarKz, PoArtKennz, PoAbDatum, PoBisDatum) VALUES (2, 'BK', 'Betriebskosten', 10, 0, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00')")
+        Dim wählen = Function(liste As String, zeile As Integer) CType(Sub(f As Form)
+                                                                           Grid(f, liste).CurrentCell = Grid(f, liste).Rows(zeile).Cells(0)
+                                                                           CType(Feld(f, "cmdOK"), Button).PerformClick()
+                                                                       End Sub, Action(Of Form))
+        Using frm = Öffnen()
+            Registerkarte(frm, "TabPage3")
+            dialoge("frmPostenListe") = wählen("grdBlkPos", 1)
+            dialoge("frmObjSchlüsselListe") = wählen("grdObjSchlDaten", 0)
+            Knopf(frm, "tsVorschreibung", "tsVoPostenHinzu").PerformClick()
+            Assert.Equal("1", Zeile("SELECT ObjPoSchlPos FROM ObjEntgPoDaten WHERE ObjPoNr = 2"))
+            Dim grd = Grid(frm, "grdObjVorschr")
+            grd.CurrentCell = grd.Rows(1).Cells("colPoNr")
+            dialoge("frmObjSchlüsselListe") = wählen("grdObjSchlDaten", 1)
+            Knopf(frm, "tsVorschreibung", "tsVoAuswahlHilfe").PerformClick()
+            Assert.True(meldungen.Count = 0, String.Join(vbLf, meldungen))
+            Assert.Equal("1|1 / 2|2", Werte("SELECT ObjPoNr, ObjPoSchlPos FROM ObjEntgPoDaten ORDER BY ObjPoNr"))
+            Assert.Equal("2 - ANT", grd.Rows(1).Cells("colPoSchlPos").Value & " - " & grd.Rows(1).Cells("colPoSchlBez").Value)
+        End Using
+    End Sub
 End Class
