@@ -208,6 +208,7 @@ Partial Public Class frmObjStamm
          DataPosition = 0
          DataBindingSetzen()
 
+         BuildgrdHeizlieferTable()
 
          'Eingabefelder aktivieren oder nicht
          If OoData.Rows.Count > 0 Then
@@ -221,8 +222,8 @@ Partial Public Class frmObjStamm
 
 
          ' MandData must hold at least one row by now. If it is empty, Rows(0) throws, the Catch
-         ' reports it, and nothing below runs: read-only locking, call lists, heating-supplier
-         ' grid and the grid handlers are all skipped.
+         ' reports it, and nothing below runs: read-only locking, call lists and the grid handlers
+         ' are all skipped.
          AllgMonatsstatus = CDate(MandData.Rows(0).Item("MandMonStatusDatum"))
          ' Shows the general month status as a two-digit month, a dot and a four-digit year.
          lblMonatsstatusAllg.Text = Format(AllgMonatsstatus, "MM.yyyy")
@@ -255,8 +256,6 @@ Partial Public Class frmObjStamm
 
          ' Wenn keine Anrufliste vorhanden, dann aussublenden
          CheckAnruflisten()
-
-         BuildgrdHeizlieferTable()
 
          lblObjSchlErklärung.Text = "Wenn Sie dem Objekt neue Schlüssel hinzufügen wollen, dann klicken Sie auf " &
             "die Auswahl ""Hinzufügen einer Schlüsselzeile"", erweitern die Zeilen um eine neue Schlüsselzeile und " &

@@ -203,4 +203,17 @@ Partial Public Class ObjStammTests
             Assert.Equal("2 - ANT", grd.Rows(1).Cells("colPoSchlPos").Value & " - " & grd.Rows(1).Cells("colPoSchlBez").Value)
         End Using
     End Sub
+
+    ' A heating supplier added in the object master is shown again when the object is opened next time.
+    <Fact>
+    Public Sub Heizlieferant_ObjektMitLieferantOeffnen()
+        Using frm = Öffnen()
+            Knopf(frm, "tsHeizkosten", "tsNeuerHeizlieferant").PerformClick()
+        End Using
+        Using frm = Öffnen()
+            Assert.True(meldungen.Count = 0, String.Join(vbLf, meldungen))
+            Dim zeile = Grid(frm, "grdHeizlieferanten").Rows(0)
+            Assert.Equal("Techem|01.03.2024|31.12.2099", String.Join("|", zeile.Cells("colFirmenname").Value, zeile.Cells("colBeginnDatum").Value, zeile.Cells("colEndeDatum").Value))
+        End Using
+    End Sub
 End Class
