@@ -131,6 +131,14 @@ Partial Public Class frmAuftragNEUTEST
         lblAdAnschrift.Text = If(adrNr < 0, "***Adressat nicht gefunden***", funktionen.getAdresse(adrNr, Info, False, False))
     End Sub
 
+    ''' <summary>Zeigt nur die Nummernfelder der gewählten Buchungsart (sie liegen übereinander), so gehen Tab und Enter nur durch diese.</summary>
+    Private Sub cmbAfBuchungsArt_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbAfBuchungsArt.SelectedIndexChanged
+        inpDeKontoNr.Visible = cmbAfBuchungsArt.SelectedIndex = 0
+        inpHeNr.Visible = cmbAfBuchungsArt.SelectedIndex = 1
+        inpBeAusw.Visible = cmbAfBuchungsArt.SelectedIndex = 2
+        inpBnAusw.Visible = inpBeAusw.Visible
+    End Sub
+
     ''' <summary>Die Adressnummer des Kunden laut Buchungsart und Nummernfeldern (-1: nicht gefunden); beim Bestandnehmer auch sein Mwst-Satz.</summary>
     Private Function KundenAdresse() As Integer
         Dim obj As Integer = Val(inpObjnr.Text)

@@ -87,14 +87,15 @@ Public Class NorsaRiaTests
             "INSERT INTO AbDaten VALUES (1, 1, 1, 1, 'W1', 3, 3, 100, 60, 'Filter getauscht', '', 0)")
     End Sub
 
-    ' Ein Auftrag wird angelegt, bekommt Kunde und Position und wird mit Summe gespeichert.
+    ' Ein Auftrag wird angelegt, bekommt Kunde (im Objektfeld 12, 1 und 1 mit Enter getippt) und Position und wird mit Summe gespeichert.
     <Fact>
     Public Sub AuftragErfassen_KundePositionUndSumme()
         Using frm = Öffnen(New frmAuftragNEUTEST)
             frm.tscmdNeu.PerformClick()
             CType(Feld(frm, "cmbAfBuchungsArt"), ComboBox).SelectedIndex = 2
-            For Each f In {"inpObjnr=12", "inpBeAusw=1", "inpBnAusw=1"}
-                Feld(frm, f.Split("="c)(0)).Text = f.Split("="c)(1)
+            Feld(frm, "inpObjnr").Focus()
+            For Each nr In {"12", "1", "1"}
+                Tippen(frm, nr & vbCr)
             Next
             Dim menü = CType(Feld(frm, "MenuStrip"), MenuStrip)
             menü.Items("tsKurztext").Text = "Wartung"
@@ -106,6 +107,25 @@ Public Class NorsaRiaTests
         End Using
         Assert.Equal({"1/2/00012000101/300/1/1"}, Zeilen("SELECT AfAuftrNr, AfBuchungsArt, AfAdKeyNr, AfAbSummenpreis, AfAbAnzEcht, AfAdrNr FROM AfDaten"))
         Assert.Equal({"1/1/W1/3/100"}, Zeilen("SELECT AbAuftrNr, AbFortlNr, AbArtikelNr, AbLieferArtikelMenge, AbArtikelPreis FROM AbDaten"))
+    End Sub
+
+    ' Hauseigentümerbuchung gewählt, mit Tab weiter und 12, 1 mit Enter getippt: der Auftrag geht an den Hauseigentümer 12/1.
+    <Fact>
+    Public Sub AuftragErfassen_HauseigentümerMitTabUndEnter()
+        Sql("INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, AdrNr) VALUES (12, 1, 'Maier', 1)")
+        Using frm = Öffnen(New frmAuftragNEUTEST)
+            frm.tscmdNeu.PerformClick()
+            Dim buchungsart = CType(Feld(frm, "cmbAfBuchungsArt"), ComboBox)
+            buchungsart.Focus()
+            buchungsart.SelectedIndex = 1
+            Drücken(frm, Keys.Tab)
+            For Each nr In {"12", "1"}
+                Tippen(frm, nr & vbCr)
+            Next
+            frm.tscmdSpeichern.PerformClick()
+            Assert.Contains("Maier", Feld(frm, "lblAdAnschrift").Text)
+        End Using
+        Assert.Equal({"1/000120001/1"}, Zeilen("SELECT AfBuchungsArt, AfAdKeyNr, AfAdrNr FROM AfDaten"))
     End Sub
 
     ' Die Faktura bekommt die nächste Rechnungsnummer und das Rechnungsdatum; Positionen mit Ust aus dem Erlöskonto.
