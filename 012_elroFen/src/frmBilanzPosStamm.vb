@@ -1171,9 +1171,8 @@ Public Class frmBilanzPosStamm
         Try
 
             ' EndCurrentEdit pushes the pending edit from the bound inpBilPosText into the current
-            ' row (under Mono it doesn't: the field writes it first). Without it, the last typed
-            ' text would still be in the edit and PosCon.update would not write it.
-            inpBilPosText.DataBindings("Text").WriteValue()
+            ' row. Without it, the last typed text would still be in the edit and PosCon.update
+            ' would not write it.
             Me.BindingContext.Item(PosData).EndCurrentEdit()
             PosCon.update()
 

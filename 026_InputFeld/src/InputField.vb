@@ -153,6 +153,8 @@ Public Overrides Property Text() As String
 
         Catch ex As Exception
 
+        Finally
+            vonBindung = False
         End Try
     End Set
 End Property
@@ -454,25 +456,49 @@ Public Property BearbNummer() As Integer
 
     End Sub
     Private alreadyFocused As Boolean
-    Protected Overrides Sub OnLeave(e As EventArgs)
-        ' The forms save in their Leave handlers through EndCurrentEdit, which under Mono does not
-        ' take the typed value into the row first (as .NET does): write it before Leave is raised.
-        ' A value the column can't take stays in the field, as with .NET's validation.
-        ' Mono's Binding reads no thousands separators ("100.000,00"): such a number is written as .NET would.
+
+    ' Under Mono, EndCurrentEdit takes nothing from the bound controls (.NET takes what they show), and the Binding
+    ' reads no thousands separators ("1.200,00"), so its validation keeps the focus in the field. Each binding of the
+    ' field reads numbers as .NET does, and what the field shows, typed or put there by the form's code, is written to
+    ' the row at once; the value that the binding itself puts into the field (vonBindung) is not written back.
+    ' A value the column can't take stays in the field, as with .NET's validation.
+    Private vonBindung As Boolean
+    Public Sub New()
+        InitializeComponent()
+        AddHandler DataBindings.CollectionChanged, AddressOf Bindung_Hinzugefügt
+    End Sub
+
+    Private Sub Bindung_Hinzugefügt(sender As Object, e As System.ComponentModel.CollectionChangeEventArgs)
+        Dim b = TryCast(e.Element, Binding)
+        If e.Action <> System.ComponentModel.CollectionChangeAction.Add OrElse b Is Nothing OrElse b.PropertyName <> "Text" Then Exit Sub
+        AddHandler b.Format, Sub() vonBindung = True
+        AddHandler b.Parse, AddressOf Bindung_Parse
+    End Sub
+
+    Private Sub Bindung_Parse(sender As Object, e As ConvertEventArgs)
+        Dim typ = If(Nullable.GetUnderlyingType(e.DesiredType), e.DesiredType)
+        Dim zahl As Decimal
+        If Type.GetTypeCode(typ) >= TypeCode.SByte AndAlso Type.GetTypeCode(typ) <= TypeCode.Decimal AndAlso
+                Decimal.TryParse(CStr(e.Value), NumberStyles.Number, CultureInfo.CurrentCulture, zahl) Then
+            e.Value = Convert.ChangeType(zahl, typ)
+        End If
+    End Sub
+
+    Private Sub WertSchreiben()
         For Each b As Binding In DataBindings
             Try
                 b.WriteValue()
             Catch ex As Exception
-                Dim zahl As Decimal
-                If Decimal.TryParse(Text, Globalization.NumberStyles.Number, Globalization.CultureInfo.CurrentCulture, zahl) Then
-                    Try
-                        Dim feld = b.BindingManagerBase.GetItemProperties()(b.BindingMemberInfo.BindingField)
-                        feld.SetValue(b.BindingManagerBase.Current, Convert.ChangeType(zahl, If(Nullable.GetUnderlyingType(feld.PropertyType), feld.PropertyType)))
-                    Catch
-                    End Try
-                End If
             End Try
         Next
+    End Sub
+
+    Protected Overrides Sub OnTextChanged(e As EventArgs)
+        If Not vonBindung Then WertSchreiben()
+        MyBase.OnTextChanged(e)
+    End Sub
+
+    Protected Overrides Sub OnLeave(e As EventArgs)
         MyBase.OnLeave(e)
         alreadyFocused = False
     End Sub

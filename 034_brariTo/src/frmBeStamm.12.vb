@@ -183,9 +183,6 @@ Partial Public Class frmBeStamm
         inpEzBankltz.Text = Banken(bankDatenIndex).BankLeitz.ToString()
         inpEzBIC.Text = Banken(bankDatenIndex).BICCode
         lblBankName.Text = Banken(bankDatenIndex).BankKurzBez
-        ' Mono's EndCurrentEdit takes no value that code put into a field: the bank found is written to the row as well.
-        inpEzBankltz.DataBindings("Text").WriteValue()
-        inpEzBIC.DataBindings("Text").WriteValue()
     End Sub
 
     Private Sub cmbBnVorschreibArtSymbol_KeyPress(sender As Object, e As KeyPressEventArgs) Handles cmbBnVorschreibArtSymbol.KeyPress

@@ -106,7 +106,6 @@ Partial Public Class frmBeStamm
     ''' </summary>
     Private Sub inpBeAnschrift_TextChanged(sender As Object, e As EventArgs) Handles inpBeStrasse.TextChanged, inpBePlz.TextChanged, inpBeOrt.TextChanged
         If Not FormGeladen Or InWechsel Or CType(sender, Control).DataBindings("Text") Is Nothing Then Exit Sub
-        CType(sender, Control).DataBindings("Text").WriteValue()
         FillAnschriftTable()
     End Sub
 

@@ -109,7 +109,6 @@ Partial Public Class frmObjStamm
         frmAuswahlHilfeKonten.Dispose()
         If imGrid OrElse KtoNummerAuwswahl = "" OrElse fokusiertesKontenInputfeld Is Nothing Then Exit Sub
         fokusiertesKontenInputfeld.Text = KtoNummerAuwswahl
-        fokusiertesKontenInputfeld.DataBindings(0).WriteValue()
         KontoDatenSpeichern(fokusiertesKontenInputfeld, EventArgs.Empty)
     End Sub
 

@@ -48,5 +48,9 @@ Public Class BeNeuanlageTests
         Eingeben(frm, "inpEzBIC", "BKAUATWW", "inpEzIBAN")
         Assert.Equal({"12000", "Bank Austria"}, {Feld(frm, "inpEzBankltz").Text, Feld(frm, "lblBankName").Text})
         Assert.Equal("12000,BKAUATWW", Werte("SELECT EzBankltz, EzBIC FROM BnBankVerbind"))
+        ' An unknown BIC typed over it clears the bank, and the connection is stored as the form then shows it.
+        Eingeben(frm, "inpEzBIC", "XXXXATWW", "inpEzIBAN")
+        Assert.Equal({"0", "", ""}, {Feld(frm, "inpEzBankltz").Text, Feld(frm, "inpEzBIC").Text, Feld(frm, "lblBankName").Text})
+        Assert.Equal("0,", Werte("SELECT EzBankltz, EzBIC FROM BnBankVerbind"))
     End Sub
 End Class

@@ -32,6 +32,24 @@ Public Class BeStammTests
         Assert.Empty(meldungen)
     End Sub
 
+    ' A deposit of 1.000 or more, typed with its thousands separator and left with Tab, or shown so and clicked into
+    ' and out of again, is stored and lets the focus go.
+    <Fact>
+    Public Sub Kaution_MitTausenderpunktGespeichertUndFokusGeht()
+        Dim frm = Stamm()
+        Tab(frm, 4)
+        Dim kaution = Feld(frm, "inpBnKautionBetrag")
+        kaution.Focus()
+        Tippen(frm, "1.500,00")
+        Drücken(frm, Keys.Tab)
+        Assert.False(kaution.Focused)
+        kaution.Focus()
+        Feld(frm, "inpBnKautionDatum").Focus()
+        Application.DoEvents()
+        Assert.False(kaution.Focused)
+        Assert.Equal("1500", Werte("SELECT BnKautionBetrag FROM BestandnehmerDaten WHERE BnBeNr = 3 AND BnBnNr = 1"))
+    End Sub
+
     ' Paging moves to the next unit; a unit number that does not exist restores the last valid one.
     <Fact>
     Public Sub Blättern_UndSuche_UngültigeNummerStelltZurück()

@@ -74,13 +74,16 @@ Public Class BaStammTests
         Return db.abfrageAusführen(sql).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
     End Function
 
+    ' Speichern in the tool strip, which leaves the focus in the field just typed into, stores that field too.
     <Fact>
     Public Sub Buchungstext_NeuAnlegenUndTextSpeichern()
         Using frm = Öffnen(New frmTeStamm)
             Antworten(frm.tscmdNeu, "7")
             Eingeben(frm, "inpTeText1", "Miete")
+            Feld(frm, "inpTeText2").Focus()
+            Tippen(frm, "Hauptmietzins")
             frm.tscmdSpeichern.PerformClick()
-            Assert.Equal({"7|0|Miete|"}, Werte(mand, "SELECT TeNr, TeArt, TeText1, TeText2 FROM TeTexte"))
+            Assert.Equal({"7|0|Miete|Hauptmietzins"}, Werte(mand, "SELECT TeNr, TeArt, TeText1, TeText2 FROM TeTexte"))
         End Using
     End Sub
 

@@ -78,7 +78,8 @@ Public Class FirmenStammTests
         End Using
     End Sub
 
-    ' Ein neuer Kat-Satz gilt ab dem Ersten des eingegebenen Monats; ein Satz wird mit 150 % und 2/3 ergänzt.
+    ' Ein neuer Kat-Satz gilt ab dem Ersten des eingegebenen Monats; ein Satz wird mit 150 % und 2/3 ergänzt, die mit
+    ' dem nächsten Feld gespeichert werden.
     <Fact>
     Public Sub KatSatz_NeuAnlegenUndAbleiten()
         allg.abfrageAusführen("INSERT INTO KatSaetze (KatDatum, KatASatz) VALUES (#1/1/2020#, 3)")
@@ -89,10 +90,12 @@ Public Class FirmenStammTests
             Eingeben(frm, "inpKatASatz", "12")
             Assert.Equal({"12"}, Werte("SELECT KatASatz FROM KatSaetze WHERE KatDatum = #3/1/2024#"))
             Assert.Equal({18D, 8D}, {CDec(Feld(frm, "inpKatASatz_150").Text), CDec(Feld(frm, "inpKatASatz_2_3").Text)})
+            Eingeben(frm, "inpKatBSatz", "9")
+            Assert.Equal({"12|18|8|9"}, Werte("SELECT KatASatz, KatASatz_150, KatASatz_2_3, KatBSatz FROM KatSaetze WHERE KatDatum = #3/1/2024#"))
         End Using
     End Sub
 
-    ' Der Richtwert zeigt die Änderung in Prozent gegenüber dem vorigen Datum.
+    ' Der Richtwert zeigt die Änderung in Prozent gegenüber dem vorigen Datum und speichert sie mit dem nächsten Feld.
     <Fact>
     Public Sub Richtwert_ProzentGegenueberVorigemDatum()
         allg.abfrageAusführen("INSERT INTO Richtwerte (RichtwDatum, RichtwBetragWien) VALUES (#4/1/2022#, 5)")
@@ -101,6 +104,8 @@ Public Class FirmenStammTests
             Seite(frm, 2)
             Eingeben(frm, "inpRichtwBetragWien", "5,5")
             Assert.Equal(10D, CDec(Feld(frm, "inpRichtwProzentWien").Text))
+            Eingeben(frm, "inpRichtwBetragNOe", "6")
+            Assert.Equal({"5,5|10|6"}, Werte("SELECT RichtwBetragWien, RichtwProzentWien, RichtwBetragNOe FROM Richtwerte WHERE RichtwDatum = #4/1/2023#"))
         End Using
     End Sub
 End Class

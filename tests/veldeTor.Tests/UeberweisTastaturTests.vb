@@ -1,0 +1,16 @@
+Imports Xunit
+
+Partial Public Class UeberweisTests
+    ' An invoice of 1.000 or more typed and ended with Return is shown "1.200,00" before the focus moves on: the
+    ' focus still goes to the discount, and the transfer keeps the invoice with the discount typed there.
+    <Fact>
+    Public Sub Erfassen_TausenderbetragMitEnterGehtZumSkonto()
+        Dim frm = NeueUeberweisung()
+        Feld(frm, "inpUeRechnugsBetr").Focus()
+        Tippen(frm, "1200" & vbCr)
+        Assert.True(Feld(frm, "inpUeSktoProz").Focused)
+        Tippen(frm, "2" & vbCr)
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"1200|2"}, Zeilen("SELECT UeBetrag, UeSktoproz FROM Überweisungen"))
+    End Sub
+End Class
