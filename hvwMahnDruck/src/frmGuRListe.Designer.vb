@@ -31,6 +31,7 @@ Partial Class frmGuRListe
         '
         Me.inpStichtag.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpStichtag.Location = New System.Drawing.Point(140, 187)
+        Me.inpStichtag.MaxWert = 10.0R
         Me.inpStichtag.Name = "inpStichtag"
         Me.inpStichtag.Size = New System.Drawing.Size(80, 20)
         '

@@ -34,6 +34,7 @@ Partial Class frmMahnDruck
         '
         Me.inpMahndatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpMahndatum.Location = New System.Drawing.Point(140, 187)
+        Me.inpMahndatum.MaxWert = 10.0R
         Me.inpMahndatum.Name = "inpMahndatum"
         Me.inpMahndatum.Size = New System.Drawing.Size(80, 20)
         '
@@ -50,6 +51,7 @@ Partial Class frmMahnDruck
         Me.inpMindestbetrag.AnzDezimalzahlen = 2
         Me.inpMindestbetrag.KeinMinus = True
         Me.inpMindestbetrag.Location = New System.Drawing.Point(140, 212)
+        Me.inpMindestbetrag.MaxWert = 10.0R
         Me.inpMindestbetrag.Name = "inpMindestbetrag"
         Me.inpMindestbetrag.Size = New System.Drawing.Size(80, 20)
         '
