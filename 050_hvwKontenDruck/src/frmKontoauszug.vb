@@ -18,8 +18,8 @@ Public Class frmKontoauszug
     ' Column prefix of the booking table: Db, Kb or Hb.
     Private ReadOnly p As String
     Friend WithEvents BeAuswahl As New AuswahlObjBeBn.Auswahl With {.Name = "BeAuswahl", .Location = New Point(12, 66)}
-    Friend WithEvents inpDatumAb As New InputFeld.InputField With {.Name = "inpDatumAb", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .Location = New Point(190, 200)}
-    Friend WithEvents inpDatumBis As New InputFeld.InputField With {.Name = "inpDatumBis", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .Location = New Point(190, 228)}
+    Friend WithEvents inpDatumAb As New InputFeld.InputField With {.Name = "inpDatumAb", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .MaxWert = 10, .Location = New Point(190, 200)}
+    Friend WithEvents inpDatumBis As New InputFeld.InputField With {.Name = "inpDatumBis", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .MaxWert = 10, .Location = New Point(190, 228)}
     Friend WithEvents DruckStarten As New Button With {.Name = "DruckStarten", .Text = "Verarbeitung starten", .Location = New Point(12, 264), .Width = 180}
     Friend WithEvents lblProgress As New Label With {.Name = "lblProgress", .Text = "Warte auf Auswahl...", .Location = New Point(200, 268), .AutoSize = True}
     Private ÜbergabeTabelle, BuchungsTabelle As DataTable
