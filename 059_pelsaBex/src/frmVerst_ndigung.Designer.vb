@@ -41,6 +41,7 @@ Partial Class frmVerständigung
         '
         Me.inpAuswertDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
         Me.inpAuswertDatum.Location = New System.Drawing.Point(130, 162)
+        Me.inpAuswertDatum.MaxWert = 10.0R
         Me.inpAuswertDatum.Name = "inpAuswertDatum"
         Me.inpAuswertDatum.Size = New System.Drawing.Size(100, 20)
         Me.inpAuswertDatum.TabIndex = 1
@@ -81,6 +82,7 @@ Partial Class frmVerständigung
         '
         Me.inpTextDauerrech.FeldType = InputFeld.InputField.EFeldType.Text
         Me.inpTextDauerrech.Location = New System.Drawing.Point(12, 287)
+        Me.inpTextDauerrech.MaxWert = 200.0R
         Me.inpTextDauerrech.Name = "inpTextDauerrech"
         Me.inpTextDauerrech.Size = New System.Drawing.Size(470, 20)
         Me.inpTextDauerrech.TabIndex = 6
