@@ -5,7 +5,7 @@ Public Class frmBnHeBuchungsprüfer
     Inherits frmPrüfliste
 
     Protected ReadOnly inpBuJahr As New InputFeld.InputField With {.Name = "inpBuJahr", .FeldType = InputFeld.InputField.EFeldType.Betrag,
-        .AnzDezimalzahlen = 0, .KeinMinus = True, .KeinTausendPkt = True, .Location = New Point(100, 100), .Size = New Size(50, 20)}
+        .AnzDezimalzahlen = 0, .KeinMinus = True, .KeinTausendPkt = True, .MaxWert = 4, .Location = New Point(100, 100), .Size = New Size(50, 20)}
 
     Public Sub New()
         Controls.AddRange({New Label With {.Text = "Buchungsjahr:", .Location = New Point(12, 103), .AutoSize = True}, inpBuJahr})

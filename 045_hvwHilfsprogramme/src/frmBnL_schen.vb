@@ -8,7 +8,7 @@ Public Class frmBnLöschen
     Inherits frmDatenobjektLöschen
 
     Protected WithEvents inpBnNr As New InputFeld.InputField With {.Name = "inpBnNr", .FeldType = InputFeld.InputField.EFeldType.Betrag,
-        .AnzDezimalzahlen = 0, .KeinMinus = True, .KeinTausendPkt = True, .Location = New Point(374, 230), .Size = New Size(38, 20), .TabIndex = 100007}
+        .AnzDezimalzahlen = 0, .KeinMinus = True, .KeinTausendPkt = True, .MaxWert = 2, .Location = New Point(374, 230), .Size = New Size(38, 20), .TabIndex = 100007}
     Private _datenObjekt As IDatenObjekt
 
     Public Sub New()
