@@ -73,18 +73,21 @@ Partial Class frmZinsliste
         '
         Me.inpMonAuswahl.Enabled = False
         Me.inpMonAuswahl.FeldType = InputFeld.InputField.EFeldType.DatumMonat
+        Me.inpMonAuswahl.MaxWert = 7.0R
         Me.inpMonAuswahl.Name = "inpMonAuswahl"
         '
         'inpPeriodeVon
         '
         Me.inpPeriodeVon.Enabled = False
         Me.inpPeriodeVon.FeldType = InputFeld.InputField.EFeldType.DatumMonat
+        Me.inpPeriodeVon.MaxWert = 7.0R
         Me.inpPeriodeVon.Name = "inpPeriodeVon"
         '
         'inpPeriodeBis
         '
         Me.inpPeriodeBis.Enabled = False
         Me.inpPeriodeBis.FeldType = InputFeld.InputField.EFeldType.DatumMonat
+        Me.inpPeriodeBis.MaxWert = 7.0R
         Me.inpPeriodeBis.Name = "inpPeriodeBis"
         '
         'chkSubBn
