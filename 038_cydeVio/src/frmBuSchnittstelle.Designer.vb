@@ -48,6 +48,7 @@ Partial Class frmBuSchnittstelle
         Me.Label2.Location = New System.Drawing.Point(20, 123)
         Me.Label2.Text = "Buchungsdatum:"
         Me.inpVerbuchungsDatum.FeldType = InputFeld.InputField.EFeldType.DatumTag
+        Me.inpVerbuchungsDatum.MaxWert = New Decimal(10)
         Me.inpVerbuchungsDatum.Location = New System.Drawing.Point(160, 120)
         Me.inpVerbuchungsDatum.Name = "inpVerbuchungsDatum"
         Me.inpVerbuchungsDatum.Size = New System.Drawing.Size(80, 20)
