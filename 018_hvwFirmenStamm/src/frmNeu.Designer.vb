@@ -15,6 +15,7 @@ Partial Class frmNeu
         Me.lblDatum.Text = "Gültig ab (MM.JJJJ)"
         Me.inpDatum.FeldType = InputFeld.InputField.EFeldType.DatumMonat
         Me.inpDatum.Location = New System.Drawing.Point(130, 12)
+        Me.inpDatum.MaxWert = 7.0R
         Me.inpDatum.Name = "inpDatum"
         Me.inpDatum.Size = New System.Drawing.Size(80, 20)
         Me.inpDatum.TabIndex = 0
