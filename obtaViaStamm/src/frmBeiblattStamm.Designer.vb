@@ -72,6 +72,7 @@ Partial Class frmBeiblattStamm
         Me.inpObjLtztBeiblJahr.KeinMinus = True
         Me.inpObjLtztBeiblJahr.KeinTausendPkt = True
         Me.inpObjLtztBeiblJahr.Location = New System.Drawing.Point(230, 100)
+        Me.inpObjLtztBeiblJahr.MaxWert = 4.0R
         Me.inpObjLtztBeiblJahr.Name = "inpObjLtztBeiblJahr"
         Me.inpObjLtztBeiblJahr.Size = New System.Drawing.Size(50, 20)
         Me.inpObjLtztBeiblJahr.TabIndex = 2
