@@ -12,8 +12,8 @@ Public Class frmBkAbrBuchen
     Friend WithEvents AbrAuswahl As New AuswahlObjBeBn.Auswahl With {.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.Abrechnung, .ObjBezeichner = "AbrObjNr",
         .BeBezeichner = "AbrHeBeNr", .TabellenBezeichner = "AbrErgebnisse", .Location = New Point(12, 27), .Size = New Size(611, 128)}
     Friend WithEvents inpBuchJahr As New InputFeld.InputField With {.Name = "inpBuchJahr", .FeldType = InputFeld.InputField.EFeldType.Betrag, .AnzDezimalzahlen = 0,
-        .KeinTausendPkt = True, .Location = New Point(120, 160), .Size = New Size(60, 20)}
-    Friend WithEvents inpBuchDatum As New InputFeld.InputField With {.Name = "inpBuchDatum", .FeldType = InputFeld.InputField.EFeldType.DatumTag,
+        .KeinTausendPkt = True, .MaxWert = 4, .Location = New Point(120, 160), .Size = New Size(60, 20)}
+    Friend WithEvents inpBuchDatum As New InputFeld.InputField With {.Name = "inpBuchDatum", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .MaxWert = 10,
         .Location = New Point(120, 186), .Size = New Size(90, 20)}
     Friend WithEvents lblProgress As New Label With {.Location = New Point(12, 218), .Size = New Size(500, 13)}
     Friend WithEvents cmdStart As New Button With {.Name = "cmdStart", .Text = "Ergebnisse buchen", .Location = New Point(12, 240), .Size = New Size(140, 28)}
