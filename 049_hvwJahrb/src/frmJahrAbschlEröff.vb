@@ -11,7 +11,7 @@ Imports JetOleDb
 Public Class frmJahrAbschlEröff
     Inherits quariRa.hvwStandardForm
 
-    Friend WithEvents inpBuJahr As New InputFeld.InputField With {.Name = "inpBuJahr", .FeldType = InputFeld.InputField.EFeldType.Text, .Location = New Point(220, 60)}
+    Friend WithEvents inpBuJahr As New InputFeld.InputField With {.Name = "inpBuJahr", .FeldType = InputFeld.InputField.EFeldType.Text, .MaxWert = 4, .Location = New Point(220, 60)}
     Friend WithEvents cmdOk As New Button With {.Name = "cmdOk", .Text = "Buchungen erstellen", .Location = New Point(12, 96), .Width = 180}
     Friend WithEvents lblAnzBuchungen As New Label With {.Name = "lblAnzBuchungen", .Location = New Point(220, 100), .AutoSize = True}
     Private db As DbAccessor
