@@ -8,8 +8,8 @@ Public Class frmEinzüge
     Inherits quariRa.hvwStandardForm
 
     Friend WithEvents cmbDatei As New ComboBox With {.Name = "cmbDatei", .DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(180, 20), .Width = 250}
-    Friend WithEvents inpBuDatum As New InputFeld.InputField With {.Name = "inpBuDatum", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .Location = New Point(180, 55), .Width = 90}
-    Friend WithEvents inpBelegNr As New InputFeld.InputField With {.Name = "inpBelegNr", .FeldType = InputFeld.InputField.EFeldType.Betrag, .AnzDezimalzahlen = 0, .KeinTausendPkt = True, .Location = New Point(180, 90), .Width = 90}
+    Friend WithEvents inpBuDatum As New InputFeld.InputField With {.Name = "inpBuDatum", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .MaxWert = 10, .Location = New Point(180, 55), .Width = 90}
+    Friend WithEvents inpBelegNr As New InputFeld.InputField With {.Name = "inpBelegNr", .FeldType = InputFeld.InputField.EFeldType.Betrag, .AnzDezimalzahlen = 0, .KeinTausendPkt = True, .MaxWert = 5, .Location = New Point(180, 90), .Width = 90}
     Friend WithEvents lblProgress As New Label With {.Name = "lblProgress", .Location = New Point(20, 130), .AutoSize = True}
 
     Public Sub New()
