@@ -9,8 +9,8 @@ Public Class frmFAB
     Friend WithEvents BeAuswahl As New AuswahlObjBeBn.Auswahl With {.Name = "BeAuswahl", .Location = New Point(12, 66), .AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.Bestandnehmer,
         .ObjBezeichner = "BnObjNr", .BeBezeichner = "BnBeNr", .BnBezeichner = "BnBnNr", .OrderParamter = "ORDER BY BnObjNr, BnBeNr, BnBnNr",
         .SelectKlausel = "SELECT * FROM BestandnehmerDaten INNER JOIN BestandseinheitsDaten ON (BnObjNr = BeObjNr AND BnBeNr = BeBeNr) WHERE"}
-    Friend WithEvents inpDatumAb As New InputFeld.InputField With {.Name = "inpDatumAb", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .Location = New Point(190, 200)}
-    Friend WithEvents inpDatumBis As New InputFeld.InputField With {.Name = "inpDatumBis", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .Location = New Point(190, 228)}
+    Friend WithEvents inpDatumAb As New InputFeld.InputField With {.Name = "inpDatumAb", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .MaxWert = 10, .Location = New Point(190, 200)}
+    Friend WithEvents inpDatumBis As New InputFeld.InputField With {.Name = "inpDatumBis", .FeldType = InputFeld.InputField.EFeldType.DatumTag, .MaxWert = 10, .Location = New Point(190, 228)}
     Friend WithEvents DruckStarten As New Button With {.Name = "DruckStarten", .Text = "Verarbeitung starten", .Location = New Point(12, 264), .Width = 180}
     Private ReadOnly BbCon As New hvwDBCon.hvwDBConNET
 
