@@ -30,7 +30,7 @@ Public Class frmBuJournalDruck
 
     Private Function Feld(name As String, beschriftung As String, oben As Integer) As InputFeld.InputField
         Controls.Add(New Label With {.Text = beschriftung, .Location = New Point(20, oben + 3), .AutoSize = True})
-        Dim f As New InputFeld.InputField With {.Name = name, .FeldType = InputFeld.InputField.EFeldType.Betrag, .AnzDezimalzahlen = 0, .KeinTausendPkt = True, .Location = New Point(140, oben), .Width = 80}
+        Dim f As New InputFeld.InputField With {.Name = name, .FeldType = InputFeld.InputField.EFeldType.Betrag, .AnzDezimalzahlen = 0, .KeinTausendPkt = True, .MaxWert = 6, .Location = New Point(140, oben), .Width = 80}
         Controls.Add(f)
         Return f
     End Function
