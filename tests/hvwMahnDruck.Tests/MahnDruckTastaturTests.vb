@@ -2,7 +2,7 @@ Imports hvwMahnDruck
 Imports Xunit
 
 Partial Public Class MahnDruckTests
-    ' Mahndatum and minimum typed with the keyboard: the arrears of 300 at 15.12.2026 are dunned (the later booking not),
+    ' Mahndatum and minimum typed with the keyboard: the arrears of 300 at 14.12.2026 are dunned (the later booking not),
     ' the 20 of unit 2 stay below 25.
     <Fact>
     Public Sub Mahnungen_GetipptesMahndatumUndMindestbetrag()
@@ -10,17 +10,17 @@ Partial Public Class MahnDruckTests
         Bestandnehmer(12, 2, 1, 0, 0, "2026-12-01:S:20")
         Using frm As New frmMahnDruck
             Öffnen(frm)
-            For Each eingabe In {"inpMahndatum=15.12.2026", "inpMindestbetrag=25"}
+            For Each eingabe In {"inpMahndatum=14.12.2026", "inpMindestbetrag=25"}
                 frm.Controls.Find(eingabe.Split("="c)(0), True)(0).Focus()
                 Tippen(frm, eingabe.Split("="c)(1))
             Next
             Drucken(frm)
         End Using
         Dim druck = Gedruckt("Mahnung")
-        Assert.Contains("Mahndatum=15.12.2026", druck)
+        Assert.Contains("Mahndatum=14.12.2026", druck)
         Assert.Contains(";1;1. Mahnung;Bitte zahlen Sie;Fixteil;300;5;305;0012-0001-01 ", druck)
         Assert.DoesNotContain("0012-0002-01", druck)
-        Assert.Equal(#12/15/2026#, CDate(Feld(1, "BnLetztesMahnDatum")))
+        Assert.Equal(#12/14/2026#, CDate(Feld(1, "BnLetztesMahnDatum")))
     End Sub
 
     ' The key date takes a typed date.
@@ -30,8 +30,8 @@ Partial Public Class MahnDruckTests
             Öffnen(frm)
             Dim stichtag = frm.Controls.Find("inpStichtag", True)(0)
             stichtag.Focus()
-            Tippen(frm, "15.12.2026")
-            Assert.Equal("15.12.2026", stichtag.Text)
+            Tippen(frm, "14.12.2026")
+            Assert.Equal("14.12.2026", stichtag.Text)
         End Using
     End Sub
 End Class
