@@ -1896,13 +1896,13 @@ Public Class frmObjAuslagern
     End Sub
 
     ''' <summary>
-    ''' Rejects empty paths, missing files and the current client database. The last check is an
-    ''' exact string comparison, so a differently spelled path to the same file is not caught.
+    ''' Rejects empty paths, missing files and the current client database, compared as full paths
+    ''' (the file dialog gives "/", the program's own path "\").
     ''' </summary>
     Private Function PfadDateiExistiert(ByVal PfadMitDatei) As Boolean
         If Trim(PfadMitDatei).Length = 0 Then Return False
         If IO.File.Exists(PfadMitDatei) = False Then Return False
-        If PfadMitDatei = Info.HvDbPfadMand Then
+        If IO.Path.GetFullPath(PfadMitDatei) = IO.Path.GetFullPath(Info.HvDbPfadMand) Then
             Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es wurde die aktuelle Mandantendatenbank ausgewählt. Bitte wählen Sie eine externe Mandantendatenbank aus.", ToolTipIcon.Error)
             Return False
         End If

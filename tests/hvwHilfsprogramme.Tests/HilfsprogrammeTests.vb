@@ -531,6 +531,20 @@ Public Class HilfsprogrammeTests
         Assert.Equal("Huber|0", Wert("SELECT BnName, ObjAuslSperr FROM BestandnehmerDaten, ObjDaten"))
         Assert.Empty(meldungen)
     End Sub
+    ' The current client database chosen as the external one, as the file dialog gives its path ("/"; the program's
+    ' own path has "\"), is refused with the balloon, and Auslagern then deletes nothing here.
+    <Fact>
+    Public Sub Objekt_Auslagern_AktuelleMandantendatenbankAbgewiesen()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjHvStatusDatum, ObjAuslSperr) VALUES (1, 'Gasse 1', #4/1/2024#, 0)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')")
+        Using frm = Öffnen(New frmObjAuslagern)
+            Eingeben(frm, "inpExterneDB", Path.Combine(ordner, "hv01.mdb"))
+            Assert.Contains(Application.OpenForms.Cast(Of Form), Function(f) f.Text.StartsWith("Es wurde die aktuelle Mandantendatenbank ausgewählt."))
+            CType(Feld(frm, "grdIntern"), DataGridView).Rows(0).Selected = True
+            CType(Feld(frm, "cmdAuslagern"), Button).PerformClick()
+        End Using
+        Assert.Equal("Huber|0", Wert("SELECT BnName, ObjAuslSperr FROM BestandnehmerDaten, ObjDaten"))
+    End Sub
     ' Deleting a settlement journal makes its results bookable again; deleting a collection journal makes its data
     ' carrier bookable again; a month change journal is refused.
     <Fact>
