@@ -408,9 +408,10 @@ Partial Public Class frmEinzAusgabe
 
     ''' <summary>
     ''' Schreibt den Einzugsdatenträger (Sätze zu 120 Zeichen): je Objekt der Bankleitzahl (ObjData) einen Bestand mit Kopfsatz 00,
-    ''' je Bestandnehmer mit Einzug (BnBankVerbind, EzEinzugKz 1), der im Monat dort wohnt, den Umsatz 01 über seine
-    ''' Bruttovorschreibung des Monats mit dem Anschriftsatz 02, und den Endsatz 99 mit Anzahl und Summe. Ein Bestandnehmer
-    ''' ohne IBAN oder ohne Vorschreibung kommt in die Liste der unverarbeiteten. Der Umsatztext trägt Monat und Obj-Be-Bn,
+    ''' je Bestandnehmer mit Einzug (BnBankVerbind, EzEinzugKz 1), der im Monat dort wohnt, den Umsatz 01 über die
+    ''' Bruttovorschreibung des Monats seiner Bestandseinheit (VoPoBnNr 0, wie das Programm sie schreibt) mit dem
+    ''' Anschriftsatz 02, und den Endsatz 99 mit Anzahl und Summe. Ein Bestandnehmer ohne IBAN oder ohne Vorschreibung kommt
+    ''' in die Liste der unverarbeiteten. Der Umsatztext trägt Monat und Obj-Be-Bn,
     ''' z. B. "Miete 03.2024/00012-0003-01".
     ''' </summary>
     Private Sub DruckVerarbeitung00erDatei(dateiPfad As String)
@@ -422,7 +423,7 @@ Partial Public Class frmEinzAusgabe
             con.Open()
             For Each obj As DataRow In ObjData.Rows
                 Dim cmd As New JetOleDb.OleDbCommand("SELECT EzBeNr, EzBnNr, EzIBAN, EzBankltz, EzBankKontoNr, BnName, " &
-                    "(SELECT SUM(VoPoBetrag + (Int(((VoPoBetrag * VoPoMwstProzent / 100) + 0.0051) * 100) / 100)) FROM Vorschreibungen WHERE VoPoObjNr = EzObjNr AND VoPoBeNr = EzBeNr AND VoPoBnNr = EzBnNr AND VoPoAbDatum <= ? AND VoPoBisDatum >= ?) AS Betrag " &
+                    "(SELECT SUM(VoPoBetrag + (Int(((VoPoBetrag * VoPoMwstProzent / 100) + 0.0051) * 100) / 100)) FROM Vorschreibungen WHERE VoPoObjNr = EzObjNr AND VoPoBeNr = EzBeNr AND VoPoBnNr = 0 AND VoPoAbDatum <= ? AND VoPoBisDatum >= ?) AS Betrag " &
                     "FROM BnBankVerbind INNER JOIN BestandnehmerDaten ON (BnBankVerbind.EzObjNr = BestandnehmerDaten.BnObjNr AND BnBankVerbind.EzBeNr = BestandnehmerDaten.BnBeNr AND BnBankVerbind.EzBnNr = BestandnehmerDaten.BnBnNr) " &
                     "WHERE EzObjNr = ? AND EzEinzugKz = 1 AND BnBezugsDatum <= ? AND (BnAuszugsDatum >= ? OR BnAuszugsDatum <= ?) ORDER BY EzBeNr, EzBnNr", con)
                 For Each wert As Object In {monatsEnde, VerarbMonstat, obj("ObjNummer"), monatsEnde, VerarbMonstat, #1/1/1900#}
