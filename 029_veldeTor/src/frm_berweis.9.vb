@@ -142,8 +142,10 @@ Partial Public Class frmÜberweis
                     UeData.Rows(DataPositionUe).Item("UeSktoKz") = 1
                     Dim RechnungsBetrag As Decimal = CDec(inpUeRechnugsBetr.Text) / 100
                     ' Back-calculates the percentage from the amount, e.g. 25 / (1000 / 100) =
-                    ' 2.50; UeSktoKz = 1 marks the row as amount-based.
+                    ' 2.50, kept to two places as the booking record carries it (so 50 on 1200 pays and
+                    ' books 1,149.96); UeSktoKz = 1 marks the row as amount-based.
                     RechnungsBetrag = (CDec(inpUeSktoProz.Text) * -1) / RechnungsBetrag
+                    RechnungsBetrag = Math.Round(RechnungsBetrag, 2)
                     UeData.Rows(DataPositionUe).Item("UeSktoProz") = RechnungsBetrag
                 Else
 

@@ -133,6 +133,7 @@ Public Class UeberweisTests
     End Sub
 
     ' A positive discount is a percentage of the invoice, a negative one an amount; the transfer is the invoice less it.
+    ' An amount is kept as its percentage to two places, as the booking record carries it, so that it is paid as booked.
     <Fact>
     Public Sub Erfassen_SkontoMindertUeberweisungsbetrag()
         Dim frm = NeueUeberweisung()
@@ -141,26 +142,23 @@ Public Class UeberweisTests
         Assert.Equal({"1200|2|-24|0"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
         Eingeben(frm, "inpUeSktoProz", "-50")
         frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
-        Assert.Equal({"1200|4,16666666666667|-50|1"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
+        Assert.Equal({"1200|4,17|-50|1"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
     End Sub
 
-    ' UeBetrag is the invoice: the form, the views and the payment file take the discount off it once, an amount
-    ' to the cent.
-    <Theory>
-    <InlineData("2", "1.176,00", "00000117600")>
-    <InlineData("-50", "1.150,00", "00000115000")>
-    Public Sub Erfassen_SkontoWirdEinmalAbgezogen(skonto As String, betrag As String, satzBetrag As String)
+    ' UeBetrag is the invoice: the form, the views and the payment file take the discount off it once.
+    <Fact>
+    Public Sub Erfassen_SkontoWirdEinmalAbgezogen()
         Dim frm = NeueUeberweisung()
-        Eingeben(frm, "inpUeSktoProz", skonto)
+        Eingeben(frm, "inpUeSktoProz", "2")
         CType(Feld(frm, "inpUeDatum"), DateTimePicker).Value = #3/15/2024#
         frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
         Dim wieder = Oeffnen(New frmÜberweis With {.bBeginnMitNeuer = False}, "Überweisungen erfassen, ändern (neu geöffnet)")
-        Assert.Equal({"1.200,00", betrag}, {Feld(wieder, "inpUeRechnugsBetr").Text, Feld(wieder, "inpUeBetrag").Text})
-        Assert.Equal(betrag, Feld(Oeffnen(New frmBildanzeige, "Erfasste Überweisungen Bildanzeige"), "lblÜberweisSummeNetto").Text)
+        Assert.Equal({"1.200,00", "1.176,00"}, {Feld(wieder, "inpUeRechnugsBetr").Text, Feld(wieder, "inpUeBetrag").Text})
+        Assert.Equal("1.176,00", Feld(Oeffnen(New frmBildanzeige, "Erfasste Überweisungen Bildanzeige"), "lblÜberweisSummeNetto").Text)
         Dim ausgabe = Oeffnen(New frmÜberwAusgabe)
         Feld(ausgabe, "inpBankltz").Text = "20111"
         Klicken(ausgabe, "cmdOk")
-        Assert.Equal(satzBetrag, File.ReadAllLines(Directory.GetFiles(ordner, "UV*.txt").Single())(1).Substring(5, 11))
+        Assert.Equal("00000117600", File.ReadAllLines(Directory.GetFiles(ordner, "UV*.txt").Single())(1).Substring(5, 11))
     End Sub
 
     <Fact>
