@@ -67,8 +67,8 @@ Partial Public Class frmMonÜb
         Dim vo As String = If(subBn, "SubVo", "Vo")
         OpData = frmBuJournalDruck.Abfrage(Info.HvDbPfadMand, "SELECT " & vo & "PoBetrag AS VoPoBetrag, " & vo & "PoFremdWBetrag AS VoPoFremdWBetrag, " & vo & "PoFremdWKz AS VoPoFremdWKz, " &
             "ObjPoNr, ObjPoPlazierungNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoVorschreibKennz FROM (" & vo & "rschreibungen INNER JOIN ObjEntgPoDaten ON " & vo & "PoObjNr = ObjPoObjNr AND " &
-            vo & "PoNr = ObjPoNr) INNER JOIN AllgPostenDaten ON ObjPoNr = PoNr WHERE " & vo & "PoObjNr = ? AND " & vo & "PoBeNr = ?" & If(subBn, "", " AND VoPoBnNr = ?") &
-            " AND " & vo & "PoAbDatum <= ? AND " & vo & "PoBisDatum >= ? ORDER BY ObjPoPlazierungNr", {objNr, beNr, bnNr, funktionen.dhLastDayinMonth(monat), monat}.Where(Function(w, i) Not (subBn And i = 2)).ToArray)
+            vo & "PoNr = ObjPoNr) INNER JOIN AllgPostenDaten ON ObjPoNr = PoNr WHERE " & vo & "PoObjNr = ? AND " & vo & "PoBeNr = ?" & If(subBn, "", " AND VoPoBnNr = 0") &
+            " AND " & vo & "PoAbDatum <= ? AND " & vo & "PoBisDatum >= ? ORDER BY ObjPoPlazierungNr", {objNr, beNr, funktionen.dhLastDayinMonth(monat), monat})
         For Each c As DataColumn In OpData.Columns
             c.ReadOnly = False
         Next

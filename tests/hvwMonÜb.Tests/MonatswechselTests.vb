@@ -32,7 +32,7 @@ Public Class MonatswechselTests
                          "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnName2, BnMwstProzent, BnBezugsDatum, BnAuszugsDatum, AdrNr) VALUES (1, 3, 1, 'Huber', '', 10, #1/1/2020#, #12/30/1899#, 7)",
                          "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoVorschreibKennz, PoÜbEmpfKonto10) VALUES (1, 'Miete', 99, 0, '0', '4000')",
                          "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoPlazierungNr) VALUES (1, 1, #1/1/2020#, #12/31/2099#, 1)",
-                         "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum, VoPoBnNr) VALUES (1, 3, 1, 500, 10, #1/1/2024#, #12/31/2099#, 1)"}
+                         "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum, VoPoBnNr) VALUES (1, 3, 1, 500, 10, #1/1/2024#, #12/31/2099#, 0)"}
             mand.abfrageAusführen(befehl)
         Next
         Konto("4000", "Mieterlöse", 10, "3510")
