@@ -14,6 +14,15 @@ Public Module Tastatur
         Next
     End Sub
 
+    ' Types each "Name=Text" into the control of that name, focused first, as a user fills in a form.
+    Public Sub Eintippen(fenster As Control, ParamArray eingaben() As String)
+        For Each eingabe In eingaben
+            Dim teile = eingabe.Split({"="c}, 2)
+            fenster.Controls.Find(teile(0), True)(0).Focus()
+            Tippen(fenster, teile(1))
+        Next
+    End Sub
+
     Public Sub Drücken(fenster As Control, taste As Keys)
         Senden(fenster, &H100, taste)
     End Sub

@@ -10,10 +10,7 @@ Partial Public Class ZinslisteTests
             Tippen(frm, "02.2024")
             Dim monat = Feld(frm, "inpMonAuswahl").Text
             CType(Feld(frm, "rdPeriode"), RadioButton).Checked = True
-            For Each eingabe In {"inpPeriodeVon=01.2024", "inpPeriodeBis=03.2024"}
-                Feld(frm, eingabe.Split("="c)(0)).Focus()
-                Tippen(frm, eingabe.Split("="c)(1))
-            Next
+            Eintippen(frm, "inpPeriodeVon=01.2024", "inpPeriodeBis=03.2024")
             Assert.Equal({"02.2024", "01.2024", "03.2024"}, {monat, Feld(frm, "inpPeriodeVon").Text, Feld(frm, "inpPeriodeBis").Text})
         End Using
     End Sub

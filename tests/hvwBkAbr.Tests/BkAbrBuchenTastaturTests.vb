@@ -7,10 +7,7 @@ Partial Public Class BkAbrTests
     Public Sub ErgebnisseBuchen_JahrUndDatumGetippt()
         Using frm As New frmBkAbrBuchen
             Öffnen(frm)
-            For Each eingabe In {"inpBuchJahr=2023", "inpBuchDatum=31.12.2023"}
-                frm.Controls.Find(eingabe.Split("="c)(0), True)(0).Focus()
-                Tippen(frm, eingabe.Split("="c)(1))
-            Next
+            Eintippen(frm, "inpBuchJahr=2023", "inpBuchDatum=31.12.2023")
             Assert.Equal({"2023", "31.12.2023"}, {"inpBuchJahr", "inpBuchDatum"}.Select(Function(n) frm.Controls.Find(n, True)(0).Text))
         End Using
     End Sub

@@ -10,10 +10,7 @@ Partial Public Class HilfsprogrammeTests
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BeTuerNr, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1', '1010', 'Wien')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber'), (1, 1, 2, 'Berger')")
         Using frm = Öffnen(New frmBnLöschen)
-            For Each eingabe In {"inpObjNr=1", "inpBeNr=1", "inpBnNr=2"}
-                Feld(frm, eingabe.Split("="c)(0)).Focus()
-                Tippen(frm, eingabe.Split("="c)(1))
-            Next
+            Eintippen(frm, "inpObjNr=1", "inpBeNr=1", "inpBnNr=2")
             Feld(frm, "inpObjNr").Focus()
             Assert.Equal("Berger", Feld(frm, "lblName").Text)
             CType(Feld(frm, "cmdStart"), Button).PerformClick()

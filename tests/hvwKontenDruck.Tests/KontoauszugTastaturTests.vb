@@ -11,10 +11,7 @@ Partial Public Class KontenDruckTests
             "INSERT INTO KreditorenBuchungen (KbObjNr, KbKontoNr, KbDatum, KbBelegNr, KbNr, KbBetrag, KbSH, KbText1, KbJournalNr) VALUES (12, 77, '2026-03-05 00:00:00', 3, 1, 100, 'S', 'März', 5)")
         Using frm As New frmKreditoren
             Öffnen(frm)
-            For Each eingabe In {"inpDatumAb=01.02.2026", "inpDatumBis=28.02.2026"}
-                frm.Controls.Find(eingabe.Split("="c)(0), True)(0).Focus()
-                Tippen(frm, eingabe.Split("="c)(1))
-            Next
+            Eintippen(frm, "inpDatumAb=01.02.2026", "inpDatumBis=28.02.2026")
             Drucken(frm)
         End Using
         Dim zeilen = Gedruckt("Kontoauszug Kreditor")

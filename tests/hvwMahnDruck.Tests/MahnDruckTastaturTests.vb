@@ -10,10 +10,7 @@ Partial Public Class MahnDruckTests
         Bestandnehmer(12, 2, 1, 0, 0, "2026-12-01:S:20")
         Using frm As New frmMahnDruck
             Öffnen(frm)
-            For Each eingabe In {"inpMahndatum=14.12.2026", "inpMindestbetrag=25"}
-                frm.Controls.Find(eingabe.Split("="c)(0), True)(0).Focus()
-                Tippen(frm, eingabe.Split("="c)(1))
-            Next
+            Eintippen(frm, "inpMahndatum=14.12.2026", "inpMindestbetrag=25")
             Drucken(frm)
         End Using
         Dim druck = Gedruckt("Mahnung")

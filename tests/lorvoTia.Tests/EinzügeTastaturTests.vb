@@ -6,10 +6,7 @@ Partial Public Class ZahlungseingangTests
     <Fact>
     Public Sub Einzüge_DatumUndBelegGetippt()
         Dim frm = Öffnen(Of frmEinzüge)("Buchung Zahlungseingang Einzüge")
-        For Each eingabe In {"inpBuDatum=31.03.2024", "inpBelegNr=123"}
-            frm.Controls.Find(eingabe.Split("="c)(0), True)(0).Focus()
-            Tippen(frm, eingabe.Split("="c)(1))
-        Next
+        Eintippen(frm, "inpBuDatum=31.03.2024", "inpBelegNr=123")
         Assert.Equal({"31.03.2024", "123"}, {"inpBuDatum", "inpBelegNr"}.Select(Function(n) frm.Controls.Find(n, True)(0).Text))
     End Sub
 End Class

@@ -10,10 +10,7 @@ Partial Public Class WertsicherungTests
         Const text As String = "Gilt als Dauerrechnung laut UStG ab 01.2027 bis auf Widerruf"
         Verarbeiten(True)
         Dim verst = Öffnen(New frmVerständigung)
-        For Each eingabe In {"inpAuswertDatum=30.11.2026", "inpTextDauerrech=" & text, "txtVon0=1"}
-            Feld(Of Control)(verst, eingabe.Split("="c)(0)).Focus()
-            Tippen(verst, eingabe.Split("="c)(1))
-        Next
+        Eintippen(verst, "inpAuswertDatum=30.11.2026", "inpTextDauerrech=" & text, "txtVon0=1")
         Assert.Equal({text}, Tabelle("SELECT AllgEinstWert FROM AllgEinstellungen WHERE AllgEinstNr = 385"))
         Drucken(verst, "DruckStarten")
         Dim druck = File.ReadAllLines(Path.Combine(ordner, "Druck", "Wertsicherung Verständigung.txt"))

@@ -10,10 +10,7 @@ Partial Public Class SteuerTests
             host.Controls.Add(tabForms)
             host.Show()
             frm.funktionen.FormÖffnen(Info, tabForms, frm, "Finanzamtsbestätigung")
-            For Each eingabe In {"inpDatumAb=01.02.2026", "inpDatumBis=28.02.2026"}
-                frm.Controls.Find(eingabe.Split("="c)(0), True)(0).Focus()
-                Tippen(frm, eingabe.Split("="c)(1))
-            Next
+            Eintippen(frm, "inpDatumAb=01.02.2026", "inpDatumBis=28.02.2026")
             Assert.Equal({"01.02.2026", "28.02.2026"}, {"inpDatumAb", "inpDatumBis"}.Select(Function(n) frm.Controls.Find(n, True)(0).Text))
         End Using
     End Sub
