@@ -8,8 +8,7 @@ Partial Public Class SchnittstelleTests
         Dim frm As New frmBuSchnittstelle With {.AuswahlArt = frmBuSchnittstelle.EAuswahlArt.Hausbesorger}
         frm.funktionen.FormÖffnen(Info, tabForms, frm, "Hausbesorger-Überweisungen buchen")
         Dim datum = frm.Controls.Find("inpVerbuchungsDatum", True)(0)
-        datum.Focus()
-        Tippen(frm, "15.04.2024")
+        Eintippen(frm, "inpVerbuchungsDatum=15.04.2024")
         Assert.Equal("15.04.2024", datum.Text)
     End Sub
 End Class

@@ -6,8 +6,7 @@ Partial Public Class ZinslisteTests
     Public Sub Zinsliste_MonateGetippt()
         Using frm = Öffnen()
             CType(Feld(frm, "rdMonAuswahl"), RadioButton).Checked = True
-            Feld(frm, "inpMonAuswahl").Focus()
-            Tippen(frm, "02.2024")
+            Eintippen(frm, "inpMonAuswahl=02.2024")
             Dim monat = Feld(frm, "inpMonAuswahl").Text
             CType(Feld(frm, "rdPeriode"), RadioButton).Checked = True
             Eintippen(frm, "inpPeriodeVon=01.2024", "inpPeriodeBis=03.2024")

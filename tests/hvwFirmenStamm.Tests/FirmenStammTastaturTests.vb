@@ -11,8 +11,7 @@ Partial Public Class FirmenStammTests
                            Dim dlg = Application.OpenForms.OfType(Of Global.hvwFirmenStamm.frmNeu).FirstOrDefault(Function(f) f.Visible)
                            If dlg Is Nothing Then Return
                            RemoveHandler Application.Idle, imDialog
-                           Feld(dlg, "inpDatum").Focus()
-                           Tippen(dlg, "03.2024")
+                           Eintippen(dlg, "inpDatum=03.2024")
                            CType(Feld(dlg, "cmdOK"), Button).PerformClick()
                        End Sub
             AddHandler Application.Idle, imDialog

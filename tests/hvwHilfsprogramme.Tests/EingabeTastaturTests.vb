@@ -22,8 +22,7 @@ Partial Public Class HilfsprogrammeTests
     <Fact>
     Public Sub BnHeBuchungen_JahrGetippt()
         Using frm = Öffnen(New frmBnHeBuchungsprüfer)
-            Feld(frm, "inpBuJahr").Focus()
-            Tippen(frm, "2023")
+            Eintippen(frm, "inpBuJahr=2023")
             Assert.Equal("2023", Feld(frm, "inpBuJahr").Text)
         End Using
     End Sub

@@ -8,8 +8,7 @@ Partial Public Class JahrÜbTests
         Using frm As New frmJahrAbschlEröff
             Öffnen(frm)
             Dim jahr = frm.Controls.Find("inpBuJahr", True)(0)
-            jahr.Focus()
-            Tippen(frm, "2023")
+            Eintippen(frm, "inpBuJahr=2023")
             Assert.Equal("2023", jahr.Text)
         End Using
     End Sub

@@ -26,8 +26,7 @@ Partial Public Class MahnDruckTests
         Using frm As New frmGuRListe
             Öffnen(frm)
             Dim stichtag = frm.Controls.Find("inpStichtag", True)(0)
-            stichtag.Focus()
-            Tippen(frm, "14.12.2026")
+            Eintippen(frm, "inpStichtag=14.12.2026")
             Assert.Equal("14.12.2026", stichtag.Text)
         End Using
     End Sub

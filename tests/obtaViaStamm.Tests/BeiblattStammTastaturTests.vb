@@ -6,8 +6,7 @@ Partial Public Class BeiblattStammTests
     Public Sub Objekt_BeiblattjahrGetippt()
         Dim frm = Öffnen()
         Dim jahr = Feld(Of Control)(frm, "inpObjLtztBeiblJahr")
-        jahr.Focus()
-        Tippen(frm, "2024")
+        Eintippen(frm, "inpObjLtztBeiblJahr=2024")
         Assert.Equal("2024", jahr.Text)
     End Sub
 End Class

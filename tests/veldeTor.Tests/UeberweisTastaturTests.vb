@@ -6,8 +6,7 @@ Partial Public Class UeberweisTests
     <Fact>
     Public Sub Erfassen_TausenderbetragMitEnterGehtZumSkonto()
         Dim frm = NeueUeberweisung()
-        Feld(frm, "inpUeRechnugsBetr").Focus()
-        Tippen(frm, "1200" & vbCr)
+        Eintippen(frm, "inpUeRechnugsBetr=1200" & vbCr)
         Assert.True(Feld(frm, "inpUeSktoProz").Focused)
         Tippen(frm, "2" & vbCr)
         frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
