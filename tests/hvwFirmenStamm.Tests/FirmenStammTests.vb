@@ -49,12 +49,12 @@ Public Class FirmenStammTests
         frm.SelectNextControl(f, True, True, True, True)
     End Sub
 
-    ' Gibt im Datumsdialog, den der Knopf öffnet, Monat und Jahr ein und bestätigt.
+    ' Tippt im Datumsdialog, den der Knopf öffnet, Monat und Jahr ein und bestätigt.
     Private Shared Sub DatumEingeben(knopf As ToolStripItem, datum As String)
         Dim h As EventHandler = Sub()
                                     For Each f As Form In Application.OpenForms
                                         If f.Modal Then
-                                            f.Controls.Find("inpDatum", True)(0).Text = datum
+                                            Eintippen(f, "inpDatum=" & datum)
                                             CType(f.Controls.Find("cmdOK", True)(0), Button).PerformClick()
                                             Exit For
                                         End If

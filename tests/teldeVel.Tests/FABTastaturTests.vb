@@ -6,10 +6,7 @@ Partial Public Class SteuerTests
     <Fact>
     Public Sub Finanzamtsbestätigung_ZeitraumGetippt()
         Using frm As New frmFAB
-            Dim tabForms As New TabControl
-            host.Controls.Add(tabForms)
-            host.Show()
-            frm.funktionen.FormÖffnen(Info, tabForms, frm, "Finanzamtsbestätigung")
+            Öffnen(frm, "Finanzamtsbestätigung")
             Eintippen(frm, "inpDatumAb=01.02.2026", "inpDatumBis=28.02.2026")
             Assert.Equal({"01.02.2026", "28.02.2026"}, {"inpDatumAb", "inpDatumBis"}.Select(Function(n) frm.Controls.Find(n, True)(0).Text))
         End Using
