@@ -251,8 +251,7 @@ Partial Public Class frmDirektbuchen
         Dim wfw As Decimal
         Try
             AbfrageKrKontoNr = inpGegKontoNr.Text
-            ' GegKontoKontoTypus is not refreshed here, so the value from the last account check
-            ' applies.
+            ' GegKontoKontoTypus is the creditor's AdKontoTypus, set by PersonenKontoPrüfung.
             Select Case GegKontoKontoTypus
                 Case 0   ' kein Kontoauszug, wird nur verbucht
                     AbfrageObjNr = 0

@@ -81,11 +81,13 @@ Partial Public Class frmDirektbuchen
         If art = 3 Then
             daten = frmBuJournalDruck.Abfrage(Info.HvDbPfadMand, "SELECT HeName AS Name FROM HauseigentümerDaten WHERE HeObjNr = ? AND HeHeNr = ?", CInt(Val(If(feld Is inpKontoNr, inpObjNr, inpGegObjNr).Text)), CInt(Val(feld.Text)))
         Else
-            daten = frmBuJournalDruck.Abfrage(Info.HvDbPfadMand, "SELECT AdName AS Name FROM AdDaten WHERE AdArtCode = ? AND AdNr = ?", If(art = 1, 2, 1), CInt(Val(feld.Text)))
+            daten = frmBuJournalDruck.Abfrage(Info.HvDbPfadMand, "SELECT AdName AS Name, AdKontoTypus FROM AdDaten WHERE AdArtCode = ? AND AdNr = ?", If(art = 1, 2, 1), CInt(Val(feld.Text)))
         End If
         FehlerEingetreten = daten.Rows.Count = 0
         ErrorProvider.SetError(feld, If(FehlerEingetreten, "Konto " & feld.Text & " ist nicht vorhanden.", ""))
         lbl.Text = If(FehlerEingetreten, "", daten.Rows(0)("Name") & "")
+        If FehlerEingetreten Or art = 3 Then Exit Sub
+        If feld Is inpGegKontoNr Then GegKontoKontoTypus = Val(daten.Rows(0)("AdKontoTypus") & "") Else KontoKontoTypus = Val(daten.Rows(0)("AdKontoTypus") & "")
     End Sub
 
     Private Sub BeBnNrPrüfung()

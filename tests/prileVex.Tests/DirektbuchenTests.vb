@@ -145,6 +145,18 @@ Public Class DirektbuchenTests
         Assert.Equal({"1|77|1"}, Zeilen("SELECT * FROM KreditorenSalden"))
     End Sub
 
+    ' A creditor as counter-booking, right after opening, is booked on the object when the address master makes it an object account.
+    <Fact>
+    Public Sub Kreditor_AlsGegenbuchung_MitAdKontoTypus1_GehtAufsObjekt()
+        mand.abfrageAusführen("UPDATE AdDaten SET AdKontoTypus = 1 WHERE AdNr = 77")
+        Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
+        CType(frm.Controls.Find("cmbGegBuchArt", True)(0), ComboBox).SelectedIndex = 1
+        Eingeben(frm, "inpDatum=15.03.2024", "inpBelegNr=11", "inpGegObjNr=1", "inpGegKontoNr=77", "inpGegBetrag=120", "inpGegSH=H", "inpObjNr=1", "inpKontoNr=4000", "inpBetrag=120")
+        Speichern(frm)
+        Assert.Equal({"1|77|120|H|5"}, Zeilen("SELECT KbObjNr, KbKontoNr, KbBetrag, KbSH, KbArt FROM KreditorenBuchungen"))
+        Assert.Equal({"1|77|1"}, Zeilen("SELECT * FROM KreditorenSalden"))
+    End Sub
+
     ' Until the single bookings add up to the counter-booking the circle stays open; each booking of the circle draws the next number.
     <Fact>
     Public Sub OffenerBuchungskreis_LässtSichNichtAbschließen_BisDerRestVerbuchtIst()
