@@ -582,7 +582,7 @@ Partial Public Class frmDirektbuchen
         For Each c As Control In {inpUstProz, inpUstBetrag, lblUst, lblUstBetr}
             c.Visible = cmbBuchArt.SelectedIndex = 0
         Next
-        For Each c As Control In {inpBruttoZahlung, inpRechNr, inpAusglCode, lblRechNr, lblAusglCode}
+        For Each c As Control In {inpRechNr, inpAusglCode, lblRechNr, lblAusglCode}
             c.Visible = cmbBuchArt.SelectedIndex = 1 Or cmbBuchArt.SelectedIndex = 2
         Next
         lblEinzelKontoBezeichnung.Text = ""

@@ -132,12 +132,17 @@ Public Class DirektbuchenTests
     End Sub
 
     ' A creditor booking goes through the creditor booking class: the creditor's account and the collective account ObjBuKonto5.
+    ' The amount is typed after a click where Betrag stands, and is booked as the amount, not as a discount.
     <Fact>
     Public Sub Kreditorenbuchung_GehtAufsKreditorenkontoUndAufsKreditorenSammelkonto()
         Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
         Gegenbuchung(frm, "50", "H")
         CType(frm.Controls.Find("cmbBuchArt", True)(0), ComboBox).SelectedIndex = 1
-        Eingeben(frm, "inpObjNr=1", "inpKontoNr=77", "inpBetrag=50", "inpText1=Rechnung 12")
+        Eingeben(frm, "inpObjNr=1", "inpKontoNr=77")
+        Dim betrag = frm.Controls.Find("inpBetrag", True)(0)
+        betrag.Parent.GetChildAtPoint(betrag.Location + New Size(5, 5), GetChildAtPointSkip.Invisible).Focus()
+        Tippen(frm, "50")
+        Eingeben(frm, "inpText1=Rechnung 12")
         Assert.Equal("Installateur Maier", Text(frm, "lblEinzelKontoBezeichnung"))
         Speichern(frm)
         Assert.Equal({"1|77|50|S|-1|4|2800|1"}, Zeilen("SELECT KbObjNr, KbKontoNr, KbBetrag, KbSH, KbSHVorzeichen, KbArt, KbGegKontoNr, KbJournalNr FROM KreditorenBuchungen"))
