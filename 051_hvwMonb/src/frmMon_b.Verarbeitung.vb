@@ -65,7 +65,7 @@ Partial Public Class frmMonÜb
 
     Private Sub VorschreibungenSelect(objNr As Integer, beNr As Integer, bnNr As Integer, retWert As Integer, monat As Date, subBn As Boolean)
         Dim vo As String = If(subBn, "SubVo", "Vo")
-        OpData = frmBuJournalDruck.Abfrage(Info.HvDbPfadMand, "SELECT " & vo & "PoBetrag AS VoPoBetrag, " & vo & "PoFremdWBetrag AS VoPoFremdWBetrag, " & vo & "PoFremdWKz AS VoPoFremdWKz, " &
+        OpData = frmBuJournalDruck.Abfrage(Info.HvDbPfadMand, "SELECT " & vo & "PoBetrag, " & vo & "PoFremdWBetrag, " & vo & "PoFremdWKz, " &
             "ObjPoNr, ObjPoPlazierungNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoVorschreibKennz FROM (" & vo & "rschreibungen INNER JOIN ObjEntgPoDaten ON " & vo & "PoObjNr = ObjPoObjNr AND " &
             vo & "PoNr = ObjPoNr) INNER JOIN AllgPostenDaten ON ObjPoNr = PoNr WHERE " & vo & "PoObjNr = ? AND " & vo & "PoBeNr = ?" & If(subBn, "", " AND VoPoBnNr = 0") &
             " AND " & vo & "PoAbDatum <= ? AND " & vo & "PoBisDatum >= ? ORDER BY ObjPoPlazierungNr", {objNr, beNr, funktionen.dhLastDayinMonth(monat), monat})
@@ -126,7 +126,7 @@ Partial Public Class frmMonÜb
     ''' Netto auf das Konto, die Umsatzsteuer auf sein USt-Konto, je mit dem Objekt, wenn das Konto ein Objektkonto ist.
     ''' </summary>
     Private Sub BuBuchen(subBn As Boolean, konto As DataRow, kontoNr As String, netto As Decimal, ust As Decimal, sh As String, text As String, gegenKonto As String)
-        Dim objNr As Integer = If(Val(konto("KontoTypus") & "") = 0, 0, CInt(Pr_ObjNr))
+        Dim objNr As Integer = If(Val(konto("KontoTypus") & "") = 0, 0, If(subBn, SubBnSammelkonto_AdrNr, CInt(Pr_ObjNr)))
         BuZeileAusgeben(subBn, objNr, kontoNr, netto, sh, text, gegenKonto, 1)
         If ust <> 0 Then BuZeileAusgeben(subBn, objNr, RTrim(konto("KontoUstKtoNr") & ""), ust, sh, text, kontoNr, 61)
     End Sub
@@ -211,7 +211,7 @@ Partial Public Class frmMonÜb
     ' Bei Einzelerlösen die Posten des Bestandnehmers (OpData) einzeln.
     Private Sub PosteneinzelbuchungDetail(subBn As Boolean, leerstand As Boolean, monat As Date)
         For Each po As DataRow In OpData.Rows
-            Dim netto As Decimal = If(IsDBNull(po("VoPoBetrag")), 0, po("VoPoBetrag"))
+            Dim netto As Decimal = If(IsDBNull(po(If(subBn, "Sub", "") & "VoPoBetrag")), 0, po(If(subBn, "Sub", "") & "VoPoBetrag"))
             If netto = 0 Then Continue For
             MwstProz_num = If(po("PoMwstProz") >= 88, BnMwstProz, po("PoMwstProz"))
             StringFeld_MwstProz = MwstProz_num.ToString("00")
@@ -231,21 +231,32 @@ Partial Public Class frmMonÜb
     End Sub
 
     ''' <summary>
-    ''' Die Sub-Bestandnehmer eines Vermieters (Adresse) aus den Objekten der Liste (Obj-Be-SubBn), mit Sammelbuchung auf sein Sammelkonto.
+    ''' Die Sub-Bestandnehmer eines Vermieters (Adresse) aus den Objekten der Liste (Obj-Be-SubBn), je Objekt mit Erlös-/Umsatzsteuerbuchungen und Sammelbuchung auf sein Sammelkonto.
     ''' </summary>
     Private Sub SubBnObjVerarbeitung(echtVerarbeitung As Boolean, adrNr As Integer, objNummern As List(Of String), monat As Date, verbuchungsDatum As Date, journale As Dictionary(Of Integer, Integer))
         SubBnSammelkonto_AdrNr = adrNr
         AnzahlObjBe = 0
-        For Each nr In objNummern
-            Dim teile = nr.Split("-"c)
-            Pr_ObjNr = CInt(teile(0)).ToString
+        For Each obj In objNummern.GroupBy(Function(nr) CInt(nr.Split("-"c)(0)))
+            Pr_ObjNr = obj.Key.ToString
             ObjNttoSumme = 0 : ObjMwstSumme = 0 : ObjBttoSumme = 0 : ObjNttoSumme_Leerst = 0 : ObjMwstSumme_Leerst = 0 : ObjBttoSumme_Leerst = 0
-            Dim subBn As DataTable = frmBuJournalDruck.Abfrage(Info.HvDbPfadMand, "SELECT * FROM SubBestandnehmerDaten INNER JOIN BestandseinheitsDaten ON SubBnObjNr = BeObjNr AND SubBnBeNr = BeBeNr " &
-                                                               "WHERE SubBnObjNr = ? AND SubBnBeNr = ? AND SubBnSubBnNr = ?", CInt(teile(0)), CInt(teile(1)), CInt(teile(2)))
-            For Each zeile As DataRow In subBn.Rows
-                Leerstehung = False
-                BeSubBnVerarbeitung(echtVerarbeitung, zeile, monat, 30)
+            For Each nr In obj
+                Dim teile = nr.Split("-"c)
+                Dim subBn As DataTable = frmBuJournalDruck.Abfrage(Info.HvDbPfadMand, "SELECT * FROM SubBestandnehmerDaten INNER JOIN BestandseinheitsDaten ON SubBnObjNr = BeObjNr AND SubBnBeNr = BeBeNr " &
+                                                                   "WHERE SubBnObjNr = ? AND SubBnBeNr = ? AND SubBnSubBnNr = ?", obj.Key, CInt(teile(1)), CInt(teile(2)))
+                For Each zeile As DataRow In subBn.Rows
+                    Leerstehung = False
+                    BeSubBnVerarbeitung(echtVerarbeitung, zeile, monat, 30)
+                Next
             Next
+            ' Die Erlöse der Sub-Bestandnehmer des Vermieters im Objekt, je Posten und Mwst-Satz wie im Prüflauf summiert.
+            If echtVerarbeitung And Not chkErloeseeinzel Then
+                For Each summe As DataRow In ObjSummenData.Select("ObjektNummer = " & obj.Key & " AND ObjAdrNrVermieter = " & adrNr, "ObjPostenPosition, ObjPostenMwst")
+                    SummeNtto = summe("ObjNttoSumme") : SummeMwst = summe("ObjMwstSumme") : SummeBtto = summe("ObjBttoSumme")
+                    SummeNtto_Leerst = summe("ObjNttoSumme_Leerst") : SummeMwst_Leerst = summe("ObjMwstSumme_Leerst") : SummeBtto_Leerst = summe("ObjBttoSumme_Leerst")
+                    MwstProz_num = summe("ObjPostenMwst") : StringFeld_MwstProz = MwstProz_num.ToString("00")
+                    PostenbuchungAusgeben(True, True, summe("ObjPostenPosition"))
+                Next
+            End If
             ObjektAbschluss(echtVerarbeitung, adrNr, verbuchungsDatum, True)
         Next
     End Sub

@@ -106,4 +106,20 @@ Public Class MonatswechselTests
         Assert.Equal({"4000|500|H", "3510|50|H", "4900|500|S", "3510|50|S"},
                      Zeilen("SELECT BuKontoNr, BuBetrag, BuSH FROM ObjKanzleiBuchungen2024 WHERE BuArt <> 51 ORDER BY BuNr"))
     End Sub
+
+    ' A sub-tenant's prescription is booked to him, gross, and in the sub-administration of the main tenant's address (collective
+    ' account from the address master) as revenue, VAT and collective booking.
+    <Fact>
+    Public Sub Monatswechsel_BuchtDieVorschreibungDesSubBestandnehmers()
+        For Each befehl In {"UPDATE AdressStamm SET AdrSubBnSammelkonto = '2310' WHERE ADRNummer = 7",
+                            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubBnName2, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubAdrNr) VALUES (1, 3, 1, 'Klein', '', #1/1/2020#, #12/30/1899#, 10, 8)",
+                            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoMwstProzent, SubVoPoAbDatum, SubVoPoBisDatum) VALUES (1, 3, 1, 300, 10, #1/1/2024#, #12/31/2099#)"}
+            mand.abfrageAusführen(befehl)
+        Next
+        Konto("2310", "Sub-Bestandnehmer-Sammelkonto")
+        Dialoge.Beantworten("MessageBoxForm", "Yes")
+        Starten()
+        Assert.Equal({"1|3|1|330|S|2310"}, Zeilen("SELECT SubBbObjNr, SubBbBeNr, SubBbSubBnNr, SubBbBetrag, SubBbSH, SubBbGegKontoNr FROM SubBestandnehmerBuchungen"))
+        Assert.Equal({"7|4000|300|H", "7|3510|30|H", "7|2310|330|S"}, Zeilen("SELECT BuObjNr, BuKontoNr, BuBetrag, BuSH FROM SubObjKanzleiBuchungen2024 ORDER BY BuJournalPlazierungNr"))
+    End Sub
 End Class
