@@ -1,9 +1,9 @@
 Imports hvwDBCon
 
 ' Verbucht die nicht verbuchten Ergebnisse der BK-Einzelabrechnung (AbrErgebnisse, AbrArt 10, Journal 0) eines Buchungsjahres
-' in einem neuen Journal (BhJournalArt 50): je Ergebnis auf das Konto des aktuellen Bestandnehmers der Einheit (ein Guthaben im
-' Haben) und im Objekt auf das Bestandnehmer-Sammelkonto (ObjBuKonto1) gegen das Verrechnungskonto des Blocks
-' (ObjKontenZuord.OkKontoNr00v); die Ergebnisse tragen danach die Journalnummer.
+' in einem neuen Journal (BhJournalArt 50): je Ergebnis mit seiner Umsatzsteuer auf das Konto des aktuellen Bestandnehmers der
+' Einheit (ein Guthaben im Haben) und im Objekt auf das Bestandnehmer-Sammelkonto (ObjBuKonto1) gegen das Verrechnungskonto des
+' Blocks (ObjKontenZuord.OkKontoNr00v, netto) und dessen USt-Konto; die Ergebnisse tragen danach die Journalnummer.
 Public Class frmBkAbrBuchen
     Inherits quariRa.hvwStandardForm
 
@@ -57,15 +57,17 @@ Public Class frmBkAbrBuchen
             ' Vor dem ersten Satz wird geprüft, dass jedes Ergebnis seine Konten hat, damit kein Journal halb gebucht wird.
             Dim Konten As New Dictionary(Of DataRow, String())
             For Each Erg As DataRow In AbrData
-                Dim Obj As DataTable = Abfragen(BuCon, "SELECT ObjBuKonto1, OkKontoNr00v, BeAktuellBnNr FROM (ObjDaten INNER JOIN BestandseinheitsDaten ON ObjDaten.ObjNummer = BestandseinheitsDaten.BeObjNr)" &
-                                                " LEFT JOIN ObjKontenZuord ON (ObjKontenZuord.OkObjNr = ObjDaten.ObjNummer AND ObjKontenZuord.OkPos = ?) WHERE ObjNummer = ? AND BeBeNr = ?",
-                                                Erg("AbrPos"), Erg("AbrObjNr"), Erg("AbrHeBeNr"))
-                If Obj.Rows.Count = 0 OrElse Trim(Obj.Rows(0)("ObjBuKonto1") & "") = "" OrElse Trim(Obj.Rows(0)("OkKontoNr00v") & "") = "" Then
+                Dim Obj As DataTable = Abfragen(BuCon, "SELECT ObjBuKonto1, OkKontoNr00v, BeAktuellBnNr, KontoUstKtoNr FROM ((ObjDaten INNER JOIN BestandseinheitsDaten ON ObjDaten.ObjNummer = BestandseinheitsDaten.BeObjNr)" &
+                                                " LEFT JOIN ObjKontenZuord ON (ObjKontenZuord.OkObjNr = ObjDaten.ObjNummer AND ObjKontenZuord.OkPos = ?))" &
+                                                " LEFT JOIN ObjKanzleiKontenstamm ON (KontoNr = OkKontoNr00v AND KontoJJ = ?) WHERE ObjNummer = ? AND BeBeNr = ?",
+                                                Erg("AbrPos"), Jahr, Erg("AbrObjNr"), Erg("AbrHeBeNr"))
+                If Obj.Rows.Count = 0 OrElse Trim(Obj.Rows(0)("ObjBuKonto1") & "") = "" OrElse Trim(Obj.Rows(0)("OkKontoNr00v") & "") = "" OrElse
+                   (Erg("AbrMwstProz") <> 0 AndAlso Trim(Obj.Rows(0)("KontoUstKtoNr") & "") = "") Then
                     Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Objekt/Be " & Erg("AbrObjNr") & "/" & Erg("AbrHeBeNr") & ", Block " & Erg("AbrPos") &
-                                                      ": Bestandnehmer-Sammelkonto und Verrechnungskonto des Blocks müssen im Objektstamm definiert sein.", ToolTipIcon.Error)
+                                                      ": Bestandnehmer-Sammelkonto und Verrechnungskonto des Blocks müssen im Objektstamm definiert sein, das Verrechnungskonto mit USt-Konto im Kontenstamm " & Jahr & ".", ToolTipIcon.Error)
                     Exit Sub
                 End If
-                Konten(Erg) = {Trim(Obj.Rows(0)("ObjBuKonto1")), Trim(Obj.Rows(0)("OkKontoNr00v")), Nz(Obj.Rows(0)("BeAktuellBnNr"))}
+                Konten(Erg) = {Trim(Obj.Rows(0)("ObjBuKonto1")), Trim(Obj.Rows(0)("OkKontoNr00v")), Nz(Obj.Rows(0)("BeAktuellBnNr")), Trim(Obj.Rows(0)("KontoUstKtoNr") & "")}
             Next
 
             Dim JournalNr As Integer = funktionen.JournalNrEntnahme(Jahr, Info)
@@ -74,17 +76,20 @@ Public Class frmBkAbrBuchen
             Dim Platz As Integer = 0
             For Each Erg As DataRow In AbrData
                 Dim ObjNr As Integer = Erg("AbrObjNr"), Betrag As Decimal = Erg("AbrErgBetrag")
+                ' Wie im Ergebnisdruck: die Umsatzsteuer des Ergebnisses kommt zum Ergebnis, der Bestandnehmer wird brutto belastet.
+                Dim Ust As Decimal = Math.Abs(Math.Round(Betrag * Erg("AbrMwstProz") / 100, 2)), Brutto As Decimal = Math.Abs(Betrag) + Ust
                 Dim SH As String = If(Betrag < 0, "S", "H"), GegenSH As String = If(Betrag < 0, "H", "S")
                 Dim Text As String = "BK-Abrechnung " & Format(Erg("AbrVonDatum"), "dd.MM.yy") & "-" & Format(Erg("AbrBisDatum"), "dd.MM.yy")
                 Dim Sammelkonto As String = Konten(Erg)(0), Verrechnung As String = Konten(Erg)(1)
                 Platz += 1
                 Einfügen("BestandnehmerBuchungen", New Dictionary(Of String, Object) From {{"BbObjNr", ObjNr}, {"BbBeNr", Erg("AbrHeBeNr")}, {"BbBnNr", CInt(Konten(Erg)(2))},
-                    {"BbDatum", Datum}, {"BbBelegNr", JournalNr}, {"BbNr", Platz}, {"BbBetrag", Math.Abs(Betrag)}, {"BbSH", SH}, {"BbSHVorzeichen", If(SH = "H", 1, -1)},
+                    {"BbDatum", Datum}, {"BbBelegNr", JournalNr}, {"BbNr", Platz}, {"BbBetrag", Brutto}, {"BbSH", SH}, {"BbSHVorzeichen", If(SH = "H", 1, -1)},
                     {"BbText1", Text}, {"BbGegKontoNr", Verrechnung}, {"BbJournalNr", JournalNr}, {"BbJournalPlazierungNr", Platz}, {"BbArt", "1"}, {"BbHerkunft", JournalArt}})
-                For Each Buchung In {({Sammelkonto, SH, Verrechnung}), ({Verrechnung, GegenSH, Sammelkonto})}
+                For Each Buchung In {({Sammelkonto, SH, Verrechnung, Brutto, "1"}), ({Verrechnung, GegenSH, Sammelkonto, Math.Abs(Betrag), "1"}), ({Konten(Erg)(3), GegenSH, Verrechnung, Ust, "61"})}
+                    If Buchung(3) = 0 Then Continue For
                     Einfügen("ObjKanzleiBuchungen" & Jahr, New Dictionary(Of String, Object) From {{"BuObjNr", ObjNr}, {"BuKontoNr", Buchung(0)}, {"BuDatum", Datum},
-                        {"BuBelegNr", JournalNr}, {"BuNr", Platz}, {"BuBetrag", Math.Abs(Betrag)}, {"BuUstBetrag", 0}, {"BuSH", Buchung(1)}, {"BuSHVorzeichen", If(Buchung(1) = "H", 1, -1)},
-                        {"BuText1", Text}, {"BuGegKontoNr", Buchung(2)}, {"BuJournalNr", JournalNr}, {"BuJournalPlazierungNr", Platz}, {"BuArt", "1"}, {"BuHerkunft", JournalArt}})
+                        {"BuBelegNr", JournalNr}, {"BuNr", Platz}, {"BuBetrag", Buchung(3)}, {"BuUstBetrag", 0}, {"BuSH", Buchung(1)}, {"BuSHVorzeichen", If(Buchung(1) = "H", 1, -1)},
+                        {"BuText1", Text}, {"BuGegKontoNr", Buchung(2)}, {"BuJournalNr", JournalNr}, {"BuJournalPlazierungNr", Platz}, {"BuArt", Buchung(4)}, {"BuHerkunft", JournalArt}})
                 Next
                 Abfragen(BuCon, "UPDATE AbrErgebnisse SET AbrJournalNr = ? WHERE AbrJahr = ? AND AbrArt = ? AND AbrObjNr = ? AND AbrHeBeNr = ? AND AbrBnBnNr = ? AND AbrPos = ? AND AbrFortlNr = ? AND AbrMwstProz = ?",
                          JournalNr, Jahr, CInt(AbrArt.BkEinzel), ObjNr, Erg("AbrHeBeNr"), Erg("AbrBnBnNr"), Erg("AbrPos"), Erg("AbrFortlNr"), Erg("AbrMwstProz"))

@@ -254,19 +254,21 @@ Public Class BkAbrTests
         GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.MenuBar, {New ToolStripItemClickedEventArgs(frm.MenuBar.Items(name))})
     End Sub
 
-    ' Die nicht verbuchten Einzelergebnisse gehen in ein Journal: auf das Bestandnehmerkonto und im Objekt auf das
-    ' Bestandnehmer-Sammelkonto gegen das Verrechnungskonto des Blocks; verbuchte Ergebnisse bleiben, wie sie sind.
+    ' Die nicht verbuchten Einzelergebnisse gehen mit ihrer Umsatzsteuer in ein Journal: brutto auf das Bestandnehmerkonto und im
+    ' Objekt auf das Bestandnehmer-Sammelkonto gegen das Verrechnungskonto des Blocks (netto) und dessen USt-Konto; verbuchte
+    ' Ergebnisse bleiben, wie sie sind.
     <Fact>
     Public Sub ErgebnisseBuchen_AufBestandnehmerUndSammelkonto()
         Ergebnis(10, 1, 1001, 10, "-60")
         Ergebnis(10, 2, 1001, 10, "-40", 7)
+        Sql("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung, KontoUstProz, KontoUstKtoNr) VALUES (2024, '5500', 'BK-Verrechnung', 10, '3510')")
         Using frm As New frmBkAbrBuchen
             Öffnen(frm)
             frm.Controls.Find("inpBuchDatum", True)(0).Text = "31.12.2024"
             CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
         End Using
-        Assert.Equal({"12/1/1/60/S/5500/1/50"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbGegKontoNr, BbJournalNr, BbHerkunft FROM BestandnehmerBuchungen"))
-        Assert.Equal({"2000/60/S/5500", "5500/60/H/2000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 WHERE BuJournalNr = 1 ORDER BY BuKontoNr"))
+        Assert.Equal({"12/1/1/66/S/5500/1/50"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag, BbSH, BbGegKontoNr, BbJournalNr, BbHerkunft FROM BestandnehmerBuchungen"))
+        Assert.Equal({"2000/66/S/5500/1", "3510/6/H/5500/61", "5500/60/H/2000/1"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr, BuArt FROM ObjKanzleiBuchungen2024 WHERE BuJournalNr = 1 ORDER BY BuKontoNr"))
         Assert.Equal({"1/1", "2/7"}, Zeilen("SELECT AbrHeBeNr, AbrJournalNr FROM AbrErgebnisse ORDER BY AbrHeBeNr"))
         Assert.Equal({"1/50"}, Zeilen("SELECT BhJournalNr, BhJournalArt FROM BhJahresDaten WHERE BhJahr = 2024"))
     End Sub
