@@ -126,7 +126,7 @@ Public Class frmKontoDatenStamm
             Dim drow() As DataRow
             ' Bank code and property number are compared as numbers. The ledger account below is
             ' compared as a quoted string.
-            drow = BaData.Select("BaBankleitz = " & inpBkBankBlz.Text)
+            drow = BaData.Select("BaBankleitz = " & BkData.Rows(DataPosition).Item("BkBankBlz"))
             If drow.Count = 0 Then 'Wenn Bankleitzahl nicht existent
                 lblBkBankBlzBezeich.Text = " = ???"
 
@@ -135,7 +135,7 @@ Public Class frmKontoDatenStamm
             End If
 
 
-            drow = ObjData.Select("ObjNummer = " & inpBkObnr.Text)
+            drow = ObjData.Select("ObjNummer = " & BkData.Rows(DataPosition).Item("BkObnr"))
             If drow.Count = 0 Then 'Wenn Objektnummer nicht existent
                 lblBkObnrAnschr.Text = " = ???"
 
@@ -143,7 +143,7 @@ Public Class frmKontoDatenStamm
                 lblBkObnrAnschr.Text = drow(0).Item("ObjAnschrift")
             End If
 
-            drow = KkData.Select("KontoNr = '" & inpBkKonr.Text & "'")
+            drow = KkData.Select("KontoNr = '" & BkData.Rows(DataPosition).Item("BkKonr") & "'")
             If drow.Count = 0 Then
                 lblBkKonrBezeich.Text = " = ???"
 

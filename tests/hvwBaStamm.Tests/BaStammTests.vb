@@ -119,6 +119,18 @@ Public Class BaStammTests
         End Using
     End Sub
 
+    ' Mit zwei Konten öffnet der Stamm ohne Fehler und zeigt die Bank des ersten.
+    <Fact>
+    Public Sub Bankkonto_ZweiKontenOeffnenMitDerBankDesErsten()
+        Info.AllgError.autoMail = True
+        allg.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaBezeich, BaBIC) VALUES (20111, 'Erste Bank', 'GIBAATWW'), (32000, 'Raiffeisen', 'RLNWATWW')")
+        mand.abfrageAusführen("INSERT INTO ÜberwBankdaten (BkNr, BkBankBlz, BkKonr, BkObnr) VALUES (1, 20111, '', 0), (2, 32000, '', 0)")
+        Using frm = Öffnen(New frmKontoDatenStamm)
+            Assert.Null(Info.AllgError.ErrorReport)
+            Assert.Equal("Erste Bank", Feld(frm, "lblBkBankBlzBezeich").Text)
+        End Using
+    End Sub
+
     ' Die Nummer 0 wird abgewiesen; eine vorhandene Nummer wird angezeigt statt ein zweites Mal angelegt.
     <Fact>
     Public Sub Buchungstext_NullUndVorhandeneNummerLegenNichtsAn()
