@@ -518,7 +518,7 @@ Partial Public Class frmObjStamm
     End Function
 
     Private Sub BePostenVorschreibAktualisieren(ByVal poNr As Integer, ByVal beCounter As Integer, ByVal von As Date, ByVal bis As Date)
-        VoAkt.NeueVoPeriode(von, bis, BeAnteil(beCounter), CInt(SelObjNr.Text), CInt(BeData.Rows(beCounter)("BeBeNr")), poNr, 20 + If(RollungJa, 2, 0), -1,
+        VoAkt.NeueVoPeriode(von, bis, BeAnteil(beCounter), CInt(SelObjNr.Text), CInt(BeData.Rows(beCounter)("BeBeNr")), poNr, 20 + If(RollungJa, 2, If(KalkulationMITEndeDatumToolStripMenuItem.Checked, 1, 0)), -1,
                             If(RollungJa, von, Date.MinValue), If(RollungJa, bis, Date.MinValue), 0, 0, 0, Date.MinValue)
     End Sub
 

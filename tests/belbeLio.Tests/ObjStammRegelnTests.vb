@@ -103,6 +103,22 @@ Partial Public Class ObjStammTests
         End Using
     End Sub
 
+    ' A recalculation "mit Ende-Datum" stores its prescriptions with change type 21, as its event log records.
+    <Fact>
+    Public Sub Vorschreibung_NeukalkulationMitEndeDatumAenderungsart21()
+        Daten()
+        dialoge("frmPoNeukalk") = Sub(f) CType(f, quariRa.hvwStandardForm).tscmdOK_Click(Nothing, Nothing)
+        Using frm = Öffnen()
+            Registerkarte(frm, "TabPage3")
+            CType(Knopf(frm, "tsVorschreibung", "tsVoNeuKalkDD"), ToolStripDropDownItem).DropDownItems(1).PerformClick()
+            Dim zeile = Grid(frm, "grdObjVorschr").Rows(0)
+            zeile.Cells("colKalkArtVO").Value = "K   nach Schlüssel kalkulieren"
+            zeile.Cells("colNeuerBetrag").Value = "1000"
+            Knopf(frm, "tsVorschreibung", "tsVoNeukalk").PerformClick()
+            Assert.Equal("1|600|21 / 2|400|21", Werte("SELECT VoPoBeNr, VoPoBetrag, VoPoÄndArt FROM Vorschreibungen WHERE VoPoAbDatum = '2024-03-01 00:00:00' ORDER BY VoPoBeNr"))
+        End Using
+    End Sub
+
     ' A block position goes to the tenants in a rental object; the same position again goes to the owners, a third time is refused.
     <Fact>
     Public Sub BkKonten_BlockpositionJeArtNurEinmal()
