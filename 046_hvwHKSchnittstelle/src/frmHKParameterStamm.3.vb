@@ -125,7 +125,7 @@ Partial Public Class frmHKParameterStamm
     End Sub
 
     Private Sub inpHKSLen_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles inpHKSLen.Validated
-        ChangeZeichenLaenge()
+        If inpHKSLen.Modified Then ChangeZeichenLaenge() : inpHKSLen.Modified = False
     End Sub
 
 #End Region

@@ -19,4 +19,26 @@ Partial Public Class HKSchnittstelleTests
         Assert.Equal("Brunata;Gasse 1;1100;Wien", String.Join(";", allg.abfrageAusführen("SELECT HKFFAHvName, HKFFAHvAnschrift, HKFFAHvPlz, HKFFAHvOrt FROM HKFirmenstamm WHERE HKFFAHvNr = 5").Rows(0).ItemArray))
         Assert.Equal("5;B-Satz", String.Join(";", allg.abfrageAusführen("SELECT HKSAHKCFaNr, HKSABezeichnung FROM HKSatzArt WHERE HKSANr = 14").Rows(0).ItemArray))
     End Sub
+
+    ' A length typed into a field moves the following fields' starts. Closing the form after a new firm's first record
+    ' type, which has no fields, shows no error and leaves the layouts as they are (Mono validates every field on Close).
+    <Fact>
+    Public Sub ParameterStamm_FeldlaengeVerschiebtFolgendeFelder()
+        Info.AllgError.autoMail = True
+        Using frm = Öffnen(New frmHKParameterStamm)
+            Wählen(frm, "cmbHkFirmen", "ista")
+            Wählen(frm, "cmbHKSatzart", "Abnehmer-Daten")
+            CType(frm.Controls.Find("btnEditHkFeld", True)(0), Button).PerformClick()
+            Eintippen(frm, "inpHKSLen=5")
+            Drücken(frm, Keys.Tab)
+            For Each knopf In {"btnNewHkFirma", "btnNewHkSatzArt"}
+                CType(frm.Controls.Find(knopf, True)(0), Button).PerformClick()
+                Tippen(frm, "Kalo")
+                Drücken(frm, Keys.Tab)
+            Next
+            frm.Close()
+        End Using
+        Assert.Null(Info.AllgError.ErrorReport)
+        Assert.Equal("1;6;16;20", String.Join(";", allg.abfrageAusführen("SELECT HKSZeichenposBeginn FROM HKSatzaufbau WHERE HKSHKSAID = 5 AND HKSFeldId <= 4 ORDER BY HKSFeldId").Rows.Cast(Of DataRow).Select(Function(r) r(0))))
+    End Sub
 End Class
