@@ -35,6 +35,12 @@ Public Class hvwBenutzerStamm
         DatenSatzSuchen()
     End Sub
 
+    ' Mono validates every field when the form closes, also those never entered; the empty PLZ and Personalnummer of a
+    ' user (INT columns) fail their binding's check there and cancelled the close, which .NET does not.
+    Private Sub Me_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        e.Cancel = False
+    End Sub
+
     Private Sub Me_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         Try
             GridCon.schließen()

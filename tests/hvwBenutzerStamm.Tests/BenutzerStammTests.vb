@@ -133,4 +133,12 @@ Public Class BenutzerStammTests
             Assert.Equal("*"c, CType(Feld(frm, "inpPasswort"), TextBox).PasswordChar)
         End Using
     End Sub
+
+    ' Der Stamm schließt sich, auch wenn Postleitzahl und Personalnummer des Benutzers leer sind.
+    <Fact>
+    Public Sub Schliessen_MitLeererPostleitzahl()
+        Dim frm = Öffnen()
+        frm.Close()
+        Assert.True(frm.IsDisposed)
+    End Sub
 End Class
