@@ -380,7 +380,7 @@ Partial Public Class frmSubBnStamm
         End If
 
         If BnVoData.Rows.Count > 0 Then
-            If IsNothing(SubBnVoData) Then SubBnVoData = SubBnVoCon.abfrageAusführen("")
+            If IsNothing(SubBnVoData) Then VoSelectSubBn()
 
             If BnTeilOption = frmUebernahmeVoGeteilt.TeilungsOption.GesBnAusz Or BnTeilOption = frmUebernahmeVoGeteilt.TeilungsOption.GesBnEinz Then
                 CopyDataRowGeteilt(BnVoData, SubBnVoData, SubBnVoCon)

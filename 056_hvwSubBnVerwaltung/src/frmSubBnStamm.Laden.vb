@@ -169,6 +169,7 @@ Partial Public Class frmSubBnStamm
         Try
             Me.BindingContext(SubBnData).EndCurrentEdit()
             SubBnCon.update()
+            VoSpeichern()
         Catch ex As Exception
             err.ProgrammName = "frmSubBnStamm, in DatenSpeichern"
             err.VbStandardFehler(ex)
@@ -314,6 +315,18 @@ Partial Public Class frmSubBnStamm
             err.ProgrammName = "frmSubBnStamm, in VoGridSelect"
             err.VbStandardFehler(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Die im Grid eingetippten Beträge gehen in die angezeigten Zeilen der Sub-Vorschreibung (gleicher Posten und Beginn).
+    ''' </summary>
+    Private Sub VoSpeichern()
+        If gridVoTable Is Nothing Or SubBnVoData Is Nothing Then Exit Sub
+        For Each r As DataRow In gridVoTable.Rows
+            Dim vo As DataRow = SubBnVoData.Rows.Cast(Of DataRow).FirstOrDefault(Function(v) CInt(v("SubVoPoNr")) = CInt(r(1)) And Format(v("SubVoPoAbDatum"), "dd.MM.yyyy") = r(13).ToString)
+            If vo IsNot Nothing AndAlso IsNumeric(r(6)) AndAlso CDec(r(6)) <> CDec(vo("SubVoPoBetrag")) Then vo("SubVoPoBetrag") = CDec(r(6))
+        Next
+        SubBnVoCon.update()
     End Sub
 
     Private Sub ReNewVoGrid()

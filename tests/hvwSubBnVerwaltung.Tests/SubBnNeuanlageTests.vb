@@ -16,4 +16,29 @@ Partial Public Class SubBnTests
         frm.tscmdSpeichern.PerformClick()
         Assert.Equal("1|8|ATU99999999", Wert("SELECT SubBnSubBnNr, SubAdrNr, SubBNUID FROM SubBestandnehmerDaten"))
     End Sub
+
+    ' Two sub-tenants made in a master that opened empty both get their unit's prescription, and the amounts typed into
+    ' each one's grid (set as the grid sets them) are stored on Save.
+    <Fact>
+    Public Sub ZweiSubBn_AusLeeremStamm_VorschreibungUndBeträge()
+        Sql("DELETE FROM SubBestandnehmerDaten", "DELETE FROM SubVorschreibungen",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt, BeAktuellBnNr) VALUES (12, 4, 1, 1)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, AdrNr, BnBezugsDatum, BnAuszugsDatum, BnMwstProzent) VALUES (12, 4, 1, 7, '2020-01-01 00:00:00', '1899-12-30 00:00:00', 10)",
+            "INSERT INTO AllgPostenDaten (PoNr, PoBezeichnung, PoMwstProz, PoArtKennz, PoIndexKennz) VALUES (2, 'Betriebskosten', 10, 11, 0)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES " &
+            "(12, 3, 0, 1, 300, 10, '2024-01-01 00:00:00', '2099-12-31 00:00:00'), (12, 3, 0, 2, 50, 10, '2024-01-01 00:00:00', '2099-12-31 00:00:00'), " &
+            "(12, 4, 0, 1, 200, 10, '2024-01-01 00:00:00', '2099-12-31 00:00:00'), (12, 4, 0, 2, 40, 10, '2024-01-01 00:00:00', '2099-12-31 00:00:00')")
+        Info.ObjektNummer = 12 : Info.BnNummer = 1
+        Dim frm = Öffnen(New hvwSubBnVerwaltung.frmSubBnStamm With {.addNew = True}, "Subbestandnehmerstamm")
+        Dim grid = CType(frm.Controls.Find("grdVorschr", True)(0), DataGridView)
+        For Each be In {3, 4}
+            Info.BeNummer = be
+            VorhandeneAdresse(8)
+            frm.tscmdNeu.PerformClick()
+            grid.Rows(0).Cells(6).Value = be & "10"
+            grid.Rows(1).Cells(6).Value = be & "5"
+            frm.tscmdSpeichern.PerformClick()
+        Next
+        Assert.Equal({"3|1|310", "3|2|35", "4|1|410", "4|2|45"}, mand.abfrageAusführen("SELECT SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag FROM SubVorschreibungen ORDER BY SubVoPoBeNr, SubVoPoNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+    End Sub
 End Class
