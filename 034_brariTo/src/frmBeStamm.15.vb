@@ -101,6 +101,7 @@ Partial Class frmBeStamm
         ' sucht die Position in der BnData-Datatable 
         ' schreibt die Info an die Position aus BnData wenn BN-Jahr Feld Leer ist -> ansonten Mietjahr = Mietjahr
         ' schmeißt alle evlt.Terminerinnerungen raus
+        If InWechsel Or Not sender.Focused Then Exit Sub
         Dim spName As String
         Try
             ' sender is Object, so Text, name and SelectAll are resolved at run time.

@@ -173,7 +173,7 @@ Partial Public Class frmBeStamm
     End Sub
 
     Private Sub cmbBnKautionErlagKz_SelectedIndexChanged(sender As Object, e As EventArgs)
-        If Not FormGeladen Or cmbBnKautionErlagKz.SelectedIndex < 0 Then Exit Sub
+        If Not FormGeladen Or InWechsel Or Not cmbBnKautionErlagKz.Focused Or cmbBnKautionErlagKz.SelectedIndex < 0 Then Exit Sub
         BnData.Rows(DataPositionBn).Item("BnKautionErlagKz") = cmbBnKautionErlagKz.SelectedIndex
         BindingContext(BnData).EndCurrentEdit()
         BnCon.update()

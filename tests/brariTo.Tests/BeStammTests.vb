@@ -62,6 +62,22 @@ Public Class BeStammTests
         Assert.Equal("3", Feld(frm, "SelBeNr").Text)
     End Sub
 
+    ' Paging to a unit without dates and back, then showing the deposit tab, leaves the tenant's row as stored; a
+    ' deposit kind the user chooses is stored.
+    <Fact>
+    Public Sub Blättern_ÄndertKeinenBestandnehmer_AuswahlDesBenutzersGespeichert()
+        Sql("UPDATE BestandnehmerDaten SET BnBefristungsDatum = '2026-06-30 00:00:00', BnKautionDatum = '2020-01-01 00:00:00', BnKautionErlagKz = 1 WHERE BnBeNr = 3")
+        Dim frm = Stamm()
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        frm.tscmdFirstDS_Click(Nothing, EventArgs.Empty)
+        Tab(frm, 4)
+        Assert.Equal("30.06.2026 00:00:00,01.01.2020 00:00:00,1", Werte("SELECT BnBefristungsDatum, BnKautionDatum, BnKautionErlagKz FROM BestandnehmerDaten WHERE BnBeNr = 3"))
+        Dim erlag = CType(Feld(frm, "cmbBnKautionErlagKz"), ComboBox)
+        erlag.Focus()
+        erlag.SelectedIndex = 3
+        Assert.Equal("3", Werte("SELECT BnKautionErlagKz FROM BestandnehmerDaten WHERE BnBeNr = 3"))
+    End Sub
+
     ' An instalment agreement starts with the tenant's arrears; 12 months at 5 % give an annuity of 102,73, which
     ' becomes charge item 989 from the start month on, and the instalment letter prints with the agreement's values.
     <Fact>
