@@ -139,6 +139,7 @@ Partial Public Class frmBeStamm
 
             'die Ratenvereinbarung muss eigentlich nur einmal initialisert werden
             LadeTabRatenvereinbarung()
+            BeFreiVerwSelect()
 
 
             'Datumsanstriche

@@ -316,8 +316,6 @@ Partial Public Class frmBeStamm
                 AltObjNr = CInt(SelObjNr.Text)
                 AltBeNr = CInt(SelBeNr.Text)
                 AltBnNr = CInt(SelBnNr.Text)
-                'Load Freiverträge
-                BeFreiVerwSelect()
             End If
 
             ' nurLesen disables the whole form. The address labels are re-enabled so addresses

@@ -78,6 +78,23 @@ Public Class BeStammTests
         Assert.Equal("3", Werte("SELECT BnKautionErlagKz FROM BestandnehmerDaten WHERE BnBeNr = 3"))
     End Sub
 
+    ' The free texts typed on two units are stored for each and shown with their own unit, also in a new form.
+    <Fact>
+    Public Sub FreieVerwendung_JeEinheitGespeichertUndAngezeigt()
+        Dim frm = Stamm()
+        Tab(frm, 7)
+        Eingeben(frm, "inpBeFreiVerw1", "Schluessel 3 Stk", "inpBeFreiVerw2")
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("", Feld(frm, "inpBeFreiVerw1").Text)
+        Eingeben(frm, "inpBeFreiVerw1", "Garage 7", "inpBeFreiVerw2")
+        Assert.Equal("12,3,1,Schluessel 3 Stk / 12,4,1,Garage 7", Werte("SELECT FrObjNr, FrBeNr, FrTextNr, FrText FROM BeFreieVerwendung ORDER BY FrBeNr"))
+        frm = Öffnen(New brariTo.frmBeStamm, "Be/Bn-Stamm neu")
+        Tab(frm, 7)
+        Assert.Equal("Schluessel 3 Stk", Feld(frm, "inpBeFreiVerw1").Text)
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("Garage 7", Feld(frm, "inpBeFreiVerw1").Text)
+    End Sub
+
     ' An instalment agreement starts with the tenant's arrears; 12 months at 5 % give an annuity of 102,73, which
     ' becomes charge item 989 from the start month on, and the instalment letter prints with the agreement's values.
     <Fact>
