@@ -140,6 +140,7 @@ Partial Public Class frmBeStamm
             'die Ratenvereinbarung muss eigentlich nur einmal initialisert werden
             LadeTabRatenvereinbarung()
             BeFreiVerwSelect()
+            LadeZusatzText()
 
 
             'Datumsanstriche

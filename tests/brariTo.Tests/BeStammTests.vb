@@ -95,6 +95,19 @@ Public Class BeStammTests
         Assert.Equal("Garage 7", Feld(frm, "inpBeFreiVerw1").Text)
     End Sub
 
+    ' Each unit shows its tenant's stored Zusatztexte.
+    <Fact>
+    Public Sub Zusatztexte_DesAngezeigtenBestandnehmers()
+        Sql("INSERT INTO TexteSysZusatztexte (TxtZusVoNr, TxtZusVoArt, TxtZusVoText) VALUES (1, 'Eins', ''), (2, 'Zwei', '')",
+            "INSERT INTO BestandnehmerDatenZS VALUES (12, 3, 1, 1), (12, 4, 1, 2)")
+        Dim frm = Stamm()
+        Tab(frm, 4)
+        Dim texte = Function() String.Join("/", CType(Feld(frm, "lvZusatzTexte"), ListView).Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text))
+        Assert.Equal("1 Eins", texte())
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("2 Zwei", texte())
+    End Sub
+
     ' An instalment agreement starts with the tenant's arrears; 12 months at 5 % give an annuity of 102,73, which
     ' becomes charge item 989 from the start month on, and the instalment letter prints with the agreement's values.
     <Fact>
