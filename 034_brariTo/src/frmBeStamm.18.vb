@@ -450,9 +450,9 @@ Partial Public Class frmBeStamm
             ' RzdIntervall is stored 1-based, so the combo index is the value minus one.
             cmbRatenintervall.SelectedIndex = bnRatenzDaten.Rows(0)("RzdIntervall") - 1
 
-            mnuRateInVoÜbernehmen.Enabled = SindAlleNotwendigenFelderVorhanden() AndAlso AusgzusdatumIstValid()
-
             DataBindingSetzenRatenvereinbarung()
+
+            mnuRateInVoÜbernehmen.Enabled = SindAlleNotwendigenFelderVorhanden() AndAlso AusgzusdatumIstValid()
 
             LadeZinseszinsKapitelIntervall()
 

@@ -17,6 +17,16 @@ Public Class RatenTests
         Feld(frm, "txtBis0").Text = obj
     End Sub
 
+    ' The unit master opens a tenant with an agreement without an error and shows the agreement.
+    <Fact>
+    Public Sub BeStamm_ZeigtVereinbarungOhneFehler()
+        Dim frm = Öffnen(New brariTo.frmBeStamm, "Be/Bn-Stamm")
+        CType(Feld(frm, "TabControl"), TabControl).SelectedIndex = 9
+        Application.DoEvents()
+        Assert.Empty(meldungen)
+        Assert.Equal("01.03.2024|1.200,00|100,00 €", Feld(frm, "inpRzdAbDatum").Text & "|" & Feld(frm, "inpRzdGesamtkapital").Text & "|" & Feld(frm, "lblIntervallsRate").Text)
+    End Sub
+
     <Fact>
     Public Sub Ratenbrief_NurOffeneVereinbarungen_MitDenTextenDesBestandnehmers()
         Dim frm = Öffnen(New brariTo.frmBnRatenbrief, "Ratenbrief drucken")
