@@ -14,8 +14,8 @@ Partial Public Class frmBeStamm
     End Function
 
     ''' <summary>
-    ''' Fragt das Auszugsdatum des letzten Bestandnehmers ab (vorgeschlagen: Monatsende des Objektstatus) und
-    ''' speichert es; der neue Bestandnehmer zieht am Folgetag ein (bnEinzug). False bei Abbruch oder ungültigem Datum.
+    ''' Fragt das Auszugsdatum des letzten Bestandnehmers ab (vorgeschlagen: Monatsende des Objektstatus) und trägt es
+    ''' ein (gespeichert mit dem neuen Bestandnehmer); der zieht am Folgetag ein (bnEinzug). False bei Abbruch oder ungültigem Datum.
     ''' </summary>
     Private Function AnlageNeuerBnViaKalenderErfolgreich(ByVal datLetzterStatus As Date, ByVal bLeerstand As Boolean) As Boolean
         Dim letzter As DataRow = BnData.Rows(BnData.Rows.Count - 1)
@@ -24,7 +24,6 @@ Partial Public Class frmBeStamm
                                          "Auszugsdatum", funktionen.dhLastDayinMonth(datLetzterStatus).ToShortDateString)
         If Not IsDate(eingabe) OrElse CDate(eingabe) < CDate(letzter("BnBezugsDatum")) Then Return False
         letzter("BnAuszugsDatum") = CDate(eingabe)
-        BnCon.update()
         bnEinzug = CDate(eingabe).AddDays(1)
         bnNeuanlageMitTeilung = bnEinzug.Day <> 1
         Return True
@@ -90,14 +89,14 @@ Partial Public Class frmBeStamm
             Dim neueBnNr As Integer = If(BnData.Rows.Count = 0, 1, CInt(BnData.Rows(BnData.Rows.Count - 1)("BnBnNr")) + 1)
             Using frm As New frmBeNeu With {.adrArt = frmBeNeu.AdressArt.BN, .NeuObjNr = objNr, .NeuBeNr = beNr, .NeueBnNr = neueBnNr}
                 frm.ShowDialog()
-                If frm.NeuObjNr < 0 Then Exit Sub
+                If frm.NeuObjNr < 0 Then BnData.RejectChanges() : Exit Sub
                 Dim adresse As DataRow = If(frm.bNeuerBn,
                     mdlNeueAdresse.NeueAdresseAnlegen(Info, Nothing, frmBaseNeuAnlage.StammKz.Bn, True, False, -1),
                     mdlNeueAdresse.VorhandeneAdresseZuweisen(Info, Nothing, False))
-                If adresse Is Nothing OrElse adresse("ADRNummer") <= 0 Then Exit Sub
+                If adresse Is Nothing OrElse adresse("ADRNummer") <= 0 Then BnData.RejectChanges() : Exit Sub
                 Dim mwst As Integer = If(BnData.Rows.Count = 0, 0, CInt(BnData.Rows(BnData.Rows.Count - 1)("BnMwstProzent")))
                 Dim neu As DataRow = InitBn(BnData, adresse, objNr, beNr, bnEinzug, Info.SAPExport, frm.NeueBnNr, mwst, DateValue("30.12.1899"))
-                If neu Is Nothing Then Exit Sub
+                If neu Is Nothing Then BnData.RejectChanges() : Exit Sub
                 BnData.Rows.Add(neu)
                 BeData.Rows(DataPositionBe)("BeAktuellBnNr") = frm.NeueBnNr
             End Using

@@ -140,6 +140,18 @@ Public Class BeStammTests
         Assert.Equal("2", Feld(frm, "SelBnNr").Text)
     End Sub
 
+    ' A new tenant cancelled after the move-out date was given leaves the tenant's row as stored, also when the form
+    ' saves next.
+    <Fact>
+    Public Sub BnNeuanlage_Abgebrochen_AuszugsdatumBleibt()
+        Dim frm = Stamm()
+        dialoge("Form") = Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+        dialoge("frmBeNeu") = Sub(d) CType(Feld(d, "cmdAbbrechen"), Button).PerformClick()
+        Menü(frm, "mnuBnNeu").PerformClick()
+        Eingeben(frm, "inpBeStrasse", "Ring 12/Stiege 2", "inpBeOrt")
+        Assert.Equal("1,30.12.1899 00:00:00", Werte("SELECT BnBnNr, BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBeNr = 3"))
+    End Sub
+
     ' A move-out date before the move-in date is refused and the field goes back to its value.
     <Fact>
     Public Sub Auszugsdatum_VorBezugsdatum_WirdAbgewiesen()
