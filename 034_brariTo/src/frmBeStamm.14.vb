@@ -139,6 +139,8 @@ Partial Public Class frmBeStamm
 
             'die Ratenvereinbarung muss eigentlich nur einmal initialisert werden
             LadeTabRatenvereinbarung()
+            BeFreiVerwSelect()
+            LadeZusatzText()
 
 
             'Datumsanstriche

@@ -62,6 +62,52 @@ Public Class BeStammTests
         Assert.Equal("3", Feld(frm, "SelBeNr").Text)
     End Sub
 
+    ' Paging to a unit without dates and back, then showing the deposit tab, leaves the tenant's row as stored; a
+    ' deposit kind the user chooses is stored.
+    <Fact>
+    Public Sub Blättern_ÄndertKeinenBestandnehmer_AuswahlDesBenutzersGespeichert()
+        Sql("UPDATE BestandnehmerDaten SET BnBefristungsDatum = '2026-06-30 00:00:00', BnKautionDatum = '2020-01-01 00:00:00', BnKautionErlagKz = 1 WHERE BnBeNr = 3")
+        Dim frm = Stamm()
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        frm.tscmdFirstDS_Click(Nothing, EventArgs.Empty)
+        Tab(frm, 4)
+        Assert.Equal("30.06.2026 00:00:00,01.01.2020 00:00:00,1", Werte("SELECT BnBefristungsDatum, BnKautionDatum, BnKautionErlagKz FROM BestandnehmerDaten WHERE BnBeNr = 3"))
+        Dim erlag = CType(Feld(frm, "cmbBnKautionErlagKz"), ComboBox)
+        erlag.Focus()
+        erlag.SelectedIndex = 3
+        Assert.Equal("3", Werte("SELECT BnKautionErlagKz FROM BestandnehmerDaten WHERE BnBeNr = 3"))
+    End Sub
+
+    ' The free texts typed on two units are stored for each and shown with their own unit, also in a new form.
+    <Fact>
+    Public Sub FreieVerwendung_JeEinheitGespeichertUndAngezeigt()
+        Dim frm = Stamm()
+        Tab(frm, 7)
+        Eingeben(frm, "inpBeFreiVerw1", "Schluessel 3 Stk", "inpBeFreiVerw2")
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("", Feld(frm, "inpBeFreiVerw1").Text)
+        Eingeben(frm, "inpBeFreiVerw1", "Garage 7", "inpBeFreiVerw2")
+        Assert.Equal("12,3,1,Schluessel 3 Stk / 12,4,1,Garage 7", Werte("SELECT FrObjNr, FrBeNr, FrTextNr, FrText FROM BeFreieVerwendung ORDER BY FrBeNr"))
+        frm = Öffnen(New brariTo.frmBeStamm, "Be/Bn-Stamm neu")
+        Tab(frm, 7)
+        Assert.Equal("Schluessel 3 Stk", Feld(frm, "inpBeFreiVerw1").Text)
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("Garage 7", Feld(frm, "inpBeFreiVerw1").Text)
+    End Sub
+
+    ' Each unit shows its tenant's stored Zusatztexte.
+    <Fact>
+    Public Sub Zusatztexte_DesAngezeigtenBestandnehmers()
+        Sql("INSERT INTO TexteSysZusatztexte (TxtZusVoNr, TxtZusVoArt, TxtZusVoText) VALUES (1, 'Eins', ''), (2, 'Zwei', '')",
+            "INSERT INTO BestandnehmerDatenZS VALUES (12, 3, 1, 1), (12, 4, 1, 2)")
+        Dim frm = Stamm()
+        Tab(frm, 4)
+        Dim texte = Function() String.Join("/", CType(Feld(frm, "lvZusatzTexte"), ListView).Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text))
+        Assert.Equal("1 Eins", texte())
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("2 Zwei", texte())
+    End Sub
+
     ' An instalment agreement starts with the tenant's arrears; 12 months at 5 % give an annuity of 102,73, which
     ' becomes charge item 989 from the start month on, and the instalment letter prints with the agreement's values.
     <Fact>
@@ -92,6 +138,18 @@ Public Class BeStammTests
         Assert.Equal("7,01.04.2024 00:00:00,10", Werte("SELECT AdrNr, BnBezugsDatum, BnMwstProzent FROM BestandnehmerDaten WHERE BnBeNr = 3 AND BnBnNr = 2"))
         Assert.Equal("2", Werte("SELECT BeAktuellBnNr FROM BestandseinheitsDaten WHERE BeBeNr = 3"))
         Assert.Equal("2", Feld(frm, "SelBnNr").Text)
+    End Sub
+
+    ' A new tenant cancelled after the move-out date was given leaves the tenant's row as stored, also when the form
+    ' saves next.
+    <Fact>
+    Public Sub BnNeuanlage_Abgebrochen_AuszugsdatumBleibt()
+        Dim frm = Stamm()
+        dialoge("Form") = Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+        dialoge("frmBeNeu") = Sub(d) CType(Feld(d, "cmdAbbrechen"), Button).PerformClick()
+        Menü(frm, "mnuBnNeu").PerformClick()
+        Eingeben(frm, "inpBeStrasse", "Ring 12/Stiege 2", "inpBeOrt")
+        Assert.Equal("1,30.12.1899 00:00:00", Werte("SELECT BnBnNr, BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBeNr = 3"))
     End Sub
 
     ' A move-out date before the move-in date is refused and the field goes back to its value.
