@@ -459,10 +459,14 @@ Public Property BearbNummer() As Integer
 
     ' Under Mono, EndCurrentEdit takes nothing from the bound controls (.NET takes what they show), and the Binding
     ' reads no thousands separators ("1.200,00"), so its validation keeps the focus in the field. Each binding of the
-    ' field reads numbers as .NET does, and what the field shows, typed or put there by the form's code, is written to
-    ' the row at once; the value that the binding itself puts into the field (vonBindung) is not written back.
+    ' field reads numbers as .NET does. What the form's code puts into the field is written to the row at once; the
+    ' value that the binding itself puts into it (vonBindung) is not written back. What is typed (getippt) reaches the
+    ' row when the field is validated, or when a Leave handler of the field ends the row's edit, as .NET's
+    ' EndCurrentEdit takes it: until then the row holds the stored value.
     ' A value the column can't take stays in the field, as with .NET's validation.
     Private vonBindung As Boolean
+    Private getippt As Boolean
+    Private Taste As Boolean
     Public Sub New()
         InitializeComponent()
         AddHandler DataBindings.CollectionChanged, AddressOf Bindung_Hinzugefügt
@@ -494,13 +498,45 @@ Public Property BearbNummer() As Integer
     End Sub
 
     Protected Overrides Sub OnTextChanged(e As EventArgs)
-        If Not vonBindung Then WertSchreiben()
+        If vonBindung Or Taste Then
+            getippt = Not vonBindung
+        Else
+            WertSchreiben()
+        End If
         MyBase.OnTextChanged(e)
     End Sub
 
+    Protected Overrides Sub OnValidated(e As EventArgs)
+        getippt = False
+        MyBase.OnValidated(e)
+    End Sub
+
+    Private zeilen As New List(Of DataRow)
     Protected Overrides Sub OnLeave(e As EventArgs)
+        zeilen.Clear()
+        For Each b As Binding In DataBindings
+            Dim zeile = TryCast(If(b.BindingManagerBase Is Nothing OrElse b.BindingManagerBase.Position < 0, Nothing, b.BindingManagerBase.Current), DataRowView)
+            If getippt AndAlso zeile IsNot Nothing AndAlso Not zeile.Row.HasVersion(DataRowVersion.Proposed) Then
+                zeile.Row.BeginEdit()
+                zeilen.Add(zeile.Row)
+                AddHandler zeile.Row.Table.RowChanged, AddressOf Zeile_Geändert
+            End If
+        Next
         MyBase.OnLeave(e)
+        For Each zeile In zeilen
+            RemoveHandler zeile.Table.RowChanged, AddressOf Zeile_Geändert
+            If Not zeile.HasVersion(DataRowVersion.Proposed) Then Continue For
+            If zeile.Table.Columns.Cast(Of DataColumn).All(Function(s) Equals(zeile(s, DataRowVersion.Proposed), zeile(s, DataRowVersion.Current))) Then zeile.CancelEdit() Else zeile.EndEdit()
+        Next
         alreadyFocused = False
+    End Sub
+
+    ' A Leave handler's EndCurrentEdit ended the row's edit: the typed value follows, before the handler saves.
+    Private Sub Zeile_Geändert(sender As Object, e As DataRowChangeEventArgs)
+        If Not getippt OrElse e.Action <> DataRowAction.Change OrElse Not zeilen.Contains(e.Row) Then Exit Sub
+        getippt = False
+        WertSchreiben()
+        If e.Row.HasVersion(DataRowVersion.Proposed) Then e.Row.EndEdit()
     End Sub
     ''' <summary>
     ''' Focus from the keyboard or from code selects everything at once. Focus from a click is
@@ -617,6 +653,8 @@ Public Property BearbNummer() As Integer
     Protected Overrides Sub WndProc(ByRef m As Message)
         Try
             Const WM_PASTE As Integer = &H302
+            ' Keys, characters and pastes that reach the field are typed; what else changes its text is put there by code.
+            Taste = m.Msg = &H100 Or m.Msg = &H102 Or m.Msg = WM_PASTE
             If m.Msg = WM_PASTE Then
                 Dim txt As String
                 Dim clipText As String = Clipboard.GetText()
@@ -648,6 +686,8 @@ Public Property BearbNummer() As Integer
             End If
             MyBase.WndProc(m)
         Catch ex As Exception
+        Finally
+            Taste = False
         End Try
     End Sub
 

@@ -579,14 +579,6 @@ Partial Public Class frmÜberweis
     ''' Position_Changed reads it back the same way.
     ''' </summary>
     Private Sub DatenSpeichern()
-        ' Mono's EndCurrentEdit does not take what the code filled into the bound fields into the row, as .NET does;
-        ' the amounts are written by the form itself.
-        For Each b As Binding In BindingContext(UeData).Bindings
-            Try
-                If b.BindingMemberInfo.BindingField <> "UeBetrag" And b.BindingMemberInfo.BindingField <> "UeUstBetrag" Then b.WriteValue()
-            Catch ex As Exception
-            End Try
-        Next
         BindingContext(UeData).EndCurrentEdit()                     'in mainArbeitsdaten.Rows(mainDatenPosition)
         UeData.Rows(DataPositionUe).Item("UeBuchArt") = cmbUeBuchArt.SelectedIndex  'Einzel-Überweisungsdaten speichern
         UeCon.Update()                                              'in TabelleUeberweisung (immer speichern)

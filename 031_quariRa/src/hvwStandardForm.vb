@@ -74,6 +74,23 @@ Public Class hvwStandardForm
         End If
     End Function
     ' Standardbuttons ------------------------------------------------
+    ' Under Mono, EndCurrentEdit takes no typed value into its row (.NET's takes it): Speichern writes what the field
+    ' with the focus shows before the form saves.
+    Private Sub FokusFeldSchreiben(sender As Object, e As EventArgs) Handles tscmdSpeichern.Click
+        Dim feld As Control = Me
+        While feld IsNot Nothing AndAlso Not feld.Focused
+            feld = feld.Controls.Cast(Of Control).FirstOrDefault(Function(c) c.ContainsFocus)
+        End While
+        If feld IsNot Nothing Then
+            For Each b As Binding In feld.DataBindings
+                Try
+                    b.WriteValue()
+                Catch ex As Exception
+                End Try
+            Next
+        End If
+    End Sub
+
     Public Overridable Sub tscmdNeu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tscmdNeu.Click
     End Sub
     Public Overridable Sub tscmdLoeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tscmdLoeschen.Click
@@ -470,6 +487,7 @@ Public Class hvwStandardForm
         If IsNothing(err) = False Then
             err.IsClosing = False
         End If
+        BindungenVerfolgen(Me)
 
         For Each ctrl As Control In Me.Controls
             If ctrl.Name.Contains("Auswahl") = True Then
@@ -478,6 +496,35 @@ Public Class hvwStandardForm
                 Exit For
             End If
         Next
+    End Sub
+
+    ' Under Mono, EndCurrentEdit takes nothing from the bound controls (.NET takes what they show): what the code or a
+    ' click puts into a bound label, check box or list is written to its row at once (an InputField sees to itself),
+    ' unless the row already holds it, as after the binding itself filled the control.
+    Private Sub BindungenVerfolgen(ctl As Control)
+        For Each c As Control In ctl.Controls
+            If Not TypeOf c Is InputFeld.InputField Then
+                AddHandler c.DataBindings.CollectionChanged, AddressOf Bindung_Hinzugefügt
+                For Each b As Binding In c.DataBindings
+                    Bindung_Hinzugefügt(Nothing, New System.ComponentModel.CollectionChangeEventArgs(System.ComponentModel.CollectionChangeAction.Add, b))
+                Next
+            End If
+            BindungenVerfolgen(c)
+        Next
+    End Sub
+
+    Private Sub Bindung_Hinzugefügt(sender As Object, e As System.ComponentModel.CollectionChangeEventArgs)
+        Dim b = TryCast(e.Element, Binding)
+        If e.Action <> System.ComponentModel.CollectionChangeAction.Add OrElse b Is Nothing Then Exit Sub
+        Dim eigenschaft = System.ComponentModel.TypeDescriptor.GetProperties(b.Control)(b.PropertyName)
+        eigenschaft?.AddValueChanged(b.Control, Sub()
+                                                   Try
+                                                       Dim feld = b.BindingManagerBase.GetItemProperties()(b.BindingMemberInfo.BindingField)
+                                                       Dim wert = eigenschaft.GetValue(b.Control)
+                                                       If Not Equals(Convert.ChangeType(feld.GetValue(b.BindingManagerBase.Current), wert.GetType), wert) Then b.WriteValue()
+                                                   Catch ex As Exception
+                                                   End Try
+                                               End Sub)
     End Sub
 
     Private Sub MenuBar_MenuActivate(sender As Object, e As EventArgs) Handles MenuBar.MenuActivate

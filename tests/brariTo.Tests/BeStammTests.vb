@@ -50,6 +50,19 @@ Public Class BeStammTests
         Assert.Equal("1500", Werte("SELECT BnKautionBetrag FROM BestandnehmerDaten WHERE BnBeNr = 3 AND BnBnNr = 1"))
     End Sub
 
+    ' A Guthabensrest typed and left by a click is stored, and the change is logged for the month.
+    <Fact>
+    Public Sub Restguthaben_GeändertGespeichertUndProtokolliert()
+        Dim frm = Stamm()
+        Tab(frm, 1)
+        For Each betrag In {"150", "80"}
+            Eintippen(frm, "inpBeRestguth=" & betrag)
+            Feld(frm, "grdVorschr").Focus()
+            Application.DoEvents()
+        Next
+        Assert.Equal("80 / 80", Werte("SELECT BeRestguth FROM BestandseinheitsDaten WHERE BeBeNr = 3") & " / " & Werte("SELECT BeRestBetrag FROM BeRestguthabenLog"))
+    End Sub
+
     ' Paging moves to the next unit; a unit number that does not exist restores the last valid one.
     <Fact>
     Public Sub Blättern_UndSuche_UngültigeNummerStelltZurück()
