@@ -183,7 +183,8 @@ Public Class frmAlteBilanzPosStamm : Inherits quariRa.hvwStandardForm
     Private Sub DatenSpeichern_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles inpBilHv7PosText.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' Typed text reaches the row only through EndCurrentEdit, and only then can update
-            ' save it.
+            ' save it; under Mono, EndCurrentEdit takes none (.NET's takes it), so it is written first.
+            inpBilHv7PosText.DataBindings(0).WriteValue()
             BindingContext(PosData).EndCurrentEdit()
             PosCon.update()
         End If

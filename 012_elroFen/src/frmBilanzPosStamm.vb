@@ -1309,7 +1309,8 @@ Public Class frmBilanzPosStamm
     End Sub
 
     Private Sub inpBilPosText_KeyDown(sender As Object, e As KeyEventArgs) Handles inpBilPosText.KeyDown
-        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Enter Then DatenSpeichern()
+        ' The name typed is written first: under Mono, EndCurrentEdit takes no typed text (.NET's takes it).
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Enter Then inpBilPosText.DataBindings(0).WriteValue() : DatenSpeichern()
     End Sub
     ''' <summary>
     ''' Leaving the description field saves it, even without the save button.

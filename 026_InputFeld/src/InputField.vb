@@ -462,10 +462,12 @@ Public Property BearbNummer() As Integer
     ' field reads numbers as .NET does. What the form's code puts into the field is written to the row at once; the
     ' value that the binding itself puts into it (vonBindung) is not written back. What is typed (getippt) reaches the
     ' row when the field is validated, or when a Leave handler of the field ends the row's edit, as .NET's
-    ' EndCurrentEdit takes it: until then the row holds the stored value.
+    ' EndCurrentEdit takes it: until then the row holds the stored value. Validating a field that was not typed
+    ' writes nothing (.NET's binding pulls only a changed value), so what the code put into the row is kept.
     ' A value the column can't take stays in the field, as with .NET's validation.
     Private vonBindung As Boolean
     Private getippt As Boolean
+    Private schreibt As Boolean
     Private Taste As Boolean
     Public Sub New()
         InitializeComponent()
@@ -480,6 +482,11 @@ Public Property BearbNummer() As Integer
     End Sub
 
     Private Sub Bindung_Parse(sender As Object, e As ConvertEventArgs)
+        Dim b = CType(sender, Binding)
+        If Not getippt AndAlso Not schreibt Then
+            e.Value = b.BindingManagerBase.GetItemProperties().Find(b.BindingMemberInfo.BindingField, True).GetValue(b.BindingManagerBase.Current)
+            Return
+        End If
         Dim typ = If(Nullable.GetUnderlyingType(e.DesiredType), e.DesiredType)
         Dim zahl As Decimal
         If Type.GetTypeCode(typ) >= TypeCode.SByte AndAlso Type.GetTypeCode(typ) <= TypeCode.Decimal AndAlso
@@ -489,12 +496,14 @@ Public Property BearbNummer() As Integer
     End Sub
 
     Private Sub WertSchreiben()
+        schreibt = True
         For Each b As Binding In DataBindings
             Try
                 b.WriteValue()
             Catch ex As Exception
             End Try
         Next
+        schreibt = False
     End Sub
 
     Protected Overrides Sub OnTextChanged(e As EventArgs)

@@ -446,10 +446,10 @@ Partial Public Class frmÜberweis
                 End If
 
             End If
-            bNoTextChangedEvent = False
         Catch ex As Exception
             err.ProgrammName = "frmÜberweis, in FillEmpfangDatenKreditor"
             err.VbStandardFehler(ex)
+        Finally
             bNoTextChangedEvent = False
         End Try
 

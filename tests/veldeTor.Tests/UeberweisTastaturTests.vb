@@ -24,4 +24,19 @@ Partial Public Class UeberweisTests
         frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
         Assert.Equal({"1|100", "2|200"}, Zeilen("SELECT UeNr, UeBetrag FROM Überweisungen ORDER BY UeNr"))
     End Sub
+
+    ' A creditor's name, taken by its number typed and Tab, and then a receiver's name typed after a bank account of
+    ' no creditor, are shown and stored with the transfer.
+    <Fact>
+    Public Sub Empfaengername_VomKreditorUndGetipptGespeichert()
+        Dim frm = Oeffnen(New frmÜberweis With {.bBeginnMitNeuer = False})
+        Eintippen(frm, "inpUeEmpfKreditNr=300001")
+        Drücken(frm, Keys.Tab)
+        Eintippen(frm, "inpUeRechnugsBetr=100")
+        Drücken(frm, Keys.Tab)
+        Assert.Equal({"Installateur Huber"}, Zeilen("SELECT UeEmpfName FROM Überweisungen"))
+        Eintippen(frm, "inpUeEmpfKreditNr=0", "inpUeEmpfBankkonr=4711", "inpUeEmpfName=Dachdecker Maier", "inpUeRechnugsBetr=200")
+        Drücken(frm, Keys.Tab)
+        Assert.Equal({"Dachdecker Maier", "Dachdecker Maier"}, Zeilen("SELECT UeEmpfName FROM Überweisungen").Append(Feld(frm, "lblEmpfName").Text))
+    End Sub
 End Class
