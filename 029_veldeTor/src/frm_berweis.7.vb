@@ -428,7 +428,7 @@ Partial Public Class frmÜberweis
                     lblHinweisAbweichendeKtodaten.Visible = (setKreditorBankdetails = False) And ((SindBankdetailsAbweichend(Index) = False))
                 End If
 
-                If CInt(UeData.Rows(DataPositionUe)("UeBuchArt")) = 0 Then
+                If cmbUeBuchArt.SelectedIndex = 0 Then
                     'Sachkonto
                     If Not IsDBNull(KredData.Rows(Index)("AdKontoNr")) Then
                         ' The creditor's own ledger account is used for a general-ledger booking.
