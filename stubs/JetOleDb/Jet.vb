@@ -1,5 +1,6 @@
 ' Jet SQL to SQLite (part of the JetOleDb stand-in): the rules that the program's own statements need, SQLite
-' functions for Jet's DateValue and DatePart, and Jet's German error messages for SQLite's errors.
+' functions for Jet's DateValue and DatePart, a collation for Jet's text comparison without regard to case, and Jet's
+' German error messages for SQLite's errors.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
@@ -75,6 +76,8 @@ Friend Module Jet
         For Each m As Match In Regex.Matches(sql, "\bLIKE\s+\x01(\d+)\x02", I)
             texte(CInt(m.Groups(1).Value)) = text(m.Groups(1)).Replace("*"c, "%"c)
         Next
+        ' Jet compares text without regard to case (the collation jet below).
+        sql = Regex.Replace(sql, "(=|<>)\s*\x01\d+\x02", "$0 COLLATE jet ")
         ' Table IN 'file' or [file;PWD=…].Table: the table of another file, attached under its path.
         Dim anhängen As Func(Of String, String) =
             Function(pfad)
@@ -176,5 +179,13 @@ Friend Class FnDatePart
     Public Overrides Function Invoke(args() As Object) As Object
         If IsDBNull(args(1)) Then Return args(1)
         Return DateAndTime.DatePart(CStr(args(0)), Datum(args(1)))
+    End Function
+End Class
+
+<SqliteFunction(Name:="jet", FuncType:=FunctionType.Collation)>
+Friend Class FnJetVergleich
+    Inherits SqliteFunction
+    Public Overrides Function Compare(param1 As String, param2 As String) As Integer
+        Return String.Compare(param1, param2, StringComparison.OrdinalIgnoreCase)
     End Function
 End Class

@@ -14,6 +14,7 @@ Public Class OleDbConnection
         SqliteFunction.RegisterFunction(GetType(FnDateValue))
         SqliteFunction.RegisterFunction(GetType(FnDatePart))
         SqliteFunction.RegisterFunction(GetType(FnLeft))
+        SqliteFunction.RegisterFunction(GetType(FnJetVergleich))
     End Sub
 
     Public Sub New()

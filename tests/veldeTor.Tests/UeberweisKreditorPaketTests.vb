@@ -22,4 +22,12 @@ Partial Public Class UeberweisTests
         Assert.Equal({"280000|360|H", "330000|360|S"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
         Assert.Equal({"300001|360|S"}, Zeilen("SELECT KbKontoNr, KbBetrag, KbSH FROM KreditorenBuchungen"))
     End Sub
+
+    ' A package stored in lower case is listed in capitals; Jet finds it without regard to case, and it is taken over.
+    <Fact>
+    Public Sub VorratAbrufen_PaketInKleinschrift()
+        Ueberweisung(5, 0, "Versich", "VorrÜberweisungen")
+        Klicken(Oeffnen(New frmVorratsÜberweisAbrufen), "cmdOk")
+        Assert.Equal({"VERSICH|500"}, Zeilen("SELECT UeVorratPaket, UeBetrag FROM Überweisungen"))
+    End Sub
 End Class
