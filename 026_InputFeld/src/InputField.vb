@@ -523,14 +523,16 @@ Public Property BearbNummer() As Integer
     Private zeilen As New List(Of DataRow)
     Protected Overrides Sub OnLeave(e As EventArgs)
         zeilen.Clear()
-        For Each b As Binding In DataBindings
-            Dim zeile = TryCast(If(b.BindingManagerBase Is Nothing OrElse b.BindingManagerBase.Position < 0, Nothing, b.BindingManagerBase.Current), DataRowView)
-            If getippt AndAlso zeile IsNot Nothing AndAlso Not zeile.Row.HasVersion(DataRowVersion.Proposed) Then
-                zeile.Row.BeginEdit()
-                zeilen.Add(zeile.Row)
-                AddHandler zeile.Row.Table.RowChanged, AddressOf Zeile_Geändert
-            End If
-        Next
+        If getippt Then
+            For Each b As Binding In DataBindings
+                Dim zeile = TryCast(If(b.BindingManagerBase Is Nothing OrElse b.BindingManagerBase.Position < 0, Nothing, b.BindingManagerBase.Current), DataRowView)
+                If zeile IsNot Nothing AndAlso Not zeile.Row.HasVersion(DataRowVersion.Proposed) Then
+                    zeile.Row.BeginEdit()
+                    zeilen.Add(zeile.Row)
+                    AddHandler zeile.Row.Table.RowChanged, AddressOf Zeile_Geändert
+                End If
+            Next
+        End If
         MyBase.OnLeave(e)
         For Each zeile In zeilen
             RemoveHandler zeile.Table.RowChanged, AddressOf Zeile_Geändert
