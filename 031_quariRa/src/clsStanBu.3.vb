@@ -410,7 +410,7 @@ Partial Public Class clsStanBu
 			BuchKontoNr = Trim(Mid(BuchungsInputSatz, 6, 6))
 			PrüfBuTextNr = Mid(BuchungsInputSatz, 50, 3)
 			PrüfBuArt = Mid(BuchungsInputSatz, 99, 2)
-			BuchGegKontoNr = Mid(BuchungsInputSatz, 83, 6)
+			BuchGegKontoNr = Trim(Mid(BuchungsInputSatz, 83, 6))
 			PrüfBuBeleg = Mid(BuchungsInputSatz, 18, 5)
 			PrüfBuRechNr = Mid(BuchungsInputSatz, 261, 12)
 
