@@ -77,6 +77,8 @@ Public Overrides Property Text() As String
         ' Any conversion error is swallowed and MyBase.Text is not set, so the field keeps its
         ' previous text.
         Try
+            ' The binding pushes the row again when the code writes another of its columns: what is typed stays.
+            If vonBindung AndAlso getippt AndAlso BindungsZeile() Is getipptZeile Then Exit Try
             value = Trim(value)
 
 
@@ -467,6 +469,7 @@ Public Property BearbNummer() As Integer
     ' A value the column can't take stays in the field, as with .NET's validation.
     Private vonBindung As Boolean
     Private getippt As Boolean
+    Private getipptZeile As Object
     Private schreibt As Boolean
     Private Taste As Boolean
     Public Sub New()
@@ -492,8 +495,17 @@ Public Property BearbNummer() As Integer
         If Type.GetTypeCode(typ) >= TypeCode.SByte AndAlso Type.GetTypeCode(typ) <= TypeCode.Decimal AndAlso
                 Decimal.TryParse(CStr(e.Value), NumberStyles.Number, CultureInfo.CurrentCulture, zahl) Then
             e.Value = Convert.ChangeType(zahl, typ)
+        ElseIf typ Is GetType(Date) AndAlso CStr(e.Value) = "" Then
+            ' An emptied date is the zero date that the field shows for "" (the binding would make it 01.01.0001).
+            e.Value = #12/30/1899#
         End If
     End Sub
+
+    Private Function BindungsZeile() As Object
+        Dim b = DataBindings("Text")
+        If b Is Nothing OrElse b.BindingManagerBase Is Nothing OrElse b.BindingManagerBase.Position < 0 Then Return Nothing
+        Return If(TryCast(b.BindingManagerBase.Current, DataRowView)?.Row, b.BindingManagerBase.Current)
+    End Function
 
     Private Sub WertSchreiben()
         schreibt = True
@@ -508,6 +520,7 @@ Public Property BearbNummer() As Integer
 
     Protected Overrides Sub OnTextChanged(e As EventArgs)
         If vonBindung Or Taste Then
+            If Taste AndAlso Not getippt Then getipptZeile = BindungsZeile()
             getippt = Not vonBindung
         Else
             WertSchreiben()
@@ -523,11 +536,16 @@ Public Property BearbNummer() As Integer
     Private zeilen As New List(Of DataRow)
     Protected Overrides Sub OnLeave(e As EventArgs)
         zeilen.Clear()
+        Dim begonnen As New List(Of DataRow)
         If getippt Then
             For Each b As Binding In DataBindings
                 Dim zeile = TryCast(If(b.BindingManagerBase Is Nothing OrElse b.BindingManagerBase.Position < 0, Nothing, b.BindingManagerBase.Current), DataRowView)
-                If zeile IsNot Nothing AndAlso Not zeile.Row.HasVersion(DataRowVersion.Proposed) Then
-                    zeile.Row.BeginEdit()
+                If zeile IsNot Nothing Then
+                    ' A row already in edit (the binding of another column began it) is watched as it is.
+                    If Not zeile.Row.HasVersion(DataRowVersion.Proposed) Then
+                        zeile.Row.BeginEdit()
+                        begonnen.Add(zeile.Row)
+                    End If
                     zeilen.Add(zeile.Row)
                     AddHandler zeile.Row.Table.RowChanged, AddressOf Zeile_Geändert
                 End If
@@ -536,7 +554,7 @@ Public Property BearbNummer() As Integer
         MyBase.OnLeave(e)
         For Each zeile In zeilen
             RemoveHandler zeile.Table.RowChanged, AddressOf Zeile_Geändert
-            If Not zeile.HasVersion(DataRowVersion.Proposed) Then Continue For
+            If Not begonnen.Contains(zeile) OrElse Not zeile.HasVersion(DataRowVersion.Proposed) Then Continue For
             If zeile.Table.Columns.Cast(Of DataColumn).All(Function(s) Equals(zeile(s, DataRowVersion.Proposed), zeile(s, DataRowVersion.Current))) Then zeile.CancelEdit() Else zeile.EndEdit()
         Next
         alreadyFocused = False

@@ -500,7 +500,7 @@ Public Class hvwStandardForm
 
     ' Under Mono, EndCurrentEdit takes nothing from the bound controls (.NET takes what they show): what the code or a
     ' click puts into a bound label, check box or list is written to its row at once (an InputField sees to itself),
-    ' unless the row already holds it, as after the binding itself filled the control.
+    ' unless the row already holds it, as after the binding itself filled the control. A removed binding writes nothing.
     Private Sub BindungenVerfolgen(ctl As Control)
         For Each c As Control In ctl.Controls
             If Not TypeOf c Is InputFeld.InputField Then
@@ -521,7 +521,7 @@ Public Class hvwStandardForm
                                                    Try
                                                        Dim feld = b.BindingManagerBase.GetItemProperties()(b.BindingMemberInfo.BindingField)
                                                        Dim wert = eigenschaft.GetValue(b.Control)
-                                                       If Not Equals(Convert.ChangeType(feld.GetValue(b.BindingManagerBase.Current), wert.GetType), wert) Then b.WriteValue()
+                                                       If b.Control.DataBindings(b.PropertyName) Is b AndAlso Not Equals(Convert.ChangeType(feld.GetValue(b.BindingManagerBase.Current), wert.GetType), wert) Then b.WriteValue()
                                                    Catch ex As Exception
                                                    End Try
                                                End Sub)

@@ -430,8 +430,10 @@ Partial Public Class frmBeStamm
             Next
 
 
-            ' "0" becomes "01.0", which is not a date, so the TextChanged handler writes nothing.
+            ' The field shows "0" as the zero date 12.1899; the TextChanged handler would write it into the previous unit's row.
+            RemoveHandler inpgueltigAb.TextChanged, AddressOf inpgueltigAb_TextChanged
             inpgueltigAb.Text = 0
+            AddHandler inpgueltigAb.TextChanged, AddressOf inpgueltigAb_TextChanged
 
             inpbildPfad.DataBindings.Clear()
             RemoveHandler inpbildPfad.Leave, AddressOf DatenSpeichernAusstattung

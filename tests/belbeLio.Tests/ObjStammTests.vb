@@ -103,4 +103,15 @@ Partial Public Class ObjStammTests
             Assert.Equal("Haus Eins|Innere Stadt|2000", Zeile("SELECT ObjBezeichnung, ObjKatGem, ObjBuKonto2 FROM ObjDaten WHERE ObjNummer = 1"))
         End Using
     End Sub
+
+    ' A bank code typed key by key and left with Tab is stored, with the BIC that the form fills in from it meanwhile.
+    <Fact>
+    Public Sub Bankleitzahl_GetipptMitTabGespeichert()
+        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich, BaBIC) VALUES (32000, 'Raiffeisen', 'RLNWATWWXXX')")
+        Using frm = Öffnen()
+            Eintippen(frm, "inpObjMikoBankltz=32000")
+            Drücken(frm, Keys.Tab)
+            Assert.Equal("32000|RLNWATWWXXX", Zeile("SELECT ObjMikoBankltz, ObjMiBIC FROM ObjDaten WHERE ObjNummer = 1"))
+        End Using
+    End Sub
 End Class

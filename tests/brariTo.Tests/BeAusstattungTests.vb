@@ -2,7 +2,8 @@ Imports Xunit
 
 Partial Public Class BeStammTests
     ' BE-Ausstattung on a data folder made from the schema: a record for each of two units, with rooms, kitchens and
-    ' baths typed, is stored.
+    ' baths typed and Keller ticked, is stored; the tab shown on the second unit, still without a record, leaves the
+    ' first unit's date and box.
     <Fact>
     Public Sub Ausstattung_ZweiEinheitenAnlegen()
         Dim frm = Stamm()
@@ -14,9 +15,11 @@ Partial Public Class BeStammTests
             Eingeben(frm, "inpanzZimmer", zahl(0), "inpanzKueche")
             Eingeben(frm, "inpanzKueche", zahl(1), "inpanzBad")
             Eingeben(frm, "inpanzBad", zahl(2), "inpanzZimmer")
+            CType(Feld(frm, "chkKeller"), CheckBox).Checked = True
             frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
         Next
         Assert.Empty(meldungen)
-        Assert.Equal("12,3,3,1,1 / 12,4,2,1,2", Werte("SELECT ObjNr, BeNr, anzZimmer, anzKueche, anzBad FROM BeAusstattung ORDER BY BeNr"))
+        Dim ab = Date.Today.ToString("01.MM.yyyy 00:00:00")
+        Assert.Equal("12,3," & ab & ",3,1,1,True / 12,4," & ab & ",2,1,2,True", Werte("SELECT ObjNr, BeNr, gueltigAb, anzZimmer, anzKueche, anzBad, Keller FROM BeAusstattung ORDER BY BeNr"))
     End Sub
 End Class

@@ -33,7 +33,7 @@ Public Class BeStammTests
     End Sub
 
     ' A deposit of 1.000 or more, typed with its thousands separator and left with Tab, or shown so and clicked into
-    ' and out of again, is stored and lets the focus go.
+    ' and out of again, is stored and lets the focus go; the deposit date emptied and left is stored as "no date".
     <Fact>
     Public Sub Kaution_MitTausenderpunktGespeichertUndFokusGeht()
         Dim frm = Stamm()
@@ -48,6 +48,11 @@ Public Class BeStammTests
         Application.DoEvents()
         Assert.False(kaution.Focused)
         Assert.Equal("1500", Werte("SELECT BnKautionBetrag FROM BestandnehmerDaten WHERE BnBeNr = 3 AND BnBnNr = 1"))
+        CType(Feld(frm, "inpBnKautionDatum"), TextBox).SelectAll()
+        Tippen(frm, ChrW(8))
+        kaution.Focus()
+        Application.DoEvents()
+        Assert.Equal("30.12.1899 00:00:00", Werte("SELECT BnKautionDatum FROM BestandnehmerDaten WHERE BnBeNr = 3 AND BnBnNr = 1"))
     End Sub
 
     ' A Guthabensrest typed and left by a click is stored, and the change is logged for the month.

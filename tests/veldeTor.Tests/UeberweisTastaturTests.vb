@@ -39,4 +39,33 @@ Partial Public Class UeberweisTests
         Drücken(frm, Keys.Tab)
         Assert.Equal({"Dachdecker Maier", "Dachdecker Maier"}, Zeilen("SELECT UeEmpfName FROM Überweisungen").Append(Feld(frm, "lblEmpfName").Text))
     End Sub
+
+    ' Typed key by key, the house bank account and Kreditor 300001's bank account stay as typed while the form fills
+    ' IBAN, creditor and name from them, and are stored.
+    <Fact>
+    Public Sub Erfassen_GetippteKontonummernBleiben()
+        Dim frm = Oeffnen(New frmÜberweis With {.bBeginnMitNeuer = False})
+        For Each eingabe In {"inpUeZpflBankltz=20111", "inpUeZpflBankKonr=234573201", "inpUeEmpfBankltz=32000", "inpUeEmpfBankkonr=12345864", "inpUeRechnugsBetr=100"}
+            Eintippen(frm, eingabe)
+            Drücken(frm, Keys.Tab)
+        Next
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"234573201|AT611904300234573201|300001|12345864|Installateur Huber"}, Zeilen("SELECT UeZpflBankkonr, UeZpflIBAN, UeEmpfKreditNr, UeEmpfBankkonr, UeEmpfName FROM Überweisungen"))
+    End Sub
+
+    ' A receiver's name typed after the house bank is stored as typed; Neu with "Felder übernehmen" takes the house
+    ' bank over into the next transfer.
+    <Fact>
+    Public Sub Erfassen_NameGetipptUndNeuMitFelderUebernehmen()
+        Sql("INSERT INTO AllgEinstellungen (AllgEinstNr, AllgEinstWert, AllgEinstText) VALUES (88, '1', 'Felder übernehmen')")
+        Dim frm = Oeffnen(New frmÜberweis With {.bBeginnMitNeuer = False})
+        For Each eingabe In {"inpUeZpflBankltz=20111", "inpUeZpflBankKonr=234573201", "inpUeEmpfBankltz=32000", "inpUeEmpfBankkonr=4711", "inpUeEmpfBankKonrBez=Huber",
+                             "inpUeEmpfName=Installateur Huber", "inpUeKtonr=500000", "inpUeRechnugsBetr=100", "inpUeKurzText=Rechnung 1", "inpUeBuText1=Rechnung 1"}
+            Eintippen(frm, eingabe)
+            Drücken(frm, Keys.Tab)
+        Next
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        frm.tscmdNeu_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"1|234573201|Installateur Huber", "2|234573201|"}, Zeilen("SELECT UeNr, UeZpflBankkonr, UeEmpfName FROM Überweisungen ORDER BY UeNr"))
+    End Sub
 End Class
