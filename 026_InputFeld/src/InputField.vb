@@ -77,8 +77,7 @@ Public Overrides Property Text() As String
         ' Any conversion error is swallowed and MyBase.Text is not set, so the field keeps its
         ' previous text.
         Try
-            ' The binding pushes the row again when the code writes another of its columns: what is typed stays.
-            If vonBindung AndAlso getippt AndAlso BindungsZeile() Is getipptZeile Then Exit Try
+            If vonBindung AndAlso getippt AndAlso bindungenSchreiben > 0 Then Exit Try
             value = Trim(value)
 
 
@@ -464,12 +463,14 @@ Public Property BearbNummer() As Integer
     ' field reads numbers as .NET does. What the form's code puts into the field is written to the row at once; the
     ' value that the binding itself puts into it (vonBindung) is not written back. What is typed (getippt) reaches the
     ' row when the field is validated, or when a Leave handler of the field ends the row's edit, as .NET's
-    ' EndCurrentEdit takes it: until then the row holds the stored value. Validating a field that was not typed
+    ' EndCurrentEdit takes it: until then the row holds the stored value. A value written at once (BindungSchreiben, as
+    ' .NET writes none before validation) or the end of the edit begun here makes the binding push the row into every
+    ' field: that push leaves what is typed. Validating a field that was not typed
     ' writes nothing (.NET's binding pulls only a changed value), so what the code put into the row is kept.
     ' A value the column can't take stays in the field, as with .NET's validation.
     Private vonBindung As Boolean
     Private getippt As Boolean
-    Private getipptZeile As Object
+    Private Shared bindungenSchreiben As Integer
     Private schreibt As Boolean
     Private Taste As Boolean
     Public Sub New()
@@ -501,17 +502,20 @@ Public Property BearbNummer() As Integer
         End If
     End Sub
 
-    Private Function BindungsZeile() As Object
-        Dim b = DataBindings("Text")
-        If b Is Nothing OrElse b.BindingManagerBase Is Nothing OrElse b.BindingManagerBase.Position < 0 Then Return Nothing
-        Return If(TryCast(b.BindingManagerBase.Current, DataRowView)?.Row, b.BindingManagerBase.Current)
-    End Function
+    Public Shared Sub BindungSchreiben(b As Binding)
+        bindungenSchreiben += 1
+        Try
+            b.WriteValue()
+        Finally
+            bindungenSchreiben -= 1
+        End Try
+    End Sub
 
     Private Sub WertSchreiben()
         schreibt = True
         For Each b As Binding In DataBindings
             Try
-                b.WriteValue()
+                BindungSchreiben(b)
             Catch ex As Exception
             End Try
         Next
@@ -520,7 +524,6 @@ Public Property BearbNummer() As Integer
 
     Protected Overrides Sub OnTextChanged(e As EventArgs)
         If vonBindung Or Taste Then
-            If Taste AndAlso Not getippt Then getipptZeile = BindungsZeile()
             getippt = Not vonBindung
         Else
             WertSchreiben()
@@ -552,11 +555,13 @@ Public Property BearbNummer() As Integer
             Next
         End If
         MyBase.OnLeave(e)
+        bindungenSchreiben += 1
         For Each zeile In zeilen
             RemoveHandler zeile.Table.RowChanged, AddressOf Zeile_Geändert
             If Not begonnen.Contains(zeile) OrElse Not zeile.HasVersion(DataRowVersion.Proposed) Then Continue For
             If zeile.Table.Columns.Cast(Of DataColumn).All(Function(s) Equals(zeile(s, DataRowVersion.Proposed), zeile(s, DataRowVersion.Current))) Then zeile.CancelEdit() Else zeile.EndEdit()
         Next
+        bindungenSchreiben -= 1
         alreadyFocused = False
     End Sub
 

@@ -521,7 +521,7 @@ Public Class hvwStandardForm
                                                    Try
                                                        Dim feld = b.BindingManagerBase.GetItemProperties()(b.BindingMemberInfo.BindingField)
                                                        Dim wert = eigenschaft.GetValue(b.Control)
-                                                       If b.Control.DataBindings(b.PropertyName) Is b AndAlso Not Equals(Convert.ChangeType(feld.GetValue(b.BindingManagerBase.Current), wert.GetType), wert) Then b.WriteValue()
+                                                       If b.Control.DataBindings(b.PropertyName) Is b AndAlso Not Equals(Convert.ChangeType(feld.GetValue(b.BindingManagerBase.Current), wert.GetType), wert) Then InputFeld.InputField.BindungSchreiben(b)
                                                    Catch ex As Exception
                                                    End Try
                                                End Sub)

@@ -170,12 +170,14 @@ Public Class BeStammTests
         Assert.Equal("1,30.12.1899 00:00:00", Werte("SELECT BnBnNr, BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBeNr = 3"))
     End Sub
 
-    ' A move-out date before the move-in date is refused and the field goes back to its value.
+    ' A move-out date typed before the move-in date is refused and the field goes back to its value.
     <Fact>
     Public Sub Auszugsdatum_VorBezugsdatum_WirdAbgewiesen()
         Dim frm = Stamm()
         Tab(frm, 4)
-        Eingeben(frm, "inpBnAuszugsdatum", "31.12.2019", "inpBnBezugsdatum")
+        Eintippen(frm, "inpBnAuszugsdatum=31.12.2019")
+        Feld(frm, "inpBnBezugsdatum").Focus()
+        Application.DoEvents()
         Assert.Contains("nicht vor dem Bezugsdatum", String.Join(" ", meldungen))
         Assert.Equal("30.12.1899 00:00:00", Werte("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBeNr = 3"))
     End Sub
