@@ -556,12 +556,15 @@ Public Property BearbNummer() As Integer
         End If
         MyBase.OnLeave(e)
         bindungenSchreiben += 1
-        For Each zeile In zeilen
-            RemoveHandler zeile.Table.RowChanged, AddressOf Zeile_Geändert
-            If Not begonnen.Contains(zeile) OrElse Not zeile.HasVersion(DataRowVersion.Proposed) Then Continue For
-            If zeile.Table.Columns.Cast(Of DataColumn).All(Function(s) Equals(zeile(s, DataRowVersion.Proposed), zeile(s, DataRowVersion.Current))) Then zeile.CancelEdit() Else zeile.EndEdit()
-        Next
-        bindungenSchreiben -= 1
+        Try
+            For Each zeile In zeilen
+                RemoveHandler zeile.Table.RowChanged, AddressOf Zeile_Geändert
+                If Not begonnen.Contains(zeile) OrElse Not zeile.HasVersion(DataRowVersion.Proposed) Then Continue For
+                If zeile.Table.Columns.Cast(Of DataColumn).All(Function(s) Equals(zeile(s, DataRowVersion.Proposed), zeile(s, DataRowVersion.Current))) Then zeile.CancelEdit() Else zeile.EndEdit()
+            Next
+        Finally
+            bindungenSchreiben -= 1
+        End Try
         alreadyFocused = False
     End Sub
 
