@@ -83,6 +83,16 @@ Partial Public Class ObjStammTests
         End Using
     End Sub
 
+    ' Runs the recalculation chosen by its place in the drop-down (0 = from the month, 1 = "mit Ende-Datum") for the
+    ' first prescription, 1000 split by key.
+    Private Shared Sub NeukalkulationNachSchluessel(frm As Form, eintrag As Integer)
+        CType(Knopf(frm, "tsVorschreibung", "tsVoNeuKalkDD"), ToolStripDropDownItem).DropDownItems(eintrag).PerformClick()
+        Dim zeile = Grid(frm, "grdObjVorschr").Rows(0)
+        zeile.Cells("colKalkArtVO").Value = "K   nach Schlüssel kalkulieren"
+        zeile.Cells("colNeuerBetrag").Value = "1000"
+        Knopf(frm, "tsVorschreibung", "tsVoNeukalk").PerformClick()
+    End Sub
+
     ' The grid sums the month's prescriptions net, VAT and gross; recalculating by key splits the new amount 60:40 from the month.
     <Fact>
     Public Sub Vorschreibung_SummenUndNeukalkulationNachSchluessel()
@@ -92,11 +102,7 @@ Partial Public Class ObjStammTests
             Registerkarte(frm, "TabPage3")
             Dim summen = Grid(frm, "grdVoSummen").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value.ToString)
             Assert.Equal({"500,00", "50,00", "550,00"}, summen)
-            CType(Knopf(frm, "tsVorschreibung", "tsVoNeuKalkDD"), ToolStripDropDownItem).DropDownItems(0).PerformClick()
-            Dim zeile = Grid(frm, "grdObjVorschr").Rows(0)
-            zeile.Cells("colKalkArtVO").Value = "K   nach Schlüssel kalkulieren"
-            zeile.Cells("colNeuerBetrag").Value = "1000"
-            Knopf(frm, "tsVorschreibung", "tsVoNeukalk").PerformClick()
+            NeukalkulationNachSchluessel(frm, 0)
             Assert.True(meldungen.Count = 0, String.Join(vbLf, meldungen))
             Assert.Equal("1|300|01.01.2020 00:00:00|29.02.2024 00:00:00 / 1|600|01.03.2024 00:00:00|31.12.2099 00:00:00 / " &
                          "2|200|01.01.2020 00:00:00|29.02.2024 00:00:00 / 2|400|01.03.2024 00:00:00|31.12.2099 00:00:00", Werte("SELECT VoPoBeNr, VoPoBetrag, VoPoAbDatum, VoPoBisDatum FROM Vorschreibungen ORDER BY VoPoBeNr, VoPoAbDatum"))
@@ -110,11 +116,7 @@ Partial Public Class ObjStammTests
         dialoge("frmPoNeukalk") = Sub(f) CType(f, quariRa.hvwStandardForm).tscmdOK_Click(Nothing, Nothing)
         Using frm = Öffnen()
             Registerkarte(frm, "TabPage3")
-            CType(Knopf(frm, "tsVorschreibung", "tsVoNeuKalkDD"), ToolStripDropDownItem).DropDownItems(1).PerformClick()
-            Dim zeile = Grid(frm, "grdObjVorschr").Rows(0)
-            zeile.Cells("colKalkArtVO").Value = "K   nach Schlüssel kalkulieren"
-            zeile.Cells("colNeuerBetrag").Value = "1000"
-            Knopf(frm, "tsVorschreibung", "tsVoNeukalk").PerformClick()
+            NeukalkulationNachSchluessel(frm, 1)
             Assert.Equal("1|600|21 / 2|400|21", Werte("SELECT VoPoBeNr, VoPoBetrag, VoPoÄndArt FROM Vorschreibungen WHERE VoPoAbDatum = '2024-03-01 00:00:00' ORDER BY VoPoBeNr"))
         End Using
     End Sub
