@@ -85,7 +85,8 @@ Partial Public Class ObjStammTests
 
     ' Runs the recalculation chosen by its place in the drop-down (0 = from the month, 1 = "mit Ende-Datum") for the
     ' first prescription, 1000 split by key.
-    Private Shared Sub NeukalkulationNachSchluessel(frm As Form, eintrag As Integer)
+    Private Sub NeukalkulationNachSchluessel(frm As Form, eintrag As Integer)
+        dialoge("frmPoNeukalk") = Sub(f) CType(f, quariRa.hvwStandardForm).tscmdOK_Click(Nothing, Nothing)
         CType(Knopf(frm, "tsVorschreibung", "tsVoNeuKalkDD"), ToolStripDropDownItem).DropDownItems(eintrag).PerformClick()
         Dim zeile = Grid(frm, "grdObjVorschr").Rows(0)
         zeile.Cells("colKalkArtVO").Value = "K   nach Schlüssel kalkulieren"
@@ -97,7 +98,6 @@ Partial Public Class ObjStammTests
     <Fact>
     Public Sub Vorschreibung_SummenUndNeukalkulationNachSchluessel()
         Daten()
-        dialoge("frmPoNeukalk") = Sub(f) CType(f, quariRa.hvwStandardForm).tscmdOK_Click(Nothing, Nothing)
         Using frm = Öffnen()
             Registerkarte(frm, "TabPage3")
             Dim summen = Grid(frm, "grdVoSummen").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value.ToString)
@@ -113,7 +113,6 @@ Partial Public Class ObjStammTests
     <Fact>
     Public Sub Vorschreibung_NeukalkulationMitEndeDatumAenderungsart21()
         Daten()
-        dialoge("frmPoNeukalk") = Sub(f) CType(f, quariRa.hvwStandardForm).tscmdOK_Click(Nothing, Nothing)
         Using frm = Öffnen()
             Registerkarte(frm, "TabPage3")
             NeukalkulationNachSchluessel(frm, 1)
