@@ -465,7 +465,8 @@ Public Property BearbNummer() As Integer
     ' row when the field is validated, or when a Leave handler of the field ends the row's edit, as .NET's
     ' EndCurrentEdit takes it: until then the row holds the stored value. A value written at once (BindungSchreiben, as
     ' .NET writes none before validation) or the end of the edit begun here makes the binding push the row into every
-    ' field: that push leaves what is typed. Validating a field that was not typed
+    ' field: that push leaves what is typed. A value written to the column of a typed field replaces what is typed
+    ' there, unless it is that text (as a label showing the typed text writes it). Validating a field that was not typed
     ' writes nothing (.NET's binding pulls only a changed value), so what the code put into the row is kept.
     ' A value the column can't take stays in the field, as with .NET's validation.
     Private vonBindung As Boolean
@@ -509,6 +510,15 @@ Public Property BearbNummer() As Integer
         Finally
             bindungenSchreiben -= 1
         End Try
+        Dim wert = Convert.ToString(b.BindingManagerBase.GetItemProperties().Find(b.BindingMemberInfo.BindingField, True).GetValue(b.BindingManagerBase.Current))
+        For Each andere In b.BindingManagerBase.Bindings.Cast(Of Binding)().Where(Function(x) x IsNot b AndAlso TypeOf x.Control Is InputField AndAlso
+                String.Equals(x.BindingMemberInfo.BindingField, b.BindingMemberInfo.BindingField, StringComparison.OrdinalIgnoreCase)).ToList()
+            Dim feld = CType(andere.Control, InputField)
+            If feld.getippt AndAlso feld.Text <> wert Then
+                feld.getippt = False
+                andere.ReadValue()
+            End If
+        Next
     End Sub
 
     Private Sub WertSchreiben()

@@ -53,6 +53,20 @@ Partial Public Class UeberweisTests
         Assert.Equal({"234573201|AT611904300234573201|300001|12345864|Installateur Huber"}, Zeilen("SELECT UeZpflBankkonr, UeZpflIBAN, UeEmpfKreditNr, UeEmpfBankkonr, UeEmpfName FROM Überweisungen"))
     End Sub
 
+    ' A name typed and then a creditor picked with F2: the creditor's name replaces the typed one, shown and stored.
+    <Fact>
+    Public Sub Erfassen_KreditorMitF2ErsetztGetipptenNamen()
+        Dim frm = Oeffnen(New frmÜberweis With {.bBeginnMitNeuer = False})
+        For Each eingabe In {"inpUeEmpfBankltz=32000", "inpUeEmpfBankkonr=4711"}
+            Eintippen(frm, eingabe)
+            Drücken(frm, Keys.Tab)
+        Next
+        Eintippen(frm, "inpUeEmpfName=Typname")
+        Drücken(frm, Keys.F2)
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"300001|Installateur Huber|Installateur Huber"}, Zeilen("SELECT UeEmpfKreditNr, UeEmpfName FROM Überweisungen").Select(Function(z) z & "|" & Feld(frm, "inpUeEmpfName").Text))
+    End Sub
+
     ' A receiver's name typed after the house bank is stored as typed; Neu with "Felder übernehmen" takes the house
     ' bank over into the next transfer.
     <Fact>

@@ -39,7 +39,7 @@ Public Class UeberweisTests
             "UPDATE AllgMandDaten SET MandName = 'HV Muster', MandName2 = '', MandName3 = '', MandAnschrift = 'Ring 1', MandNation = '', MandPlz = '1010', MandOrt = 'Wien'")
         host.Controls.Add(tabForms)
         host.Show()
-        ' Every message box is confirmed (Yes/OK) and its text kept; the print dialog prints.
+        ' Every message box is confirmed (Yes/OK) and its text kept; the print dialog prints; the creditor choice takes its first row.
         AddHandler Application.Idle, AddressOf Antworten
     End Sub
 
@@ -49,10 +49,12 @@ Public Class UeberweisTests
     End Sub
 
     Private Sub Antworten(sender As Object, e As EventArgs)
-        Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso (f.GetType().Name = "MessageBoxForm" OrElse TypeOf f Is hvwPrintDialog))
+        Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso (f.GetType().Name = "MessageBoxForm" OrElse f.GetType().Name = "frmDebKred" OrElse TypeOf f Is hvwPrintDialog))
         If dlg Is Nothing Then Return
         If TypeOf dlg Is hvwPrintDialog Then
             CType(dlg.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
+        ElseIf dlg.GetType().Name = "frmDebKred" Then
+            CType(dlg.Controls.Find("cmdOK", True)(0), Button).PerformClick()
         Else
             Meldungen.Add(String.Join(" ", dlg.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(dlg)))))
             CType(dlg.Controls.Cast(Of Control).First(Function(c) c.Text = "Yes" Or c.Text = "OK"), Button).PerformClick()
