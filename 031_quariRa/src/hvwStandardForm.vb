@@ -531,6 +531,35 @@ Public Class hvwStandardForm
         Me.MenuBar.Focus()
     End Sub
 
+    ' Mono's close validates every field of the form; .NET's validates only the active one, so only that one is validated.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return NurAktivesValidieren(Me, Function() MyBase.ValidateChildren())
+    End Function
+
+    ' Validates with every field but the active one (through nested forms and containers) left out.
+    Public Shared Function NurAktivesValidieren(form As ContainerControl, validieren As Func(Of Boolean)) As Boolean
+        Dim aktiv As Control = form.ActiveControl
+        While TypeOf aktiv Is ContainerControl AndAlso CType(aktiv, ContainerControl).ActiveControl IsNot Nothing
+            aktiv = CType(aktiv, ContainerControl).ActiveControl
+        End While
+        Dim andere = Felder(form).Where(Function(c) c IsNot aktiv AndAlso c.CausesValidation).ToList()
+        andere.ForEach(Sub(c) c.CausesValidation = False)
+        Try
+            Return validieren()
+        Finally
+            andere.ForEach(Sub(c) c.CausesValidation = True)
+        End Try
+    End Function
+
+    Private Shared Iterator Function Felder(ctl As Control) As IEnumerable(Of Control)
+        For Each c As Control In ctl.Controls
+            Yield c
+            For Each f In Felder(c)
+                Yield f
+            Next
+        Next
+    End Function
+
     Private Sub ToolBar_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ToolBar.ItemClicked
         Me.ToolBar.Focus()
         ' Under Mono the toolbar takes no focus and EndCurrentEdit doesn't take a typed value into its

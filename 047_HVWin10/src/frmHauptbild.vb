@@ -387,6 +387,11 @@ Partial Public Class frmHauptbild
         usrLst.UserAnmelden(Trim(lblUser.Text.Substring(5)))
     End Sub
 
+    ' Mono's close validates every field of the window, those of the forms in the tabs too; .NET's only the active one.
+    Public Overrides Function ValidateChildren() As Boolean
+        Return quariRa.hvwStandardForm.NurAktivesValidieren(Me, Function() MyBase.ValidateChildren())
+    End Function
+
     Private Sub frmHauptbild_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Not SchliesseAlleTabs(False) Then
             e.Cancel = True

@@ -96,6 +96,26 @@ Public Class BeStammTests
         Assert.Equal("3", Werte("SELECT BnKautionErlagKz FROM BestandnehmerDaten WHERE BnBeNr = 3"))
     End Sub
 
+    ' Closing the form and its tab as the tab's close button does, after the tenant tab was shown with no edit, leaves
+    ' the reminders as they are; a deposit date typed into the field that has the focus is still taken at the close,
+    ' and the reminder moves with it.
+    <Fact>
+    Public Sub Schließen_PrüftNurDasFeldMitDemFokus()
+        Sql("UPDATE BestandnehmerDaten SET BnBefristungsDatum = '2026-06-30 00:00:00', BnKautionDatum = '2020-01-01 00:00:00' WHERE BnBeNr = 3",
+            "INSERT INTO Termine (TENr, TEName, TEObjNr, TEBeNr, TEBnNr, TEBeginnDatum) VALUES (1, 'Kaution', 12, 3, 1, '2020-01-01 00:00:00')")
+        Dim frm = Stamm()
+        Dim seite = frm.Parent
+        Tab(frm, 4)
+        frm.Close()
+        seite.Dispose()
+        Assert.Equal("1,Kaution,01.01.2020 00:00:00", Werte("SELECT TENr, TEName, TEBeginnDatum FROM Termine"))
+        frm = Stamm()
+        Tab(frm, 4)
+        Eintippen(frm, "inpBnKautionDatum=15.03.2020")
+        frm.Close()
+        Assert.Equal("2,Kaution,15.03.2020 00:00:00", Werte("SELECT TENr, TEName, TEBeginnDatum FROM Termine"))
+    End Sub
+
     ' The free texts typed on two units are stored for each and shown with their own unit, also in a new form.
     <Fact>
     Public Sub FreieVerwendung_JeEinheitGespeichertUndAngezeigt()
