@@ -489,7 +489,7 @@ Public Property BearbNummer() As Integer
     Private Sub Bindung_Parse(sender As Object, e As ConvertEventArgs)
         Dim b = CType(sender, Binding)
         If Not getippt AndAlso Not schreibt Then
-            e.Value = b.BindingManagerBase.GetItemProperties().Find(b.BindingMemberInfo.BindingField, True).GetValue(b.BindingManagerBase.Current)
+            e.Value = Zeilenwert(b)
             Return
         End If
         Dim typ = If(Nullable.GetUnderlyingType(e.DesiredType), e.DesiredType)
@@ -503,6 +503,11 @@ Public Property BearbNummer() As Integer
         End If
     End Sub
 
+    ' The value of the binding's column in its current row.
+    Private Shared Function Zeilenwert(b As Binding) As Object
+        Return b.BindingManagerBase.GetItemProperties().Find(b.BindingMemberInfo.BindingField, True).GetValue(b.BindingManagerBase.Current)
+    End Function
+
     Public Shared Sub BindungSchreiben(b As Binding)
         bindungenSchreiben += 1
         Try
@@ -510,7 +515,7 @@ Public Property BearbNummer() As Integer
         Finally
             bindungenSchreiben -= 1
         End Try
-        Dim wert = Convert.ToString(b.BindingManagerBase.GetItemProperties().Find(b.BindingMemberInfo.BindingField, True).GetValue(b.BindingManagerBase.Current))
+        Dim wert = Convert.ToString(Zeilenwert(b))
         For Each andere In b.BindingManagerBase.Bindings.Cast(Of Binding)().Where(Function(x) x IsNot b AndAlso TypeOf x.Control Is InputField AndAlso
                 String.Equals(x.BindingMemberInfo.BindingField, b.BindingMemberInfo.BindingField, StringComparison.OrdinalIgnoreCase)).ToList()
             Dim feld = CType(andere.Control, InputField)

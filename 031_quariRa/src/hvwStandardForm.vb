@@ -542,7 +542,7 @@ Public Class hvwStandardForm
         While TypeOf aktiv Is ContainerControl AndAlso CType(aktiv, ContainerControl).ActiveControl IsNot Nothing
             aktiv = CType(aktiv, ContainerControl).ActiveControl
         End While
-        Dim andere = Felder(form).Where(Function(c) c IsNot aktiv AndAlso c.CausesValidation).ToList()
+        Dim andere = AlleControls(form).Where(Function(c) c IsNot aktiv AndAlso c.CausesValidation).ToList()
         andere.ForEach(Sub(c) c.CausesValidation = False)
         Try
             Return validieren()
@@ -551,13 +551,9 @@ Public Class hvwStandardForm
         End Try
     End Function
 
-    Private Shared Iterator Function Felder(ctl As Control) As IEnumerable(Of Control)
-        For Each c As Control In ctl.Controls
-            Yield c
-            For Each f In Felder(c)
-                Yield f
-            Next
-        Next
+    ' Every control inside c, each followed by those inside it.
+    Protected Shared Function AlleControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AlleControls(x)))
     End Function
 
     Private Sub ToolBar_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ToolBar.ItemClicked

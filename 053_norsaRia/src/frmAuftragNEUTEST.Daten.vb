@@ -34,10 +34,6 @@ Partial Public Class frmAuftragNEUTEST
         End Try
     End Sub
 
-    Private Shared Function AlleControls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AlleControls(x)))
-    End Function
-
     Private ReadOnly Property AfRow As DataRow
         Get
             If AfData.Rows.Count = 0 Then Return Nothing
