@@ -247,6 +247,19 @@ Partial Public Class frmDokImport
                 Me.Dispose()
                 End
             End If
+            FormularEinrichten()
+        Catch ex As Exception
+            err.ProgrammName = "frmDokImport, in FormLoad"
+            err.VbStandardFehler(ex)
+            FormGeladen = True
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Load's steps behind the licence check.
+    ''' </summary>
+    Private Sub FormularEinrichten()
+        Try
             Info.NotifyService = Notify
 
             err.DllName = "ixteRix"
@@ -319,7 +332,7 @@ Partial Public Class frmDokImport
                          "0,1,2,3,4,5,6,8,9,14,15,")
 
             Dim bt As New ToolStripButton
-            bt.Size = ToolBar.Items("tscmdOk").Size
+            bt.Size = ToolBar.Items("tscmdOK").Size
             bt.Name = "tsGoToHome"
             bt.Image = Global.ixteRix.My.Resources.Resources.Home_New_28x28
             bt.ImageScaling = ToolStripItemImageScaling.None
@@ -329,7 +342,7 @@ Partial Public Class frmDokImport
             ToolBar.Items.Add(bt)
 
             bt = New ToolStripButton
-            bt.Size = ToolBar.Items("tscmdOk").Size
+            bt.Size = ToolBar.Items("tscmdOK").Size
             bt.Name = "tsAddKeyword"
             bt.Image = Global.ixteRix.My.Resources.Resources.add_key_32x32
             bt.ImageScaling = ToolStripItemImageScaling.None

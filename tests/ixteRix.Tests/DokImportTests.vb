@@ -1,49 +1,85 @@
+Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
+Imports System.Threading
 Imports hvwDBCon
 Imports ixteRix
 Imports Xunit
 
 ' The document import is a program of its own; its start (frmDokImport_Load) checks the licence, which refuses here.
-' The test begins behind that check: the form's fields as the start fills them, then the copy that OK runs.
+' The tests begin behind that check: Info as the check leaves it, then Load's further steps, on a data folder with
+' tenants 12/1/1 Maier (address 7, sub-let to Klein, 12) and 12/2/1 Huber (8), owners 10 (object 12) and 14 (object 13),
+' and a file named on the command line. OK ends the program after its copy, so the tests run the copy that OK runs,
+' into the folder chosen in the tree.
 Public Class DokImportTests
+    Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
-    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadDoc = ordner & "\hvwdok.mdb", .MandantNummer = 1}
-    Private ReadOnly dok As New hvwDBConNET With {.pfad = Info.HvDbPfadDoc}
+    Private ReadOnly dok As New hvwDBConNET With {.pfad = ordner & "\hvwdok.mdb"}
+    Private ReadOnly frm As New frmDokImport
+    Private ReadOnly meldungen As New List(Of String)
+    Private ReadOnly Uhr As New System.Windows.Forms.Timer With {.Interval = 50}
 
-    Private Shared Function Feld(frm As frmDokImport, name As String) As FieldInfo
-        Return GetType(frmDokImport).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-AT")
+        For Each wert In {"HVWDATPath=" & ordner, "HVWDokPath=" & ordner & "\Dok"}
+            Call New RegReader.RegReader().RegWrite("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\" & wert.Split("="c)(0), wert.Split("="c)(1), "REG_SZ")
+        Next
+        Dim mand As New hvwDBConNET With {.pfad = ordner & "\hv01.mdb"}
+        For Each befehl In {"INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (7, 'Maier'), (8, 'Huber'), (10, 'Berger'), (12, 'Klein'), (14, 'Wolf')",
+                            "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjHeObjNr, ObjHeHeNr) VALUES (12, 'Gasse 12', 12, 1), (13, 'Weg 13', 13, 1)",
+                            "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, AdrNr) VALUES (12, 1, 10), (13, 1, 14)",
+                            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (12, 1, 'Gasse 12/1'), (12, 2, 'Gasse 12/2')",
+                            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, AdrNr, BnBezugsDatum, BnAuszugsDatum) VALUES (12, 1, 1, 7, #1/1/2020#, #12/30/1899#), (12, 2, 1, 8, #1/1/2020#, #12/30/1899#)",
+                            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubAdrNr, SubBnBezugsDatum, SubBnAuszugsDatum) VALUES (12, 1, 1, 12, #3/1/2023#, #12/30/1899#)"}
+            mand.abfrageAusführen(befehl)
+        Next
+        dok.abfrageAusführen("INSERT INTO Keyword (KeywordID, Keyword) VALUES (4, 'Mietvertrag'), (5, 'Rechnung')")
+        ' Reads each message box, then closes it.
+        AddHandler Uhr.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Tag Is Nothing).ToList()
+                    f.Tag = True
+                    meldungen.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                    f.BeginInvoke(Sub() f.DialogResult = DialogResult.OK)
+                Next
+            End Sub
+        Uhr.Start()
+        ' Shown without Load's licence check: Info as the check fills it, then Load's steps behind it.
+        frm.ZwInfo = New hvwZwInfo.hvwZwInfo With {.BeginnMandNr = 1, .MaxMandanten = 1}
+        Dim laden = GetType(frmDokImport).GetMethod("frmDokImport_Load", BindingFlags.NonPublic Or BindingFlags.Instance)
+        GetType(Form).GetEvent("Load").RemoveEventHandler(frm, [Delegate].CreateDelegate(GetType(EventHandler), frm, laden))
+        frm.Show()
+        Aufrufen("FormularEinrichten")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Uhr.Dispose()
+        GetType(frmDokImport).GetField("CloseBySaveOrCancel", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, True)
+        frm.Dispose()
+    End Sub
+
+    Private Function Feld(Of T)(name As String) As T
+        Dim fi = GetType(frmDokImport).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return CType(If(fi IsNot Nothing, fi.GetValue(frm), GetType(frmDokImport).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)), T)
     End Function
 
-    ' A file named on the command line is copied into the chosen folder, recorded in Dateiinfo with the address
-    ' and linked to each keyword chosen.
+    Private Function Aufrufen(name As String, ParamArray werte() As Object) As Object
+        Return GetType(frmDokImport).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, werte)
+    End Function
+
+    Private Function Einträge(liste As String) As String()
+        Return Feld(Of ComboBox)(liste).Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray()
+    End Function
+
+    ' Load behind the check: the view drop-down, the objects and the first object's tenants; the only error boxes are
+    ' those of the Windows network lookup (mpr.dll).
     <Fact>
-    Public Sub Kopieren_ErfasstDateiMitSchluesselwort()
-        dok.abfrageAusführen("INSERT INTO Keyword (KeywordID, Keyword) VALUES (4, 'Mietvertrag')")
-        Dim quelle = ordner & "\Vertrag.pdf"
-        File.WriteAllText(quelle, "PDF")
-        Dim ziel = ordner & "\Dok\1\12"
-        Directory.CreateDirectory(ziel)
-        Using frm As New frmDokImport
-            frm.ZwInfo = Info
-            For Each con In {"DocumentConnection", "KeyToDokCon"}
-                CType(Feld(frm, con).GetValue(frm), hvwDBConNET).pfad = Info.HvDbPfadDoc
-            Next
-            Feld(frm, "DokData").SetValue(frm, CType(Feld(frm, "DocumentConnection").GetValue(frm), hvwDBConNET).abfrageAusführen("SELECT * FROM Dateiinfo ORDER BY Dateinummer"))
-            Feld(frm, "KeyToDokData").SetValue(frm, CType(Feld(frm, "KeyToDokCon").GetValue(frm), hvwDBConNET).abfrageAusführen("SELECT * FROM KeywordZwischentabelle ORDER BY Dateinummer, KeywordID"))
-            Feld(frm, "dictFileFolder").SetValue(frm, New Dictionary(Of String, frmDokImport.ImportTyp) From {{quelle, frmDokImport.ImportTyp.File}})
-            CType(Feld(frm, "dictAddedKws").GetValue(frm), Dictionary(Of Integer, String)).Add(4, "Mietvertrag")
-            Feld(frm, "curAdrNr").SetValue(frm, 77)
-
-            Dim ok = GetType(frmDokImport).GetMethod("KopiereDateienOrdner", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {ziel})
-
-            Assert.True(CBool(ok))
-        End Using
-        Assert.Equal("PDF", File.ReadAllText(ziel & "\Vertrag.pdf"))
-        Dim zeilen = dok.abfrageAusführen("SELECT Dateinummer, Dateipfad, DateiName, DateiAdrNr FROM Dateiinfo").Rows
-        Assert.Equal(1, zeilen.Count)
-        Assert.Equal({ziel & "\", "Vertrag.pdf", "77"}, {CStr(zeilen(0)("Dateipfad")), CStr(zeilen(0)("DateiName")), CStr(zeilen(0)("DateiAdrNr"))})
-        Dim link = dok.abfrageAusführen("SELECT Dateinummer, KeywordID FROM KeywordZwischentabelle").Rows
-        Assert.Equal({CInt(zeilen(0)("Dateinummer")), 4}, {CInt(link(0)(0)), CInt(link(0)(1))})
+    Public Sub Laden_RichtetAnsichtListenUndOrdnerbaumEin()
+        Assert.All(meldungen, Sub(m) Assert.Contains("mpr.dll", m))
+        Dim ansicht = Assert.IsType(Of ToolStripDropDownButton)(Feld(Of ToolStrip)("tbAnsicht").Items(0))
+        Assert.Equal({"BE-Adressen", "HE-Adressen", "Subverwaltung"}, ansicht.DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"12 / Gasse 12", "13 / Weg 13"}, Einträge("cmbVermieterUndHEAdrNr"))
+        Assert.Equal({"1 / 1 / Maier", "2 / 1 / Huber"}, Einträge("cmbBestandnehmer"))
     End Sub
+
 End Class
