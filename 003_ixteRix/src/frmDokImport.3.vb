@@ -25,10 +25,10 @@ Partial Public Class frmDokImport
             For Each key As String In dictFileFolder.Keys
                 Dim toCheckKey As String = key
                 ' Takes the last path segment. Example: "C:\A\b.txt" becomes "b.txt". A key
-                ' without a backslash makes Substring(0, -1) throw, which ends the whole loop
-                ' through the catch below.
+                ' without a backslash or the system's separator makes Substring(0, -1) throw,
+                ' which ends the whole loop through the catch below.
                 toCheckKey = StrReverse(toCheckKey)
-                toCheckKey = toCheckKey.Substring(0, toCheckKey.IndexOf("\"))
+                toCheckKey = toCheckKey.Substring(0, toCheckKey.IndexOfAny({"\"c, Path.DirectorySeparatorChar}))
                 toCheckKey = StrReverse(toCheckKey)
                 Try
                     If dictFileFolder(key) = ImportTyp.File Then
@@ -42,7 +42,7 @@ Partial Public Class frmDokImport
                         ' Same cut for folders. A key ending in "\" yields an empty name, so the
                         ' folder content is copied straight into FullDokPath.
                         Dim lastFolder As String = StrReverse(key)
-                        lastFolder = lastFolder.Substring(0, lastFolder.IndexOf("\"))
+                        lastFolder = lastFolder.Substring(0, lastFolder.IndexOfAny({"\"c, Path.DirectorySeparatorChar}))
                         lastFolder = StrReverse(lastFolder)
                         Dim res As Boolean = KopiereOrdner(key, FullDokPath & "\" & lastFolder)
                         If res = False Then

@@ -130,14 +130,14 @@ Partial Public Class frmDokImport
 
             For Each child As TreeNode In parentNode.Nodes
 
-                If child.Tag = navigateDokPath Then
+                If child.Tag = Replace(navigateDokPath, "\", Path.DirectorySeparatorChar) Then
                     Me.FolderTree.SelectedNode = child
                     foundDokPath = True
                     Exit Sub
                 End If
                 ' Folders matching the document root get the same image as the document share
                 ' root.
-                If child.Tag = dokPath And Not child.ImageIndex = 3 Then
+                If child.Tag = Replace(dokPath, "\", Path.DirectorySeparatorChar) And Not child.ImageIndex = 3 Then
                     child.ImageIndex = 3
                 End If
                 nodes.Add(child.Text)
@@ -237,7 +237,7 @@ Partial Public Class frmDokImport
 
                             ' Takes the last path segment, for example "C:\Daten\Akte" gives
                             ' "Akte".
-                            pos = SubDir.LastIndexOf("\")
+                            pos = SubDir.LastIndexOf(Path.DirectorySeparatorChar)
 
                             item = SubDir.Substring(pos + 1, SubDir.Length - pos - 1)
 
@@ -249,7 +249,7 @@ Partial Public Class frmDokImport
 
                             ' Folders lying on the way to navigateDokPath are loaded at once, so
                             ' the target node exists before the tree is searched.
-                            If InStr(navigateDokPath, SubDir) Then
+                            If InStr(Replace(navigateDokPath, "\", Path.DirectorySeparatorChar), SubDir) Then
                                 LoadDir(Node.LastNode.Tag, Node.LastNode)
                             End If
 

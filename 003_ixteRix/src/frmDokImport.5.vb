@@ -191,7 +191,8 @@ Partial Public Class frmDokImport
             ' Info.MandantNummer must already be set (ShowMandant does it). Example: root
             ' "D:\Dok\3" and a selected "D:\Dok\3\12\4\1\" leave "\12\4\1\", then "12\4\1\" after
             ' the leading backslash is dropped.
-            Dim sPfad = funktionen.getDokPath() & Info.MandantNummer.ToString
+            Dim sPfad = Replace(funktionen.getDokPath() & Info.MandantNummer.ToString, Path.DirectorySeparatorChar, "\")
+            pfad = Replace(pfad, Path.DirectorySeparatorChar, "\")
             If Trim(sPfad).Length = 0 Then
                 Return ""
             End If

@@ -34,6 +34,7 @@ Public Class DokImportTests
             mand.abfrageAusführen(befehl)
         Next
         dok.abfrageAusführen("INSERT INTO Keyword (KeywordID, Keyword) VALUES (4, 'Mietvertrag'), (5, 'Rechnung')")
+        File.WriteAllText(Path.Combine(ordner, "Vertrag.pdf"), "PDF")
         ' Reads each message box, then closes it.
         AddHandler Uhr.Tick,
             Sub()
@@ -50,6 +51,9 @@ Public Class DokImportTests
         GetType(Form).GetEvent("Load").RemoveEventHandler(frm, [Delegate].CreateDelegate(GetType(EventHandler), frm, laden))
         frm.Show()
         Aufrufen("FormularEinrichten")
+        ' The file list as the command line gives it.
+        GetType(frmDokImport).GetField("dictFileFolder", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm,
+            New Dictionary(Of String, frmDokImport.ImportTyp) From {{Path.Combine(ordner, "Vertrag.pdf"), frmDokImport.ImportTyp.File}})
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -71,8 +75,38 @@ Public Class DokImportTests
         Return Feld(Of ComboBox)(liste).Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray()
     End Function
 
-    ' Load behind the check: the view drop-down, the objects and the first object's tenants; the only error boxes are
-    ' those of the Windows network lookup (mpr.dll).
+    Private Function DokOrdner(ParamArray teile() As String) As String
+        Return Path.Combine({ordner, "Dok", "1"}.Concat(teile).ToArray())
+    End Function
+
+    ' Chooses the item of a drop-down that starts with text, as the user does (SelectionChangeCommitted).
+    Private Sub Wählen(liste As String, text As String)
+        Dim cmb = Feld(Of ComboBox)(liste)
+        cmb.SelectedIndex = Einträge(liste).ToList().FindIndex(Function(i) i.StartsWith(text))
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cmb, {EventArgs.Empty})
+    End Sub
+
+    ' The keyword typed and confirmed with Enter, then the copy that OK runs into the folder chosen in the tree;
+    ' returns that folder.
+    Private Function Speichern(keyword As String) As String
+        Dim txt = Feld(Of TextBox)("txtKeywords")
+        txt.Text = keyword
+        Aufrufen("txtKeywords_KeyDown", txt, New KeyEventArgs(Keys.Enter))
+        Dim ziel As String = Feld(Of TreeView)("FolderTree").SelectedNode.Tag
+        Assert.True(CBool(Aufrufen("KopiereDateienOrdner", ziel)))
+        Assert.Equal("PDF", File.ReadAllText(Path.Combine(ziel, "Vertrag.pdf")))
+        Return ziel
+    End Function
+
+    ' What the import records in hvwdok.mdb: file, address and keyword.
+    Private Function Erfasst() As String()
+        Return dok.abfrageAusführen("SELECT Dateipfad, DateiName, DateiAdrNr, Keyword FROM (Dateiinfo INNER JOIN KeywordZwischentabelle ON Dateiinfo.Dateinummer = KeywordZwischentabelle.Dateinummer) " &
+                                    "INNER JOIN Keyword ON KeywordZwischentabelle.KeywordID = Keyword.KeywordID").Rows.Cast(Of DataRow).
+            Select(Function(r) r(0).ToString().Replace("\"c, "/"c) & r(1).ToString() & ";" & r(2).ToString() & ";" & r(3).ToString()).ToArray()
+    End Function
+
+    ' Load behind the check: the view drop-down, the objects and the first object's tenants, and the folder tree at that
+    ' object's folder; the only error boxes are those of the Windows network lookup (mpr.dll).
     <Fact>
     Public Sub Laden_RichtetAnsichtListenUndOrdnerbaumEin()
         Assert.All(meldungen, Sub(m) Assert.Contains("mpr.dll", m))
@@ -80,6 +114,44 @@ Public Class DokImportTests
         Assert.Equal({"BE-Adressen", "HE-Adressen", "Subverwaltung"}, ansicht.DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Text))
         Assert.Equal({"12 / Gasse 12", "13 / Weg 13"}, Einträge("cmbVermieterUndHEAdrNr"))
         Assert.Equal({"1 / 1 / Maier", "2 / 1 / Huber"}, Einträge("cmbBestandnehmer"))
+        Dim gewählt = Feld(Of TreeView)("FolderTree").SelectedNode
+        Assert.Equal({DokOrdner("12"), "12"}, {CStr(gewählt.Tag), gewählt.Text})
+    End Sub
+
+    ' A tenant chosen in the lists (BE-Adressen): OK copies the file into the tenant's folder, made when missing, and
+    ' records it with the tenant's address and the keyword.
+    <Fact>
+    Public Sub Bestandnehmer_DateiInSeinenOrdnerMitAdresseUndSchlüsselwort()
+        Wählen("cmbVermieterUndHEAdrNr", "12 ")
+        Wählen("cmbBestandnehmer", "1 / 1 ")
+        Assert.Equal(DokOrdner("12", "1", "1"), Speichern("Mietvertrag"))
+        Assert.Equal({Path.Combine(DokOrdner("12", "1", "1"), "Vertrag.pdf") & ";7;Mietvertrag"}, Erfasst())
+    End Sub
+
+    ' An owner's object (HE-Adressen): the folder HE/owner/object, with the owner's address.
+    <Fact>
+    Public Sub Hauseigentümer_DateiInDenOrdnerSeinesObjekts()
+        Feld(Of ToolStripMenuItem)("tsmnuSwtichToHe").PerformClick()
+        Wählen("cmbVermieterUndHEAdrNr", "14 ")
+        Wählen("cmbSubmieterUndHEObjekte", "13 ")
+        Assert.Equal(DokOrdner("HE", "14", "13"), Speichern("Rechnung"))
+        Assert.Equal({Path.Combine(DokOrdner("HE", "14", "13"), "Vertrag.pdf") & ";14;Rechnung"}, Erfasst())
+    End Sub
+
+    ' A tenant's folder chosen in the tree: the file is recorded with that tenant's address.
+    <Fact>
+    Public Sub Ordnerwahl_ErfasstDieAdresseDesBestandnehmers()
+        Directory.CreateDirectory(DokOrdner("12", "2", "1"))
+        frm.ToolBar.Items("tscmdRefresh").PerformClick()
+        Dim baum = Feld(Of TreeView)("FolderTree")
+        Dim knoten = baum.SelectedNode
+        For Each name In {"12", "2", "1"}
+            knoten.Expand()
+            knoten = knoten.Nodes.Cast(Of TreeNode).First(Function(k) k.Text = name)
+        Next
+        baum.SelectedNode = knoten
+        Speichern("Mietvertrag")
+        Assert.Equal({Path.Combine(DokOrdner("12", "2", "1"), "Vertrag.pdf") & ";8;Mietvertrag"}, Erfasst())
     End Sub
 
 End Class
