@@ -57,6 +57,7 @@ Partial Public Class frmDokImport
                     Return Nothing
                 End If
                 funktionen.init(err, Info)
+                Dim hvwVofunc As New quariRa.hvwVoAktualisieren(Info)
                 For Each row As DataRow In AdressenTable.Rows
                     ' The defaults cover the whole period when the stored dates are earlier. The
                     ' literals are converted with the current culture, so they need a culture that
@@ -69,7 +70,7 @@ Partial Public Class frmDokImport
                     Dim einBeNr As Integer = CInt(row("BnBeNr"))
                     ' Only units that have a subtenant within the tenancy period become landlord
                     ' rows. If none qualify, an empty table is returned, not Nothing.
-                    If funktionen.HatSubBn(einObjNr, einBeNr, dStart, dEnde) = False Then Continue For
+                    If hvwVofunc.HatSubBn(einObjNr, einBeNr, dStart, dEnde) = False Then Continue For
 
                     Dim newRow As DataRow = vermieterTable.NewRow
                     newRow("AdrNr") = row("AdrNr")

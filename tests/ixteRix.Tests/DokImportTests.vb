@@ -154,4 +154,15 @@ Public Class DokImportTests
         Assert.Equal({Path.Combine(DokOrdner("12", "2", "1"), "Vertrag.pdf") & ";8;Mietvertrag"}, Erfasst())
     End Sub
 
+    ' Subverwaltung lists each landlord whose unit has a sub-tenant within the tenancy (Maier, whose sub-tenant Klein
+    ' moved in after him; not Huber, who has none); the sub-tenant's file goes to SV/landlord/object/unit/sub-tenant.
+    <Fact>
+    Public Sub Subverwaltung_ListetDenVermieterUndSpeichertBeimUntermieter()
+        Feld(Of ToolStripMenuItem)("tsmnuSwtichToSv").PerformClick()
+        Assert.Equal({"7 / Maier"}, Einträge("cmbVermieterUndHEAdrNr"))
+        Assert.Equal({"", "12 / Klein"}, Einträge("cmbSubmieterUndHEObjekte"))
+        Wählen("cmbSubmieterUndHEObjekte", "12 ")
+        Assert.Equal(DokOrdner("SV", "7", "12", "1", "1"), Speichern("Mietvertrag"))
+        Assert.Equal({Path.Combine(DokOrdner("SV", "7", "12", "1", "1"), "Vertrag.pdf") & ";7;Mietvertrag"}, Erfasst())
+    End Sub
 End Class
