@@ -25,10 +25,10 @@ Partial Public Class frmDokImport
             For Each key As String In dictFileFolder.Keys
                 Dim toCheckKey As String = key
                 ' Takes the last path segment. Example: "C:\A\b.txt" becomes "b.txt". A key
-                ' without a backslash makes Substring(0, -1) throw, which ends the whole loop
-                ' through the catch below.
+                ' without a backslash or the system's separator makes Substring(0, -1) throw,
+                ' which ends the whole loop through the catch below.
                 toCheckKey = StrReverse(toCheckKey)
-                toCheckKey = toCheckKey.Substring(0, toCheckKey.IndexOf("\"))
+                toCheckKey = toCheckKey.Substring(0, toCheckKey.IndexOfAny({"\"c, Path.DirectorySeparatorChar}))
                 toCheckKey = StrReverse(toCheckKey)
                 Try
                     If dictFileFolder(key) = ImportTyp.File Then
@@ -42,7 +42,7 @@ Partial Public Class frmDokImport
                         ' Same cut for folders. A key ending in "\" yields an empty name, so the
                         ' folder content is copied straight into FullDokPath.
                         Dim lastFolder As String = StrReverse(key)
-                        lastFolder = lastFolder.Substring(0, lastFolder.IndexOf("\"))
+                        lastFolder = lastFolder.Substring(0, lastFolder.IndexOfAny({"\"c, Path.DirectorySeparatorChar}))
                         lastFolder = StrReverse(lastFolder)
                         Dim res As Boolean = KopiereOrdner(key, FullDokPath & "\" & lastFolder)
                         If res = False Then
@@ -247,6 +247,19 @@ Partial Public Class frmDokImport
                 Me.Dispose()
                 End
             End If
+            FormularEinrichten()
+        Catch ex As Exception
+            err.ProgrammName = "frmDokImport, in FormLoad"
+            err.VbStandardFehler(ex)
+            FormGeladen = True
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Load's steps behind the licence check.
+    ''' </summary>
+    Private Sub FormularEinrichten()
+        Try
             Info.NotifyService = Notify
 
             err.DllName = "ixteRix"
@@ -319,7 +332,7 @@ Partial Public Class frmDokImport
                          "0,1,2,3,4,5,6,8,9,14,15,")
 
             Dim bt As New ToolStripButton
-            bt.Size = ToolBar.Items("tscmdOk").Size
+            bt.Size = ToolBar.Items("tscmdOK").Size
             bt.Name = "tsGoToHome"
             bt.Image = Global.ixteRix.My.Resources.Resources.Home_New_28x28
             bt.ImageScaling = ToolStripItemImageScaling.None
@@ -329,7 +342,7 @@ Partial Public Class frmDokImport
             ToolBar.Items.Add(bt)
 
             bt = New ToolStripButton
-            bt.Size = ToolBar.Items("tscmdOk").Size
+            bt.Size = ToolBar.Items("tscmdOK").Size
             bt.Name = "tsAddKeyword"
             bt.Image = Global.ixteRix.My.Resources.Resources.add_key_32x32
             bt.ImageScaling = ToolStripItemImageScaling.None
