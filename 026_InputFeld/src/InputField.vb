@@ -54,6 +54,7 @@ Public Class InputField
         DatumTag = 10
         DatumMonat = 15
         Text = 20
+        sonstigerText = 30 ' Free text: unlike Text, KeyPress does not check every key against MaxWert.
     End Enum
 
     Const FELDTYPE_TEXT = 20

@@ -51,7 +51,7 @@ Partial Class frmBeStamm
         Me.inpBnBuergeName.AnzDezimalzahlen = 0
         Me.inpBnBuergeName.BearbNummer = 0
         Me.inpBnBuergeName.Fehlermeldungen = False
-        Me.inpBnBuergeName.FeldType = InputFeld.InputField.EFeldType.Text
+        Me.inpBnBuergeName.FeldType = InputFeld.InputField.EFeldType.sonstigerText
         Me.inpBnBuergeName.KeinMinus = False
         Me.inpBnBuergeName.KeinTausendPkt = False
         Me.inpBnBuergeName.Location = New System.Drawing.Point(250, 38)

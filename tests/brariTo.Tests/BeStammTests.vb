@@ -201,4 +201,18 @@ Public Class BeStammTests
         Assert.Contains("nicht vor dem Bezugsdatum", String.Join(" ", meldungen))
         Assert.Equal("30.12.1899 00:00:00", Werte("SELECT BnAuszugsDatum FROM BestandnehmerDaten WHERE BnBeNr = 3"))
     End Sub
+
+    ' A guarantor's name typed into Bürge is stored and shown again after paging, also for the next unit's tenant.
+    <Fact>
+    Public Sub Buerge_GetipptGespeichertUndNachBlätternAngezeigt()
+        Dim frm = Stamm()
+        Tab(frm, 4)
+        For Each name In {"Karl Buerge", "Otto Zweit"}
+            Eintippen(frm, "inpBnBuergeName=" & name, "inpBnBezugsdatum=")
+            frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Next
+        frm.tscmdFirstDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("Karl Buerge", Feld(frm, "inpBnBuergeName").Text)
+        Assert.Equal("3,Karl Buerge / 4,Otto Zweit", Werte("SELECT BnBeNr, BnBuergeName FROM BestandnehmerDaten ORDER BY BnBeNr"))
+    End Sub
 End Class
