@@ -69,6 +69,7 @@ Public Module mdlNeueAdresse
         objAdresse.bVersanAdr = bVersandAdresse
         objAdresse.bNeuAnlage = bNeueAnlegen
         objAdresse.bBearbeiten = False
+        objAdresse.bDelete = False
         Select Case Kz
             Case frmBaseNeuAnlage.StammKz.Bn, frmBaseNeuAnlage.StammKz.BnStamm
                 objAdresse.StammKz = hvwAdressObjekt.StammArt.BN

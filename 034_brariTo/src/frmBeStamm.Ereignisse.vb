@@ -228,6 +228,7 @@ Partial Public Class frmBeStamm
         BnVersAdrNr = adresse("ADRNummer")
         BindingContext(BnData).EndCurrentEdit()
         BnCon.update()
+        hvwNeuAnlagen.mdlNeueAdresse.StammTabellenAbgleich(Me.Adresse, BnVersAdrNr, hvwNeuAnlagen.frmBaseNeuAnlage.StammKz.Bn, False, True, -1)
         VersAdressSelect()
         Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Versandadresse erfolgreich angelegt.", ToolTipIcon.Info)
     End Sub

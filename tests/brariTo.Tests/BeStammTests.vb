@@ -215,4 +215,50 @@ Public Class BeStammTests
         Assert.Equal("Karl Buerge", Feld(frm, "inpBnBuergeName").Text)
         Assert.Equal("3,Karl Buerge / 4,Otto Zweit", Werte("SELECT BnBeNr, BnBuergeName FROM BestandnehmerDaten ORDER BY BnBeNr"))
     End Sub
+
+    ' In the next "Versandadresse anlegen" a new address with these values is made.
+    Private Sub NeueVersandadresse(name As String, strasse As String, plz As String, ort As String)
+        dialoge("frmBaseNeuAnlage") = Sub(d)
+                                          CType(Feld(d, "optNeuenBn"), RadioButton).Checked = True
+                                          CType(Feld(d, "cmdOK"), Button).PerformClick()
+                                      End Sub
+        dialoge("frmAdressStamm") = Sub(d)
+                                        Eingeben(d, "inpADRName", name, "inpADRStrasse")
+                                        Eingeben(d, "inpADRStrasse", strasse, "inpADRPlz")
+                                        Eingeben(d, "inpADRPlz", plz, "inpADROrt")
+                                        Eingeben(d, "inpADROrt", ort, "inpADRName")
+                                        CType(d, hvwAdressStamm.frmAdressStamm).tscmdOK.PerformClick()
+                                    End Sub
+    End Sub
+
+    ' "Versandadresse anlegen" with a new address stores it in the tenant's shipping address, which the prints read;
+    ' "Versandadresse löschen" removes it again.
+    <Fact>
+    Public Sub Versandadresse_AnlegenSchreibtSieUndLöschenEntferntSie()
+        Dim frm = Stamm()
+        Tab(frm, 5)
+        NeueVersandadresse("Versand Eins", "Postfach 12", "1010", "Wien")
+        Menü(frm, "mnuVersAdrAnlegen").PerformClick()
+        Assert.Equal("8", Werte("SELECT VersAdrNr FROM BestandnehmerDaten WHERE BnBeNr = 3"))
+        Assert.Equal("12,3,1,Versand Eins,Postfach 12,1010,Wien", Werte("SELECT VersandObjNr, VersandBeNr, VersandBnNr, VersandName, VersandStrasse, VersandPlz, VersandOrt FROM VersandAdressen"))
+        Menü(frm, "mnuVersAdrLöschen").PerformClick()
+        Assert.Equal("", Werte("SELECT VersAdrNr FROM BestandnehmerDaten WHERE BnBeNr = 3") & Werte("SELECT * FROM VersandAdressen"))
+    End Sub
+
+    ' After a shipping address was deleted, a new one made through the address label of the next unit's tenant is
+    ' stored in that tenant's shipping address.
+    <Fact>
+    Public Sub Versandadresse_NachLöschen_AdressfeldSchreibtDieNeue()
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol) VALUES (11, 'Spare', 'Markt 11', 4020, 'Linz', 1)",
+            "UPDATE BestandnehmerDaten SET VersAdrNr = 11",
+            "INSERT INTO VersandAdressen (VersandObjNr, VersandBeNr, VersandBnNr, VersandName, VersandStrasse, VersandPlz, VersandOrt) VALUES (12, 3, 1, 'Spare', 'Markt 11', '4020', 'Linz'), (12, 4, 1, 'Spare', 'Markt 11', '4020', 'Linz')")
+        Dim frm = Stamm()
+        Tab(frm, 5)
+        Menü(frm, "mnuVersAdrLöschen").PerformClick()
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Tab(frm, 5)
+        NeueVersandadresse("Versand Drei", "Postgasse 3", "1030", "Wien")
+        CType(Feld(frm, "lblVersAdressenObjekt"), AdressLabel.AdressLabel).tsNeueAdrAnlegen.PerformClick()
+        Assert.Equal("4,12,Versand Drei,Postgasse 3", Werte("SELECT BnBeNr, VersAdrNr, VersandName, VersandStrasse FROM BestandnehmerDaten INNER JOIN VersandAdressen ON BnBeNr = VersandBeNr"))
+    End Sub
 End Class
