@@ -135,6 +135,8 @@ Partial Public Class frmBeStamm
 
                 Case 8 ' Info; ohne Grid
 
+                Case 10 ' Ausstattung
+                    AusstattungsSelect()
             End Select
 
             'die Ratenvereinbarung muss eigentlich nur einmal initialisert werden

@@ -22,4 +22,21 @@ Partial Public Class BeStammTests
         Dim ab = Date.Today.ToString("01.MM.yyyy 00:00:00")
         Assert.Equal("12,3," & ab & ",3,1,1,True / 12,4," & ab & ",2,1,2,True", Werte("SELECT ObjNr, BeNr, gueltigAb, anzZimmer, anzKueche, anzBad, Keller FROM BeAusstattung ORDER BY BeNr"))
     End Sub
+
+    ' Paging on the Ausstattung tab shows the unit paged to: unit 4, without a record, gets its own, Garten ticked
+    ' there is stored in its row only, and paging back shows unit 3's rooms.
+    <Fact>
+    Public Sub Ausstattung_BlätternZeigtUndÄndertDieAngezeigteEinheit()
+        Dim frm = Stamm()
+        CType(Feld(frm, "TabControl"), TabControl).SelectedTab = CType(Feld(frm, "tabBeAusstattung"), TabPage)
+        Menü(frm, "tsAusstattungNeu").PerformClick()
+        Eingeben(frm, "inpanzZimmer", "3", "inpanzKueche")
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        Menü(frm, "tsAusstattungNeu").PerformClick()
+        CType(Feld(frm, "chkGarten"), CheckBox).Checked = True
+        frm.tscmdPrevDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("3", Feld(frm, "inpanzZimmer").Text)
+        Assert.Equal("3,3,False / 4,0,True", Werte("SELECT BeNr, anzZimmer, Garten FROM BeAusstattung ORDER BY BeNr"))
+    End Sub
+
 End Class
