@@ -456,7 +456,8 @@ Partial Public Class frmBeStamm
                 Exit Sub
             End If
 
-            For Each Index As Integer In listSchluessel.SelectedIndices
+            ' A copy, last index first: each removal changes the selection and moves the items after it.
+            For Each Index As Integer In listSchluessel.SelectedIndices.Cast(Of Integer).Reverse.ToArray
                 listSchluessel.Items.RemoveAt(Index)
             Next
 
@@ -481,7 +482,7 @@ Partial Public Class frmBeStamm
                 Exit Sub
             End If
 
-            For Each Index As Integer In listSchluessel.SelectedIndices
+            For Each Index As Integer In listSchluessel.SelectedIndices.Cast(Of Integer).Reverse.ToArray
                 listSchluesselAusg.Items.Add(listSchluessel.Items.Item(Index))
                 listSchluessel.Items.RemoveAt(Index)
             Next
@@ -508,7 +509,7 @@ Partial Public Class frmBeStamm
                 Exit Sub
             End If
 
-            For Each Index As Integer In listSchluesselAusg.SelectedIndices
+            For Each Index As Integer In listSchluesselAusg.SelectedIndices.Cast(Of Integer).Reverse.ToArray
                 listSchluessel.Items.Add(listSchluesselAusg.Items.Item(Index))
                 listSchluesselAusg.Items.RemoveAt(Index)
             Next

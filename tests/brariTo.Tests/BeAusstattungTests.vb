@@ -39,4 +39,32 @@ Partial Public Class BeStammTests
         Assert.Equal("3,3,False / 4,0,True", Werte("SELECT BeNr, anzZimmer, Garten FROM BeAusstattung ORDER BY BeNr"))
     End Sub
 
+    ' Keys: of two new ones, the first marked as handed out and the second deleted are stored so and shown so after
+    ' paging back; marked as not handed out, the first moves back.
+    <Fact>
+    Public Sub Ausstattung_SchlüsselAusgebenLöschenZurücknehmen()
+        Dim frm = Stamm()
+        CType(Feld(frm, "TabControl"), TabControl).SelectedTab = CType(Feld(frm, "tabBeAusstattung"), TabPage)
+        Menü(frm, "tsAusstattungNeu").PerformClick()
+        Dim liste = CType(Feld(frm, "listSchluessel"), ListBox), ausgegeben = CType(Feld(frm, "listSchluesselAusg"), ListBox)
+        For Each nummer In {"S-101", "S-102"}
+            dialoge("Form") = Sub(d)
+                                  d.Controls.OfType(Of TextBox).First().Text = nummer
+                                  d.AcceptButton.PerformClick()
+                              End Sub
+            CType(Feld(frm, "cmdNeuSchlAusstattung"), Button).PerformClick()
+        Next
+        liste.SelectedIndex = 0
+        CType(Feld(frm, "cmdMarkAsAusg"), Button).PerformClick()
+        liste.SelectedIndex = 0
+        CType(Feld(frm, "cmdLoeschenSchlAusstattung"), Button).PerformClick()
+        frm.tscmdNextDS_Click(Nothing, EventArgs.Empty)
+        frm.tscmdPrevDS_Click(Nothing, EventArgs.Empty)
+        Assert.Equal("|S-101", String.Join(",", liste.Items.Cast(Of String)) & "|" & String.Join(",", ausgegeben.Items.Cast(Of String)))
+        Assert.Equal(",S-101", Werte("SELECT SchluesselNummern, SchluesselNummernAusgegeben FROM BeAusstattung"))
+        ausgegeben.SelectedIndex = 0
+        CType(Feld(frm, "cmdMarkAsNotAusg"), Button).PerformClick()
+        Assert.Equal("S-101,", Werte("SELECT SchluesselNummern, SchluesselNummernAusgegeben FROM BeAusstattung"))
+        Assert.Empty(meldungen)
+    End Sub
 End Class
