@@ -589,6 +589,7 @@ Public Class frmSendMail
     End Sub
 
     Private Sub cmdSend_Click(sender As Object, e As EventArgs) Handles cmdSend.Click
+        If Not ValidateMailSettings() Then Exit Sub
         cmdSend.Enabled = False
         cmdSchliessen.Enabled = False
         cmdAddMailAttachments.Enabled = False
