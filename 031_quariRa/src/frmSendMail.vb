@@ -635,7 +635,7 @@ Public Class frmSendMail
 
                 ' copy file to tmp path
                 File.Copy(fd.FileName, AddAttachmentPath & fd.SafeFileName)
-                lstViewAddAttachments.Items.Add(fd.SafeFileName).SubItems.Add(StrReverse(StrReverse(fd.FileName).Substring(StrReverse(fd.FileName).IndexOf("\"))))
+                lstViewAddAttachments.Items.Add(fd.SafeFileName).SubItems.Add(StrReverse(StrReverse(fd.FileName).Substring(StrReverse(fd.FileName).IndexOf(Path.DirectorySeparatorChar))))
                 lstViewAddAttachments.Items.Item(lstViewAddAttachments.Items.Count - 1).Checked = True
 
                 Dim fi As New FileInfo(fd.FileName)

@@ -104,6 +104,22 @@ Public Class MailTests
         Assert.Equal({"Huber|huber@example.at|Kontoauszug_Huber.pdf|SENT", "Maier|maier@example.at|Kontoauszug_Maier.pdf|SENT"}, Protokoll())
     End Sub
 
+    ' "Dokument anhängen" with a file chosen in the dialog (a path of this machine) attaches it to every mail.
+    <Fact>
+    Public Sub DokumentAnhaengen_GehtMitJederMail()
+        anhang = Path.Combine(ordner, "anhang.txt")
+        File.WriteAllText(anhang, "Hausordnung")
+        imVersand = Sub(frm)
+                        Knopf(frm, "cmdAddMailAttachments").PerformClick()
+                        Knopf(frm, "cmdSend").PerformClick()
+                    End Sub
+        dlg.ShowDialog()
+        Assert.Equal({"Mails wurden erfolgreich versendet."}, meldungen.Select(Function(m) m.Trim))
+        For Each an In {"huber@example.at", "maier@example.at"}
+            Assert.Contains("filename=anhang.txt", Assert.Single(Mails(an)))
+        Next
+    End Sub
+
     ' With the server not answering, each mail is logged as pending and the user told that not all were sent.
     <Fact>
     Public Sub EMail_OhneServer_MeldetUndProtokolliertDieNichtVersendeten()
