@@ -589,6 +589,7 @@ Public Class frmSendMail
     End Sub
 
     Private Sub cmdSend_Click(sender As Object, e As EventArgs) Handles cmdSend.Click
+        If Not ValidateMailSettings() Then Exit Sub
         cmdSend.Enabled = False
         cmdSchliessen.Enabled = False
         cmdAddMailAttachments.Enabled = False
@@ -634,7 +635,7 @@ Public Class frmSendMail
 
                 ' copy file to tmp path
                 File.Copy(fd.FileName, AddAttachmentPath & fd.SafeFileName)
-                lstViewAddAttachments.Items.Add(fd.SafeFileName).SubItems.Add(StrReverse(StrReverse(fd.FileName).Substring(StrReverse(fd.FileName).IndexOf("\"))))
+                lstViewAddAttachments.Items.Add(fd.SafeFileName).SubItems.Add(StrReverse(StrReverse(fd.FileName).Substring(StrReverse(fd.FileName).IndexOf(Path.DirectorySeparatorChar))))
                 lstViewAddAttachments.Items.Item(lstViewAddAttachments.Items.Count - 1).Checked = True
 
                 Dim fi As New FileInfo(fd.FileName)
