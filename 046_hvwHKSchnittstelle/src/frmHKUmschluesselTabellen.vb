@@ -294,15 +294,15 @@ Public Class frmHKUmschluesselTabellen
     End Sub
 
     ''' <summary>
-    ''' Walks the rows in FortlNr order and fills the first position i whose FortlNr is not i. Odd i
-    ''' gets +1 and even i gets -1. The digit counter goes up after every even i, e.g. rows 1-6
-    ''' present and 7 missing gives digit 3, positive, FortlNr 7.
+    ''' Walks the rows in FortlNr order and fills the first position i whose FortlNr is not i, or
+    ''' with no gap adds the next one. Odd i gets +1 and even i gets -1. The digit counter goes up
+    ''' after every even i, e.g. rows 1-6 present and 7 missing gives digit 3, positive, FortlNr 7.
     ''' </summary>
     Private Sub AddNextMissingZiffer()
         Try
             Dim FortlNr As Int32 = 0
-            For i = 1 To UmschlData.Rows.Count
-                If UmschlData.Rows(i - 1)("HKCFortlNr") <> i Then
+            For i = 1 To UmschlData.Rows.Count + 1
+                If i > UmschlData.Rows.Count OrElse UmschlData.Rows(i - 1)("HKCFortlNr") <> i Then
                     NewUmschlFeld(FortlNr, IIf(i Mod 2 = 0, -1, 1), i)
                     DatenSpeichernUmschlFelder()
                     Application.DoEvents()

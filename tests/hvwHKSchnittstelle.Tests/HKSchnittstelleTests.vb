@@ -133,4 +133,45 @@ Public Class HKSchnittstelleTests
         Importieren("G", "00002000")
         Assert.Equal(-20D, Heizung())
     End Sub
+
+    ' The TECHEM mapping table (rows 1 and 2 from update 69) as "…" of a field of the S-Satz in edit opens it; the steps
+    ' run in the dialog, which is closed then; its question is answered with Yes. No error is shown. Returns the
+    ' table's rows (FortlNr;Ascii;Bedeutung;Vorzeichen).
+    Private Function Umschlüsseln(schritte As Action(Of Form)) As String()
+        Dim dialog As EventHandler = Sub()
+                                         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToArray
+                                             If f.GetType.Name = "MessageBoxForm" Then
+                                                 f.Controls.OfType(Of Button).First(Function(b) b.Text = "Yes").PerformClick()
+                                             ElseIf TypeOf f Is frmHKUmschluesselTabellen AndAlso f.Tag Is Nothing Then
+                                                 f.Tag = "gespielt"
+                                                 schritte(f)
+                                                 f.Close()
+                                             End If
+                                         Next
+                                     End Sub
+        Info.AllgError.autoMail = True
+        AddHandler Application.Idle, dialog
+        Using frm = Öffnen(New frmHKParameterStamm)
+            Klicken(frm, "btnEditHkFeld")
+            Klicken(frm, "btnUmschluesselTabelleForm")
+        End Using
+        RemoveHandler Application.Idle, dialog
+        Assert.Null(Info.AllgError.ErrorReport)
+        Return allg.abfrageAusführen("SELECT HKCFortlNr, HKCAscii, HKCBedeutung, HKCVorzeichen FROM HKFUmschluesselung WHERE HKCID = 1 ORDER BY HKCFortlNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)).ToArray
+    End Function
+
+    Private Shared Sub Klicken(frm As Form, knopf As String)
+        CType(frm.Controls.Find(knopf, True)(0), Button).PerformClick()
+    End Sub
+
+    ' "Neues Feld" fills the first gap in the numbering (here 1: digit 0, positive), then, with none left, adds the next
+    ' number (3: digit 1, positive).
+    <Fact>
+    Public Sub Umschluesselung_NeuesFeldFuelltLueckeUndHaengtAn()
+        Sql(allg, "DELETE FROM HKFUmschluesselung WHERE HKCID = 1 AND HKCFortlNr = 1")
+        Assert.Equal({"1;;0;1", "2;Æ;0;-1", "3;;1;1"}, Umschlüsseln(Sub(d)
+                                                                        Klicken(d, "btnNew")
+                                                                        Klicken(d, "btnNew")
+                                                                    End Sub))
+    End Sub
 End Class
