@@ -349,9 +349,9 @@ Public Class frmHKUmschluesselTabellen
             Exit Sub
         End If
         Try
-            ' Removing a row from the bound grid deletes its DataRow. The save and reload below
-            ' run even if the removal failed.
-            gridUmschlTabellen.Rows.RemoveAt(gridUmschlTabellen.CurrentRow.Index)
+            ' Deletes the DataRow of the grid's current row (Mono's grid removes only its own row). The
+            ' save and reload below run even if the removal failed.
+            CType(gridUmschlTabellen.CurrentRow.DataBoundItem, DataRowView).Delete()
 
         Catch ex As Exception
             err.ProgrammName = "frmHKUmschluesselTabellen, in DeleteUmschlFeld_Rows.RemoveAt()"

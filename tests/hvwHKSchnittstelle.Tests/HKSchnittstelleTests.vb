@@ -174,4 +174,14 @@ Public Class HKSchnittstelleTests
                                                                         Klicken(d, "btnNew")
                                                                     End Sub))
     End Sub
+
+    ' "Feld Löschen" on the row chosen in the grid deletes it.
+    <Fact>
+    Public Sub Umschluesselung_FeldLoeschen()
+        Assert.Equal({"1;Ù;0;1"}, Umschlüsseln(Sub(d)
+                                                   Dim grid = CType(d.Controls.Find("gridUmschlTabellen", True)(0), DataGridView)
+                                                   grid.CurrentCell = grid.Rows(1).Cells(1)
+                                                   Klicken(d, "btnDelete")
+                                               End Sub))
+    End Sub
 End Class
