@@ -175,6 +175,16 @@ Public Class HKSchnittstelleTests
                                                                     End Sub))
     End Sub
 
+    ' A character typed into row 1 with "Feld Bearbeiten" is stored when the field is left.
+    <Fact>
+    Public Sub Umschluesselung_ZeichenEintippen()
+        Assert.Equal("1;A;0;1", Umschlüsseln(Sub(d)
+                                                 Klicken(d, "btnEdit")
+                                                 Eintippen(d, "inpHKCAscii=A")
+                                                 Drücken(d, Keys.Tab)
+                                             End Sub)(0))
+    End Sub
+
     ' "Feld Löschen" on the row chosen in the grid deletes it.
     <Fact>
     Public Sub Umschluesselung_FeldLoeschen()
