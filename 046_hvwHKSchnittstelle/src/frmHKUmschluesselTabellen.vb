@@ -294,15 +294,15 @@ Public Class frmHKUmschluesselTabellen
     End Sub
 
     ''' <summary>
-    ''' Walks the rows in FortlNr order and fills the first position i whose FortlNr is not i. Odd i
-    ''' gets +1 and even i gets -1. The digit counter goes up after every even i, e.g. rows 1-6
-    ''' present and 7 missing gives digit 3, positive, FortlNr 7.
+    ''' Walks the rows in FortlNr order and fills the first position i whose FortlNr is not i, or
+    ''' with no gap adds the next one. Odd i gets +1 and even i gets -1. The digit counter goes up
+    ''' after every even i, e.g. rows 1-6 present and 7 missing gives digit 3, positive, FortlNr 7.
     ''' </summary>
     Private Sub AddNextMissingZiffer()
         Try
             Dim FortlNr As Int32 = 0
-            For i = 1 To UmschlData.Rows.Count
-                If UmschlData.Rows(i - 1)("HKCFortlNr") <> i Then
+            For i = 1 To UmschlData.Rows.Count + 1
+                If i > UmschlData.Rows.Count OrElse UmschlData.Rows(i - 1)("HKCFortlNr") <> i Then
                     NewUmschlFeld(FortlNr, IIf(i Mod 2 = 0, -1, 1), i)
                     DatenSpeichernUmschlFelder()
                     Application.DoEvents()
@@ -349,9 +349,9 @@ Public Class frmHKUmschluesselTabellen
             Exit Sub
         End If
         Try
-            ' Removing a row from the bound grid deletes its DataRow. The save and reload below
-            ' run even if the removal failed.
-            gridUmschlTabellen.Rows.RemoveAt(gridUmschlTabellen.CurrentRow.Index)
+            ' Deletes the DataRow of the grid's current row (Mono's grid removes only its own row). The
+            ' save and reload below run even if the removal failed.
+            CType(gridUmschlTabellen.CurrentRow.DataBoundItem, DataRowView).Delete()
 
         Catch ex As Exception
             err.ProgrammName = "frmHKUmschluesselTabellen, in DeleteUmschlFeld_Rows.RemoveAt()"
