@@ -93,6 +93,33 @@ Partial Public Class frmHeStamm
         End If
     End Sub
 
+    ' Dokumentenverwaltung des Hauseigentümers: über das Programme-Menü des Hauptbilds, mit Objekt- und He-Nummer.
+    Public Overrides Sub tscmdDokuVerwaltung(ByVal sender As Object, ByVal e As System.EventArgs)
+        If IsNothing(ParentForm) Then Exit Sub
+        Dim hauptMenu As MenuStrip = ParentForm.Controls("mnuProgramme")
+        If IsNothing(hauptMenu) Then Exit Sub
+        Info.ObjektNummer = CInt(SelObjNr.Text) : Info.HeNummer = CInt(SelHeNr.Text) : Info.BeNummer = 0 : Info.BnNummer = 0 : Info.AdressNummer = 0
+        hauptMenu.Items(1).Tag = "Stammaufruf"
+        hauptMenu.Items(1).PerformClick()
+    End Sub
+
+    Public Overrides Sub tsMenuItemNeuerAnruf_Click(ByVal sender As Object, ByVal e As EventArgs)
+        AnruflisteÖffnen(True)
+        CheckAnruflisten()
+    End Sub
+
+    Public Overrides Sub tsMenuItemAnrufeVerwalten_Click(ByVal sender As Object, ByVal e As EventArgs)
+        AnruflisteÖffnen(False)
+    End Sub
+
+    ' Die Anrufliste der Hauseigentümer (AufrufArt He) bei der Adresse des gezeigten Eigentümers.
+    Private Sub AnruflisteÖffnen(ByVal neuerAnruf As Boolean)
+        Using frmAnruf As New quariRa.frmAnruflisten With {.bNeuerAnruf = neuerAnruf}
+            frmAnruf.init(Info, lblAdressenObjekt.AdressNummer, quariRa.frmAnruflisten.AufrufArt.He, -1)
+            frmAnruf.ShowDialog()
+        End Using
+    End Sub
+
     Private Function SindKeineObjekteVorhanden() As Boolean
         Using cn As New hvwDBConNET
             cn.pfad = Info.HvDbPfadMand

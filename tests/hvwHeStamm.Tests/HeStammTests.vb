@@ -8,7 +8,7 @@ Imports Xunit
 Public Class HeStammTests
     Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
-    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .NotifyService = New NotifyIcon}
+    Private ReadOnly Info As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = ordner & "\hv00.mdb", .HvDbPfadMand = ordner & "\hv01.mdb", .HvDbPfadDoc = ordner & "\hvwdok.mdb", .UserNr = 1001, .MandantNummer = 1, .Buchungsjahr = 2024, .NotifyService = New NotifyIcon}
     Private ReadOnly mand As New hvwDBConNET With {.pfad = Info.HvDbPfadMand}
     Private ReadOnly host As New Form
     ' The message boxes the form shows (caption: text), each closed with OK; what the user does in a dialog, by its type.
@@ -164,5 +164,43 @@ Public Class HeStammTests
             Assert.Equal("7|Maier|Hauptstraße 1|4020|Linz", Zeile("SELECT AdrNr, HeName, HeStrasse, HePlz, HeOrt FROM HauseigentümerDaten WHERE HeHeNr = 1"))
             Assert.Equal("Maier", Feld(frm, "lblHeName").Text)
         End Using
+    End Sub
+
+    Private Shared Function Anrufliste(frm As Form, eintrag As String) As ToolStripItem
+        Return CType(CType(Feld(frm, "ToolBar"), ToolStrip).Items("tscmdAnrufliste"), ToolStripDropDownItem).DropDownItems(eintrag)
+    End Function
+
+    ' "Neuer Anruf" on owner 1/1 stores the call with the subject typed, as a call of an owner (AnrufAufrufArt 3) at the
+    ' owner's address; "Anrufe verwalten" is enabled from then on.
+    <Fact>
+    Public Sub NeuerAnruf_BeimEigentuemer()
+        Sql("UPDATE HauseigentümerDaten SET AdrNr = 7 WHERE HeHeNr = 1")
+        dialoge("frmAnruflisten") = Sub(d)
+                                        Eintippen(d, "inpAnrufBetreff=Heizung", "rchAnrufKommentar=")
+                                        d.Close()
+                                    End Sub
+        Using frm = Öffnen()
+            Assert.False(Anrufliste(frm, "tsMenuItemAnrufeVerwalten").Enabled)
+            Anrufliste(frm, "tsMenuItemNeuerAnruf").PerformClick()
+            Assert.Equal("Heizung|7|3", Zeile("SELECT AnrufBetreff, AnrufAdrNr, AnrufAufrufArt FROM Anruflisten"))
+            Assert.True(Anrufliste(frm, "tsMenuItemAnrufeVerwalten").Enabled)
+        End Using
+    End Sub
+
+    ' "Anrufe verwalten" shows the calls at the owner's address, not those of another owner (address 5).
+    <Fact>
+    Public Sub AnrufeVerwalten_ZeigtDieAnrufeDesEigentuemers()
+        Sql("UPDATE HauseigentümerDaten SET AdrNr = 7 WHERE HeHeNr = 1",
+            "INSERT INTO Anruflisten (AnrufID, AnrufBetreff, AnrufAdrNr, AnrufDatum, AnrufBeginn, AnrufEnde, AnrufObjNr, AnrufAufrufArt) VALUES (1, 'Fenster', 5, #03/01/2024#, #03/01/2024 10:00#, #03/01/2024 10:05#, -1, 3)",
+            "INSERT INTO Anruflisten (AnrufID, AnrufBetreff, AnrufAdrNr, AnrufDatum, AnrufBeginn, AnrufEnde, AnrufObjNr, AnrufAufrufArt) VALUES (2, 'Heizung', 7, #03/02/2024#, #03/02/2024 10:00#, #03/02/2024 10:05#, -1, 3)")
+        Dim gezeigt As String = Nothing
+        dialoge("frmAnruflisten") = Sub(d)
+                                        gezeigt = Feld(d, "inpAnrufBetreff").Text & "|" & CType(Feld(d, "lstvAnruflisteAdrNr"), ListView).Items.Count
+                                        d.Close()
+                                    End Sub
+        Using frm = Öffnen()
+            Anrufliste(frm, "tsMenuItemAnrufeVerwalten").PerformClick()
+        End Using
+        Assert.Equal("Heizung|1", gezeigt)
     End Sub
 End Class
