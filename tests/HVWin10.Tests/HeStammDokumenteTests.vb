@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports Xunit
 
 Partial Public Class HauptbildTests
@@ -10,13 +9,7 @@ Partial Public Class HauptbildTests
         Dim mand As New hvwDBCon.hvwDBConNET With {.pfad = info.HvDbPfadMand}
         mand.abfrageAusführen("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjLtztBeiblJahr) VALUES (1, 'Haus 1', 2023)")
         mand.abfrageAusführen("INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, AdrNr, HeFinanzamtskz, HeAfaArt, HeEmailVersandJN, HeAnredeSymbol) VALUES (1, 1, 'Huber', 0, 0, 0, 0, 0)")
-        Dim laden = GetType(HVWin10.frmHauptbild).GetMethod("frmHauptbild_Load", BindingFlags.NonPublic Or BindingFlags.Instance)
-        GetType(Form).GetEvent("Load").RemoveEventHandler(frm, [Delegate].CreateDelegate(GetType(EventHandler), frm, laden))
-        frm.Show()
-        Klick("lstStamm", "Hauseigentümerstamm")
-        Dim tabForms As TabControl = Mitglied("tabForms")
-        CType(tabForms.TabPages("Hauseigentümerstamm").Controls(0), hvwHeStamm.frmHeStamm).tscmdDokuVerw.PerformClick()
-        Assert.IsType(Of hvwDokumentenverwaltung.frmDokumentenverwaltung)(tabForms.TabPages("Dokumentenverwaltung").Controls(0))
+        DokumentenverwaltungAusStamm("Hauseigentümerstamm")
         Assert.Equal("1|1", info.ObjektNummer & "|" & info.HeNummer)
     End Sub
 End Class
