@@ -605,6 +605,14 @@ Public Class hvwStandardForm
 
     End Sub
 
+    ' Die Anrufliste der Aufrufart bei der Adresse bzw. dem Objekt, mit einem neuen Anruf oder zum Verwalten.
+    Protected Sub AnruflisteÖffnen(ByVal neuerAnruf As Boolean, ByVal adrNr As Integer, ByVal art As frmAnruflisten.AufrufArt, ByVal objNr As Integer)
+        Using frmAnruf As New frmAnruflisten With {.bNeuerAnruf = neuerAnruf}
+            frmAnruf.init(Info, adrNr, art, objNr)
+            frmAnruf.ShowDialog()
+        End Using
+    End Sub
+
     Public Overridable Sub NeueAdresseAnlegenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NeueAdresseAnlegenToolStripMenuItem.Click
     End Sub
 

@@ -113,11 +113,8 @@ Partial Public Class frmHeStamm
     End Sub
 
     ' Die Anrufliste der Hauseigentümer (AufrufArt He) bei der Adresse des gezeigten Eigentümers.
-    Private Sub AnruflisteÖffnen(ByVal neuerAnruf As Boolean)
-        Using frmAnruf As New quariRa.frmAnruflisten With {.bNeuerAnruf = neuerAnruf}
-            frmAnruf.init(Info, lblAdressenObjekt.AdressNummer, quariRa.frmAnruflisten.AufrufArt.He, -1)
-            frmAnruf.ShowDialog()
-        End Using
+    Private Overloads Sub AnruflisteÖffnen(ByVal neuerAnruf As Boolean)
+        AnruflisteÖffnen(neuerAnruf, lblAdressenObjekt.AdressNummer, quariRa.frmAnruflisten.AufrufArt.He, -1)
     End Sub
 
     Private Function SindKeineObjekteVorhanden() As Boolean

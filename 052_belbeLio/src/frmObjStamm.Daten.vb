@@ -646,13 +646,9 @@ Partial Public Class frmObjStamm
         AnruflisteÖffnen(False)
     End Sub
 
-    ' Die Anrufliste der Objekte (AufrufArt Obj) beim gewählten Objekt, mit einem neuen Anruf oder zum Verwalten.
-    Private Sub AnruflisteÖffnen(ByVal neuerAnruf As Boolean)
-        If Not IsNumeric(SelObjNr.Text) Then Exit Sub
-        Using frmAnruf As New quariRa.frmAnruflisten With {.bNeuerAnruf = neuerAnruf}
-            frmAnruf.init(Info, -1, quariRa.frmAnruflisten.AufrufArt.Obj, CInt(SelObjNr.Text))
-            frmAnruf.ShowDialog()
-        End Using
+    ' Die Anrufliste der Objekte (AufrufArt Obj) beim gewählten Objekt.
+    Private Overloads Sub AnruflisteÖffnen(ByVal neuerAnruf As Boolean)
+        If IsNumeric(SelObjNr.Text) Then AnruflisteÖffnen(neuerAnruf, -1, quariRa.frmAnruflisten.AufrufArt.Obj, CInt(SelObjNr.Text))
     End Sub
 
 #End Region
