@@ -552,7 +552,7 @@ Public Class hvwStandardForm
     End Function
 
     ' Every control inside c, each followed by those inside it.
-    Protected Shared Function AlleControls(c As Control) As IEnumerable(Of Control)
+    Public Shared Function AlleControls(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AlleControls(x)))
     End Function
 

@@ -72,15 +72,11 @@ Public Class MailTests
             ElseIf TypeOf f Is frmSendMail Then
                 imVersand(f)
             ElseIf f.GetType.Name = "DialogForm" Then
-                Alle(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = anhang
-                Alle(f).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+                hvwStandardForm.AlleControls(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = anhang
+                hvwStandardForm.AlleControls(f).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
             End If
         Next
     End Sub
-
-    Private Shared Function Alle(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) Alle(x).Prepend(x))
-    End Function
 
     ' The mails that reached the server during the test, as they were received.
     Private Function Mails(an As String) As String()
