@@ -1,10 +1,12 @@
 Imports combit.ListLabel24
 Imports hvwDBCon
 
-' Honorarrechnung an die Hauseigentümer: je gewähltem Objekt mit He-Honorar laut Objektstamm (ObjHeHonorarArt 1: Prozentsatz
-' der monatlichen Brutto-Vorschreibungen des Objekts, 2: Prozentsatz des eingegebenen Bruttobetrags, 3: der eingegebene Betrag)
-' das Honorar des Monats mit Umsatzsteuer (Normalsatz des Mandanten), an den ersten Hauseigentümer, mit dem Text
-' "Hauseigentümer Honorarrechnung" des Objekts (sonst dem allgemeinen).
+' Honorarrechnung an die Hauseigentümer: je gewähltem Objekt mit He-Honorar laut Objektstamm (HeHonorare, der im Monat gültige
+' Satz; HEHHeHonorarArt 1: Prozentsatz der monatlichen Brutto-Vorschreibungen des Objekts, 2: Prozentsatz des eingegebenen
+' Bruttobetrags, 3: der eingegebene Betrag) das Honorar mit Umsatzsteuer (Normalsatz des Mandanten), an den ersten
+' Hauseigentümer, mit dem Text "Hauseigentümer Honorarrechnung" des Objekts (sonst dem allgemeinen). Wie im Monatswechsel wird
+' ein Quartals-, Halbjahres- oder Jahreshonorar (HEHTypHe 2-4) im letzten Monat der Periode verrechnet, je Monat der Periode
+' mit dem dann gültigen Satz.
 Public Class frmHeHonorar
 
     Private ReadOnly HonCon As New hvwDBConNET
@@ -38,20 +40,29 @@ Public Class frmHeHonorar
             funktionen.AddObjReDatenFelderToLlTable(ÜbergabeTabelle)
             For Each ObjRow As DataRow In ObjData.Rows
                 Dim ObjNr As Integer = ObjRow("ObjNummer")
-                Dim Basis As Decimal, Prozent As Decimal = Betrag(ObjRow("ObjHeHonorarProz"))
-                Select Case Betrag(ObjRow("ObjHeHonorarArt"))
-                    Case 1
-                        Basis = Betrag(Abfragen(HonCon, "SELECT SUM(VoPoBetrag * (100 + VoPoMwstProzent) / 100) FROM Vorschreibungen WHERE VoPoObjNr = ? AND VoPoAbDatum <= ? AND VoPoBisDatum >= ?",
-                                                ObjNr, Monat, Monat).Rows(0)(0))
-                    Case 2
-                        Basis = Betrag(ObjRow("ObjHeHonorarBttoBetr"))
-                    Case 3
-                        Basis = Betrag(ObjRow("ObjHeHonorarBetr"))
-                        Prozent = 100
-                    Case Else
-                        Continue For
-                End Select
-                Dim Netto As Decimal = Math.Round(Basis * Prozent / 100, 2)
+                Dim Sätze As DataTable = Abfragen(HonCon, "SELECT * FROM HeHonorare WHERE HEHObjNr = ? AND HEHHEAbDatum <= ? ORDER BY HEHHEAbDatum DESC", ObjNr, Monat)
+                If Sätze.Rows.Count = 0 OrElse Betrag(Sätze.Rows(0)("HEHHeHonorarArt")) = 0 Then Continue For
+                Dim Monate As Integer = {1, 1, 3, 6, 12}(Betrag(Sätze.Rows(0)("HEHTypHe")))
+                If Monat.Month Mod Monate <> 0 Then Continue For
+                Dim Basis As Decimal = 0, Prozent As Decimal = 0, Netto As Decimal = 0
+                For PeriodenMonat As Integer = 1 - Monate To 0
+                    Dim Satz As DataRow = Sätze.Select("HEHHeHonorarArt > 0", "HEHHEAbDatum DESC").FirstOrDefault(Function(r) r("HEHHEAbDatum") <= Monat.AddMonths(PeriodenMonat))
+                    If Satz Is Nothing Then Continue For
+                    Dim MonatsBasis As Decimal = 0
+                    Prozent = Betrag(Satz("HEHHeHonorarProz"))
+                    Select Case Satz("HEHHeHonorarArt")
+                        Case 1
+                            MonatsBasis = Betrag(Abfragen(HonCon, "SELECT SUM(VoPoBetrag * (100 + VoPoMwstProzent) / 100) FROM Vorschreibungen WHERE VoPoObjNr = ? AND VoPoAbDatum <= ? AND VoPoBisDatum >= ?",
+                                                          ObjNr, Monat, Monat).Rows(0)(0))
+                        Case 2
+                            MonatsBasis = Betrag(Satz("HEHObjHeHonorarBttoBetr"))
+                        Case 3
+                            MonatsBasis = Betrag(Satz("HEHObjHeHonorarBetr"))
+                            Prozent = 100
+                    End Select
+                    Basis += MonatsBasis
+                    Netto += Math.Round(MonatsBasis * Prozent / 100, 2)
+                Next
                 If Netto = 0 Then Continue For
                 Dim Mwst As Decimal = Math.Round(Netto * MwstProz / 100, 2)
                 Dim He As DataTable = Abfragen(HonCon, "SELECT * FROM HauseigentümerDaten WHERE HeObjNr = ? ORDER BY HeHeNr", ObjNr)

@@ -5,7 +5,8 @@ Imports hvwDBCon
 Imports hvwHeHonorar
 Imports Xunit
 
-' The owners' fee invoice as the main window opens it (New, letterhead support, FormÖffnen into a tab), for June 2024.
+' The owners' fee invoice as the main window opens it (New, letterhead support, FormÖffnen into a tab), for June 2024
+' unless a test names another month.
 Public Class HeHonorarTests
     Implements IDisposable
     Private ReadOnly ordner As String = Datenordner.Anlegen()
@@ -30,14 +31,20 @@ Public Class HeHonorarTests
         Next
     End Sub
 
-    Private Sub Objekt(objNr As Integer, art As Integer, proz As String, betrag As String, brutto As String)
-        Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjHeHonorarArt, ObjHeHonorarProz, ObjHeHonorarBetr, ObjHeHonorarBttoBetr) VALUES (" &
-            objNr & ", 'Gasse " & objNr & "', '1010', 'Wien', " & art & ", " & proz & ", " & betrag & ", " & brutto & ")",
+    Private Sub Objekt(objNr As Integer, art As Integer, proz As String, betrag As String, brutto As String, Optional typ As Integer = 1)
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt) VALUES (" & objNr & ", 'Gasse " & objNr & "', '1010', 'Wien')",
             "INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, HeName, HeName2) VALUES (" & objNr & ", 1, 'Eigentümer " & objNr & "', '')")
+        Satz(objNr, "2024-01-01", art, proz, betrag, brutto, typ)
     End Sub
 
-    ' Prints for June 2024 (the print dialog answered with "Drucken") and returns the rows of the invoice table.
-    Private Function Drucken() As String()
+    ' A fee rate as the object master stores it (tab Honorare), valid from the date ab.
+    Private Sub Satz(objNr As Integer, ab As String, art As Integer, proz As String, betrag As String, brutto As String, Optional typ As Integer = 1)
+        Sql("INSERT INTO HeHonorare (HEHObjNr, HEHBkHonorarArt, HEHTypBK, HEHBkAbDatum, HEHHeHonorarArt, HEHTypHe, HEHHEAbDatum, HEHHeHonorarProz, HEHObjHeHonorarBetr, HEHObjHeHonorarBttoBetr) VALUES (" &
+            objNr & ", 0, 0, '" & ab & " 00:00:00', " & art & ", " & typ & ", '" & ab & " 00:00:00', " & proz & ", " & betrag & ", " & brutto & ")")
+    End Sub
+
+    ' Prints for the month (the print dialog answered with "Drucken") and returns the rows of the invoice table.
+    Private Function Drucken(Optional monat As String = "06.2024") As String()
         Dim frm As New frmHeHonorar With {.druckSupportsBriefkopf = True}
         Dim tabForms As New TabControl
         host.Controls.Add(tabForms)
@@ -49,7 +56,7 @@ Public Class HeHonorarTests
                                           Next
                                       End Sub
         AddHandler Application.Idle, antwort
-        frm.Controls.Find("inpMonat", True)(0).Text = "06.2024"
+        frm.Controls.Find("inpMonat", True)(0).Text = monat
         CType(frm.Controls.Find("DruckStarten", True)(0), Button).PerformClick()
         RemoveHandler Application.Idle, antwort
         frm.Dispose()
@@ -88,5 +95,20 @@ Public Class HeHonorarTests
         Assert.Equal(2, druck.Length)
         Assert.StartsWith("0012;Eigentümer 12;06.2024;1.700,00;5,00;85,00;20%;17,00;102,00;", druck(0))
         Assert.StartsWith("0013;Eigentümer 13;06.2024;2.500,00;4,00;100,00;20%;20,00;120,00;", druck(1))
+    End Sub
+
+    ' The rate valid in the month counts (a newer one from its own month on); a quarterly fee is invoiced in the quarter's
+    ' last month for each of its months with the rate valid then, and not in the other months.
+    <Fact>
+    Public Sub Honorarrechnung_GueltigerSatzUndQuartal()
+        Objekt(12, 3, "0", "100", "0")
+        Satz(12, "2024-07-01", 3, "0", "200", "0")
+        Objekt(13, 3, "0", "50", "0", 2)
+        Satz(13, "2024-06-01", 3, "0", "80", "0", 2)
+        Dim juni = Drucken()
+        Assert.Equal(2, juni.Length)
+        Assert.StartsWith("0012;Eigentümer 12;06.2024;100,00;100,00;100,00;", juni(0))
+        Assert.StartsWith("0013;Eigentümer 13;06.2024;180,00;100,00;180,00;20%;36,00;216,00;", juni(1))
+        Assert.Collection(Drucken("07.2024"), Sub(z) Assert.StartsWith("0012;Eigentümer 12;07.2024;200,00;100,00;200,00;", z))
     End Sub
 End Class
