@@ -83,6 +83,7 @@ Public Class frmKontoauszug
                 .Add("MandantAnschrift", mandant("MandAnschrift"))
                 .Add("MandantZusatzAnschrift", mandant("MandPlz") & " " & mandant("MandOrt"))
             End With
+            funktionen.SetFirmenLogo(Info, funktionen.ErstelleObjektBriefkopfDictionary(Info), mitFirmenLogo, 0)
             Dim daten As New DataSet
             daten.Tables.AddRange({ÜbergabeTabelle, BuchungsTabelle})
             daten.Relations.Add(ÜbergabeTabelle.Columns("DruckIndex"), BuchungsTabelle.Columns("DruckIndex"))
