@@ -2,8 +2,9 @@ Imports JetOleDb
 
 ''' <summary>
 ''' Statements of debtor, creditor and owner accounts (frmDebitoren, frmKreditoren, frmHeKonten): one header row a chosen
-''' account with name and address (Konten) and its bookings up to the end date (Buchungen, joined by DruckIndex); the
-''' bookings before the start date make the carried-forward balance. Saldo is Soll less Haben.
+''' account with name and address (Konten; an owner's also with the object's statement text, ObjektText) and its bookings
+''' up to the end date (Buchungen, joined by DruckIndex); the bookings before the start date make the carried-forward
+''' balance. Saldo is Soll less Haben.
 ''' </summary>
 Public Class frmKontoauszug
     Inherits quariRa.hvwStandardForm
@@ -111,10 +112,12 @@ Public Class frmKontoauszug
         For Each spalte In {"KontoNr", "Anrede", "Name", "Anschrift", "PlzOrt", "SummeSoll", "SummeHaben", "Saldo"}
             ÜbergabeTabelle.Columns.Add(spalte)
         Next
+        If art = Kontoart.Hauseigentümer Then ÜbergabeTabelle.Columns.Add("ObjektText")
         For Each spalte In {"ObjNr", "Datum", "Beleg", "JournalNr", "Text", "Soll", "Haben", "Saldo"}
             BuchungsTabelle.Columns.Add(spalte)
         Next
         Dim tabelle As String = If(art = Kontoart.Hauseigentümer, "HeBuchungen", If(art = Kontoart.Debitor, "DebitorenBuchungen", "KreditorenBuchungen"))
+        Dim texte As New quariRa.quariRa.AuswTextArt(Info.HvDbPfadMand, err, quariRa.quariRa.AuswTextArt.HeKontoAusz)
         For Each konto As DataRow In konten.Rows
             Dim schlüssel As Object() = If(art = Kontoart.Hauseigentümer, {konto("HeObjNr"), konto("HeHeNr")}, {konto("AdNr")})
             Dim buchungen As DataTable = Abfrage("SELECT * FROM " & tabelle & " WHERE " & If(art = Kontoart.Hauseigentümer, "HbObjNr = ? AND HbHeNr = ?", p & "KontoNr = ?") &
@@ -139,9 +142,10 @@ Public Class frmKontoauszug
             Next
             If Not vortrag Then VortragsZeile(druckIndex, soll, haben)
             Dim adrNr As Integer = If(IsDBNull(konto("AdrNr")), 0, konto("AdrNr"))
-            ÜbergabeTabelle.Rows.Add(druckIndex, String.Join("-", schlüssel), funktionen.AnredeBildenAdrNr(Info, adrNr, False), funktionen.getAdressName(adrNr, Info, True, False, False),
+            Dim kopf As DataRow = ÜbergabeTabelle.Rows.Add(druckIndex, String.Join("-", schlüssel), funktionen.AnredeBildenAdrNr(Info, adrNr, False), funktionen.getAdressName(adrNr, Info, True, False, False),
                                      funktionen.getAnschriftOhnePlzOrt(adrNr, Info, False), funktionen.getAnschriftPLZ(adrNr, Info) & " " & funktionen.getAnschriftOrt(adrNr, Info),
                                      soll, haben, soll - haben)
+            If art = Kontoart.Hauseigentümer Then kopf("ObjektText") = texte.DruckText(konto("HeObjNr"))
         Next
         lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
     End Sub

@@ -211,8 +211,8 @@ Public Class KontenDruckTests
             Drucken(frm)
         End Using
         Dim zeilen = Gedruckt("Kontoauszug Hauseigentümer")
-        Assert.Contains("Anna;Gasse 3;1020  Wien;250;900;-650", zeilen)
-        Assert.Contains("Anna;Gasse 3;1020  Wien;0;777;-777", zeilen)
+        Assert.Contains("Anna;Gasse 3;1020  Wien;250;900;-650;", zeilen)
+        Assert.Contains("Anna;Gasse 3;1020  Wien;0;777;-777;", zeilen)
         Assert.DoesNotContain(zeilen, Function(z) z.Contains("Saldovortrag"))
     End Sub
 
