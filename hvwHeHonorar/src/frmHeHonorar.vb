@@ -45,15 +45,17 @@ Public Class frmHeHonorar
                 Dim Monate As Integer = {1, 1, 3, 6, 12}(Betrag(Sätze.Rows(0)("HEHTypHe")))
                 If Monat.Month Mod Monate <> 0 Then Continue For
                 Dim Basis As Decimal = 0, Prozent As Decimal = 0, Netto As Decimal = 0
+                Dim GültigeSätze As DataRow() = Sätze.Select("HEHHeHonorarArt > 0", "HEHHEAbDatum DESC")
+                Dim VoBrutto As New Lazy(Of Decimal)(Function() Betrag(Abfragen(HonCon, "SELECT SUM(VoPoBetrag * (100 + VoPoMwstProzent) / 100) FROM Vorschreibungen WHERE VoPoObjNr = ? AND VoPoAbDatum <= ? AND VoPoBisDatum >= ?",
+                                                                                  ObjNr, Monat, Monat).Rows(0)(0)))
                 For PeriodenMonat As Integer = 1 - Monate To 0
-                    Dim Satz As DataRow = Sätze.Select("HEHHeHonorarArt > 0", "HEHHEAbDatum DESC").FirstOrDefault(Function(r) r("HEHHEAbDatum") <= Monat.AddMonths(PeriodenMonat))
+                    Dim Satz As DataRow = GültigeSätze.FirstOrDefault(Function(r) r("HEHHEAbDatum") <= Monat.AddMonths(PeriodenMonat))
                     If Satz Is Nothing Then Continue For
                     Dim MonatsBasis As Decimal = 0
                     Prozent = Betrag(Satz("HEHHeHonorarProz"))
                     Select Case Satz("HEHHeHonorarArt")
                         Case 1
-                            MonatsBasis = Betrag(Abfragen(HonCon, "SELECT SUM(VoPoBetrag * (100 + VoPoMwstProzent) / 100) FROM Vorschreibungen WHERE VoPoObjNr = ? AND VoPoAbDatum <= ? AND VoPoBisDatum >= ?",
-                                                          ObjNr, Monat, Monat).Rows(0)(0))
+                            MonatsBasis = VoBrutto.Value
                         Case 2
                             MonatsBasis = Betrag(Satz("HEHObjHeHonorarBttoBetr"))
                         Case 3
