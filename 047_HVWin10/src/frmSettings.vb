@@ -47,7 +47,7 @@ Public Class frmSettings
                 ctl = New TextBox With {.Name = "pwd" & spalte, .PasswordChar = "*"c, .Tag = daten}
             Else
                 ctl = New TextBox With {.Name = "inp" & spalte}
-                ctl.DataBindings.Add("Text", daten, spalte)
+                ctl.DataBindings.Add("Text", daten, spalte, True, DataSourceUpdateMode.OnPropertyChanged)
             End If
             ctl.SetBounds(130, 20 + 25 * i, 200, 20)
             grp.Controls.Add(New Label With {.Text = text, .Location = New Point(8, 23 + 25 * i), .AutoSize = True})

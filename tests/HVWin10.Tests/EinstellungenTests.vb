@@ -35,7 +35,8 @@ Public Class EinstellungenTests
         Return namen.Select(Function(n) frm.Controls.Find(n, True)(0).Text).ToArray()
     End Function
 
-    ' Tippt je "Feld=Text" über den Inhalt des Feldes und speichert.
+    ' Tippt je "Feld=Text" über den Inhalt des Feldes und speichert mit der Maus: die Werkzeugleiste meldet den Klick
+    ' (ItemClicked, sie nimmt den Fokus), bevor der Knopf Click auslöst.
     Private Shared Sub Speichern(frm As HVWin10.frmSettings, ParamArray eingaben() As String)
         For Each eingabe In eingaben
             Dim feld = CType(frm.Controls.Find(eingabe.Split("="c)(0), True)(0), TextBox)
@@ -43,6 +44,7 @@ Public Class EinstellungenTests
             feld.SelectAll()
             Tippen(frm, eingabe.Split({"="c}, 2)(1))
         Next
+        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.ToolBar, {New ToolStripItemClickedEventArgs(frm.tscmdSpeichern)})
         frm.tscmdSpeichern.PerformClick()
     End Sub
 
