@@ -109,6 +109,8 @@ Friend Module Jet
         End If
         ' #m/d/yyyy# and #hh:mm:ss# (a time alone is on Jet's day zero, 30.12.1899).
         sql = Regex.Replace(sql, "#([^#]+)#", Function(m) "'" & JetDatum(m.Groups(1).Value).ToString(DatumFormat) & "'")
+        ' Jet's / divides as floating point, SQLite's divides two integers as integers (a whole amount is stored as one).
+        sql = Regex.Replace(sql, "\[[^\]]*\]|/", Function(m) If(m.Value = "/", "*1.0/", m.Value))
         ' A date field compared with 0 means Jet's day zero, the empty date.
         sql = Regex.Replace(sql, "\b(\w*Datum\w*)\s*(=|<>)\s*0\b(?!\.)", "$1 $2 '" & New Date(1899, 12, 30).ToString(DatumFormat) & "'", I)
         sql = Regex.Replace(sql, "\]!\[", "].[")
