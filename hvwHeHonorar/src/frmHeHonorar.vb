@@ -63,7 +63,7 @@ Public Class frmHeHonorar
                             Prozent = 100
                     End Select
                     Basis += MonatsBasis
-                    Netto += Math.Round(MonatsBasis * Prozent / 100, 2)
+                    Netto += Math.Round(MonatsBasis * Prozent / 100, 2, MidpointRounding.AwayFromZero)
                 Next
                 If Netto = 0 Then Continue For
                 Dim Mwst As Decimal = Math.Round(Netto * MwstProz / 100, 2)

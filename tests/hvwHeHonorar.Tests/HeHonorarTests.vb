@@ -82,19 +82,19 @@ Public Class HeHonorarTests
     End Sub
 
     ' The percentage applies to the object's gross prescriptions valid in the month (kind 1) or to the entered gross amount
-    ' (kind 2); objects without a fee are left out.
+    ' (kind 2), the fee rounded half away from zero as Monatswechsel books it; objects without a fee are left out.
     <Fact>
     Public Sub Honorarrechnung_ProzentVonBruttoVorschreibungOderBruttobetrag()
         Objekt(12, 1, "5", "0", "0")
-        Objekt(13, 2, "4", "0", "2500")
+        Objekt(13, 2, "5", "0", "100.5")
         Objekt(14, 0, "5", "100", "0")
-        Sql("INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 1, 1, 1000, 10, '2024-01-01 00:00:00', '2099-12-31 00:00:00')",
+        Sql("INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 1, 1, 401, 10, '2024-01-01 00:00:00', '2099-12-31 00:00:00')",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 2, 1, 1, 500, 20, '2024-01-01 00:00:00', '2099-12-31 00:00:00')",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 2, 1, 1, 400, 20, '2023-01-01 00:00:00', '2023-12-31 00:00:00')")
         Dim druck = Drucken()
         Assert.Equal(2, druck.Length)
-        Assert.StartsWith("0012;Eigentümer 12;06.2024;1.700,00;5,00;85,00;20%;17,00;102,00;", druck(0))
-        Assert.StartsWith("0013;Eigentümer 13;06.2024;2.500,00;4,00;100,00;20%;20,00;120,00;", druck(1))
+        Assert.StartsWith("0012;Eigentümer 12;06.2024;1.041,10;5,00;52,06;20%;10,41;62,47;", druck(0))
+        Assert.StartsWith("0013;Eigentümer 13;06.2024;100,50;5,00;5,03;20%;1,01;6,04;", druck(1))
     End Sub
 
     ' The rate valid in the month counts (a newer one from its own month on); a quarterly fee is invoiced in the quarter's
