@@ -23,7 +23,7 @@ Public Class EinzAusgabeTests
         Info.ListLabel.Core.LlPreviewSetTempPath(ordner)
         Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich, BaAbsenderKz, BaEmpfaengerKz) VALUES (20111, 'Erste Bank', 'HV Muster', 'Erste')")
         ' Two tenants with a collection, the second without IBAN; their units' prescriptions as the program writes them
-        ' (VoPoBnNr 0, hvwVoAktualisieren).
+        ' (VoPoBnNr 0, hvwVoAktualisieren), a whole amount as an integer: the second's 1234,00 at 20 % is 1480,80.
         Sql("UPDATE AllgMandDaten SET MandCreditorID = 'AT12ZZZ00000000001', MandName2 = '', MandName3 = '', MandAnschrift = 'Ring 1', MandNation = '', MandPlz = '1010', MandOrt = 'Wien'",
             "INSERT INTO ObjDaten (ObjNummer, ObjMikoBankltz, ObjMiKontoNr, ObjMikoBezeich, ObjMiIBAN, ObjMiBIC, ObjTypus, ObjMonÜbKz, ObjGueltigBisDatum) VALUES (12, 20111, '1234567', 'Haus Ring 12', 'AT611904300234573201', 'GIBAATWWXXX', 0, 0, '2099-12-31 00:00:00')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr, BnBezugsDatum, BnAuszugsDatum) VALUES (12, 1, 1, 'Maier', 7, '2020-01-01 00:00:00', '1899-12-30 00:00:00')",
@@ -31,7 +31,7 @@ Public Class EinzAusgabeTests
             "INSERT INTO BnBankVerbind (EzObjNr, EzBeNr, EzBnNr, EzEinzugKz, EzIBAN, EzBIC, EzBankltz, EzBankKontoNr) VALUES (12, 1, 1, 1, 'AT48 3200 0000 1234 5864', 'RLNWATWWXXX', 32000, '12345864')",
             "INSERT INTO BnBankVerbind (EzObjNr, EzBeNr, EzBnNr, EzEinzugKz, EzIBAN) VALUES (12, 2, 1, 1, NULL)",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2024-01-01 00:00:00', '2024-12-31 00:00:00')",
-            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 2, 0, 1, 300, 20, '2024-01-01 00:00:00', '2024-12-31 00:00:00')",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 2, 0, 1, 1234, 20, '2024-01-01 00:00:00', '2024-12-31 00:00:00')",
             "INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol) VALUES (7, 'Maier', 'Gasse 3', 1020, 'Wien', 0)")
     End Sub
 
@@ -87,19 +87,21 @@ Public Class EinzAusgabeTests
         Assert.Contains("'MOA+9:550:EUR'FII+OR+12345864:Maier+:::32000:25:5+AT'FTX+PMD+++Miete 03.2024/00012-0001-01'", edi)
         Dim liste = File.ReadAllLines(Path.Combine(ordner, "EinzAusgabe.txt"))
         Assert.Contains("12;1;1;Maier;AT48 3200 0000 1234 5864;550;15.03.2024", liste)
-        Assert.Contains("12;2;1;Huber;360;kein IBAN", liste)
+        Assert.Contains("12;2;1;Huber;1480,8;kein IBAN", liste)
     End Sub
 
-    ' Two tenants with a collection: each is collected over his unit's prescriptions of the month, in the file and in SEPA.
+    ' Two tenants with a collection: each is collected over his unit's prescriptions of the month, with their cents, in the
+    ' file, in SEPA and in the list.
     <Fact>
     Public Sub Einzuege_ZweiBestandnehmerUeberDieVorschreibungenIhrerBestandseinheit()
         Sql("UPDATE BnBankVerbind SET EzIBAN = 'AT02 1200 0000 0000 1234', EzBIC = 'BKAUATWWXXX', EzBankltz = 12000, EzBankKontoNr = '1234' WHERE EzBeNr = 2")
         Einziehen()
-        Assert.Equal({"00000055000", "00000036000"}, File.ReadAllLines(Datei("dat")).Where(Function(z) z.EndsWith("01")).Select(Function(z) z.Substring(5, 11)))
+        Assert.Equal({"00000055000", "00000148080"}, File.ReadAllLines(Datei("dat")).Where(Function(z) z.EndsWith("01")).Select(Function(z) z.Substring(5, 11)))
         Dim xml = File.ReadAllText(Datei("xml"))
-        For Each teil In {"<NbOfTxs>2</NbOfTxs>", "<CtrlSum>910.00</CtrlSum>", "<InstdAmt Ccy=""EUR"">360</InstdAmt>", "<IBAN>AT021200000000001234</IBAN>"}
+        For Each teil In {"<NbOfTxs>2</NbOfTxs>", "<CtrlSum>2030.80</CtrlSum>", "<InstdAmt Ccy=""EUR"">1480.8</InstdAmt>", "<IBAN>AT021200000000001234</IBAN>"}
             Assert.Contains(teil, xml)
         Next
+        Assert.Contains("12;2;1;Huber;AT02 1200 0000 0000 1234;1480,8;15.03.2024", File.ReadAllLines(Path.Combine(ordner, "EinzAusgabe.txt")))
     End Sub
 
     ' The first collection of a mandate is FRST, a later one RCUR; the carrier's record says which kinds it holds.
