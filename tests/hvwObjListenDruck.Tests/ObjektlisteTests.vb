@@ -24,7 +24,7 @@ Public Class ObjektlisteTests
         Sql("UPDATE AllgEinstellungen SET AllgEinstWert = '" & ordner & "' WHERE AllgEinstNr = 665",
             "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjAnschrift, ObjPlz, ObjOrt, ObjSammelObjNr, ObjVoranmPeriode, ObjSteuerNr, ObjReferat, ObjFaNr, ObjMiKontoNr, ObjMikoBankltz, ObjMiIBAN, ObjNutzflSchlNr, ObjHvStatusDatum, ObjGueltigAbDatum, ObjGueltigBisDatum) " &
             "VALUES (12, 'Wohnhaus', 'Ring 12', '1010', 'Wien', 0, 1, '123/4567', 5, 7, '4711', 20111, 'AT611904300234573201', 0, '2024-03-01 00:00:00', '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
-            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 1, 1, 500, 10, '2024-01-01 00:00:00', '2024-12-31 00:00:00')",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 1, 1, 401, 10, '2024-01-01 00:00:00', '2024-12-31 00:00:00')",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 2, 1, 1, 300, 20, '2024-01-01 00:00:00', '2024-12-31 00:00:00')",
             "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, 1, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 80.5)",
             "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, 2, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 39.5)",
@@ -67,10 +67,11 @@ Public Class ObjektlisteTests
 
     <Fact>
     Public Sub Objektliste_DrucktDieObjekteMitBruttovorschreibungNutzflaecheUndHonorar()
-        ' The fees in the table that lanvoVan's update 74 creates.
+        ' The fees in the table that lanvoVan's update 74 creates. The whole 401 is stored as an integer and its 10 % keep
+        ' their cents: 401 + 40,10 + 300 + 60 = 801,10, and 3,5 % of it 28,04.
         Sql("INSERT INTO HeHonorare VALUES (12, 2, 0, '2020-01-01 00:00:00', 45, 1, 0, '2020-01-01 00:00:00', 3.5, 0, 0)",
             "INSERT INTO HeHonorare VALUES (12, 2, 0, '2024-06-01 00:00:00', 99, 1, 0, '2024-06-01 00:00:00', 9, 0, 0)")
-        Assert.Equal({"12;Wohnhaus;Ring 12;1010;Wien;;M;123/4567;05;07;4711;20111;S;45;B;3,50;31,85;910;120;03.24;n/a;AT611904300234573201;n/a",
+        Assert.Equal({"12;Wohnhaus;Ring 12;1010;Wien;;M;123/4567;05;07;4711;20111;S;45;B;3,50;28,04;801,1;120;03.24;n/a;AT611904300234573201;n/a",
                       "13;Verkauft;;;;12;J;;05;07;;;;0;;;0;0;0;12.23;n/a;n/a;n/a"}, Drucken())
     End Sub
 
