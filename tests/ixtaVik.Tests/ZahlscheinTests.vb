@@ -111,6 +111,20 @@ Public Class ZahlscheinTests
         Assert.Equal({"0;Miete;500"}, Spalten("PoTabelle", "ZahlscheinID", "Entgelt", "Netto"))
     End Sub
 
+    ' Zahlscheine für BK-Nachverrechnung: nur die Nachverrechnungsposten (PoArtKennz 21 bis 40) des Monats; ganze Euro-Beträge
+    ' (als Ganzzahl gespeichert) behalten die Cent ihrer USt: 1.234,- zu 20 % und 401,- zu 10 % geben 1.921,90.
+    <Fact>
+    Public Sub BkNachverrechnung_UstMitCentBeiGanzenBetraegen()
+        Sql("INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoArtKennz, PoAbDatum, PoBisDatum) VALUES (21, 'BK-Nachv', 10, 1, 21, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (1, 1, 1, 21, 1234, 20, '2024-03-01 00:00:00', '2024-03-31 00:00:00'), (1, 1, 1, 21, 401, 10, '2024-03-01 00:00:00', '2024-03-31 00:00:00')")
+        Dim frm = Öffnen(frmZahlscheinDruck.ZahlscheinArt.Standard)
+        Feld(Of ComboBox)(frm, "cmbAuswVorschrArtWertsich").SelectedIndex = 2
+        Drucken(frm, "Zahlscheine Standard")
+        Assert.Equal({"00000192190<"}, Spalten("Tabelle", "OCRB"))
+        Assert.Equal(String.Join(vbNewLine, "Netto:         " & vbTab & vbTab & "1.635,00", "USt:  10%   401,00   40,10", "USt:  20%   1.234,00   246,80", "Brutto:            1.921,90"),
+                     Spalten("Tabelle", "VerwZweckListe2")(0))
+    End Sub
+
     ' Die Druckjustierung speichert die Abstände je Drucker (hier der namenlose Standarddrucker); der Druck übergibt sie der Vorlage.
     <Fact>
     Public Sub Justierung_AbstaendeJeDruckerGehenInDenDruck()
