@@ -91,6 +91,23 @@ Public Class ZahlungseingangTests
         Assert.Equal({"1|3|1|123,45"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag FROM BestandnehmerBuchungen"))
     End Sub
 
+    ' A PVA payment without reference goes to the tenant named in it whose monthly charge with VAT it matches:
+    ' 1234 (a whole amount, stored as an integer) at 20 % is 1480,80, so 1474,00 is not hers.
+    <Fact>
+    Public Sub PvaCsv_OhneReferenz_NachNameUndMonatsvorschreibung()
+        mand.abfrageAusführen("INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum, VoPoBnNr) VALUES (1, 3, 1, 1234, 20, #1/1/2024#, #12/31/2024#, 0)")
+        Dim datei = Path.Combine(ordner, "pva.csv")
+        File.WriteAllLines(datei, {"1;20240315;20240315;AT611904300234573201;BKAUATWW;Familie Huber;1480,80;;R1;Miete;MZH;0",
+                                   "1;20240315;20240315;AT021100000012345678;BKAUATWW;Herr Huber;1474,00;;R2;Miete;MZH;0"})
+        Dim frm = Öffnen(Of frmZahlscheine)("Buchung Zahlungseingang Zahlscheine")
+        CType(frm.Controls.Find("rdPva", True)(0), RadioButton).Checked = True
+        Eingeben(frm, "inpDateiName=" & datei, "inpDatumVon=01.03.2024", "inpDatumBis=31.03.2024", "inpBuDatum=31.03.2024")
+        Beantworten("hvwPrintDialog", "cmdDrucken")
+        CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+        Assert.Equal({"1|3|1|1480,8"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag FROM BestandnehmerBuchungen"))
+        Assert.Equal({"1|3|1|AT611904300234573201"}, Zeilen("SELECT BnBankObjNr, BnBankBeNr, BnBankBnNr, BnBankIBAN FROM BankverbindungProBn"))
+    End Sub
+
     <Fact>
     Public Sub Einzüge_VerbuchtDenDatenträger_UndVermerktDasJournal()
         File.WriteAllLines(Path.Combine(ordner, "EZ20111_202403.dat"), {"00" & Space(118), Umsatz("05", 45000, "000001000301", "240305", "Miete 03.2024/00001-0003-01", "01"),
