@@ -166,9 +166,9 @@ Public Class Auswahl
     Private artVorAdresse As EAuswahlArt
     Private nachAdrNr As Boolean
     Private ReadOnly zeile(2) As Panel, lbl(2) As Label, txtVon(2) As TextBox, txtBis(2) As TextBox
-    Private ReadOnly lstAuswahl As New ListBox With {.Name = "lstAuswahl", .Location = New Point(330, 4), .Size = New Size(140, 82)}
-    Private WithEvents cmdHinzu As New Button With {.Name = "cmdHinzu", .Text = "Hinzufügen", .Location = New Point(476, 4), .Width = 90}
-    Private WithEvents cmdEntfernen As New Button With {.Name = "cmdEntfernen", .Text = "Entfernen", .Location = New Point(476, 32), .Width = 90}
+    Private ReadOnly lstAuswahl As New ListBox With {.Name = "lstAuswahl", .Location = New Point(330, 4), .Size = New Size(125, 56)}
+    Private WithEvents cmdHinzu As New Button With {.Name = "cmdHinzu", .Text = "Hinzufügen", .Location = New Point(330, 62), .Width = 125}
+    Private WithEvents cmdEntfernen As New Button With {.Name = "cmdEntfernen", .Text = "Entfernen", .Location = New Point(330, 90), .Width = 125}
     Private WithEvents chkAdrNr As New CheckBox With {.Name = "chkAdrNr", .Text = "Auswahl nach Adressnummer", .Location = New Point(4, 88), .AutoSize = True, .Visible = False}
 
     Public Sub New()
