@@ -216,9 +216,9 @@ Public Class frmFaStamm
                 End If
             End If
             neueNummer = inptxt
-            If neueNummer = 0 Then
+            If neueNummer <= 0 Then
                 Info.NotifyService.ShowBalloonTip(5000, "Fehler",
-                         "Die Zahl NULL ist kein zulässiger Wert.",
+                         "Nur Zahlen größer NULL sind zulässige Werte.",
                           ToolTipIcon.Error)
                 Exit Sub
             End If
@@ -263,11 +263,15 @@ Public Class frmFaStamm
                 Exit Sub
             End If
             FaData.Rows(DataPosition).Delete()
-            ' After the delete, both the binding position and DataPosition step back one row
-            ' together.
+            ' After the delete, the binding position steps back one row; the list is then reloaded
+            ' and DataPosition is read back from the binding position.
             BindingContext(FaData).Position -= 1
-            DataPosition -= 1
+            Dim neuePosition As Integer = BindingContext(FaData).Position
             FaCon.update()
+            FaSelect()
+            BindingContext(FaData).Position = neuePosition
+            DataPosition = BindingContext(FaData).Position
+            DatenSatzÄndern()
             Info.NotifyService.ShowBalloonTip(5000, "Erfolg",
                          "Das Finanzamt wurde erfolgreich gelöscht.", System.Windows.Forms.ToolTipIcon.Info)
 
@@ -285,6 +289,7 @@ Public Class frmFaStamm
         If frmAuswahlHilfe.ausgewählteNummer > 0 Then
             SelNummer.Text = frmAuswahlHilfe.ausgewählteNummer
         End If
+        frmAuswahlHilfe.Dispose()
         Exit Sub
 L0:
         err.ProgrammName = "frmFaStamm, in AuswahlHilfe_Click"
