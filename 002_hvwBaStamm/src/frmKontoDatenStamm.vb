@@ -21,6 +21,7 @@ Public Class frmKontoDatenStamm
     Dim hvwMsgBox As New quariRa.sylavoMessageBox
     Dim altBkNr As String
     Dim DataPosition As Long
+    Dim DatenSchreibenFehler As Boolean
 
     ''' <summary>
     ''' Also runs whenever the form is shown or hidden, not only when it is closed.
@@ -113,7 +114,7 @@ Public Class frmKontoDatenStamm
                         ctrl.Enabled = False
                     End If
                 Next
-                Exit Sub
+                If BkData.Rows.Count = 0 Then Exit Sub
             Else
                 For Each ctrl As Control In Controls
                     If TypeOf ctrl Is TextBox And ctrl.Name.StartsWith("inp") Then
@@ -122,6 +123,7 @@ Public Class frmKontoDatenStamm
                 Next
             End If
             SelBkNr.Text = BkData.Rows(DataPosition).Item("BkNr")
+            altBkNr = SelBkNr.Text
 
             Dim drow() As DataRow
             ' Bank code and property number are compared as numbers. The ledger account below is
@@ -160,6 +162,7 @@ Public Class frmKontoDatenStamm
     Public Overrides Sub tscmdPrevDS_Click(sender As Object, e As EventArgs)
         Try
             DatenSchreiben()
+            If DatenSchreibenFehler Then Exit Sub
             BindingContext.Item(BkData).Position -= 1
             DataPosition = BindingContext.Item(BkData).Position
             DatensatzGeändert()
@@ -173,6 +176,7 @@ Public Class frmKontoDatenStamm
     Public Overrides Sub tscmdNextDS_Click(sender As Object, e As EventArgs)
         Try
             DatenSchreiben()
+            If DatenSchreibenFehler Then Exit Sub
             BindingContext.Item(BkData).Position += 1
             DataPosition = BindingContext.Item(BkData).Position
 
@@ -186,6 +190,7 @@ Public Class frmKontoDatenStamm
     Public Overrides Sub tscmdFirstDS_Click(sender As Object, e As EventArgs)
         Try
             DatenSchreiben()
+            If DatenSchreibenFehler Then Exit Sub
             BindingContext.Item(BkData).Position = 0
             DataPosition = BindingContext.Item(BkData).Position
             DatensatzGeändert()
@@ -199,6 +204,7 @@ Public Class frmKontoDatenStamm
     Public Overrides Sub tscmdLastDS_Click(sender As Object, e As EventArgs)
         Try
             DatenSchreiben()
+            If DatenSchreibenFehler Then Exit Sub
             ' Setting the position past the end is clamped by the binding manager to the last row.
             BindingContext.Item(BkData).Position = BkData.Rows.Count
             ' DataPosition is read back after each move so it holds the clamped position, not the
@@ -215,9 +221,11 @@ Public Class frmKontoDatenStamm
         Try
             ' Pending control edits must be committed to the row before the update, or the last
             ' typed value is not written.
+            DatenSchreibenFehler = False
             BindingContext.Item(BkData).EndCurrentEdit()
             BkCon.update()
         Catch h As Exception
+            DatenSchreibenFehler = True
             err.ProgrammName = "frmKontoDatenStamm, in DatenSchreiben"
             err.VbStandardFehler(h)
         End Try
@@ -246,6 +254,7 @@ Public Class frmKontoDatenStamm
         Try
             ' bevor neu angezeigt wird, wird der alte Datensatz abgespeichert
             DatenSchreiben()
+            If DatenSchreibenFehler Then Exit Sub
             'Neue Nummer  anfordern'
             altBkNr = SelBkNr.Text
             Dim NeuBk As Integer = 0
@@ -279,6 +288,7 @@ Public Class frmKontoDatenStamm
             newRow.Item("BkBezeich") = "Bezeichnung (Name) des Kontos"
             BkData.Rows.Add(newRow)
             DatenSchreiben()
+            If DatenSchreibenFehler Then Exit Sub
             Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Die Bankleitzahl wurde erfolgreich zum Stamm hinzugefügt.", ToolTipIcon.Info)
             BkSelect()
             DataBindingsSetzen()
@@ -335,6 +345,7 @@ Public Class frmKontoDatenStamm
             Else
                 BkData.Rows(DataPosition).Delete()
                 DatenSchreiben()
+                If DatenSchreibenFehler Then Exit Sub
                 Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Die Kontonummer wurde erfolgreich aus dem Stamm gelöscht.", ToolTipIcon.Info)
                 ' After the deletion is written, the view moves one row back.
                 BindingContext.Item(BkData).Position -= 1
@@ -359,7 +370,12 @@ Public Class frmKontoDatenStamm
 
         ' Changing the bank code also overwrites the BIC with the one stored for that code, and
         ' clears it when the code is unknown.
-        drow = BaData.Select("BaBankleitz = " & inpBkBankBlz.Text)
+        Dim blz As Long
+        If Long.TryParse(inpBkBankBlz.Text, System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, blz) Then
+            drow = BaData.Select("BaBankleitz = " & blz)
+        Else
+            drow = New DataRow() {}
+        End If
         If drow.Count = 0 Then 'Wenn Bankleitzahl nicht existent
             lblBkBankBlzBezeich.Text = " = ???"
             inpBkBIC.Text = ""
@@ -371,7 +387,7 @@ Public Class frmKontoDatenStamm
     Private Sub inpBkKonr_TextChanged(sender As Object, e As EventArgs) Handles inpBkKonr.TextChanged
         Dim drow() As DataRow
 
-        drow = KkData.Select("KontoNr = '" & inpBkKonr.Text & "'")
+        drow = KkData.Select("KontoNr = '" & inpBkKonr.Text.Replace("'", "''") & "'")
         If drow.Count = 0 Then 'Wenn Sachkontonummer nicht existent
             lblBkKonrBezeich.Text = " = ???"
 
@@ -383,7 +399,12 @@ Public Class frmKontoDatenStamm
     Private Sub inpBkObnr_TextChanged(sender As Object, e As EventArgs) Handles inpBkObnr.TextChanged
         Dim drow() As DataRow
 
-        drow = ObjData.Select("ObjNummer = " & inpBkObnr.Text)
+        Dim objNr As Long
+        If Long.TryParse(inpBkObnr.Text, System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, objNr) Then
+            drow = ObjData.Select("ObjNummer = " & objNr)
+        Else
+            drow = New DataRow() {}
+        End If
         If drow.Count = 0 Then 'Wenn Objektnummer nicht existent
             lblBkObnrAnschr.Text = " = ???"
         Else
