@@ -27,9 +27,9 @@ Public Class frmTeStamm
             ' A number of 0 or less means nothing was picked, and the current entry stays.
             If ah.ausgewählteNummer > 0 Then
                 SelTeNr.Text = ah.ausgewählteNummer
-                ah.Dispose()
                 DatenSatzSuchen()
             End If
+            ah.Dispose()
         Catch ex As Exception
             err.ProgrammName = "frmTeStamm, in AuswahlHilfe"
             err.VbStandardFehler(ex)
@@ -267,7 +267,7 @@ Public Class frmTeStamm
     Private Sub SelTeNr_KeyPress(sender As Object, e As KeyPressEventArgs) Handles SelTeNr.KeyPress
         If e.KeyChar = ChrW(Keys.Enter) Then DatenSatzSuchen() : Return
         ' Typing "q" in the number box opens the selection help instead of entering the letter.
-        If e.KeyChar = "q"c Then AuswahlHilfe() : Return
+        If e.KeyChar = "q"c Then e.Handled = True : AuswahlHilfe() : Return
     End Sub
 
     Public Overrides Sub tscmdAuswahl_Click(sender As Object, e As EventArgs)
