@@ -140,7 +140,7 @@ Public Module GetNetShares
                 ' entry's strings point into the same buffer.
                 nr = CType(Marshal.PtrToStructure(ipintrres, GetType(NETRESOURCE)), NETRESOURCE)
                 ' increment pointer for next loop.
-                lptr = lptr + Len(nr)
+                lptr = lptr + Marshal.SizeOf(GetType(NETRESOURCE))
                 'add items depending on level we are at.
                 Dim typeName As String
                 Dim computerName As String
@@ -176,7 +176,13 @@ Public Module GetNetShares
                             ' Compute over zero rows returns DBNull, hence this guard. The first
                             ' ID is 1.
                             If dtNetShares.Rows.Count > 0 Then
-                                ShareID = dtNetShares.Compute("MAX(ShareID)", "") + 1
+                                Dim maxID As Integer = 0
+                                For Each existingRow As DataRow In dtNetShares.Rows
+                                    If Not IsDBNull(existingRow("ShareID")) Then
+                                        maxID = Math.Max(maxID, CInt(existingRow("ShareID")))
+                                    End If
+                                Next
+                                ShareID = maxID + 1
                             End If
                             dtRow("ShareID") = ShareID
                             ' strEnumTypes holds the level-2 name, which is the computer owning
