@@ -498,7 +498,7 @@ Partial Public Class frmDokImport
                 ' Chip width is text + 5 + button + 25. Example: text 60 px and button 20 px give
                 ' 110 px.
                 ctrlKW.Width = sz.Width + 5 + ctrlKW.btnRemove.Width + 25
-                ctrlKW.btnRemove.Left = sz.Width + 35
+                ctrlKW.btnRemove.Left = sz.Width + 30
 
                 ' Wraps to a new row 5 px below when this chip would pass the panel width.
                 If leftBorder + panelKeywords.Controls(i).Width > panelKeywords.Width Then
@@ -529,7 +529,7 @@ Partial Public Class frmDokImport
                     If MsgBox("Eingegebenes Keywort '" & txtKeywords.Text & "' ist nicht vorhanden. " & vbCrLf &
                               "Um ein neues Schlüsselwort zu erstellen bestätigen Sie bitte mit 'JA'." & vbCrLf &
                               "Um abzubrechen klicken Sie auf 'NEIN'. ",
-                              vbCritical + vbYesNo + vbQuestion, "Schlüsselwort nicht vorhanden") = MsgBoxResult.Yes Then
+                              vbYesNo + vbQuestion, "Schlüsselwort nicht vorhanden") = MsgBoxResult.Yes Then
                         NeuesKeywort(txtKeywords.Text)
                         ' Looks the keyword up again, because NeuesKeywort must have put the new
                         ' row into KeyData for it to be found.
