@@ -431,7 +431,7 @@ Partial Public Class frmDokImport
     End Sub
 
     Public Overrides Sub tscmdRefresh_Click(sender As Object, e As System.EventArgs)
-        ShowDokPfad(Info.BeginnMandNr)
+        ShowDokPfad(Info.MandantNummer)
     End Sub
 
     Private Sub DokumenteSpeichern()
