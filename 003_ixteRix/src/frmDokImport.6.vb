@@ -141,9 +141,9 @@ Partial Public Class frmDokImport
                     untermieterUndHeNamen.Add(subadresNr.ToString & " / " & subAdrName)
                     ' The column has no type and so holds strings, which is why the number is
                     ' compared as a quoted string.
-                    Dim newRowArray() As DataRow = UnterMieterTable.Select("SubAdrNr = '" & subadresNr.ToString & "'")
                     ' A subtenant already in the table is still listed in the combo box, but its
-                    ' earlier row is kept. That earlier row may belong to another landlord.
+                    ' earlier row is kept. Rows are looked up per landlord.
+                    Dim newRowArray() As DataRow = UnterMieterTable.Select("SubAdrNr = '" & subadresNr.ToString & "' AND VermieterAdrNr = '" & adressNr.ToString & "'")
                     If newRowArray IsNot Nothing AndAlso newRowArray.Length > 0 Then Continue For
                     Dim newRow As DataRow = UnterMieterTable.NewRow
                     newRow("VermieterAdrNr") = adressNr
@@ -352,9 +352,12 @@ Partial Public Class frmDokImport
                 subAdrString = subAdrString.Substring(0, subAdrString.IndexOf(" "))
                 If IsNumeric(subAdrString) = False Then Exit Sub
                 If UnterMieterTable Is Nothing Then Exit Sub
-                ' The first row stored for this subtenant supplies the object, unit and subtenant
-                ' numbers.
-                Dim newRowArray() As DataRow = UnterMieterTable.Select("SubAdrNr = '" & subAdrString & "'")
+                Dim vmString As String = cmbVermieterUndHEAdrNr.SelectedItem.ToString
+                vmString = vmString.Substring(0, vmString.IndexOf(" "))
+                If IsNumeric(vmString) = False Then Exit Sub
+                ' The first row stored for this subtenant under the selected landlord supplies the
+                ' object, unit and subtenant numbers.
+                Dim newRowArray() As DataRow = UnterMieterTable.Select("SubAdrNr = '" & subAdrString & "' AND VermieterAdrNr = '" & CInt(vmString).ToString & "'")
                 If newRowArray Is Nothing OrElse newRowArray.Length = 0 Then Exit Sub
                 UntermieterAnzeigen(CInt(subAdrString), newRowArray(0)("SubBnObjNr"), newRowArray(0)("SubBnBeNr"), newRowArray(0)("SubBnSubBnNr"))
             End If
@@ -424,6 +427,8 @@ Partial Public Class frmDokImport
             Catch ex As Exception
                 err.ProgrammName = "frmDokImport, in HeAuswahlhilfe"
                 err.VbStandardFehler(ex)
+            Finally
+                UnterbindeNavigation = False
             End Try
         End Using
     End Sub
