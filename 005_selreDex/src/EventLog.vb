@@ -43,6 +43,7 @@ Public Class EventLog
 
         Catch ex As Exception
             err.ProgrammName = "EventLog.vb, in startLogging"
+            Throw
         End Try
     End Sub
 
