@@ -150,7 +150,7 @@ Partial Public Class welvoVik
             ' trimmed before it is compared with FaName.
             SortierView.Sort = "FaName"
             Dim index As Integer = SortierView.Find(Trim(ausgewaelt))
-            Dim AuswFaNr As System.Int32 = FaData.Rows(index).Item("FaNummer")
+            Dim AuswFaNr As System.Int32 = SortierView(index).Item("FaNummer")
 
             'Index im DataSet auf selektierte Zeile setzen
             With MaData

@@ -97,4 +97,15 @@ Public Class MandantenstammTests
             Assert.Equal("Graz-Stadt", Feld(frm, "cmbFinanzamt").Text)
         End Using
     End Sub
+
+    ' Liefert die Datenbank die Finanzämter nicht in der Namensfolge der Auswahl, bekommt der Mandant doch die Nummer des gewählten.
+    <Fact>
+    Public Sub Finanzamt_AuswahlSetztNummerAuchBeiAndererReihenfolge()
+        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO AllgFaDaten (FaNummer, FaName) VALUES (5, 'Österreich')")
+        Using frm = Öffnen()
+            CType(Feld(frm, "cmbFinanzamt"), ComboBox).SelectedItem = "Wien 3/6/7/11/15"
+            Eingeben(frm, "inpMandSteuernummer", "123/4567")
+            Assert.Equal("3", Gespeichert("MandFaNr"))
+        End Using
+    End Sub
 End Class
