@@ -216,7 +216,9 @@ Public Class hvwBenutzerStamm
 
     Private Sub UserSelect()
         Try
-            GridData = GridCon.abfrageAusführen("SELECT * FROM UserPermissions WHERE UserNr = 0 ORDER BY UserListenIndex")
+            If GridData Is Nothing Then
+                GridData = GridCon.abfrageAusführen("SELECT * FROM UserPermissions WHERE UserNr = 0 ORDER BY UserListenIndex")
+            End If
 
             UserDatenData = UserDatenCon.abfrageAusführen("SELECT * FROM UserDaten WHERE UserNr > 0 ORDER BY UserNr")
             SelUserNr.Items.Clear()
@@ -487,7 +489,7 @@ Public Class hvwBenutzerStamm
                 values(1) = Trim(UserRechteData.Rows(i).Item("UserProgrammGruppe"))
                 index = GridView.Find(values)
                 If index < 0 Then
-                    Exit Sub
+                    Continue For
                 End If
                 If GridView.Item(index).Item("UserBerechtigung") <> UserRechteData.Rows(i).Item("UserBerechtigung") Then
                     UserRechteData.Rows(i).Item("UserBerechtigung") = GridView.Item(index).Item("UserBerechtigung")
@@ -553,6 +555,7 @@ Public Class hvwBenutzerStamm
 
                     BindingContext(UserDatenData).Position -= 1
                     DataPosition = BindingContext(UserDatenData).Position
+                    SelUserNr.Text = Trim(UserDatenData.Rows(DataPosition).Item("UserNr"))
 
                     datenSatzGeändert()
                     Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Der Benutzer wurde erfolgreich gelöscht.", ToolTipIcon.Info)

@@ -111,6 +111,17 @@ Public Class BenutzerStammTests
         End Using
     End Sub
 
+    ' Auch nach dem Anlegen eines Benutzers werden die geänderten Rechte (nun seine) gespeichert.
+    <Fact>
+    Public Sub Berechtigung_NachNeuemBenutzerGespeichert()
+        Using frm = Öffnen()
+            Antworten(Sub() frm.tscmdNeu.PerformClick(), "1002")
+            CType(Feld(frm, "radAdmin"), RadioButton).PerformClick()
+            CType(Feld(frm, "optNurLesen"), RadioButton).Checked = True
+            Assert.Contains("Firmenstamm|Nur Lesen", Werte("SELECT UserProgrammName, UserBerechtigung FROM UserPermissions WHERE UserNr = 1002"))
+        End Using
+    End Sub
+
     ' Ein angehaktes Objekt wird für den Benutzer im aktuellen Mandanten gesperrt, ein abgehaktes wieder freigegeben.
     <Fact>
     Public Sub Objektsperre_SperrenUndFreigeben()
