@@ -265,6 +265,7 @@ Public Class frmHauptMzResStamm
             FrmJahr.ScaleFaktor = Info.ScaleFaktor
             FrmJahr.ShowDialog()
             neJahr = FrmJahr.AuswahlJahr
+            FrmJahr.Dispose()
             If neJahr = 0 Then
                 Exit Sub
             End If
@@ -310,6 +311,7 @@ Public Class frmHauptMzResStamm
             FrmJahrLö.ScaleFaktor = Info.ScaleFaktor
             FrmJahrLö.ShowDialog()
             lösJahr = FrmJahrLö.AuswahlJahr
+            FrmJahrLö.Dispose()
             If lösJahr = 0 Then
                 Exit Sub
             End If
