@@ -79,7 +79,7 @@ Public Class EMail
     End Function
 
     Public Sub Send()
-        Dim msg As New MailMessage()
+        Using msg As New MailMessage()
         Dim smtp As New System.Net.NetworkCredential
 
 
@@ -87,7 +87,7 @@ Public Class EMail
             smtp.UserName = Username
             smtp.Password = Password
             msg.IsBodyHtml = False
-            Dim smtp1 As New SmtpClient
+            Using smtp1 As New SmtpClient
             smtp1.Host = SMTPHost
             smtp1.Port = SMTPPort
             smtp1.EnableSsl = SSLenabled
@@ -99,9 +99,11 @@ Public Class EMail
             msg.Subject = "Error Report (" & Now & ")"
             msg.Body = Me.Message
             smtp1.Send(msg)
+            End Using
         Catch ex As Exception
-            RaiseEvent ErrorDuringSend(Me.Message)
+            RaiseEvent ErrorDuringSend(ex.Message)
         End Try
+        End Using
     End Sub
 
 
