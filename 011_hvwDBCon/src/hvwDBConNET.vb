@@ -158,6 +158,7 @@ Public Class hvwDBConNET
                     ";Database=" & DbName & _
                     ";Trusted_Connection=yes;"
                     Else
+                        SQLExpressPfad = String.Join("\", splittedPfad, 0, splittedPfad.Length - 1)
                         DbName = splittedPfad(splittedPfad.Length - 1)
                         .ConnectionString = "Provider=" & provider & _
         ";Server=" & SQLExpressPfad & _
@@ -790,6 +791,7 @@ fail:
             If GlobaleProperties.HvwProperties.hvwProperties.LockedObjekte.Count = 0 Then Return abfrage
 
             If abfrage.ToUpper.IndexOf("CREATE TABLE") >= 0 Then Return abfrage
+            If abfrage.TrimStart.ToUpper.StartsWith("ALTER") OrElse abfrage.TrimStart.ToUpper.StartsWith("DROP") OrElse (abfrage.TrimStart.ToUpper.StartsWith("INSERT") AndAlso selectCount.Count() = 0) Then Return abfrage
 
             If GlobaleProperties.HvwProperties.hvwProperties.DisableObjektSperre Then Return abfrage
 
