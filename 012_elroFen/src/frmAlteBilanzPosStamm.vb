@@ -439,9 +439,9 @@ Public Class frmAlteBilanzPosStamm : Inherits quariRa.hvwStandardForm
                 SelBilHv7Pos3.Text = .Pos3
             End With
             DatensatzSuchen()
-            auswahl.Dispose()
-            auswahl = Nothing
         End If
+        auswahl.Dispose()
+        auswahl = Nothing
     End Sub
 
 End Class
