@@ -26,7 +26,7 @@ Public Class frmBilanzPosNeu
 
     Private Sub SelBilPosABCklein_KeyPress(sender As Object, e As KeyPressEventArgs) Handles SelBilPosABCklein.KeyPress
 
-        If Not "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz".Contains(CStr(e.KeyChar)) Then
+        If Not "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz".Contains(CStr(e.KeyChar)) AndAlso e.KeyChar <> ControlChars.Back Then
 
             e.Handled = True
         End If
@@ -35,7 +35,7 @@ Public Class frmBilanzPosNeu
 
     Private Sub SelBilPosArab_KeyPress(sender As Object, e As KeyPressEventArgs) Handles SelBilPosArab.KeyPress
 
-        If Not "0123456789".Contains(CStr(e.KeyChar)) Then
+        If Not "0123456789".Contains(CStr(e.KeyChar)) AndAlso e.KeyChar <> ControlChars.Back Then
 
             e.Handled = True
         End If
@@ -43,7 +43,7 @@ Public Class frmBilanzPosNeu
 
     Private Sub SelBilPosRöm_KeyPress(sender As Object, e As KeyPressEventArgs) Handles SelBilPosRöm.KeyPress
 
-        If Not "Ii".Contains(CStr(e.KeyChar)) Then
+        If Not "Ii".Contains(CStr(e.KeyChar)) AndAlso e.KeyChar <> ControlChars.Back Then
 
             e.Handled = True
         End If
@@ -51,7 +51,7 @@ Public Class frmBilanzPosNeu
 
     Private Sub SelBilPosAbc_KeyPress(sender As Object, e As KeyPressEventArgs) Handles SelBilPosAbc.KeyPress
 
-        If Not "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz".Contains(CStr(e.KeyChar)) Then
+        If Not "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz".Contains(CStr(e.KeyChar)) AndAlso e.KeyChar <> ControlChars.Back Then
 
             e.Handled = True
         End If
