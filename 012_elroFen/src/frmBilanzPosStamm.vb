@@ -144,18 +144,22 @@ Public Class frmBilanzPosStamm
                 ' A separate connection and table are used here, so PosCon and PosData stay
                 ' untouched until PosSelect reloads them.
                 Dim TmpCon As New hvwDBCon.hvwDBConNET
+                Try
 
-                TmpCon.pfad = Info.HvDbPfadMand
+                    TmpCon.pfad = Info.HvDbPfadMand
 
-                TmpCon.abfrageAusführen("delete from Bilanzpos")
+                    TmpCon.abfrageAusführen("delete from Bilanzpos")
 
-                ' Reading the table back after the delete gives an empty table with the BilanzPos
-                ' columns, which is what NewRow in BilanzPosInitialisieren needs.
-                Dim tmptab As DataTable = TmpCon.abfrageAusführen("SELECT * FROM BilanzPos")
-                BilanzPosInitialisieren(tmptab)
-                Me.BindingContext.Item(tmptab).EndCurrentEdit()  ' sonst Fehlermeldung: Daten können nicht geschrieben werden...
+                    ' Reading the table back after the delete gives an empty table with the BilanzPos
+                    ' columns, which is what NewRow in BilanzPosInitialisieren needs.
+                    Dim tmptab As DataTable = TmpCon.abfrageAusführen("SELECT * FROM BilanzPos")
+                    BilanzPosInitialisieren(tmptab)
+                    Me.BindingContext.Item(tmptab).EndCurrentEdit()  ' sonst Fehlermeldung: Daten können nicht geschrieben werden...
 
-                TmpCon.update()
+                    TmpCon.update()
+                Finally
+                    TmpCon.schließen()
+                End Try
 
                 ' Reloads PosData so the seeded rows can be shown and searched.
                 PosSelect()
@@ -1287,13 +1291,13 @@ Public Class frmBilanzPosStamm
         DatensatzÄndern()
     End Sub
     Public Overrides Sub tscmdLastDS_Click(sender As Object, e As EventArgs)
-        MyBase.tscmdFirstDS_Click(sender, e)
+        MyBase.tscmdLastDS_Click(sender, e)
         Me.BindingContext.Item(PosData).Position = PosData.Rows.Count - 1
         DataPosition = Me.BindingContext.Item(PosData).Position
         DatensatzÄndern()
     End Sub
     Public Overrides Sub tscmdPrevDS_Click(sender As Object, e As EventArgs)
-        MyBase.tscmdFirstDS_Click(sender, e)
+        MyBase.tscmdPrevDS_Click(sender, e)
         ' The binding manager clamps Position to the valid range. On the first row, subtracting 1
         ' leaves it at 0, so the first row is shown again and no error is raised.
         Me.BindingContext.Item(PosData).Position -= 1
@@ -1301,7 +1305,7 @@ Public Class frmBilanzPosStamm
         DatensatzÄndern()
     End Sub
     Public Overrides Sub tscmdNextDS_Click(sender As Object, e As EventArgs)
-        MyBase.tscmdFirstDS_Click(sender, e)
+        MyBase.tscmdNextDS_Click(sender, e)
         ' Clamped in the same way: on the last row, adding 1 keeps Position at Rows.Count - 1.
         Me.BindingContext.Item(PosData).Position += 1
         DataPosition = Me.BindingContext.Item(PosData).Position
