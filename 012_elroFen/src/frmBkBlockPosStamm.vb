@@ -499,6 +499,7 @@ Public Class frmBkBlockPosStamm
         ' Only a positive selection changes the text. Otherwise the following search re-finds the
         ' current position.
         If frmAuswahlHilfe.ausgewählteNr > 0 Then SelBkPos.Text = frmAuswahlHilfe.ausgewählteNr
+        frmAuswahlHilfe.Dispose()
 
     End Sub
 
@@ -520,7 +521,11 @@ Public Class frmBkBlockPosStamm
             If Not IsNumeric(SelBkPos.Text) Then SelBkPos.Text = altBkPos
             DatenSatzSuchen()
 
-        ElseIf e.KeyChar = Chr(113) Then
+        End If
+    End Sub
+
+    Private Sub SelBkPos_FunktionsTaste(sender As Object, e As KeyEventArgs) Handles SelBkPos.KeyDown
+        If e.KeyCode = Keys.F2 Then
             AuswahlHilfe()
             DatenSatzSuchen()
         End If
