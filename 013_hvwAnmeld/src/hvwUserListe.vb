@@ -45,11 +45,12 @@ Public Class hvwUserListe
             Else
                 MsgBox("Es sind derzeit keine Benutzer angemeldet! ", vbOKOnly + vbInformation, "Keine User angemeldet")
             End If
-            UsrConn.schließen()
         Catch ex As Exception
             err.ProgrammName = "frmEinstellungen, in CheckUserListe"
             err.VbStandardFehler(ex)
 
+        Finally
+            UsrConn.schließen()
         End Try
     End Sub
     ' An- und Abmeldung: der Benutzer Info.UserNr kommt mit seinem Namen in UserDaten, die CheckUserListe auflistet.
@@ -73,10 +74,11 @@ Public Class hvwUserListe
                 Next
                 cmd.ExecuteNonQuery()
             End Using
-            UsrConn.schließen()
         Catch ex As Exception
             err.ProgrammName = "hvwUserListe, in UserDatenÄndern"
             err.VbStandardFehler(ex)
+        Finally
+            UsrConn.schließen()
         End Try
     End Sub
 
@@ -106,6 +108,7 @@ Public Class hvwUserListe
                             + "Nummer INTEGER, " _
                             + "Name TEXT" _
                             + ");")
+                UserDB.schließen()
             End If
 
 
