@@ -231,7 +231,7 @@ Public Class frmPoStamm
         ' matching the four designer items.
         cmbPoRechtsbereich.DataBindings.Add("SelectedIndex", PoData, "PoRechtsbereich")
         ' Needs DataPositionPo to be a valid row index.
-        SelPoNr.Text = PoData.Rows(DataPositionPo)("PoNr")
+        If PoData.Rows.Count > 0 Then SelPoNr.Text = PoData.Rows(DataPositionPo)("PoNr")
     End Sub
 
     Private Sub KntoSelect()
@@ -725,7 +725,7 @@ Public Class frmPoStamm
     End Sub
 
     Private Function KntoSuchHilfe() As String
-        Dim KntoAnzFrm As frmKonten
+        Dim KntoAnzFrm As frmKonten = Nothing
 
         Try
             KntoAnzFrm = New frmKonten(Info.Buchungsjahr)
@@ -742,6 +742,8 @@ Public Class frmPoStamm
             err.ProgrammName = "frmPoStamm, in KntoSuchhulfe"
             err.VbStandardFehler(ex)
             Return ""
+        Finally
+            If KntoAnzFrm IsNot Nothing Then KntoAnzFrm.Dispose()
         End Try
     End Function
 
@@ -771,7 +773,7 @@ Public Class frmPoStamm
                     DataPositionPo -= 1
                 Else
                     If PoData.Rows.Count > 0 Then
-                        DataPositionPo += 1
+                        DataPositionPo = 0
                     End If
                 End If
                 ' bNeuAnlage makes DatenSatzSuchen reload PoData and rebind, so the deleted row
@@ -1047,7 +1049,11 @@ Public Class frmPoStamm
             ' After Enter, non-numeric text falls back to the number held when the field was
             ' entered.
             DatenSatzSuchen(CInt(SelPoNr.Text))
-        ElseIf e.KeyChar = Chr(113) Then
+        End If
+    End Sub
+
+    Private Sub SelPoNr_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles SelPoNr.KeyDown
+        If e.KeyCode = Keys.F2 Then
             PoSuchHilfe()
         End If
     End Sub
