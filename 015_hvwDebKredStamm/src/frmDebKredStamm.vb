@@ -472,6 +472,7 @@ Public Class frmDebKredStamm
                 Me.SelKundennummer.Text = frmAuswahlHilfe.ausgewählteNr.ToString
                 DatenSatzSuchen()
             End If
+            frmAuswahlHilfe.Dispose()
         Catch ex As Exception
             err.ProgrammName = "frmDebKredStamm (Aufrufart: " & FormArt & "), in DebKredAuswahlhilfe"
             err.VbStandardFehler(ex)
@@ -596,6 +597,10 @@ Public Class frmDebKredStamm
 
             If NeuAnlageFrm.bAbbruchDurchExistsAlready Then
                 Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es existiert bereits ein Datensatz mit dieser Kundennummer. Der Datensatz wird nun angezeigt.", ToolTipIcon.Info)
+                ' The dialog resets NeueKundenNr to -1 here, so the number is read from its entry field.
+                Decimal.TryParse(NeuAnlageFrm.Controls.Find("inpObjNr", True)(0).Text, NeueNummer)
+                Me.SelKundennummer.Text = NeueNummer
+                DatenSatzSuchen()
                 Exit Sub
             End If
 
