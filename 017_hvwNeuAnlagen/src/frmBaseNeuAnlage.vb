@@ -242,13 +242,22 @@ Public Class frmBaseNeuAnlage
 
     Private Sub frmBaseNeuAnlage_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
-            ' KeyPreview lets the form see Escape first. The user is asked to confirm before
-            ' cancelling.
+            ' ProcessCmdKey passes Escape here before the cancel button can take it. The user is
+            ' asked to confirm before cancelling.
             If MsgBox("Wollen Sie die Neuanlage wirklich abbrechen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Abbrechen?") = MsgBoxResult.Yes Then
                 AbbruchDurchBenutzer()
             End If
         End If
     End Sub
+
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
+        ' Escape is taken here, before the cancel button can handle it, so the confirmation is shown.
+        If keyData = Keys.Escape Then
+            frmBaseNeuAnlage_KeyDown(Me, New KeyEventArgs(keyData))
+            Return True
+        End If
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
 
     Private Sub frmBaseNeuAnlage_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         '' bei Kunden und Kreditoren ist nur das Feld der Kundennummer sichtbar, alles andere ist ausgeblendet
