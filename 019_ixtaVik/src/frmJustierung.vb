@@ -106,10 +106,10 @@ Public Class frmJustierung
 
             Catch ex As Exception
                 MsgBox("Es wurden falsche Werte übergeben, bitte versuchen Sie es erneut.", vbExclamation, "Speichern wurde abgebrochen")
+                Exit Sub
             End Try
 
-            ' Reached both after a successful save and after the warning, so the dialog closes in
-            ' either case.
+            ' Reached only after a successful save, so the dialog stays open after the warning.
             Me.Close()
             Me.Dispose()
         Catch ex As Exception
