@@ -232,7 +232,7 @@ Partial Public Class frmZahlscheinDruck
                     ' LEFT JOINs, so their columns can be NULL.
                     FromKomponente = " FROM (((SubBeWertsBriefe1 as wb INNER JOIN BestandseinheitsDaten as be ON (wb.SubIvBeNr = be.BeBeNr) AND (wb.SubIvObjNr = be.BeObjNr)) INNER JOIN SubBestandnehmerDaten as bn ON (be.BeBeNr = bn.SubBnBeNr) AND (be.BeObjNr = bn.SubBnObjNr)) LEFT JOIN SubVersandAdressen as va ON (bn.SubBnSubBnNr = va.SubVersandSubBnNr) AND (bn.SubBnBeNr = va.SubVersandBeNr) AND (bn.SubBnObjNr = va.SubVersandObjNr)) LEFT JOIN SubBnBankVerbind as bv ON (bn.SubBnSubBnNr = bv.SubEzSubBnNr) AND (bn.SubBnBeNr = bv.SubEzBeNr) AND (bn.SubBnObjNr = bv.SubEzObjNr)"
 
-                Case 0, 2 ' für Wertsicherungen des nächsten Monats, die noch nicht vorgeschrieben wurden und Mischform
+                Case -1, 0, 2 ' für Wertsicherungen des nächsten Monats, die noch nicht vorgeschrieben wurden und Mischform
                     FromKomponente = " FROM ((BestandseinheitsDaten as be INNER JOIN SubBestandnehmerDaten as bn ON (be.BeBeNr = bn.SubBnBeNr AND be.BeObjNr = bn.SubBnObjNr)) LEFT JOIN SubVersandAdressen as va ON (bn.SubBnSubBnNr = va.SubVersandSubBnNr AND bn.SubBnBeNr = va.SubVersandBeNr AND bn.SubBnObjNr = va.SubVersandObjNr)) LEFT JOIN SubBnBankVerbind as bv ON (bn.SubBnObjNr = bv.SubEzObjNr AND bn.SubBnBeNr = bv.SubEzBeNr AND bn.SubBnSubBnNr = bv.SubEzSubBnNr) "
 
             End Select
