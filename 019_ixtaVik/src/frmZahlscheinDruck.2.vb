@@ -45,8 +45,10 @@ Partial Public Class frmZahlscheinDruck
             Dim oldLL As New Drawing.Printing.PrintDocument
 
             Dim printer As String = oldLL.PrinterSettings.PrinterName
+            oldLL.Dispose()
             frm.Printer = printer
             frm.ShowDialog()
+            frm.Dispose()
 
         Catch ex As Exception
             ' Set before reporting so the error message names this method.
