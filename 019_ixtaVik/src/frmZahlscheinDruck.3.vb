@@ -98,6 +98,7 @@ Partial Public Class frmZahlscheinDruck
     Public Sub WertsicherungZahlscheinDirektdruck(ByVal AuswahlListe As Windows.Forms.ListBox.ObjectCollection)
         ' This is reset on every run and handed to the report as TextVerkleinern.
         textVerkleinern = False
+        Dim Einstellung As Integer? = Nothing
         Try
             EinstCon.pfad = Info.HvDbPfadMand
             MaCon.pfad = Info.HvDbPfadMand
@@ -111,10 +112,9 @@ Partial Public Class frmZahlscheinDruck
             BeAuswahl.init(Info)
             BeAuswahl.setAuswahlListe(AuswahlListe)
             'Das oben darf auch weg da das so wie ausgeführt für ZS momentan egal ist
-            Dim Einstellung As Integer = cmbAuswVorschrArtWertsich.SelectedIndex
+            Einstellung = cmbAuswVorschrArtWertsich.SelectedIndex
             ' The user's selection is parked in Einstellung and index 1 is forced for this run. It
-            ' is put back only when the run reaches the end; the Exit Sub paths and the
-            ' ListLabelException handler leave index 1 selected.
+            ' is put back in the Finally block on every path.
             cmbAuswVorschrArtWertsich.SelectedIndex = 1
             VerarbeitungAbgebrochen = False
             lblProgress.Text = "Beginne Verarbeitung..."
@@ -205,12 +205,12 @@ Partial Public Class frmZahlscheinDruck
             hvwPrinter.ShowDialog()
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
-            cmbAuswVorschrArtWertsich.SelectedIndex = Einstellung
         Catch ex1 As combit.ListLabel24.ListLabelException
             lblProgress.Text = "Verarbeitung vorzeitig abgebrochen..."
             err.ProgrammName = "frmZahlscheinDruck, in WertsicherungZahlscheinDirektdruck"
             err.VbStandardFehler(ex1)
         Finally
+            If Einstellung.HasValue Then cmbAuswVorschrArtWertsich.SelectedIndex = Einstellung.Value
 
         End Try
     End Sub

@@ -142,6 +142,17 @@ Public Class ZahlscheinTests
         Assert.Equal({12.5, 3.0, 1.0}, {"Abstand Oben", "Abstand Rechts", "OCRB ZS Oben"}.Select(Function(n) CDbl(Info.ListLabel.Variables(n))))
     End Sub
 
+    ' Der Direktdruck aus der Wertsicherung wählt die Wertsicherungs-Zahlscheine nur für diesen Lauf: findet er nichts, bleibt
+    ' die gespeicherte Auswahl des Benutzers (hier BK-Nachverrechnung) stehen.
+    <Fact>
+    Public Sub WertsicherungDirektdruck_OhneTrefferBleibtGespeicherteAuswahl()
+        Sql("INSERT INTO AllgEinstellungen (AllgEinstNr, AllgEinstWert, AllgEinstText) VALUES (9, 2, 'Verst Auswahl VorschrArt')")
+        Dim frm As New frmZahlscheinDruck
+        frm.init(Info)
+        frm.WertsicherungZahlscheinDirektdruck(New ListBox().Items)
+        Assert.Equal("2", CStr(mand.abfrageAusführen("SELECT AllgEinstWert FROM AllgEinstellungen WHERE AllgEinstNr = 9").Rows(0)(0)))
+    End Sub
+
     ' Das Restguthaben der Bestandseinheit mindert den Betrag; übersteigt es ihn, wird der Betrag ausgesternt.
     <Fact>
     Public Sub Restguthaben_MindertOderSterntAus()
