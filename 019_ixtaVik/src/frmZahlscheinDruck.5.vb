@@ -421,7 +421,7 @@ Private Sub TabelleFüllen()
                                 zVerwendung = "Vorschreibung"
                             End If
 
-                            If WertsichSteuerung = 2 Then VerwendungsZweck = VerwendungsZweck & "Nachverrechnung"
+                            If WertsichSteuerung = 2 Then VerwendungsZweck = VerwendungsZweck & " Nachverrechnung"
                         End If
 
                         If Not rdLeerZsBeDaten.Checked Then
