@@ -146,7 +146,7 @@ Partial Public Class frmZahlscheinDruck
                     Else
                         VoGeteilt = True
                         If chkDatumVal = 31 Or chkDatumVal = 41 Then
-                            If nDatenzeile("SubBnAuszugsdatum") = Date.MinValue Or nDatenzeile("BnAuszugsdatum") <= #1/1/1900# Then
+                            If nDatenzeile("SubBnAuszugsdatum") = Date.MinValue Or nDatenzeile("SubBnAuszugsdatum") <= #1/1/1900# Then
                                 bezDatum = DateValue("31.12.2099")
                             Else
                                 ' The move-out month starts on its first day. For example, a
