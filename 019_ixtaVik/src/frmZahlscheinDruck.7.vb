@@ -18,8 +18,8 @@ Partial Public Class frmZahlscheinDruck
             End With
             ' A row qualifies only when both the tenant key and the object key are valid on
             ' ObjMonStatus. The date is turned into text with the current culture and parsed back
-            ' by DateValue, so both must use the same date format. On failure SchlData keeps its
-            ' previous result.
+            ' by DateValue, so both must use the same date format. On failure SchlData is left
+            ' empty.
             SchlData = SchlCon.abfrageAusführen("SELECT asd.SchlKurzBezeich,asd.SchlAnzDezimalen,bsd.BeSchlBetrag  FROM (" & _
                                                         "BeSchlDaten as bsd" & _
                                                         " LEFT JOIN ObjSchlDaten as osd ON bsd.BeSchlSchlPos = osd.ObjSchlPos AND bsd.BeSchlObjNr = osd.ObjSchlObjNr" & _
@@ -30,6 +30,7 @@ Partial Public Class frmZahlscheinDruck
                                                         " AND DateValue('" & ObjMonStatus & "') BETWEEN BeSchlAbdatum and BeSchlBisdatum" &
                                                         " AND DateValue('" & ObjMonStatus & "') BETWEEN ObjSchlAbdatum and ObjSchlBisdatum")
         Catch ex As Exception
+            SchlData = New DataTable
             ProgrammName = "frmZahlscheinDruck, in SchlüsselSelect"
             VbStandardFehler(ex)
         End Try
@@ -251,7 +252,7 @@ Partial Public Class frmZahlscheinDruck
             End With
 
             ' Totals grow with every call and are not reset here.
-            If VoGeteilt = True And Art = ZahlscheinArt.Quartalsset Then
+            If VoGeteilt = True And Art = ZahlscheinArt.Quartalsset And VarPoBoolScalar = True Then
                 PoNettoSummeBn2 += aktPoNettobetrag
                 If BeRow.Item("BnMwstAusweis") = 0 Then
                     PoBruttoSummeBn2 += aktPoNettobetrag
