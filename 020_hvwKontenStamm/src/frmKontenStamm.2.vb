@@ -10,6 +10,7 @@ Partial Public Class frmKontenStamm
         Try
             Dim SuchKto As Integer
             Dim i As Integer
+            Dim zeile As Integer
             Dim merkeBetreff As String
             ' This local hides the field abrPosComboIndex, so BkPosSelect never changes the field.
             ' BefuelleAlle sets the field through SetAbrPosition.
@@ -33,7 +34,7 @@ Partial Public Class frmKontenStamm
             ' i counts only the rows that become combo entries. A row that opens a new
             ' AbrPosBkPos1 group adds no entry, so the i -= 1 here cancels the i += 1 at the end
             ' of the loop.
-            While Not BkPosData.Rows.Count = i
+            While zeile < BkPosData.Rows.Count
 
                 If SuchKto <> BkPosData.Rows(BindingContext(BkPosData).Position).Item("AbrPosBkPos1") Then
                     SuchKto = CInt(BkPosData.Rows(BindingContext(BkPosData).Position).Item("AbrPosBkPos1"))
@@ -56,7 +57,7 @@ Partial Public Class frmKontenStamm
                         ' value is DBNull or 0, no match is searched and the combo falls back to
                         ' index 0.
                         If KntoData.Rows(BindingContext(KntoData).Position).Item("KontoÖNORMAbrPos_I_II_III") = BkPosData.Rows(BindingContext(BkPosData).Position).Item("AbrPosBkPos1") And KntoData.Rows(BindingContext(KntoData).Position).Item("KontoÖNORMAbrPos_ABC") = BkPosData.Rows(BindingContext(BkPosData).Position).Item("AbrPosBkPos2") Then
-                            abrPosComboIndex = i
+                            abrPosComboIndex = i + 1
                         End If
 
                     End If
@@ -64,6 +65,7 @@ Partial Public Class frmKontenStamm
 
                 BindingContext(BkPosData).Position += 1
                 i += 1
+                zeile += 1
 
             End While
 
