@@ -372,6 +372,8 @@ Partial Public Class frmKontenStamm
                         cmbBkAbrUstProz.SelectedIndex = 7
                     Case 20
                         cmbBkAbrUstProz.SelectedIndex = 8
+                    Case -1
+                        cmbBkAbrUstProz.SelectedIndex = 0
                 End Select
                 ' cmbBkAbrUstProz2 always mirrors the first list after reading.
                 cmbBkAbrUstProz2.SelectedIndex = cmbBkAbrUstProz.SelectedIndex
