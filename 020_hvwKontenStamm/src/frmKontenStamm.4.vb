@@ -113,7 +113,7 @@ Partial Public Class frmKontenStamm
         Try
             If Trim(ByValUstKto) <> "" Then
                 ' UstKntoData is only re-queried for numbers above 0. For 0 or less it keeps the
-                ' previous lookup result, which the Leave handler then reads. Blank input leaves
+                ' previous lookup result; the Leave handler checks the label instead. Blank input leaves
                 ' the label untouched.
                 If CInt(ByValUstKto) > 0 Then
                     ' RTrim on the stored number lets padded KontoNr values match the trimmed
@@ -321,6 +321,7 @@ Partial Public Class frmKontenStamm
                     DatenSatzSuchen()
                 End If
             End If
+            auswahl.Dispose()
         Catch ex As Exception
             With err
                 .ProgrammName = "hvwKontenStamm, in KntoSuchhilfe"
@@ -358,10 +359,11 @@ Partial Public Class frmKontenStamm
             lblUstKontoBezeich.Text = ""
         Else
             If IsNumeric(inpKontoUstKtoNr.Text) Then
+                lblUstKontoBezeich.Text = ""
                 UstKontoPruefen(inpKontoUstKtoNr.Text, lblUstKontoBezeich)
                 ' Leaving with an unknown number warns and puts focus back. The entered text
                 ' stays.
-                If UstKntoData.Rows.Count = 0 Then
+                If lblUstKontoBezeich.Text = "ungültige UstKontoNr" Then
                     MsgBox("UstKontoNummer ist nicht im Kontenstamm enthalten")
                     inpKontoUstKtoNr.Focus()
                 Else
@@ -453,9 +455,9 @@ Partial Public Class frmKontenStamm
                     ' once. Nothing waits for a separate save.
                     BilPosHV7Speichern(.Pos1, .Pos2, .Pos3)
                 End With
-                auswahl.Dispose()
-                auswahl = Nothing
             End If
+            auswahl.Dispose()
+            auswahl = Nothing
         Catch ex As Exception
             With err
                 .ProgrammName = "hvwKontenStamm, in BilanzPosAuswahlHV7"
@@ -520,6 +522,7 @@ Partial Public Class frmKontenStamm
                     KntoCon.update()
                 End With
             End If
+            auswahl.Dispose()
         Catch ex As Exception
             With err
                 .ProgrammName = "hvwKontenStamm, in cmdBilPosAuswahl"

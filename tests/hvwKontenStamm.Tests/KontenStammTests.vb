@@ -85,6 +85,19 @@ Public Class KontenStammTests
         End Using
     End Sub
 
+    ' 0 in the VAT account field means no account: leaving it looks nothing up and warns of nothing.
+    <Fact>
+    Public Sub UstKonto_NullVerlassenOhneWarnung()
+        Konto(2024, "2800", "Bank")
+        Using frm = Öffnen()
+            Dim inp = frm.Controls.Find("inpKontoUstKtoNr", True)(0)
+            inp.Focus()
+            inp.Text = "0"
+            frm.Controls.Find("inpKontoAnmerkung1", True)(0).Focus()
+            Assert.Equal("", frm.Controls.Find("lblUstKontoBezeich", True)(0).Text)
+        End Using
+    End Sub
+
     ' An account with balances in the year stays; one without is deleted after the question.
     <Fact>
     Public Sub Loeschen_NurOhneSalden()
