@@ -330,7 +330,7 @@ Partial Public Class frmKontenStamm
             Dim currentRowIndex As Integer = Me.BindingContext(KntoData).Position
             LöscheKonto()
             NavigiereZumVorherigenKonto(currentRowIndex)
-            Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Sachkonto wurde erfolgreich gelöscht", ToolTipIcon.Error)
+            Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Sachkonto wurde erfolgreich gelöscht", ToolTipIcon.Info)
 
         Catch ex As Exception
             err.ProgrammName = "hvwKontenStamm, in cmdKontoLöschen_Click"
