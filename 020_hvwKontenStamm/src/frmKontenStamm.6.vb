@@ -230,7 +230,7 @@ Partial Public Class frmKontenStamm
             If pos < 0 Then Return 0
             ' Guards against the combo holding fewer entries than the table, so the returned index
             ' is always valid.
-            If cmbAbrPos2.Items.Count - 1 < pos Then Return 0
+            If cmbAbrPos2.Items.Count - 1 < pos + 1 Then Return 0
 
             Return pos + 1
 
