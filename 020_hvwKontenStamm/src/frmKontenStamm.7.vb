@@ -96,7 +96,7 @@ Partial Public Class frmKontenStamm
                     If Not IsDBNull(.Item("KontoPVAZusatz")) Then kkNeu("KontoPVAZusatz") = .Item("KontoPVAZusatz")
                     If Not IsDBNull(.Item("KontoEstgPflichtig")) Then kkNeu("KontoEstgPflichtig") = .Item("KontoEstgPflichtig")
                     If Not IsDBNull(.Item("KontoRechtsbereich")) Then kkNeu("KontoRechtsbereich") = .Item("KontoRechtsbereich")
-                    If Not IsDBNull(.Item("KontoVstKuerz")) Then kkNeu("KontoVstKuerz") = .Item("KontoVstKuerz") Else .Item("KontoVstKuerz") = 0
+                    If Not IsDBNull(.Item("KontoVstKuerz")) Then kkNeu("KontoVstKuerz") = .Item("KontoVstKuerz") Else kkNeu("KontoVstKuerz") = 0
                 End With
 
                 KkNeuData.Rows.Add(kkNeu)
