@@ -340,11 +340,13 @@ Partial Class frmKontenStamm
 
             cmbKontoRechtsbereich.DataBindings.Clear()
             cmbKontoRechtsbereich.DataBindings.Add("SelectedIndex", KntoData, "KontoRechtsbereich", False, DataSourceUpdateMode.Never, 0)
+            RemoveHandler cmbKontoRechtsbereich.SelectedIndexChanged, AddressOf inp_Leave
             AddHandler cmbKontoRechtsbereich.SelectedIndexChanged, AddressOf inp_Leave
 
 
             cmbEstgPflichtig.DataBindings.Clear()
             cmbEstgPflichtig.DataBindings.Add("SelectedIndex", KntoData, "KontoEstgPflichtig", False, DataSourceUpdateMode.Never, 0)
+            RemoveHandler cmbEstgPflichtig.SelectedIndexChanged, AddressOf inp_Leave
             AddHandler cmbEstgPflichtig.SelectedIndexChanged, AddressOf inp_Leave
 
             BilPosSort()
@@ -357,6 +359,9 @@ Partial Class frmKontenStamm
                 KntoAktionCon.abfrageAusführen("UPDATE ObjKanzleiKontenstamm SET KontoRechtsbereich = 0 WHERE KontoRechtsbereich IS NULL")
                 KntoAktionCon.schließen()
                 KntoSelect()            'rekursiv
+            Else
+                err.ProgrammName = "hvwKontenStamm, in KntoSelect"
+                err.VbStandardFehler(ex)
             End If
         Catch ex As Exception
             err.ProgrammName = "hvwKontenStamm, in KntoSelect"
