@@ -541,6 +541,11 @@ Public Class frmBase
         If bExcludeVersand = True Then
             ExcludeVersandadressen()
         End If
+        For i As Integer = 0 To DbData.Columns.Count - 1
+            If DbData.Columns(i).DataType Is GetType(Date) Then
+                ChangeDataTableColumnDataType(DbData, DbData.Columns(i).ColumnName, GetType(String))
+            End If
+        Next
         If MultiSelect = True Then
             auswGrid.DataBindings.Clear()
         Else
@@ -586,6 +591,7 @@ Public Class frmBase
         Else
             auswGridAlt.DataSource = DbView
         End If
+        SetGridSpaltennamen()
 
         ' Clearing raises TextChanged when there was text, which resets the row filter on the new
         ' view.
@@ -1038,6 +1044,7 @@ Public Class frmBase
         Catch
         End Try
 
+        Try
         If txtSuchText.Text = "" Then
             DbView.RowFilter = ""
         Else
@@ -1177,6 +1184,8 @@ Public Class frmBase
                 DbView.RowFilter = ""
             End If
         End If
+        Catch ex As Exception
+        End Try
 
         ' After every search, the count is updated and the first row is selected, so Enter
         ' confirms it.
@@ -1597,13 +1606,19 @@ Public Class frmBase
 
     ''' <summary>
     ''' Removes every row whose first column, as Integer, equals column 3 of a DbHelpData row. On
-    ''' any exception, DbData stays unfiltered. CopyToDataTable throws when no row remains, so in
-    ''' that case all rows stay.
+    ''' any exception, DbData stays unfiltered. When no row remains, DbData becomes an empty table
+    ''' with the same columns. Null key cells are not matched.
     ''' </summary>
     Private Sub ExcludeVersandadressen()
         Try
-            Dim arrColisToRemove = From rowId In DbHelpData.Select Select CInt(rowId(3))
-            Dim filteredDT As DataTable = (From row In DbData.Select Where Not arrColisToRemove.Contains(CInt(row(0)))).CopyToDataTable
+            Dim arrColisToRemove = (From rowId In DbHelpData.Select Where Not IsDBNull(rowId(3)) Select CInt(rowId(3))).ToList
+            Dim filteredRows As DataRow() = (From row In DbData.Select Where IsDBNull(row(0)) OrElse Not arrColisToRemove.Contains(CInt(row(0)))).ToArray
+            Dim filteredDT As DataTable
+            If filteredRows.Length = 0 Then
+                filteredDT = DbData.Clone()
+            Else
+                filteredDT = filteredRows.CopyToDataTable
+            End If
             DbData = filteredDT
         Catch ex As Exception
 
@@ -1626,7 +1641,7 @@ Public Class frmBase
     ''' </summary>
     Private Sub SucheNachNummern()
 
-        Dim mvarsuchobjnr As String = txtSuchObjNr.Text
+        Dim mvarsuchobjnr As String = EscapeLikeWert(txtSuchObjNr.Text)
         Dim tmpTxt As String = ""
 
         ColDataType = DbData.Columns(varFilterObj).DataType
@@ -1640,9 +1655,9 @@ Public Class frmBase
             If Trim(txtSuchBeNr.Text) <> "" Then
                 ColDataType = DbData.Columns(varFilterBe).DataType
                 If ColDataType.Equals(GetType(Int16)) Or ColDataType.Equals(GetType(Int32)) Or ColDataType.Equals(GetType(Int64)) Or ColDataType.Equals(GetType(Integer)) Or ColDataType.Equals(GetType(Long)) Or ColDataType.Equals(GetType(Decimal)) Or ColDataType.Equals(GetType(Double)) Then
-                    tmpTxt &= " AND " & "Convert(" & varFilterBe & ", System.String) LIKE" & " '*" & txtSuchBeNr.Text & "*'"
+                    tmpTxt &= " AND " & "Convert(" & varFilterBe & ", System.String) LIKE" & " '*" & EscapeLikeWert(txtSuchBeNr.Text) & "*'"
                 ElseIf ColDataType.Equals(GetType(String)) Then
-                    tmpTxt &= " AND " & varFilterBe & " LIKE" & " '*" & txtSuchBeNr.Text & "*'"
+                    tmpTxt &= " AND " & varFilterBe & " LIKE" & " '*" & EscapeLikeWert(txtSuchBeNr.Text) & "*'"
 
                 End If
             End If
@@ -1651,9 +1666,9 @@ Public Class frmBase
             If Trim(txtSuchBnNr.Text) <> "" Then
                 ColDataType = DbData.Columns(varFilterBn).DataType
                 If ColDataType.Equals(GetType(Int16)) Or ColDataType.Equals(GetType(Int32)) Or ColDataType.Equals(GetType(Int64)) Or ColDataType.Equals(GetType(Integer)) Or ColDataType.Equals(GetType(Long)) Or ColDataType.Equals(GetType(Decimal)) Or ColDataType.Equals(GetType(Double)) Then
-                    tmpTxt &= " AND " & "Convert(" & varFilterBn & ", System.String) LIKE" & " '*" & txtSuchBnNr.Text & "*'"
+                    tmpTxt &= " AND " & "Convert(" & varFilterBn & ", System.String) LIKE" & " '*" & EscapeLikeWert(txtSuchBnNr.Text) & "*'"
                 ElseIf ColDataType.Equals(GetType(String)) Then
-                    tmpTxt &= " AND " & varFilterBn & " LIKE" & " '*" & txtSuchBnNr.Text & "*'"
+                    tmpTxt &= " AND " & varFilterBn & " LIKE" & " '*" & EscapeLikeWert(txtSuchBnNr.Text) & "*'"
                 End If
             End If
         End If
@@ -1671,6 +1686,21 @@ Public Class frmBase
         End If
 
     End Sub
+
+    Private Function EscapeLikeWert(wert As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In wert
+            Select Case c
+                Case "'"c
+                    sb.Append("''")
+                Case "*"c, "%"c, "["c, "]"c
+                    sb.Append("[").Append(c).Append("]")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString
+    End Function
 
 #End Region
 

@@ -76,13 +76,16 @@ Public Class AuswahlhilfenTests
         End Using
     End Sub
 
-    ' The object-number option searches the number as text, so "1" finds 12 and 31.
+    ' The object-number option searches the number as text, so "1" finds 12 and 31; an apostrophe typed there finds nothing.
     <Fact>
     Public Sub Nummernsuche_FindetNummernDieDieZiffernEnthalten()
         Using dlg As New frmObjekte
             dlg.init(Info, True, 3, 0)
             Dim treffer As String() = Nothing
-            Zeigen(dlg, Sub(d) treffer = Suche(d, "txtSuchObjNr", "1"))
+            Zeigen(dlg, Sub(d)
+                            Assert.Empty(Suche(d, "txtSuchObjNr", "1'"))
+                            treffer = Suche(d, "txtSuchObjNr", "1")
+                        End Sub)
             Assert.Equal({"12", "31"}, treffer)
             Assert.Equal(12, dlg.ausgewählteNummer)
         End Using
