@@ -23,7 +23,7 @@ Public Class frmDebKred
         InitializeComponent()
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        WindowTitle = IIf(FormArt = AufrufArt.Debitor, "Debitoren", "Kreditoren") & "-Auswahlhilfe"
+        WindowTitle = IIf((FormArt = AufrufArt.Debitor) OrElse (FormArt = AufrufArt.DebitorKonten), "Debitoren", "Kreditoren") & "-Auswahlhilfe"
 
         Tabellenname = "AdDaten"
         If (FormArt = AufrufArt.Debitor) Or (FormArt = AufrufArt.Kreditor) Then
