@@ -55,6 +55,9 @@ Partial Public Class frmNeuTermin
         Public Const SHGFI_LARGEICON As Integer = &H0
     End Class
 
+    <DllImport("user32.dll", SetLastError:=True)> Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
 
     Private Sub frmNeuTermin_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
@@ -139,17 +142,19 @@ Partial Public Class frmNeuTermin
                 End If
 
                 ' ################### 15 / 45 Minuten auf - bzw. abrunden
-                If NeuTermin.StartDate.Minute = 15 Or NeuTermin.StartDate.Minute = 45 Then
-                    NeuTermin.StartDate.AddMinutes(-15)
+                Dim Beginn As Date = NeuTermin.StartDate
+                Dim Ende As Date = NeuTermin.EndDate
+                If Beginn.Minute = 15 Or Beginn.Minute = 45 Then
+                    Beginn = Beginn.AddMinutes(-15)
                 End If
-                If NeuTermin.EndDate.Minute = 15 Or NeuTermin.EndDate.Minute = 45 Then
-                    NeuTermin.EndDate.AddMinutes(-15)
+                If Ende.Minute = 15 Or Ende.Minute = 45 Then
+                    Ende = Ende.AddMinutes(-15)
                 End If
 
                 ' Only times that exist as entries (half-hour steps, or 23:59 for the end) can be
                 ' matched here.
-                cmbUhrzeitBeginn.SelectedItem = Format(NeuTermin.StartDate, "HH:mm")
-                cmbUhrzeitEnde.SelectedItem = Format(NeuTermin.EndDate, "HH:mm")
+                cmbUhrzeitBeginn.SelectedItem = Format(Beginn, "HH:mm")
+                cmbUhrzeitEnde.SelectedItem = Format(Ende, "HH:mm")
                 ' TerminArt is used directly as an index into the cmbTerminArt items.
                 cmbTerminArt.SelectedIndex = NeuTermin.TerminArt
                 txtText.Text = NeuTermin.Text
@@ -352,6 +357,8 @@ End_With_ErinnerungDate:
 
         Try
             ListView.Items.Clear()
+            ListViewSmallImageList.Images.Clear()
+            nIndex = 0
             Dim file_info As New FileInfoClass.SHFILEINFO
 
             lItmX = New ListViewItem("", 0)
@@ -378,6 +385,7 @@ End_With_ErinnerungDate:
                 ' pre-sized to the 260 and 80 characters declared in the structure.
                 imgIndex = FileInfoClass.SHGetFileInfo(DatCollection, 0, file_info, Marshal.SizeOf(file_info), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_SMALLICON)
                 ListViewSmallImageList.Images.Add(System.Drawing.Icon.FromHandle(file_info.hIcon))
+                DestroyIcon(file_info.hIcon)
 
                 dblSize = My.Computer.FileSystem.GetFileInfo(DatCollection).Length
                 sFileEndung = "Byte"
