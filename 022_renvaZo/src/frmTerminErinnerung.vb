@@ -207,10 +207,11 @@ Public Class frmTerminErinnerung
 			End Select
 
 			Dim TerminGruppenString As String = ""
-			UserData = UserCon.abfrageAusführen("SELECT UserName FROM UserDaten WHERE UserNr = " & .Item("TeBenutzer"))
+			Dim BenutzerNr As Object = If(IsDBNull(.Item("TeBenutzer")), 0, .Item("TeBenutzer"))
+			UserData = UserCon.abfrageAusführen("SELECT UserName FROM UserDaten WHERE UserNr = " & BenutzerNr)
 			' TeBenutzer 0 or an unknown user number gives "0 - Allgemein"; otherwise e.g. "7 - "
 			' followed by the trimmed user name.
-			If UserData.Rows.Count = 0 Or .Item("TeBenutzer") = 0 Then
+			If UserData.Rows.Count = 0 Or BenutzerNr = 0 Then
 				TerminGruppenString = "0 - Allgemein"
 			ElseIf IsDBNull(UserData.Rows(0).Item("UserName")) Then
 				TerminGruppenString = .Item("TeBenutzer") & " - [Kein Benutzername angegeben]"

@@ -163,6 +163,23 @@ Public Class TerminTests
         Assert.Contains("Allgemeine;Wien;", File.ReadAllText(Path.Combine(ordner, "Termin.txt")))
     End Sub
 
+    ' A shared appointment whose user field is empty prints under "0 - Allgemein".
+    <Fact>
+    Public Sub Erinnerung_OhneBenutzer_WirdAlsAllgemeinGedruckt()
+        Termin(2, "Allgemeine", Now.Date.AddDays(3), 0, "'" & Now.ToString("yyyy-MM-dd 00:00:00") & "'")
+        mand.abfrageAusführen("UPDATE Termine SET TeBenutzer = NULL")
+        Using host As New Form, tabForms As New TabControl, frm As New frmTerminErinnerung
+            host.Controls.Add(tabForms)
+            host.Show()
+            frm.funktionen.FormÖffnen(Info, tabForms, frm, "Termin-Erinnerungen")
+            CType(frm.Controls.Find("ListView", True)(0), ListView).Items(0).Selected = True
+            ' An error message would be the only modal window: it is closed, so the run goes on to the asserts.
+            Modal(Sub() Klicken(frm, "DruckenStarten"), Sub(meldung) meldung.Close())
+        End Using
+        Assert.Contains("Allgemeine;Wien;", File.ReadAllText(Path.Combine(ordner, "Termin.txt")))
+        Assert.Contains(";Geschäftlich;0 - Allgemein;", File.ReadAllText(Path.Combine(ordner, "Termin.txt")))
+    End Sub
+
     ' From a master form: the record's label is the subject; True asks to open the appointment manager.
     <Fact>
     Public Sub VonExtern_LegtDenTerminZumDatensatzAn()
