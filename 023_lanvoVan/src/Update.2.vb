@@ -37,7 +37,7 @@ Public Class Update93
                     ' Accounts with no matching tenant, or with more than one, are left alone.
                     If drs.Length <> 1 Then Continue For
                     ' Tenants who already have payment type 4 are neither counted nor logged.
-                    If drs(0).Item("BnVorschreibArtSymbol") = 4 Then Continue For
+                    If Not IsDBNull(drs(0).Item("BnVorschreibArtSymbol")) AndAlso drs(0).Item("BnVorschreibArtSymbol") = 4 Then Continue For
 
                     CntChanges += 1
                     Log += CntChanges.ToString & ".) " & dr("EzObjNr") & "/" & dr("EzBeNr") & "/" & dr("EzBnNr") & " wurde von " & drs(0)("BnVorschreibArtSymbol").ToString & " auf 4 geändert." & vbCrLf
@@ -165,9 +165,10 @@ Public Class Update94
                         End If
                     Next
                     Try
-                        ' A failed write is ignored and does not reach the report.
+                        ' A failed write is added to the report.
                         DBBank.update()
                     Catch ex As Exception
+                        If ErrorValid(ex.Message) Then Report &= vbCrLf & "Fehler: " & ex.Message & vbCrLf & vbCrLf
                     End Try
                 End Using
             Catch ex As Exception
@@ -190,7 +191,8 @@ Public Class Update94
             If Report = "" Then Report = vbCrLf & "Keine Fehler bei der Durchführung."
             Report = "Update 94" & Report
         Catch ex As Exception
-
+            If ErrorValid(ex.Message) Then Report &= vbCrLf & "Fehler: " & ex.Message & vbCrLf & vbCrLf
+            Report = "Update 94" & Report
 
         Finally
             ' Both connections are closed even when a step failed.
@@ -350,6 +352,7 @@ Public Class Update97
 
         Dim vorlagenPath As String = ""
 
+        Try
         Using DBCon As New hvwDBCon.hvwDBConNET
             DBCon.pfad = Info.HvDbPfadAllg
 
@@ -361,6 +364,10 @@ Public Class Update97
                 If Not IsDBNull(dt.Rows(0).Item("MailVorlagenPfad")) Then vorlagenPath = dt.Rows(0).Item("MailVorlagenPfad")
             End If
         End Using
+        Catch ex As Exception
+            DBAllg.schließen()
+            Throw
+        End Try
 
         If vorlagenPath.Length = 0 Then
             ' Without a stored folder, the default template folder is used and created if needed.

@@ -71,6 +71,21 @@ Public Class UpdateTests
         End Using
     End Sub
 
+    ' Update 93 switches every tenant with a direct-debit account to payment type 4, also one whose type was never set.
+    <Fact>
+    Public Sub Update93_StelltAlleBestandnehmerMitEinzugAufZahlungsart4_AuchOhneBisherigeZahlungsart()
+        Dim db As New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+        db.abfrageAusführen("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnVorschreibArtSymbol) VALUES (901, 1, 1, NULL)")
+        db.abfrageAusführen("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnVorschreibArtSymbol) VALUES (901, 1, 2, 1)")
+        db.abfrageAusführen("INSERT INTO BnBankVerbind (EzObjNr, EzBeNr, EzBnNr, EzEinzugKz) VALUES (901, 1, 1, 1)")
+        db.abfrageAusführen("INSERT INTO BnBankVerbind (EzObjNr, EzBeNr, EzBnNr, EzEinzugKz) VALUES (901, 1, 2, 1)")
+        db.schließen()
+        Dim upd As New lanvoVan.Update93()
+        upd.init(Info)
+        upd.update()
+        Assert.Equal(2, CInt(Wert(Info.HvDbPfadMand, "SELECT COUNT(*) FROM BestandnehmerDaten WHERE BnObjNr = 901 AND BnVorschreibArtSymbol = 4")))
+    End Sub
+
     <Fact>
     Public Sub Manuell_FuehrtDieGewaehltenUpdatesAus_EinZweiterLaufMeldetNurEchteFehler()
         For Each lauf In {1, 2}
