@@ -199,8 +199,8 @@ Public Class Update101
 
     ''' <summary>
     ''' Copies every row loaded from the general database into the client's EmailVorlagen and
-    ''' gives each template file a client-specific copy. Any exception ends the import without
-    ''' adding anything to Report.
+    ''' gives each template file a client-specific copy. Any exception ends the import and is
+    ''' passed on to the caller, which adds it to Report.
     ''' </summary>
     Private Sub ImportiereAlleVorlagenVonAllgDb(ByVal mailVorlagenPfad As String)
         Try
@@ -254,7 +254,7 @@ Public Class Update101
                 newDB.update()
             End Using
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
