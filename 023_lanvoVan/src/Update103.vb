@@ -24,11 +24,23 @@ Public Class Update103
         DBAllg.pfad = Info.HvDbPfadAllg
         DBAllg.verbinden()
 
-        ' All three columns share one Try, so if the first column already exists, the other
-        ' two are not added.
+        ' Each column has its own Try, so a column that already exists does not stop the
+        ' other two from being added.
         Try
             DBMand.abfrageAusführen("ALTER TABLE BeWertsDaten ADD COLUMN BeWsUebernahmeInVo DATE;")
+        Catch ex As Exception
+            If (ErrorValid(ex.Message)) Then
+                Report += vbCrLf + "Fehler: " + ex.Message + vbCrLf + vbCrLf
+            End If
+        End Try
+        Try
             DBMand.abfrageAusführen("ALTER TABLE BeWertsDaten ADD COLUMN BeWsLaufObjStatus DATE;")
+        Catch ex As Exception
+            If (ErrorValid(ex.Message)) Then
+                Report += vbCrLf + "Fehler: " + ex.Message + vbCrLf + vbCrLf
+            End If
+        End Try
+        Try
             DBMand.abfrageAusführen("ALTER TABLE BeWertsDaten ADD COLUMN BeWsZeitstempel DATE;")
         Catch ex As Exception
             If (ErrorValid(ex.Message)) Then
@@ -190,6 +202,9 @@ Public Class Update103
                 db.schließen()
             End Using
         Catch ex As Exception
+            If (frmProg IsNot Nothing) Then
+                frmProg.Close()
+            End If
             Report += vbCrLf + "Beim Einlesen der EZDaten in die neue Tabelle ist ein Fehler aufgetreten. " + vbCrLf +
             "Fehler: " + ex.Message
         End Try
