@@ -42,7 +42,13 @@ Err_:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                Resume Aufräumen
         End Select
+        Exit Sub
+Aufräumen:
+        On Error Resume Next
+        DBMand.schließen()
+        DBAllg.schließen()
     End Sub
 
 End Class
