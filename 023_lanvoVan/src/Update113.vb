@@ -67,8 +67,16 @@ Public Class Update113 : Inherits Update
         '#651 - Rollung bei Subs. Dauervorschreibungen quartalsweise
         Try
 
-            ' Both columns share one Try. If the first ALTER fails, the second is never attempted.
+            ' Each column has its own Try, so a failing first ALTER does not skip the second.
             DBMand.abfrageAusführen("ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoRollungAb DATE")
+
+        Catch ex As Exception
+            If ErrorValid(ex.Message) Then Report &= vbNewLine & "Fehler: " & ex.Message & vbCrLf & vbCrLf
+
+        End Try
+
+        Try
+
             DBMand.abfrageAusführen("ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoRollungBis DATE")
 
         Catch ex As Exception
