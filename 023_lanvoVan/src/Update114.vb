@@ -98,6 +98,8 @@ Public Class Update114 : Inherits Update
                     frmProg.DoRefresh()
                 End If
 
+                Dim kopieErfolgreich As Boolean = True
+
                 '3. Neue Tabelle erzeugen
 
                 Try
@@ -124,6 +126,7 @@ Public Class Update114 : Inherits Update
                     End With
 
                 Catch ex As Exception
+                    kopieErfolgreich = False
                     If ErrorValid(ex.Message) Then Report &= vbNewLine & "Fehler: " & ex.Message & vbCrLf & vbCrLf
                 End Try
 
@@ -145,6 +148,7 @@ Public Class Update114 : Inherits Update
                     DBMand.abfrageAusführen("INSERT INTO BestandnehmerBuchungen_NEU SELECT * FROM BestandnehmerBuchungen")
 
                 Catch ex As Exception
+                    kopieErfolgreich = False
                     If ErrorValid(ex.Message) Then Report &= vbNewLine & "Fehler: " & ex.Message & vbCrLf & vbCrLf
                 End Try
 
@@ -161,21 +165,31 @@ Public Class Update114 : Inherits Update
 
                 End If
 
-                ' The old table must be renamed first to free its name for _NEU. The old data
-                ' stays in BestandnehmerBuchungen_ALT.
-                RenameTable("BestandnehmerBuchungen", "BestandnehmerBuchungen_ALT")
+                Try
 
-                '5. Neue Tabelle umbenennen
-                RenameTable("BestandnehmerBuchungen_NEU", "BestandnehmerBuchungen")
+                    If kopieErfolgreich Then
 
-                If Info.HvDbPfadMand.IndexOf("\restore\hv") < 0 Then        'Ohne Freilauf bei Direktinstallation
+                        ' The old table must be renamed first to free its name for _NEU. The old data
+                        ' stays in BestandnehmerBuchungen_ALT.
+                        RenameTable("BestandnehmerBuchungen", "BestandnehmerBuchungen_ALT")
 
-                    frmProg.Close()
+                        '5. Neue Tabelle umbenennen
+                        RenameTable("BestandnehmerBuchungen_NEU", "BestandnehmerBuchungen")
 
-                    ' Lets the closed form disappear before the update goes on.
-                    Application.DoEvents()
+                    End If
 
-                End If
+                Finally
+
+                    If Info.HvDbPfadMand.IndexOf("\restore\hv") < 0 Then        'Ohne Freilauf bei Direktinstallation
+
+                        frmProg.Close()
+
+                        ' Lets the closed form disappear before the update goes on.
+                        Application.DoEvents()
+
+                    End If
+
+                End Try
 
             End If
 
@@ -368,10 +382,13 @@ Public Class Update114 : Inherits Update
 
         catalog.ActiveConnection = oCon
 
-        ' Setting Name on the catalog table performs the rename in the database.
-        catalog.Tables(dtTableName).Name = dtNewTableName
-        catalog.ActiveConnection.Close()
-        catalog.ActiveConnection = Nothing
+        Try
+            ' Setting Name on the catalog table performs the rename in the database.
+            catalog.Tables(dtTableName).Name = dtNewTableName
+        Finally
+            catalog.ActiveConnection.Close()
+            catalog.ActiveConnection = Nothing
+        End Try
 
     End Sub
 

@@ -86,6 +86,21 @@ Public Class UpdateTests
         Assert.Equal(2, CInt(Wert(Info.HvDbPfadMand, "SELECT COUNT(*) FROM BestandnehmerDaten WHERE BnObjNr = 901 AND BnVorschreibArtSymbol = 4")))
     End Sub
 
+    ' Update 114 widens the tenant bookings' contra account; a copy table left by an earlier run must not cost the bookings.
+    <Fact>
+    Public Sub Update114_BehaeltDieBestandnehmerBuchungen_WennDieKopieScheitert()
+        Dim db As New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+        db.abfrageAusführen("DROP TABLE BestandnehmerBuchungen")
+        db.abfrageAusführen("CREATE TABLE BestandnehmerBuchungen (BbObjNr LONG, BbBeNr LONG, BbBnNr LONG, BbDatum DATE, BbBelegNr LONG, BbNr LONG, BbBetrag CURRENCY, BbGegKontoNr TEXT(7), CONSTRAINT PrimaerSchluessel PRIMARY KEY (BbObjNr, BbBeNr, BbBnNr, BbDatum, BbBelegNr, BbNr))")
+        db.abfrageAusführen("INSERT INTO BestandnehmerBuchungen VALUES (1, 1, 1, #01/15/2024#, 7, 1, 500, '2800')")
+        db.abfrageAusführen("CREATE TABLE BestandnehmerBuchungen_NEU (BbObjNr LONG)")
+        db.schließen()
+        Dim upd As New lanvoVan.Update114()
+        upd.init(Info)
+        upd.update()
+        Assert.Equal(500D, CDec(Wert(Info.HvDbPfadMand, "SELECT BbBetrag FROM BestandnehmerBuchungen WHERE BbBelegNr = 7")))
+    End Sub
+
     <Fact>
     Public Sub Manuell_FuehrtDieGewaehltenUpdatesAus_EinZweiterLaufMeldetNurEchteFehler()
         For Each lauf In {1, 2}
