@@ -46,7 +46,9 @@ Public Class Update32
         lRst = Nothing
         DBMand.abfrageAusführen("ALTER TABLE AfDaten DROP COLUMN AfAdKeyNr")
 
+        On Error Resume Next
         DBMand.abfrageAusführen("ALTER TABLE ObjDaten RENAME COLUMN ObjPLZ2 TO ObjPLZ")
+        On Error GoTo L0
 
         DBMand.abfrageAusführen("ALTER TABLE ArDaten ADD COLUMN ArKontoNr text(10)")
         DBMand.abfrageAusführen("ALTER TABLE ArDaten ADD COLUMN ArKontoNrKred text(10)")
@@ -83,6 +85,8 @@ L0:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 
