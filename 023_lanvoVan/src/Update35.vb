@@ -52,8 +52,8 @@ Public Class Update35
             SQL = "SELECT * FROM AllgFirmenDaten"
             rs = DBAllg.abfrageAusführen(SQL)
 
-            ' Only the current (first) row is copied. An empty table shows a message and ends
-            ' the update here.
+            ' Only the current (first) row is copied. An empty table shows a message and skips
+            ' the copying.
             If rs.RecordCount > 0 Then
                 'Daten aus der Firmendatei der Allgmeinen Daten nehmen und übertragen
                 werte(0) = rs.Fields("FiKatASatz").Value
@@ -112,7 +112,7 @@ Public Class Update35
             Else
                 MsgBox("Es befanden sich keine Daten in der Tabelle Firmendaten. Übertragung der Kat-Sätze " &
                        "und Richtwerte gescheitert.", vbInformation, "Fehler")
-                Exit Sub
+                Exit Try
             End If
         Catch ex As Exception
             Report += vbNewLine & "Fehler: " & ex.Message & vbNewLine & vbNewLine &
