@@ -65,8 +65,8 @@ Public Class Update36
                       MsgBoxStyle.YesNo,
                       "Update bestätigen") = MsgBoxResult.Yes Then
                 '------------------------------- Daten aus Tabelle TexteSys lesen und in Arrays speichern
-                Dim array1 = New Object(99) {} ' Text
-                Dim array2 = New Object(99) {} ' Art
+                Dim array1 As Object() = New Object(99) {} ' Text
+                Dim array2 As Object() = New Object(99) {} ' Art
                 Dim rs As ADODB.Recordset
                 ' All rows are buffered in the two arrays, matched by index, because the table is
                 ' dropped before they are written back.
@@ -79,8 +79,12 @@ Public Class Update36
                     rs.MoveFirst()
                     zaehler = 0
                     Do While Not rs.EOF
-                        array2(zaehler) = rs.Fields("TxtArt").Value
-                        array1(zaehler) = rs.Fields("TxtText").Value
+                        If zaehler > UBound(array1) Then
+                            ReDim Preserve array1(zaehler)
+                            ReDim Preserve array2(zaehler)
+                        End If
+                        array2(zaehler) = If(IsDBNull(rs.Fields("TxtArt").Value), Nothing, rs.Fields("TxtArt").Value)
+                        array1(zaehler) = If(IsDBNull(rs.Fields("TxtText").Value), Nothing, rs.Fields("TxtText").Value)
                         rs.MoveNext()
                         zaehler += 1
                     Loop
@@ -90,6 +94,7 @@ Public Class Update36
                 rs = Nothing
 
                 ' ---------------------- Tabelle droppen und neu anlegen (TxtNr muss Autoincrement sein)
+                DBMand.abfrageAusführen("SELECT * INTO TexteSysSicherung FROM TexteSys")
                 DBMand.abfrageAusführen("DROP TABLE TexteSys")
                 DBMand.abfrageAusführen("CREATE TABLE TexteSys(" &
                                          "TxtNr AUTOINCREMENT, " &
@@ -113,6 +118,7 @@ Public Class Update36
                         zaehler = zaehler + 1
                     Loop
                 End With
+                DBMand.abfrageAusführen("DROP TABLE TexteSysSicherung")
             End If
         Catch ex As Exception
             ' Any failure during reading, dropping or re-inserting ends the whole text rebuild.
