@@ -91,11 +91,18 @@ Public Class Update40
         End Try
 
 
-        ' These three share one Try. If the first ALTER fails, the two after it are not run, and
-        ' only that first message can appear in the report.
+        ' Each of these three has its own Try, so a failing ALTER does not stop the ones after it.
         Try
             DBMand.abfrageAusführen("ALTER TABLE Vorschreibungen ADD COLUMN VoBereitsVerbucht LONG")
+        Catch ex As Exception
+            If ErrorValid(ex.Message) Then Report &= vbNewLine & "Fehler: " & ex.Message
+        End Try
+        Try
             DBMand.abfrageAusführen("ALTER TABLE ObjKanzleiKontenstamm ADD COLUMN KontoPVAZusatz yesno")
+        Catch ex As Exception
+            If ErrorValid(ex.Message) Then Report &= vbNewLine & "Fehler: " & ex.Message
+        End Try
+        Try
             DBMand.abfrageAusführen("ALTER TABLE Vorschreibungen ADD COLUMN VoPoUeberleitungsBetrag currency")
         Catch ex As Exception
             If ErrorValid(ex.Message) Then Report &= vbNewLine & "Fehler: " & ex.Message
