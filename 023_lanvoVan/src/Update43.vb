@@ -43,6 +43,10 @@ Public Class Update43
             If Me.ErrorValid(ex.Message) = True Then
                 Report = Report + vbCrLf + "Fehler: " + ex.Message + vbCrLf + vbCrLf
             End If
+            If Report = "" Then Report = vbCrLf + "Keine Fehler bei der Durchführung."
+            Report = "Update 43:" + Report
+            DBMand.schließen()
+            DBAllg.schließen()
             Exit Sub
         End Try
 
