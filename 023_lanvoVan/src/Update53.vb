@@ -131,7 +131,11 @@ Public Class Update53
                                  "Nach der Konvertierung finden sich die Adressdaten von Hauseigentümern, Debitoren, Kreditoren und Bestandnehmern (sowie deren Versandadressen) im Adressstamm wieder. Es werden unter Umständen doppelte Einträge vorgenommen, diese müssen manuell berichtigt werden." & vbNewLine & vbNewLine &
                                  "Soll die Konvertierung nun gestartet werden?", MsgBoxStyle.YesNo, "Konvertierung der Adressdaten")
             ' Declining here leaves Report unchanged. The columns added above remain.
-            If result2 = MsgBoxResult.No Then Exit Sub
+            If result2 = MsgBoxResult.No Then
+                DBMand.schließen()
+                DBAllg.schließen()
+                Exit Sub
+            End If
 
             ' One running number is shared by all four sections, in this order: Deb/Kred, tenants,
             ' owners, shipping. Example: existing maximum 120 and 10 AdDaten rows gives AdDaten
@@ -230,6 +234,7 @@ Public Class Update53
                 AdrCon.update()
 
             Catch e As Exception
+                If Not frmProg Is Nothing Then frmProg.Close()
                 Report &= vbNewLine & "Beim Umschreiben der AdDaten ist ein Fehler aufgetreten. " & vbNewLine & "Fehler: " & e.Message
             End Try
 
@@ -284,10 +289,8 @@ Public Class Update53
                                 ' Tenant salutations are copied unmapped. Only the Fräulein symbol
                                 ' is replaced by Frau when that option is set.
                                 .Item("AdrAnredeSymbol") = Row.Item("BnAnredeSymbol")
-                                If MandAnrede.bNoFrleinAnymore Then
-                                    ' A null BnAnredeSymbol makes this Integer conversion throw.
-                                    ' The outer Catch then ends the whole tenant section,
-                                    ' including the saves after the loop.
+                                If MandAnrede.bNoFrleinAnymore AndAlso Not IsDBNull(Row.Item("BnAnredeSymbol")) Then
+                                    ' A null BnAnredeSymbol is copied as is and not converted here.
                                     Dim anredeType As Integer = Row.Item("BnAnredeSymbol")
 
                                     If anredeType = MandAnrede.Frlein Then
@@ -331,18 +334,19 @@ Public Class Update53
                 AdrCon.update()
 
                 ' TeData stays Nothing when no reminder was attempted, and then nothing is
-                ' written. A failing reminder save is swallowed.
+                ' written. A failing reminder save is added to Report.
                 Try
                     If Not TeCon Is Nothing Then
                         If Not TeData Is Nothing Then
                             TeCon.update()
                         End If
                     End If
-                Catch
-
+                Catch ex As Exception
+                    Report &= vbNewLine & "Beim Speichern der Termine ist ein Fehler aufgetreten. " & vbNewLine & "Fehler: " & ex.Message
                 End Try
 
             Catch e As Exception
+                If Not frmProg Is Nothing Then frmProg.Close()
                 Report &= vbNewLine & "Beim Umschreiben der BestandnehmerDaten ist ein Fehler aufgetreten. " & vbNewLine & "Fehler: " & e.Message
             End Try
 
@@ -380,8 +384,7 @@ Public Class Update53
                         If IsDBNull(Row.Item("HeAnredeSymbol")) Then
                             .Item("AdrAnredeSymbol") = MandAnrede.NoDef
                         Else
-                            ' This mapping has no FrauHerr case, so owner code 5 leaves
-                            ' AdrAnredeSymbol unset.
+                            ' Owner codes are mapped like the Deb/Kred codes, including FrauHerr.
                             Select Case CInt(Row.Item("HeAnredeSymbol"))
                                 Case 0
                                     .Item("AdrAnredeSymbol") = MandAnrede.NoDef
@@ -398,6 +401,8 @@ Public Class Update53
                                     End If
                                 Case A_Firma
                                     .Item("AdrAnredeSymbol") = MandAnrede.Firma
+                                Case A_FrauHerr
+                                    .Item("AdrAnredeSymbol") = MandAnrede.FrauHerr
                                 Case Else
                             End Select
                         End If
@@ -427,6 +432,7 @@ Public Class Update53
                 AdrCon.update()
 
             Catch e As Exception
+                If Not frmProg Is Nothing Then frmProg.Close()
                 Report &= vbNewLine & "Beim Umschreiben der HauseigentümerDaten ist ein Fehler aufgetreten. " & vbNewLine & "Fehler: " & e.Message
             End Try
 
@@ -474,7 +480,7 @@ Public Class Update53
                         .Item("AdrNation") = Row.Item("VersandNationalitätSymb")
                         .Item("AdrAnredeSymbol") = Row.Item("VersandAnrede")
 
-                        If MandAnrede.bNoFrleinAnymore Then
+                        If MandAnrede.bNoFrleinAnymore AndAlso Not IsDBNull(Row.Item("VersandAnrede")) Then
                             Dim anredeType As Integer = Row.Item("VersandAnrede")
 
                             If anredeType = MandAnrede.Frlein Then
@@ -496,6 +502,7 @@ Public Class Update53
                 AdrCon.update()
 
             Catch e As Exception
+                If Not frmProg Is Nothing Then frmProg.Close()
                 Report &= vbNewLine & "Beim Umschreiben der VersandAdressen ist ein Fehler aufgetreten. " & vbNewLine & "Fehler: " & e.Message
             End Try
 
@@ -600,14 +607,15 @@ Public Class Update53
                 .Item("TeErinnerungsDatum") = CDate(DateString)
             End With
 
-            ' Any failure here or in the outer block is swallowed, so a reminder that cannot be
-            ' built is skipped without an entry in Report.
+            ' Any failure here or in the outer block is added to Report, and a reminder that
+            ' cannot be built is skipped.
             Try
                 TeData.Rows.Add(NeuesTeRow)
             Catch ex As Exception
+                Report &= vbNewLine & "Beim Anlegen eines Termins ist ein Fehler aufgetreten. " & vbNewLine & "Fehler: " & ex.Message
             End Try
         Catch ex As Exception
-
+            Report &= vbNewLine & "Beim Anlegen eines Termins ist ein Fehler aufgetreten. " & vbNewLine & "Fehler: " & ex.Message
         End Try
 
     End Sub
