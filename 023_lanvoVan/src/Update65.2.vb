@@ -1167,6 +1167,7 @@ Partial Public Class Update65
 
         ' Every Try above catches its own exception without rethrowing, so this line is reached
         ' after any failed statement. It is not reached if one of the connects at the top threw.
+        DBMand.schließen()
         DBAllg.schließen()
     End Sub
 End Class
