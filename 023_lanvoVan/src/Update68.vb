@@ -122,7 +122,7 @@ Public Class Update68
                 factor = Convert.ToDecimal(1)
             End If
             sr.Close()
-            scaleModeActive = scaleModeActive
+            ScaleActive = scaleModeActive
             ' The factor is stored as a percentage, for example 1,25 becomes 125 and inactive
             ' gives 100.
             ScaleFactor = CDec(factor * 100)
