@@ -120,11 +120,12 @@ Public Class Update74
                 'Daten übertragen
                 HonorarCon.update()
             Catch ex As Exception
-
+                If ErrorValid(ex.Message) = True Then Report += vbNewLine & "Fehler: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine
             End Try
 
 
         Catch ex As Exception
+            If frmProg IsNot Nothing Then frmProg.Close()
             If ErrorValid(ex.Message) = True Then
                 Report += vbNewLine & "Fehler: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine
 
