@@ -189,9 +189,15 @@ Public Class Update76
         Next _row
 
         ' The loop only edits the in-memory table, and this single call afterwards hands all
-        ' changes to conEventLog. It sits outside any Try, so an exception here leaves update
-        ' before the report and closing steps.
-        conEventLog.update()
+        ' changes to conEventLog. It sits in its own Try, so an exception here is reported and
+        ' the report and closing steps still run.
+        Try
+            conEventLog.update()
+        Catch ex As Exception
+            If ErrorValid(ex.Message) = True Then
+                Report += vbNewLine & "Fehler: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine
+            End If
+        End Try
         conEventLog.schließen()
 
 
