@@ -25,7 +25,12 @@ Public Class Update79
 
         Try
             DBMand.abfrageAusführen("ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbDurchfZeit TEXT(8)")
-            ' This shares the Try with the ALTER, so the back-fill is skipped when the column
+        Catch ex As Exception
+            If Me.ErrorValid(ex.Message) = True Then Report = Report & vbNewLine & "Fehler: " & ex.Message & "" & vbNewLine & vbNewLine
+        End Try
+
+        Try
+            ' This has its own Try, so the back-fill also runs when the column
             ' already exists.
             DBMand.abfrageAusführen("UPDATE ObjDaten SET ObjLtztMonÜbVerarbDurchfZeit='00:00:00' WHERE ObjLtztMonÜbVerarbDurchfZeit IS NULL")
 
@@ -35,6 +40,11 @@ Public Class Update79
 
         Try
             DBMand.abfrageAusführen("ALTER TABLE BhJahresDaten ADD COLUMN BhJournalZeit TEXT(8)")
+        Catch ex As Exception
+            If Me.ErrorValid(ex.Message) = True Then Report = Report & vbNewLine & "Fehler: " & ex.Message & "" & vbNewLine & vbNewLine
+        End Try
+
+        Try
             DBMand.abfrageAusführen("UPDATE BhJahresDaten SET BhJournalZeit='00:00:00' WHERE BhJournalZeit IS NULL")
 
         Catch ex As Exception

@@ -117,4 +117,24 @@ Public Class UpdateTests
         Assert.Equal("Test-Vorlage", Wert(Info.HvDbPfadMand, "SELECT TxVorName FROM TextVorlagen WHERE TxVorID = 0"))
         Assert.Equal(60, CInt(Wert(Info.HvDbPfadMand, "SELECT MandVersionsNrHVWin10 FROM AllgMandDaten")))
     End Sub
+
+    ' Update 79 run again after an earlier run added its two time columns but did not fill them: the rows still get '00:00:00'.
+    <Fact>
+    Public Sub Manuell_Update79_FuelltDieZeitenAuchWennDieSpaltenSchonDaSind()
+        Dim con As New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadMand}
+        con.abfrageAusführen("ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbDurchfZeit TEXT(8)")
+        con.abfrageAusführen("ALTER TABLE BhJahresDaten ADD COLUMN BhJournalZeit TEXT(8)")
+        con.abfrageAusführen("INSERT INTO ObjDaten (ObjNummer) VALUES (1)")
+        con.abfrageAusführen("INSERT INTO BhJahresDaten (BhJahr, BhJournalNr) VALUES (2024, 1)")
+        con.schließen()
+        Using frm As New lanvoVan.frmManuellUpdate(Info)
+            frm.init(Info)
+            frm.Show()
+            CType(frm.Controls.Find("lstUpdates", True)(0), ListBox).SelectedItem = "Update 79"
+            Klicken(frm, "cmdUpdateAdd")
+            Klicken(frm, "cmdOk")
+        End Using
+        Assert.Equal("00:00:00", Wert(Info.HvDbPfadMand, "SELECT ObjLtztMonÜbVerarbDurchfZeit FROM ObjDaten WHERE ObjNummer = 1"))
+        Assert.Equal("00:00:00", Wert(Info.HvDbPfadMand, "SELECT BhJournalZeit FROM BhJahresDaten WHERE BhJournalNr = 1"))
+    End Sub
 End Class
