@@ -396,6 +396,7 @@ Public Class Update72 : Inherits Update
         End If
         Report = "Update 72:" & Report
         DBMand.schließen()
+        DBAllg.schließen()
 
     End Sub
 End Class
