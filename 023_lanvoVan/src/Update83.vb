@@ -98,6 +98,7 @@ Public Class Update83
             Next
             updMand.update()
         Catch ex As Exception
+            Report += vbNewLine & "Fehler: " & ex.Message & vbNewLine & vbNewLine
         Finally
             ' Both connections are closed in every case.
             If updMand IsNot Nothing Then updMand.schließen()
