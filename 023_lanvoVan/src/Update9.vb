@@ -33,7 +33,7 @@ Public Class Update9
 
         ' The rates are filled only when MwstSatz0 of the current row is NULL, so a rerun leaves
         ' set rates alone.
-        If IsDBNull(titelAdoRs.Fields("MwstSatz0").Value) Then
+        If Not titelAdoRs.EOF AndAlso IsDBNull(titelAdoRs.Fields("MwstSatz0").Value) Then
             titelAdoRs.Fields("MwstSatz0").Value = 0
             titelAdoRs.Fields("MwstSatz1").Value = 10
             titelAdoRs.Fields("MwstSatz2").Value = 20
@@ -43,7 +43,7 @@ Public Class Update9
         ' An empty table gets one row with only MwstValidFrom set, because that key column cannot
         ' stay empty.
         If titelAdoRs.RecordCount = 0 Then
-            titelAdoRs.AddNew("MwstValidFrom", New DateTime(CLng("30.12.1899")))
+            titelAdoRs.AddNew("MwstValidFrom", New DateTime(1899, 12, 30))
             titelAdoRs.Update()
         End If
         titelAdoRs = Nothing
@@ -66,6 +66,8 @@ FehlerBehandlung:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 
