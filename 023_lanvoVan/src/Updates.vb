@@ -224,6 +224,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -266,6 +268,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -316,6 +320,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -368,6 +374,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -413,6 +421,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -469,6 +479,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -522,6 +534,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -599,6 +613,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -643,6 +659,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -684,6 +702,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
@@ -738,6 +758,8 @@ err:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class
