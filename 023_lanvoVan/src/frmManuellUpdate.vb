@@ -86,8 +86,8 @@ Public Class frmManuellUpdate
                 ' The version is written after each update and only when it rises, so a later
                 ' failure keeps the versions already reached.
                 If Info.DBVersion < x.version Then
-                    Info.DBVersion = x.version
                     UpdateDbVersion(x.version)
+                    Info.DBVersion = x.version
                 End If
             Next
 
@@ -113,10 +113,11 @@ Public Class frmManuellUpdate
                 ' With no WHERE clause, every row of AllgMandDaten gets this version.
                 AllUserCon.abfrageAusführen("UPDATE AllgMandDaten SET MandVersionsNrHVWin10 = " & aktuelleVersion)
             Catch ex As Exception
-                ' Write failures are swallowed; the message appears only with a debugger attached.
+                ' Write failures are passed on to the caller; the message box appears only with a debugger attached.
                 If Debugger.IsAttached Then
                     MsgBox(ex.Message)
                 End If
+                Throw
             End Try
         End Using
     End Sub
@@ -153,11 +154,17 @@ Public Class frmManuellUpdate
 
     Private Sub AddUpdateToList()
         Try
-            ' With nothing selected, Items.Add(Nothing) throws ArgumentNullException, which is
+            ' With nothing selected, Items.Insert(0, Nothing) throws ArgumentNullException, which is
             ' caught and reported below.
             Dim updateItem As String = lstUpdates.SelectedItem
-            lstUpdatesAuswahl.Items.Add(updateItem)
-            lstUpdatesAuswahl.Sorted = True
+            lstUpdatesAuswahl.Sorted = False
+            Dim pos As Integer = 0
+            If updateItem IsNot Nothing Then
+                While pos < lstUpdatesAuswahl.Items.Count AndAlso CInt(CStr(lstUpdatesAuswahl.Items(pos)).Substring(7)) < CInt(updateItem.Substring(7))
+                    pos += 1
+                End While
+            End If
+            lstUpdatesAuswahl.Items.Insert(pos, updateItem)
             lstUpdates.Items.Remove(updateItem)
         Catch ex As Exception
             err.ProgrammName = "frmManuellUpdate, in cmdAddUpdate_Click"
