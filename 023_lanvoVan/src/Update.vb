@@ -56,5 +56,19 @@ Public MustInherit Class Update
         End If
     End Function
 
+    ''' <summary>
+    ''' Runs one statement and reports its error like the callers' Catch, so one failure does not
+    ''' skip the statements that follow it.
+    ''' </summary>
+    Protected Sub AusführenEinzeln(sql As String)
+        Try
+            DBMand.abfrageAusführen(sql)
+        Catch ex As Exception
+            If ErrorValid(ex.Message) Then
+                Report &= vbCrLf & "Fehler: " & ex.Message & vbCrLf & vbCrLf
+            End If
+        End Try
+    End Sub
+
 
 End Class

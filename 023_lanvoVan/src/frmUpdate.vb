@@ -14,6 +14,8 @@ Public Class frmUpdate
     Dim report As String
     Private Const Trennzeichen As String = vbCrLf & "------------------------" & vbCrLf
     Public bQuitApp As Boolean = False
+    Private bUpdateBeendet As Boolean = False
+    Private bUpdateFehler As Boolean = False
     Private Sub Me_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         DBCon.schließen()
     End Sub
@@ -104,6 +106,11 @@ Public Class frmUpdate
         ' Below version 58 the form cannot close silently. Yes runs the update, which closes the
         ' form itself. No sets bQuitApp for the caller.
         If dbVersion >= 58 Then Exit Sub
+        ' After a finished run the prompt is not shown again. A failed run sets bQuitApp for the caller.
+        If bUpdateBeendet Then
+            If bUpdateFehler Then bQuitApp = True
+            Exit Sub
+        End If
         If MsgBox("Ohne dieses SolveVex kann das Programm nicht ordnungsgemäß arbeiten. Führen Sie das Update durch oder beenden Sie  das Programm." & vbCrLf & "Update jetzt starten! (Bestätigen Sie mit 'Ja') " & vbCrLf & "Programm beenden! (Klicken Sie auf 'Nein')", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "SolveVex") = MsgBoxResult.Yes Then
             cmdStart_Click(cmdStart, Nothing)
         Else
@@ -173,14 +180,18 @@ Public Class frmUpdate
             dbVersion = aktuelleVersion
             Info.DBVersion = aktuelleVersion
         Catch ex As Exception
+            bUpdateFehler = True
+            report += Trennzeichen & "Fehler: " & ex.Message
         Finally
             HvwProperties.hvwProperties.DisableObjektSperre = False
         End Try
-        ' The report is shown even when an exception ended the run. It then holds only the updates
-        ' finished so far, and no new version is written.
+        ' The report is shown even when an exception ended the run. It then holds the updates
+        ' finished so far and the error, and no new version is written.
         Dim reportForm As New frmReport(report)
         reportForm.init(Info)
         reportForm.ShowDialog()
+        bUpdateBeendet = True
+        If bUpdateFehler Then Me.DialogResult = DialogResult.Abort
         Me.Close()
         Me.Dispose()
     End Sub
@@ -319,18 +330,18 @@ Public Class Update46
         DBAllg.verbinden()
 
         Try
-            ' One Try covers all ten statements, so one failure skips all the columns that follow
-            ' it.
-            DBMand.abfrageAusführen("ALTER TABLE Überweisungen ADD COLUMN UeZpflBIC text(11)")
-            DBMand.abfrageAusführen("ALTER TABLE Überweisungen ADD COLUMN UeZpflIBAN text(35)")
-            DBMand.abfrageAusführen("ALTER TABLE Überweisungen ADD COLUMN UeEmpfBIC text(11)")
-            DBMand.abfrageAusführen("ALTER TABLE Überweisungen ADD COLUMN UeEmpfIBAN text(35)")
-            DBMand.abfrageAusführen("ALTER TABLE VorrÜberweisungen ADD COLUMN UeZpflBIC text(11)")
-            DBMand.abfrageAusführen("ALTER TABLE VorrÜberweisungen ADD COLUMN UeZpflIBAN text(35)")
-            DBMand.abfrageAusführen("ALTER TABLE VorrÜberweisungen ADD COLUMN UeEmpfBIC text(11)")
-            DBMand.abfrageAusführen("ALTER TABLE VorrÜberweisungen ADD COLUMN UeEmpfIBAN text(35)")
-            DBMand.abfrageAusführen("ALTER TABLE ÜberwBankDaten ADD COLUMN BkBIC text(11)")
-            DBMand.abfrageAusführen("ALTER TABLE ÜberwBankDaten ADD COLUMN BkIBAN text(35)")
+            ' Each statement reports its own error, so one failure does not skip the columns that
+            ' follow it.
+            AusführenEinzeln("ALTER TABLE Überweisungen ADD COLUMN UeZpflBIC text(11)")
+            AusführenEinzeln("ALTER TABLE Überweisungen ADD COLUMN UeZpflIBAN text(35)")
+            AusführenEinzeln("ALTER TABLE Überweisungen ADD COLUMN UeEmpfBIC text(11)")
+            AusführenEinzeln("ALTER TABLE Überweisungen ADD COLUMN UeEmpfIBAN text(35)")
+            AusführenEinzeln("ALTER TABLE VorrÜberweisungen ADD COLUMN UeZpflBIC text(11)")
+            AusführenEinzeln("ALTER TABLE VorrÜberweisungen ADD COLUMN UeZpflIBAN text(35)")
+            AusführenEinzeln("ALTER TABLE VorrÜberweisungen ADD COLUMN UeEmpfBIC text(11)")
+            AusführenEinzeln("ALTER TABLE VorrÜberweisungen ADD COLUMN UeEmpfIBAN text(35)")
+            AusführenEinzeln("ALTER TABLE ÜberwBankDaten ADD COLUMN BkBIC text(11)")
+            AusführenEinzeln("ALTER TABLE ÜberwBankDaten ADD COLUMN BkIBAN text(35)")
         Catch ex As Exception
             If ErrorValid(ex.Message) Then
                 Report &= vbCrLf & "Fehler: " & ex.Message & vbCrLf & vbCrLf
@@ -417,9 +428,9 @@ Public Class Update44
         DBAllg.verbinden()
 
         Try
-            DBMand.abfrageAusführen("ALTER TABLE AllgMandDaten ADD COLUMN MandCreditorID text(255)")
-            DBMand.abfrageAusführen("ALTER TABLE BnBankVerbind ADD COLUMN EzErstEinzug date")
-            DBMand.abfrageAusführen("ALTER TABLE BnBankVerbind ADD COLUMN EzLetzterEinzug date")
+            AusführenEinzeln("ALTER TABLE AllgMandDaten ADD COLUMN MandCreditorID text(255)")
+            AusführenEinzeln("ALTER TABLE BnBankVerbind ADD COLUMN EzErstEinzug date")
+            AusführenEinzeln("ALTER TABLE BnBankVerbind ADD COLUMN EzLetzterEinzug date")
         Catch ex As Exception
             If ErrorValid(ex.Message) Then
                 Report &= vbCrLf & "Fehler: " & ex.Message & vbCrLf & vbCrLf
