@@ -139,6 +139,12 @@ Public Class Update58
                 Return "TEXT"
             ElseIf dtType = "Boolean" Then
                 Return "BIT"
+            ElseIf dtType = "Double" Then
+                Return "DOUBLE"
+            ElseIf dtType = "Int16" Then
+                Return "SMALLINT"
+            ElseIf dtType = "Byte" Then
+                Return "BYTE"
             Else
                 ' For any other type an empty string is returned, and the caller still issues its
                 ' ADD COLUMN with it.
@@ -183,12 +189,13 @@ Public Class Update58
                     ' ist Text-Feld
                     fldSizeRetValue = GetFieldSize(dtTabeName, c.ColumnName)
                     ' Only widths above 0 are stored. GetFieldSize returns 0 when no schema row
-                    ' matches the column.
+                    ' matches the column. Every text column takes one slot, so a slot left at 0
+                    ' keeps the order in step with the rename pass.
                     If fldSizeRetValue > 0 Then
                         ' aktuelles Feld hat eine Größe > als 0, diese sichern
                         fldSizeTextColumns(intCounter) = GetFieldSize(dtTabeName, c.ColumnName)
-                        intCounter += 1
                     End If
+                    intCounter += 1
                 End If
             Next
         Catch ex As Exception
@@ -258,7 +265,12 @@ Public Class Update58
                         ' so the width saved from the source is appended. For example, a saved
                         ' width of 50 gives "TEXT(50)". The index moves forward only here, so
                         ' widths must come in the same order as the source's text columns.
-                        AddColumn(dtTableName, LeadingStringForRenameColumn + c.ColumnName, GetDataTypeName(c.DataType.Name) + "(" + CType(fldSizeTextColumns(intCounter), String) + ")")
+                        ' A slot with no stored width is re-added as MEMO.
+                        If fldSizeTextColumns(intCounter) > 0 Then
+                            AddColumn(dtTableName, LeadingStringForRenameColumn + c.ColumnName, GetDataTypeName(c.DataType.Name) + "(" + CType(fldSizeTextColumns(intCounter), String) + ")")
+                        Else
+                            AddColumn(dtTableName, LeadingStringForRenameColumn + c.ColumnName, "MEMO")
+                        End If
                         intCounter += 1
                     Else
                         AddColumn(dtTableName, LeadingStringForRenameColumn + c.ColumnName, GetDataTypeName(c.DataType.Name))
