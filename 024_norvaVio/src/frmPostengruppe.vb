@@ -17,7 +17,7 @@ Public Class frmPostengruppe
 
     Private Sub frm_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
         If Me.Visible Then
-            If SelPostengruppe.Text <> "" Then
+            If IsNumeric(SelPostengruppe.Text) Then
                 DatenSatzSuchen(SelPostengruppe.Text)
             End If
         End If
@@ -130,7 +130,8 @@ Public Class frmPostengruppe
                 lblPoCount.Text = "0"
                 Exit Sub
             End If
-            SelPostengruppe.Text = PoGrData.Rows.Item(DataPosition).Item("PoGruppenNr")
+            altPoGrNr = PoGrData.Rows.Item(DataPosition).Item("PoGruppenNr")
+            SelPostengruppe.Text = altPoGrNr
             PoSelect()
 
         Catch ex As Exception
@@ -252,6 +253,9 @@ Public Class frmPostengruppe
             Me.BindingContext(PoGrData).EndCurrentEdit()
             DatenSpeichern()
 
+            SelPostengruppe.Items.Remove(geloeschtePoGrNr)
+            DataPosition = Me.BindingContext(PoGrData).Position
+
             DatenSatzÄndern()
 
         Catch ex As Exception
@@ -264,10 +268,10 @@ Public Class frmPostengruppe
         If e.KeyChar <> Chr(Windows.Forms.Keys.Return) Then
             Exit Sub
         End If
-        DatenSatzSuchen(SelPostengruppe.Text)
+        If IsNumeric(SelPostengruppe.Text) Then DatenSatzSuchen(SelPostengruppe.Text)
     End Sub
     Private Sub SelPostengruppe_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelPostengruppe.Leave
-        DatenSatzSuchen(SelPostengruppe.Text)
+        If IsNumeric(SelPostengruppe.Text) Then DatenSatzSuchen(SelPostengruppe.Text)
     End Sub
     Private Sub SelPostengruppe_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelPostengruppe.SelectedIndexChanged
         DatenSatzSuchen(SelPostengruppe.Text)
