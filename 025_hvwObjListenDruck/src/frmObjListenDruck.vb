@@ -163,8 +163,8 @@ Public Class frmObjListenDruck
             End If
 
             ' Any exception inside the loop ends it through the outer Catch. Rows added so far
-            ' stay in ÜbergabeTabelle, and WarDruckErfolgreich only checks that the row count is
-            ' not zero.
+            ' are then cleared from ÜbergabeTabelle, so WarDruckErfolgreich finds no rows and
+            ' nothing is printed.
             For Each aktRow As DataRow In ObjData.Rows
                 Dim intObj As Integer = CInt(aktRow.Item("ObjNummer"))
 
@@ -188,8 +188,8 @@ Public Class frmObjListenDruck
                 Application.DoEvents()
 
                 'Abdatum, Bisdatum behandeln
-                dtAbdatum = CDate(aktRow.Item("ObjGueltigAbDatum"))
-                dtBisDatum = CDate(aktRow.Item("ObjGueltigBisDatum"))
+                dtAbdatum = If(IsDBNull(aktRow.Item("ObjGueltigAbDatum")), DateValue("01.01.1992"), CDate(aktRow.Item("ObjGueltigAbDatum")))
+                dtBisDatum = If(IsDBNull(aktRow.Item("ObjGueltigBisDatum")), DateValue("31.12.2099"), CDate(aktRow.Item("ObjGueltigBisDatum")))
                 If IsDate(dtAbdatum) = False Then
                     dtAbdatum = DateValue("01.01.1992")
                 End If
@@ -343,9 +343,9 @@ Public Class frmObjListenDruck
 
                 'Passive
                 If rdPassive.Checked = True Then
-                    ' Passive drops an object only when the month date lies strictly between its
-                    ' start and end dates.
-                    If DateValue(strMoStat) > DateValue(CStr(dtAbdatum)) And DateValue(strMoStat) < DateValue(CStr(dtBisDatum)) Then
+                    ' Passive drops an object when the month date lies within its start and end
+                    ' dates, both ends included.
+                    If DateValue(strMoStat) >= DateValue(CStr(dtAbdatum)) And DateValue(strMoStat) <= DateValue(CStr(dtBisDatum)) Then
                         blnTest = False
                     End If
                 End If
@@ -362,6 +362,7 @@ Public Class frmObjListenDruck
             Next
 
         Catch ex As Exception
+            ÜbergabeTabelle.Rows.Clear()
             err.ProgrammName = "frmObjListenDruck, in TabelleFüllen"
             err.VbStandardFehler(ex)
         End Try
@@ -786,6 +787,7 @@ Public Class frmObjListenDruck
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"

@@ -75,10 +75,13 @@ Public Class ObjektlisteTests
                       "13;Verkauft;;;;12;J;;05;07;;;;0;;;0;0;0;12.23;n/a;n/a;n/a"}, Drucken())
     End Sub
 
-    ' "Aktive" keeps the objects valid in the month status, "Passive" those that are not.
+    ' "Aktive" keeps the objects valid in the month status, "Passive" those that are not. Object 14 starts on the month
+    ' date and has no end date: it is active only.
     <Fact>
     Public Sub Objektliste_AktiveUndPassiveNachDemGueltigkeitszeitraum()
-        Assert.Equal({"12"}, Drucken(Sub(frm) CType(frm.Controls.Find("rdAktive", True)(0), RadioButton).PerformClick()).Select(Function(z) z.Split(";"c)(0)))
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjSammelObjNr, ObjVoranmPeriode, ObjReferat, ObjFaNr, ObjNutzflSchlNr, ObjHvStatusDatum, ObjGueltigAbDatum) " &
+            "VALUES (14, 'Neubau', 0, 1, 5, 7, 0, '2024-03-01 00:00:00', '2024-03-01 00:00:00')")
+        Assert.Equal({"12", "14"}, Drucken(Sub(frm) CType(frm.Controls.Find("rdAktive", True)(0), RadioButton).PerformClick()).Select(Function(z) z.Split(";"c)(0)))
         Assert.Equal({"13"}, Drucken(Sub(frm) CType(frm.Controls.Find("rdPassive", True)(0), RadioButton).PerformClick()).Select(Function(z) z.Split(";"c)(0)))
     End Sub
 End Class
