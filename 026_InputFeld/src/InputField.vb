@@ -85,19 +85,10 @@ Public Overrides Property Text() As String
             If FeldType = EFeldType.Betrag Then
                 If value <> "" Then
                     If KeinTausendPkt = False Then
-                        ' The padding and cutting below assume "N" gives exactly two decimals.
+                        ' "N" with the decimal count groups thousands and keeps that many decimals.
                         ' Example: 1234.5 gives "1.234,50"; with 3 decimals it becomes
-                        ' "1.234,500", and with 0 it becomes "1.234".
-                        value = CDec(value).ToString("N", CultureInfo.CurrentCulture)
-                        If Me.AnzDezimalzahlen > 2 Then
-                            For i As Integer = 3 To AnzDezimalzahlen
-                                value += "0"
-                            Next
-                        ElseIf AnzDezimalzahlen = 1 Then
-                            value = value.Substring(0, value.Length - 1)
-                        ElseIf AnzDezimalzahlen = 0 Then
-                            value = value.Substring(0, value.Length - 3)
-                        End If
+                        ' "1.234,500", and with 0 it has no decimals.
+                        value = CDec(value).ToString("N" & AnzDezimalzahlen, CultureInfo.CurrentCulture)
                     Else
 
                         If AnzDezimalzahlen > 0 Then
@@ -372,7 +363,7 @@ Public Property BearbNummer() As Integer
             If varFeldType = EFeldType.Betrag And KeinMinus = True And KeinTausendPkt = True And _
                 AnzDezimalzahlen = 0 Then
                 'wenn kein Minus, kein Tausendpunkt und keine Dezimalstellen dann nur Integer zulassen
-                e.Handled = Not (Char.IsDigit(e.KeyChar) Or AscW(e.KeyChar) = 8 Or AscW(e.KeyChar) = 113)
+                e.Handled = Not (Char.IsDigit(e.KeyChar) Or AscW(e.KeyChar) = 8)
             End If
         End If
     End Sub
@@ -391,8 +382,8 @@ Public Property BearbNummer() As Integer
 
             If FeldType = EFeldType.Betrag Then
                 ' A non-numeric amount is rolled back, except a lone "+" or "-" typed as the start
-                ' of a number. This check is skipped when KeinMinus is set.
-                If Not IsNumeric(Text) And Text <> Nothing And KeinMinus = False Then
+                ' of a number.
+                If Not IsNumeric(Text) And Text <> Nothing Then
                     If Text.Length = 1 And Text.Equals("+") Or Text.Length = 1 And Text.Equals("-") Then
                         'nur + oder - aber keine Zahl!
                     Else
@@ -653,7 +644,7 @@ Public Property BearbNummer() As Integer
             End If
 
             If InStr(InDatum, ".") > 0 Then
-                iTag = StrReverse(Mid(InDatum, 1, 2))
+                iTag = StrReverse(Mid(InDatum, 1, InStr(InDatum, ".") - 1))
             End If
         End If
         If IsNothing(iTag) Then iTag = "01"
@@ -711,7 +702,7 @@ Public Property BearbNummer() As Integer
             If m.Msg = WM_PASTE Then
                 Dim txt As String
                 Dim clipText As String = Clipboard.GetText()
-                If clipText.Length <= varMaxWert Then
+                If varMaxWert = 0 OrElse clipText.Length <= varMaxWert Then
                     SelectedText = clipText
                     errProvider.SetError(Me, "")
                     Exit Sub

@@ -15,9 +15,11 @@ Public Class InputFeldTests
         feld.AnzDezimalzahlen = 3
         feld.Text = "1234,5"
         Assert.Equal("1.234,500", feld.Text)
+        feld.Text = "1234,5678"
+        Assert.Equal("1.234,568", feld.Text)
         feld.AnzDezimalzahlen = 0
         feld.Text = "1234,5"
-        Assert.Equal("1.234", feld.Text)
+        Assert.Equal("1.235", feld.Text)
     End Sub
 
     <Fact>
