@@ -54,7 +54,7 @@ Partial Public Class TEST_frmKurzfassung_NEU
                 Betrag = HabenBetrag - SollBetrag
                 UstProz = KkDataZeile("KontoAbrUstproz")
                 BkBlockPosDataZeile = KkBlockDataABW.Select("BkBlockPos = " & KkDataZeile("KontoBkBlockPos"))
-                If BkBlockPosDataZeile(0) Is Nothing Then
+                If BkBlockPosDataZeile.Length = 0 Then
                     BlockPosFehlerABW(SollBetrag, HabenBetrag, KkDataZeile("KontoBkBlockPos"), KkDataABW.Rows(KkCounter))
                 Else
                     BlockSchlPos = BkBlockPosDataZeile(0).Item("BkBlockSchlPos")
@@ -213,12 +213,12 @@ ende:
 
     Private Sub RömÜberschrZeile()
         Try
-            Dim DtRow As DataRow
-            DtRow = BkPosData.Select("AbrposBkPos1 = " & BnVar.APos1 & " AND AbrposBkPos2 = 0")(0)
-            If DtRow Is Nothing Then
+            Dim DtRows() As DataRow
+            DtRows = BkPosData.Select("AbrposBkPos1 = " & BnVar.APos1 & " AND AbrposBkPos2 = 0")
+            If DtRows.Length = 0 Then
                 BnVar.RömPos1 = "Römische-Pos nicht gefunden"
             Else
-                BnVar.RömPos1 = DtRow.Item("AbrPosBkPosText")
+                BnVar.RömPos1 = DtRows(0).Item("AbrPosBkPosText")
             End If
 
         Catch ex As Exception
@@ -472,8 +472,8 @@ NächsterSatz:
                     If KkCounter = KkDataABW.Rows.Count Then
                         x = True
                     Else
-                        BnVar.VerglPos2 = Format(.Item("KontoÖNORMAbrPos_ABC"), "000000")
-                        BnVar.VerglPos1Pos2 = .Item("KontoÖNORMAbrPos_I_II_III") & BnVar.VerglPos2
+                        BnVar.VerglPos2 = Format(KkDataABW.Rows(KkCounter).Item("KontoÖNORMAbrPos_ABC"), "000000")
+                        BnVar.VerglPos1Pos2 = KkDataABW.Rows(KkCounter).Item("KontoÖNORMAbrPos_I_II_III") & BnVar.VerglPos2
                     End If
                 End With
             Loop
