@@ -257,16 +257,17 @@ Partial Public Class TEST_frmKurzfassung_NEU
             ' BESTIMMT - Bei einen allgemeinen Konto wird 1 eingefügt, darum immer alle eingeben
 
             ObjAbrPosSelectALLG(ObjNr)
-            ' Any general account with bookings sets the count to 999; with no such rows the
-            ' previous value is left unchanged.
-            If KkDataAllg.Rows.Count > 0 Then
-                ObjVar.AnzKontenAllgAuft = 999
-            End If
 
             ' ObjAbrPosSelectALLG sets this flag when the booking table of the year is missing;
             ' the remaining queries read the same table, so processing stops here.
             If VerarbAbgebrochen = True Then
                 Exit Sub
+            End If
+
+            ' Any general account with bookings sets the count to 999; with no such rows the
+            ' previous value is left unchanged.
+            If KkDataAllg.Rows.Count > 0 Then
+                ObjVar.AnzKontenAllgAuft = 999
             End If
 
             ObjBlockPosSelectALLG(ObjNr)
