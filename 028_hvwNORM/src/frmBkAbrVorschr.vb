@@ -467,6 +467,9 @@ Public Class frmBkAbrVorschr
             Return -1
         Else
             With OpData.Rows(0)
+                If IsDBNull(.Item("ObjHvStatusDatum")) Then
+                    Return -1
+                End If
                 OPDataSelect = .Item("ponr")
                 ObjektMonStatus = .Item("ObjHvStatusDatum")
             End With
