@@ -21,6 +21,11 @@ Partial Public Class frmKurzfassung
             VerarbAbgebrochen = False
 
             ' Abfragen VerarbBuchjahr, Abr.vondatum, Abrbisdatum
+            If Not IsNumeric(inpBkAbrJahr.Text) Then
+                Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Das Abrechnungsjahr ist keine gültige Zahl." & vbNewLine _
+                & "Verarbeitung beendet.", ToolTipIcon.Warning)
+                Exit Sub
+            End If
             If inpBkAbrJahr.Text > 99 Then
             ElseIf inpBkAbrJahr.Text < 31 Then
                 ' Two-digit years are expanded: below 31 becomes 20xx and 31 to 99 becomes 19xx,
@@ -122,7 +127,7 @@ Partial Public Class frmKurzfassung
             Application.DoEvents()
             Try
                 ' An ObjectDisposedException from the designer is ignored. Only ListLabelException
-                ' is caught outside, so other errors, such as an unreadable year or date, leave
+                ' is caught outside, so other errors, such as an unreadable date, leave
                 ' this handler.
                 Info.ListLabel.Design()
             Catch exObj As System.ObjectDisposedException
