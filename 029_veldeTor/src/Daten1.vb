@@ -64,10 +64,9 @@ Partial Public Class frmÜberwAusgabe
         Dim quellen As String
         Dim QuellenDaten As String = ""
 
+        Dim resDatei As System.IO.StreamReader = Nothing
         Try
             TransaktionsWährung = IIf(DatePart("yyyy", VerarbMonStatus) <= 2001, "ATS", "EUR")
-
-            Dim resDatei As System.IO.StreamReader
 
             ' An existing target file is removed first. If it is locked, the run stops before the
             ' source is opened.
@@ -451,6 +450,8 @@ Partial Public Class frmÜberwAusgabe
             ' A caller can read FehlerEingetreten to tell an exception apart from a validation
             ' stop, since both return False.
             FehlerEingetreten = True
+            If resDatei IsNot Nothing Then resDatei.Close()
+            If StrWrt IsNot Nothing Then StrWrt.Close()
             Return False
         End Try
     End Function
