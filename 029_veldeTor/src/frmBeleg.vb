@@ -136,7 +136,7 @@ Public Class frmBeleg
         Try
             ' Doubling the quotes keeps a batch name that contains an apostrophe inside the SQL
             ' string literal.
-            UeData = UeCon.abfrageAusführen("SELECT * FROM Überweisungen  WHERE UeDurchfMerkmal = '" & Replace(AuswahlDurchfMerkmal, "'", "''") & "'")
+            UeData = UeCon.abfrageAusführen("SELECT * FROM Überweisungen  WHERE UeAktivKz = 1 AND UeDurchfMerkmal = '" & Replace(AuswahlDurchfMerkmal, "'", "''") & "'")
             AnzGedruckteBelege = UeData.Rows.Count
         Catch ex As Exception
             err.ProgrammName = "frmBeleg, in UeSelect"
@@ -294,7 +294,9 @@ Public Class frmBeleg
     End Sub
 
     Private Sub Designer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Designer.Click
+        If inDruckVerarbeitung Then Exit Sub
         Try
+            inDruckVerarbeitung = True
             GrundVerarbeitung()
 
             If ÜbergabeTabelle Is Nothing OrElse ÜbergabeTabelle.Rows.Count = 0 Then
