@@ -80,6 +80,7 @@ Public Class frmReaktivieren
             End If
 
             ÜberwAktivieren(ReaktDurchfMerkmal)
+            If AnzReaktivierteÜb < 0 Then Exit Sub
 
             ' The combo is cleared before refilling because cmbBefüllen only appends items.
             UeData = UeCon.abfrageAusführen("SELECT UeDurchfMerkmal FROM Überweisungen WHERE UeAktivKz = 1 GROUP BY UeDurchfMerkmal ORDER BY UeDurchfMerkmal DESC")
@@ -120,6 +121,7 @@ Public Class frmReaktivieren
                                   & " WHERE  UeDurchfMerkmal = '" + SqlDurchfMerkmal + "'")
 
         Catch ex As Exception
+            AnzReaktivierteÜb = -1
             err.ProgrammName = "frmReaktivieren, in ÜberwAktivieren"
             err.VbStandardFehler(ex)
         End Try
