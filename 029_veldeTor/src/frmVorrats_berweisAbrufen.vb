@@ -444,7 +444,7 @@ Public Class frmVorratsÜberweisAbrufen
                 "UeEmpfKreditNr = " & selEmpfKNr & " AND " &
                 "UeEmpfBankltz = " & UvData.Rows(0).Item("UeEmpfBankltz") & " AND " &
                 "UeEmpfBankkonr = " & UvData.Rows(0).Item("UeEmpfBankkonr") & " AND " &
-                "rtrim(UeEmpfBankkonrBez) = '" & Replace(RTrim(UvData.Rows(0).Item("UeEmpfBankkonrBez")), "'", "''") & "'" & " AND " &
+                "rtrim(UeEmpfBankkonrBez) = '" & Replace(RTrim(UvData.Rows(0).Item("UeEmpfBankkonrBez") & ""), "'", "''") & "'" & " AND " &
                 "UeKurztext = '" & Replace(UvData.Rows(0).Item("UeKurztext") & "", "'", "''") & "'" & " AND " &
                 "UeAktivKz = 0" & " AND " &
                 "UeBetrag * 100 = " & CInt(UvData.Rows(0).Item("UeBetrag") * 100)
