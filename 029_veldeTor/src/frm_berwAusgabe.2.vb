@@ -76,13 +76,13 @@ Partial Public Class frmÜberwAusgabe
         Dim MsgSumme As Decimal
         Dim Msg1 As String
         Dim iDatensatz_Vorhanden As Boolean = False
+        Dim Leser As StreamReader = Nothing
 
         Try
             RetVal = CStr(False)
             ' Currency depends only on the processing month: ATS up to and including 2001, EUR
             ' from 2002 on.
             Währung = CStr(IIf(DatePart("yyyy", VerarbMonStatus) <= 2001, "ATS", "EUR"))
-            Dim Leser As StreamReader
             Dim ZeileLesen As Boolean
             Dim Zeile As String
 
@@ -203,7 +203,7 @@ Partial Public Class frmÜberwAusgabe
 
                         ' Type 15 transfers get no RFF segments. Their text and identification
                         ' number go into the FTX+ZV2 segment instead.
-                        If Len(rec1.Text) > 1 And rec1.BelegArt <> "15" Then
+                        If Len(RTrim(rec1.Text)) > 0 And rec1.BelegArt <> "15" Then
                             SeqSegmente = SeqSegmente & "RFF+PQ:" & Sonderzeichenkonvertierung(Mid(RTrim(rec1.Text), 1, 28)) & "'"
                             ' Counts SEQ, MOA and RFF+PQ. Without the reference only SEQ and MOA
                             ' are counted.
@@ -407,6 +407,8 @@ Partial Public Class frmÜberwAusgabe
             RetVal = CStr(True)
 
         Catch ex As Exception
+            If Leser IsNot Nothing Then Leser.Close()
+            If StrWrt IsNot Nothing Then StrWrt.Close()
             err.ProgrammName = "frmÜberwAusgabe, in PayMulKonvertierung"
             err.VbStandardFehler(ex)
             FehlerEingetreten = True
@@ -419,7 +421,7 @@ Partial Public Class frmÜberwAusgabe
 
 #Region "UTFKonvertierung"
     ''' <summary>
-    ''' Puts the release character '?' before '+', ':' and ''', so these characters in free text do
+    ''' Puts the release character '?' before '+', ':', ''' and '?', so these characters in free text do
     ''' not end an element, component or segment.
     ''' </summary>
     Public Function Sonderzeichenkonvertierung(ByVal InputString As String) As String
@@ -436,6 +438,8 @@ Partial Public Class frmÜberwAusgabe
                     Ausgabestring = Ausgabestring & "?:"
                 Case "'"
                     Ausgabestring = Ausgabestring & "?'"
+                Case "?"
+                    Ausgabestring = Ausgabestring & "??"
                 Case Else
                     Ausgabestring = Ausgabestring & B
             End Select
