@@ -342,8 +342,8 @@ Partial Public Class frmÜberwAusgabe
             .Item("KontoNrAbsender") = ez0KtoMiein
             .Item("KontrollNummer") = ez0BestKontrNr
             ' The key is the two numbers joined as text, for example batch 3 and transfer 12 give
-            ' "312". Textzeilen_Ausgeben builds the same key to link its text rows.
-            .Item("BestandLaufend") = BestKontrNr & AnzÜberwJeBestand
+            ' "300012". Textzeilen_Ausgeben builds the same key to link its text rows.
+            .Item("BestandLaufend") = BestKontrNr & Format(AnzÜberwJeBestand, "00000")
         End With
 
         With UeData.Rows(UeRowIndex)
@@ -378,7 +378,7 @@ Partial Public Class frmÜberwAusgabe
         Dim BasisZeile As DataRow
         With UtRow
             BasisZeile = ÜbergabeTabelleTexte.NewRow()
-            BasisZeile.Item("BestandLaufend") = BestKontrNr & AnzÜberwJeBestand
+            BasisZeile.Item("BestandLaufend") = BestKontrNr & Format(AnzÜberwJeBestand, "00000")
             BasisZeile.Item("Text") = "Text " & Format(.Item("UtTextNr"), "00") & ":  " & .Item("UtTextZeile")
 
         End With
