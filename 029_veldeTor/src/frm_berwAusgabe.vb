@@ -421,6 +421,9 @@ Partial Public Class frmÜberwAusgabe
             lblProgress.Text = "Verarbeitung fehlgeschlagen..."
 
         Finally
+            If StrWrt IsNot Nothing Then
+                StrWrt.Close()
+            End If
             inDruckVerarbeitung = False
         End Try
 
