@@ -387,7 +387,7 @@ Public Class frmÜberwBuchen
                 ' the batch key are doubled for the SQL literal.
                 UeData = dbCon.abfrageAusführen _
                     ("SELECT * FROM Überweisungen  " _
-                     & "WHERE UeDurchfMerkmal = '" & Replace(BuchungsDurchfMerkmal, "'", "''") & "' " _
+                     & "WHERE UeAktivKz = 1 AND UeDurchfMerkmal = '" & Replace(BuchungsDurchfMerkmal, "'", "''") & "' " _
                      & "ORDER BY UeZpflBankltz, UeZpflBankkonr, UeNr")
             End Using
 
@@ -417,7 +417,7 @@ Public Class frmÜberwBuchen
                      & " SUM(Int(((UeSktoProz / 100 * UeBetrag) + 0.0051) * 100) / 100) as SktoSumme, " _
                      & " MIN(UeDatum) as MinDatum, MAX(UeDatum) as MaxDatum, COUNT(UeBetrag) as Anzahl " _
                      & " FROM Überweisungen " _
-                     & " WHERE UeDurchfMerkmal = '" & Replace(BuchungsDurchfMerkmal, "'", "''") & "'")
+                     & " WHERE UeAktivKz = 1 AND UeDurchfMerkmal = '" & Replace(BuchungsDurchfMerkmal, "'", "''") & "'")
             End Using
 
             With UeSumData.Rows(0)
@@ -502,7 +502,7 @@ Public Class frmÜberwBuchen
             ' posted until the whole file has been checked without an error or a cancel.
             Do While srdr.Peek() > -1 And Not clsStanbu.FehlerEingetreten And Not clsStanbu.VerarbAbgebrochen
                 strStanBuSatz = srdr.ReadLine()
-                lblProgress.Text = "laufende ÜberweisungsNr:  " & Mid(strStanBuSatz, 256, 12)
+                lblProgress.Text = "laufende ÜberweisungsNr:  " & Mid(strStanBuSatz, 261, 12)
                 Application.DoEvents()
                 clsStanbu.BuchungsGesamtPrüfungen(strStanBuSatz, clsStanbu.VerbuchungsBuchJahr)
                 progBar.PerformStep()
@@ -510,7 +510,7 @@ Public Class frmÜberwBuchen
             Loop
             srdr.Close()
 
-            If clsStanbu.FehlerEingetreten Then FehlerImErstenTeil = True
+            FehlerImErstenTeil = clsStanbu.FehlerEingetreten
             ' Exit Sub inside Try still runs Finally. That closes the clsStanbu databases and
             ' clears inDruckVerarbeitung, so a failed check leaves the form usable.
             If FehlerImErstenTeil Or clsStanbu.VerarbAbgebrochen Then
@@ -531,7 +531,7 @@ Public Class frmÜberwBuchen
             progBar.Value = 0
             Do While srdr.Peek() > -1 And Not clsStanbu.FehlerEingetreten And Not clsStanbu.VerarbAbgebrochen
                 strStanBuSatz = srdr.ReadLine()
-                lblProgress.Text = "laufende ÜberweisungsNr:  " & Mid(strStanBuSatz, 256, 12)
+                lblProgress.Text = "laufende ÜberweisungsNr:  " & Mid(strStanBuSatz, 261, 12)
                 Application.DoEvents()
                 clsStanbu.Echtverbuchen(strStanBuSatz)
                 progBar.PerformStep()
@@ -594,7 +594,8 @@ ende:       cmbBefüllen()
             err.VbStandardFehler(ex)
         Finally
             inDruckVerarbeitung = False
-            cmdOk.Enabled = True
+            cmdOk.Enabled = cmbDurchfMerkmale.Items.Count > 0
+            If StrWtr IsNot Nothing Then StrWtr.Close()
             ' clsStanbu is created before any early exit, so its databases are closed on every
             ' path, including cancellations before posting.
             If Not clsStanbu Is Nothing Then _
@@ -665,16 +666,16 @@ ende:       cmbBefüllen()
             StanBu.StanBuBeleg = Format(BuchBelegNr, "00000")
             ' Amount is net of VAT and stored in cents. Example: UeBetrag 119.00 minus UeUstBetrag
             ' 19.00 gives 100.00, times 100 gives "00000010000".
-            StanBu.StanBuBetr = Format((.Item("UeBetrag") - .Item("UeUstBetrag")) * 100, "00000000000")
-            If Mid(StanBu.StanBuBetr, 1, 1) = 0 Then
+            StanBu.StanBuBetr = Format(Math.Abs(CDec((.Item("UeBetrag") - .Item("UeUstBetrag")) * 100)), "00000000000")
+            If CDec(.Item("UeBetrag") - .Item("UeUstBetrag")) >= 0 Then
                 StanBu.StanBuBetrVorz = "+"
             Else
                 Mid(StanBu.StanBuBetr, 1, 1) = 0
                 StanBu.StanBuBetrVorz = "-"
             End If
             StanBu.StanBuSH = "S"
-            StanBu.StanBuUstBetr = Format((.Item("UeUstBetrag") * 100), "00000000000")
-            If Mid(StanBu.StanBuUstBetr, 1, 1) = 0 Then
+            StanBu.StanBuUstBetr = Format(Math.Abs(CDec(.Item("UeUstBetrag") * 100)), "00000000000")
+            If CDec(.Item("UeUstBetrag")) >= 0 Then
                 StanBu.StanBuUstBetrVorz = "+"
             Else
                 Mid(StanBu.StanBuUstBetr, 1, 1) = 0

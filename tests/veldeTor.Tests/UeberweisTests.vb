@@ -247,6 +247,26 @@ Public Class UeberweisTests
         Assert.Equal(4, File.ReadAllLines(Path.Combine(ordner, "BuJournal DirBu.txt")).SkipWhile(Function(z) Not z.StartsWith("JBuObjNr")).Count)
     End Sub
 
+    ' Only the batch's issued (active) transfers are posted.
+    <Fact>
+    Public Sub Buchen_NurAktiveUeberweisungenDesPakets()
+        Buchungstabelle()
+        Ueberweisung(12, 1, "UE150548.txt")
+        Ueberweisung(6, 0, "UE150548.txt")
+        Buchen()
+        Assert.Equal({"250000|200|S|280000", "280000|1200|H|500000", "500000|1000|S|280000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+    End Sub
+
+    ' A credit note books its negative amounts in full.
+    <Fact>
+    Public Sub Buchen_GutschriftMitNegativemBetrag()
+        Buchungstabelle()
+        Ueberweisung(12, 1, "UE150548.txt")
+        Sql("UPDATE Überweisungen SET UeBetrag = -1200, UeUstBetrag = -200")
+        Buchen()
+        Assert.Equal({"250000|-200|S|280000", "280000|-1200|H|500000", "500000|-1000|S|280000"}, Zeilen("SELECT BuKontoNr, BuBetrag, BuSH, BuGegKontoNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+    End Sub
+
     ' A creditor transfer at 2 %: the discount goes to the discount account of setting 87, less its VAT.
     <Fact>
     Public Sub Buchen_SkontoAufSkontokonto()
