@@ -41,7 +41,7 @@ Partial Public Class frmÜberweis
                 NeueUeberweisung()
                 ' Needs the combo entries from FillUeBuArtCombo and BuchArt as read by AeSelect.
                 cmbUeBuchArt.SelectedIndex = BuchArt 'Wählt die zuletzt verwendete Bu-Art aus
-                DisableComboItems(2) 'Deaktiviert alle Einträge außer dem in BuchArt angegebenen Eintrag
+                DisableComboItems(BuchArt) 'Deaktiviert alle Einträge außer dem in BuchArt angegebenen Eintrag
             Else
                 UeSelect()
                 DataBindingSetzen()
@@ -55,7 +55,7 @@ Partial Public Class frmÜberweis
                             'Prozedur aufrufen um eine neue UE zu erstellen
                             NeueUeberweisung()
                             cmbUeBuchArt.SelectedIndex = BuchArt 'Wählt die zuletzt verwendete Bu-Art aus
-                            DisableComboItems(2) 'Deaktiviert alle Einträge außer dem in BuchArt angegebenen Eintrag
+                            DisableComboItems(BuchArt) 'Deaktiviert alle Einträge außer dem in BuchArt angegebenen Eintrag
                         Else
                             DisableControls(False) 'Aufsformular nicht bedienbar machen
                         End If
