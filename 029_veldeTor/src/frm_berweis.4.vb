@@ -618,6 +618,7 @@ Partial Public Class frmÜberweis
         Catch ex As Exception
             err.ProgrammName = "frmÜberweis, in PflichtFelderFehler"
             err.VbStandardFehler(ex)
+            bFehlerEingetreten = True
             Return True
         Finally
             ' On an error, bNoLeaveEvent and bNoValidateEvent stay set and the number shows coral.
