@@ -203,7 +203,7 @@ Partial Public Class frmÜberweis
             Dim tmpSkontoKonto As String
             Dim tmpKontoArt As String
             'Kanzlei??
-            If inpUeObnr.Text = 0 Then
+            If Trim(inpUeObnr.Text) = "" OrElse inpUeObnr.Text = 0 Then
                 'Kanzlei
                 tmpSkontoKonto = AeSkontoKontoNrKanzl
                 tmpKontoArt = "Kanzlei-SkontoKonto"
@@ -394,7 +394,7 @@ Partial Public Class frmÜberweis
                             Return False
                         End If
                         If KkData.Rows(Rec).Item("KontoTypus") = 1 And inpUeObnr.Text = "0" Then
-                            FehlerInfoAusgeben("Objektnummer fehlt, da Ustkonto " & KkData.Rows(Rec).Item("KontoUstKtoNr").ToString &
+                            FehlerInfoAusgeben("Objektnummer fehlt, da Ustkonto " & UstKtoNr &
                                                " in Sachkonto " & inpUeKtonr.Text & " als Objektkonto definiert ist!")
                             inpUeObnr.Focus()
                             Return False
@@ -457,10 +457,10 @@ Partial Public Class frmÜberweis
             If ParseDecimal(inpUeUstProz.Text) = False Or ParseDecimal(inpUeSktoProz.Text) = False Then
                 Return True
             End If
-            ' CInt rounds before the Select, so "10,4" becomes 10 and is accepted.
+            ' CDec keeps the fraction, so "10,4" matches no allowed rate.
             If CDec(inpUeUstProz.Text) > 0 Or CDec(inpUeSktoProz.Text) = 0 Then
                 'Skonto-Mwst-Satz prüfen. Nur 0,10,20 Prozent sind erlaubt
-                Select Case CInt(inpUeUstProz.Text)
+                Select Case CDec(inpUeUstProz.Text)
                     Case 0, 10, 20
                     Case Else
                         FehlerInfoAusgeben("Ungültiger Ust%: Erlaubt sind 0,10,20 %")
@@ -471,7 +471,7 @@ Partial Public Class frmÜberweis
 
             ' Only for booking type 0: the automatic discount booking needs a VAT rate when a
             ' discount rate is given.
-            If inpUeUstProz.Text = "0" And CDec(inpUeSktoProz.Text) > 0 And cmbUeBuchArt.SelectedIndex = 0 Then
+            If CDec(inpUeUstProz.Text) = 0 And CDec(inpUeSktoProz.Text) > 0 And cmbUeBuchArt.SelectedIndex = 0 Then
                 FehlerInfoAusgeben("Da ein SkontoProzentsatz eingegeben wurde, muß auch " &
                                    "ein UstProzentsatz (für die autom. Skontobuchung) definiert werden.")
                 inpUeSktoProz.Focus()
