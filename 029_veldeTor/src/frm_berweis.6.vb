@@ -533,6 +533,8 @@ Partial Public Class frmÜberweis
             err.ProgrammName = "frmÜberweis, in FillHausBank"
             err.VbStandardFehler(ex)
             bNoTextChangedEvent = False
+        Finally
+            bNoTextChangedEvent = False
         End Try
     End Sub
 
