@@ -579,6 +579,7 @@ Partial Public Class frmÜberweis
             If bNeuSetzen Then
                 If Not ParseDecimal(inpUeRechnugsBetr.Text) Or Not ParseDecimal(inpUeSktoProz.Text) Then
                     bParseFehler = True
+                    Exit Sub
                 Else
                     If CDec(inpUeRechnugsBetr.Text) = 0 Or CDec(inpUeSktoProz.Text) = 0 Then
                         bParseFehler = True
@@ -621,7 +622,7 @@ Partial Public Class frmÜberweis
                 inpUeSktoProz.Text = "0,00"
                 Exit Sub
             Else
-                Math.Round(SktoBetrag, 2)
+                SktoBetrag = Math.Round(SktoBetrag, 2)
                 inpUeBetrag.Text = SktoBetrag.ToString
                 inpUeUstBetrag.Text = MwstNeuRechnen().ToString
             End If
