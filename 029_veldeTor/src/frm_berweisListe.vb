@@ -124,7 +124,8 @@ Public Class frmÜberweisListe
                 lblBankltzTxt.Text = "Alle Banken"
                 lblBankltzTxt.ForeColor = Color.Black
             Else
-                Dim Rows = BlzData.Select("BaBankleitz = " & inpBankltz.Text)
+                Dim BlzNr As Long
+                Dim Rows = If(Long.TryParse(inpBankltz.Text, Globalization.NumberStyles.None, Nothing, BlzNr), BlzData.Select("BaBankleitz = " & inpBankltz.Text), New DataRow() {})
                 If Rows.Count = 0 Then
                     lblBankltzTxt.Text = "Bank nicht gefunden!"
                     lblBankltzTxt.ForeColor = Color.Red
@@ -168,7 +169,7 @@ Public Class frmÜberweisListe
             Info.ListLabel.Variables.Add("MandantName3", MaData.Rows(0)("MandName3"))
             Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)("MandAnschrift"))
             Dim Nation As String = ""
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 Nation = ""
             Else
                 Nation = MaData.Rows(0)("MandNation") & "-"
@@ -225,7 +226,7 @@ Public Class frmÜberweisListe
             Info.ListLabel.Variables.Add("MandantName3", MaData.Rows(0)("MandName3"))
             Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)("MandAnschrift"))
             Dim Nation As String = ""
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 Nation = ""
             Else
                 Nation = MaData.Rows(0)("MandNation") & "-"
@@ -495,7 +496,7 @@ Public Class frmÜberweisListe
            inpBisDatum.Text = "999999" Then inpBisDatum.Text = DateValue("31.12.2099")
 
 
-        If Not IsDate(inpBisDatum.Text) And Not inpVonDatum.Text = 0 Then
+        If Not IsDate(inpBisDatum.Text) AndAlso inpBisDatum.Text <> "0" Then
             FehlerEingetreten = True
             Info.NotifyService.ShowBalloonTip(5000, "Fehler", "das Datum ""bis TT.MM.JJ"" ist ungültig" & Chr(13) & Chr(10) & _
                                               "bitte ein gültiges Datum im Format TT.MM.JJ oder TT.MM.JJJJ eingeben.", ToolTipIcon.Error)
