@@ -36,7 +36,7 @@ Public Class frmÜberweisTexte
             End If
             Me.Left = frmXLocation
             Me.Top = frmYLocation
-            If Not IsOnScreen(Me) Then Me.StartPosition = Windows.Forms.FormStartPosition.CenterScreen
+            If Not IsOnScreen(Me) Then Me.CenterToScreen()
 
             UtData = UtCon.abfrageAusführen("SELECT * FROM " & TabellenName & " WHERE UtUeNr =" & UeNr & " ORDER BY UtTextNr")
 
@@ -93,7 +93,7 @@ Public Class frmÜberweisTexte
                     UoTextTemp = TextTemp(0)
                     If Trim(Me.Controls(InpC).Text) <> Nothing Then
                         With UoTextTemp
-                            .Item("UtTextzeile") = Trim(Me.Controls(InpC).Text)
+                            .Item("UtTextzeile") = RTrim(Me.Controls(InpC).Text)
                         End With
                     Else
                         '"UeTextzeile" Löschen, da vorhanden und Lehr 
