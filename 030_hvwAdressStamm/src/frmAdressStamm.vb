@@ -137,7 +137,7 @@ Public Class frmAdressStamm
             If strAbbruchDurch = String.Empty Then
                 Dim Frage As Integer = MsgBox("Bestätigen Sie diese Meldung mit JA wenn die neue Adresse übernommen werden soll." & vbNewLine & _
                                               "Klicken Sie auf NEIN um OHNE übernehmen fortzufahren." & _
-                                              "Um zur Neuanlage zurückzukehren wählen Sie ABBRECHEN.", vbYesNoCancel + vbCritical + vbQuestion, "Änderungen übernehmen?")
+                                              "Um zur Neuanlage zurückzukehren wählen Sie ABBRECHEN.", vbYesNoCancel + vbQuestion, "Änderungen übernehmen?")
                 ' No removes the row created for the new address again; Cancel keeps the form open
                 ' and returns to the new entry.
                 If Frage = vbNo Then
@@ -250,6 +250,7 @@ Public Class frmAdressStamm
 
             If bEditMode And intEditAdrNr >= 0 Then
                 AdSelectEditMode()
+                If AdData.Rows.Count = 0 Then Exit Sub
                 DataPosition = 0
                 SelADRNr.Enabled = False
             ElseIf bNeuAnlage Then
@@ -355,7 +356,7 @@ Public Class frmAdressStamm
                 ' match button is offered.
                 If Not Trim(strStrasse).ToUpper.Equals(Trim(inpADRStrasse.Text.ToUpper)) Or _
                 Not Trim(strOrt).ToUpper.Equals(Trim(inpADROrt.Text.ToUpper)) Or _
-                Not intPlz = CDbl(inpADRPlz.Text) Then
+                Not intPlz = Val(inpADRPlz.Text) Then
                     inpADRStrasse.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
                     inpADRNation.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
                     inpADRPlz.Enabled = Info.Zugriffsrecht.Adressstamm = Zugriffsrechte.Berechtigung.Vollzugriff
@@ -521,6 +522,7 @@ Public Class frmAdressStamm
                     ' e.g. inpADRStrasse binds to ADRStrasse; every TextBox whose name contains
                     ' "inp" needs a matching column, or Add throws.
                     .DataBindings.Add("Text", AdData, .Name.Substring(3))
+                    RemoveHandler .Leave, AddressOf inp_Leave
                     AddHandler .Leave, AddressOf inp_Leave
                 End If
             End With
@@ -538,6 +540,7 @@ Public Class frmAdressStamm
 
                 If TypeOf ActCtrlTab1 Is TextBox Then
                     .DataBindings.Add("Text", AdData, .Name.Substring(3))
+                    RemoveHandler .Leave, AddressOf inp_Leave
                     AddHandler .Leave, AddressOf inp_Leave
                 End If
             End With
@@ -555,6 +558,7 @@ Public Class frmAdressStamm
 
                 If TypeOf ActCtrlSubBn Is TextBox Then
                     .DataBindings.Add("Text", AdData, .Name.Substring(3))
+                    RemoveHandler .Leave, AddressOf inp_Leave
                     AddHandler .Leave, AddressOf inp_Leave
                 End If
             End With
@@ -645,7 +649,7 @@ Public Class frmAdressStamm
     End Sub
 
     Private Sub SelADRNr_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SelADRNr.KeyPress
-        e.Handled = Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = Chr(8) Or e.KeyChar = Chr(13) Or e.KeyChar = "q"c)
+        e.Handled = Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = Chr(8) Or e.KeyChar = Chr(13))
 
         If e.KeyChar = Chr(13) Then
             DatenSatzSuchen()
@@ -1097,7 +1101,7 @@ Public Class frmAdressStamm
                 ' the date stored for new addresses.
                 If Not IsDBNull(dr("SubBnBezugsDatum")) AndAlso CDate(dr("SubBnBezugsDatum")) > CDate("30.12.1899") Then subBnEinzug = CDate(dr("SubBnBezugsDatum")).ToShortDateString
                 Dim subBnAuszug As String = "n/a"
-                If CDate(dr("SubBnAuszugsDatum")) > CDate("30.12.1899") Then subBnAuszug = CDate(dr("SubBnAuszugsDatum")).ToShortDateString
+                If Not IsDBNull(dr("SubBnAuszugsDatum")) AndAlso CDate(dr("SubBnAuszugsDatum")) > CDate("30.12.1899") Then subBnAuszug = CDate(dr("SubBnAuszugsDatum")).ToShortDateString
                 Dim subBnSaldo As Decimal = GetSubBnSaldo(dr)
                 ' The balance is shown with two decimals and thousands grouping, e.g. 1234.5 as
                 ' 1,234.50 with the separators of the current culture.
@@ -1149,13 +1153,17 @@ Public Class frmAdressStamm
 
             Dim IDPosition As Integer = EineDatansicht.Find(SelADRNr.Text)
 
-            ' An unknown number restores the previous one and searches again, so the previous
-            ' number must exist in AdData.
+            ' An unknown number restores the previous one and searches again; if the previous
+            ' number is gone as well, the current record is shown again.
             If IDPosition < 0 Then
                 hvwMsgBox.Message("Kein Kontakt mit der Nummer " & SelADRNr.Text & " gefunden", 0, "Nicht gefunden")
                 SelADRNr.Focus()
                 SelADRNr.Text = alteADNr
-                DatenSatzSuchen()
+                If EineDatansicht.Find(SelADRNr.Text) >= 0 Then
+                    DatenSatzSuchen()
+                Else
+                    DatenSatzAnzeigen()
+                End If
             Else
                 Me.BindingContext(AdData).Position = IDPosition
                 DataPosition = IDPosition
