@@ -154,7 +154,7 @@ Public Class frmAuswahlNeu
             Else
                 'wurde PLZ eingetragen? => Typ prüfen, sonst Fehlermeldung in OutpLookUp
                 If inpKriterium.Text <> "" Then
-                    If IsNumeric(inpKriterium) Then
+                    If IsNumeric(inpKriterium.Text) Then
                         ' PLZ is converted to a string so that LIKE can match the digits anywhere,
                         ' e.g. 10 finds 1010 and 8100.
                         rowFilter = "Convert(PLZ, System.String) LIKE '*" & FilterWert(inpKriterium.Text) & "*'"
@@ -194,7 +194,7 @@ Public Class frmAuswahlNeu
                 'wurde PLZ eingetragen? => Typ prüfen, sonst Fehlermeldung in OutpLookUp
                 If inpKriterium.Text <> "" Then
 
-                    If IsNumeric(inpKriterium) Then
+                    If IsNumeric(inpKriterium.Text) Then
                         rowFilter = "Convert(PLZ, System.String) LIKE '*" & FilterWert(inpKriterium.Text) & "*'"
                     Else
                         rowFilter = ""
