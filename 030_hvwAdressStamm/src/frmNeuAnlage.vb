@@ -87,6 +87,9 @@ Public Class frmNeuAnlage : Inherits quariRa.hvwStandardForm
                     AdrObj.Stiege = .Item("AdrStiege")
                     AdrObj.Stock = .Item("AdrStock")
                     AdrObj.Block = .Item("AdrBlock")
+                    AdrObj.Strasse = .Item("AdrStrasse")
+                    AdrObj.PLZ = .Item("AdrPlz")
+                    AdrObj.Ort = .Item("AdrOrt")
                 End With
                 AdrData.Rows.Add(ODataRow)
             End If
