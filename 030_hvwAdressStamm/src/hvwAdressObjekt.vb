@@ -160,6 +160,7 @@ Public Class hvwAdressObjekt
         ' the constructor that takes just nf loads it up front.
         If AdressData Is Nothing Or bTableIsSet = False Or renewConnection = True Then
             Call SetAdressTable()
+            If AdressNr >= 0 Then AdressData = GetAdressTable.ErzeugeTable()
         End If
         ' This flag only forces a single reload. It is cleared whether or not a reload happened,
         ' so it must be set again before each call that needs fresh data.
@@ -175,6 +176,7 @@ Public Class hvwAdressObjekt
             ' connections and reloads the whole table once. If the number is still missing after
             ' this one retry, Nothing is returned and every caller shows its error text.
             Call SetAdressTable(False, True)
+            If AdressNr >= 0 Then AdressData = GetAdressTable.ErzeugeTable()
             Adresszeile = AdressData.Select("AdrNummer = " & AdrNr)
             If Adresszeile.Length = 0 Then
                 getAdressRow = Nothing
@@ -203,6 +205,7 @@ Public Class hvwAdressObjekt
         Else
             GetAdressTable.EditiereAdresse(lstNeueAdr, AdrNr)
         End If
+        AddEditAdress = True
 
     End Function
 
@@ -430,10 +433,9 @@ Public Class hvwAdressObjekt
                     ' A slash is added only when the text so far ends in a digit. For example,
                     ' street "Hauptstraße 5" with block "A" gives "Hauptstraße 5 / A /". Each
                     ' later part then follows the trailing "/", so stair "2" and door "3" give
-                    ' "Hauptstraße 5 / A / 2 / Tür: 3". The check reads the last character, so the
-                    ' text before it must not be empty. With no street and a block set,
-                    ' Substring(-1) throws.
-                    If IsNumeric(RTrim(getAnschriftMehrzeilig).Substring(getAnschriftMehrzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    ' "Hauptstraße 5 / A / 2 / Tür: 3". The check reads the last character and is
+                    ' skipped while the text is still empty.
+                    If getAnschriftMehrzeilig.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftMehrzeilig).Substring(getAnschriftMehrzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftMehrzeilig = getAnschriftMehrzeilig & " /"
                     End If
                     getAnschriftMehrzeilig = getAnschriftMehrzeilig & " " & RTrim(.Item("AdrBlock")) & " /"
@@ -441,7 +443,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrStiege")) = False Then
                 If Len(RTrim(.Item("AdrStiege"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftMehrzeilig).Substring(getAnschriftMehrzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftMehrzeilig.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftMehrzeilig).Substring(getAnschriftMehrzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftMehrzeilig = getAnschriftMehrzeilig & " /"
                     End If
                     getAnschriftMehrzeilig = getAnschriftMehrzeilig & " " & RTrim(.Item("AdrStiege")) & " /"
@@ -449,7 +451,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrStock")) = False Then
                 If Len(RTrim(.Item("AdrStock"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftMehrzeilig).Substring(getAnschriftMehrzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftMehrzeilig.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftMehrzeilig).Substring(getAnschriftMehrzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftMehrzeilig = getAnschriftMehrzeilig & " /"
                     End If
                     getAnschriftMehrzeilig = getAnschriftMehrzeilig & " " & RTrim(.Item("AdrStock")) & " /"
@@ -457,7 +459,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrTuerNr")) = False Then
                 If Len(RTrim(.Item("AdrTuerNr"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftMehrzeilig).Substring(getAnschriftMehrzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftMehrzeilig.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftMehrzeilig).Substring(getAnschriftMehrzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftMehrzeilig = getAnschriftMehrzeilig & " /"
                     End If
                     getAnschriftMehrzeilig = getAnschriftMehrzeilig & " Tür: " & RTrim(.Item("AdrTuerNr"))
@@ -556,7 +558,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrBlock")) = False Then
                 If Len(RTrim(.Item("AdrBlock"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftOhnePlzOrt).Substring(getAnschriftOhnePlzOrt.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftOhnePlzOrt.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftOhnePlzOrt).Substring(getAnschriftOhnePlzOrt.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftOhnePlzOrt = getAnschriftOhnePlzOrt & " /"
                     End If
                     getAnschriftOhnePlzOrt = getAnschriftOhnePlzOrt & " " & RTrim(.Item("AdrBlock")) & " /"
@@ -564,7 +566,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrStiege")) = False Then
                 If Len(RTrim(.Item("AdrStiege"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftOhnePlzOrt).Substring(getAnschriftOhnePlzOrt.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftOhnePlzOrt.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftOhnePlzOrt).Substring(getAnschriftOhnePlzOrt.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftOhnePlzOrt = getAnschriftOhnePlzOrt & " /"
                     End If
                     getAnschriftOhnePlzOrt = getAnschriftOhnePlzOrt & " " & RTrim(.Item("AdrStiege")) & " /"
@@ -572,7 +574,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrStock")) = False Then
                 If Len(RTrim(.Item("AdrStock"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftOhnePlzOrt).Substring(getAnschriftOhnePlzOrt.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftOhnePlzOrt.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftOhnePlzOrt).Substring(getAnschriftOhnePlzOrt.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftOhnePlzOrt = getAnschriftOhnePlzOrt & " /"
                     End If
                     getAnschriftOhnePlzOrt = getAnschriftOhnePlzOrt & " " & RTrim(.Item("AdrStock")) & " /"
@@ -580,7 +582,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrTuerNr")) = False Then
                 If Len(RTrim(.Item("AdrTuerNr"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftOhnePlzOrt).Substring(getAnschriftOhnePlzOrt.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftOhnePlzOrt.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftOhnePlzOrt).Substring(getAnschriftOhnePlzOrt.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftOhnePlzOrt = getAnschriftOhnePlzOrt & " /"
                     End If
                     getAnschriftOhnePlzOrt = getAnschriftOhnePlzOrt & " Tür: " & RTrim(.Item("AdrTuerNr"))
@@ -706,7 +708,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrBlock")) = False Then
                 If Len(RTrim(.Item("AdrBlock"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftEinzeilig).Substring(getAnschriftEinzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftEinzeilig.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftEinzeilig).Substring(getAnschriftEinzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftEinzeilig = getAnschriftEinzeilig & " /"
                     End If
                     getAnschriftEinzeilig = getAnschriftEinzeilig & " " & RTrim(.Item("AdrBlock")) & " /"
@@ -714,7 +716,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrStiege")) = False Then
                 If Len(RTrim(.Item("AdrStiege"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftEinzeilig).Substring(getAnschriftEinzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftEinzeilig.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftEinzeilig).Substring(getAnschriftEinzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftEinzeilig = getAnschriftEinzeilig & " /"
                     End If
                     getAnschriftEinzeilig = getAnschriftEinzeilig & " " & RTrim(.Item("AdrStiege")) & " /"
@@ -722,7 +724,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrStock")) = False Then
                 If Len(RTrim(.Item("AdrStock"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftEinzeilig).Substring(getAnschriftEinzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftEinzeilig.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftEinzeilig).Substring(getAnschriftEinzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftEinzeilig = getAnschriftEinzeilig & " /"
                     End If
                     getAnschriftEinzeilig = getAnschriftEinzeilig & " " & RTrim(.Item("AdrStock")) & " /"
@@ -730,7 +732,7 @@ Public Class hvwAdressObjekt
             End If
             If IsDBNull(.Item("AdrTuerNr")) = False Then
                 If Len(RTrim(.Item("AdrTuerNr"))) > 0 Then
-                    If IsNumeric(RTrim(getAnschriftEinzeilig).Substring(getAnschriftEinzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
+                    If getAnschriftEinzeilig.Length > 0 AndAlso IsNumeric(RTrim(getAnschriftEinzeilig).Substring(getAnschriftEinzeilig.Length - 1)) = True Then 'Schau ob die Anschrift mit einer Zahl endet, wenn ja füge "/" an
                         getAnschriftEinzeilig = getAnschriftEinzeilig & " /"
                     End If
                     getAnschriftEinzeilig = getAnschriftEinzeilig & " Tür: " & RTrim(.Item("AdrTuerNr"))

@@ -115,4 +115,14 @@ Public Class AdressStammTests
             Assert.Empty(meldungen)
         End Using
     End Sub
+
+    ' An address without a street but with a block still gives its address lines.
+    <Fact>
+    Public Sub Anschrift_OhneStrasseMitBlock()
+        Sql("INSERT INTO AdressStamm VALUES(9,'Wald', '', '', '', 'A', 3400, 'Klosterneuburg', '', '', '', 'B', '', '', '', '', '', 1, #12/31/2999#, '')")
+        Dim adr As New hvwAdressObjekt(Info)
+        Assert.Equal(" B /" & vbNewLine & "A-3400 Klosterneuburg", adr.getAnschriftMehrzeilig(9))
+        Assert.Equal(" B /, A-3400 Klosterneuburg", adr.getAnschriftEinzeilig(9))
+        Assert.Equal(" B /", adr.getAnschriftOhnePlzOrt(9))
+    End Sub
 End Class
