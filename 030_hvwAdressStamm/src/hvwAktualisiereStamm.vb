@@ -254,6 +254,7 @@ Public Class hvwAktualisiereStamm
     Private Sub SetStructureHeStammDaten(ByVal dtStammRow As DataRow)
 
         mStammDaten = Nothing
+        mStammDaten.StammEndDatum = CDate("30.12.1899")
 
         If Not IsDBNull(dtStammRow.Item("HeName")) Then mStammDaten.StammName = CStr(dtStammRow.Item("HeName"))
         If Not IsDBNull(dtStammRow.Item("HeName2")) Then mStammDaten.StammName2 = CStr(dtStammRow.Item("HeName2"))
@@ -379,6 +380,7 @@ Public Class hvwAktualisiereStamm
                     ' AdressNummer now holds the assigned number, and the caller can read it after
                     ' the call returns.
                     AdressNummer = GetMaxAdrNr()
+                    AdrData = AdrCon.abfrageAusführen("SELECT * FROM AdressStamm WHERE ADRNummer = " & AdressNummer)
 
                     Select Case AdressTyp
                         Case AdressenTyp.BN

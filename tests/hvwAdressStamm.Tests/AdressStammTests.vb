@@ -116,6 +116,17 @@ Public Class AdressStammTests
         End Using
     End Sub
 
+    ' The address update (Hilfsprogramme) for a creditor whose address number is missing in AdressStamm inserts the
+    ' address under the next free number.
+    <Fact>
+    Public Sub Aktualisieren_FehlendeAdresseWirdNeuAngelegt()
+        Sql("INSERT INTO AdDaten (AdNr, AdArtCode, AdrNr, AdName, AdAnschrift, AdPLZ, AdOrt) VALUES (4712, 2, 6, 'Berger', 'Gasse 2', 8010, 'Graz')")
+        Dim akt As New hvwAktualisiereStamm(Info)
+        akt.AktualStammDaten(6, mand.abfrageAusführen("SELECT * FROM AdDaten WHERE AdNr = 4712").Rows(0), hvwAktualisiereStamm.AdressenTyp.Kred)
+        Assert.Equal("Berger|Gasse 2|8010|Graz", String.Join("|", mand.abfrageAusführen("SELECT ADRName, ADRStrasse, ADRPlz, ADROrt FROM AdressStamm WHERE ADRNummer = 8").Rows(0).ItemArray))
+        Assert.Empty(meldungen)
+    End Sub
+
     ' An address without a street but with a block still gives its address lines.
     <Fact>
     Public Sub Anschrift_OhneStrasseMitBlock()
