@@ -148,7 +148,10 @@ Public Class hvwErzeugeArdessData
         Try
             AdressData = AdressCon.abfrageAusführen("SELECT * FROM AdressStamm " &
                                                     "WHERE AdrNummer = " & AdrNr)
-            If AdressData.Rows.Count = 0 Then Return False
+            If AdressData.Rows.Count = 0 Then
+                AdressCon.schließen()
+                Return False
+            End If
             Dim AdrEditValues() As String = FieldValues.Split({Environment.NewLine}, StringSplitOptions.None)
 
 
