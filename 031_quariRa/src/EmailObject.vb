@@ -35,7 +35,8 @@ Public Class EmailObject
             Return "Sehr geehrte Damen und Herren"
         Else
             SetAnredeMitName = funktionen.AnredeBildenAdrNr(zwInfo, AdrNr, True)
-            If funktionen.KeinNameNachAnrede Then
+            KeinNameNachAnrede = funktionen.KeinNameNachAnrede
+            If KeinNameNachAnrede Then
                 Return SetAnredeMitName
             End If
 
