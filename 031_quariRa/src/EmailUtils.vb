@@ -263,11 +263,11 @@ Public NotInheritable Class EmailUtils
             ' placed earlier would hide the specific handlers.
             client.Send(mail)
             Try
-                ' Disposing the attachment releases its file, so the file can be used again after
+                ' Disposing the attachments releases their files, so the files can be used again after
                 ' sending.
-                If attachment IsNot Nothing Then
-                    attachment.Dispose()
-                End If
+                For Each mailAttachment As Attachment In mail.Attachments
+                    mailAttachment.Dispose()
+                Next
                 attachment = Nothing
             Catch ex As Exception
                 MsgBox("Beim Versuch den Zugriff auf den Anhang zu beenden, trat nach dem Senden der Mail folgender Fehler auf: " & ex.Message,
@@ -300,6 +300,11 @@ Public NotInheritable Class EmailUtils
 
             MsgBox("Beim Senden der Email trat ein scherwiegender Fehler auf : " & msg, MsgBoxStyle.Critical, "Email-Fehler")
             status = EmailNotificationStatus.PENDING.ToString()
+        Finally
+            For Each mailAttachment As Attachment In mail.Attachments
+                mailAttachment.Dispose()
+            Next
+            client.Dispose()
         End Try
         Return status
     End Function
@@ -329,9 +334,11 @@ Public NotInheritable Class EmailUtils
         Dim status As String = EmailNotificationStatus.SENT.ToString()
 
         Try
-            ' To is rebuilt from the failed recipients alone. CC and Bcc are left as they are, so
-            ' the retry sends to them again.
+            ' To is rebuilt from the failed recipients alone. CC and Bcc are cleared, so the retry
+            ' does not send to them again.
             mail.To.Clear()
+            mail.CC.Clear()
+            mail.Bcc.Clear()
             Dim builder As New StringBuilder("")
             For Each inner As SmtpFailedRecipientException In ex.InnerExceptions
 
