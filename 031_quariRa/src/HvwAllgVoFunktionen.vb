@@ -344,10 +344,10 @@ Public Class hvwAllgVoFunktionen
 
     Function NeuerVoDatensatz(ByVal ObjNr As Integer, ByVal BeNr As Integer, ByVal PoNr As Integer, ByVal VoPoMwst As Integer, ByVal VoPoBetrag As Decimal, ByVal VoAbDatum As Date, ByVal VoBisDatum As Date) As Boolean
         Try
-            ' VoData is only queried when empty, so a table left by an earlier call is reused. The
+            ' VoData is queried on every call, so a table left by an earlier call is not reused. The
             ' column names below are those of Vorschreibungen, so VoData must hold that table's
             ' columns.
-            If IsNothing(VoData) Then VoData = VoCon.abfrageAusführen("SELECT * FROM Vorschreibungen WHERE VoPoObjNr = " & ObjNr & " AND VoPoBeNr = " & BeNr & " AND VoPoNr = " & PoNr)
+            VoData = VoCon.abfrageAusführen("SELECT * FROM Vorschreibungen WHERE VoPoObjNr = " & ObjNr & " AND VoPoBeNr = " & BeNr & " AND VoPoNr = " & PoNr)
 
             ' Erzeugen und füllen des Datensatzes
             Dim newrow As DataRow
