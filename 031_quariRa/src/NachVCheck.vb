@@ -24,10 +24,8 @@ Public Class NachVCheck
     Dim BS_Con As New hvwDBConNET
     Dim funktionen As New quariRa
     ''' <summary>
-    ''' Set by UpdateVONachV from the start month of each row and kept in the field. When
-    ''' vonMonUebKommend is True, VerbuchenAlt reads it without setting it, so it holds the value
-    ''' left by the last row of the last UpdateVONachV call on this instance. On a new instance it
-    ''' is False.
+    ''' Set by UpdateVONachV and VerbuchenAlt from the start month of each row and kept in the
+    ''' field. On a new instance it is False.
     ''' </summary>
     Dim JahresNV As Boolean
     Public NachVBetragHVW As Decimal
@@ -212,8 +210,9 @@ Public Class NachVCheck
                         End If
 
                         ' Removes the trailing "OR " the loop leaves behind. The filter is joined
-                        ' into the WHERE clause with AND, so at least one posting must have
-                        ' matched.
+                        ' into the WHERE clause with AND, so a row without a matching posting is
+                        ' skipped.
+                        If sqlZusatz = "" Then Continue For
                         sqlZusatz = Mid(sqlZusatz, 1, Len(sqlZusatz) - 3)
 
                         'Betrag
@@ -287,6 +286,13 @@ Public Class NachVCheck
                             ' The old amount is saved before it is overwritten, so the previous
                             ' monthly value stays available.
                             SAP2_Data.Rows(0)("VoPoUeberleitungsBetrag") = Format(SAP2_Data.Rows(0)("VoPoBetrag"), "#,##0.00")
+                            If oMForterAbdie2 Then
+                                If DateAndTime.Month(BzDatum1) <> 1 Then
+                                    MonatGering = DateDiff("M", (BzDatum1), CDate(DateValue("31.12." & VerarbBuchjahr - 1)), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
+                                Else
+                                    MonatGering = 12
+                                End If
+                            End If
                             ' Example: a total of 1200.00 over 9 months gives 133.33 per month.
                             SAP2_Data.Rows(0)("VoPoBetrag") = Format(SAP_Row("VoPoBetrag") / MonatGering, "#,##0.00")
                             SAP2_Data.Rows(0)("VoPoÄndArt") = 61
@@ -331,10 +337,10 @@ Public Class NachVCheck
                             SAP2_NewRow("VoPoMwstProzent") = Format(SAP_Row("VoPoMwstProzent"), "#,##0.00")
                             SAP2_NewRow("VoPoÄndArt") = 61
                             SAP2_NewRow("VoPoAbDatum") = erstTag
-                            ' Without a move-out date, or with one before the new start, the
-                            ' prescription stays open until 31.12.2099. Otherwise it ends at the
-                            ' move-out.
-                            If BnData_hlp.Rows(0)("BnAuszugsDatum") <= DateValue("01.01.1900") Or BnData_hlp.Rows(0)("BnAuszugsDatum") < erstTag Then
+                            ' Without a tenant record or move-out date, or with one before the new
+                            ' start, the prescription stays open until 31.12.2099. Otherwise it
+                            ' ends at the move-out.
+                            If BnData_hlp.Rows.Count = 0 OrElse BnData_hlp.Rows(0)("BnAuszugsDatum") <= DateValue("01.01.1900") OrElse BnData_hlp.Rows(0)("BnAuszugsDatum") < erstTag Then
                                 SAP2_NewRow("VoPoBisDatum") = DateValue("31.12.2099")
                             Else
                                 SAP2_NewRow("VoPoBisDatum") = BnData_hlp.Rows(0)("BnAuszugsDatum")
@@ -424,6 +430,7 @@ Public Class NachVCheck
                             Next
                         End If
 
+                        If sqlZusatz = "" Then Continue For
                         sqlZusatz = Mid(sqlZusatz, 1, Len(sqlZusatz) - 3)
 
                         VorsZwPoBetrag = Format((SAP_Row("VoPoBetrag")), "#,##0.00")
@@ -485,7 +492,7 @@ Public Class NachVCheck
                             End If
 
                             'Update VO 
-                            If DateAndTime.Month(BnDatum1) < DateAndTime.Month(SAPDatum) Then
+                            If DateDiff("M", BnDatum1, SAPDatum) > 0 Then
                                 SAP2_Data.Rows(0)("VoPoBisDatum") = funktionen.dhLastDayinMonth(BnDatum1)
                             Else
                                 SAP2_Data.Rows(0)("VoPoBisDatum") = funktionen.dhLastDayinMonth(SAPDatum)
@@ -499,7 +506,7 @@ Public Class NachVCheck
                             'Fall 4: neue SAPVO gleich Monatsverteilung
                             'Alle Monatssummen VOO j bis Dez Monat (- SAP-Vo) = 0  : VO bis Dez Monatssumme,  SAP-Vo: bisDatum
 
-                            If DateAndTime.Month(BnDatum1) >= DateAndTime.Month(SAPDatum) Then
+                            If DateDiff("M", BnDatum1, SAPDatum) <= 0 Then
                                 'Dez VO rel >  tats Monatssumme oder = 0 SAPVo = Monatssumme abzügl.   VO
                                 SAP2_Data = SAP2_Con.abfrageAusführen("SELECT *  FROM Vorschreibungen " &
                                                                       "WHERE VoPoObjNr = " & SAP_Row("VoPoObjNr") &
@@ -801,6 +808,14 @@ Public Class NachVCheck
 
                     Else
                         'Betrage der einzelnen Buchungszeilen summieren
+                        If vonMonUebKommend Then
+                            JahresNV = (DateAndTime.Month(SAP_Data_Row("VoPoAbDatum")) = 12)
+                            If JahresNV Then
+                                Buchungsjahr = info.Buchungsjahr - 1
+                            Else
+                                Buchungsjahr = info.Buchungsjahr
+                            End If
+                        End If
 
                         If SAP_Data_Row("VoPoMwstProzent") = 10 Then
                             ' Amounts are grossed up by their VAT rate: 10 % × 1.1, 20 % × 1.2,
@@ -1157,9 +1172,10 @@ Public Class NachVCheck
 
                 'PostenData
                 'Abrechnungskonten ermorden
-                ReqQuery = KkCon_hlp2.abfrageAusführen("SELECT * FROM AllgPostenDaten WHERE PoNr = " & SAP_Data.Rows(0)("VoPoNr"))
+                Dim PostenRow As DataRow = SAP_Data.Rows(If(vonMonUebKommend, 0, SAP_RowCounter))
+                ReqQuery = KkCon_hlp2.abfrageAusführen("SELECT * FROM AllgPostenDaten WHERE PoNr = " & PostenRow("VoPoNr"))
 
-                Select Case SAP_Data.Rows(0)("VoPoMwstProzent")
+                Select Case PostenRow("VoPoMwstProzent")
                     Case 10
                         APKontoNr = ReqQuery.Rows(0)("PoÜbEmpfKonto10")
                     Case 20
@@ -1173,12 +1189,13 @@ Public Class NachVCheck
 
             If Not IsDBNull(BnData_hlp.Rows(0)("ObjBuKonto1")) Then
 
-                ' On the direct path ObjBuKonto1 becomes the counter account, and APKontoNr keeps
-                ' the collective account passed by the caller.
+                ' On the direct path ObjBuKonto1 becomes the counter account, and APKontoNr is
+                ' the collective account passed by the caller, or the posting data account.
                 If vonMonUebKommend Then
                     APKontoNr = BnData_hlp.Rows(0)("ObjBuKonto1")
                     SAPBankKto = BnData_hlp.Rows(0)("ObjBuKonto2")
                 Else
+                    If Not PostenDataReq Then APKontoNr = BnSammelkonto
                     SAPBankKto = BnData_hlp.Rows(0)("ObjBuKonto1")
                 End If
 
@@ -1202,8 +1219,8 @@ Public Class NachVCheck
                     End If
 
                     ' The first row's booking was found at the offset in NVIndex(0). If it was -1,
-                    ' SAPObjSumme is also added to the collective booking at -2, once for each row
-                    ' that fell back to -2. The reverse applies when it was -2.
+                    ' SAPObjSumme is also added to the collective booking at -2, once if any row
+                    ' fell back to -2. The reverse applies when it was -2.
                     If NVIndex(0) = -1 Then
                         ' The bound is inclusive. NVIndex has Rows.Count + 1 slots, so index
                         ' NVIndex_Row stays inside the array.
@@ -1219,6 +1236,7 @@ Public Class NachVCheck
                                     KkData_hlp.Rows(0)("BuBetrag") = Format((KkData_hlp.Rows(0)("BuBetrag") + SAPObjSumme), "#,##0.00")
                                     KkCon_hlp.update()
                                 End If
+                                Exit For
                             End If
                         Next
                     ElseIf NVIndex(0) = -2 Then
@@ -1235,6 +1253,7 @@ Public Class NachVCheck
                                     KkData_hlp.Rows(0)("BuBetrag") = Format((KkData_hlp.Rows(0)("BuBetrag") + SAPObjSumme), "#,##0.00")
                                     KkCon_hlp.update()
                                 End If
+                                Exit For
 
                             End If
                         Next
