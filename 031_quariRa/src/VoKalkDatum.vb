@@ -200,10 +200,10 @@ Public Class VoKalkDatum
             ElseIf IsDBNull(objData.Rows(0).Item("ObjGueltigAbDatum")) Then
                 Return vonDatum
             ElseIf objData.Rows(0).Item("ObjGueltigAbDatum") <= vonDatum Then
-                Return vonDatum
+                datVon = vonDatum
+            Else
+                datVon = CDate(objData.Rows(0).Item("ObjGueltigAbDatum"))
             End If
-
-            datVon = CDate(objData.Rows(0).Item("ObjGueltigAbDatum"))
 
             Dim tempDat As Date
             ' When beNr <= 0, tempDat keeps its default Date value (1 January 0001), so the
@@ -279,7 +279,7 @@ Public Class VoKalkDatum
 
             Dim dtrTemp() As DataRow
             ' Only rows of this position count, newest ObjPoAbDatum first, and older ranges of
-            ' the same position are ignored. The function returns the earlier of that date and
+            ' the same position are ignored. The function returns the later of that date and
             ' vonDatum.
             dtrTemp = Me.objEntgPoData.Select("ObjPoNr = " & CStr(poNr), "ObjPoAbDatum DESC")
             If dtrTemp.Length = 0 Then
@@ -288,7 +288,7 @@ Public Class VoKalkDatum
 
             If IsDBNull(dtrTemp(0).Item("ObjPoAbDatum")) Then
                 Return CDate("30.12.1899")
-            ElseIf dtrTemp(0).Item("ObjPoAbDatum") >= vonDatum Then
+            ElseIf dtrTemp(0).Item("ObjPoAbDatum") <= vonDatum Then
                 Return vonDatum
             Else
                 Return CDate(dtrTemp(0).Item("ObjPoAbDatum"))
@@ -338,6 +338,12 @@ Public Class VoKalkDatum
                 End If
             Else
                 If objData.Rows(0).Item("ObjGueltigBisDatum") >= bisDatum Then
+                    ' An earlier policy end lowers the end; a missing policy row (30.12.1899)
+                    ' keeps the requested end, as before.
+                    Dim polBis As Date = SetBisDatumObjPoEntg(objNr, poNr, bisDatum)
+                    If polBis < bisDatum And polBis > CDate("30.12.1899") Then
+                        Return polBis
+                    End If
                     Return bisDatum
                 End If
             End If
@@ -400,8 +406,8 @@ Public Class VoKalkDatum
     End Function
 
     ''' <summary>
-    ''' Each select opens its own connection to Info.HvDbPfadMand. On error only a message is
-    ''' shown and the previously cached table stays in place.
+    ''' Each select opens its own connection to Info.HvDbPfadMand. On error a message is
+    ''' shown; the object and policy tables are cleared, the unit table stays in place.
     ''' </summary>
     Private Sub ObjSelect(objNr As Integer)
         Try
@@ -412,6 +418,7 @@ Public Class VoKalkDatum
                                                       "WHERE ObjNummer = " & CStr(objNr))
             End Using
         Catch ex As Exception
+            Me.objData = Nothing
             MsgBox(ex.Message)
         End Try
     End Sub
@@ -448,6 +455,7 @@ Public Class VoKalkDatum
                                                     " ORDER BY ObjPoNr;")
             End Using
         Catch ex As Exception
+            Me.objEntgPoData = Nothing
             MsgBox(ex.Message)
         End Try
     End Sub

@@ -27,6 +27,15 @@ Public Class RegelnTests
         Assert.Equal(#11/30/2024#, kalk.EndeDatum)
     End Sub
 
+    ' A fee policy of the position that starts and ends inside the object's range narrows both ends.
+    <Fact>
+    Public Sub VoKalkDatum_EngtAufEntgeltpolitikDerPositionEin()
+        mand.abfrageAusführen("INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum) VALUES (12, 6, #6/1/2024#, #9/30/2024#)")
+        Dim kalk As New VoKalkDatum(Info, #1/1/2024#, #10/31/2024#)
+        Assert.True(kalk.KalkulationIstValid(12, 1, 6, False))
+        Assert.Equal({#6/1/2024#, #9/30/2024#}, {kalk.StartDatum, kalk.EndeDatum})
+    End Sub
+
     <Fact>
     Public Sub VoKalkDatum_InaktiveEinheitUndBereichNachObjektendeSindUngueltig()
         Assert.False(New VoKalkDatum(Info, #1/1/2024#, #12/31/2024#).KalkulationIstValid(12, 2, 5, False))
