@@ -142,6 +142,7 @@ Public Class clsListLabelObject
     ''' <remarks>Hier wird das Formular verändert!</remarks>
     Private Sub InitializePrintDialogForPrintPreview()
         ' 26.03.09: clsHVWUserFunktionen ausgetauscht!
+        If Not IsNothing(Me.hvwPrinter) Then Me.hvwPrinter.Dispose()
         Me.hvwPrinter = New hvwPrintDialog()
         Me.hvwPrinter.bNurSammelPDF = False
         Me.hvwPrinter.intArt = 3   'Finanzamsbestätigung
