@@ -175,9 +175,6 @@ Partial Public Class clsStanBu
                 If JournalArt = 75 Then .Item("BuArt") = 1 Else .Item("BuArt") = PrüfBuArt
                 .Item("BuHerkunft") = JournalArt
                 .Item("BuKorrKz") = " "
-                ' Overwrites the Now() value set by InitBUNeu, so general ledger rows written
-                ' here carry the fixed text 30.12.1899 as timestamp, not the posting time.
-                .Item("Zeitstempel") = CStr("30.12.1899")
             End With
             BuData.Rows.Add(BU)
             Call BuCon.Update()
