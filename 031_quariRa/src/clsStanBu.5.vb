@@ -472,7 +472,7 @@ Partial Public Class clsStanBu
             ZwErgoLen = Len(strOutPut)
             ZwErgo = Mid(ZwString, 1, 7)
 
-            ZwErgo = ZwErgoLen
+            ZwErgo = Trim(ZwString)
             B = A
             A = InStr(B + 1, BuchungsInputSatz, Sep) 'old lohn konto typus (1 = BWG object !)
             B = A
