@@ -232,11 +232,11 @@ Partial Public Class clsStanBu
             ' both at zero, and the branch below then writes a zero credit (H) amount.
             Select Case HvCode
                 Case 1
-                    HvBetr = Betrag & BAr
+                    HvBetr = Betrag
                     RvBetr = "00000000000"
                 Case 2
                     HvBetr = "00000000000"
-                    RvBetr = Betrag & BAr
+                    RvBetr = Betrag
                 Case Else
                     HvBetr = "00000000000"
                     RvBetr = "00000000000"
@@ -492,8 +492,9 @@ Partial Public Class clsStanBu
 
             'Kontobuchung zum Gegen-Konto
             BuchungsInputSatz = SollKtoSatz
-            ' FehlerEingetreten is reset here, so after this method it reflects only the check of
-            ' the counter booking.
+            ' FehlerEingetreten is reset here; the result of the main booking is kept and combined
+            ' with the check of the counter booking.
+            Dim HauptBuchungFehler As Boolean = FehlerEingetreten
             FehlerEingetreten = False
             '
             If SlohnBuchen = True Then
@@ -501,7 +502,7 @@ Partial Public Class clsStanBu
 
             Else
                 'Gesamtprüfungen aller Buchungsvarianten; alte Hv 3000 Buchungslogik
-                FehlerEingetreten = Not BuchungsGesamtPrüfungen(SollKtoSatz, 0)
+                FehlerEingetreten = HauptBuchungFehler Or Not BuchungsGesamtPrüfungen(SollKtoSatz, 0)
 
                 Call DateiNummerOutputfile1.WriteLine(SollKtoSatz & "  ")
             End If
