@@ -114,21 +114,21 @@ Partial Public Class clsStanBu
 
                     Fehler = False
                     If PrüfKontoTypus = 1 Then
-                        ' Relies on OoData as loaded by OOSelectKonto above for this object
-                        ' number. A blank or all-zero ObjBuKonto5 counts as undefined.
-                        With OoData.Rows(0)
-                            If .Item("ObjBuKonto5") = Nothing Or .Item("ObjBuKonto5") = "0000" Or .Item("ObjBuKonto5") = "00000" Or .Item("ObjBuKonto5") = "000000" Then
-                                FehlerMeldung("Objektnr: " & PrüfBuObnr & vbNewLine &
-                                              "Kreditoren-Nr: " & PrüfBuKoNr1 & vbNewLine &
-                                              "Objekt-KreditorenSammelkonto ist nicht definiert")
-                                If VerarbAbgebrochen Then
-                                    BuchungsGesamtPrüfungen = False
-                                    Exit Function
-                                End If
-                            Else
-                                KreditorenSammelKontoNr = .Item("ObjBuKonto5")
+                        ' Loads OoData for this object number. A blank or all-zero ObjBuKonto5,
+                        ' or an object that cannot be loaded, counts as undefined.
+                        If PrüfBuObnr > 0 Then OOSelectKonto() Else Fehler = True
+                        Dim ObjBuKonto5 As Object = If(Fehler OrElse OoData.Rows.Count = 0, DBNull.Value, OoData.Rows(0).Item("ObjBuKonto5"))
+                        If IsDBNull(ObjBuKonto5) OrElse (ObjBuKonto5 = Nothing Or ObjBuKonto5 = "0000" Or ObjBuKonto5 = "00000" Or ObjBuKonto5 = "000000") Then
+                            FehlerMeldung("Objektnr: " & PrüfBuObnr & vbNewLine &
+                                          "Kreditoren-Nr: " & PrüfBuKoNr1 & vbNewLine &
+                                          "Objekt-KreditorenSammelkonto ist nicht definiert")
+                            If VerarbAbgebrochen Then
+                                BuchungsGesamtPrüfungen = False
+                                Exit Function
                             End If
-                        End With
+                        Else
+                            KreditorenSammelKontoNr = ObjBuKonto5
+                        End If
                     Else
                         ' Non-object creditors fall back to the firm-wide collective account.
                         ' "0000" is treated as not defined.
@@ -163,9 +163,11 @@ Partial Public Class clsStanBu
                         End With
                     End If
 
-                ' Type "7 " skips the account lookup. PrüfKontoUstKtoNr and PrüfKontoTypus are not
-                ' set on this path.
+                ' Type "7 " skips the account lookup. PrüfKontoUstKtoNr and PrüfKontoTypus are
+                ' cleared on this path.
                 Case "7 "
+                    PrüfKontoUstKtoNr = Nothing
+                    PrüfKontoTypus = 0
                 Case Else
                     PrüfBuKoNr1 = Mid(BuchungsInputSatz, 6, 6)
 
@@ -360,10 +362,12 @@ Partial Public Class clsStanBu
 
             End If
 
+            Fehler = False
             If IsNumeric(Mid(BuchungsInputSatz, 48, 2)) Then
                 PrüfBuUstProz = CDec(Mid(BuchungsInputSatz, 48, 2))
             Else
                 Fehler = True
+                PrüfBuUstProz = 0
             End If
             If Fehler Then
                 FehlerMeldung("Nicht numerischer Wert in UstProzent")
@@ -595,7 +599,12 @@ Partial Public Class clsStanBu
 
             '***** BS : BestandnehmerSaldo fortschreiben
             SelectObNr = PrüfBuObnr.ToString()
+            Dim BsFehlerVorher As Boolean = Fehler : Fehler = False
             BsSelect(SelectObNr, SelectBeNr, SelectBnNr)
+            If Fehler Then
+                Exit Sub
+            End If
+            Fehler = BsFehlerVorher
             If BsExistent Then
 
 
