@@ -136,6 +136,7 @@ Partial Public Class clsStanBu
             ' collective entry.
             SammelbuBetr = 0
             Sach_Debitoren_Gleichteil(BuchungsInputSatz)
+            SelectObNr = CStr(PrüfBuObnr)
             Dim SelectHeNr As String
             ' Drops the first two characters of the account number. This throws if the account
             ' number is shorter than two characters.
@@ -167,7 +168,7 @@ Partial Public Class clsStanBu
                     Dim zeile As DataRow = .NewRow
                     With zeile
                         .Item("HsObjNr") = SelectObNr
-                        .Item("HsKontoNr") = SelectHeNr
+                        .Item("HsHeNr") = SelectHeNr
                         .Item("HsBuNr") = 1
                         NeueBuNr = 1
                     End With
@@ -189,7 +190,7 @@ Partial Public Class clsStanBu
                 Call InitHB(zeile)
                 With zeile
                     .Item("HbObjNr") = SelectObNr
-                    .Item("HbKontoNr") = SelectHeNr
+                    .Item("HbHeNr") = SelectHeNr
                     .Item("HbDatum") = PrüfBuDatum
                     .Item("HbBelegNr") = PrüfBuBeleg
                     .Item("HbRechNr") = PrüfBuRechNr
@@ -412,6 +413,7 @@ Partial Public Class clsStanBu
         Catch Exc As Exception
             err.ProgrammName = "clsStanBu, in SaveAndGetObjSaldenNr"
             err.VbStandardFehler(Exc)
+            Fehler = True
         End Try
     End Sub
 
