@@ -245,7 +245,7 @@ Partial Public Class clsStanBu
         Else
             ' After a conversion, later processing reads the converted file instead of the
             ' original.
-            BuInpFileName = NeuerName
+            If NeuerName <> "" Then BuInpFileName = NeuerName
             Return True
         End If
     End Function
