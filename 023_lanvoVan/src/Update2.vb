@@ -65,6 +65,8 @@ FehlerBehandlung:
                 ' For other errors, ProgrammName was set just before, so the report names this
                 ' step.
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 

@@ -146,6 +146,8 @@ L0:
             Case 3380 : Resume Next
             Case 3010 : Resume Next
             Case Else : err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 End Class

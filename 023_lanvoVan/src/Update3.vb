@@ -44,6 +44,8 @@ FehlerBehandlung:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 

@@ -52,6 +52,8 @@ ErrorHandler:
                     Resume Next
                 Case Else
                     .VbStandardFehler()
+                    DBMand.schließen()
+                    DBAllg.schließen()
             End Select
         End With
     End Sub

@@ -63,6 +63,8 @@ Err_:
                 Resume Next
             Case Else
                 err.VbStandardFehler()
+                DBMand.schließen()
+                DBAllg.schließen()
         End Select
     End Sub
 
