@@ -118,7 +118,7 @@ Partial Public Class frmBeiblatt
             ' The nation prefix is added only when the value is neither null nor empty. For
             ' example, "A" with postal code "1010" gives "A-1010" followed by the town.
             If Not IsDBNull(MaData.Rows(0).Item("MandNation")) Then
-                If MaData.Rows(0).Item("MandNation") = "" Or IsDBNull(MaData.Rows(0).Item("MandNation")) Then
+                If IsDBNull(MaData.Rows(0).Item("MandNation")) OrElse MaData.Rows(0).Item("MandNation") = "" Then
                     Nat = ""
                 Else
                     Nat = MaData.Rows(0).Item("MandNation") & "-"
