@@ -768,8 +768,8 @@ Public Class frmNamensliste
 
                 'Anschrift
                 Dim MandAnschrift As String = ""
-                If MaData.Rows(0)("MandNation") = "" Or
-                    IsDBNull(MaData.Rows(0)("MandNation")) Then
+                If IsDBNull(MaData.Rows(0)("MandNation")) OrElse
+                    MaData.Rows(0)("MandNation") = "" Then
                     MandAnschrift = ""
                 Else
                     MandAnschrift = MaData.Rows(0)("MandNation") & "-"
@@ -970,8 +970,8 @@ Public Class frmNamensliste
                 Dim MandAnschrift As String = ""
                 ' A country prefix with a dash goes before Plz and Ort, e.g. "D" gives "D-12345
                 ' Ort". An empty country gives only Plz and Ort.
-                If MaData.Rows(0)("MandNation") = "" Or
-                    IsDBNull(MaData.Rows(0)("MandNation")) Then
+                If IsDBNull(MaData.Rows(0)("MandNation")) OrElse
+                    MaData.Rows(0)("MandNation") = "" Then
                     MandAnschrift = ""
                 Else
                     MandAnschrift = MaData.Rows(0)("MandNation") & "-"
@@ -1174,8 +1174,8 @@ Public Class frmNamensliste
 
                 'Anschrift
                 Dim MandAnschrift As String = ""
-                If MaData.Rows(0)("MandNation") = "" Or
-                    IsDBNull(MaData.Rows(0)("MandNation")) Then
+                If IsDBNull(MaData.Rows(0)("MandNation")) OrElse
+                    MaData.Rows(0)("MandNation") = "" Then
                     MandAnschrift = ""
                 Else
                     MandAnschrift = MaData.Rows(0)("MandNation") & "-"
