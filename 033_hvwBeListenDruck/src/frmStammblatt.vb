@@ -1616,7 +1616,7 @@ Weiter:
         Dim strMandNation As String
         ' A country prefix is added only when MandNation has text. For example, MandNation "X",
         ' MandPlz "1234" and MandOrt "Y" give "X-1234 Y"; without a nation the result is "1234 Y".
-        If MaData.Rows(0).Item("MandNation") = "" Or IsDBNull(MaData.Rows(0).Item("MandNation")) Then
+        If IsDBNull(MaData.Rows(0).Item("MandNation")) OrElse MaData.Rows(0).Item("MandNation") = "" Then
             strMandNation = ""
         Else
             strMandNation = MaData.Rows(0).Item("MandNation") & "-"
@@ -1706,7 +1706,7 @@ Weiter:
             Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)!MandAnschrift)
 
             Dim strMandNation As String
-            If MaData.Rows(0).Item("MandNation") = "" Or IsDBNull(MaData.Rows(0).Item("MandNation")) Then
+            If IsDBNull(MaData.Rows(0).Item("MandNation")) OrElse MaData.Rows(0).Item("MandNation") = "" Then
                 strMandNation = ""
             Else
                 strMandNation = MaData.Rows(0).Item("MandNation") & "-"
