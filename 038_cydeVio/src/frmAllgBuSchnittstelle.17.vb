@@ -446,7 +446,7 @@ Partial Public Class frmAllgBuSchnittstelle
             Dim z As String = ""
             ' The country code is written with a hyphen before the postcode, for example "X-12345
             ' Town"; without a code only the postcode and town are printed.
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 z = ""
             Else
                 z = MaData.Rows(0)("MandNation") & "-"
