@@ -184,7 +184,7 @@ Partial Public Class frmAllgBuSchnittstelle
             sTemp = ""
             ' An empty or null nation gives no prefix. Otherwise nation "D", Plz 12345 and Ort
             ' "Musterstadt" become "D-12345 Musterstadt".
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 sTemp = ""
             Else
                 sTemp = MaData.Rows(0)("MandNation") & "-"
