@@ -119,7 +119,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
 				' The nation code becomes a prefix with a hyphen. For example, "D" with "12345
 				' Berlin" gives "D-12345 Berlin".
-				If MaData.Rows(0).Item("MandNation") = "" Or IsDBNull(MaData.Rows(0).Item("MandNation")) Then
+				If IsDBNull(MaData.Rows(0).Item("MandNation")) OrElse MaData.Rows(0).Item("MandNation") = "" Then
 					tmpstr = ""
 				Else
 					tmpstr = MaData.Rows(0).Item("MandNation") & "-"
@@ -220,7 +220,7 @@ Partial Public Class frmAllgBuSchnittstelle
 				Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0).Item("MandAnschrift"))
 				Dim tmpstr As String = ""
 
-				If MaData.Rows(0).Item("MandNation") = "" Or IsDBNull(MaData.Rows(0).Item("MandNation")) Then
+				If IsDBNull(MaData.Rows(0).Item("MandNation")) OrElse MaData.Rows(0).Item("MandNation") = "" Then
 					tmpstr = ""
 				Else
 					tmpstr = MaData.Rows(0).Item("MandNation") & "-"
