@@ -100,7 +100,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
                 Dim s As String = ""
 
-                If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+                If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                     s = ""
                 Else
                     ' The nation becomes a prefix for postcode and town, e.g. "D", "12345" and
@@ -165,7 +165,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
                     Dim s As String = ""
 
-                    If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+                    If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                         s = ""
                     Else
                         s = MaData.Rows(0)("MandNation") & "-"
