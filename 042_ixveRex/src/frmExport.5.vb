@@ -296,7 +296,7 @@ Partial Public Class frmExport
             Dim mandNation As String = ""
             ' MaData must hold at least one row. A nation code becomes a prefix joined with a
             ' hyphen before the postcode, as in A-1010 followed by the town.
-            If MaData.Rows(0).Item("MandNation") = "" Or IsDBNull(MaData.Rows(0).Item("MandNation")) Then
+            If IsDBNull(MaData.Rows(0).Item("MandNation")) OrElse MaData.Rows(0).Item("MandNation") = "" Then
                 mandNation = ""
             Else
                 mandNation = MaData.Rows(0).Item("MandNation") & "-"
