@@ -1138,7 +1138,7 @@ Public Class frmHKSchnittstelleExport
             Info.ListLabel.Variables.Add("MandantName3", MaData.Rows(0)("MandName3"))
             Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)("MandAnschrift"))
             Dim MandNation As String = ""
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 MandNation = ""
             Else
                 MandNation = MaData.Rows(0)("MandNation") & "-"
