@@ -949,7 +949,7 @@ Public Class frmHKSchnittstelleImport
                 Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)("MandAnschrift"))
                 Dim varNationPlusBinderStrich As String = ""
 
-                If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+                If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                     varNationPlusBinderStrich = ""
                 Else
                     varNationPlusBinderStrich = MaData.Rows(0)("MandNation") & "-"
