@@ -486,7 +486,7 @@ Public Class frmSachkonten
         Info.ListLabel.Variables.Add("MandantName3", MaData.Rows(0)("MandName3"))
         Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)("MandAnschrift"))
         Dim land As String = ""
-        If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+        If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
             land = ""
         Else
             land = MaData.Rows(0)("MandNation") & "-"
@@ -674,7 +674,7 @@ Public Class frmSachkonten
             Info.ListLabel.Variables.Add("MandantName3", MaData.Rows(0)("MandName3"))
             Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)("MandAnschrift"))
             Dim land As String = ""
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 land = ""
             Else
                 land = MaData.Rows(0)("MandNation") & "-"
