@@ -734,7 +734,7 @@ Public Class FakturaLieferschDruck
             Dim Nation As String = ""
             ' A non-empty nation code is put in front of the postcode and town, joined by a
             ' hyphen.
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 Nation = ""
             Else
                 Nation = MaData.Rows(0)("MandNation") & "-"
