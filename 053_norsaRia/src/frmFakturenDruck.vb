@@ -790,7 +790,7 @@ Public Class frmFakturenDruck
                 Dim nation As String = ""
                 ' The nation code becomes a prefix of the postcode: "XX" with 1234 and "Ort" gives
                 ' "XX-1234 Ort". Without a code, only postcode and place remain.
-                If MaData.Rows(0).Item("MandNation") = "" Or IsDBNull(MaData.Rows(0).Item("MandNation")) Then
+                If IsDBNull(MaData.Rows(0).Item("MandNation")) OrElse MaData.Rows(0).Item("MandNation") = "" Then
                     nation = ""
                 Else
                     nation = MaData.Rows(0).Item("MandNation") & "-"
@@ -927,7 +927,7 @@ Public Class frmFakturenDruck
                 .Variables.Add("MandantName3", MaData.Rows(0).Item("MandName3"))
                 .Variables.Add("MandantAnschrift", MaData.Rows(0).Item("MandAnschrift"))
                 Dim nation As String = ""
-                If MaData.Rows(0).Item("MandNation") = "" Or IsDBNull(MaData.Rows(0).Item("MandNation")) Then
+                If IsDBNull(MaData.Rows(0).Item("MandNation")) OrElse MaData.Rows(0).Item("MandNation") = "" Then
                     nation = ""
                 Else
                     nation = MaData.Rows(0).Item("MandNation") & "-"
