@@ -964,7 +964,7 @@ Public Class frmBilanz
 
             Info.ListLabel.Variables.Add("MandantAnschrift", MandData.Rows(0).Item("MandAnschrift"))
             Dim str As String = ""
-            If MandData.Rows(0).Item("MandNation") = "" Or IsDBNull(MandData.Rows(0).Item("MandNation")) Then
+            If IsDBNull(MandData.Rows(0).Item("MandNation")) OrElse MandData.Rows(0).Item("MandNation") = "" Then
                 str = ""
             Else
                 str = MandData.Rows(0).Item("MandNation") & "-"
