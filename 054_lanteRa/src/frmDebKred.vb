@@ -687,7 +687,7 @@ Public Class frmDebKred
             Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)("MandAnschrift"))
             tmpStr = ""
             ' A non-empty nation code is put in front of the postcode with a hyphen.
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 tmpStr = ""
             Else
                 tmpStr = MaData.Rows(0)("MandNation") & "-"
@@ -764,7 +764,7 @@ Public Class frmDebKred
             Info.ListLabel.Variables.Add("MandantName3", MaData.Rows(0)("MandName3"))
             Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)("MandAnschrift"))
             tmpStr = ""
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 tmpStr = ""
             Else
                 tmpStr = MaData.Rows(0)("MandNation") & "-"
