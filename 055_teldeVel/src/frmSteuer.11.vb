@@ -327,7 +327,7 @@ Partial Public Class frmSteuer
             Info.ListLabel.Variables.Add("MandantAnschrift", MaData.Rows(0)("MandAnschrift"))
             Dim MandantenNationFPlz As String = ""
 
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 MandantenNationFPlz = ""
             Else
                 MandantenNationFPlz = MaData.Rows(0)("MandNation") & "-"
