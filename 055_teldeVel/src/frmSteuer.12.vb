@@ -424,7 +424,7 @@ Partial Public Class frmSteuer
             Dim ZusMandAnschrift As String = ""
             ' A country code, when present, is put in front of the postcode with a hyphen, e.g.
             ' "D" gives "D-" followed by postcode and town.
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 ZusMandAnschrift = ""
             Else
                 ZusMandAnschrift = MaData.Rows(0)("MandNation") & "-"
