@@ -209,7 +209,7 @@ Public Class frmBuchungÜberleiten
             Dim nnation As String = ""
             ' Without a nation code the line is plain postcode and town; with code "X", postcode
             ' "1234" and town "Y" it becomes "X-1234 Y".
-            If dt.Rows(0).Item("MandNation") = "" Or IsDBNull(dt.Rows(0).Item("MandNation")) Then
+            If IsDBNull(dt.Rows(0).Item("MandNation")) OrElse dt.Rows(0).Item("MandNation") = "" Then
                 nnation = ""
             Else
                 nnation = dt.Rows(0).Item("MandNation") & "-"
