@@ -153,7 +153,7 @@ Partial Public Class frmZinsliste
             Dim sNation As String = ""
             ' With MandNation "D", MandPlz "12345" and MandOrt "Stadt", MandantZusatzAnschrift
             ' becomes "D-12345 Stadt". An empty nation drops both the prefix and the dash.
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then sNation = "" Else sNation = MaData.Rows(0)("MandNation") & "-"
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then sNation = "" Else sNation = MaData.Rows(0)("MandNation") & "-"
             With Info.ListLabel.Variables
                 .Add("MandantZusatzAnschrift", sNation & MaData.Rows(0)("MandPlz") & " " & MaData.Rows(0)("MandOrt"))
             End With
