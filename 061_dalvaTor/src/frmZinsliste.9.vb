@@ -149,7 +149,7 @@ Partial Public Class frmZinsliste
             Info.ListLabel.Variables.Add("AnzahlLeerstehungen", AnzahlLeerstehungen)
             Info.ListLabel.Variables.Add("DruckNachAdrNr", (BeAuswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.Bnr))
             Dim MandantZusatzInfo As String = ""
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 MandantZusatzInfo = ""
             Else
                 ' Builds a prefix for the postal code. Example: nation "A", postal code "1010",
