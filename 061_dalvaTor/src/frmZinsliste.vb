@@ -235,7 +235,7 @@ Partial Public Class frmZinsliste
             Dim strNationMandant As String = ""
             ' A blank or null nation gives no prefix; otherwise the nation and a dash go before
             ' postcode and town, e.g. nation "X" gives "X-" then postcode, space, town.
-            If MaData.Rows(0)("MandNation") = "" Or IsDBNull(MaData.Rows(0)("MandNation")) Then
+            If IsDBNull(MaData.Rows(0)("MandNation")) OrElse MaData.Rows(0)("MandNation") = "" Then
                 strNationMandant = ""
             Else
                 strNationMandant = MaData.Rows(0)("MandNation") & "-"
