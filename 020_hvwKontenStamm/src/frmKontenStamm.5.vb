@@ -31,10 +31,11 @@ Partial Public Class frmKontenStamm
         If Trim(inpKontoSbkGuvKontoNr.Text) = "" Then
             lblSbkGuvKontoNrBezeich.Text = ""
         ElseIf IsNumeric(inpKontoSbkGuvKontoNr.Text) = True Then
+            lblSbkGuvKontoNrBezeich.Text = ""
             UstKontoPruefen(inpKontoSbkGuvKontoNr.Text, lblSbkGuvKontoNrBezeich)
-            ' An empty UstKntoData after the lookup is taken to mean the number is not in the
-            ' account list, and focus is sent back to the field.
-            If UstKntoData.Rows.Count() = 0 Then
+            ' The lookup's "ungültige UstKontoNr" label means the number is not in the account
+            ' list, and focus is sent back to the field.
+            If lblSbkGuvKontoNrBezeich.Text = "ungültige UstKontoNr" Then
                 MsgBox("KontoSbkGuv-KontoNummer ist nicht im Kontenstamm enthalten")
                 inpKontoSbkGuvKontoNr.Focus()
             Else
@@ -73,10 +74,11 @@ Partial Public Class frmKontenStamm
         If Trim(inpKontoEbkKontoNr.Text) = "" Then
             lblEbkKontoNrBezeich.Text = ""
         ElseIf IsNumeric(inpKontoEbkKontoNr.Text) = True Then
+            lblEbkKontoNrBezeich.Text = ""
             UstKontoPruefen(inpKontoEbkKontoNr.Text, lblEbkKontoNrBezeich)
-            ' An empty UstKntoData after the lookup is taken to mean the number is not in the
-            ' account list, and focus is sent back to the field.
-            If UstKntoData.Rows.Count() = 0 Then
+            ' The lookup's "ungültige UstKontoNr" label means the number is not in the account
+            ' list, and focus is sent back to the field.
+            If lblEbkKontoNrBezeich.Text = "ungültige UstKontoNr" Then
                 MsgBox("KontoEbk-KontoNummer ist nicht im Kontenstamm enthalten")
                 inpKontoEbkKontoNr.Focus()
             Else
