@@ -208,6 +208,7 @@ Public Class frmRatenbriefTexte
         If e.KeyChar = ChrW(13) Then
             CheckAndNavigate()
         ElseIf e.KeyChar = "q"c Then
+            e.Handled = True
             AuswahlHilfe()
         End If
     End Sub

@@ -261,6 +261,7 @@ Public Class frmZusatzTexte
 
         ElseIf e.KeyChar = "q" Then
             'für Auswahlhilfe
+            e.Handled = True
             AuswahlHilfe()
         End If
 
