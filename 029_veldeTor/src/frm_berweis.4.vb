@@ -441,12 +441,12 @@ Partial Public Class frmÜberweis
             Dim UeNrL As Decimal = 0
             If bSicherheitsFrage = True Then
                 If bVorrÜberw = True Then
-                    If MsgBox("Wollen Sie die angezeigte Überweisung mit der Nummer " & lblVorratsÜberwNr.Text & " wirklich löschen?", vbYesNo + vbCritical + vbQuestion, "Überweisung löschen?") = vbNo Then
+                    If MsgBox("Wollen Sie die angezeigte Überweisung mit der Nummer " & lblVorratsÜberwNr.Text & " wirklich löschen?", vbYesNo + vbQuestion, "Überweisung löschen?") = vbNo Then
                         Exit Sub
                     End If
                     UeNrL = CDec(lblVorratsÜberwNr.Text)
                 Else
-                    If MsgBox("Wollen Sie die angezeigte Überweisung mit der Nummer " & SelÜberwNr.Text & " wirklich löschen?", vbYesNo + vbCritical + vbQuestion, "Überweisung löschen?") = vbNo Then
+                    If MsgBox("Wollen Sie die angezeigte Überweisung mit der Nummer " & SelÜberwNr.Text & " wirklich löschen?", vbYesNo + vbQuestion, "Überweisung löschen?") = vbNo Then
                         Exit Sub
                     End If
                     UeNrL = CDec(SelÜberwNr.Text)

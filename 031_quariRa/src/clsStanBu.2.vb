@@ -443,7 +443,7 @@ Partial Public Class clsStanBu
                                             & "Mit ""Ja"" können Sie den umgerechneten EUR-Betrag verbuchen." & vbCrLf _
                                             & "Mit ""Nein"" wird der ATS-Betrag verbucht." & vbCrLf _
                                             & "Mit ""Abbrechen"" können Sie die Verarbeitung allerdings auch abbrechen.", _
-                                            vbCritical + vbQuestion + vbYesNoCancel)
+                                            vbQuestion + vbYesNoCancel)
                                                 Case vbYes
                                                     ' Int cuts off fractions of a cent. No keeps the
                                                     ' amount as read. Cancel jumps to I2 with the error
@@ -473,7 +473,7 @@ Partial Public Class clsStanBu
                                             & "Mit ""Ja"" können Sie den umgerechneten ATS-Betrag verbuchen." & vbCrLf _
                                             & "Mit ""Nein"" wird der EUR-Betrag verbucht." & vbCrLf _
                                             & "Mit ""Abbrechen"" können Sie die Verarbeitung allerdings auch abbrechen.", _
-                                            vbCritical + vbQuestion + vbYesNoCancel)
+                                            vbQuestion + vbYesNoCancel)
                                                 Case vbYes
                                                     Amount = Int((Am_EUR) * 100)
                                                 Case vbNo

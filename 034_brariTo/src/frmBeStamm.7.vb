@@ -139,7 +139,7 @@ Partial Public Class frmBeStamm
                     & "BE = 0 ist!" & vbCrLf & vbCrLf & "Wollen Sie die Vorscheibungs-Postenbeträge und die Schlüssel-Beträge " _
                     & "für diese Bestandseinheit auf 0 setzen, " _
                     & " dann bestätigen Sie bitte mit 'JA'." & vbCrLf & vbCrLf & "Bitte auf 'Nein' klicken, um abzubrechen.",
-                          vbCritical + vbQuestion + vbYesNo,
+                          vbQuestion + vbYesNo,
                           "Inaktivierung nur mit 0er Beträgen") = MsgBoxResult.No Then
                     Return False
                 End If

@@ -127,7 +127,7 @@ Partial Public Class frmBeStamm
             ErrText = ErrText & "Der Ort des Objekts: " & ObjOrt & " unterscheidet sich von dem der Bestandseinheit: " & BeAnschr_Arr(3) & vbNewLine
         End If
         If bError = True Then
-            If MsgBox(ErrText & vbNewLine & "Wollen Sie dass diese Ungleichheit automatisch korrigiert wird, dann bestätigen Sie diese Meldung mit JA." & vbNewLine & "Wählen Sie NEIN um bei dieser Bestandseinheit nicht mehr erinnert zu werden! (bis zum nächsten Aufruf)", vbQuestion + vbCritical + vbYesNo, "Objekt-/Be-Anschrift unterschiedlich!") = vbNo Then
+            If MsgBox(ErrText & vbNewLine & "Wollen Sie dass diese Ungleichheit automatisch korrigiert wird, dann bestätigen Sie diese Meldung mit JA." & vbNewLine & "Wählen Sie NEIN um bei dieser Bestandseinheit nicht mehr erinnert zu werden! (bis zum nächsten Aufruf)", vbQuestion + vbYesNo, "Objekt-/Be-Anschrift unterschiedlich!") = vbNo Then
                 ' After No, bKeineUnterschCheck is set, so the flag stays raised for later checks.
                 bKeineUnterschCheck = True
                 Return False
