@@ -186,7 +186,7 @@ Partial Public Class frmHeStamm
                     Exit Sub
                 End If
 
-                Dim SuchNr As Int32 = FaData.Rows(gefunden)("FaNummer")
+                Dim SuchNr As Int32 = SuchView(gefunden)("FaNummer")
                 HeData.Rows(DataPosition)("HeFinanzamtskz") = SuchNr
             End If
 
