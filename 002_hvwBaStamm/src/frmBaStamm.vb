@@ -244,14 +244,15 @@ Public Class frmBaStamm
         If e.KeyChar = Chr(13) Then
 
             BLZAnzeigen()
-        ElseIf e.KeyChar = Chr(113) Then
-
-            tscmdAuswahl_Click(Nothing, Nothing)
         Else
-            ' Apart from the keys handled above, only digits and backspace (8) reach the combo.
+            ' Apart from Enter, only digits and backspace (8) reach the combo.
             e.Handled = Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = Chr(8))
 
         End If
+    End Sub
+
+    Private Sub SelBLZ_KeyDown(sender As Object, e As KeyEventArgs) Handles SelBLZ.KeyDown
+        If e.KeyCode = Keys.F2 Then tscmdAuswahl_Click(Nothing, Nothing)
     End Sub
 
     Private Sub inpBLZ_LostFocus(sender As Object, e As EventArgs) Handles SelBLZ.Leave
