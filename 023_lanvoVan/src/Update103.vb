@@ -24,29 +24,11 @@ Public Class Update103
         DBAllg.pfad = Info.HvDbPfadAllg
         DBAllg.verbinden()
 
-        ' Each column has its own Try, so a column that already exists does not stop the
+        ' Each column is added on its own, so a column that already exists does not stop the
         ' other two from being added.
-        Try
-            DBMand.abfrageAusführen("ALTER TABLE BeWertsDaten ADD COLUMN BeWsUebernahmeInVo DATE;")
-        Catch ex As Exception
-            If (ErrorValid(ex.Message)) Then
-                Report += vbCrLf + "Fehler: " + ex.Message + vbCrLf + vbCrLf
-            End If
-        End Try
-        Try
-            DBMand.abfrageAusführen("ALTER TABLE BeWertsDaten ADD COLUMN BeWsLaufObjStatus DATE;")
-        Catch ex As Exception
-            If (ErrorValid(ex.Message)) Then
-                Report += vbCrLf + "Fehler: " + ex.Message + vbCrLf + vbCrLf
-            End If
-        End Try
-        Try
-            DBMand.abfrageAusführen("ALTER TABLE BeWertsDaten ADD COLUMN BeWsZeitstempel DATE;")
-        Catch ex As Exception
-            If (ErrorValid(ex.Message)) Then
-                Report += vbCrLf + "Fehler: " + ex.Message + vbCrLf + vbCrLf
-            End If
-        End Try
+        AusführenEinzeln("ALTER TABLE BeWertsDaten ADD COLUMN BeWsUebernahmeInVo DATE;")
+        AusführenEinzeln("ALTER TABLE BeWertsDaten ADD COLUMN BeWsLaufObjStatus DATE;")
+        AusführenEinzeln("ALTER TABLE BeWertsDaten ADD COLUMN BeWsZeitstempel DATE;")
 
         Try
             ' This is a separate Try, so existing rows get a value even when the columns

@@ -65,24 +65,9 @@ Public Class Update113 : Inherits Update
         End Try
 
         '#651 - Rollung bei Subs. Dauervorschreibungen quartalsweise
-        Try
-
-            ' Each column has its own Try, so a failing first ALTER does not skip the second.
-            DBMand.abfrageAusführen("ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoRollungAb DATE")
-
-        Catch ex As Exception
-            If ErrorValid(ex.Message) Then Report &= vbNewLine & "Fehler: " & ex.Message & vbCrLf & vbCrLf
-
-        End Try
-
-        Try
-
-            DBMand.abfrageAusführen("ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoRollungBis DATE")
-
-        Catch ex As Exception
-            If ErrorValid(ex.Message) Then Report &= vbNewLine & "Fehler: " & ex.Message & vbCrLf & vbCrLf
-
-        End Try
+        ' Each column is added on its own, so a failing first ALTER does not skip the second.
+        AusführenEinzeln("ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoRollungAb DATE")
+        AusführenEinzeln("ALTER TABLE SubVorschreibungen ADD COLUMN SubVoPoRollungBis DATE")
 
 
         ' Report is still empty only when no accepted error was recorded.

@@ -23,33 +23,12 @@ Public Class Update79
 
         DBMand.verbinden()
 
-        Try
-            DBMand.abfrageAusführen("ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbDurchfZeit TEXT(8)")
-        Catch ex As Exception
-            If Me.ErrorValid(ex.Message) = True Then Report = Report & vbNewLine & "Fehler: " & ex.Message & "" & vbNewLine & vbNewLine
-        End Try
-
-        Try
-            ' This has its own Try, so the back-fill also runs when the column
-            ' already exists.
-            DBMand.abfrageAusführen("UPDATE ObjDaten SET ObjLtztMonÜbVerarbDurchfZeit='00:00:00' WHERE ObjLtztMonÜbVerarbDurchfZeit IS NULL")
-
-        Catch ex As Exception
-            If Me.ErrorValid(ex.Message) = True Then Report = Report & vbNewLine & "Fehler: " & ex.Message & "" & vbNewLine & vbNewLine
-        End Try
-
-        Try
-            DBMand.abfrageAusführen("ALTER TABLE BhJahresDaten ADD COLUMN BhJournalZeit TEXT(8)")
-        Catch ex As Exception
-            If Me.ErrorValid(ex.Message) = True Then Report = Report & vbNewLine & "Fehler: " & ex.Message & "" & vbNewLine & vbNewLine
-        End Try
-
-        Try
-            DBMand.abfrageAusführen("UPDATE BhJahresDaten SET BhJournalZeit='00:00:00' WHERE BhJournalZeit IS NULL")
-
-        Catch ex As Exception
-            If Me.ErrorValid(ex.Message) = True Then Report = Report & vbNewLine & "Fehler: " & ex.Message & "" & vbNewLine & vbNewLine
-        End Try
+        ' Each statement runs on its own, so the back-fill also runs when the column already
+        ' exists.
+        AusführenEinzeln("ALTER TABLE ObjDaten ADD COLUMN ObjLtztMonÜbVerarbDurchfZeit TEXT(8)")
+        AusführenEinzeln("UPDATE ObjDaten SET ObjLtztMonÜbVerarbDurchfZeit='00:00:00' WHERE ObjLtztMonÜbVerarbDurchfZeit IS NULL")
+        AusführenEinzeln("ALTER TABLE BhJahresDaten ADD COLUMN BhJournalZeit TEXT(8)")
+        AusführenEinzeln("UPDATE BhJahresDaten SET BhJournalZeit='00:00:00' WHERE BhJournalZeit IS NULL")
 
         If Report = "" Then
             Report = vbNewLine & "Keine Fehler bei der Durchführung."
