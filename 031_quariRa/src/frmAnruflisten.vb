@@ -178,7 +178,10 @@ Public Class frmAnruflisten
             cmdPlayPause.Image = My.Resources.Pause_icon
             cmdStop.Image = My.Resources.Stop_icon
 
-            imglstDokIcons = New ImageList
+            If IsNothing(imglstDokIcons) Then
+                imglstDokIcons = New ImageList
+            End If
+            lstvDokumente.SmallImageList = imglstDokIcons
         Catch ex As Exception
             Fehler.ProgrammName = "frmAnruflisten, in frmAnruflisten_Load"
             Fehler.VbStandardFehler(ex)
@@ -477,6 +480,7 @@ Public Class frmAnruflisten
     End Sub
     Private Sub BuildAdressLabelObjekt()
         Try
+            OoSelect()
             lblAdrNr.Text = "Objekt: " & ObjNr.ToString & vbCrLf & GetObjBezeichnung() & vbCrLf & GetObjAnschrift()
         Catch ex As Exception
             Fehler.ProgrammName = "frmAnruflisten, in BuildAdressLabelObjekt"
@@ -517,11 +521,14 @@ Public Class frmAnruflisten
         End Try
     End Sub
     ''' <summary>
-    ''' Fires every 1000 ms and writes the current time into the end field. Only the Hours, Minutes
+    ''' Fires every 1000 ms and writes the current time into the end field while the new call, the
+    ''' last row, is shown. Only the Hours, Minutes
     ''' and Seconds parts are shown, so whole days are dropped; 1 h 2 min 5 s gives "01:02:05".
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        inpAnrufEnde.Text = Format(Now, "HH:mm:ss")
+        If DataPosition = AnrufData.Rows.Count - 1 Then
+            inpAnrufEnde.Text = Format(Now, "HH:mm:ss")
+        End If
 
         Dim endTime As DateTime = System.DateTime.Now
         Dim difference As TimeSpan = endTime.Subtract(startTime)
@@ -681,8 +688,8 @@ Public Class frmAnruflisten
     End Sub
     ''' <summary>
     ''' Navigation may only go on when this returns True. A running timer is the only sign of a new
-    ''' call, so a call paused with cmdPlayPause does not prompt. Yes deletes the row at
-    ''' DataPosition, which must still be the new call. No saves it. Cancel returns False and leaves
+    ''' call, so a call paused with cmdPlayPause does not prompt. Yes deletes the last row of
+    ''' AnrufData, which is the new call. No saves it. Cancel returns False and leaves
     ''' the timer running.
     ''' </summary>
     Private Function NeuerAnrufInProgress() As Boolean
@@ -694,7 +701,7 @@ Public Class frmAnruflisten
                              MsgBoxStyle.Exclamation + MsgBoxStyle.YesNoCancel, "Aktiver Anruf")
 
                 If meldung = MsgBoxResult.Yes Then
-                    AnrufData.Rows(DataPosition).Delete()
+                    AnrufData.Rows(AnrufData.Rows.Count - 1).Delete()
                     DatenSpeichern()
 
                     'Datenfelder aktualisieren
@@ -793,9 +800,9 @@ Public Class frmAnruflisten
         Dim AnrufBeginn As Date = Convert.ToDateTime(AnrufData.AsEnumerable.ElementAtOrDefault(DataPosition)("AnrufBeginn"))
         Dim AnrufEnde As Date = Convert.ToDateTime(AnrufData.AsEnumerable.ElementAtOrDefault(DataPosition)("AnrufEnde"))
 
-        Dim difference As TimeSpan = AnrufEnde.Subtract(AnrufBeginn)
+        Dim difference As TimeSpan = AnrufEnde.Subtract(AnrufBeginn).Add(TimeSpan.FromSeconds(1))
 
-        lblAnrufDauer.Text = difference.Hours.ToString("D2") & ":" & difference.Minutes.ToString("D2") & ":" & (difference.Seconds + 1).ToString("D2")
+        lblAnrufDauer.Text = difference.Hours.ToString("D2") & ":" & difference.Minutes.ToString("D2") & ":" & difference.Seconds.ToString("D2")
     End Sub
     ''' <summary>
     ''' The full path is DateiPfad directly followed by DateiName, so stored paths must end with a
@@ -867,7 +874,7 @@ Public Class frmAnruflisten
                 Dim TMP_Datei As String = funktionen.GetTempSpacePfadEndsWBackslash(info.HvDbPfadMand, False) & "neue Datei" & IO.Path.GetExtension(filePath)
                 If Not System.IO.File.Exists(TMP_Datei) Then
                     Try
-                        System.IO.File.Create(TMP_Datei)
+                        System.IO.File.Create(TMP_Datei).Close()
                     Catch ex As Exception
                         Return Nothing
                     End Try
