@@ -110,6 +110,7 @@ Public Class frmSendMail
             If MailTemplateData Is Nothing Then
                 MsgBox("Bitte installieren Sie umgehend das Datenbank-Update 101...", MsgBoxStyle.Exclamation, "fehlende Tabelle")
                 Me.Close()
+                Exit Sub
             End If
 
             ' get signature table
@@ -277,6 +278,8 @@ Public Class frmSendMail
                             EmailUtils.pixSignature.Add(imgSignature)
 
                             outputSignature &= tmpReadLine.Replace(pixPfad, "cid:" & imgSignature.ContentId)
+                        Else
+                            outputSignature &= tmpReadLine
                         End If
 
                     Else
@@ -299,9 +302,10 @@ Public Class frmSendMail
             If Not File.Exists(fileSignatureFullPfad) Then Return outputSignature
 
             Dim fiSign As New FileInfo(fileSignatureFullPfad)
-            Dim reader = New StreamReader(fileSignatureFullPfad, Encoding.Default)
+            Using reader = New StreamReader(fileSignatureFullPfad, Encoding.Default)
 
-            outputSignature = reader.ReadToEnd
+                outputSignature = reader.ReadToEnd
+            End Using
             ' special outlook signatur "-Dateien" path adaption
             If (Not String.IsNullOrEmpty(outputSignature)) Then
                 Dim StringPartSearch = fiSign.Name.Replace(fiSign.Extension, String.Empty)
@@ -455,6 +459,7 @@ Public Class frmSendMail
                     MsgBox("Der temporäre Ordner konnte weder gefunden noch erstellt werden. Möglicherweise liegt ein Berechtigungsproblem vor." & vbNewLine & tmpPfad & vbNewLine & "Es wird abgebrochen...",
                            MsgBoxStyle.Exclamation, "Temp Ordner nicht vorhanden")
                     UserCanceledSendMail = True
+                    bCancel = True
                     Exit Sub
                 End If
 
@@ -539,6 +544,7 @@ Public Class frmSendMail
                                 rowsMailSent.Add(dtOffset)
                             End If
                         Catch exSend As Exception
+                            LogSentMails(dtDruckProtokoll.Rows(dtOffset), exSend.Message)
                             rowsMailSent.Add(dtOffset)
                             errorSent = True
                         End Try
@@ -581,7 +587,9 @@ Public Class frmSendMail
                 Try
                     EmProCon.update()
                     Application.DoEvents()
-                Catch
+                Catch exUpd As Exception
+                    err.ProgrammName = "frmSendMail, in SendMails"
+                    err.VbStandardFehler(exUpd)
                 End Try
                 EmProCon.schließen()
             End If
@@ -674,15 +682,17 @@ Public Class frmSendMail
             oldTyp = lblFileSize.Text.Substring(lblFileSize.Text.IndexOf(" ") + 1)
             If Not Double.TryParse(lblFileSize.Text.Substring(0, lblFileSize.Text.IndexOf(" ")), oldSize) Then Exit Sub
 
+            Dim newSize As Double = size
             Select Case oldTyp
                 Case "KB"
                     size = size / 1024 + oldSize
+                    newSize = size
                 Case "MB"
-                    size = size / 1024 'KB
-                    size = size / 1024 + oldSize 'MB
+                    newSize = size / 1024 'KB
+                    newSize = newSize / 1024 + oldSize 'MB
             End Select
 
-            lblFileSize.Text = size.ToString & " " & oldTyp
+            lblFileSize.Text = newSize.ToString & " " & oldTyp
         Catch ex As Exception
             err.ProgrammName = "frmSendMail, in SetFileSizeInfo"
             err.VbStandardFehler(ex)
