@@ -60,7 +60,7 @@ Public Class hvwAllgSchlFunktionen
                                 AuswahlMonatsStatus As Date, ObjMonatsstatus As Date, Optional bSchluesselGeloescht As Boolean = False) As Boolean
         Dim bVoGeaendert As Boolean = False
         Dim cnObj As New hvwDBCon.hvwDBConNET
-        cnObj.pfad = Info.HvDbPfadMand
+        If Not IsNothing(Info) Then cnObj.pfad = Info.HvDbPfadMand
 
         Try
             'vonSchluessel ist in der BeSchlDaten bei reden Abrechnungsmonat letzten Po-Betrag zugeordnet
@@ -141,6 +141,10 @@ Public Class hvwAllgSchlFunktionen
                         Dim selSchlRows() As DataRow = KorrespSchlBeSchlData.Select("BeSchlBeNr = " & beNr)
                         If selSchlRows.Length = 0 Then
                             newBeSchl = True
+                            Dim neuerSchl As New BeSchluessel With {.SchlObjNr = objNr, .SchlBeNr = beNr, .SchlPos = origSchlNr,
+                                .SchlBetrag = anteil, .SchlKalkArt = kalkArt, .SchlAbDatum = AuswahlMonatsStatus}
+                            Dim neueZeile As DataRow = GetBeSchluesselZeile(neuerSchl, KorrespSchlBeSchlData)
+                            If neueZeile IsNot Nothing Then KorrespSchlBeSchlData.Rows.Add(neueZeile)
                         Else
                             newBeSchl = (selSchlRows(0)("BeSchlBetrag") = 0)
                             ' A row that already starts in the chosen month is overwritten in
@@ -197,6 +201,7 @@ Public Class hvwAllgSchlFunktionen
                             ' The old prepayment is spread in proportion to each unit's key
                             ' amount, e.g. 600 / 200 gives 3, and a unit amount of 12.5 then pays
                             ' 37.50.
+                            If objSchlSumme = 0 Then Continue For
                             faktor = CDec(vzahld("ObjPoAltBetrag") / objSchlSumme)
 
                             For intI As Integer = 0 To KorrespSchlBeSchlData.Rows.Count - 1
