@@ -923,12 +923,14 @@ Public Class hvwVoAktualisieren
                 "ORDER BY VoPoObjNr, VoPoBeNr, VoPoAbDatum;")
 
             Dim beNr As Integer = 0
+            Dim letzteObjNr As Integer = 0
 
             For z As Integer = VoData.Rows.Count - 1 To 0 Step -1
                 Dim objNr As Integer = VoData.Rows(z)("VoPoObjNr")
                 'BnCheckData wird neugefüllt, wenn sich VoBeNr geändert hat.
-                If beNr <> VoData.Rows(z)("VoPoBeNr") Or objNr <> VoData.Rows(z)("VoPoObjNr") Then
+                If beNr <> VoData.Rows(z)("VoPoBeNr") Or objNr <> letzteObjNr Then
                     beNr = VoData.Rows(z)("VoPoBeNr")
+                    letzteObjNr = objNr
                     BnsImVoZeitraum(objNr, beNr, start, ende)
                 End If
                 If BnCheckData.Rows.Count = 0 Then
@@ -1013,11 +1015,13 @@ Public Class hvwVoAktualisieren
             Dim beNr As Integer = 0
 
             Dim overlapping As Boolean = False
+            Dim letzteObjNr As Integer = 0
 
             For z As Integer = VoData.Rows.Count - 1 To 0 Step -1
                 Dim objNr As Integer = VoData.Rows(z)("VoPoObjNr")
-                If beNr <> VoData.Rows(z)("VoPoBeNr") Or objNr <> VoData.Rows(z)("VoPoObjNr") Then
+                If beNr <> VoData.Rows(z)("VoPoBeNr") Or objNr <> letzteObjNr Then
                     beNr = VoData.Rows(z)("VoPoBeNr")
+                    letzteObjNr = objNr
                     ' Tenants are looked up for the row's whole months, from the 1st of its start
                     ' month to its end.
                     BnsImVoZeitraum(objNr, beNr,
@@ -1521,7 +1525,7 @@ Public Class hvwVoAktualisieren
                         Dim voRows As DataRow()
                         ' The row ending last is the only one that may reach past the period, so
                         ' its amount, VAT and end are what the tail row needs.
-                        voRows = VoData.Select("VoPoBeNr = " & VoBeNr & " AND VoPoNr = " & VoPoNr, "VoPoBisDatum DESC")
+                        voRows = VoData.Select("VoPoObjNr = " & VoObjNr & " AND VoPoBeNr = " & VoBeNr & " AND VoPoNr = " & VoPoNr, "VoPoBisDatum DESC")
                         If voRows.Length > 0 Then
                             ' Variable one-off posten whose last row is open-ended do not get that
                             ' remainder back as a tail row.
@@ -2653,7 +2657,18 @@ Public Class hvwVoAktualisieren
                             gValue = SubVoData.Rows(j)("SubVoPoBetrag")
                             Dim gEndeVoalt As Date = SubVoData.Rows(j)("SubVoPoBisDatum")
                             SubVoData.Rows(j)("SubVoPoBisDatum") = funktionen.dhLastDayinMonth(DateAdd(DateInterval.Month, -1, VerarbeitungsStart))
-                            NeuerVoDatenSatz(objNr, beNr, poNr, VerarbeitungsStart, gEndeVoalt, gValue, poMwst, 50)
+                            Dim vo As DataRow = SubVoData.NewRow
+                            vo("SubVoPoObjNr") = objNr
+                            vo("SubVoPoBeNr") = beNr
+                            vo("SubVoPoNr") = poNr
+                            vo("SubVoPoAbDatum") = VerarbeitungsStart
+                            vo("SubVoPoBisDatum") = gEndeVoalt
+                            vo("SubVoPoBetrag") = gValue
+                            vo("SubVoPoMwstProzent") = poMwst
+                            vo("SubVoPoÄndArt") = 50
+                            vo("SubVoPoRestore") = 0
+                            vo("SubVoPoLogDatum") = AenderungsDatum.ToString(dateFormat)
+                            SubVoData.Rows.Add(vo)
                         Else
                         End If
                     End If
