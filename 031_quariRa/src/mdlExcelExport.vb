@@ -91,6 +91,8 @@ Public Module mdlExcelExport
                 MsgBox("Sie haben keine Berechtigung die vorhandene Excel Datei zu löschen. Bitte wenden Sie sich an Ihren System-/Netzwerk-Administrator.",
                        MsgBoxStyle.Critical,
                        "Benutzerrechte fehlen")
+                xApp.Quit()
+                Runtime.InteropServices.Marshal.ReleaseComObject(xApp)
                 Return
             End Try
         End If
@@ -277,6 +279,7 @@ Public Module mdlExcelExport
                 End If
             End If
             If Not IsNothing(frmProg) Then
+                frmProg.Close()
                 frmProg = Nothing
             End If
         End Try
@@ -312,6 +315,8 @@ Public Module mdlExcelExport
                 MsgBox("Sie haben keine Berechtigung die vorhandene Excel Datei zu löschen. Bitte wenden Sie sich an Ihren System-/Netzwerk-Administrator.",
                        MsgBoxStyle.Critical,
                        "Benutzerrechte fehlen")
+                xApp.Quit()
+                Runtime.InteropServices.Marshal.ReleaseComObject(xApp)
                 Return
             End Try
         End If
@@ -433,6 +438,7 @@ Public Module mdlExcelExport
                 End If
             End If
             If Not IsNothing(frmProg) Then
+                frmProg.Close()
                 frmProg = Nothing
             End If
         End Try
@@ -588,6 +594,7 @@ Public Module mdlExcelExport
             End If
 
             'UL Zwischenzeilen einfügen 
+            intAppendedRows.Reverse()
             For Each row As Integer In intAppendedRows
                 Dim r As Excel.Range = CType(xlWorksheet.Rows(row + 1), Excel.Range)
                 r.Insert()
@@ -595,7 +602,7 @@ Public Module mdlExcelExport
 
             frmProg.progBar.Value = frmProg.progBar.Maximum
             xlWorkbook.SaveAs(strDateiName,
-                          Excel.XlFileFormat.xlOpenXMLWorkbook,
+                          xlWorkbook.FileFormat,
                           Type.Missing,
                           Type.Missing,
                           Type.Missing,

@@ -14,6 +14,7 @@ Namespace Excel
 
     Public Enum XlFileFormat
         xlOpenXMLWorkbook
+        xlCSV
     End Enum
 
     Public Enum XlSaveAsAccessMode
@@ -84,6 +85,8 @@ Namespace Excel
         Private ReadOnly owner As Workbooks
         Private path As String
         Public ReadOnly Property Worksheets As New Sheets
+        ' The format the workbook was opened in: always CSV here.
+        Public ReadOnly Property FileFormat As XlFileFormat = XlFileFormat.xlCSV
 
         Friend Sub New(owner As Workbooks)
             Me.owner = owner
