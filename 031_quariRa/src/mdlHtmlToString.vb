@@ -184,6 +184,7 @@ Public Module mdlHtmlToString
         ' <OBJEKTBEZ>.
         ObjNr = _ObjNr
         Dim html As String = CreateHTMLMail()
+        If Not File.Exists(mailObject.VorlagenBodyDatei) Then html = html.Replace(vbCrLf, HTMLZeilenumbruch)
         Dim avHtml As AlternateView
         Dim liner As LinkedResource
 
@@ -249,10 +250,10 @@ Public Module mdlHtmlToString
             For Each ZeilenText In rtbTmp.Lines
                 If InStr(ZeilenText, "<img src=""") <> 0 Then
 
-                    ' For a line like <img src="sig.png">, this gives sig.png. The last character
-                    ' before the first ">" is cut off, which is taken to be the closing quote.
+                    ' For a line like <img src="sig.png">, this gives sig.png. The path ends at
+                    ' the closing quote.
                     dummyText = ZeilenText.Substring(ZeilenText.IndexOf("<img src=""") + Len("<img src="""))
-                    dummyText = dummyText.Substring(0, dummyText.IndexOf(">") - 1)
+                    dummyText = dummyText.Substring(0, dummyText.IndexOf(""""))
                     ' Missing image files are skipped and not counted, so PictureCount numbers
                     ' only the pasted images.
                     If Not File.Exists(dummyText) Then
@@ -261,8 +262,10 @@ Public Module mdlHtmlToString
                     ' The image is pasted through the clipboard, which replaces its previous
                     ' content.
                     Clipboard.Clear()
-                    Clipboard.SetImage(Image.FromFile(dummyText))
-                    rtbMain.Paste()
+                    Using sigImage As Image = Image.FromFile(dummyText)
+                        Clipboard.SetImage(sigImage)
+                        rtbMain.Paste()
+                    End Using
                     If picturePositions IsNot Nothing Then
                         picturePositions.Add(PictureCount, dummyText)
                     End If
