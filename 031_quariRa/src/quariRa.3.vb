@@ -381,7 +381,7 @@ Partial Public Class quariRa
         Dim SumH As Decimal = 0.0
         Dim SHDiff As Decimal = 0.0
 
-        Dim SHData As DataTable = GetShCheckTable(SelectJahr, Info.HvDbPfadMand)
+        Dim SHData As DataTable = GetShCheckTable(SelectJahr, dbMandPfad)
         If SHData Is Nothing Then
             Return False
         End If
