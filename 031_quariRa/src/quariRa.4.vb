@@ -175,6 +175,7 @@ Partial Public Class quariRa
                 ' therefore replaced by a placeholder before wrapping and restored after Rtb.Text
                 ' is read. Any literal "NEWLINE" in the text, including RTF input, also becomes a
                 ' line break.
+                input = input.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}")
                 input = Replace(input, Environment.NewLine, "NEWLINE")
                 Rtb.Rtf = "{\rtf1\ansi\ansicpg1252\deff0\deflang1053{\fonttbl{\f0\fnil\fcharset0 Microsoft Sans Serif;}}\viewkind4\uc1\pard\f0\fs17 " & input & "\par}"
             End If
