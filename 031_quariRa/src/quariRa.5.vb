@@ -528,14 +528,14 @@ Partial Public Class quariRa
         Try
             If PoVarKz = 0 Or PoVarKz = 1 Then Return True
 
-            Dim ObjMonat As String = DatePart("m", Mid(CStr(ObjMonstatus), 2, Len(ObjMonstatus) - 2))
+            Dim ObjMonat As String = ObjMonstatus.Month.ToString
 
             If PoVarKz >= 2 And PoVarKz <= 13 Then
                 Return ObjMonat.Equals((PoVarKz - 1).ToString)
             ElseIf PoVarKz >= 14 And PoVarKz <= 16 Then
-                Return ObjMonat.Equals((PoVarKz - 13).ToString)
+                Return (((ObjMonstatus.Month - 1) Mod 3) + 1) = PoVarKz - 13
             ElseIf PoVarKz >= 17 And PoVarKz <= 22 Then
-                Return ObjMonat.Equals((PoVarKz - 16).ToString)
+                Return (((ObjMonstatus.Month - 1) Mod 6) + 1) = PoVarKz - 16
             Else
                 Return False
             End If
