@@ -358,6 +358,7 @@ Public Module hvwAllgMwst
             End If
 
             Using hvdbcon As New hvwDBCon.hvwDBConNET
+                hvdbcon.pfad = info.HvDbPfadMand
                 Dim dtVoToUpdate = hvdbcon.abfrageAusführen(
                     "SELECT * " &
                     " FROM Vorschreibungen " &
