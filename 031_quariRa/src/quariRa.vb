@@ -248,10 +248,11 @@ Partial Public Class quariRa
                 retStr = Application.StartupPath
             Else
                 'Pfad auslesen und überprüfen
-                If dataTbl.Rows(0).IsNull("AllgEinstWert") = True OrElse dataTbl.Rows(0).Item("AllgEinstWert").ToString.Length = 0 OrElse Directory.Exists(dataTbl.Rows(0).Item("AllgEinstWert").ToString) = False Then
+                If dataTbl.Rows(0).IsNull("AllgEinstWert") = True OrElse dataTbl.Rows(0).Item("AllgEinstWert").ToString.Length = 0 Then
                     retStr = Application.StartupPath
+                Else
+                    retStr = dataTbl.Rows(0).Item("AllgEinstWert").ToString
                 End If
-                retStr = dataTbl.Rows(0).Item("AllgEinstWert").ToString
             End If
 
             ' A configured folder that does not exist falls back to the program folder after a
@@ -288,11 +289,11 @@ Partial Public Class quariRa
     Function CreMulCheck(ByVal strfilename As String) As Boolean
         Try
 
-            Dim objfile As New StreamReader(strfilename)
-            ' The first two characters are skipped before the code is compared. An empty file, a
+            Using objfile As New StreamReader(strfilename)
+            ' The first two characters hold the code. An empty file, a
             ' missing file or a line that is too short ends in the Catch block, which returns
             ' False.
-            Dim strReadLine As String = objfile.ReadLine().Substring(2)
+            Dim strReadLine As String = objfile.ReadLine().Substring(0, 2)
             Dim iAnswer As Integer
 
             Select Case strReadLine
@@ -307,6 +308,7 @@ Partial Public Class quariRa
             End Select
 
             objfile.Close()
+            End Using
         Catch exp As Exception
             MsgBox("Fehler in Prüfung des Datenträgers (CreMulCheck)" & vbNewLine & vbNewLine & exp.Message)
         End Try
