@@ -62,7 +62,7 @@ Public Class sylavoCloneDS
     Private Sub KntoCheck()
         ' The existence check uses info.Buchungsjahr, while the lookup list opens with buJahr from
         ' init. Quotes in the input are doubled so they stay inside the string literal.
-        Vergleichsdata = VergleichsCon.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & info.Buchungsjahr & " AND Trim(KontoNr) LIKE '" & Replace(Trim(inpClonenMit.Text), "'", "''") & "'")
+        Vergleichsdata = VergleichsCon.abfrageAusführen("SELECT * FROM ObjKanzleiKontenstamm WHERE KontoJJ = " & info.Buchungsjahr & " AND Trim(KontoNr) = '" & Replace(Trim(inpClonenMit.Text), "'", "''") & "'")
         VergleichsCon.schließen()
         If Vergleichsdata.Rows.Count = 0 Then
             MsgBox("Konto nicht vorhanden")
