@@ -293,6 +293,7 @@ Partial Public Class frmBeiblatt
                                              " GROUP BY " &
                                              " datepart('m', BuDatum)")
         Catch ex As Exception
+            BuData = New DataTable
             err.ProgrammName = "frmBeiblatt, in BuchungeSelectMonatsSummen"
             err.VbStandardFehler(ex)
         End Try
@@ -311,6 +312,7 @@ Partial Public Class frmBeiblatt
                                                 "AND datevalue('" & funktionen.dhLastDayinMonth(CDate(inpAbrBisDatum.Text)) & "')) " &
                                                   " AND BuKontoNr = '" & Replace(WrkRow.Item("JBuKontoNr").ToString(), "'", "''") & "'" & " ORDER BY BuDatum, BuBelegNr, BuNr  ")
         Catch ex As Exception
+            BuData = New DataTable
             err.ProgrammName = "frmBeiblatt, in BuchungenDetailSelect"
             err.VbStandardFehler(ex)
         End Try
