@@ -77,6 +77,7 @@ Partial Public Class frmBeiblatt
                                          "AND datevalue('" & dhLastDayinMonth(CDate(inpAbrBisDatum.Text)) & "')) " & _
                                          " ORDER BY HbDatum, HbBelegNr, HbNr  ")
       Catch ex As Exception
+         HbData = New DataTable
          err.ProgrammName = "frmBeiblatt, in HeBuchungenSelect"
          err.VbStandardFehler(ex)
       End Try
