@@ -136,7 +136,7 @@ Partial Public Class frmBeiblatt
 						If .Item("BeiblJahr") = CDate(inpAbrBisDatum.Text).Year And Not HeSummen.HeHerstAufwAktivSch Then 
 						Else 
 							
-							JNwerte = HeBeiblJahresDatenSelect(HeRow, 4, CInt(.Item("BeiblJahr")), CInt(.Item("BeiblAfaJahre")))
+							JNwerte = HeBeiblJahresDatenSelect(HeRow, 4, CInt(.Item("BeiblJahr")), If(IsDBNull(.Item("BeiblAfaJahre")), 15, CInt(.Item("BeiblAfaJahre"))))
 							
 							' Construction cost needs "J". Large repairs also accept "A".
 							If JNwerte = "J" Then 
