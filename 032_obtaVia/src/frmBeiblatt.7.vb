@@ -416,12 +416,13 @@ Partial Public Class frmBeiblatt
                 Next
 
             Next
-            ' The print dialog is disposed once, after all objects.
-            sylavoPrinter.Dispose()
 
         Catch ex As Exception
             err.ProgrammName = "frmBeiblatt, in TabelleFüllenNachAdrNr"
             err.VbStandardFehler(ex)
+        Finally
+            ' The print dialog is disposed once, after all objects or after an error.
+            If sylavoPrinter IsNot Nothing Then sylavoPrinter.Dispose()
         End Try
     End Sub
 
