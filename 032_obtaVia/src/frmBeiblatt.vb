@@ -235,14 +235,15 @@ Partial Public Class frmBeiblatt
     Private Sub TabelleFüllen()
         ' One Try covers the whole loop, so an exception (for example an invalid date in CDate)
         ' stops all remaining objects.
+        Dim druckDialogAktiv As Boolean = False
         Try
             progBar.Maximum = ObjData.Rows.Count
             progBar.Value = 0
 
-            ' The print dialog is set up once for the whole run and disposed only after the last
-            ' object.
+            ' The print dialog is set up once for the whole run and disposed when the run ends.
             Dim doExportPDF = SaveToDokuVerw(Info)
             InitializePrintDialog(doExportPDF)
+            druckDialogAktiv = True
 
             Dim abrBisYear As Integer = CDate(inpAbrBisDatum.Text).Year
             For Each ObjRow As DataRow In ObjData.Rows
@@ -381,10 +382,11 @@ Partial Public Class frmBeiblatt
                 Next
             Next
 
-            hvwPrinter.Dispose()
         Catch ex As Exception
             err.ProgrammName = "frmBeiblatt, in TabelleFüllen"
             err.VbStandardFehler(ex)
+        Finally
+            If druckDialogAktiv Then hvwPrinter.Dispose()
         End Try
     End Sub
     Private Sub ObjBeiblTeil_Echtverarb(ByVal ObjRow As DataRow)
