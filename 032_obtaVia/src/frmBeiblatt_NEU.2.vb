@@ -327,10 +327,10 @@ Partial Public Class frmBeiblatt_NEU
     End Sub
     Private Function IstAdresseValid(heRow As DataRow) As Boolean
         Try
-            ' And binds tighter than Or, so this reads (AuswahlArt = 5 And address matches) Or
-            ' AuswahlArt <> 5. Because And does not short-circuit, AdrNr is converted even when
-            ' AuswahlArt is not 5. A DBNull AdrNr then lands in the catch, which returns False.
-            IstAdresseValid = Auswahl.AuswahlArt = 5 And CInt(heRow.Item("AdrNr")) = DruckAdrNr Or
+            ' AndAlso binds tighter than OrElse, so this reads (AuswahlArt = 5 AndAlso address
+            ' matches) OrElse AuswahlArt <> 5. AdrNr is converted only when AuswahlArt is 5. A
+            ' DBNull AdrNr in that case lands in the catch, which returns False.
+            IstAdresseValid = Auswahl.AuswahlArt = 5 AndAlso CInt(heRow.Item("AdrNr")) = DruckAdrNr OrElse
                     Auswahl.AuswahlArt <> 5
         Catch ex As Exception
             ProgrammName = "frmBeiblatt, in IstAdresseValid"
