@@ -294,7 +294,7 @@ Partial Public Class frmBeiblatt_NEU
 
                         Else
                             Select Case HeBeiblJahresDatenSelect(HeRow, 4,
-                                CInt(.Item("BeiblJahr")), CInt(.Item("BeiblAfaJahre")))
+                                CInt(.Item("BeiblJahr")), If(IsDBNull(.Item("BeiblAfaJahre")), 15, CInt(.Item("BeiblAfaJahre"))))
                                 Case "J"
 
                                     HerstAufwZehntelAbschrZeile(ObRow, HeRow, NurRücklagenAddieren)
