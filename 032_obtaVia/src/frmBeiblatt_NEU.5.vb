@@ -249,7 +249,9 @@ Partial Public Class frmBeiblatt_NEU
                 Labeldaten.Relations.Add("Verbindung5", ParentColumns, ChildColumns, False)
 
                 ParentColumns = {ÜbergabeTabelleObj.Columns("ObjNr"), ÜbergabeTabelleObj.Columns("AdrNr")}
-                Labeldaten.Relations.Add("Verbindung6", ParentColumns, ChildColumns, False)
+                If Not Labeldaten.Relations.Cast(Of DataRelation)().Any(Function(r) r.ParentColumns.SequenceEqual(ParentColumns) AndAlso r.ChildColumns.SequenceEqual(ChildColumns)) Then
+                    Labeldaten.Relations.Add("Verbindung6", ParentColumns, ChildColumns, False)
+                End If
 
             End If
 
