@@ -318,6 +318,7 @@ Partial Public Class frmBeiblatt_NEU
 
             For i = 0 To ObjKreuz.Rows.Count - 1
 
+               If i > 0 AndAlso ObjKreuz.Rows(i)("AdrNr").Equals(ObjKreuz.Rows(i - 1)("AdrNr")) AndAlso ObjKreuz.Rows(i)("HeObjNr").Equals(ObjKreuz.Rows(i - 1)("HeObjNr")) Then Continue For
 
                Dim row = tblAdressObjNummern.NewRow()
                row("ID") = i
@@ -512,6 +513,7 @@ Partial Public Class frmBeiblatt_NEU
 
 
       Catch ex As Exception
+         If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
          err.ProgrammName = "frmBeiblatt, in TabelleFüllenNachAdrNr"
          err.VbStandardFehler(ex)
          Exit Sub
