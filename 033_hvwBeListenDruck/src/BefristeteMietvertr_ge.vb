@@ -413,6 +413,7 @@ Public Class frmBefristeteMietverträge
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
 
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
         Catch ex As Exception
@@ -471,6 +472,7 @@ Public Class frmBefristeteMietverträge
         End Try
     End Sub
     Private Sub InitializePrintDialog(ByVal bInDoku As Boolean)
+        If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
         hvwPrinter = New quariRa.hvwPrintDialog
         hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
         hvwPrinter.intArt = 1
