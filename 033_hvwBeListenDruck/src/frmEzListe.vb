@@ -47,6 +47,7 @@ Public Class frmEzListe
     Private sumUndurchfuehrbarAlle As Decimal
     Private sumDurchfuehrbar As Decimal
     Private aktuellVerarbNr As Integer
+    Private nurDesigner As Boolean
 
     ''' <summary>
     ''' This also runs on VisibleChanged, so the connections close whenever the form is shown or
@@ -58,6 +59,8 @@ Public Class frmEzListe
         ObjCon.schließen()
         EinstCon.schließen()
         SubBnCon.schließen()
+        BnCon.schließen()
+        OpCon.schließen()
     End Sub
 
     Private Sub frmEzListe_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -184,10 +187,12 @@ Public Class frmEzListe
             Dim oldObj As Boolean = False
             Dim bInDoku As Boolean = funktionen.SaveToDokuVerw(Info)
 
+            If Not hvwPrinter Is Nothing Then hvwPrinter.Dispose()
             InitializePrintDialog(bInDoku)
 
             SubBn = funktionen.GetSubBnsProVermieter(vermieterAdrNr, Info.Monatsstatus, Date.MinValue)
             If SubBn Is Nothing OrElse SubBn.Rows.Count = 0 Then
+                hvwPrinter.Dispose()
                 Exit Sub
             End If
 
@@ -323,7 +328,7 @@ Public Class frmEzListe
     End Sub
 
     Private Function GetEzDatenVonSubBn(ByVal subBn As DataRow) As DataRow
-        ' Only object and unit restrict this query, not the sub-tenant number, and the first row
+        ' Object, unit and sub-tenant number restrict this query, and the first row
         ' returned is used. The same EinzugKz and BeRestguth filters as in DruckVerarbeitung
         ' apply. When nothing matches, Nothing is returned and the caller skips the sub-tenant.
         Dim sql As String = "SELECT   BeRestguth,  SubEzObjNr, SubEzBeNr, SubEzSubBnNr, SubEzEinzugKz, SubEzBelegNr, " & _
@@ -333,7 +338,7 @@ Public Class frmEzListe
                                 "(SubBestandnehmerDaten.SubBnObjNr = SubBnBankVerbind.SubEzObjNr)) " & _
                                 " INNER JOIN BestandseinheitsDaten ON (SubBestandnehmerDaten.SubBnObjNr = BestandseinheitsDaten.BeObjNr) " & _
                                 " AND (SubBestandnehmerDaten.SubBnBeNr = BestandseinheitsDaten.BeBeNr) " & _
-                                " WHERE (SubEzObjNr = " & subBn("SubBnObjNr") & " AND SubEzBeNr = " & subBn("SubBnBeNr") & ") "
+                                " WHERE (SubEzObjNr = " & subBn("SubBnObjNr") & " AND SubEzBeNr = " & subBn("SubBnBeNr") & " AND SubEzSubBnNr = " & subBn("SubBnSubBnNr") & ") "
 
         If optEinzug.Checked Then
             sql &= " AND (SubEzEinzugKz = 1)"
@@ -410,9 +415,10 @@ Public Class frmEzListe
 
 
                     ' When no valid property row exists, the data row is skipped and AktObjNr
-                    ' stays on the previous property. Every further row of this property therefore
+                    ' is reset to 0. Every further row of this property therefore
                     ' queries it again.
                     If ObjData.Rows.Count = 0 Then
+                        AktObjNr = 0
                         Continue For
                     End If
                     AktObjNr = DR("EzObjNr")
@@ -884,6 +890,7 @@ Public Class frmEzListe
         If inDruckVerarbeitung Then Exit Sub
         Try
             inDruckVerarbeitung = True 'Sperrung, während des Druckvorgangs
+            nurDesigner = inDesignMode
             progBar.Value = 0
 
             anzUndurchfuehrbar = 0
@@ -927,14 +934,14 @@ Public Class frmEzListe
                     If Not (chkSubBns.Checked) Then
                         BeAuswahl.ZusatzParameter = " AND (EzEinzugKz = 1)"
                     Else
-                        BeAuswahl.ZusatzParameter = " AND (SubEzEinzugKz = 1)"
+                        BeAuswahl.ZusatzParameter = " AND BeAktuellSubBnNr > 0  AND (SubEzEinzugKz = 1)"
                     End If
                     Info.ListLabel.Variables.Add("Listenart", "Einzugsdaten")
                 Else
                     If Not chkSubBns.Checked Then
                         BeAuswahl.ZusatzParameter = " AND (EzEinzugKz >= 0)"
                     Else
-                        BeAuswahl.ZusatzParameter = " AND (SubEzEinzugKz >= 0)"
+                        BeAuswahl.ZusatzParameter = " AND BeAktuellSubBnNr > 0  AND (SubEzEinzugKz >= 0)"
                     End If
                     Info.ListLabel.Variables.Add("Listenart", "Einzugsdaten")
                 End If
@@ -1003,7 +1010,7 @@ Public Class frmEzListe
             Info.ListLabel.Variables.Add("DruckArt", optDruckEinzugArt)
 
 
-            ' After the PDFs are written, the whole collected table is bound again for the preview
+            ' After any PDFs are written, the whole collected table is bound again for the preview
             ' or the designer.
             Info.ListLabel.SetDataBinding(ÜbergabeTabelle, "Tabelle")
             progBar.PerformStep()
@@ -1062,6 +1069,7 @@ Public Class frmEzListe
         hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
 
         hvwPrinter.ShowDialog()
+        hvwPrinter.Dispose()
     End Sub
 
     Private Sub DruckIntoLlDesigner()
@@ -1257,6 +1265,7 @@ Public Class frmEzListe
                 End If
             Next
 
+            aktuellVerarbNr = Counter
             If bFinishedLoop = False Then
                 ExportObjektToPDF(AktObjNr, bInDoku)
             End If
@@ -1477,6 +1486,8 @@ Public Class frmEzListe
 
     Private Sub ExportObjektToPDF(ByVal ObjNr As Integer, ByVal bInDoku As Boolean, Optional ByVal vermieterDruck As Boolean = False)
         Try
+            ' A designer run collects the rows but writes no PDF.
+            If nurDesigner Then Exit Sub
             ' The table is emptied so each PDF holds only the rows of this number.
             If Not IsNothing(PDFÜbergabeTabelle) Then
                 PDFÜbergabeTabelle.Rows.Clear()
