@@ -264,6 +264,7 @@ Public Class frmBeAusstattung
     End Sub
 
     Private Sub frmBeAusstattung_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If AusData Is Nothing Then Exit Sub
         ' The RadioButtons and key lists are not data-bound, so their state is copied into the row
         ' here before saving.
         With AusData.Rows(0)
@@ -456,6 +457,7 @@ Public Class frmBeAusstattung
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
         Catch ex As Exception
             err.ProgrammName = "frmBeAusstattung, in AusstattungDrucken"
@@ -484,8 +486,8 @@ Public Class frmBeAusstattung
         If listSchluessel.SelectedItems.Count = 0 Then
             Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es wurde kein Schlüssel zum Löschen ausgewählt.", ToolTipIcon.Warning)
         Else
-            For Each x As Integer In listSchluessel.SelectedIndices
-                listSchluessel.Items.RemoveAt(x)
+            For i As Integer = listSchluessel.SelectedIndices.Count - 1 To 0 Step -1
+                listSchluessel.Items.RemoveAt(listSchluessel.SelectedIndices(i))
             Next
             lblSchlGes.Text = listSchluessel.Items.Count + listSchluesselAusg.Items.Count
         End If
@@ -501,10 +503,11 @@ Public Class frmBeAusstattung
         If listSchluessel.SelectedItems.Count = 0 Then
             Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es wurde kein Schlüssel zum Markieren ausgewählt.", ToolTipIcon.Warning)
         Else
-            For Each x As Integer In listSchluessel.SelectedIndices
+            Do While listSchluessel.SelectedIndices.Count > 0
+                Dim x As Integer = listSchluessel.SelectedIndices(0)
                 listSchluesselAusg.Items.Add(listSchluessel.Items(x))
                 listSchluessel.Items.RemoveAt(x)
-            Next
+            Loop
             lblSchlGes.Text = listSchluessel.Items.Count + listSchluesselAusg.Items.Count
             lblSchlAusgegben.Text = listSchluesselAusg.Items.Count
         End If
@@ -515,10 +518,11 @@ Public Class frmBeAusstattung
         If listSchluesselAusg.SelectedItems.Count = 0 Then
             Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es wurde kein Schlüssel zum Markieren ausgewählt.", ToolTipIcon.Warning)
         Else
-            For Each x As Integer In listSchluesselAusg.SelectedIndices
+            Do While listSchluesselAusg.SelectedIndices.Count > 0
+                Dim x As Integer = listSchluesselAusg.SelectedIndices(0)
                 listSchluessel.Items.Add(listSchluesselAusg.Items(x))
                 listSchluesselAusg.Items.RemoveAt(x)
-            Next
+            Loop
             lblSchlGes.Text = listSchluessel.Items.Count + listSchluesselAusg.Items.Count
             lblSchlAusgegben.Text = listSchluesselAusg.Items.Count
         End If
@@ -578,6 +582,7 @@ Public Class frmBeAusstattung
             RetVal = FileInfoClass.SHGetFileInfo(datei, 0&, dateiInfo, Marshal.SizeOf(dateiInfo), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_SMALLICON)
             'Icon hinzufügen
             ListViewSmallImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             ' The second call overwrites hIcon in the same structure. The small icon must be added
             ' before it, and the large one after it.
@@ -597,6 +602,7 @@ Public Class frmBeAusstattung
             'Dateiname zerlegen
             neuerName = datei.Split("\")(datei.Split("\").Length - 1)
             ListViewLargeImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             ' The image index nIndex ties the item to the icons just added to both image lists.
             ListView.Items.Add(New ListViewItem(New String() {neuerName, Format(ImageSize, "##,##0") & " " & Groesse, Änderung.ToString}, nIndex))
@@ -615,6 +621,7 @@ Public Class frmBeAusstattung
             RetVal = FileInfoClass.SHGetFileInfo(datei, 0&, dateiInfo, Marshal.SizeOf(dateiInfo), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_SMALLICON)
             'Icon hinzufügen
             ListViewSmallImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             RetVal2 = FileInfoClass.SHGetFileInfo(datei, 0&, dateiInfo, Marshal.SizeOf(dateiInfo), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_LARGEICON)
 
@@ -630,6 +637,7 @@ Public Class frmBeAusstattung
             'Dateiname zerlegen
             neuerName = datei.Split("\")(datei.Split("\").Length - 1)
             ListViewLargeImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             ListView.Items.Add(New ListViewItem(New String() {neuerName, Format(ImageSize, "##,##0") & " " & Groesse, Änderung.ToString}, nIndex))
             nIndex += 1
@@ -647,6 +655,7 @@ Public Class frmBeAusstattung
             RetVal = FileInfoClass.SHGetFileInfo(datei, 0&, dateiInfo, Marshal.SizeOf(dateiInfo), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_SMALLICON)
             'Icon hinzufügen
             ListViewSmallImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             RetVal2 = FileInfoClass.SHGetFileInfo(datei, 0&, dateiInfo, Marshal.SizeOf(dateiInfo), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_LARGEICON)
 
@@ -662,6 +671,7 @@ Public Class frmBeAusstattung
             'Dateiname zerlegen
             neuerName = datei.Split("\")(datei.Split("\").Length - 1)
             ListViewLargeImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             ListView.Items.Add(New ListViewItem(New String() {neuerName, Format(ImageSize, "##,##0") & " " & Groesse, Änderung.ToString}, nIndex))
             nIndex += 1
@@ -679,6 +689,7 @@ Public Class frmBeAusstattung
             RetVal = FileInfoClass.SHGetFileInfo(datei, 0&, dateiInfo, Marshal.SizeOf(dateiInfo), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_SMALLICON)
             'Icon hinzufügen
             ListViewSmallImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             RetVal2 = FileInfoClass.SHGetFileInfo(datei, 0&, dateiInfo, Marshal.SizeOf(dateiInfo), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_LARGEICON)
 
@@ -694,6 +705,7 @@ Public Class frmBeAusstattung
             'Dateiname zerlegen
             neuerName = datei.Split("\")(datei.Split("\").Length - 1)
             ListViewLargeImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             ListView.Items.Add(New ListViewItem(New String() {neuerName, Format(ImageSize, "##,##0") & " " & Groesse, Änderung.ToString}, nIndex))
             nIndex += 1
@@ -711,6 +723,7 @@ Public Class frmBeAusstattung
             RetVal = FileInfoClass.SHGetFileInfo(datei, 0&, dateiInfo, Marshal.SizeOf(dateiInfo), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_SMALLICON)
             'Icon hinzufügen
             ListViewSmallImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             RetVal2 = FileInfoClass.SHGetFileInfo(datei, 0&, dateiInfo, Marshal.SizeOf(dateiInfo), FileInfoClass.SHGFI_ICON Or FileInfoClass.SHGFI_LARGEICON)
 
@@ -727,6 +740,7 @@ Public Class frmBeAusstattung
             neuerName = datei.Split("\")(datei.Split("\").Length - 1)
 
             ListViewLargeImageList.Images.Add(System.Drawing.Icon.FromHandle(dateiInfo.hIcon))
+            DestroyIcon(dateiInfo.hIcon)
 
             ListView.Items.Add(New ListViewItem(New String() {neuerName, Format(ImageSize, "##,##0") & " " & Groesse, Änderung.ToString}, nIndex))
             nIndex += 1
@@ -910,6 +924,8 @@ Public Class frmBeAusstattung
 
 #Region "Class to support FileInfo / Structs"
     'Als Klasse gekapselt, so dass wir die Struktur SHFileInfo nur hier kennen
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     Class FileInfoClass
         ''' <summary>
