@@ -51,9 +51,12 @@ Public Class frmBeNeu
     End Sub
 
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
-        ' Text converts implicitly to Integer, so an empty or non-numeric field throws here.
-        NeuObjNr = inpObjNr.Text
-        NeuBeNr = inpBeNr.Text
+        ' An empty or non-numeric object or unit number keeps the dialog open.
+        Dim objNr As Integer
+        Dim beNr As Integer
+        If Not Integer.TryParse(inpObjNr.Text, objNr) OrElse Not Integer.TryParse(inpBeNr.Text, beNr) Then Exit Sub
+        NeuObjNr = objNr
+        NeuBeNr = beNr
         ' For BE the BnNr field stays hidden, so NeueBnNr keeps what the caller passed in.
         Select Case adrArt
             Case AdressArt.BE
