@@ -21,11 +21,20 @@ Partial Public Class frmBeStamm
             Dim iPrfMon As Integer
             Dim dTolProz As Decimal
 
-            ' CellValidating sets this flag for a rejected value in columns 6 to 9. Here only the
-            ' date cell is reset to the last accepted date. The flag is cleared so it applies to
+            ' CellValidating sets this flag for a rejected value in columns 6 to 9. Here the
+            ' edited cell is reset to its last accepted value. The flag is cleared so it applies to
             ' one edit only.
             If grdWsDatumsFehler = True Then
-                grdWertsicherung.Rows(e.RowIndex).Cells(8).Value = AltIndexDatum.ToString("MM.yyyy")
+                Select Case e.ColumnIndex
+                    Case 6
+                        grdWertsicherung.Rows(e.RowIndex).Cells(6).Value = AltPrfMon
+                    Case 7
+                        grdWertsicherung.Rows(e.RowIndex).Cells(7).Value = FormatNumber(AltIndexBetrag, 2)
+                    Case 8
+                        grdWertsicherung.Rows(e.RowIndex).Cells(8).Value = If(AltIndexDatum = CDate("30.12.1899"), String.Empty, AltIndexDatum.ToString("MM.yyyy"))
+                    Case 9
+                        grdWertsicherung.Rows(e.RowIndex).Cells(9).Value = FormatNumber(AltTolProz, 2)
+                End Select
                 grdWsDatumsFehler = False
                 Exit Sub
             End If
@@ -105,7 +114,7 @@ Partial Public Class frmBeStamm
                             Exit Sub
                         End If
                     End If
-                    grdWertsicherung.Rows(e.RowIndex).Cells(8).Value = AltIndexDatum.ToString("MM.yyyy")
+                    grdWertsicherung.Rows(e.RowIndex).Cells(8).Value = If(AltIndexDatum = CDate("30.12.1899"), String.Empty, AltIndexDatum.ToString("MM.yyyy"))
                     Exit Sub
                 End If
             End If
