@@ -189,11 +189,13 @@ Partial Public Class frmBeStamm
                     grdWsIndexArt = CInt(.Item("BeWsIndexArt"))
                     grdWsPrfMon = CInt(.Item("BeWsPrfMon"))
                     grdWsLtztIndex = CDec(.Item("BeWsLtztIndex"))
+                    grdWsDatum = DateValue("30.12.1899")
                     If Not .IsNull("BeWsLtztIndexDatum") Then
                         grdWsDatum = CDate(.Item("BeWsLtztIndexDatum"))
                     End If
                     grdWsTlproz = CDec(.Item("BeWsTlProz"))
                     grdWsBlKz = CInt(.Item("BeWsBlKz"))
+                    grdWsLetzteWS = DateValue("30.12.1899")
                     If Not .IsNull("BeWsLetzteWs") Then
                         grdWsLetzteWS = CDate(.Item("BeWsLetzteWS"))
                     End If
@@ -229,7 +231,7 @@ Partial Public Class frmBeStamm
 
             AltPrfMon = Convert.ToInt32(WsData.Rows(0).Item("BeWsPrfMon").ToString)
             AltIndexBetrag = Convert.ToDecimal(WsData.Rows(0).Item("BeWsLtztIndex").ToString)
-            AltIndexDatum = Convert.ToDateTime(WsData.Rows(0).Item("BeWsLtztIndexDatum").ToString)
+            AltIndexDatum = If(WsData.Rows(0).IsNull("BeWsLtztIndexDatum"), DateValue("30.12.1899"), Convert.ToDateTime(WsData.Rows(0).Item("BeWsLtztIndexDatum").ToString))
             AltTolProz = Convert.ToDecimal(WsData.Rows(0).Item("BeWsTlProz").ToString)
             indexVPI = Convert.ToInt32(WsData.Rows(0).Item("BeWsIndexArt").ToString)
 
@@ -375,8 +377,11 @@ Partial Public Class frmBeStamm
 
             ' IndexArt prüfen und ggfs abbrechen
             Dim indexArtIstLeer As Boolean = False
-            ' WsData holds the record that WertsicherungGridSelect loaded last, which is the first
-            ' grid row's record.
+            ' WsData is loaded with the current grid row's record.
+            WsData = WsCon.abfrageAusführen("SELECT * FROM BeWertsDaten WHERE BeWsObjNr = " & CInt(SelObjNr.Text) & " AND BeWsBeNr = " & CInt(SelBeNr.Text) & " AND BeWsPoNr = " & CInt(grdWertsicherung.Rows(RowIdx).Cells(1).Value))
+            If WsData.Rows.Count = 0 Then
+                Exit Sub
+            End If
             If IsDBNull(WsData.Rows(0)("BeWsIndexArt")) Then
                 indexArtIstLeer = True
             ElseIf WsData.Rows(0)("BeWsIndexArt") = 0 Then
@@ -433,8 +438,8 @@ Partial Public Class frmBeStamm
 
         ' Returns False only when all five values equal the baseline taken from the first grid
         ' row.
-        If AltIndexBetrag.ToString = lastIndexFromGrid And
-           AltIndexDatum.ToString = dateIndexValueFromGrid And
+        If FormatNumber(AltIndexBetrag, 2) = lastIndexFromGrid And
+           If(AltIndexDatum <= DateValue("30.12.1899"), "", Format(AltIndexDatum, "MM.yyyy")) = dateIndexValueFromGrid And
            CDbl(AltTolProz) = CDbl(tolproz) And
            AltPrfMon = CDbl(prfMonatFromGrid) And
            colWsIndArt.Items.Item(indexVPI) = vpiAktuell Then
