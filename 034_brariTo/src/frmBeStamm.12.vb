@@ -25,7 +25,7 @@ Partial Public Class frmBeStamm
             ' für ComboBox: "Zahlungsart" disabled, wenn Bankverbindung vorhanden ist
             If BnBankverbData.Rows.Count > 0 Then
                 ' wenn Einzugsauftrag dann Zahlungsart = "Bankeinzug(4)" setzen
-                If BnBankverbData.Rows(0).Item("EzEinzugKz") = 1 Then
+                If Not BnBankverbData.Rows(0).IsNull("EzEinzugKz") AndAlso BnBankverbData.Rows(0).Item("EzEinzugKz") = 1 Then
                     If BnData.Rows(DataPositionBn).Item("BnVorschreibArtSymbol") <> 4 Then
                         BnData.Rows(DataPositionBn).Item("BnVorschreibArtSymbol") = 4
                         BnCon.update()
