@@ -412,7 +412,7 @@ Partial Public Class frmBeStamm
                         End If
                     Next
                 Case 3 'last
-                    If DataPositionBnPeriode = BnPeriodeData.Rows.Count Then Exit Sub
+                    If DataPositionBnPeriode = BnPeriodeData.Rows.Count - 1 Then Exit Sub
                     i = BnPeriodeData.Rows.Count - 1
                     found = True
             End Select
