@@ -28,9 +28,11 @@ Partial Public Class frmBeStamm
             Dim DatumsFunktion As New hvwAllgVoFunktionen(Info)
             ' This reads row 0, before the search loop moves the position. An empty result throws
             ' here and is reported by the Catch.
-            BnIstGeteilt = DatumsFunktion.IstBnGeteilt(BnData.Rows(DataPositionBn).Item("BnObjNr"), BnData.Rows(DataPositionBn).Item("BnBeNr"), VerglMonStatus)
-
-            DatumsFunktion.CloseVoFunc()
+            Try
+                BnIstGeteilt = DatumsFunktion.IstBnGeteilt(BnData.Rows(DataPositionBn).Item("BnObjNr"), BnData.Rows(DataPositionBn).Item("BnBeNr"), VerglMonStatus)
+            Finally
+                DatumsFunktion.CloseVoFunc()
+            End Try
 
             'Sucht aus der Recordset-Sammlung den ersten Datensatz mit dem entsprechenden BnNrInPeriode
             '   und setzt die aktuelle Position auf diesen Datensatz
@@ -52,8 +54,8 @@ Partial Public Class frmBeStamm
             ' therefore keeps DataPositionBn a valid row index even when no row matched.
             DataPositionBn = Me.BindingContext(BnData).Position
 
-            AltAuszugsDatum = BnData.Rows(DataPositionBn).Item("BnBezugsDatum")
-            AltBezugsDatum = BnData.Rows(DataPositionBn).Item("BnAuszugsDatum")
+            AltAuszugsDatum = BnData.Rows(DataPositionBn).Item("BnAuszugsDatum")
+            AltBezugsDatum = BnData.Rows(DataPositionBn).Item("BnBezugsDatum")
         Catch ex As Exception
             err.ProgrammName = "frmBeStamm, in BnSelect"
             err.VbStandardFehler(ex)
