@@ -12,6 +12,7 @@ Partial Class frmBeStamm
         'bindingsource.config ist auch hierbei wichtig -> DataSourceUpdateMode.OnValidation - denn sonst speichert er sofort die Änderung und die Nullbarkeit geht verloren
         '     (Nullbare Felder mussten wie folgt angepasst werden: NullValue="<DBNull>" anzupassen)
         'wir öffnen für die übergebene Zelle auch ein passendes Fenster so hat der Bearbeiter automatisch ein Eingabefeld und muss nicht noch erst mit einem Klick das Eingabefeld öffnen
+        If TypeOf e.Control Is TextBox Then RemoveHandler DirectCast(e.Control, TextBox).KeyPress, AddressOf GridTextBox_KeyPress
         If ((grdVorschr.CurrentCell.ColumnIndex = 13 Or grdVorschr.CurrentCell.ColumnIndex = 14 Or grdVorschr.CurrentCell.ColumnIndex = 15) And TypeOf e.Control Is TextBox) Then
             With DirectCast(e.Control, TextBox)
                 AddHandler .KeyPress, AddressOf GridTextBox_KeyPress
@@ -329,6 +330,7 @@ Partial Class frmBeStamm
         Info.BnNummer = CInt(SelBnNr.Text)
         frmHeizkosten.init(Info)
         frmHeizkosten.ShowDialog()
+        frmHeizkosten.Dispose()
     End Sub
 
     Private Sub HeizkostenVerrechner()
@@ -424,7 +426,7 @@ Partial Class frmBeStamm
         Dim myAnschrift As String
 
         ' Daten in BnData holen -> evtl. wurde es durch Funktion aktualisiert und noch nicht gelesen
-        If IsDBNull(CInt(BnData.Rows(DataPositionBn).Item("AdrNr"))) Then Exit Sub
+        If IsDBNull(BnData.Rows(DataPositionBn).Item("AdrNr")) Then Exit Sub
         If Int32.TryParse(CInt(BnData.Rows(DataPositionBn).Item("AdrNr")).ToString, AdrNr) = False Then Exit Sub
         ' Zero or negative means no address is linked, so nothing is synchronised.
         If AdrNr <= 0 Then Exit Sub
