@@ -71,10 +71,9 @@ Partial Public Class frmBeStamm
 
                         'Alles Außer dem Kommentarfeld bei der Ratenzahlung sperren
                         For lngX As Integer = 0 To grdVorschr.Columns.Count - 2
-                            ' ReadOnly is set on the whole column, so it applies to every row, not
-                            ' only this one. Index Count-1 is skipped, so only the last column
-                            ' stays editable.
-                            grdVorschr.Columns(lngX).ReadOnly = True
+                            ' ReadOnly is set on the cells of this row only. Index Count-1 is
+                            ' skipped, so only the last column of this row stays editable.
+                            grdVorschr.Rows(lngZ).Cells(lngX).ReadOnly = True
                         Next
                     End If
                 End If
@@ -161,20 +160,21 @@ Partial Public Class frmBeStamm
                 Dim vkDatum As New VoKalkDatum(Info)
                 For lngIndex As Integer = 0 To grdVorschr.Rows.Count - 1
                     Dim dtVonDatum As Date = vkDatum.SetVonDatumObj(CInt(SelObjNr.Text), CInt(SelBeNr.Text), grdVorschr.Rows(lngIndex).Cells(colPoNr.Name).Value, dtStartDatum)
-                    ' dtStartDatum and dtEndeDatum are not reset per row, so the range can only
-                    ' narrow. Each row gets the latest start and the earliest end seen so far,
-                    ' including those from the rows above it.
+                    ' Each row starts from dtStartDatum and dtEndeDatum and narrows only its own
+                    ' range, so rows above do not affect it.
+                    Dim dtZeileStart As Date = dtStartDatum
                     If dtVonDatum > dtStartDatum Then
-                        dtStartDatum = dtVonDatum
+                        dtZeileStart = dtVonDatum
                     End If
 
                     Dim dtBisDatum As Date = vkDatum.SetBisDatumObj(CInt(SelObjNr.Text), CInt(SelBeNr.Text), grdVorschr.Rows(lngIndex).Cells(colPoNr.Name).Value, dtEndeDatum, True)
+                    Dim dtZeileEnde As Date = dtEndeDatum
                     If dtBisDatum < dtEndeDatum Then
-                        dtEndeDatum = dtBisDatum
+                        dtZeileEnde = dtBisDatum
                     End If
 
-                    grdVorschr.Rows(lngIndex).Cells(colVonDatum.Name).Value = dtStartDatum
-                    grdVorschr.Rows(lngIndex).Cells(colBisDatum.Name).Value = dtEndeDatum
+                    grdVorschr.Rows(lngIndex).Cells(colVonDatum.Name).Value = dtZeileStart
+                    grdVorschr.Rows(lngIndex).Cells(colBisDatum.Name).Value = dtZeileEnde
 
                 Next
                 vkDatum.Destroy()
@@ -343,6 +343,7 @@ Partial Public Class frmBeStamm
                     ' box named txtBeFreiVerw7 binds to BeFreiVerw7, so every textbox needs a
                     ' three-character prefix in front of an existing column name.
                     ctl.DataBindings.Add("Text", localBeFreiVerwData, ctl.Name.Substring(3))
+                    RemoveHandler ctl.Leave, AddressOf FreieVerwSpeichern
                     AddHandler ctl.Leave, AddressOf FreieVerwSpeichern
                 End If
             Next
@@ -350,6 +351,7 @@ Partial Public Class frmBeStamm
                 If TypeOf ctl Is TextBox Then
                     ctl.DataBindings.Clear()
                     ctl.DataBindings.Add("Text", localBeFreiVerwData, ctl.Name.Substring(3))
+                    RemoveHandler ctl.Leave, AddressOf FreieVerwSpeichern
                     AddHandler ctl.Leave, AddressOf FreieVerwSpeichern
                 End If
             Next
