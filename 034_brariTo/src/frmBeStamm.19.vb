@@ -456,7 +456,8 @@ Partial Public Class frmBeStamm
                     ' text box in the group needs such a column.
                     ctrl.DataBindings.Add("Text", Me.bnRatenzDaten, ctrl.Name.Substring(3))
 
-                    AddHandler ctrl.Leave, AddressOf RatenvereinbarungSpeichern
+                    RemoveHandler ctrl.Leave, AddressOf RatenvereinbarungSpeichernLeave
+                    AddHandler ctrl.Leave, AddressOf RatenvereinbarungSpeichernLeave
                 End If
             Next
         Catch ex As Exception
@@ -476,6 +477,10 @@ Partial Public Class frmBeStamm
             End If
         Next
 
+    End Sub
+
+    Private Sub RatenvereinbarungSpeichernLeave(sender As Object, e As EventArgs)
+        RatenvereinbarungSpeichern()
     End Sub
 
     Private Sub RatenvereinbarungSpeichern()
@@ -600,10 +605,11 @@ Partial Public Class frmBeStamm
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub SetRzUndBerechneRaten()
-        ' Reads the fields as they are; each conversion throws if the text is not numeric.
+        ' Reads the fields as they are; capital and months throw if the text is not numeric, a
+        ' non-numeric rate counts as 0.
         bnRatenzahlung.GesamtKapitalbetrag = CDec(inpRzdGesamtkapital.Text)
         bnRatenzahlung.LaufzeitInMonate = CInt(inpRzdLaufzeitInMonate.Text)
-        bnRatenzahlung.ZinsSatz = CDbl(inpRzdZinssatz.Text)
+        bnRatenzahlung.ZinsSatz = If(IsNumeric(inpRzdZinssatz.Text), CDbl(inpRzdZinssatz.Text), 0.0)
         ' Requires the enum values to start at 1 and run without gaps in combo order.
         bnRatenzahlung.RatenIntervall = CType(cmbRatenintervall.SelectedIndex + 1, BnRatenzahlung.RatenIntervalle)
         BerechneRaten()
