@@ -224,6 +224,7 @@ Partial Public Class frmBeStamm
         If chkRzdAbgeschlossen.Checked Then
 
             RatenvereinbarungBeenden()
+            chkRzdAbgeschlossen.Checked = (CInt(bnRatenzDaten.Rows(0)("RzdAbgeschlossen")) <> 0)
             bnRückstand = LadeRückstandBn()
             chkRzdAbgeschlossen.Enabled = AktiviereAbgeschlossenCheckbox(bnRatenzDaten.Rows(0)("RzdAbDatum"), bnRückstand)
 
@@ -297,9 +298,9 @@ Partial Public Class frmBeStamm
 
         If Not IsDate(inpRzdAbDatum.Text) Then Exit Sub
 
-        ' "0" is caught here; other non-positive values are also rejected inside
+        ' Non-positive values are caught here; they are also rejected inside
         ' SetDatumLetzterMonatsrate.
-        If Not IsNumeric(inpRzdLaufzeitInMonate.Text) OrElse inpRzdLaufzeitInMonate.Text = "0" Then Exit Sub
+        If Not IsNumeric(inpRzdLaufzeitInMonate.Text) OrElse CInt(inpRzdLaufzeitInMonate.Text) <= 0 Then Exit Sub
 
         ' DateAdd clamps to the month's end, so a month status on the 31st gives the last day of
         ' the next month.
