@@ -170,6 +170,7 @@ Partial Public Class frmBeStamm
             ' Daher erst Meldung:
             If funktionen.SaveToDokuVerw(Info) Then
                 hvwPrinter = New hvwPrintDialog
+                Try
                 hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
                 hvwPrinter.intArt = 2
                 ' A non-numeric object or unit number throws here, and the error is handled in the
@@ -181,7 +182,9 @@ Partial Public Class frmBeStamm
                 ' Direkt PDF, ohne es anzuzeigen:
                 Call hvwPrinter.DirectPDF("", False)
 
-                hvwPrinter.Dispose()
+                Finally
+                    hvwPrinter.Dispose()
+                End Try
             End If
 
             ' Speichern in DokuVerw ok, drucken:
@@ -191,6 +194,7 @@ Partial Public Class frmBeStamm
             hvwPrinter = New hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
         Catch ex As Exception
             err.ProgrammName = "frmBeAusstattung, in AusstattungDrucken"
