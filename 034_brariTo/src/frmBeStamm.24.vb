@@ -51,6 +51,7 @@ Partial Public Class frmBeStamm
         ''' Field order, types and fixed string sizes must match the native shell structure;
         ''' reordering or resizing breaks marshaling.
         ''' </summary>
+        <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
         Public Structure SHFILEINFO
             Public hIcon As IntPtr
             Public iIcon As Integer
