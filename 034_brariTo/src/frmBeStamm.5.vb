@@ -382,11 +382,12 @@ Partial Public Class frmBeStamm
     End Sub
 
     Private Sub CheckAnruflisten()
-        Dim DbTab As New hvwDBConNET
         Dim dt As DataTable
 
-        DbTab.pfad = Info.HvDbPfadMand
-        dt = DbTab.abfrageAusführen("SELECT * FROM AnrufListen WHERE AnrufAufrufArt = 2")
+        Using DbTab As New hvwDBConNET
+            DbTab.pfad = Info.HvDbPfadMand
+            dt = DbTab.abfrageAusführen("SELECT * FROM AnrufListen WHERE AnrufAufrufArt = 2")
+        End Using
 
         ' Without any call list of type 2, dropdown entry 1 is always disabled.
         If dt.Rows.Count = 0 Then
