@@ -137,11 +137,9 @@ Partial Public Class frmBeStamm
                     Me.BindingContext(BeSchlData).EndCurrentEdit()
                     BeSchlCon.update()
                 Catch updateError As Exception
-                    ' Save errors show only while a debugger is attached. Otherwise the grid is
-                    ' built as if the save had succeeded.
-                    If Debugger.IsAttached Then
-                        MsgBox(updateError.Message)
-                    End If
+                    ' Save errors are shown to the user. The grid is then built from what the
+                    ' database holds.
+                    MsgBox(updateError.Message)
                 End Try
             End If
 
@@ -209,8 +207,10 @@ Partial Public Class frmBeStamm
                     newRow(1) = BezSch
                     newRow(2) = Format(SchlSumme, FormatDez)
                     newRow(3) = Format(SchlWert, FormatDez)
-                    newRow(4) = CDate(BeSchlData.Rows(0)("BeSchlAbdatum")).ToShortDateString
-                    newRow(5) = CDate(BeSchlData.Rows(0)("BeSchlBisDatum")).ToShortDateString
+                    If BeSchlData.Rows.Count > 0 Then
+                        newRow(4) = CDate(BeSchlData.Rows(0)("BeSchlAbdatum")).ToShortDateString
+                        newRow(5) = CDate(BeSchlData.Rows(0)("BeSchlBisDatum")).ToShortDateString
+                    End If
                     gridSchlData.Rows.Add(newRow)
                 Else
                     found(0)(2) = Format(SchlSumme, FormatDez)
@@ -490,8 +490,8 @@ Partial Public Class frmBeStamm
                             Exit For
                         End If
                     Else
-                        If CDate(ZRow("BnBezugsDatum")).Month > VerglMonStatus.Month And
-                            CDate(ZRow("BnBezugsDatum")).Year > VerglMonStatus.Year Then
+                        If CDate(ZRow("BnBezugsDatum")).Year * 12 + CDate(ZRow("BnBezugsDatum")).Month >
+                            VerglMonStatus.Year * 12 + VerglMonStatus.Month Then
                             If DataPositionBn > 0 And Not NeuAnlageBn Then
                                 DataPositionBn -= 1
                             End If
@@ -507,8 +507,8 @@ Partial Public Class frmBeStamm
             Me.BindingContext(BnData).Position = DataPositionBn
             DataPositionBn = Me.BindingContext(BnData).Position
 
-            AltAuszugsDatum = BnData.Rows(DataPositionBn)("BnBezugsDatum")
-            AltBezugsDatum = BnData.Rows(DataPositionBn)("BnAuszugsDatum")
+            AltAuszugsDatum = BnData.Rows(DataPositionBn)("BnAuszugsDatum")
+            AltBezugsDatum = BnData.Rows(DataPositionBn)("BnBezugsDatum")
 
         Catch ex As Exception
             err.ProgrammName = "frmBeStamm, in BnSelect"
