@@ -163,8 +163,8 @@ Partial Public Class frmBeStamm
                 For i As Integer = 0 To grdVorschr.Rows.Count - 1
                     If IsNothing(grdVorschr.Rows(i).Cells(6).Value) Then Continue For
                     If IsDBNull(grdVorschr.Rows(i).Cells(6).Value) Then Continue For
-                    ' CInt rounds, so an amount such as 0.4 counts as 0 and is skipped.
-                    If CInt(grdVorschr.Rows(i).Cells(6).Value) = 0 Then Continue For
+                    ' Only an amount of exactly 0 is skipped.
+                    If CDec(grdVorschr.Rows(i).Cells(6).Value) = 0 Then Continue For
 
                     'Neue VO-Periode einfügen mit 0 als Betrag
                     'Setzt voraus, daß bereits alte VO-Periode existiert, die bei DateCheck beendet werden kann
@@ -244,6 +244,9 @@ Partial Public Class frmBeStamm
                     If CInt(ObjSchlData.Rows(0).Item("ObjSchlAutoNeuKalk")) > 0 Then
                     End If
 
+                    Me.BindingContext(BeSchlData).EndCurrentEdit()
+                    BeSchlCon.update()
+
                     'Unterkonto-Eigene Aktualisieren
                     'SchlüsselBetrag = SUMME der Einzelbeträge
                     Dim UKEigeneTemp As DataTable =
@@ -266,8 +269,7 @@ Partial Public Class frmBeStamm
                                                  CInt(SelObjNr.Text),
                                                  VerglMonStatus)
 
-                    ' Returning here leaves the BeSchlData edits unsaved, because BeSchlCon.update
-                    ' is only reached after the loop.
+                    ' Returning here skips the remaining BeSchlData rows of the loop.
                     If IsNothing(SchlüsselListe) Then Return False
 
                     ' Amounts are only distributed when GetÜKSchlüssel returned at least one
@@ -279,7 +281,7 @@ Partial Public Class frmBeStamm
                                               VerglMonStatus, CDate(lblObjMonStat.Text), False)
                     End If
                 Next
-                ' All BeSchlData changes from the loop are written in one update.
+                ' Any remaining BeSchlData changes are written here.
                 Me.BindingContext(BeSchlData).EndCurrentEdit()
                 BeSchlCon.update()
                 'Schlüsselgrid neu einlesen
