@@ -413,7 +413,7 @@ Partial Public Class frmBeStamm
 
         ' A number of 0 or less means the dialog closed without a choice, and the current record
         ' stays.
-        If BeAuswahl.ausgewählteObjNummer <= 0 Then Exit Sub
+        If BeAuswahl.ausgewählteObjNummer <= 0 Then BeAuswahl.Dispose() : Exit Sub
 
         InWechsel = True
         SelObjNr.Text = BeAuswahl.ausgewählteObjNummer
@@ -432,6 +432,8 @@ Partial Public Class frmBeStamm
         Else
             DatensatzSuchenBe()
             PeriodenAuswahl()
+
+            BeAuswahl.Dispose()
         End If
     End Sub
 
