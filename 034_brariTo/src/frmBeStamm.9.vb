@@ -174,14 +174,18 @@ Partial Public Class frmBeStamm
             progBarVoTeilen.Maximum = HilfsData.Rows.Count
 
             Dim lstVoNr As New Dictionary(Of Integer, Decimal)
+            Dim lstVoZeile As New Dictionary(Of Integer, DataRow)
             ' Charges for the same VoPoNr are merged into one. The first row seen for a VoPoNr is
             ' deleted and its amount remembered. Each later row gets the running total and is
-            ' stretched over the whole month, so the last row read carries the sum. Example: rows
+            ' stretched over the whole month, and the row kept before it is deleted, so only the
+            ' last row read is kept and carries the sum. Example: rows
             ' of 100 and 50 for VoPoNr 3 leave one row of 150.
             For Each voHilfsZeileDataRow As DataRow In HilfsData.Rows
                 If lstVoNr.ContainsKey(voHilfsZeileDataRow("VoPoNr")) Then
                     Dim addierterBetr As Decimal = voHilfsZeileDataRow("VoPoBetrag") + lstVoNr.Item(CInt(voHilfsZeileDataRow("VoPoNr")))
                     lstVoNr.Item(CInt(voHilfsZeileDataRow("VoPoNr"))) = addierterBetr
+                    If lstVoZeile.ContainsKey(CInt(voHilfsZeileDataRow("VoPoNr"))) Then lstVoZeile.Item(CInt(voHilfsZeileDataRow("VoPoNr"))).Delete()
+                    lstVoZeile.Item(CInt(voHilfsZeileDataRow("VoPoNr"))) = voHilfsZeileDataRow
                     'Der um Value ist ein Umweg weil oben ist das Item die Objekteigenschaft item enthalten
                     voHilfsZeileDataRow("VoPoBetrag") = addierterBetr
                     voHilfsZeileDataRow("VoPoAbDatum") = BeSaldoDatum
