@@ -132,7 +132,7 @@ Public Class frmPostenHistory
         ' new version using eventlog
         GetVoArtBezeichnungen()
         ' Without any change types the grid stays empty and no message is shown.
-        If VoArtData.Rows.Count = 0 Then Exit Sub
+        If VoArtData Is Nothing OrElse VoArtData.Rows.Count = 0 Then Exit Sub
         Dim dbCon As New hvwDBConNET
         ' Change types come from the general database and the log from the client database, so the
         ' two are joined in memory.
@@ -163,6 +163,7 @@ Public Class frmPostenHistory
             Next
             grdVorschreibungen.DataSource = dt
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         Finally
             dbCon.schließen()
