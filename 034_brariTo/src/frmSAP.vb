@@ -46,10 +46,10 @@ Public Class frmSAP
   Private Sub SetDbField(ByVal tb As InputFeld.InputField)
     Dim DbFieldName = tb.Name.Substring(3)
     Try
-      ' A rejected value is dropped silently; the row keeps its old value.
+      ' A rejected value is reported to the user; the row keeps its old value.
       BeRow(DbFieldName) = tb.Text
     Catch ex As Exception
-
+      MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Try
 
   End Sub
