@@ -47,11 +47,13 @@ Public Class frmDebKredBildkonto
 
             MyBase.lblHeNr.Text = "DebKtoNr"
             MyBase.lblObjNr.Text = "ObjNr"
+            _kontoArt = New Konto(AbschlussArt.Debitoren)
         Else
             init(nf, BildkontenArt.KredBu, ObjNr, KtoNr, 0)
 
             MyBase.lblHeNr.Text = "KredKtoNr"
             MyBase.lblObjNr.Text = "ObjNr"
+            _kontoArt = New Konto(AbschlussArt.Kreditoren)
         End If
     End Sub
 
