@@ -331,7 +331,7 @@ Public Class VorschreibungsVerständigung
                 ' übersetzung aufteilen
                 Select Case True
 
-                    Case Not tabelleLaden.Rows(0).IsNull(X) Or tabelleLaden.Rows(0).IsNull(SSp) ' spalte+zeile vorhanden
+                    Case Not tabelleLaden.Rows(0).IsNull(X) And Not tabelleLaden.Rows(0).IsNull(SSp) ' spalte+zeile vorhanden
                         ' An index outside OUT (0 to 100, 0 to 20) throws. The catch stops
                         ' loading, and entries already read stay.
                         OUT(tabelleLaden.Rows(0).Item(X), tabelleLaden.Rows(0).Item(SSp)) = tabelleLaden.Rows(0).Item(SSp + 2)
@@ -398,7 +398,7 @@ Public Class VorschreibungsVerständigung
 
             '3. Prüfen ob zu viele Rautezeichen gesetzt wurden
             If StrText.Count > 2 Then
-                _info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es wurden zu viele Rautezeichen im Verständigungstext angegeben." & vbCrLf & "Erlaubte Anzahl: 1" & vbCrLf & "Gefundene Rautezeichen: " & StrText.Count - 2, ToolTipIcon.Error)
+                _info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es wurden zu viele Rautezeichen im Verständigungstext angegeben." & vbCrLf & "Erlaubte Anzahl: 1" & vbCrLf & "Gefundene Rautezeichen: " & StrText.Count - 1, ToolTipIcon.Error)
                 Return False
             End If
 
@@ -594,16 +594,16 @@ Public Class VorschreibungsVerständigung
     End Function
 
     ''' <summary>
-    ''' Clears only the first matching row in each table. ObjBe contains no BN number, so
-    ''' several BNs of one unit share the key.
+    ''' Clears only the last matching row in each table, which belongs to the BN added last.
+    ''' ObjBe contains no BN number, so several BNs of one unit share the key.
     ''' </summary>
     Private Sub RemoveQrCodePath(ByVal beRow As DataRow)
         Try
             Dim objBe As String = Format(beRow("BeObjNr"), "00000") & Format(beRow("BeBeNr"), "0000")
             Dim zeilen As DataRow() = _tabelleOben.Select("ObjBe = '" & objBe & "'")
-            If zeilen.Length > 0 Then zeilen(0)("QrBildPfad") = ""
+            If zeilen.Length > 0 Then zeilen(zeilen.Length - 1)("QrBildPfad") = ""
             zeilen = _tabelleUnten.Select("ObjBe = '" & objBe & "'")
-            If zeilen.Length > 0 Then zeilen(0)("Zahlungsref") = ""
+            If zeilen.Length > 0 Then zeilen(zeilen.Length - 1)("Zahlungsref") = ""
         Catch ex As Exception
             _allgError.ProgrammName = "VorschreibungsVerständigung, in RemoveQrCodePath"
             _allgError.VbStandardFehler(ex)
@@ -632,6 +632,8 @@ Public Class VorschreibungsVerständigung
                     qr.BetragAsText = "EUR" & bnMwstGesamtVoSumme.ToString.Replace(",", ".")
 
                     If Not qr.WarQRErstellungErfolgreich(_info.HvDbPfadTemplate & "\Templates\zahlenMitCode_Rahmen_skaliert.png", True) Then
+                        Dim zeilen As DataRow() = _tabelleOben.Select()
+                        If zeilen.Length > 0 Then zeilen(zeilen.Length - 1)("QrBildPfad") = ""
                     End If
                 End If
             End If
@@ -643,11 +645,11 @@ Public Class VorschreibungsVerständigung
     End Sub
 
     ''' <summary>
-    ''' DruckIndex is a text column, hence the quotes. Upper rows of the unit are removed for
-    ''' every print index, lower rows only for the given one.
+    ''' DruckIndex is a text column, hence the quotes. Upper and lower rows of the unit are
+    ''' removed only for the given print index.
     ''' </summary>
     Public Sub DeleteVoZeilen(ByVal objBe As String, ByVal druckIndex As String)
-        For Each row As DataRow In _tabelleOben.Select("ObjBe = '" & objBe & "'", "")
+        For Each row As DataRow In _tabelleOben.Select("ObjBe = '" & objBe & "' AND DruckIndex = '" & druckIndex & "'", "")
             row.Delete()
         Next
         For Each row As DataRow In _tabelleUnten.Select("ObjBe = '" & objBe & "' AND DruckIndex = '" & druckIndex & "'", "")
