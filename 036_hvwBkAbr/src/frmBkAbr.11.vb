@@ -135,7 +135,7 @@ Partial Public Class frmBkAbr
                     ' The QR code gets the gross total of all lines of the unit, so it must run
                     ' after the last line is written. This depends on the rows arriving sorted by
                     ' unit.
-                    If curIndex = kundenResult.Rows.Count - 1 OrElse kundenResult.Rows(curIndex + 1).Item("AbrHeBeNr") <> zl("AbrHeBeNr") Then
+                    If curIndex = kundenResult.Rows.Count - 1 OrElse kundenResult.Rows(curIndex + 1).Item("AbrHeBeNr") <> zl("AbrHeBeNr") OrElse kundenResult.Rows(curIndex + 1).Item("AbrObjNr") <> zl("AbrObjNr") Then
                         vorschreibung.ErstelleQrCode(bnMwstGesamtVoSumme, bnZeile)
                     End If
                 End If
@@ -366,6 +366,7 @@ Partial Public Class frmBkAbr
                     If ExportObjektToPDF(aktObjNr, aktBeNr, aktBnNr, True, AbrVonDatum, AbrBisDatum) = False Then Continue For
                     If bKeinMailVersand Then Continue For
                     ErstelleMailVersand(aktObjNr, aktBeNr, aktBnNr, druckIndex)
+                    druckIndex += 1
                 End If
             Next
         Catch ex As Exception
