@@ -270,6 +270,7 @@ Partial Public Class frmBkAbr
 
             AllePdfs.Add(pdfDateiPfad)
 
+            PdfId = dtPdfs.Rows.Count + 1
             Dim EineZeileID As DataRow = dtPdfs.NewRow()
             EineZeileID("ID") = PdfId
             EineZeileID("DateiPfad") = pdfDateiPfad
@@ -280,7 +281,7 @@ Partial Public Class frmBkAbr
             If bKeinMailVersand Or ObjektAbr Then Continue For
 
             'MAIL-VERSAND-TABELLE erstellen
-            Dim bnName As String = pdfDateiPfad.Substring((pdfDateiPfad.IndexOf("_") + 1), 13)
+            Dim bnName As String = Path.GetFileName(pdfDateiPfad).Substring((Path.GetFileName(pdfDateiPfad).IndexOf("_") + 1), 13)
             bnName = StrReverse(bnName) : bnName = bnName.Substring(0, 2) : bnName = StrReverse(bnName)
             ' If those characters are not numeric, bnNr keeps its value from the parameter or from
             ' an earlier row.
