@@ -147,7 +147,7 @@ Partial Public Class frmBkAbr
                             dView.Sort = "ObjBe"
                             Dim ix As Integer = dView.Find(Pr_ObjNr & Pr_BeNr)
                             ' If no row with this ObjBe exists, Schlüssel stays empty.
-                            If ix >= 0 Then .Item("Schlüssel") = ÜbergabeTabelle.Rows.Item(ix).Item("SchlAnt")
+                            If ix >= 0 Then .Item("Schlüssel") = dView(ix).Row.Item("SchlAnt")
 
 
                         End With
@@ -214,7 +214,7 @@ Partial Public Class frmBkAbr
             End If
 
             If BeTuerNr.Length > 0 Then
-                BeTopName = BeTopName & IIf(BeTopName.Length > 0, "/", "") & BeTuerNr
+                BeTopName = BeTopName & BeTuerNr
             End If
 
             ' The trailing ",  " separates the location part from the tenant name that follows.
