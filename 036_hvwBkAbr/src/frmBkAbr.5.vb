@@ -339,7 +339,7 @@ Partial Public Class frmBkAbr
                                             .Item("Ust") = "Be20"
                                         ' Rate code 100 is rewritten to 0, both in storage and in
                                         ' the row, for blocks above 0 only. A failure in the
-                                        ' rewrite is swallowed. In both cases the line is labelled
+                                        ' rewrite is reported. In both cases the line is labelled
                                         ' "00", and the VAT total below then groups the row under
                                         ' "00%".
                                         Case 100
@@ -348,6 +348,9 @@ Partial Public Class frmBkAbr
                                                     SetzeAbrUstSatzVon100Auf0(Zuord_row, CDate(inpAbrVonDatum.Text).Year)
                                                     Zuord_row("JKontoAbrUstProz") = 0
                                                 Catch ex As Exception
+                                                    err.ProgrammName = "frmBkAbr, in ObjektAbrObjektVerarb (Obj:" & Pr_ObjNr _
+                                                        & ", Konto:" & Zuord_row("JBuKontoNr") & ", Ust 100 auf 0)"
+                                                    err.VbStandardFehler(ex)
                                                 End Try
                                             End If
                                             .Item("Ust") = "00"
