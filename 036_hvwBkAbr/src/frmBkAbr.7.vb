@@ -66,6 +66,7 @@ Partial Public Class frmBkAbr
                             ' returns.
                             Thread.Sleep(8000)
                             ObjBlockFehler = True
+                            VerarbAbgebrochen = True
                             ObjBlockPosSelect = ObjBlockFehler
                             ' Stops at the first misplaced account, so later accounts are not
                             ' reported.
