@@ -75,12 +75,12 @@ Partial Public Class frmBkAbr
             ' If a setting number is not found, Find returns -1, the row access throws and control
             ' ends in the Catch.
             index = dv1.Find(668)
-            AeData.Rows(index).Item("AllgEinstWert") = chckmitGURList.Checked
+            dv1(index).Row.Item("AllgEinstWert") = chckmitGURList.Checked
             index = dv1.Find(130)
             If optAkontoAusVorschr.Checked = True Then
-                AeData.Rows(index).Item("AllgEinstWert") = 1
+                dv1(index).Row.Item("AllgEinstWert") = 1
             Else
-                AeData.Rows(index).Item("AllgEinstWert") = 0
+                dv1(index).Row.Item("AllgEinstWert") = 0
             End If
             ' Which setting holds the print detail depends on owner/tenant and object/unit: 135
             ' owner-unit, 132 owner-object, 134 tenant-unit, 131 tenant-object.
@@ -100,11 +100,11 @@ Partial Public Class frmBkAbr
             ' The stored values are 2 for detail lines, 0 for one balance line per account and 1
             ' for single postings. If no option is checked, the stored value stays unchanged.
             If optBuchDetailzeilen.Checked = True Then
-                AeData.Rows(index).Item("AllgEinstWert") = 2
+                dv1(index).Row.Item("AllgEinstWert") = 2
             ElseIf optSaldenzeileJeKonto.Checked = True Then
-                AeData.Rows(index).Item("AllgEinstWert") = 0
+                dv1(index).Row.Item("AllgEinstWert") = 0
             ElseIf optEinzelbuchungenJeKonto.Checked = True Then
-                AeData.Rows(index).Item("AllgEinstWert") = 1
+                dv1(index).Row.Item("AllgEinstWert") = 1
             End If
             ' The pending binding edit is committed first so the values written above reach the
             ' update.
