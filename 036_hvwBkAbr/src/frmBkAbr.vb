@@ -370,7 +370,7 @@ Partial Public Class frmBkAbr
                     End If
 
                     WorkSatzSchreiben(KontoZeile, StrObjNr, AktuelleObjHvStatDatum)
-                    ' An abort leaves the sub here, before the connections are closed at its end.
+                    ' An abort leaves the sub here; the connections are still closed in Finally.
                     ' The same holds for the abort check after the budget step and for the early
                     ' exit when no summary is wanted.
                     If VerarbAbgebrochen Then Exit Sub
@@ -575,14 +575,15 @@ Partial Public Class frmBkAbr
                 Next
             End If
 
+        Catch ex As Exception
+            err.ProgrammName = "frmBkAbr, in TabelleFüllen (Obj:" & IIf(ObjektAbr, "Ja", "Nein") & ",Eigentümer:" & IIf(EigentümerAbr, "Ja", "Nein") & ")"
+            err.VbStandardFehler(ex)
+        Finally
             ' Schliessen der verbleibenden Verbindungen zur WorkDB
             WrkCon.schließen()
             WrkBriefCon.schließen()
             ' schliessen der PrintConnection für die Verbindung zur Mahnberechtigung
-            hvwPrinter.Dispose()
-        Catch ex As Exception
-            err.ProgrammName = "frmBkAbr, in TabelleFüllen (Obj:" & IIf(ObjektAbr, "Ja", "Nein") & ",Eigentümer:" & IIf(EigentümerAbr, "Ja", "Nein") & ")"
-            err.VbStandardFehler(ex)
+            hvwPrinter?.Dispose()
         End Try
     End Sub
     ''' <summary>
