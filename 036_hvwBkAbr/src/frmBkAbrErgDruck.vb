@@ -28,6 +28,7 @@ Public Class frmBkAbrErgDruck
     Private PDFÜbergabeTabelleBlockPos As DataTable
     Private AbrData As DataTable
     Private bkAbrTyp As AbrArt
+    Private bTabelleFehlerhaft As Boolean = False
     Private Sub frmBkAbrErgDruck_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         err.DllName = "hvwBkAbr"
@@ -284,15 +285,18 @@ Public Class frmBkAbrErgDruck
                 progBar.PerformStep()
             Next
 
-            ' This dialog served only the PDF exports in the loop. cmdStart_Click creates a new
-            ' one.
-            hvwPrinter.Dispose()
-
         Catch ex As Exception
+            bTabelleFehlerhaft = True
             With err
                 .ProgrammName = "frmBkAbrErgDruck, in Tabellefüllen"
                 .VbStandardFehler(ex)
             End With
+        Finally
+            ' This dialog served only the PDF exports in the loop. cmdStart_Click creates a new
+            ' one.
+            If hvwPrinter IsNot Nothing Then
+                hvwPrinter.Dispose()
+            End If
         End Try
 
     End Sub
@@ -573,6 +577,7 @@ Public Class frmBkAbrErgDruck
                     TempBruttoSumme = 0
 
                     ' Dieses gilt noch der Blockposition
+                    sBlockArt = ""
                     Dim drBlockPos() As DataRow = t.Select("BkBlockPos = " & zeile("Block"))
 
                     If drBlockPos.Length > 0 Then
@@ -706,7 +711,13 @@ Public Class frmBkAbrErgDruck
 
             ' For single settlements the PDFs are already exported at this point, before the
             ' empty-table check.
+            bTabelleFehlerhaft = False
             BuildTabelle()
+
+            If bTabelleFehlerhaft Then
+                lblProgress.Text = "Fehler in der Verarbeitung...."
+                Return False
+            End If
 
             ' Ist die Übergabetabelle leer, dann wir zurueckgekehrt
             If ÜbergabeTabelle.Rows.Count = 0 Then
@@ -800,6 +811,7 @@ Public Class frmBkAbrErgDruck
             hvwPrinter.intArt = 1 ' Bk.Abr
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
             progBar.PerformStep()
 
             lblProgress.Text = "Verarbeitung abgeschlossen!"
