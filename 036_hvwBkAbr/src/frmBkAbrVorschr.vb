@@ -200,8 +200,8 @@ Public Class frmBkAbrVorschr
                 dbco.abfrageAusführen("UPDATE TempAbrErg SET AbrMwstProz = (AbrMwstProz-900)")
 
                 Auswahl.SelectKlausel = "INSERT INTO TempAbrErg IN """ & WorkDbname & """ " & _
-                        "SELECT E.AbrObjNr, E.AbrHeBeNr, E.AbrBnBnNr, E.AbrPos, " & _
-                        " E.AbrMwstProz, E.AbrBkBlockArt, SUM(E.AbrErgBetrag) as TeilSumAbrErgBetrag FROM AbrErgebnisse as E WHERE"
+                        "SELECT E.AbrObjNr, E.AbrHeBeNr, E.AbrBnBnNr, E.AbrMwstProz, " & _
+                        " E.AbrPos, E.AbrBkBlockArt, SUM(E.AbrErgBetrag) as TeilSumAbrErgBetrag FROM AbrErgebnisse as E WHERE"
 
                 Auswahl.ZusatzParameter = " AND E.AbrArt = " & VorschrAbrArt.Gesamtabrechnung_BkKn & " AND AbrJahr = " & bkJahr & ignoreThisAbrPos & _
                                           " GROUP BY E.AbrObjNr, E.AbrHeBeNr, E.AbrBnBnNr, E.AbrMwstProz, E.AbrPos, E.AbrBkBlockArt " & _
@@ -324,7 +324,7 @@ Public Class frmBkAbrVorschr
                     ' afterwards.
                     If Not IsNothing(voUpdater) Then
                         voUpdater.SaveAndCloseDb(True, "Obj: " & vorigeObjNr.ToString, VorschrAbrArt.Gesamtabrechnung_BkKn, "", Nothing)
-                        vorigeObjNr = AbrRow("AbrObjNr")
+                        If chckBKBlock.Checked Then vorigeObjNr = AbrRow("AbrObjNr")
                         voUpdater = Nothing
                     End If
                 End If
@@ -450,7 +450,7 @@ Public Class frmBkAbrVorschr
             Else
                 If Not IsDBNull(OoData.Rows(0)("ObjHvStatusDatum")) Then
                     ObjektMonStatus = OoData.Rows(0)("ObjHvStatusDatum")
-                ElseIf IsDBNull(OoData.Rows(0)("ObjHvStatusDatum")) Or OoData.Rows(0)("ObjHvStatusDatum") = 0 Then
+                ElseIf IsDBNull(OoData.Rows(0)("ObjHvStatusDatum")) OrElse OoData.Rows(0)("ObjHvStatusDatum") = 0 Then
                     MsgBox("Bitte im Objekt: " & abrPo("AbrObjNr") & " den Monatsstatus korrigieren!")
                     Exit Sub
                 End If
