@@ -13,6 +13,7 @@ Public Class frmNeueJahreszeile
         ' A year of 0 means no year was given, so the previous calendar year is used.
         If jahr = 0 Then jahr = Now.Year - 1
         auswJahr = jahr
+        inpAbrJahr.Text = jahr.ToString()
     End Sub
     '
     Private Sub tsAuswahlOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsAuswahlOk.Click
@@ -52,6 +53,7 @@ Public Class frmNeueJahreszeile
     End Sub
 
     Private Sub frmNeueJahreszeile_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.KeyPreview = True
         inpObjNr.MaxLength = CInt(GlobaleProperties.HvwProperties.hvwProperties.MaxObjNrLength)
         inpObjNr.MaxWert = GlobaleProperties.HvwProperties.hvwProperties.MaxObjNrLength
 
