@@ -87,7 +87,7 @@ Public Class frmOptionen
                 End With
                 AeData.Rows.Add(datenzeile)
             Else
-                datenzeile = AeData.Rows(row)
+                datenzeile = tmpDataView(row).Row
             End If
             ' The stored value is used directly as the item index: 0, 1 and 2 match the three
             ' combo items in order. A value above 2 throws, and the rest of the loading is skipped
@@ -105,7 +105,7 @@ Public Class frmOptionen
                 End With
                 AeData.Rows.Add(datenzeile)
             Else
-                datenzeile = AeData.Rows(row)
+                datenzeile = tmpDataView(row).Row
             End If
             ' Any value other than 0 counts as checked.
             If datenzeile.Item("AllgEinstWert") = 0 Then
@@ -125,7 +125,7 @@ Public Class frmOptionen
                 End With
                 AeData.Rows.Add(datenzeile)
             Else
-                datenzeile = AeData.Rows(row)
+                datenzeile = tmpDataView(row).Row
             End If
             If datenzeile.Item("AllgEinstWert") = 0 Then
                 chkNachverrPoInAkonto.Checked = False
@@ -145,7 +145,7 @@ Public Class frmOptionen
                 End With
                 AeData.Rows.Add(datenzeile)
             Else
-                datenzeile = AeData.Rows(row)
+                datenzeile = tmpDataView(row).Row
             End If
             ' Setting 337 is always shown unchecked whatever is stored, and the checkbox is hidden
             ' in the designer, so every OK writes 0 for it.
@@ -162,7 +162,7 @@ Public Class frmOptionen
                 End With
                 AeData.Rows.Add(datenzeile)
             Else
-                datenzeile = AeData.Rows(row)
+                datenzeile = tmpDataView(row).Row
             End If
             If datenzeile.Item("AllgEinstWert") = 0 Then
                 chkNullSaldenDrucken.Checked = False
@@ -181,7 +181,7 @@ Public Class frmOptionen
                 End With
                 AeData.Rows.Add(datenzeile)
             Else
-                datenzeile = AeData.Rows(row)
+                datenzeile = tmpDataView(row).Row
             End If
             If datenzeile.Item("AllgEinstWert") = 0 Then
                 chckGesamtSaldo.Checked = False
@@ -200,7 +200,7 @@ Public Class frmOptionen
                 End With
                 AeData.Rows.Add(datenzeile)
             Else
-                datenzeile = AeData.Rows(row)
+                datenzeile = tmpDataView(row).Row
             End If
             If datenzeile.Item("AllgEinstWert") = 0 Then
                 chckKeineUstZusamenstell.Checked = False
@@ -228,7 +228,7 @@ Public Class frmOptionen
                 End With
                 AeData.Rows.Add(datenzeile)
             Else
-                datenzeile = AeData.Rows(row)
+                datenzeile = tmpDataView(row).Row
             End If
             ' The same rule as the other checkboxes, in one expression: 0 is unchecked, anything
             ' else is checked.
@@ -280,7 +280,7 @@ Public Class frmOptionen
             End With
             AeData.Rows.Add(datenzeile)
         Else
-            datenzeile = AeData.Rows(row)
+            datenzeile = tmpDataView(row).Row
         End If
         ' If no item is selected, SelectedIndex is -1 and that value is stored.
         datenzeile.Item("AllgEinstWert") = cmbEAbrUstAutomJN.SelectedIndex
@@ -296,7 +296,7 @@ Public Class frmOptionen
             End With
             AeData.Rows.Add(datenzeile)
         Else
-            datenzeile = AeData.Rows(row)
+            datenzeile = tmpDataView(row).Row
         End If
         If chkKeineEAbrZusammenstell.Checked Then
             datenzeile.Item("AllgEinstWert") = 1
@@ -315,7 +315,7 @@ Public Class frmOptionen
             End With
             AeData.Rows.Add(datenzeile)
         Else
-            datenzeile = AeData.Rows(row)
+            datenzeile = tmpDataView(row).Row
         End If
         If chkNachverrPoInAkonto.Checked Then
             datenzeile.Item("AllgEinstWert") = 1
@@ -334,7 +334,7 @@ Public Class frmOptionen
             End With
             AeData.Rows.Add(datenzeile)
         Else
-            datenzeile = AeData.Rows(row)
+            datenzeile = tmpDataView(row).Row
         End If
         If chkSVmitdrucken.Checked Then
             ' chkSVmitdrucken is hidden and unchecked at load, so this branch only writes 0.
@@ -354,7 +354,7 @@ Public Class frmOptionen
             End With
             AeData.Rows.Add(datenzeile)
         Else
-            datenzeile = AeData.Rows(row)
+            datenzeile = tmpDataView(row).Row
         End If
         If chkNullSaldenDrucken.Checked Then
             datenzeile.Item("AllgEinstWert") = 1
@@ -373,7 +373,7 @@ Public Class frmOptionen
             End With
             AeData.Rows.Add(datenzeile)
         Else
-            datenzeile = AeData.Rows(row)
+            datenzeile = tmpDataView(row).Row
         End If
         If chckGesamtSaldo.Checked Then
             datenzeile.Item("AllgEinstWert") = 1
@@ -392,7 +392,7 @@ Public Class frmOptionen
             End With
             AeData.Rows.Add(datenzeile)
         Else
-            datenzeile = AeData.Rows(row)
+            datenzeile = tmpDataView(row).Row
         End If
         If chckKeineUstZusamenstell.Checked Then
             datenzeile.Item("AllgEinstWert") = 1
@@ -411,7 +411,7 @@ Public Class frmOptionen
             End With
             AeData.Rows.Add(datenzeile)
         Else
-            datenzeile = AeData.Rows(row)
+            datenzeile = tmpDataView(row).Row
         End If
         If chkKeineVoVerstDrucken.Checked Then
             datenzeile.Item("AllgEinstWert") = 1
