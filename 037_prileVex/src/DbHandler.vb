@@ -77,10 +77,11 @@ Public Module DbHandler
             newValues = verbuchungsJahr.ToString & bs &
                         objNr.ToString & ", '" &
                         Replace(kontoNr, "'", "''") & "', 1"
-            DbModelller.InsertIntoMandantenDb("ObjKanzleiSalden", newValues)
+            If Not DbModelller.InsertIntoMandantenDb("ObjKanzleiSalden", newValues) Then Throw New Exception("ObjKanzleiSalden-Satz konnte nicht gespeichert werden !")
         Catch ex As Exception
             err.ProgrammName = "frmMonÜb, in NeuerObjSaldenSatz"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -90,13 +91,14 @@ Public Module DbHandler
             ' [ObjKanzleiSalden]![SsBuNr] refers to the row's current value. The WHERE must name
             ' the same year, property and account as the SELECT in ObjSaldenSetzen, or a different
             ' row is raised than the one that was read.
-            DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE ObjKanzleiSalden " &
+            If Not DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE ObjKanzleiSalden " &
                                      " SET ObjKanzleiSalden.SsBuNr = [ObjKanzleiSalden]![SsBuNr] + 1 " &
-                                     " WHERE SSObjNr = " & objNr & " AND SSJJ = " & verbuchungsJahr & " AND SSKontoNr = '" & Replace(kontoNr, "'", "''") & "'", Nothing)
+                                     " WHERE SSObjNr = " & objNr & " AND SSJJ = " & verbuchungsJahr & " AND SSKontoNr = '" & Replace(kontoNr, "'", "''") & "'", Nothing) Then Throw New Exception("ObjKanzleiSalden-Satz konnte nicht hochgezählt werden !")
 
         Catch ex As Exception
             err.ProgrammName = "frmMonÜb, in AktualisiereBuNr"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -144,10 +146,11 @@ Public Module DbHandler
             newValues = objNr.ToString & bs &
                          beNr.ToString & bs &
                          bnNr.ToString & ", 1"
-            DbModelller.InsertIntoMandantenDb("BestandnehmerSalden", newValues)
+            If Not DbModelller.InsertIntoMandantenDb("BestandnehmerSalden", newValues) Then Throw New Exception("BestandnehmerSalden-Satz konnte nicht gespeichert werden !")
         Catch ex As Exception
             err.ProgrammName = "frmMonÜb, in NeuerBnSaldenSatz"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -781,11 +784,11 @@ Public Module DbHandler
             ' ConvertBhJahresdatenFieldsIntoString returns an empty string only after it has
             ' reported an error, and the insert is skipped in that case.
             If insertValuesString.Length > 0 Then
-                DbModelller.InsertIntoMandantenDb("BhJahresDaten", insertValuesString)
+                Return DbModelller.InsertIntoMandantenDb("BhJahresDaten", insertValuesString)
             End If
 
-            ' The result is True whenever no exception escapes this method.
-            Return True
+            ' The result is the outcome of the insert, or False when the insert was skipped.
+            Return False
         Catch ex As Exception
             err.ProgrammName = "DbHandler / Direktbuchen, in NeueJournalnummerErfolgreich"
             err.VbStandardFehler(ex)
