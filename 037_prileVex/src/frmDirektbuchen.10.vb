@@ -68,7 +68,7 @@ Partial Public Class frmDirektbuchen
 			' The field must hold a whole number here, or CInt throws.
 			BNAlsVermieter.AdrNrVermieterGegenkonto = CInt(inpGegObjNr.Text)
 			BNAlsVermieter.BnAusgleichen = True
-			BNAlsVermieter.AbweichungVonVermieterAdrNr = (BNAlsVermieter.AdrNrAktuellerBn = BNAlsVermieter.AdrNrVermieterGegenkonto)
+			BNAlsVermieter.AbweichungVonVermieterAdrNr = (BNAlsVermieter.AdrNrAktuellerBn <> BNAlsVermieter.AdrNrVermieterGegenkonto)
 			If BNAlsVermieter.AbweichungVonVermieterAdrNr Then
 				BNAlsVermieter.WurdeVonBenutzerAusgewählt = True
 			End If
