@@ -113,13 +113,14 @@ Partial Public Class frmDirektbuchen
 
             BbData.Rows.Add(NewBbDataRow)
 
-            ' When saving fails and no debugger is attached, processing continues. The row stays
-            ' in BbData and the journal line is still written.
+            ' When saving fails and no debugger is attached, the row is taken out of BbData
+            ' again and no journal line is written.
             If Not NeueBnBuErfolgreich(NewBbDataRow) Then
                 If Debugger.IsAttached Then
                     Throw New Exception("BB_EinzelBuchungAusgeben konnte Bestandnehmereinzel-Buchung nicht speichern !")
                 Else
-                    ' weitermachen 
+                    BbData.Rows.Remove(NewBbDataRow)
+                    Exit Sub
                 End If
             End If
             ' Must follow the row add at 158, because the journal line is copied from the last
@@ -141,12 +142,12 @@ Partial Public Class frmDirektbuchen
             AbfrageSH = IIf(GegBuchungVerarb, inpGegSH.Text, inpSH.Text)
             Dim ObjBuKonto1 As String
             If IsDBNull(ObjData.Rows(0).Item("ObjBuKonto1")) Then
-                ObjBuKonto1 = Nothing
+                ObjBuKonto1 = Space(6)
             Else
                 ObjBuKonto1 = CStr(ObjData.Rows(0).Item("ObjBuKonto1"))
             End If
             ' Only a value of exactly six blanks counts as missing and is replaced by 999998. A
-            ' null field arrives here as Nothing, which does not equal Space(6).
+            ' null field arrives here as six blanks as well.
             If ObjBuKonto1 = Space(6) Then
                 MsgBox("in Objektstamm fehlt Definition des Bestandnehmer-Sammelkontos." &
                 "" & vbCrLf & "Anstelle der fehlenden Kontonummer wird Kontonr 999998 verwendet.")
@@ -228,7 +229,7 @@ Partial Public Class frmDirektbuchen
                 If Debugger.IsAttached Then
                     Throw New Exception("BB_SammelBuchungAusgeben konnte Sachbuchung nicht speichern !")
                 Else
-                    ' weitermachen 
+                    Exit Sub
                 End If
             End If
 
@@ -424,9 +425,9 @@ Partial Public Class frmDirektbuchen
                         VorschlBetrag = CDec(.Item("BbBetrag"))
                         Dim BbModifyText1 As String = CStr(.Item("BbText1"))
                         Dim AuswahlText As String = Mid(CStr(.Item("BbText1")), 1, 15) ' auf 15 anpassen
-                        ' Text shorter than 15 characters is padded to 14. For example, 10
-                        ' characters get 4 blanks. Longer text is cut to 15.
-                        If Len(BbModifyText1) < 15 Then AuswahlText &= Mid("               ", 1, 14 - Len(BbModifyText1))
+                        ' Text shorter than 15 characters is padded to 15. For example, 10
+                        ' characters get 5 blanks. Longer text is cut to 15.
+                        If Len(BbModifyText1) < 15 Then AuswahlText &= Mid("               ", 1, 15 - Len(BbModifyText1))
                         AuswahlText &= leerstellen(Format(VorschlBetrag, "###,##0.00"), 14) & " EUR"
                         If Not IsDBNull(.Item("BbFremdWae")) Then
                             If .Item("BbFremdWae") <> 0 Then
