@@ -136,6 +136,13 @@ Partial Public Class frmDirektbuchen
             If JournalNrBereitsEntnommen = False Then
                 Dim JBhData As DataTable = BhData
                 BuchJournalNr = JournalNrEntnahme()
+                If BuchJournalNr = -1 Then
+                    If bEditMode = False Then
+                        BuchungsID -= 1
+                        JBuJournalPlazierungNrSammel -= 1
+                    End If
+                    Return
+                End If
                 Dim neueZeile_BhData As DataRow = BhData.NewRow
                 With neueZeile_BhData
                     .Item("BhJahr") = Info.Buchungsjahr
@@ -324,11 +331,10 @@ Partial Public Class frmDirektbuchen
             inpKontoNr.Text = Nothing  'Neu bei 0822...an diese Stelle verlegt.
             lblEinzelKontoBezeichnung.Text = Nothing
             lblVermieter.Text = Nothing
-            inpBetrag.Text = 0
-            inpUstBetrag.Text = 0
-
             Dim BetragTemp As Decimal
             Decimal.TryParse(inpBetrag.Text, BetragTemp)
+            inpBetrag.Text = 0
+            inpUstBetrag.Text = 0
 
             If inpSH.Text = "S" Then
                 BuSummeInnerhalbBuKreis += BetragTemp
