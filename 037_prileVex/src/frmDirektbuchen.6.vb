@@ -227,8 +227,8 @@ Partial Public Class frmDirektbuchen
                 ' Only tenant and sub-tenant bookings split the account into BeNr and BnNr.
                 If Me.cmbBuchArt.SelectedIndex = 4 Or Me.cmbBuchArt.SelectedIndex = 5 Then
                     Me.inpBeNr.Text = Mid(CStr(!JBuKontoNr), 1, 4)
-                    ' This reads from the sixth character, skipping the fifth.
-                    Me.inpBnNr.Text = Mid(CStr(!JBuKontoNr), 6)
+                    ' This reads from the fifth character on.
+                    Me.inpBnNr.Text = Mid(CStr(!JBuKontoNr), 5)
 
                     If Me.cmbBuchArt.SelectedIndex = 4 Then
                         BeBnNrPrüfung()
@@ -313,7 +313,7 @@ Partial Public Class frmDirektbuchen
         '' Abfrage
         '' Ja:      Buchungssatz wird ohne Veränderung in DB belassen
         '' Nein:    BU-Eingabe wird fortgesetzt
-        If MsgBox("Wollen Sie die Bearbeitung des Buchungssatzes abbrechen, dann bestätigen Sie bitte mit JA." & vbCrLf & "Wählen Sie NEIN um mit der Bearbeitung fortzufahren.", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Bearbeiten abbrechen?") = MsgBoxResult.No Then
+        If MsgBox("Wollen Sie die Bearbeitung des Buchungssatzes abbrechen, dann bestätigen Sie bitte mit JA." & vbCrLf & "Wählen Sie NEIN um mit der Bearbeitung fortzufahren.", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Bearbeiten abbrechen?") = MsgBoxResult.No Then
             ' On No the edit and all inputs stay as they are.
             Exit Sub
         End If
