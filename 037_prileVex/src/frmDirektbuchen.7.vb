@@ -105,7 +105,7 @@ Partial Public Class frmDirektbuchen
             ' This check filters on BuArt '2', while the collective check above filters on BuArt
             ' '51'.
             selectqueryBu = "SELECT * FROM ObjKanzleiBuchungen" & Info.Buchungsjahr & _
-                                " WHERE BuObjNr = " & objNr & _
+                                " WHERE BuObjNr = " & gegObjNr & _
                                 " AND BuKontoNr = '" & gegKontoNr & "'" & _
                                 " AND BuDatum = " & beDatsDate & _
                                 " AND BuArt = '2' " & _
@@ -159,7 +159,7 @@ Partial Public Class frmDirektbuchen
     '"holen" (inkl. der Konto-Nummern) setzen
     Private Function GetRandomObjNr(ByVal rnd As Random) As Integer
 
-        Dim myRandom As Integer = rnd.Next(0, OoData.Rows.Count - 1)
+        Dim myRandom As Integer = rnd.Next(0, OoData.Rows.Count)
         Dim objRow As DataRow = OoData.Rows(myRandom)
         If objRow Is Nothing Then Throw New ArgumentOutOfRangeException("ObjDatenzeile konnte nicht erstellt werden ! DT RowCount: " & OoData.Rows.Count - 1 & " / errechn. Index: " & myRandom.ToString)
 
