@@ -381,10 +381,10 @@ Partial Public Class frmDirektbuchen
         Dim newValues As String = ConvertBhJahresdatenFieldsIntoString(newRow)
 
         If newValues.Length > 0 Then
-            InsertIntoMandantenDb("BhJahresDaten", newValues)
+            Return InsertIntoMandantenDb("BhJahresDaten", newValues)
         End If
 
-        Return True
+        Return False
 
     End Function
 
@@ -415,15 +415,18 @@ Partial Public Class frmDirektbuchen
 
     ''' <summary>
     ''' Builds an INSERT without a column list, so the values string must hold exactly one literal
-    ''' per table column, in the table's column order. Any exception is swallowed and only shows up
-    ''' as False; nothing is reported through err here.
+    ''' per table column, in the table's column order. A failed insert or any exception is reported
+    ''' through err and returns False.
     ''' </summary>
     Private Function InsertIntoMandantenDb(ByVal tabellenName As String, ByVal values As String) As Boolean
         Try
             Dim sqlString As String = "INSERT INTO " & tabellenName & " VALUES(" & values & ")"
 
-            Return dbMandant.ChangeDaten(sqlString, Nothing)
+            If dbMandant.ChangeDaten(sqlString, Nothing) Then Return True
+            Throw New Exception(tabellenName & "-Satz konnte nicht gespeichert werden !")
         Catch ex As Exception
+            err.ProgrammName = "DbHandler / Direktbuchen, in InsertIntoMandantenDb"
+            err.VbStandardFehler(ex)
             Return False
         End Try
     End Function
