@@ -22,8 +22,8 @@ Partial Public Class frmDirektbuchen
     ''' <summary>
     ''' Suggests the amount from last month's debit row whose text matches the selected entry. Index
     ''' 4 reads the tenant bookings, and index 5 reads the sub-tenant bookings. VorschlBetrag,
-    ''' VorschlBetragFremdwae and swcode are not cleared here, so a selection without a match keeps
-    ''' earlier values, and Sub_BB_EinzelBuchungAusgeben uses them.
+    ''' VorschlBetragFremdwae and swcode are cleared on each selection, so a selection without a
+    ''' match carries no earlier values into Sub_BB_EinzelBuchungAusgeben.
     ''' </summary>
     Private Sub cmbZahlungsVorschlagBn_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbZahlungsVorschlagBn.SelectedIndexChanged
 
@@ -39,6 +39,9 @@ Partial Public Class frmDirektbuchen
             If cmbZahlungsVorschlagBn.SelectedIndex < 0 Then
                 Exit Sub
             End If
+            VorschlBetrag = 0
+            VorschlBetragFremdwae = ""
+            swcode = ""
             ' Needs a loaded object row. An empty ObjData throws, and the handler below reports
             ' it.
             ObjZeile = ObjData.Rows(0)
@@ -103,7 +106,7 @@ Partial Public Class frmDirektbuchen
 
                         VorschlBetrag = CDec(.Item("BbBetrag"))
                         ' The foreign-currency amount and code are taken only when the amount is
-                        ' present and not zero. Otherwise the previously held values stay.
+                        ' present and not zero. Otherwise they stay cleared.
                         If Not IsDBNull(.Item("BbFremdWae")) Then
                             If Not .Item("BbFremdWae") = 0 Then
                                 VorschlBetragFremdwae = .Item("BbFremdWae")
@@ -249,12 +252,9 @@ Partial Public Class frmDirektbuchen
                 End If
             End With
             SubBbData.Rows.Add(bb)
-            ' Without a debugger, a failed save raises nothing, and the journal entry below is
-            ' still written.
+            ' A failed save raises an error, and the journal entry below is not written.
             If Not NeueSubBnBuErfolgreich(bb) Then
-                If Debugger.IsAttached Then
-                    Throw New Exception("Sub_BB_EinzelBuchungAusgeben konnte Sub-Bestandnehmereinzel-Buchung nicht speichern !")
-                End If
+                Throw New Exception("Sub_BB_EinzelBuchungAusgeben konnte Sub-Bestandnehmereinzel-Buchung nicht speichern !")
             End If
             Sub_BB_JournalbuchungAusgeben()     ' JournalBuchung schreiben
         Catch ex As System.Exception
@@ -366,11 +366,9 @@ Partial Public Class frmDirektbuchen
             End With
             BuFelderGleichesRestInit(bu)
             BuData.Rows.Add(bu)
-            ' As with single bookings, a failed save is only raised under a debugger.
+            ' As with single bookings, a failed save raises an error and no journal entry is written.
             If Not NeueObjKanzleiBuErfolgreich(bu, Info.Buchungsjahr) Then
-                If Debugger.IsAttached Then
-                    Throw New Exception("Sub_BB_SammelBuchungAusgeben konnte Sachbuchung nicht speichern !")
-                End If
+                Throw New Exception("Sub_BB_SammelBuchungAusgeben konnte Sachbuchung nicht speichern !")
             End If
             BU_JournalbuchungAusgeben(bu)
         Catch ex As System.Exception
