@@ -43,6 +43,7 @@ Partial Public Class frmAllgBuSchnittstelle
         Dim SatzÜberspringen As Boolean
         Dim sapKst As Long
         Dim sapKtoGes As Long
+        Dim streamWriter As System.IO.StreamWriter = Nothing
 
         Try
             Dim l As Long
@@ -60,9 +61,8 @@ Partial Public Class frmAllgBuSchnittstelle
             Dim iPos As Integer
             ' aZeiger holds the object numbers already condensed for the six listed accounts, and
             ' akt is the next slot to fill. akt grows by one for every booking on those accounts,
-            ' not once per object, so slots can stay 0. The 101 slots (0 to 100) are used up after
-            ' 101 such bookings, and the next one indexes past the end and ends the run in the
-            ' Catch block.
+            ' not once per object, so slots can stay 0. The array starts with 101 slots (0 to 100)
+            ' and is enlarged whenever akt passes its end.
             Dim aZeiger(100) As Long
 
             ÜbergabeTabelle = New DataTable("Exportübersicht")
@@ -148,7 +148,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                     " WHERE BuAusgabeNr = " & lblAnzBuSätze & " AND kontojj=" & _
                                                     DruckJahr & " and BuKontoNr=KontoNr " & _
                                                     " ORDER BY bubelegnr, budatum, bukontonr,bujournalplazierungnr" & _
-                                                    " ORDER BY BuObjNr ")
+                                                    ", BuObjNr ")
 
                 Else
 
@@ -206,7 +206,6 @@ Partial Public Class frmAllgBuSchnittstelle
 
             End If
 
-            Dim streamWriter As System.IO.StreamWriter
             If EchtDurchführen Then
                 ' Creates a missing target folder, because the StreamWriter constructor does not
                 ' create one. StreamWriter(path) writes UTF-8 without a byte order mark.
@@ -216,6 +215,8 @@ Partial Public Class frmAllgBuSchnittstelle
                     System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(inpFileName.Text))
                 End If
                 streamWriter = New System.IO.StreamWriter(inpFileName.Text)
+            Else
+                streamWriter = New System.IO.StreamWriter(System.IO.Stream.Null)
             End If
 
             ImportExportVorbereitung()
@@ -525,6 +526,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                 ' Advances on every listed-account booking, also for
                                                 ' objects already seen.
                                                 akt = akt + 1
+                                                If akt > UBound(aZeiger) Then ReDim Preserve aZeiger(akt)
 
                                             End If
 
@@ -1504,6 +1506,8 @@ Partial Public Class frmAllgBuSchnittstelle
 
                         ' Per-booking flags are cleared so the next booking starts unmerged.
                         wKz = False
+                        UstKz = False
+                        VerdichtZeilenUstBetrag = 0
                         verdichtObj = False
                         w = False
                         berExist = False
@@ -3128,6 +3132,7 @@ Partial Public Class frmAllgBuSchnittstelle
             ' already passed to update() are not undone here.
             err.ProgrammName = "frmAllgBuSchnittstelle, in ExportVerarbeitung"
             err.VbStandardFehler(ex)
+            If streamWriter IsNot Nothing Then streamWriter.Close()
             Exit Function
         End Try
 
