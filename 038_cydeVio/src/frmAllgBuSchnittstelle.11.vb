@@ -159,7 +159,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
 
             ' The contra account is right-trimmed, or stays empty when it is null.
-            NeueZeile.Item("GegenKonto") = IIf(IsDBNull(rec.Item("BuGegKontoNr")), Nothing, RTrim(rec.Item("BuGegKontoNr")))
+            NeueZeile.Item("GegenKonto") = If(IsDBNull(rec.Item("BuGegKontoNr")), Nothing, RTrim(rec.Item("BuGegKontoNr")))
 
             'Einfügen der neuen Zeile in DetailTabelle
             ÜbergabeTabelleDetail.Rows.Add(NeueZeile)
@@ -253,7 +253,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
     End Sub
 
-    Private Sub felder_uebertragen(ByVal stcrecord As BuchungsRecord, ByVal stcemptyrecord As BuchungsRecord, ByVal BuRow As DataRow)
+    Private Sub felder_uebertragen(ByRef stcrecord As BuchungsRecord, ByVal stcemptyrecord As BuchungsRecord, ByVal BuRow As DataRow)
 
         Dim BetragString As String
         Dim BuRowEigen As DataRow
@@ -309,7 +309,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
             'Buchungstext1 & Buchungstext2 ......
             stcrecord.BuText1 = BuRowEigen.Item("BuText1")
-            stcrecord.BuText2 = BuRowEigen.Item("BuText2")
+            stcrecord.BuText2 = If(IsDBNull(BuRowEigen.Item("BuText2")), Nothing, BuRowEigen.Item("BuText2"))
 
             BuRowEigen = Nothing
 
@@ -325,7 +325,7 @@ Partial Public Class frmAllgBuSchnittstelle
     'Diese Funktion dient für das Verdichten vom Import. Das Datum wird ignoriert da nach Daten verdichtet wird. 
     'Das Verdichten selber geschieht indem bis zur nächsten OOP-Konto-Durchschreibung alles verdichtet wird und
     'dann die Endsumme in einer Buchung zusammengefaßt wird.
-    Private Function Verdichten(ByVal stcSAPRecord As SAPBuchungsRecord, ByVal stcrecord As BuchungsRecord) As Object
+    Private Function Verdichten(ByRef stcSAPRecord As SAPBuchungsRecord, ByVal stcrecord As BuchungsRecord) As Object
 
         Dim NeuerDatensatz As Integer
 
@@ -364,12 +364,12 @@ Partial Public Class frmAllgBuSchnittstelle
                 If (VerdichtSoll > VerdichtHaben) Then
 
                     stcSAPRecord.SH = "S"
-                    stcSAPRecord.betr = Format(VerdichtSoll - VerdichtHaben, "000000000000")
+                    stcSAPRecord.betr = Format((VerdichtSoll - VerdichtHaben) * 100, "000000000000")
 
                 Else
 
                     stcSAPRecord.SH = "H"
-                    stcSAPRecord.betr = Format(VerdichtHaben - VerdichtSoll, "000000000000")
+                    stcSAPRecord.betr = Format((VerdichtHaben - VerdichtSoll) * 100, "000000000000")
 
                 End If
 
