@@ -82,6 +82,10 @@ Partial Public Class frmAllgBuSchnittstelle
                             ' When leerVergleich is True, rows are added without any comparison to
                             ' the previous month.
                             If leerVergleich = True Then
+                                HRDBConSAPtabTest = HRDBConSAPTest.abfrageAusführen("SELECT * FROM SAPforHRtemp WHERE PersNr LIKE '" & .Item("PersNr").ToString().Replace("'", "''") & "'" & " AND Lohncode LIKE " & _
+                                    "'" & .Item("Lohncode").ToString().Replace("'", "''") & "'" & " AND BnAuszugKz = " & .Item("BnAuszugKz"))
+                                For Each rowHRSAPTest As System.Data.DataRow In HRDBConSAPtabTest.Rows
+                                With rowHRSAPTest
                                 rowHRSAP = HRDBConSAPtabGes.NewRow
                                 rowHRSAP(0) = .Item(0)
                                 rowHRSAP(1) = .Item(1)
@@ -105,14 +109,16 @@ Partial Public Class frmAllgBuSchnittstelle
                                 rowHRSAP("BnAuszugKz") = .Item("BnAuszugKz")
                                 HRDBConSAPtabGes.Rows.Add(rowHRSAP)
                                 HRDBConSAP.update()
+                                End With
+                                Next
                             Else
                                 ' Doubling single quotes keeps a value with an apostrophe inside
-                                ' its string literal. The result can hold several rows, one per
-                                ' BnAuszugKz.
+                                ' its string literal. The result holds at most one row, for the
+                                ' same BnAuszugKz.
                                 HRDBConSAPVormtabGes = HRDBConSAPVorm.abfrageAusführen("SELECT PersNr, Lohncode, BnAuszugKz, Sum(([SAPforHRtempVorm]![VoPoBetrag]+[SAPforHRtempVorm]![VoPoMwstBetrag]))  AS SummenfeldB FROM SAPforHRtempVorm WHERE PersNr LIKE '" & .Item("PersNr").ToString().Replace("'", "''") & "'" & " AND Lohncode LIKE " & _
-                                    "'" & .Item("Lohncode").ToString().Replace("'", "''") & "'" & " GROUP BY PersNr, Lohncode, BnAuszugKz")
+                                    "'" & .Item("Lohncode").ToString().Replace("'", "''") & "'" & " AND BnAuszugKz = " & .Item("BnAuszugKz") & " GROUP BY PersNr, Lohncode, BnAuszugKz")
                                 If HRDBConSAPVormtabGes.Rows.Count > 0 Then
-                                    ' Only the first previous-month group is compared. An entry is
+                                    ' The previous-month group with the same BnAuszugKz is compared. An entry is
                                     ' skipped only if its sum is unchanged and BnAuszugKz = 0. For
                                     ' example, 178.5 vs 178.5 with flag 0 is skipped, but with
                                     ' flag 1 it is copied.
@@ -122,7 +128,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                         ' grouped sum, so the export holds the individual
                                         ' bookings.
                                         HRDBConSAPtabTest = HRDBConSAPTest.abfrageAusführen("SELECT * FROM SAPforHRtemp WHERE PersNr LIKE '" & .Item("PersNr").ToString().Replace("'", "''") & "'" & " AND Lohncode LIKE " & _
-                                    "'" & .Item("Lohncode").ToString().Replace("'", "''") & "'")
+                                    "'" & .Item("Lohncode").ToString().Replace("'", "''") & "'" & " AND BnAuszugKz = " & .Item("BnAuszugKz"))
                                         If HRDBConSAPtabTest.Rows.Count > 0 Then
                                             For Each rowHRSAPTest As System.Data.DataRow In HRDBConSAPtabTest.Rows
                                                 rowHRSAP = HRDBConSAPtabGes.NewRow
@@ -154,7 +160,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                     ' No previous-month match means a new entry, so all of its
                                     ' current detail rows are copied.
                                     HRDBConSAPtabTest = HRDBConSAPTest.abfrageAusführen("SELECT * FROM SAPforHRtemp WHERE PersNr LIKE '" & .Item("PersNr").ToString().Replace("'", "''") & "'" & " AND Lohncode LIKE " & _
-                                    "'" & .Item("Lohncode").ToString().Replace("'", "''") & "'")
+                                    "'" & .Item("Lohncode").ToString().Replace("'", "''") & "'" & " AND BnAuszugKz = " & .Item("BnAuszugKz"))
                                     If HRDBConSAPtabTest.Rows.Count > 0 Then
                                         For Each rowHRSAPTest As System.Data.DataRow In HRDBConSAPtabTest.Rows
 
