@@ -174,7 +174,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                         savedatar.Item("BnBnNr") = datar.Item("BnBnNr")
 
                                                         If IsDBNull(datar.Item("BnLetzteSAPUeb")) Then
-                                                            datar.Item("BnLetzteSAPUeb") = 0
+                                                            datar.Item("BnLetzteSAPUeb") = DateValue("30.12.1899")
                                                         End If
 
                                                         If Not IsDBNull(datar.Item("BnLetzteSAPUeb")) _
@@ -183,7 +183,7 @@ Partial Public Class frmAllgBuSchnittstelle
 
                                                             savedatar.Item("AusgangMonatDateVon") = cVon
                                                         Else
-                                                            savedatar.Item("BnLetzteSAPUeb") = 0
+                                                            savedatar.Item("BnLetzteSAPUeb") = DateValue("30.12.1899")
                                                             savedatar.Item("AusgangMonatDateVon") = datar.Item("BnBezugsDatum")
                                                         End If
 
