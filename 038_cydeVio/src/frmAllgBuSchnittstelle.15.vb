@@ -109,7 +109,7 @@ Partial Public Class frmAllgBuSchnittstelle
                             If OoData.Rows.Count > 0 Then
                                 ' Tenants who moved out before the last day of the change month
                                 ' are skipped. A move-out date of 0 also passes.
-                                If OoData.Rows(0).Item("BnAuszugsDatum") >= funktionen.dhLastDayinMonth(vonAenderDat) Or OoData.Rows(0).Item("BnAuszugsDatum") = 0 Then
+                                If OoData.Rows(0).Item("BnAuszugsDatum") >= funktionen.dhLastDayinMonth(vonAenderDat) Or OoData.Rows(0).Item("BnAuszugsDatum") = DateValue("30.12.1899") Then
                                     If BeInaktivCheck(!VoPoObjNr, !VoPoBeNr) = False Then
 
                                         ' Only positions with a wage code and a non-zero
@@ -143,7 +143,11 @@ Partial Public Class frmAllgBuSchnittstelle
                                                     ' Drops the trailing " OR " (4 characters). Example:
                                                     ' " VoPoNr = 10 OR  VoPoNr = 12 OR " ends in "VoPoNr
                                                     ' = 12".
-                                                    vorAnVoNrListe = Mid(vorAnVoNrListe, 1, Len(vorAnVoNrListe) - 4)
+                                                    If vorAnVoNrListe = "" Then
+                                                        vorAnVoNrListe = "1 = 0"
+                                                    Else
+                                                        vorAnVoNrListe = Mid(vorAnVoNrListe, 1, Len(vorAnVoNrListe) - 4)
+                                                    End If
                                                     lohncodeListe = ""
                                                     ' Other active contracts of the same personnel
                                                     ' number. The own unit is skipped, and so are
@@ -283,7 +287,11 @@ Partial Public Class frmAllgBuSchnittstelle
                                                         End If
                                                     Next
 
-                                                    vorAnVoNrListe = Mid(vorAnVoNrListe, 1, Len(vorAnVoNrListe) - 4)
+                                                    If vorAnVoNrListe = "" Then
+                                                        vorAnVoNrListe = "1 = 0"
+                                                    Else
+                                                        vorAnVoNrListe = Mid(vorAnVoNrListe, 1, Len(vorAnVoNrListe) - 4)
+                                                    End If
 
                                                     BuData = _bookingConnection.abfrageAusführen("SELECT * FROM Vorschreibungen WHERE VoPoObjNr = " & !VoPoObjNr _
                                                                                     & " AND VoPoBeNr = " & !VoPoBeNr _
@@ -319,6 +327,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                             ' rsSAPhelp is reloaded so new rows go into a fresh
                                                             ' copy.
                                                             If rsSAP.Rows.Count > 0 And fehler = False Then
+                                                                Bnauszugkz = 0
                                                                 While rsSAP.Rows.Count <> 0
                                                                     If IsDBNull(rsSAP.Rows(0)!BnAuszugKz) = False Then
                                                                         Bnauszugkz = rsSAP.Rows(0)!BnAuszugKz
@@ -378,7 +387,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                                         End If
                                                                         If Not IsDBNull(OoData.Rows(0).Item("BnBezugsDatum")) And OoData.Rows(0).Item("BnBezugsDatum") <> DateValue("30.12.1899") Then
                                                                             If OoData.Rows(0).Item("BnBezugsDatum") > DateValue("01.01." & Info.Buchungsjahr) Then
-                                                                                monate = DateDiff("M", OoData.Rows(0).Item("BnBezugsDatum"), vonAenderDat) + 1
+                                                                                monate = Math.Max(DateDiff("M", OoData.Rows(0).Item("BnBezugsDatum"), vonAenderDat) + 1, 1)
                                                                             Else
                                                                                 ' Months run from 1 January of the booking year, or
                                                                                 ' from a later move-in, up to the change date,
@@ -543,15 +552,16 @@ Partial Public Class frmAllgBuSchnittstelle
 
             End With
 
-            rs2.schließen()
-            rs3.schließen()
-            rs4.schließen()
-
         Catch ex As System.Exception
             ' Errors are reported through err under this name and not rethrown. Rows deleted or
             ' written before the error remain.
             err.ProgrammName = "frmAllgBuSchnittst, in SAPNachVerCheck"
             err.VbStandardFehler(ex)
+        Finally
+            If rs2 IsNot Nothing Then rs2.schließen()
+            If rs3 IsNot Nothing Then rs3.schließen()
+            If rs4 IsNot Nothing Then rs4.schließen()
+            If rsSAPCon IsNot Nothing Then rsSAPCon.schließen()
         End Try
 
 
