@@ -19,6 +19,7 @@ Partial Public Class frmAllgBuSchnittstelle
     ''' stops midway keeps everything saved before that point.
     ''' </summary>
     Private Sub LanvivexVerarbeitung()
+        Dim ImportDateiReader As IO.StreamReader = Nothing
         Try
 
             Dim outfile As Integer
@@ -98,7 +99,6 @@ Partial Public Class frmAllgBuSchnittstelle
             Else
                 ImportDateiName = "E:\Programme\Ixverio\HVBBB\" & Format(inpVonObjNr.Text, "000") & "\BUCH0" & inpVonObjNr.Text & "1.DAT"
             End If
-            Dim ImportDateiReader As IO.StreamReader
             ImportDateiReader = New IO.StreamReader(ImportDateiName)
 
             ' Only the first line of the export is read. TextWrap at 120 prepares it for the temp
@@ -182,7 +182,7 @@ Partial Public Class frmAllgBuSchnittstelle
                     .Kz3 = DateiSatz.Substring(53, 3)
                     .Kz4 = DateiSatz.Substring(56, 4)
                     .KtoAnmerk = DateiSatz.Substring(60, 60)
-                    .Umbr = DateiSatz.Substring(120, 2)
+                    .Umbr = Mid(DateiSatz, 121, 2)
                 End With
 
                 AnzImports = AnzImports + 1
@@ -410,7 +410,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                       " ON BestandnehmerDaten.BnBeNr = BestandseinheitsDaten.BeBeNr " & _
                                                       " AND (BestandnehmerDaten.BnObjNr = BestandseinheitsDaten.BeObjNr) " & _
                                                       " WHERE BeObjNr = " & NeuObjNr & " AND BeBeNr = " & UmBuKtoData.Rows(0)("UmBeBeNeu") & _
-                                                      " AND BnBezugsDatum <= DATEVALUE('" & "01." & Month(BuDat) & ".2011" & "')" & _
+                                                      " AND BnBezugsDatum <= DATEVALUE('" & "01." & Month(BuDat) & "." & Info.Buchungsjahr & "')" & _
                                                       " AND (BnAuszugsDatum >= DATEVALUE('" & funktionen.dhLastDayinMonth(BuDat) & "')" & _
                                                       " OR BnAuszugsdatum <= DateValue('01.01.1900'))")
                                             End If
@@ -420,7 +420,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                   " ON BestandnehmerDaten.BnBeNr = BestandseinheitsDaten.BeBeNr " & _
                                                   " AND (BestandnehmerDaten.BnObjNr = BestandseinheitsDaten.BeObjNr) " & _
                                                   " WHERE BeObjNr = " & NeuObjNr & " AND BeBeNr = " & UmBuKtoData.Rows(0)("UmBeBeNeu") & _
-                                                  " AND BnBezugsDatum <= DATEVALUE('" & "01." & Month(BuDat) & ".2011" & "')" & _
+                                                  " AND BnBezugsDatum <= DATEVALUE('" & "01." & Month(BuDat) & "." & Info.Buchungsjahr & "')" & _
                                                   " AND (BnAuszugsDatum >= DATEVALUE('" & funktionen.dhLastDayinMonth(BuDat) & "')" & _
                                                   " OR BnAuszugsdatum <= DateValue('01.01.1900'))")
                                         End If
@@ -617,7 +617,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                  " ON BestandnehmerDaten.BnBeNr = BestandseinheitsDaten.BeBeNr " & _
                                                  " AND (BestandnehmerDaten.BnObjNr = BestandseinheitsDaten.BeObjNr) " & _
                                                  " WHERE BeObjNr = " & NeuObjNr & " AND BeBeNr = " & UmBuKtoData.Rows(0)("UmBeBeNeu") & _
-                                                 " AND BnBezugsDatum <= DATEVALUE('" & "01." & Month(BuDat) & ".2011" & "')" & _
+                                                 " AND BnBezugsDatum <= DATEVALUE('" & "01." & Month(BuDat) & "." & Info.Buchungsjahr & "')" & _
                                                  " AND (BnAuszugsDatum >= DATEVALUE('" & funktionen.dhLastDayinMonth(BuDat) & "')" & _
                                                  " OR BnAuszugsdatum <= DateValue('01.01.1900'))")
                                             Else
@@ -626,7 +626,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                     " ON BestandnehmerDaten.BnBeNr = BestandseinheitsDaten.BeBeNr " & _
                                                     " AND (BestandnehmerDaten.BnObjNr = BestandseinheitsDaten.BeObjNr) " & _
                                                     " WHERE BeObjNr = " & NeuObjNr & " AND BeBeNr = " & UmBuKtoData.Rows(0)("UmBeBeNeu") & _
-                                                    " AND BnBezugsDatum <= DATEVALUE('" & "01." & Month(BuDat) & ".2011" & "')" & _
+                                                    " AND BnBezugsDatum <= DATEVALUE('" & "01." & Month(BuDat) & "." & Info.Buchungsjahr & "')" & _
                                                     " AND (BnAuszugsDatum >= DATEVALUE('" & funktionen.dhLastDayinMonth(BuDat) & "')" & _
                                                     " OR BnAuszugsdatum <= DateValue('01.01.1900'))")
                                             End If
@@ -800,7 +800,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                     End If
                                                 End With
                                             Else
-                                                MsgBox("BeNeu " & UmBuKtoData.Rows(0)("BeBeNeu") & " konnte in Bestandnehmer Daten nicht gefeunden werden")
+                                                MsgBox("BeNeu " & UmBuKtoData.Rows(0)("UmBeBeNeu") & " konnte in Bestandnehmer Daten nicht gefeunden werden")
                                                 KtoOK = False
                                             End If
                                         End If
@@ -1067,6 +1067,10 @@ Partial Public Class frmAllgBuSchnittstelle
                 .ProgrammName = "frmAllgBuSchnittstelle, in LanvivexVerarbeitung"
                 .VbStandardFehler(ex)
             End With
+        Finally
+            If ImportDateiReader IsNot Nothing Then
+                ImportDateiReader.Close()
+            End If
         End Try
     End Sub
 
