@@ -13,6 +13,7 @@ Partial Public Class frmAllgBuSchnittstelle
     ''' failed check or an exception returns False.
     ''' </summary>
     Private Function ImportVerarbeitung() As Boolean
+        Dim FileX As StreamReader = Nothing
         Try
 
             ImportVerarbeitung = False
@@ -43,8 +44,11 @@ Partial Public Class frmAllgBuSchnittstelle
                 ' Only the first line is read, to check its length against the chosen format: 95
                 ' is HV7, 145 is HVWIN32 and 80 is SAP. Any other length passes unchecked. An
                 ' empty file makes LineInput throw, which ends in the Catch block.
-                tmpLine = LineInput(FileNummer)
-                FileClose(FileNummer)
+                Try
+                    tmpLine = LineInput(FileNummer)
+                Finally
+                    FileClose(FileNummer)
+                End Try
                 ' "Not True" evaluates to False, so this condition means the length is 95 and
                 ' format 1 is not selected.
                 If Len(tmpLine) = 95 And optFormat1.Checked = Not True Then 'gibt eine Warnmeldung aus, wenn die Datei 95 ist, aber kein M8-Format ausgewählt ist.
@@ -76,7 +80,6 @@ Partial Public Class frmAllgBuSchnittstelle
                 Dim CommonDatum As String
                 Dim tmpResultBetrag As Decimal
                 Dim tmpResultUst As Decimal
-                Dim FileX As StreamReader
                 Dim Buchungsjournalnummer As Long
                 Dim TmpLongVar As Long  'tmp, wg VB6-Coklassen...
                 Dim tmpUstKto As String
@@ -380,7 +383,10 @@ Partial Public Class frmAllgBuSchnittstelle
                         Application.DoEvents()
                     End If
                 Loop
-                If VerarbAbgebrochen Then Exit Function
+                If VerarbAbgebrochen Then
+                    FileX.Close()
+                    Exit Function
+                End If
 
 
             ' Real posting starts only after every line has passed the checks above.
@@ -488,6 +494,14 @@ Partial Public Class frmAllgBuSchnittstelle
                                     Else
                                         ExistingSapRows.Rows(0)("BuBetrag") = ExistingSapRows.Rows(0)("BuBetrag") + PviRow("BuBetrag")
                                     End If
+                                    BindingContext(ExistingSapRows).EndCurrentEdit()
+                                    SapConnection.update()
+                                    For Each SammelRow As DataRow In PVAImportData.Rows
+                                        If SammelRow("BuDatum").Equals(ExistingSapRows.Rows(0)("BuDatum")) And Trim(SammelRow("BuText1").ToString) = Trim(ExistingSapRows.Rows(0)("BuText1").ToString) And SammelRow("BuJournalPlazierungNr").Equals(ExistingSapRows.Rows(0)("BuJournalPlazierungNr")) Then
+                                            SammelRow("BuBetrag") = ExistingSapRows.Rows(0)("BuBetrag")
+                                            Exit For
+                                        End If
+                                    Next
                                 End If
 
                             End If
@@ -548,7 +562,7 @@ Partial Public Class frmAllgBuSchnittstelle
                             ' amount. It then produces two extra rows: one on BuUstKtoNr with the
                             ' source's S/H, and one on the collective VAT account with S/H
                             ' reversed.
-                            If PviRow("BuUstBetrag") > 0 And Info.MandantNummer = 2 And (PviRow("BuUstKtoNr") <> "" Or Not IsDBNull(PviRow("BuUstKtoNr"))) Then
+                            If PviRow("BuUstBetrag") > 0 And Info.MandantNummer = 2 And (PviRow("BuUstKtoNr") <> "" And Not IsDBNull(PviRow("BuUstKtoNr"))) Then
                                 'eventuelle Kontoneueröffnung Ausgleichskonto für MwSt
                                 'BuSatznummer anlegen
                                 Dim UstData As DataTable
@@ -921,7 +935,7 @@ Partial Public Class frmAllgBuSchnittstelle
                     SsData = Me.SsData
                     ' SSObjNr 0 with account 999998 is the counter row for this adjustment
                     ' posting.
-                    tmpDRows = SsData.Select("SSObjNr = 0 AND SSKontoNr = '999998'")
+                    tmpDRows = SsData.Select("SSObjNr = 0 AND SSKontoNr = '999998' AND SSJJ = " & intjjmonJahr)
                     If tmpDRows.Count = 0 Then
                         tmpSelDRow = SsData.NewRow
                         With tmpSelDRow
@@ -1008,6 +1022,7 @@ Partial Public Class frmAllgBuSchnittstelle
         Catch ex As Exception
             ' Any exception ends here with False, including a Substring on a line shorter than its
             ' layout.
+            If FileX IsNot Nothing Then FileX.Close()
             err.ProgrammName = "frmAllgBuSchnittstelle, in ImportVerarbeitung"
             err.VbStandardFehler(ex)
             ImportVerarbeitung = False
