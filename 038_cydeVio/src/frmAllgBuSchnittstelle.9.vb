@@ -92,9 +92,9 @@ Partial Public Class frmAllgBuSchnittstelle
                     End If
                 End If
             End If
-            ' This also runs when the lookup found no row. Rows(0) then throws, the Catch reports
-            ' it and the function returns an empty string, and verdichtkz keeps its earlier value.
-            If Not IsDBNull(CostPostRows.Rows(0).Item("KontoVerdichtKZ")) Then
+            ' This also runs when the lookup found no row. verdichtkz is then set to False and
+            ' the function returns an empty string.
+            If CostPostRows.Rows.Count > 0 AndAlso Not IsDBNull(CostPostRows.Rows(0).Item("KontoVerdichtKZ")) Then
                 If CostPostRows.Rows(0).Item("KontoVerdichtKZ") = "V" Then
                     verdichtkz = True
                 Else
