@@ -161,12 +161,17 @@ Public Class frmKautionsdatenListe
                     End If
                     If bisDatum > CDate("01.01.1900") And bisDatum <= CDate("31.12.2999") Then
                         ' With a date limit, rows come ordered by property and then deposit date,
-                        ' so the first row past the limit marks where the subtotal goes. It is
-                        ' written for intPreviousObjNr before this row is added, at most once per
-                        ' property, and the flag resets when the property changes.
+                        ' so the first row past the limit marks where the subtotal goes. A property
+                        ' without such a row gets its subtotal when the next property starts. It is
+                        ' written before this row is added, at most once per property, and the flag
+                        ' resets when the property changes.
+                        If intPreviousObjNr <> 0 And intPreviousObjNr <> objNr Then
+                            If Not bZwSgeschrieben Then ErstelleZwischenSumme(intPreviousObjNr)
+                            bZwSgeschrieben = False
+                        End If
                         If ((Row.Item("BnKautionDatum") > bisDatum) And (Not bZwSgeschrieben)) Then
                             ' Die erste Bestandnehmer mit größer als Bis-Datum, ZwischenSumme davor erstellen
-                            ErstelleZwischenSumme(intPreviousObjNr)
+                            ErstelleZwischenSumme(objNr)
                             bZwSgeschrieben = True
                         End If
                     End If
@@ -258,7 +263,6 @@ Public Class frmKautionsdatenListe
                         Else
                             ExportObjektToPDF(intPreviousObjNr, bInDoku)
                             intPreviousObjNr = CInt(Row.Item("BnObjNr"))
-                            bZwSgeschrieben = False
                         End If
                     End If
 
@@ -268,6 +272,7 @@ Public Class frmKautionsdatenListe
             ' In address-number mode each landlord's PDF is already written, and its printer
             ' disposed, inside TabelleFüllenVermieterAdrNr.
             If objAuswahl.AuswahlArt <> AuswahlObjBeBn.Auswahl.EAuswahlArt.AuswahlPerAdrNr Then
+                If intPreviousObjNr <> 0 And Not bZwSgeschrieben Then ErstelleZwischenSumme(intPreviousObjNr)
                 ExportObjektToPDF(intPreviousObjNr, bInDoku)
                 hvwPrinter.Dispose()
             End If
@@ -289,6 +294,7 @@ Public Class frmKautionsdatenListe
             'konstanten für die druckschleife gleich selber festlegen
             Dim bInDoku As Boolean
             bInDoku = funktionen.SaveToDokuVerw(Me.Info)
+            If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
             InitializePrintDialog(bInDoku)
 
             Dim tabMasterSubBn As DataTable = funktionen.GetSubBnsProVermieter(vermieterAdrNr, Me.Info.Monatsstatus, Date.MinValue)
@@ -655,6 +661,7 @@ Public Class frmKautionsdatenListe
 
 
                 hvwPrinter.ShowDialog()
+                hvwPrinter.Dispose()
 
                 progBar.PerformStep()
                 lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
