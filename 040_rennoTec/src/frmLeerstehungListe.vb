@@ -25,6 +25,7 @@ Public Class frmLeerstehungListe
     Private aktuellerHvMonStatus As Date
     Private PDFÜbergabeTabelle As DataTable
     Private bInDoku As Boolean
+    Private bNurDesigner As Boolean
 
     ''' <summary>
     ''' Also runs on every visibility change, so the connections are closed whenever the form is
@@ -214,7 +215,7 @@ Public Class frmLeerstehungListe
                     ' number changes, the rows collected so far are exported before the current
                     ' row is added. aktuelleObjNr starts at 0, so the first change exports
                     ' nothing.
-                    If Not (aktuelleObjNr = CInt(Zeile("BeObjNr"))) And rdPDFProObjekt.Checked Then
+                    If Not (aktuelleObjNr = CInt(Zeile("BeObjNr"))) And rdPDFProObjekt.Checked And Not bNurDesigner Then
                         If aktuelleObjNr > 0 Then
                             ExportObjektToPDF(aktuelleObjNr)
                         End If
@@ -307,7 +308,7 @@ Public Class frmLeerstehungListe
             Next
             ' Exports the last property, which no later number change would trigger. If no row
             ' passed, aktuelleObjNr is still 0, the select finds nothing and the call returns.
-            If rdPDFProObjekt.Checked Then ExportObjektToPDF(aktuelleObjNr)
+            If rdPDFProObjekt.Checked And Not bNurDesigner Then ExportObjektToPDF(aktuelleObjNr)
 
         Catch ex As Exception
             err.ProgrammName = "frmLeerstehungListe, in TabelleFüllen"
@@ -386,7 +387,9 @@ Public Class frmLeerstehungListe
             ' Nothing means no units are selected yet, so the method stops without a message.
             If BeData Is Nothing Then Exit Sub                              'Noch keine Bestandeinheiten gewählt
             Application.DoEvents()
+            bNurDesigner = True
             BuildTabelle()
+            bNurDesigner = False
             Application.DoEvents()
 
             If ÜbergabeTabelle.Rows.Count = 0 Then
