@@ -135,6 +135,7 @@ Partial Public Class frmNORVARELDruck
                 " ORDER BY BeSchlObjNr, BeSchlBeNr; ")
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
@@ -153,7 +154,8 @@ Partial Public Class frmNORVARELDruck
                 " ORDER BY BeSchlObjNr, BeSchlBeNr; ")
 
         Catch ex As Exception
-
+            SchlData = Nothing
+            Throw
         End Try
     End Sub
 
