@@ -193,6 +193,7 @@ Partial Public Class frmNORVARELDruck
 
         Catch ex As Exception
 
+            MsgBox(ex.Message)
         Finally
 
             If xlapp IsNot Nothing Then
@@ -283,7 +284,9 @@ Partial Public Class frmNORVARELDruck
         Catch ex As Exception
 
             MsgBox(ex.Message)
-            xlapp.Workbooks(1).RejectAllChanges()
+            If xlapp.Workbooks.Count > 0 AndAlso xlapp.Workbooks(1).MultiUserEditing Then
+                xlapp.Workbooks(1).RejectAllChanges()
+            End If
             xlapp.Workbooks.Close()
         Finally
             If xlapp IsNot Nothing Then

@@ -79,6 +79,12 @@ Namespace Excel
         Public Sub Close()
             books.Clear()
         End Sub
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return books.Count
+            End Get
+        End Property
     End Class
 
     Public Class Workbook
@@ -87,6 +93,8 @@ Namespace Excel
         Public ReadOnly Property Worksheets As New Sheets
         ' The format the workbook was opened in: always CSV here.
         Public ReadOnly Property FileFormat As XlFileFormat = XlFileFormat.xlCSV
+        ' A CSV file is never shared by several users.
+        Public ReadOnly Property MultiUserEditing As Boolean
 
         Friend Sub New(owner As Workbooks)
             Me.owner = owner
