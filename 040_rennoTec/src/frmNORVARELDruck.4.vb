@@ -349,7 +349,7 @@ Partial Public Class frmNORVARELDruck
                 End If
 
                 If qmSummeSonst <> 0 Then
-                    oExl.Worksheets(worksheet).cells(lngZeile + 7, 6) = qmSummeSonst & "!!"
+                    oExl.Worksheets(worksheet).cells(lngZeile + 7, 6) = qmSummeSonst
                 End If
                 If qmSummePacht <> 0 Then
                     oExl.Worksheets(worksheet).cells(lngZeile + 8, 6) = qmSummePacht
@@ -435,11 +435,11 @@ Partial Public Class frmNORVARELDruck
             prozDW = (gesamtAnzDW * 100) / gesamtAnz
             prozMW = (gesamtAnzMW * 100) / gesamtAnz
             prozLe = (gesamtAnzLe * 100) / gesamtAnz
-            prozBu = Math.Round(((anzBuero * 100) / objeinheitenSumme), 2)
-            prozLo = Math.Round(((anzLokal * 100) / objeinheitenSumme), 2)
-            prozMa = Math.Round(((anzMagazin * 100) / objeinheitenSumme), 2)
-            prozOr = Math.Round(((anzOrdi * 100) / objeinheitenSumme), 2)
-            prozSo = Math.Round(((anzSonst * 100) / objeinheitenSumme), 2)
+            prozBu = Math.Round(((gesamtAnzBu * 100) / gesamtAnz), 2)
+            prozLo = Math.Round(((gesamtAnzLo * 100) / gesamtAnz), 2)
+            prozMa = Math.Round(((gesamtAnzMa * 100) / gesamtAnz), 2)
+            prozOr = Math.Round(((gesamtAnzOr * 100) / gesamtAnz), 2)
+            prozSo = Math.Round(((gesamtAnzSo * 100) / gesamtAnz), 2)
             ' The overall shares for Dienst, Miet and Leer are rounded to whole percent, unlike
             ' the two decimals used per object.
             prozDW = Math.Round(prozDW, 0)
