@@ -232,7 +232,7 @@ Partial Public Class frmNORVARELDruck
                                         Or .Item("BeArt") = 11 _
                                         Or .Item("BeArt") = 12 _
                                         Or .Item("BeArt") = 13 _
-                                        Or .Item("BeArt") = 4 Then
+                                        Or (.Item("BeArt") = 4 And .Item("BeTypus") = 6) Then
                                     ' These kinds are counted in pieces, not area, so their amount
                                     ' goes into the per-kind total but not into SummeTopsqm.
                                     ' Example: an 80 m2 unit of kind 0 plus a unit of kind 2 with
@@ -286,10 +286,10 @@ Partial Public Class frmNORVARELDruck
                 If DetLeer(il) <> 0 Then
                     oExl.Worksheets(worksheet).cells(zeile, spalte + 3) = DetLeer(il)
                 End If
-                ' Die gesamte Leerstehende qm Fläche addieren
-                Leerstand += DetLeerSumqm(il)
                 zeile += 1
             End If
+            ' Die gesamte Leerstehende qm Fläche addieren
+            Leerstand += DetLeerSumqm(il)
         Next il
         ' Hier die Umrahmung der Detailanzeige. strspalte war bei Druckbeginn noch nicht gegeben
         strspalteBis = getColName(worksheet, oExl, zeile - 1, spalte + 3)
@@ -429,7 +429,7 @@ Partial Public Class frmNORVARELDruck
         ' The frame is drawn only if at least one unit was listed.
         If PutTopMerkRow Then
             strspalte = getColName(worksheet, oExl, lRowCount - 2, spalte)
-            strspalteBis = getColName(worksheet, oExl, zeile, spalte + 2)
+            strspalteBis = getColName(worksheet, oExl, zeile - 1, spalte + 2)
             Call Rahmen(worksheet, oExl, strspalte, strspalteBis)
         End If
 
