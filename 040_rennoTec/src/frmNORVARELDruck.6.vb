@@ -385,7 +385,7 @@ Partial Public Class frmNORVARELDruck
             progBar.Value = 0
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         Finally
             'Excel schließen
             If Not (oExl Is Nothing) Then
