@@ -162,7 +162,11 @@ Public Class frmPostenListe
             VorschauDruck()
          End If
 
+      Catch ex As ObjectDisposedException
+         ' Closing the designer raises it; ignore it
       Catch ex As Exception
+         err.ProgrammName = "frmPostenListe, in Drucken"
+         err.VbStandardFehler(ex)
       Finally
          inDruckVerarbeitung = False
       End Try
@@ -230,10 +234,11 @@ Public Class frmPostenListe
             hvwPrinter.AuswertAbDatum = "01." & Now.Month & "." & Now.Year
             hvwPrinter.bInDokuSpeichern = funktionen.SaveToDokuVerw(Info)
             hvwPrinter.DirectPDF("", False)
-            hvwPrinter.Dispose()
          Catch ex As Exception
             err.ProgrammName = "frmPostenListe, in DruckStarten_Click Aufruf DirectPDF"
             err.VbStandardFehler(ex)
+         Finally
+            If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
          End Try
 
          '#################################################
@@ -255,6 +260,7 @@ Public Class frmPostenListe
          hvwPrinter = New quariRa.hvwPrintDialog
          hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
          hvwPrinter.ShowDialog()
+         hvwPrinter.Dispose()
 
          progBar.PerformStep()
 
