@@ -32,6 +32,7 @@ Partial Public Class frmEinzAusgabe
         Dim SignaturDatum As String
         Dim EzBIC As String
         Dim EzIBAN As String
+        Dim sr As StreamReader = Nothing
 
         Try
 
@@ -165,7 +166,7 @@ Partial Public Class frmEinzAusgabe
             EGB_BNGesamtType = 0.0
             EGB_ArrayZähler = 0
 
-            Dim sr As StreamReader = New StreamReader(Übergabedatei)
+            sr = New StreamReader(Übergabedatei)
             Dim Zeile As String
             Dim y As Integer
             Dim BeNummer As String = CStr(0)
@@ -456,8 +457,7 @@ Partial Public Class frmEinzAusgabe
                                                            CLng(BeNummer) & " AND EzBnNr = " & _
                                                            CLng(BnNummer))
 
-                        ' If no row matches, Mandatsnummer, SignaturDatum, EzIBAN, EzBIC and
-                        ' EGB_SeqTp keep the values from the previous transaction.
+                        ' If no row matches, the run stops.
                         If EzData.Rows.Count > 0 Then
 
                             With EzData.Rows(0)
@@ -555,6 +555,11 @@ Partial Public Class frmEinzAusgabe
                                 End If
                             End With
 
+                        Else
+                            MsgBox("Die Einzugsdaten des Bestandnehmers " & funktionen.FormatObjBeBn(CInt(Obj), CInt(BeNummer), CInt(BnNummer), "-", 0) & " enthalten keinen gültigen IBAN." & vbNewLine & _
+                                   "Erstellung des Datenträgers fehlgeschlagen!", MsgBoxStyle.Exclamation, "Achtung")
+                            lblProgress.Text = "Fehler in der Verarbeitung des XML-Datenträgers."
+                            GoTo Verlassen
                         End If
 
                         ' This reloads the object for the current address record. Both IBAN and
@@ -723,7 +728,7 @@ Partial Public Class frmEinzAusgabe
                         ' The remittance text is the converted booking text; it is not filtered by
                         ' the pattern.
                         EGB_Arrays(EGB_SammelZähler) = EGB_Arrays(EGB_SammelZähler) & "<RmtInf>" & vbCrLf _
-                            & "<Ustrd>" & Text & "</Ustrd>" & vbCrLf _
+                            & "<Ustrd>" & System.Security.SecurityElement.Escape(Text) & "</Ustrd>" & vbCrLf _
                             & "</RmtInf>" & vbCrLf _
                             & "</DrctDbtTxInf>" & vbCrLf
 
@@ -769,9 +774,8 @@ Partial Public Class frmEinzAusgabe
             lblProgress.Text = "Schreibe XML-Datei......"
             Application.DoEvents()
 
-            ' On .NET Framework, Encoding.Default is the system ANSI code page, so umlauts are
-            ' written in that code page.
-            IO.File.WriteAllText(ÜbergabeDateiXML, XMLString, System.Text.Encoding.Default)
+            ' The file is written as UTF-8, matching the encoding in the XML declaration.
+            IO.File.WriteAllText(ÜbergabeDateiXML, XMLString, New System.Text.UTF8Encoding(False))
 
             progBar.PerformStep()
 
@@ -790,6 +794,8 @@ Partial Public Class frmEinzAusgabe
         End Try
 
 Verlassen:
+
+        If sr IsNot Nothing Then sr.Close()
 
         Return Status
 
