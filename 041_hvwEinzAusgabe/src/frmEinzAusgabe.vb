@@ -229,9 +229,10 @@ Partial Public Class frmEinzAusgabe
                 End If
 
                 If chkXML.Checked Then
-                    ' A failed XML output only changes the progress label; processing continues.
+                    ' A failed XML output sets the progress label and stops processing.
                     If XMLDirDeb2(AnzSätze) = False Then
                         lblProgress.Text = "Fehler beim Erstellen des XML-Datenträgers."
+                        Return False
                     Else
                         lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
                     End If
