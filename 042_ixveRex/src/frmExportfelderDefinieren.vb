@@ -463,6 +463,8 @@ Public Class frmExportfelderDefinieren
 
             End If
 
+            LadeExportsätze("Export_" & neuOja)
+
         End If
 
     End Sub
@@ -672,6 +674,7 @@ Public Class frmExportfelderDefinieren
 
             Dim newDefNr As Integer = NeuerExportsatz(newBuTable, frmNeuerExportsatz.NeueExportsatzBezeichnung)
             If newDefNr < 0 Then Exit Sub
+            If newBuTable = "Sachbuchungen" Then newBuTable = "ObjKanzleiBuchungen"
 
             If Trim(übernahmeVonDefBez).Length > 0 Then
                 KloneExportfelderZeilenVon(übernahmeVonDefBez, newDefNr, newBuTable)
@@ -681,9 +684,10 @@ Public Class frmExportfelderDefinieren
             LadeExportsätze(frmNeuerExportsatz.NeueExportsatzBezeichnung)
 
         Catch ex As Exception
-
+            err.ProgrammName = "frmExportfelderDefinitionen, in cmdNeuerExportSatz_Click"
+            err.VbStandardFehler(ex)
         Finally
-            ' The dialog is disposed even when an error above was caught and ignored.
+            ' The dialog is disposed even when an error above was caught and reported.
             frmNeuerExportsatz.Dispose()
             frmNeuerExportsatz = Nothing
         End Try
@@ -724,7 +728,14 @@ Public Class frmExportfelderDefinieren
         Dim selComboEntry As String = lstExportDef.Items(selIdx).ToString
         Dim toSwitchComboEntry As String = lstExportDef.Items(toTauschIdx).ToString
 
-        ÄndereFeldReihenfolgeToDB(selIdx + 1, toTauschIdx + 1)
+        Try
+            ÄndereFeldReihenfolgeToDB(selIdx + 1, toTauschIdx + 1)
+        Catch ex As Exception
+            err.ProgrammName = "frmExportfelderDefinitionen, in ÄndereFeldReihung"
+            err.VbStandardFehler(ex)
+            LadeExportfelderInListen(cmbDefBezeichnung.Text)
+            Exit Sub
+        End Try
 
         ' The database has already been changed. The list entries are swapped to match, and the
         ' selection follows the moved field.
@@ -799,10 +810,12 @@ Public Class frmExportfelderDefinieren
             exportFelder.Rows.Add(newRow)
             exportFeldCon.update()
         Catch ex As Exception
-            ' Errors are shown only while a debugger is attached. Otherwise they pass silently.
+            ' Errors are shown here only while a debugger is attached, and are passed on to the
+            ' caller.
             If System.Diagnostics.Debugger.IsAttached Then
                 MsgBox(ex.Message)
             End If
+            Throw
         End Try
 
     End Sub
@@ -875,7 +888,12 @@ Public Class frmExportfelderDefinieren
             newFNr = selExportFelder(selExportFelder.Length - 1).Item("FNr") + 1
         End If
 
+        Dim tableName As String = cmbBuchungsTabelle.Text
+        If tableName = "Sachbuchungen" Then tableName = "ObjKanzleibuchungen"
+
         Dim newRow As DataRow = exportFelder.NewRow
+        newRow.ItemArray = New Object() {defNr, newFNr, "leerstring", "Leerstring", tableName, "T", 1, _
+                                         "re", 0, "k", 0, " ", 0, 0, ",", ""}
         exportFelder.Rows.Add(newRow)
         exportFeldCon.update()
         LadeExportfelderInListen(cmbDefBezeichnung.Text)
@@ -1060,11 +1078,15 @@ Public Class frmExportfelderDefinieren
         End If
 
         adoxCon.Open(conStr)
-        adoxCat.ActiveConnection = adoxCon
-        ' Throws if the table or the column does not exist in that database.
-        Dim feldLength As Integer = adoxCat.Tables(tableName).Columns(buTableColumnName).DefinedSize
+        Dim feldLength As Integer = 0
+        Try
+            adoxCat.ActiveConnection = adoxCon
+            ' Throws if the table or the column does not exist in that database.
+            feldLength = adoxCat.Tables(tableName).Columns(buTableColumnName).DefinedSize
+        Finally
+            adoxCon.Close()
+        End Try
 
-        adoxCat.ActiveConnection.Close()
         adoxCat.ActiveConnection = Nothing
 
         Return feldLength
