@@ -9,8 +9,8 @@ Public Class frmHeNeu
     Public ScaleFaktor As Decimal
 
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
-        Me.AuswahlObjNr = inpObj.Text
-        Me.AuswahlHeNr = inpHe.Text
+        Me.AuswahlObjNr = If(String.IsNullOrWhiteSpace(inpObj.Text), 0, CInt(inpObj.Text))
+        Me.AuswahlHeNr = If(String.IsNullOrWhiteSpace(inpHe.Text), 0, CInt(inpHe.Text))
         Me.Close()
     End Sub
 
