@@ -108,7 +108,7 @@ Partial Public Class frmHeStamm
         Dim AdrNr As Integer                        ' temporärer String für Übergabe an Fremddatenbanken
         Try
             ' A missing or non-numeric address number is passed on as 0.
-            If Integer.TryParse(HeData.Rows(DataPosition).Item("AdrNr"), AdrNr) = False Then AdrNr = 0
+            If Integer.TryParse(HeData.Rows(DataPosition).Item("AdrNr").ToString, AdrNr) = False Then AdrNr = 0
             SelObjNr.Text = HeData.Rows(DataPosition).Item("HeObjNr")
             SelHeNr.Text = HeData.Rows(DataPosition).Item("HeHeNr")
 
@@ -307,7 +307,7 @@ Partial Public Class frmHeStamm
                         HeBeiblSuche = New DataView(HeBeiblData)
                         HeBeiblSuche.Sort = "HeBeiblObjNr, HeBeiblHeNr, HeBeiblAufwArt, HeBeiblJahr"
                     End If
-                    text = HeBeiblData.Rows(da2).Item("HeBeiblJN")
+                    text = HeBeiblData.Rows(da2).Item("HeBeiblJN").ToString
                 End If
                 ' The columns are a running number starting at 1, the year, the amount in money
                 ' format, and the share marker.
@@ -355,7 +355,7 @@ Partial Public Class frmHeStamm
                         HeBeiblSuche = New DataView(HeBeiblData)
                         HeBeiblSuche.Sort = "HeBeiblObjNr, HeBeiblHeNr, HeBeiblAufwArt, HeBeiblJahr"
                     End If
-                    text = HeBeiblData.Rows(da2).Item("HeBeiblJN")
+                    text = HeBeiblData.Rows(da2).Item("HeBeiblJN").ToString
                 End If
                 ' The columns are a running number, the year, the formatted amount, and the share
                 ' marker.
@@ -410,7 +410,7 @@ Partial Public Class frmHeStamm
                         HeBeiblSuche = New DataView(HeBeiblData)
                         HeBeiblSuche.Sort = "HeBeiblObjNr, HeBeiblHeNr, HeBeiblAufwArt, HeBeiblJahr"
                     End If
-                    text = HeBeiblData.Rows(da2).Item("HeBeiblJN")
+                    text = HeBeiblData.Rows(da2).Item("HeBeiblJN").ToString
                 End If
                 ' Unlike the other grids, this row has an extra column for the depreciation years
                 ' before the share marker.
