@@ -265,7 +265,7 @@ Partial Public Class frmHeStamm
             ' gesetzt.
             If IsDBNull(HeData.Rows(DataPosition)("HeFinanzamtskz")) Then
                 HeData.Rows(DataPosition)("HeFinanzamtskz") = 0
-                Call DatenSpeichern()
+                Call HeCon.update()
             End If
 
             For count = 0 To FaData.Rows.Count - 1
@@ -546,10 +546,12 @@ Partial Public Class frmHeStamm
     End Sub
 
     Private Sub CheckAnruflisten()
-        Dim Connect As New hvwDBCon.hvwDBConNET
-        Connect.pfad = Info.HvDbPfadMand
+        Dim Dat As DataTable
+        Using Connect As New hvwDBCon.hvwDBConNET
+            Connect.pfad = Info.HvDbPfadMand
 
-        Dim Dat As DataTable = Connect.abfrageAusführen("SELECT * FROM AnrufListen WHERE AnrufAufrufArt = 3")
+            Dat = Connect.abfrageAusführen("SELECT * FROM AnrufListen WHERE AnrufAufrufArt = 3")
+        End Using
 
         ' Entry 1 of the call list menu is enabled only when such lists exist and the user has
         ' more than read access.
@@ -639,7 +641,7 @@ Partial Public Class frmHeStamm
             If gefunden < 0 Then
                 lblBankName.Text = " = NICHT DEFINIERT"
             Else
-                lblBankName.Text = " = " & BaData.Rows(gefunden).Item("BaKurzbezeich")
+                lblBankName.Text = " = " & BaSuchView(gefunden).Item("BaKurzbezeich")
             End If
         End If
     End Sub
