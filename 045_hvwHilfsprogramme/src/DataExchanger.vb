@@ -9,6 +9,7 @@ Imports System.IO
 Public Class DataExchanger
     Private _sourceDb As hvwDBConNET
     Private _destinationDbPfad As String
+    Private _transferOk As Boolean
 
     Public Event ProgressChanged As Action(Of String)
     Public Event ResetProgress As Action(Of Integer)
@@ -65,16 +66,18 @@ Public Class DataExchanger
             OnResetProgress(tableAndFilters.Count)
             For Each kvp As KeyValuePair(Of String, String) In tableAndFilters
 
-                ' If the destination file is missing, the copy is skipped but the delete below
-                ' still runs. TransferToDestination catches its own errors, so the delete also
-                ' runs after a failed copy.
+                ' If the destination file is missing, the copy is skipped. The delete below
+                ' runs only when the copy of this table has completed.
+                _transferOk = False
                 If File.Exists(DestinationDbPfad) Then
                     OnProgressChanged("Kopiere Daten " & kvp.Key)
                     TransferToDestination(kvp.Key, kvp.Value)
                 End If
 
-                OnProgressChanged("Lösche Daten aus " & kvp.Key)
-                DeleteFromSource(kvp.Key, kvp.Value)
+                If _transferOk Then
+                    OnProgressChanged("Lösche Daten aus " & kvp.Key)
+                    DeleteFromSource(kvp.Key, kvp.Value)
+                End If
             Next
         Catch ex As Exception
             err.ProgrammName = "DataExchanger, in ExchangeData"
@@ -154,14 +157,14 @@ Public Class DataExchanger
                 For Each row In sourceTable.Rows
                     destinationTable.ImportRow(row)
                     ' ImportRow keeps the source row state; SetAdded makes update() insert the
-                    ' row. Addressing the row by its source index assumes the destination table
-                    ' held no rows before.
-                    destinationTable.Rows(sourceTable.Rows.IndexOf(row)).SetAdded()
+                    ' row. ImportRow appends the row, so it is the last row of the destination table.
+                    destinationTable.Rows(destinationTable.Rows.Count - 1).SetAdded()
                     OnProgressChanged("Arbeite an Datensatz " & (sourceTable.Rows.IndexOf(row) + 1).ToString & " von " & sourceTable.Rows.Count.ToString)
 
                     ' Written back after every row.
                     wrkCon.update()
                 Next
+                _transferOk = True
             End Using
 
 
