@@ -214,9 +214,9 @@ Public Class HonorarBerichtiger
             End If
 
             ' Exit Sub inside the loop ends the whole run, so any objects still to come are not
-            ' processed.
+            ' processed; an object with nothing left to book is skipped.
             Dim nochZuBuchenderBetrag As Decimal = hätteVerbuchtWerdenMüssenBetrag - tatsächlichVerbuchtBetrag '2021..
-            If nochZuBuchenderBetrag = 0 Then Exit Sub
+            If nochZuBuchenderBetrag = 0 Then Continue For
 
             Dim heBetrag As Decimal = GetAktuellGültigenHeHonorarBetrag(obj)
             ' The December row carries the shortfall on top of the current monthly amount.
@@ -288,7 +288,7 @@ Public Class HonorarBerichtiger
 
             ' HEHHEAbDatum DESC puts the newest rate on or before the given day first, and only
             ' that row is used.
-            query = "SELECT * FROM HeHonorare  WHERE HEHObjNr = 1439 AND HEHBkHonorarArt = 2 
+            query = "SELECT * FROM HeHonorare  WHERE HEHObjNr = " & dataRow!ObjNummer & " AND HEHBkHonorarArt = 2 
                                 AND HEHBkHonorarBetr <> 0 
                                 AND HEHHEAbDatum <= DATEVALUE('" & abDatum & "')  ORDER BY HeHonorare.HEHObjNr, HEHHEAbDatum DESC;"
 
@@ -308,7 +308,7 @@ Public Class HonorarBerichtiger
     ''' </summary>
 
     Private Sub GetAlleNeuenHonorareProObjekt()
-        Dim query As String = "SELECT * FROM HeHonorare  WHERE HEHObjNr = 1439 AND HEHBkHonorarArt = 2 
+        Dim query As String = "SELECT * FROM HeHonorare  WHERE HEHBkHonorarArt = 2 
                                 AND HEHBkHonorarBetr <> 0                                 
                                 ORDER BY HeHonorare.HEHObjNr, HEHBkHonorarArt, HEHBkAbDatum;"
 
@@ -320,7 +320,7 @@ Public Class HonorarBerichtiger
     Private Function GetObjDaten() As DataTable
         Try
             Dim query As String = "SELECT *  FROM ObjDaten
-                                WHERE ObjNummer = 1439  ORDER BY ObjNummer;"
+                                ORDER BY ObjNummer;"
 
             GetObjDaten = GetDatenByQuery(query)
         Catch ex As Exception
