@@ -124,6 +124,8 @@ Public Class SubBestandnehmer
     Public Sub Restore(_exchanger As DataExchanger) Implements IDatenObjekt.Restore
         SubBnTablesCollector = New SubBestandnehmerTablesCollector(Me)
         _exchanger.ExchangeData(SubBnTablesCollector.TablesAndFilters)
-        DbHandler.DeleteLog(_exchanger.DestinationDbPfad, SetFilter("Loe"))
+        ' The log holds no subtenant number (LogDeleting stores object, unit and type only), so
+        ' the entry is matched by the unit and the type "SUBBN".
+        DbHandler.DeleteLog(_exchanger.DestinationDbPfad, MyBase.SetFilter("Loe") & " AND LoeKz = 'SUBBN'")
     End Sub
 End Class
