@@ -225,13 +225,13 @@ Public Class frmAdressenMerger
             If grdSimiliarNames.SelectedRows.Count = 0 Then
                 Exit Sub
             End If
-            ' The grid row index is used as the DataTable index. This holds only while the grid
-            ' shows the rows in table order, not sorted by the user.
-            Dim rw As DataRow = AdrData.Rows(grdSimiliarNames.SelectedRows(0).Index)
+            ' The DataRow is taken from the selected grid row's bound item, so it stays correct
+            ' even when the user has sorted the grid.
+            Dim rw As DataRow = CType(grdSimiliarNames.SelectedRows(0).DataBoundItem, DataRowView).Row
             AdrToMergeData.ImportRow(rw)
             ' Rows.Remove takes the row out of AdrData entirely, so the same row never exists in
             ' both tables.
-            AdrData.Rows.Remove(AdrData.Rows(grdSimiliarNames.SelectedRows(0).Index))
+            AdrData.Rows.Remove(rw)
             ShowInaktive()
         Catch ex As Exception
             err.ProgrammName = "frmAdressenMerger, in AdresseHinzufuegen"
@@ -265,9 +265,9 @@ Public Class frmAdressenMerger
             If grdAdressenToMerge.SelectedRows.Count = 0 Then
                 Exit Sub
             End If
-            Dim rw As DataRow = AdrToMergeData.Rows(grdAdressenToMerge.SelectedRows(0).Index)
+            Dim rw As DataRow = CType(grdAdressenToMerge.SelectedRows(0).DataBoundItem, DataRowView).Row
             AdrData.ImportRow(rw)
-            AdrToMergeData.Rows.Remove(AdrToMergeData.Rows(grdAdressenToMerge.SelectedRows(0).Index))
+            AdrToMergeData.Rows.Remove(rw)
             ShowInaktive()
         Catch ex As Exception
             err.ProgrammName = "frmAdressenMerger, in AdresseEntfernen"
@@ -308,6 +308,7 @@ Public Class frmAdressenMerger
         Catch ex As Exception
             err.ProgrammName = "frmAdressenMerger, in DeaktiviereAdresse"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
