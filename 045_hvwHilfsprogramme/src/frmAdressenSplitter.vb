@@ -17,9 +17,14 @@ Public Class frmAdressenSplitter
     Private lstOfAdrNrMerged As List(Of Integer)
     Private dictAdrNrAskUser As Dictionary(Of Integer, Integer)
     Private lstOfAdrNrAnschriftDiffer As List(Of Integer)
+    Private isVerarbeitungAktiv As Boolean = False
 
 
     Private Sub frmAdressenSplitter_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        If isVerarbeitungAktiv Then
+            e.Cancel = True
+            Exit Sub
+        End If
         DatenBankDisConnects()
     End Sub
     Private Sub frmAdressenSplitter_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
@@ -47,6 +52,10 @@ Public Class frmAdressenSplitter
     End Sub
 
     Public Overrides Sub tscmdOK_Click(sender As System.Object, e As System.EventArgs)
+        If isVerarbeitungAktiv Then
+            Exit Sub
+        End If
+        isVerarbeitungAktiv = True
         Try
             lblProgress.Text = "Verarbeitung beginnt..."
             ' DoEvents lets the label repaint, because the whole run stays on the UI thread.
@@ -83,6 +92,8 @@ Public Class frmAdressenSplitter
 
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & "in tscmdOK_Click of frmAdressenSplitter")
+        Finally
+            isVerarbeitungAktiv = False
         End Try
     End Sub
 
@@ -211,7 +222,7 @@ Public Class frmAdressenSplitter
     ''' <summary>
     ''' Builds the comparison key from street, door, floor, staircase and block. Postcode, town and
     ''' nation are not part of it, so records differing only there count as duplicates. The
-    ''' separator keeps fields apart, e.g. "Hauptstr 1 /;/ 2 /;/ 3". A null field adds no segment,
+    ''' separator keeps fields apart, e.g. "Hauptstr 1 /;/ 2 /;/ 3". A null field adds a marker segment,
     ''' while an empty one adds a bare separator, so the two do not compare equal.
     ''' </summary>
     Private Function getKompletteAnschrift(adrRow As DataRow) As String
@@ -222,15 +233,23 @@ Public Class frmAdressenSplitter
         End If
         If Not IsDBNull(adrRow.Item("ADRTuerNr")) Then
             sRueckgabe += " /;/ " & Trim(adrRow.Item("ADRTuerNr"))
+        Else
+            sRueckgabe += " /-/ "
         End If
         If Not IsDBNull(adrRow.Item("ADRStock")) Then
             sRueckgabe += " /;/ " & Trim(adrRow.Item("ADRStock"))
+        Else
+            sRueckgabe += " /-/ "
         End If
         If Not IsDBNull(adrRow.Item("ADRStiege")) Then
             sRueckgabe += " /;/ " & Trim(adrRow.Item("ADRStiege"))
+        Else
+            sRueckgabe += " /-/ "
         End If
         If Not IsDBNull(adrRow.Item("ADRBlock")) Then
             sRueckgabe += " /;/ " & Trim(adrRow.Item("ADRBlock"))
+        Else
+            sRueckgabe += " /-/ "
         End If
 
         Return sRueckgabe
@@ -273,7 +292,11 @@ Public Class frmAdressenSplitter
         inpADRName3.Text = ContentOfFields("ADRName3", selectedRows(0))
         ' The salutation number is used directly as the combo index, so it must lie within the 21
         ' loaded entries.
-        cmbAdrAnredeSymbol.SelectedIndex = CInt(selectedRows(0).Item("AdrAnredeSymbol"))
+        If IsDBNull(selectedRows(0).Item("AdrAnredeSymbol")) Then
+            cmbAdrAnredeSymbol.SelectedIndex = 0
+        Else
+            cmbAdrAnredeSymbol.SelectedIndex = CInt(selectedRows(0).Item("AdrAnredeSymbol"))
+        End If
         inpADRStrasse.Text = ContentOfFields("ADRStrasse", selectedRows(0))
         inpADROrt.Text = ContentOfFields("ADROrt", selectedRows(0))
         inpADRPlz.Text = ContentOfFields("ADRPLZ", selectedRows(0))
@@ -293,6 +316,7 @@ Public Class frmAdressenSplitter
             ' Reads 21 salutations from adjacent columns starting at MandAnr0 and MandAnrKurz0 in
             ' the first row. The combo index therefore equals the stored salutation number 0 to
             ' 20.
+            cmbAdrAnredeSymbol.Items.Clear()
             For Adefschl As Integer = 0 To 20
                 cmbAdrAnredeSymbol.Items.Add(.Rows(0).Item(ColOrdMandAnrKurz0 + Adefschl) & "  /  " & .Rows(0).Item(ColOrdMandAnr0 + Adefschl))
             Next Adefschl
