@@ -115,7 +115,7 @@ Public Class frmBuJournalLöschen
             End If
 
             ' Implicit text-to-Integer conversions. If one fails, the Catch below reports it, and
-            ' the second block continues with the values already held.
+            ' the check ends without deleting anything.
             JournalNr = inpJournal.Text
             BuJahr = inpBuJahr.Text
             lblProgress.Text = "Sicherheitsfrage abwarten..."
@@ -126,6 +126,7 @@ Public Class frmBuJournalLöschen
         Catch ex As Exception
             err.ProgrammName = "frmBuJournalLöschen, in InitVerarbeitung"
             err.VbStandardFehler(ex)
+            Return False
         End Try
 
         Try
@@ -224,6 +225,7 @@ Public Class frmBuJournalLöschen
             grdJournale.Columns(1).HeaderText = "JounalNr"
             grdJournale.Columns(2).HeaderText = "Datum"
             grdJournale.Columns(3).HeaderText = "Journalart"
+            If grdJournale.Rows.Count > 0 AndAlso Info.Zugriffsrecht.BuchungLöschen <> hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then tscmdOK.Enabled = True
 
         Catch ex As Exception
             err.ProgrammName = "frmBuJournalLöschen, in BhSelect"
