@@ -102,6 +102,7 @@ Public MustInherit Class frmDatenobjektWiederherstellen
 
             ' Reloads so the list shows the state after the restore.
             LadeGelöschtesDatenobjekt()
+            If gridGeloeschteObjekte.Rows.Count = 0 Then Me.cmdStart.Enabled = False
 
         Catch ex As Exception
             err.ProgrammName = "frmDatenobjektWiederherstellen, in " & "RestoreObjekt"
