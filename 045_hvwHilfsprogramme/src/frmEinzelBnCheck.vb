@@ -48,7 +48,7 @@ Public Class frmEinzelBnCheck
 
         ' The LEFT JOIN matches on both object and unit number, and a tenant is listed when no
         ' unit matched, so BeStrasse comes back NULL.
-        BnData = BnCon.abfrageAusführen("SELECT  BnObjNr, BnBeNr, BnBnNr, BnName, BeStrasse  FROM BestandnehmerDaten LEFT JOIN BestandseinheitsDaten ON (BestandnehmerDaten.BnBeNr = BestandseinheitsDaten.BeBeNr) AND (BestandnehmerDaten.BnObjNr = BestandseinheitsDaten.BeObjNr) WHERE (BeStrasse IS NULL) ORDER By BnObjNr, BnBeNr, BnBnNr")
+        BnData = BnCon.abfrageAusführen("SELECT  BnObjNr, BnBeNr, BnBnNr, BnName, BeStrasse  FROM BestandnehmerDaten LEFT JOIN BestandseinheitsDaten ON (BestandnehmerDaten.BnBeNr = BestandseinheitsDaten.BeBeNr) AND (BestandnehmerDaten.BnObjNr = BestandseinheitsDaten.BeObjNr) WHERE (BestandseinheitsDaten.BeBeNr IS NULL) ORDER By BnObjNr, BnBeNr, BnBnNr")
 
         grdEinzelBn.DataSource = BnData
 
