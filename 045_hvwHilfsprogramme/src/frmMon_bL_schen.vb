@@ -632,7 +632,7 @@ Public Class frmMonÜbLöschen
                     ' Moving the status back one month must not land before the object's validity
                     ' start. For example, valid from 01.03. with status 01.04. may go back to
                     ' 01.03.
-                    If objMonatsstatus.AddMonths(-1) < .Item("ObjGueltigAbDatum") Then
+                    If Not .IsNull("ObjGueltigAbDatum") AndAlso objMonatsstatus.AddMonths(-1) < .Item("ObjGueltigAbDatum") Then
                         MsgBox("Ein Zurücksetzen des Monatswechsels würde das Objekt vor sein Gültigkeitsdatum (" & .Item("ObjGueltigAbDatum") & ") setzen. Ein Zurücksetzen ist daher nicht möglich.",
                                 MsgBoxStyle.Critical, "Fehler")
                         Return False
@@ -676,7 +676,7 @@ Public Class frmMonÜbLöschen
 
             ' A Vorschreibung starting in the status month needs explicit confirmation, and
             ' declining cancels the whole reset.
-            If objVoLetzteÄnderung.Month = objMonatsstatus.Month Then
+            If objVoLetzteÄnderung.Month = objMonatsstatus.Month AndAlso objVoLetzteÄnderung.Year = objMonatsstatus.Year Then
                 If MsgBox("Im Objekt, für welches der Monatswechsel zurückgesetzt werden soll, wurde eine Vorschreibungsänderung für den aktuellen Monatsstatus " & Format(objMonatsstatus, "dd.MM.yyyy") & " festgestellt." & Chr(13) & Chr(10) _
                     & "Bitte bestätigen Sie, dass alle für den aktuellen Monatsstatus geltenden Veränderungen zurückgesetzt werden sollen.", MsgBoxStyle.YesNo, "Vorschreibungsänderung festgestellt") = MsgBoxResult.Yes Then
                     Me.VoTabelleAktualisieren = True
