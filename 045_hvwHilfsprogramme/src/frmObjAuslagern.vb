@@ -576,7 +576,7 @@ Public Class frmObjAuslagern
             Application.DoEvents()
             DbsExtern.abfrageAusführen("DELETE * FROM AllgEinstellungen WHERE AllgEinstNr <> 690")
             Dbs.abfrageAusführen(" INSERT INTO [" & HvDbDrivePathName & ";PWD=DB_PASSWORD_PLACEHOLDER;].AllgEinstellungen " & _
-                                " SELECT * FROM AllgEinstellungen")
+                                " SELECT * FROM AllgEinstellungen WHERE AllgEinstNr <> 690")
         Catch ex As Exception
             err.ProgrammName = "frmObjAuslagern, in AllgEinstellungenLöschen"
             err.VbStandardFehler(ex)
@@ -1703,6 +1703,7 @@ Public Class frmObjAuslagern
         Dim i As Byte
         Dim extConn As New hvwDBCon.hvwDBConNET
         Dim IntConn As New hvwDBCon.hvwDBConNET
+        Dim chkConn As New hvwDBCon.hvwDBConNET
 
         Try
             FehlerEingetreten = False
@@ -1710,17 +1711,19 @@ Public Class frmObjAuslagern
             Application.DoEvents()
             extConn.pfad = ExtObjCon.pfad
             IntConn.pfad = IntObjCon.pfad
+            chkConn.pfad = ExtObjCon.pfad
             Dim IntJrData As DataTable = extConn.abfrageAusführen("SELECT * FROM ObjKanzleiKontenStamm ORDER BY KontoJJ,KontoNr")
             Dim ExtJrData As DataTable = IntConn.abfrageAusführen("SELECT * FROM ObjKanzleiKontenStamm ORDER BY KontoJJ,KontoNr")
             With ExtJrData
                 If .Rows.Count > 0 Then
                     For Each r As DataRow In .Rows
+                        Dim KontoData As DataTable
                         With r
                             ' Apostrophes in KontoNr are doubled to keep the SQL literal intact.
-                            IntJrData = extConn.abfrageAusführen("SELECT * FROM ObjKanzleiKontenStamm WHERE KontoJJ = " & _
+                            KontoData = chkConn.abfrageAusführen("SELECT * FROM ObjKanzleiKontenStamm WHERE KontoJJ = " & _
                                                                     .Item("KontoJJ") & " AND KontoNr LIKE " & "'" & Replace(.Item("KontoNr").ToString(), "'", "''") & "'")
                         End With
-                        If IntJrData.Rows.Count = 0 Then
+                        If KontoData.Rows.Count = 0 Then
                             Dim newrow As DataRow = IntJrData.NewRow
                             fillAllFields = False
                             i = 0
@@ -1758,6 +1761,10 @@ Public Class frmObjAuslagern
             err.ProgrammName = "frmObjAuslagern, in ObjKanzleiKontenÄndern"
             err.VbStandardFehler(ex)
         Finally
+            If chkConn IsNot Nothing Then
+                chkConn.schließen()
+                chkConn = Nothing
+            End If
             If extConn IsNot Nothing Then
                 extConn.schließen()
                 extConn = Nothing
@@ -1891,8 +1898,13 @@ Public Class frmObjAuslagern
     ''' setting 690 again.
     ''' </summary>
     Private Sub inpExterneDB_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles inpExterneDB.Leave
-        Dim DbFile As String = inpExterneDB.Text
-        LoadExterneDb(DbFile)
+        Try
+            Dim DbFile As String = inpExterneDB.Text
+            LoadExterneDb(DbFile)
+        Catch ex As Exception
+            err.ProgrammName = "frmObjAuslagern, in inpExterneDB_Leave"
+            err.VbStandardFehler(ex)
+        End Try
     End Sub
 
     ''' <summary>
