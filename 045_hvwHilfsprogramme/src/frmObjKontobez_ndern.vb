@@ -246,7 +246,7 @@ Public Class frmObjKontobezÄndern
 
         If rows Is Nothing OrElse rows.Length = 0 Then Exit Sub
 
-        inpKontoBezAlt.Text = rows(0)("ObjMikoBezeich")
-        inpKontoKurzBezAlt.Text = rows(0)("ObjMikoKurzBez")
+        inpKontoBezAlt.Text = rows(0)("ObjMikoBezeich").ToString
+        inpKontoKurzBezAlt.Text = rows(0)("ObjMikoKurzBez").ToString
     End Sub
 End Class
