@@ -33,11 +33,15 @@ Partial Public Class frmAllgBuSchnittstelle
         timoDaTa.Columns.Add("Kostenstelle")
         timoDaTa.Columns.Add("Infotyp")
 
+        Dim RstCon As hvwDBConNET = Nothing
+        Dim RstCon2 As hvwDBConNET = Nothing
+        Dim newline As StreamWriter = Nothing
+
         Try
-            Dim RstCon = New hvwDBConNET
+            RstCon = New hvwDBConNET
             RstCon.pfad = PfadTemp
 
-            Dim RstCon2 = New hvwDBConNET
+            RstCon2 = New hvwDBConNET
             RstCon2.pfad = PfadTemp
 
 
@@ -56,7 +60,6 @@ Partial Public Class frmAllgBuSchnittstelle
             Dim p1 As Object = FreeFile() 'find a file handle
             Dim re As Integer
             Dim tmpDatei As String
-            Dim newline As StreamWriter
 
             ' A one-digit month gets a leading 0 in the default name, so month 3 gives "03" and
             ' month 11 gives "11", each followed by the four-digit year and ".txt".
@@ -130,13 +133,22 @@ Partial Public Class frmAllgBuSchnittstelle
                 RstData = RstCon.abfrageAusführen("SELECT PersNr, Sum(([VoPoBetrag]+[vopomwstbetrag]))  AS SumLohnArt, Lohncode, AusgangMonatDateVon, ObjKostenstelle, Waehrung, Infotyp, BnAuszugKz From SAPforHRGes  GROUP BY PersNr, Lohncode,ObjKostenstelle,AusgangMonatDateVon,Waehrung,Infotyp, BnAuszugKz  ORDER BY PersNr,Lohncode,AusgangMonatDateVon")
             End If
 
-            ' If the query returns nothing, it is repeated. The temp branch repeats until rows
-            ' appear; the other branch polls until rows appear or timeisover is set.
+            ' If the query returns nothing, it is repeated. Both branches poll until rows appear
+            ' or timeisover is set.
             If RstData.Rows.Count = 0 Then
                 If leerVergleich Then
+                    timeisover = False
+                    secs = 0
+                    Timer2.Enabled = True
                     Do
                         RstData = RstCon.abfrageAusführen("SELECT PersNr, Sum(([VoPoBetrag]+[vopomwstbetrag]))  AS SumLohnArt, Lohncode, AusgangMonatDateVon, AusgangMonatDateBis, ObjKostenstelle, Waehrung, Infotyp, BnAuszugKz From SAPforHRtemp  GROUP BY PersNr, Lohncode,ObjKostenstelle,AusgangMonatDateVon,AusgangMonatDateBis,Waehrung,Infotyp, BnAuszugKz  ORDER BY PersNr,Lohncode")
-                    Loop Until RstData.Rows.Count > 0
+                        If RstData.Rows.Count > 0 Or timeisover Then
+                            timeisover = False
+                            Timer2.Enabled = False
+                            Exit Do
+                        End If
+                        Application.DoEvents()
+                    Loop
                 Else
                     ' secs and timeisover are reset before Timer2 starts so an earlier run's state
                     ' does not end the wait at once.
@@ -488,6 +500,10 @@ Partial Public Class frmAllgBuSchnittstelle
             ' Any exception is passed to the shared error handler under this procedure's name.
             err.ProgrammName = "frmAllgBuSchnittst, in SAPforHRExportExcel"
             err.VbStandardFehler(ex)
+        Finally
+            If newline IsNot Nothing Then newline.Close()
+            If RstCon IsNot Nothing Then RstCon.schließen()
+            If RstCon2 IsNot Nothing Then RstCon2.schließen()
         End Try
     End Sub
 
