@@ -287,18 +287,26 @@ Public Class BkAbrTests
         Assert.Equal({"0"}, Zeilen("SELECT AbrJournalNr FROM AbrErgebnisse"))
     End Sub
 
-    ' Ein Ergebnis geht mit umgedrehtem Vorzeichen in die Vorschreibung der Einheit, unter dem Ergebnisposten seines Ust-Satzes.
+    ' Ein Ergebnis geht mit umgedrehtem Vorzeichen in die Vorschreibung der Einheit, unter dem Ergebnisposten seines Ust-Satzes;
+    ' das eines zweiten Objekts auf dessen eigenen Ergebnisposten, nicht auf den des ersten.
     <Fact>
     Public Sub ErgebnisInVorschreibung_UnterDemPostenDesMwstSatzes()
         Ergebnis(10, 1, 1001, 10, "-60")
         Sql("INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoArtKennz, PoMwstProz, PoVarKz) VALUES (41, 'BK-Ergebnis 10%', 32, 10, 0)",
-            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum) VALUES (12, 41, '2000-01-01 00:00:00', '2099-12-31 00:00:00')")
+            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoArtKennz, PoMwstProz, PoVarKz) VALUES (42, 'BK-Ergebnis 10% B', 32, 10, 0)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum) VALUES (12, 41, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum) VALUES (13, 42, '2000-01-01 00:00:00', '2099-12-31 00:00:00')",
+            "INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjHvStatusDatum, ObjAllgAufteilSchlNr, ObjAuslSperr, ObjBuKonto1) VALUES (13, 'Nebengasse 2', '1010', 'Wien', '2024-12-01 00:00:00', 1, 0, '2000')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeStrasse, BeTuerNr, BePlz, BeOrt, BeTypus, BeArt, BeGueltigAbDatum) VALUES (13, 1, 1, 'Nebengasse 2', '1', '1010', 'Wien', 1, 1, '2000-01-01 00:00:00')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, BnName2, BnMwstProzent, BnBezugsDatum, BnAuszugsDatum, BnEmailVersandJN, AdrNr, BnVorschreibArtSymbol) VALUES (13, 1, 1, 'Berger', '', 10, '2000-01-01 00:00:00', '1899-12-30 00:00:00', 0, 1, 1)",
+            "INSERT INTO AbrErgebnisse VALUES (2024, 10, 1, 13, 1, 0, 1001, 0, 10, -30, 'S', '2024-01-01 00:00:00', '2024-12-31 00:00:00', '2025-02-01 00:00:00', 0, 0, NULL)")
         Using frm As New frmBkAbrVorschr
             Öffnen(frm)
             frm.Controls.Find("inpBkDurchfJahr", True)(0).Text = "2024"
             CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
         End Using
         Assert.Equal({"41/60/10"}, Zeilen("SELECT VoPoNr, VoPoBetrag, VoPoMwstProzent FROM Vorschreibungen WHERE VoPoObjNr = 12 AND VoPoBeNr = 1"))
+        Assert.Equal({"42/30"}, Zeilen("SELECT VoPoNr, VoPoBetrag FROM Vorschreibungen WHERE VoPoObjNr = 13"))
     End Sub
 
     ' Die Ergebnisse der Einheiten werden je Objekt mit Ust und Bruttobetrag gedruckt.
