@@ -112,13 +112,13 @@ Partial Public Class frmBkAbr
 
             ' If a setting number is missing, Find returns -1 and the row access throws.
             Pos = dvAeData.Find(668)
-            AeData.Rows(Pos)("AllgEinstWert") = chckmitGURList.Checked
+            dvAeData(Pos).Row("AllgEinstWert") = chckmitGURList.Checked
 
             Pos = dvAeData.Find(130)
             If optAkontoAusVorschr.Checked Then
-                AeData.Rows(Pos)("AllgEinstWert") = 1
+                dvAeData(Pos).Row("AllgEinstWert") = 1
             Else
-                AeData.Rows(Pos)("AllgEinstWert") = 0
+                dvAeData(Pos).Row("AllgEinstWert") = 0
             End If
 
             ' Setting number by mode: owner and unit 135, owner and object 132, tenant and unit
@@ -140,11 +140,11 @@ Partial Public Class frmBkAbr
             ' Stored codes: 2 means detail lines, 0 a balance line per account, 1 single bookings
             ' per account. If no option is checked, the stored value stays unchanged.
             If optBuchDetailzeilen.Checked Then
-                AeData.Rows(Pos)("AllgEinstWert") = 2
+                dvAeData(Pos).Row("AllgEinstWert") = 2
             ElseIf optSaldenzeileJeKonto.Checked Then
-                AeData.Rows(Pos)("AllgEinstWert") = 0
+                dvAeData(Pos).Row("AllgEinstWert") = 0
             ElseIf optEinzelbuchungenJeKonto.Checked Then
-                AeData.Rows(Pos)("AllgEinstWert") = 1   'Einstellung für Druckoption: EinzelBuchungen zeigen.
+                dvAeData(Pos).Row("AllgEinstWert") = 1   'Einstellung für Druckoption: EinzelBuchungen zeigen.
             End If
 
 
