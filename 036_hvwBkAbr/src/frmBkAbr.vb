@@ -578,6 +578,7 @@ Partial Public Class frmBkAbr
         Catch ex As Exception
             err.ProgrammName = "frmBkAbr, in TabelleFüllen (Obj:" & IIf(ObjektAbr, "Ja", "Nein") & ",Eigentümer:" & IIf(EigentümerAbr, "Ja", "Nein") & ")"
             err.VbStandardFehler(ex)
+            VerarbAbgebrochen = True
         Finally
             ' Schliessen der verbleibenden Verbindungen zur WorkDB
             WrkCon.schließen()
