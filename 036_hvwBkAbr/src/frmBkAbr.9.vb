@@ -370,6 +370,7 @@ Partial Public Class frmBkAbr
             End If
 
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
             progBar.PerformStep()
 
 
