@@ -351,6 +351,7 @@ Partial Public Class frmBkAbr
             End If
 
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung abgeschlossen!"
             progBar.Value = progBar.Maximum
