@@ -941,6 +941,7 @@ Public Class frmBkAbrVorschr
         hvwPrinter = New quariRa.hvwPrintDialog
         hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
         hvwPrinter.ShowDialog()
+        hvwPrinter.Dispose()
     End Sub
     Private Sub DruckIntoDesigner()
         Info.ListLabel.AutoProjectType = combit.ListLabel24.LlProject.List Or combit.ListLabel24.LlProject.FileAlsoNew
