@@ -438,6 +438,7 @@ Public Class frmBeAusstattung
 
             If liefPDF = True Then
                 hvwPrinter = New quariRa.hvwPrintDialog
+                Try
                 hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
 
                 hvwPrinter.intArt = 2
@@ -448,7 +449,9 @@ Public Class frmBeAusstattung
                 hvwPrinter.bInDokuSpeichern = True
                 hvwPrinter.DirectPDF("", False)
 
-                hvwPrinter.Dispose()
+                Finally
+                    hvwPrinter.Dispose()
+                End Try
             End If
 
             Info.ListLabel.AutoDestination = CType(256, combit.ListLabel24.LlPrintMode)  'Vorschau immer über die Vorschau wählen
@@ -937,6 +940,7 @@ Public Class frmBeAusstattung
         ''' The field order and sizes must match the native SHFILEINFO layout, because the structure
         ''' is passed by reference to shell32.
         ''' </summary>
+        <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
         Public Structure SHFILEINFO
             Dim hIcon As IntPtr : ' : handle to the icon that represents the file
             Dim iIcon As Integer : ' : index of the icon image within the system image list
