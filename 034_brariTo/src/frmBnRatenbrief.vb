@@ -70,6 +70,7 @@ Public Class frmBnRatenbrief
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
         Catch ex As Exception
             err.ProgrammName = "frmBnRatenbrief, in Drucken"
             err.VbStandardFehler(ex)
