@@ -39,6 +39,7 @@ Public Class frmBnRatenListendruck
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
         Catch ex As Exception
             err.ProgrammName = "frmBnRatenListendruck, in DruckStarten_Click"
             err.VbStandardFehler(ex)
