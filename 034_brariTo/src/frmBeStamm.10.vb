@@ -122,7 +122,7 @@ Partial Public Class frmBeStamm
             ' Index dates are accepted from 01.01.1900 up to two years after today. Anything
             ' outside that range puts the previous date back.
             If dIndexDatum > CDate(DateAdd(DateInterval.Year, 2, Now)) Or dIndexDatum < CDate("01.01.1900") Then
-                grdWertsicherung.Rows(e.RowIndex).Cells(8).Value = AltIndexDatum.ToString("MM.yyyy")
+                grdWertsicherung.Rows(e.RowIndex).Cells(8).Value = If(AltIndexDatum = CDate("30.12.1899"), String.Empty, AltIndexDatum.ToString("MM.yyyy"))
                 Exit Sub
             Else
                 ' The date is stored as the first of its month, e.g. 15.03.2024 becomes
