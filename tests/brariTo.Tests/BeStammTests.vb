@@ -68,6 +68,14 @@ Public Class BeStammTests
         Assert.Equal("80 / 80", Werte("SELECT BeRestguth FROM BestandseinheitsDaten WHERE BeBeNr = 3") & " / " & Werte("SELECT BeRestBetrag FROM BeRestguthabenLog"))
     End Sub
 
+    ' A tenant moving in next year, in an earlier month than the month status's, is not yet the unit's current one.
+    <Fact>
+    Public Sub Bestandnehmer_EinzugImFolgejahr_NochNichtAktuell()
+        Sql("UPDATE BestandnehmerDaten SET BnAuszugsDatum = '2025-01-31 00:00:00' WHERE BnBeNr = 3",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, AdrNr, BnBezugsDatum, BnAuszugsDatum, BnMwstProzent) VALUES (12, 3, 2, 7, '2025-02-01 00:00:00', '1899-12-30 00:00:00', 10)")
+        Assert.Equal("1", Feld(Stamm(), "SelBnNr").Text)
+    End Sub
+
     ' Paging moves to the next unit; a unit number that does not exist restores the last valid one.
     <Fact>
     Public Sub Blättern_UndSuche_UngültigeNummerStelltZurück()
@@ -147,7 +155,8 @@ Public Class BeStammTests
     End Sub
 
     ' An instalment agreement starts with the tenant's arrears; 12 months at 5 % give an annuity of 102,73, which
-    ' becomes charge item 989 from the start month on, and the instalment letter prints with the agreement's values.
+    ' becomes charge item 989 from the start month on, and the instalment letter prints with the agreement's values; an
+    ' emptied interest rate counts as 0.
     <Fact>
     Public Sub Ratenvereinbarung_AnlegenBerechnenUndBriefDrucken()
         Dim frm = Stamm()
@@ -161,6 +170,8 @@ Public Class BeStammTests
         Assert.Equal("102,73,01.03.2024 00:00:00,28.02.2025 00:00:00", Werte("SELECT VoPoBetrag, VoPoAbDatum, VoPoBisDatum FROM Vorschreibungen WHERE VoPoNr = 989"))
         Menü(frm, "mnuRatenvereinbarungDrucken").PerformClick()
         Assert.Contains("in 12 monatlichen Raten zu je EUR 102,73, jeweils spätestens bis zum 5. des Monats, beginnend mit dem 01.03.2024", DruckText("Ratenbrief.txt", "ObjNr;"))
+        Eingeben(frm, "inpRzdZinssatz", "", "inpRzdGesamtkapital")
+        Assert.Equal("100,00 €", Feld(frm, "lblIntervallsRate").Text)
     End Sub
 
     ' A new tenant follows the current one: without a move-out date it is asked for (31.03.2024), the new tenant
