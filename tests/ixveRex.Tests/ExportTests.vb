@@ -134,4 +134,17 @@ Public Class ExportTests
         Assert.Equal({"2;BMD Texte;ObjKanzleiBuchungen"}, allg.abfrageAusführen("SELECT DefNr, DefBezeichnung, Tabelle FROM Felddefinitionen WHERE DefNr = 2").Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)))
         Assert.Equal({"2;1;BuText1;T;80;li"}, allg.abfrageAusführen("SELECT DefNr, FNr, FFeld, FTyp, FLen, FAusrichtung FROM Exportfelder WHERE DefNr = 2").Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)))
     End Sub
+
+    ' Ein neuer Satz, der die Felder von BMD Sachbuchungen übernimmt, speichert bei ihnen das Präfix ObjKanzleiBuchungen;
+    ' "Neues Feld" hängt einen Leerstring mit der nächsten Feldnummer an.
+    <Fact>
+    Public Sub Exportfelder_UebernahmeUndNeuesFeld()
+        Dim frm = Öffnen(New frmExportfelderDefinieren)
+        Dialoge.Beantworten("frmNeuerExportsatz", "cmdOK", "inpBezeichnung=BMD Kopie", "cmbÜbernahmeVon=BMD Sachbuchungen")
+        Feld(Of Button)(frm, "cmdNeuerExportSatz").PerformClick()
+        Feld(Of ToolStrip)(frm, "ToolStrip1").Items("tsNeuesFeld").PerformClick()
+        Assert.Equal("", Fehler())
+        Assert.Equal({"1;BuObjNr;ObjKanzleiBuchungen", "2;BuKontoNr;ObjKanzleiBuchungen", "3;BuBetrag;ObjKanzleiBuchungen", "4;BuSH;ObjKanzleiBuchungen", "5;BuBelegNr;ObjKanzleiBuchungen", "6;Leerstring;ObjKanzleibuchungen"},
+                     allg.abfrageAusführen("SELECT FNr, FFeld, FTabelle FROM Exportfelder WHERE DefNr = 2 ORDER BY FNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)))
+    End Sub
 End Class
