@@ -92,6 +92,17 @@ Public Class SchnittstelleTests
         Assert.Contains("1200;1200;;", File.ReadAllLines(Path.Combine(ordner, "Exportprotokoll.txt")))
     End Sub
 
+    ' The detail journal lists a booking that has no contra account stored, with an empty contra account.
+    <Fact>
+    Public Sub Export_DetailjournalOhneGegenkonto()
+        Buchung("500000", 1200, "S", "280000")
+        Sql("UPDATE ObjKanzleiBuchungen2024 SET BuGegKontoNr = NULL")
+        Starten(New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Export}, "Buchungsdatei exportieren", "inpFileName",
+                Sub(f) CType(f.Controls.Find("chkDetail", True)(0), CheckBox).Checked = True)
+        Assert.Empty(Meldungen)
+        Assert.Equal({"500000|"}, CType(Info.ListLabel.DataSource, DataSet).Tables("ExportDetail").Rows.Cast(Of DataRow).Select(Function(r) r("Konto") & "|" & r("GegenKonto")))
+    End Sub
+
     ' The HV7 format carries one text of 30 characters and an amount of 11 digits: 95 characters a line.
     <Fact>
     Public Sub Export_HV7FormatKuerztDenSatz()
