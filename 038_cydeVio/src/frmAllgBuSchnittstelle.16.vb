@@ -196,11 +196,11 @@ Partial Public Class frmAllgBuSchnittstelle
                                                         If Not IsDBNull(OoZeile("BnLetzteSAPUeb")) And OoZeile("BnLetzteSAPUeb") <> DateValue("30.12.1899") Then
                                                             ' With an earlier transfer, a move-out on BisDatum
                                                             ' starts the period at the charge's VoPoAbDatum and
-                                                            ' resets BnLetzteSAPUeb to 0. Otherwise the earlier
+                                                            ' resets BnLetzteSAPUeb to the zero date. Otherwise the earlier
                                                             ' transfer date is kept and the period starts at
                                                             ' VonDatum.
                                                             If OoZeile("BnAuszugsDatum") = BisDatum Then
-                                                                BuZeileNeu("BnLetzteSAPUeb") = 0
+                                                                BuZeileNeu("BnLetzteSAPUeb") = DateValue("30.12.1899")
                                                                 BuZeileNeu("AusgangMonatDateVon") = BuData.Rows(0)("VoPoAbDatum")
                                                             Else
                                                                 BuZeileNeu("BnLetzteSAPUeb") = OoZeile("BnLetzteSAPUeb")
@@ -209,7 +209,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                                         Else
                                                             ' Without an earlier transfer the period starts at
                                                             ' the move-in date.
-                                                            BuZeileNeu("BnLetzteSAPUeb") = 0
+                                                            BuZeileNeu("BnLetzteSAPUeb") = DateValue("30.12.1899")
                                                             BuZeileNeu("AusgangMonatDateVon") = OoZeile("BnBezugsDatum")
                                                         End If
                                                         ' This runs after the move-out branch, so a charge
