@@ -10,7 +10,7 @@ Partial Public Class frmBeiblatt_NEU
 
     ''' <summary>
     ''' Loads this owner's bookings for the period into HbData. If the query fails, the error is
-    ''' reported and HbData keeps what it held before.
+    ''' reported and HbData is left empty.
     ''' </summary>
     Private Sub HeBuchungenSelect(ByVal HeRow As DataRow)
         Try
@@ -28,6 +28,7 @@ Partial Public Class frmBeiblatt_NEU
                                             " ORDER BY HbDatum, HbBelegNr, HbNr  ")
 
         Catch ex As Exception
+            HbData = New DataTable
             ProgrammName = "frmBeiblatt, in HeBuchungenSelect"
             VbStandardFehler(ex)
         End Try
