@@ -248,6 +248,7 @@ Partial Public Class frmBeiblatt_NEU
 
             hvwPrinter.Dispose()
         Catch ex As Exception
+            If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
             err.ProgrammName = "frmBeiblatt, in TabelleFüllen"
             err.VbStandardFehler(ex)
         End Try
@@ -683,6 +684,7 @@ Partial Public Class frmBeiblatt_NEU
                                                 "AND datevalue('" & funktionen.dhLastDayinMonth(CDate(inpAbrBisDatum.Text)) & "')) " &
                                                   " AND BuKontoNr = '" & Replace(WrkRow.Item("JBuKontoNr").ToString(), "'", "''") & "'" & " ORDER BY BuDatum, BuBelegNr, BuNr  ")
         Catch ex As Exception
+            BuData = New DataTable
             err.ProgrammName = "frmBeiblatt, in BuchungenDetailSelect"
             err.VbStandardFehler(ex)
         End Try
@@ -701,6 +703,7 @@ Partial Public Class frmBeiblatt_NEU
                                              " GROUP BY " &
                                              " datepart('m', BuDatum)")
         Catch ex As Exception
+            BuData = New DataTable
             err.ProgrammName = "frmBeiblatt, in BuchungeSelectMonatsSummen"
             err.VbStandardFehler(ex)
         End Try
