@@ -252,9 +252,10 @@ Partial Public Class frmBeiblatt
             tblAdressObjNummern.Columns.Add("AdrNr")
             tblAdressObjNummern.Columns.Add("ObjNr")
 
-            ' The table gets one row per owner record, in AdrNr, HeObjNr, HeHeNr order. An object
-            ' with several owners at one address appears once per owner.
+            ' The table gets one row per address and object, in AdrNr, HeObjNr order. An object
+            ' with several owners at one address appears once.
             For i As Integer = 0 To theData.Rows.Count - 1
+                If i > 0 AndAlso theData.Rows(i)("AdrNr").Equals(theData.Rows(i - 1)("AdrNr")) AndAlso theData.Rows(i)("HeObjNr").Equals(theData.Rows(i - 1)("HeObjNr")) Then Continue For
                 Dim row As DataRow = tblAdressObjNummern.NewRow
                 row("ID") = i
                 row("AdrNr") = theData.Rows(i).Item("AdrNr")
