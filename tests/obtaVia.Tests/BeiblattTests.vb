@@ -1,4 +1,4 @@
-Imports System.Globalization
+﻿Imports System.Globalization
 Imports System.IO
 Imports System.Threading
 Imports hvwDBCon
@@ -59,7 +59,7 @@ Public Class BeiblattTests
 
     ' Öffnet das Beiblatt wie das Hauptfenster, wählt Objekt 1 und den Zeitraum, startet die Verarbeitung und druckt im
     ' Druckdialog; eine Meldung (MsgBox) schließt es und lässt den Test scheitern.
-    Private Function Drucken(von As String, bis As String, Optional kontrolliste As Boolean = False) As frmBeiblatt_NEU
+    Private Function Drucken(von As String, bis As String, Optional kontrolliste As Boolean = False, Optional adrNr As String = Nothing) As frmBeiblatt_NEU
         Dim frm As New frmBeiblatt_NEU
         frm.druckSupportsBriefkopf = True
         Dim tabForms As New TabControl
@@ -67,6 +67,11 @@ Public Class BeiblattTests
         host.Show()
         frm.funktionen.FormÖffnen(Info, tabForms, frm, "Beiblatt drucken")
         Feld(Of Control)(frm, "txtVon0").Text = "1"
+        If adrNr IsNot Nothing Then
+            Feld(Of CheckBox)(frm, "chkAdrNr").Checked = True
+            Feld(Of Control)(frm, "txtVon0").Text = adrNr
+            Feld(Of Control)(frm, "txtBis0").Text = adrNr
+        End If
         Feld(Of Control)(frm, "inpAbrVonDatum").Text = von
         Feld(Of Control)(frm, "inpAbrBisDatum").Text = bis
         Feld(Of RadioButton)(frm, If(kontrolliste, "optKontrolliste", "optBeiblatt")).Checked = True
@@ -140,6 +145,25 @@ Public Class BeiblattTests
         Drucken("01.2024", "12.2024")
         Assert.Contains("0000100002;Auflösung der Rücklage ;500", Gedruckt("HeDaten", "ObjHeNr", "Bezeichnung", "AnteilBetrag").Select(Function(z) z.Replace(",00", "")))
         Assert.Equal({"500"}, Tabelle("SELECT HeBeiblBetrag2 FROM HeBeiblJahresDaten WHERE HeBeiblAufwArt = 5"))
+    End Sub
+
+    ' Nach Adresse: Adresse 10 besitzt in Objekt 1 zwei Einheiten (Eigentümer 1 und 3); jeder wird einmal gedruckt, Eigentümer 2
+    ' (Adresse 11) nicht.
+    <Fact>
+    Public Sub NachAdresse_JederEigentuemerEinmal()
+        Sql("INSERT INTO HauseigentümerDaten (HeObjNr, HeHeNr, AdrNr, HeAnteile, HeAbDatum, HeBisDatum, HeAfaArt, HeNeueGrossrepJN, HeNeueRücklJN) VALUES (1, 3, 10, 100, '2000-01-01 00:00:00', '1899-12-30 00:00:00', 1, 0, 0)")
+        Drucken("01.2024", "12.2024", adrNr:="10")
+        Assert.Equal({"0000100001", "0000100003"}, Gedruckt("HeBasisDaten", "ObjHeNr"))
+    End Sub
+
+    ' Herstellungsaufwand 2023 ohne AfA-Dauer: Eigentümer 1 bekommt ein Fünfzehntel, die Dauer 15 wird gespeichert.
+    <Fact>
+    Public Sub Herstellungsaufwand_OhneDauer_Fuenfzehntel()
+        Sql("INSERT INTO ObjBeiblJahresSummen (BeiblObjNr, BeiblAufwArt, BeiblJahr, BeiblBetrag, BeiblAfaJahre) VALUES (1, 4, 2023, -1500, NULL)",
+            "INSERT INTO HeBeiblJahresDaten (HeBeiblObjNr, HeBeiblHeNr, HeBeiblAufwArt, HeBeiblJahr, HeBeiblBetrag, HeBeiblJN) VALUES (1, 1, 4, 2023, 0, 'J')")
+        Drucken("01.2024", "12.2024")
+        Assert.Contains("0000100001;2. 15tel Herstellaufwand 2023;100", Gedruckt("HeDaten", "ObjHeNr", "Bezeichnung", "AnteilBetrag").Select(Function(z) z.Replace(",00", "")))
+        Assert.Contains("4;15", Tabelle("SELECT BeiblAufwArt, BeiblAfaJahre FROM ObjBeiblJahresSummen"))
     End Sub
 
     ' Ein Von-Datum nach dem Bis-Datum wird gemeldet; es wird nichts verarbeitet.
