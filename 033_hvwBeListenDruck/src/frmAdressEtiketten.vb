@@ -938,6 +938,7 @@ Public Class frmAdressEtiketten
             hvwPrinter.AuswertAbDatum = CDate("01." & Now.Month & "." & Now.Year)
             hvwPrinter.init(Info, "BeEtikettenExcel.lst", "0", "0", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
@@ -1060,6 +1061,7 @@ Public Class frmAdressEtiketten
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, "BeEtikettenExcel.lst", "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
