@@ -671,6 +671,7 @@ Public Class frmIndexDaten
             hvwPrinter.AuswertAbDatum = CDate("01." & Now.Month & "." & Now.Year)
             hvwPrinter.init(Info, "BnIndexdaten Liste Excel.lst", "0", "0", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
             progBar.Value = progBar.Maximum
