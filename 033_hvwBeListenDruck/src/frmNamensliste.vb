@@ -1057,6 +1057,7 @@ Public Class frmNamensliste
                 hvwPrinter.DruckÜbergabeText += IIf(Me.chkSubBns.Checked, "_SubBns", "")
                 hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
                 hvwPrinter.ShowDialog()
+                hvwPrinter.Dispose()
                 progBar.PerformStep()
                 lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
 
