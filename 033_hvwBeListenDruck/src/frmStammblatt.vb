@@ -1741,6 +1741,7 @@ Weiter:
             hvwPrinter.init(Info, "StammblattExcel.lst", "0", "0", "1", "1", "1", "1")
 
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
             lblProgress.Text = "Verarbeitung erfolgreich beendet."
         Catch ex As ListLabelException
@@ -1848,6 +1849,7 @@ Weiter:
 
 
                 hvwPrinter.ShowDialog()
+                hvwPrinter.Dispose()
 
                 ' The abort flag is cleared here so the next run starts without it.
                 If bDruckAbbruch Then
