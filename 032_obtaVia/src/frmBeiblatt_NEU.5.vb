@@ -121,6 +121,7 @@ Partial Public Class frmBeiblatt_NEU
             End If
 
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
 
