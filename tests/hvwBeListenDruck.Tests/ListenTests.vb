@@ -104,14 +104,18 @@ Public Class ListenTests
         Assert.Contains("Anna;;0664 1234567", Gedruckt("Bestandnehmer_Tel_Quer Liste"))
     End Sub
 
-    ' The direct debits list: the tenant's bank details and the prescription of the object's month.
-    <Fact>
-    Public Sub Einzugsliste_DrucktBankdatenUndVorschreibung()
+    Private Sub EinzugsDaten()
         Sql("UPDATE ObjDaten SET ObjMikoBankltz = 32000, ObjMiKontoNr = '1234567'",
             "UPDATE BestandnehmerDaten SET BnBezugsDatum = '2020-01-01 00:00:00', BnAuszugsDatum = '1899-12-30 00:00:00', BnMwstProzent = 10, BnMwstAusweis = 1",
             "UPDATE BestandseinheitsDaten SET BeRestguth = 0",
             "INSERT INTO BnBankVerbind (EzObjNr, EzBeNr, EzBnNr, EzEinzugKz, EzName, EzIBAN, EzBIC, EzBelegNr, EzErwuenschtAm) VALUES (12, 1, 1, 1, 'Maier Anna', 'AT483200000012345864', 'RLNWATWW', 4, 0)",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
+    End Sub
+
+    ' The direct debits list: the tenant's bank details and the prescription of the object's month.
+    <Fact>
+    Public Sub Einzugsliste_DrucktBankdatenUndVorschreibung()
+        EinzugsDaten()
         Using frm As New frmEzListe
             Öffnen(frm)
             Drucken(frm)
@@ -120,6 +124,19 @@ Public Class ListenTests
         Assert.Contains("00012;1;1;Maier Anna;4;;;AT483200000012345864;RLNWATWW;???;;J;0;550,00;32000;1234567;03.2024;", zeilen)
         Assert.Contains("SummeDurchfuehrbarer=550,00", zeilen)
     End Sub
+    ' The designer button (user 0) opens the template with the collected rows and writes no PDF.
+    <Fact>
+    Public Sub Einzugsliste_DesignerSchreibtKeinPdf()
+        EinzugsDaten()
+        Info.UserNr = 0
+        Using frm As New frmEzListe
+            Öffnen(frm)
+            Drucken(frm, "Designer")
+        End Using
+        Assert.EndsWith("\Templates\Bankdaten Liste.lst", Info.ListLabel.AutoProjectFile)
+        Assert.Empty(Directory.GetFiles(ordner, "*.pdf", SearchOption.AllDirectories))
+    End Sub
+
     ' Fixed-term leases that end by the given date, with the unit's address.
     <Fact>
     Public Sub BefristeteMietverträge_BisZumDatum()
