@@ -158,13 +158,14 @@ Public Module DbHandler
         Try
             ' The WHERE must match the key of the SELECT in BnSaldenSetzen, so that the row raised
             ' is the one that was read.
-            DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE BestandnehmerSalden " &
+            If Not DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE BestandnehmerSalden " &
                                     " SET BestandnehmerSalden.BsBuNr = [BestandnehmerSalden]![BsBuNr] + 1 " &
-                                     " WHERE BsObjNr = " & objNr & " AND BsBeNr = " & beNr & " AND BsBnNr = " & bnNr, Nothing)
+                                     " WHERE BsObjNr = " & objNr & " AND BsBeNr = " & beNr & " AND BsBnNr = " & bnNr, Nothing) Then Throw New Exception("BestandnehmerSalden-Satz konnte nicht hochgezählt werden !")
 
         Catch ex As Exception
             err.ProgrammName = "frmMonÜb, in AktualisiereBuNrBb"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -212,10 +213,11 @@ Public Module DbHandler
             newValues = objNr.ToString & bs &
                          beNr.ToString & bs &
                          bnNr.ToString & ", 1"
-            DbModelller.InsertIntoMandantenDb("SubBestandnehmerSalden", newValues)
+            If Not DbModelller.InsertIntoMandantenDb("SubBestandnehmerSalden", newValues) Then Throw New Exception("SubBestandnehmerSalden-Satz konnte nicht gespeichert werden !")
         Catch ex As Exception
             err.ProgrammName = "frmMonÜb, in NeuerSubBnSaldenSatz"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -224,13 +226,14 @@ Public Module DbHandler
         Try
             ' The WHERE must match the key of the SELECT in SubBnSaldenSetzen, so that the row
             ' raised is the one that was read.
-            DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE SubBestandnehmerSalden " &
+            If Not DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE SubBestandnehmerSalden " &
                                     " SET SubBestandnehmerSalden.SubBsBuNr = [SubBestandnehmerSalden]![SubBsBuNr] + 1 " &
-                                    " WHERE SubBsObjNr = " & objNr & " AND SubBsBeNr = " & beNr & " AND SubBsSubBnNr = " & bnNr, Nothing)
+                                    " WHERE SubBsObjNr = " & objNr & " AND SubBsBeNr = " & beNr & " AND SubBsSubBnNr = " & bnNr, Nothing) Then Throw New Exception("SubBestandnehmerSalden-Satz konnte nicht hochgezählt werden !")
 
         Catch ex As Exception
             err.ProgrammName = "frmMonÜb, in AktualisiereBuNrSubBb"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -277,10 +280,11 @@ Public Module DbHandler
             ' The value order is property, heNr, then the starting counter 1.
             newValues = objNr.ToString & bs &
                          heNr.ToString & ", 1"
-            DbModelller.InsertIntoMandantenDb("HeSalden", newValues)
+            If Not DbModelller.InsertIntoMandantenDb("HeSalden", newValues) Then Throw New Exception("HeSalden-Satz konnte nicht gespeichert werden !")
         Catch ex As Exception
             err.ProgrammName = "frmMonÜb, in NeuerHeSaldenSatz"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -289,13 +293,14 @@ Public Module DbHandler
         Try
             ' The WHERE must match the key of the SELECT in HeSaldenSetzen, so that the row raised
             ' is the one that was read.
-            DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE HeSalden " &
+            If Not DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE HeSalden " &
                                 " SET HeSalden.HsBuNr = [HeSalden]![HsBuNr] + 1 " &
-                                " WHERE HsObjNr = " & objNr & " AND HsHeNr = " & heNr, Nothing)
+                                " WHERE HsObjNr = " & objNr & " AND HsHeNr = " & heNr, Nothing) Then Throw New Exception("HeSalden-Satz konnte nicht hochgezählt werden !")
 
         Catch ex As Exception
             err.ProgrammName = "frmMonÜb, in AktualisiereHbBuNr"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -343,10 +348,11 @@ Public Module DbHandler
             ' written unquoted, as in the SELECT.
             newValues = objNr.ToString & bs &
                          kontoNr & ", 1"
-            DbModelller.InsertIntoMandantenDb("DebitorenSalden", newValues)
+            If Not DbModelller.InsertIntoMandantenDb("DebitorenSalden", newValues) Then Throw New Exception("DebitorenSalden-Satz konnte nicht gespeichert werden !")
         Catch ex As Exception
             err.ProgrammName = "frmJahrAbschlEröff, in NeuerDebitorenSaldenSatz"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -355,13 +361,14 @@ Public Module DbHandler
         Try
             ' The WHERE must match the key of the SELECT in DebitorenSaldenSetzen, so that the row
             ' raised is the one that was read.
-            DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE DebitorenSalden " &
+            If Not DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE DebitorenSalden " &
                                     " SET DebitorenSalden.DsBuNr = [DebitorenSalden]![DsBuNr] + 1 " &
-                                    " WHERE DSObjNr = " & objNr & " AND DSKontoNr = " & kontoNr, Nothing)
+                                    " WHERE DSObjNr = " & objNr & " AND DSKontoNr = " & kontoNr, Nothing) Then Throw New Exception("DebitorenSalden-Satz konnte nicht hochgezählt werden !")
 
         Catch ex As Exception
             err.ProgrammName = "frmJahrAbschlEröff, in AktualisiereDebitorenBuNr"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -408,10 +415,11 @@ Public Module DbHandler
             ' written unquoted, as in the SELECT.
             newValues = objNr.ToString & bs &
                          kontoNr & ", 1"
-            DbModelller.InsertIntoMandantenDb("KreditorenSalden", newValues)
+            If Not DbModelller.InsertIntoMandantenDb("KreditorenSalden", newValues) Then Throw New Exception("KreditorenSalden-Satz konnte nicht gespeichert werden !")
         Catch ex As Exception
             err.ProgrammName = "frmJahrAbschlEröff, in NeuerKreditorenSaldenSatz"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -420,13 +428,14 @@ Public Module DbHandler
         Try
             ' The WHERE must match the key of the SELECT in KreditorenSaldenSetzen, so that the
             ' row raised is the one that was read.
-            DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE KreditorenSalden " &
+            If Not DbModelller._dbModel.DbMandant.ChangeDaten("UPDATE KreditorenSalden " &
                                     " SET KreditorenSalden.KsBuNr = [KreditorenSalden]![KsBuNr] + 1 " &
-                                    " WHERE KSObjNr = " & objNr & " AND KSKontoNr = " & kontoNr, Nothing)
+                                    " WHERE KSObjNr = " & objNr & " AND KSKontoNr = " & kontoNr, Nothing) Then Throw New Exception("KreditorenSalden-Satz konnte nicht hochgezählt werden !")
 
         Catch ex As Exception
             err.ProgrammName = "frmJahrAbschlEröff, in AktualisiereKreditorenBuNr"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
