@@ -128,12 +128,12 @@ Partial Public Class frmDirektbuchen
                     VorschlBetrag = wb!SubBbBetrag
                     Ausdr = wb!SubBbText1
                     vart = Mid(wb!SubBbText1, 1, 15)
-                    ' The text column is cut to 15 characters. Shorter texts are padded to 14, so
-                    ' a 10-character text gets 4 spaces. The amount is then padded to 14, followed
+                    ' The text column is cut to 15 characters. Shorter texts are padded to 15, so
+                    ' a 10-character text gets 5 spaces. The amount is then padded to 14, followed
                     ' by " EUR", and, when present, the foreign amount and two spaces plus its
                     ' currency code.
                     If Len(Ausdr) < 15 Then
-                        vart &= Mid("               ", 1, 14 - Len(Ausdr))
+                        vart &= Mid("               ", 1, 15 - Len(Ausdr))
                     End If
                     vart &= leerstellen(Format(VorschlBetrag, "###,##0.00"), 14)
                     vart &= " EUR"
