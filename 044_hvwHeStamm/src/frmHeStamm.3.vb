@@ -136,7 +136,7 @@ Partial Public Class frmHeStamm
                 Else
                     ' HeBeiblData is loaded once in Load, so this flag shows the state at the time
                     ' the form was opened.
-                    JN = HeBeiblData.Rows(Search)("HeBeiblJN")
+                    JN = HeBeiblData.Rows(Search)("HeBeiblJN").ToString
                 End If
 
                 ' The four values must follow the column order of gridRücklagen: position, year,
