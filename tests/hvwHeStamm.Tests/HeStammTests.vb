@@ -166,6 +166,37 @@ Public Class HeStammTests
         End Using
     End Sub
 
+    ' An owner with empty (null) address number, finance office and share marker is shown like any other: nothing of the
+    ' owner shown before is written into it, and the repairs grid lists its year.
+    <Fact>
+    Public Sub EigentuemerMitLeerenFeldern_WirdAngezeigtOhneDenVorigenZuUebernehmen()
+        Sql("UPDATE HauseigentümerDaten SET HeAfaArt = 1 WHERE HeHeNr = 1",
+            "UPDATE HauseigentümerDaten SET AdrNr = NULL, HeFinanzamtskz = NULL WHERE HeHeNr = 2",
+            "INSERT INTO ObjBeiblJahresSummen (BeiblObjNr, BeiblAufwArt, BeiblJahr, BeiblBetrag) VALUES (1, 1, 2020, 100)",
+            "INSERT INTO HeBeiblJahresDaten (HeBeiblObjNr, HeBeiblHeNr, HeBeiblAufwArt, HeBeiblJahr, HeBeiblBetrag) VALUES (1, 2, 1, 2020, 100)")
+        Using frm = Öffnen()
+            Feld(frm, "SelHeNr").Text = "2"
+            Feld(frm, "SelHeNr").Focus()
+            Feld(frm, "inpHeUID").Focus()
+            Assert.True(meldungen.Count = 0, String.Join(vbLf, meldungen))
+            Assert.Equal("Berger", Feld(frm, "inpHeName").Text)
+            Assert.Equal("0|0", Zeile("SELECT HeAfaArt, HeFinanzamtskz FROM HauseigentümerDaten WHERE HeHeNr = 2"))
+            Assert.Equal("2020", CType(Feld(frm, "grdGroßrep"), DataGridView).Rows(0).Cells(1).Value)
+        End Using
+    End Sub
+
+    ' The bank code typed shows that bank's name, whatever order the bank table holds them in.
+    <Fact>
+    Public Sub Bankleitzahl_ZeigtDenNamenDieserBank()
+        Dim allg As New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
+        allg.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich) VALUES (20000, 'Sparkasse')")
+        allg.abfrageAusführen("INSERT INTO AllgBankDaten (BaBankleitz, BaKurzBezeich) VALUES (10000, 'Raiffeisen')")
+        Using frm = Öffnen()
+            Feld(frm, "inpHeBankltz").Text = "20000"
+            Assert.Equal(" = Sparkasse", Feld(frm, "lblBankName").Text)
+        End Using
+    End Sub
+
     Private Shared Function Anrufliste(frm As Form, eintrag As String) As ToolStripItem
         Return CType(CType(Feld(frm, "ToolBar"), ToolStrip).Items("tscmdAnrufliste"), ToolStripDropDownItem).DropDownItems(eintrag)
     End Function
