@@ -101,7 +101,7 @@ Public Class HeStammTests
         End Using
     End Sub
 
-    ' A new owner needs an existing object and a number not yet taken; it starts with 0 in its number fields.
+    ' A new owner needs an existing object and a number not yet taken (an empty number makes none); it starts with 0 in its number fields.
     <Fact>
     Public Sub Neu_NurFuerVorhandenesObjektUndFreieNummer()
         Using frm = Öffnen()
@@ -113,6 +113,8 @@ Public Class HeStammTests
             Eingabe("frmHeNeu", "inpObj=1", "inpHe=2")
             frm.tscmdNeu.PerformClick()
             Eingabe("frmHeNeu", "inpObj=9", "inpHe=1")
+            frm.tscmdNeu.PerformClick()
+            Eingabe("frmHeNeu", "inpObj=1", "inpHe=")
             frm.tscmdNeu.PerformClick()
             Assert.Equal("3", Zeile("SELECT COUNT(*) FROM HauseigentümerDaten"))
             Assert.Equal(2, meldungen.Count)
