@@ -131,6 +131,23 @@ Public Class DirektbuchenTests
         Assert.Equal({"1|3|1|1"}, Zeilen("SELECT * FROM BestandnehmerSalden"))
     End Sub
 
+    ' A double-click on a saved tenant booking loads it for editing with its tenant, also one with a two-digit number.
+    <Fact>
+    Public Sub Bestandnehmerbuchung_Bearbeiten_LädtDenBestandnehmer()
+        mand.abfrageAusführen("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 3, 12, 'Gruber')")
+        Dim frm = Öffnen(Of frmDirektbuchen)("Direktbuchen")
+        Gegenbuchung(frm, "500", "S")
+        CType(frm.Controls.Find("cmbBuchArt", True)(0), ComboBox).SelectedIndex = 4
+        Eingeben(frm, "inpObjNr=1", "inpBeNr=3", "inpBnNr=12", "inpBetrag=500", "inpText1=Miete April")
+        Speichern(frm)
+        Dim grid = CType(frm.Controls.Find("grdErfassteBuchungen", True)(0), DataGridView)
+        Dim zeile = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "B")
+        zeile.Selected = True
+        GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(0, zeile.Index)})
+        Assert.Equal("12", Text(frm, "inpBnNr"))
+        Assert.Equal("Gruber", Text(frm, "lblEinzelKontoBezeichnung"))
+    End Sub
+
     ' A creditor booking goes through the creditor booking class: the creditor's account and the collective account ObjBuKonto5.
     ' The amount is typed after a click where Betrag stands, and is booked as the amount, not as a discount.
     <Fact>
