@@ -284,12 +284,12 @@ Partial Public Class frmDirektbuchen
             ' KontoNummer aus Objektgrunddaten bestimmen 
 
             If IsDBNull(ObjData.Rows(0).Item("ObjBuKonto1")) Then
-                DbKontoNr = vbNullString
+                DbKontoNr = Space(6)
             Else
                 DbKontoNr = ObjData.Rows(0).Item("ObjBuKonto1")
             End If
-            ' Only six blanks count as a missing account. The user is warned, and 999998 is used
-            ' instead.
+            ' Six blanks or a null field count as a missing account. The user is warned, and 999998
+            ' is used instead.
             If DbKontoNr = Space(6) Then
                 MsgBox("in Objektstamm fehlt Definition des Bestandnehmer-Sammelkontos." & vbNewLine &
                     "Anstelle der fehlenden Kontonummer wird Kontonr 999998 verwendet.")
