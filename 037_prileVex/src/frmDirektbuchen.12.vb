@@ -44,7 +44,7 @@ Partial Public Class frmDirektbuchen
                     Info.NotifyService.ShowBalloonTip(5000, "Warnung", "in Mandantenstamm fehlt Definition des Kreditoren-Sammelkontos." + vbNewLine + "Anstelle der fehlenden Kontonummer wird Kontonr 999998 verwendet.", ToolTipIcon.Warning)
                 End If
             Else
-                GefundenesKontoKlasse = ObjData.Rows(0).Item("ObjBuKonto5")
+                GefundenesKontoKlasse = If(IsDBNull(ObjData.Rows(0).Item("ObjBuKonto5")), Space(6), ObjData.Rows(0).Item("ObjBuKonto5"))
                 If GefundenesKontoKlasse = Space(6) Then
                     GefundenesKontoKlasse = "999998"
                     ' When the account is missing, the object number is dropped as well, so the
@@ -189,7 +189,7 @@ Partial Public Class frmDirektbuchen
                     Info.NotifyService.ShowBalloonTip(5000, "Warnung", "in Mandantenstamm fehlt Definition des Debitoren-Sammelkontos." + vbNewLine + "Anstelle der fehlenden Kontonummer wird Kontonr 999998 verwendet.", ToolTipIcon.Warning)
                 End If
             Else
-                GefundenesKontoKlasse = ObjData.Rows(0).Item("ObjBuKonto4")
+                GefundenesKontoKlasse = If(IsDBNull(ObjData.Rows(0).Item("ObjBuKonto4")), Space(6), ObjData.Rows(0).Item("ObjBuKonto4"))
                 If GefundenesKontoKlasse = Space(6) Then
                     GefundenesKontoKlasse = "999998"
                     AbfrageObjNr = 0
@@ -287,7 +287,7 @@ Partial Public Class frmDirektbuchen
                 AbfrageSH = inpSH.Text
             End If
 
-            GefundenesKontoKlasse = ObjData.Rows(0).Item("ObjBuKonto3")
+            GefundenesKontoKlasse = If(IsDBNull(ObjData.Rows(0).Item("ObjBuKonto3")), Space(6), ObjData.Rows(0).Item("ObjBuKonto3"))
             If GefundenesKontoKlasse = Space(6) Then
                 GefundenesKontoKlasse = "999998"
                 AbfrageObjNr = 0
