@@ -86,9 +86,8 @@ Public Class Bestandnehmer
     Public Sub Restore(_exchanger As DataExchanger) Implements IDatenObjekt.Restore
         BnTablesCollector = New BestandnehmerTablesCollector(Me)
         _exchanger.ExchangeData(BnTablesCollector.TablesAndFilters)
-        ' Log columns carry the "Loe" prefix, so the same filter builder selects this tenant's log
-        ' entry.
-        DbHandler.DeleteLog(_exchanger.DestinationDbPfad, SetFilter("Loe"))
+        ' The log holds no tenant number, so the entry is matched by the unit and the type "BN".
+        DbHandler.DeleteLog(_exchanger.DestinationDbPfad, MyBase.SetFilter("Loe") & " AND LoeKz = 'BN'")
     End Sub
 End Class
 Public Class SubBestandnehmer
