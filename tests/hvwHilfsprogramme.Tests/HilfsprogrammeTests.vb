@@ -307,18 +307,21 @@ Public Class HilfsprogrammeTests
         Assert.Equal("1", Wert("SELECT COUNT(*) FROM Vorschreibungen"))
         Assert.Equal({"Achtung!"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
-    ' Tenants whose unit is missing are listed and deleted; the others stay.
+    ' Tenants whose unit is missing are listed and deleted; the others stay, also one whose unit has no street.
     <Fact>
     Public Sub EinzelneBestandnehmer_PruefenUndLoeschen()
         Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 1, 'Gasse 1')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr) VALUES (1, 3)",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
-            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')")
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 3, 1, 'Wolf')")
         Using frm = Öffnen(New frmEinzelBnCheck)
             Assert.Equal("Berger", CType(Feld(frm, "grdEinzelBn"), DataGridView).Rows(0).Cells("BnName").Value)
             CType(Feld(frm, "cmdStart"), Button).PerformClick()
         End Using
         Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten"))
-        Assert.Equal("1", Wert("SELECT COUNT(*) FROM BestandnehmerDaten"))
+        Assert.Equal("2", Wert("SELECT COUNT(*) FROM BestandnehmerDaten"))
+        Assert.Equal("1", Wert("SELECT COUNT(*) FROM BestandnehmerDaten WHERE BnName = 'Wolf'"))
         Assert.Empty(meldungen)
     End Sub
     ' The objects on the chosen bank account get the new account names; an object on another account keeps its own.
@@ -420,19 +423,24 @@ Public Class HilfsprogrammeTests
         Assert.Empty(meldungen)
     End Sub
 
+    ' The user picks address 5, Huber, in the address selection that the merger opens.
+    Private Shared Function HuberWählen() As EventHandler
+        Return Sub()
+                   Dim d = Application.OpenForms.OfType(Of hvwAuswahlhilfen.frmAdressen).FirstOrDefault(Function(f) f.Visible)
+                   If d Is Nothing Then Return
+                   d.ausgewählteObjNummer = 5
+                   d.ausgewählterName = "Huber"
+                   d.Close()
+               End Sub
+    End Function
+
     ' The addresses chosen beside the picked one are merged into it: their users point at it, they move to the
     ' inactive addresses and leave the register.
     <Fact>
     Public Sub Adressen_Zusammenfuehren()
         Adressstamm("5, 'Huber', 'Gasse 1', 1010, 'Wien'", "7, 'Anna Huber', 'Gasse 1', 1010, 'Wien'")
         Sql("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr) VALUES (1, 1, 1, 'Anna Huber', 7)")
-        Dim auswahl As EventHandler = Sub()
-                                          Dim d = Application.OpenForms.OfType(Of hvwAuswahlhilfen.frmAdressen).FirstOrDefault(Function(f) f.Visible)
-                                          If d Is Nothing Then Return
-                                          d.ausgewählteObjNummer = 5
-                                          d.ausgewählterName = "Huber"
-                                          d.Close()
-                                      End Sub
+        Dim auswahl As EventHandler = HuberWählen()
         AddHandler Application.Idle, auswahl
         Using frm = Öffnen(New frmAdressenMerger)
             CType(Feld(frm, "btnAdrWaehlen"), Button).PerformClick()
@@ -445,6 +453,25 @@ Public Class HilfsprogrammeTests
         Assert.Equal("0", Wert("SELECT COUNT(*) FROM AdressStamm WHERE ADRNummer = 7"))
         Assert.Equal("Anna Huber|5", Wert("SELECT ADRName, AdrMergedWithAdrNr FROM AdressStamm_InaktiveAdr"))
         Assert.Empty(meldungen)
+    End Sub
+    ' With the similar names sorted by the user, the address chosen there is the one merged; the other stays.
+    <Fact>
+    Public Sub Adressen_Zusammenfuehren_SortierteListe()
+        Adressstamm("5, 'Huber', 'Gasse 1', 1010, 'Wien'", "7, 'Anna Huber', 'Gasse 1', 1010, 'Wien'", "8, 'Franz Huber', 'Gasse 1', 1010, 'Wien'")
+        Dim auswahl As EventHandler = HuberWählen()
+        AddHandler Application.Idle, auswahl
+        Using frm = Öffnen(New frmAdressenMerger)
+            CType(Feld(frm, "btnAdrWaehlen"), Button).PerformClick()
+            RemoveHandler Application.Idle, auswahl
+            Dim grid = CType(Feld(frm, "grdSimiliarNames"), DataGridView)
+            grid.Sort(grid.Columns(0), System.ComponentModel.ListSortDirection.Descending)
+            grid.ClearSelection()
+            grid.Rows(0).Selected = True
+            CType(Feld(frm, "btnAddAdresse"), Button).PerformClick()
+            frm.tscmdOK.PerformClick()
+        End Using
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM AdressStamm WHERE ADRNummer = 8"))
+        Assert.Equal("Anna Huber", Wert("SELECT ADRName FROM AdressStamm WHERE ADRNummer = 7"))
     End Sub
     ' Tenant and owner bookings of the year whose journal has no booking in the object bookkeeping are listed.
     <Fact>
@@ -566,6 +593,30 @@ Public Class HilfsprogrammeTests
         Assert.Equal("0|-1", Wert("SELECT EvJournalNrFirst, EvJournalNrNext FROM EinzugAusgabeVerbuchen"))
         Assert.Equal("2", Wert("SELECT COUNT(*) FROM ObjKanzleiBuchungen2024"))
         Assert.Equal({"Sicherheitsfrage", "Sicherheitsfrage", "Löschung nicht möglich."}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+    End Sub
+
+    ' An object whose unit was deleted before joins that unit's data in the restore database: no tenant is lost.
+    <Fact>
+    Public Sub Objekt_Loeschen_NachGeloeschterBestandseinheit()
+        Dim rest = Restore()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (1, 'Haus 1', #4/1/2024#)",
+            "INSERT INTO ObjDaten (ObjNummer, ObjBezeichnung, ObjHvStatusDatum) VALUES (2, 'Haus 2', #4/1/2024#)",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 1, 'Gasse 1')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse) VALUES (1, 2, 'Gasse 1')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Huber')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Berger')")
+        Using frm = Öffnen(New frmBeLöschen)
+            Eingeben(frm, "inpObjNr", "1")
+            Eingeben(frm, "inpBeNr", "2")
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Using frm = Öffnen(New frmObjLöschen)
+            Eingeben(frm, "inpObjNr", "1")
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM BestandnehmerDaten"))
+        Assert.Equal("2", Wert("SELECT COUNT(*) FROM BestandnehmerDaten", rest))
+        Assert.Equal("1", Wert("SELECT COUNT(*) FROM BestandnehmerDaten WHERE BnName = 'Huber'", rest))
     End Sub
 
     ' The last object of the client database is not deleted.
