@@ -551,11 +551,14 @@ Public Class HilfsprogrammeTests
             Assert.Equal("Gasse 1|0", Wert("SELECT ObjAnschrift, ObjAuslSperr FROM ObjDaten", extern & "\hv01.mdb"))
             Assert.Equal("Huber", Wert("SELECT BnName FROM BestandnehmerDaten", extern & "\hv01.mdb"))
             Assert.Equal("1", Wert("SELECT ObjAuslSperr FROM ObjDaten"))
-            Sql("UPDATE BestandnehmerDaten SET BnName = 'Gelöscht'")
+            Sql("UPDATE BestandnehmerDaten SET BnName = 'Gelöscht'",
+                "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung) VALUES (2024, '2800', 'Bank')",
+                "INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung) VALUES (2024, '4000', 'Miete')")
             CType(Feld(frm, "grdExtern"), DataGridView).Rows(0).Selected = True
             CType(Feld(frm, "cndRueckspielen"), Button).PerformClick()
         End Using
         Assert.Equal("Huber|0", Wert("SELECT BnName, ObjAuslSperr FROM BestandnehmerDaten, ObjDaten"))
+        Assert.Equal("2", Wert("SELECT COUNT(*) FROM ObjKanzleiKontenstamm", extern & "\hv01.mdb"))
         Assert.Empty(meldungen)
     End Sub
     ' The current client database chosen as the external one, as the file dialog gives its path ("/"; the program's
