@@ -268,7 +268,7 @@ Public Class frmSendMail
                     If InStr(tmpReadLine, "<img src=""") Then
 
                         pixPfad = tmpReadLine.Substring(tmpReadLine.IndexOf("<img src=""") + Len("<img src="""))
-                        pixPfad = pixPfad.Substring(0, pixPfad.IndexOf(">") - 1)
+                        pixPfad = pixPfad.Substring(0, pixPfad.IndexOf(""""))
 
                         ' add new sigature image pixel
                         If File.Exists(pixPfad) Then
