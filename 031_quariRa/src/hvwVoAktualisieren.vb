@@ -2697,14 +2697,16 @@ Public Class hvwVoAktualisieren
                 "ORDER BY SubVoPoObjNr, SubVoPoBeNr, SubVoPoAbDatum;")
 
             Dim beNr As Integer = 0
+            Dim letzteObjNr As Integer = 0
 
             ' Mirrors AktualiserungAufVariablenEinmalPosten on SubVorschreibungen and writes
             ' directly through SubVoCon without logging an event.
             For z As Integer = SubVoData.Rows.Count - 1 To 0 Step -1
                 Dim objNr As Integer = SubVoData.Rows(z)("SubVoPoObjNr")
                 'BnCheckData wird neugefüllt, wenn sich VoBeNr geändert hat.
-                If beNr <> SubVoData.Rows(z)("SubVoPoBeNr") Or objNr <> SubVoData.Rows(z)("SubVoPoObjNr") Then
+                If beNr <> SubVoData.Rows(z)("SubVoPoBeNr") Or objNr <> letzteObjNr Then
                     beNr = SubVoData.Rows(z)("SubVoPoBeNr")
+                    letzteObjNr = objNr
                     SubBnsImVoZeitraum(objNr, beNr, start, ende)
                 End If
                 If SubBnCheckData.Rows.Count = 0 Then
@@ -2776,12 +2778,14 @@ Public Class hvwVoAktualisieren
             Dim beNr As Integer = 0
 
             Dim overlapping As Boolean = False
+            Dim letzteObjNr As Integer = 0
 
             ' Same backward walk and start-month sum as AktualisierungAufImmerGueltigenPosten.
             For z As Integer = SubVoData.Rows.Count - 1 To 0 Step -1
                 Dim objNr As Integer = SubVoData.Rows(z)("SubVoPoObjNr")
-                If beNr <> SubVoData.Rows(z)("SubVoPoBeNr") Or objNr <> SubVoData.Rows(z)("SubVoPoObjNr") Then
+                If beNr <> SubVoData.Rows(z)("SubVoPoBeNr") Or objNr <> letzteObjNr Then
                     beNr = SubVoData.Rows(z)("SubVoPoBeNr")
+                    letzteObjNr = objNr
                     SubBnsImVoZeitraum(objNr, beNr,
                                     GetMonatsErsten(SubVoData.Rows(z)("SubVoPoAbDatum")),
                                     SubVoData.Rows(z)("SubVoPoBisDatum"))
