@@ -95,6 +95,8 @@ Public Class MailTests
         Assert.Single(huber)
         Assert.Single(maier)
         Assert.Contains("filename=Kontoauszug_Huber.pdf", huber(0))
+        ' Without a body template the default text goes out as HTML with its line breaks.
+        Assert.Contains("!<br /><br />Hiermit", huber(0))
         Assert.DoesNotContain("Kontoauszug_Maier.pdf", huber(0))
         Assert.Contains("filename=Kontoauszug_Maier.pdf", maier(0))
         Assert.Equal({"Huber|huber@example.at|Kontoauszug_Huber.pdf|SENT", "Maier|maier@example.at|Kontoauszug_Maier.pdf|SENT"}, Protokoll())

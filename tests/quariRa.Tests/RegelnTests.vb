@@ -62,4 +62,20 @@ Public Class RegelnTests
         Assert.Equal({"AD", "AE", "AL", "AT"}, liste.Take(4).Select(Function(i) i.Länderkürzel))
         Assert.Equal({"Österreich", "20", "AT483200000012345864"}, {liste(3).LänderBezeichnung, liste(3).Stellen, liste(3).Beispiel})
     End Sub
+
+    ' Whether a variable posten falls due in the object's status month (the object master greys it out if not): Q01
+    ' and H01 again in the first month of a later quarter and half-year, not in between.
+    <Fact>
+    Public Sub VarPosten_FaelligImMonatsstatus()
+        Dim funktionen As New Global.quariRa.quariRa
+        Assert.True(funktionen.VarPoIstImObjMonstat(#4/1/2024#, funktionen.GetPoVarIndex("Q01")))
+        Assert.True(funktionen.VarPoIstImObjMonstat(#7/1/2024#, funktionen.GetPoVarIndex("H01")))
+        Assert.False(funktionen.VarPoIstImObjMonstat(#5/1/2024#, funktionen.GetPoVarIndex("Q01")))
+    End Sub
+
+    ' An object text of the settlement stored as plain text keeps its backslashes and braces when it is made print text.
+    <Fact>
+    Public Sub ObjektText_KlartextBehaeltPfadUndKlammern()
+        Assert.Equal("Ablage: C:\temp\Objekt {12}", New Global.quariRa.quariRa().ConvertRtfToText("Ablage: C:\temp\Objekt {12}").TrimEnd())
+    End Sub
 End Class
