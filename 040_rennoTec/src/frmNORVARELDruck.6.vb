@@ -177,7 +177,7 @@ Partial Public Class frmNORVARELDruck
             progBar.Value = 0
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         Finally
             If Not (oExl Is Nothing) Then
                 oExl.Quit()
