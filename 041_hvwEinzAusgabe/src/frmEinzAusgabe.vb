@@ -505,6 +505,7 @@ Partial Public Class frmEinzAusgabe
         hvwPrinter = New quariRa.hvwPrintDialog
         hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
         hvwPrinter.ShowDialog()
+        hvwPrinter.Dispose()
     End Sub
 
     ' EndToEndId aus Obj-Be-Bn des Umsatztexts, Durchführungsdatum (TTMMJJ) und Monat (MMJJ), z. B. 000120003011503240324.
