@@ -343,7 +343,7 @@ Partial Public Class frmEinzAusgabe
                             Dim CdtrIBAN As String = ObjData.Rows(0).Item("ObjMiIBAN")
                             CdtrIBAN = Replace(CdtrIBAN, " ", "")
 
-                            EGB_Datensatz = EGB_Datensatz & "<ReqdColltnDt>" & ValutaDatum & "</ReqdColltnDt>" & vbCrLf & "<Cdtr>" & vbCrLf & "<Nm>" & System.Text.RegularExpressions.Regex.Replace(BnName, pattern, "?") & "</Nm>" & vbCrLf & "</Cdtr>" & vbCrLf & "<CdtrAcct>" & vbCrLf & "<Id>" & vbCrLf & "<IBAN>" & CdtrIBAN & "</IBAN>" & vbCrLf & "</Id>" & vbCrLf & "</CdtrAcct>" & vbCrLf
+                            EGB_Datensatz = EGB_Datensatz & "<ReqdColltnDt>" & ValutaDatum & "</ReqdColltnDt>" & vbCrLf & "<Cdtr>" & vbCrLf & "<Nm>" & System.Security.SecurityElement.Escape(System.Text.RegularExpressions.Regex.Replace(BnName, pattern, "?")) & "</Nm>" & vbCrLf & "</Cdtr>" & vbCrLf & "<CdtrAcct>" & vbCrLf & "<Id>" & vbCrLf & "<IBAN>" & CdtrIBAN & "</IBAN>" & vbCrLf & "</Id>" & vbCrLf & "</CdtrAcct>" & vbCrLf
 
                             ebBN = ""
 
@@ -716,7 +716,7 @@ Partial Public Class frmEinzAusgabe
                         DebtorName = Trim(DebtorName)
 
                         EGB_Arrays(EGB_SammelZähler) = EGB_Arrays(EGB_SammelZähler) & "<Dbtr>" & vbCrLf _
-                                & "<Nm>" & System.Text.RegularExpressions.Regex.Replace(DebtorName, pattern, "?") & "</Nm>" & vbCrLf _
+                                & "<Nm>" & System.Security.SecurityElement.Escape(System.Text.RegularExpressions.Regex.Replace(DebtorName, pattern, "?")) & "</Nm>" & vbCrLf _
                                 & "</Dbtr>" & vbCrLf
 
                         EGB_Arrays(EGB_SammelZähler) = EGB_Arrays(EGB_SammelZähler) & "<DbtrAcct>" & vbCrLf _
