@@ -249,11 +249,6 @@ Partial Public Class frmBeiblatt_NEU
                 ChildColumns = {ÜbergabeTabelleObjAntrag.Columns("ObjNr"), ÜbergabeTabelleObjAntrag.Columns("AdrNr")}
                 Labeldaten.Relations.Add("Verbindung5", ParentColumns, ChildColumns, False)
 
-                ParentColumns = {ÜbergabeTabelleObj.Columns("ObjNr"), ÜbergabeTabelleObj.Columns("AdrNr")}
-                If Not Labeldaten.Relations.Cast(Of DataRelation)().Any(Function(r) r.ParentColumns.SequenceEqual(ParentColumns) AndAlso r.ChildColumns.SequenceEqual(ChildColumns)) Then
-                    Labeldaten.Relations.Add("Verbindung6", ParentColumns, ChildColumns, False)
-                End If
-
             End If
 
             Return Labeldaten
