@@ -175,7 +175,7 @@ Public Class frmRepairDb
             '*********************************************************************************
             MsgBox("Reparatur & Komprimierung erfolgreich abgeschlossen!", MsgBoxStyle.Information, "Erfolg")
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbOKOnly Or vbCritical, "Ergebnis der DB-Reparatur")
         Finally
             cmdAllgDbVerarb.Enabled = True
             cmdMandDbVerarb.Enabled = True
