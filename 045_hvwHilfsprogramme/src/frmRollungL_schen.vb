@@ -23,13 +23,14 @@ Public Class frmRollungLöschen
             Exit Sub
         End If
 
-        If MsgBox("Wollen Sie die Rollung - PostenNummer: " & " für das Objekt wirklich rückgängig machen?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Achtung!") = vbNo Then
+        If MsgBox("Wollen Sie die Rollung - PostenNummer: " & CType(cmbPosten.SelectedItem, String) & " für das Objekt " & RollObjNr & " wirklich rückgängig machen?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Achtung!") = vbNo Then
             Exit Sub
         End If
 
-        ' Only the first three characters are taken, since items read "ObjPoNr <->
-        ' ObjPoRollOrigPoNr"; a four-digit posting would be cut, so "1234 <-> 7" yields 123.
-        RollPoNr = Strings.Left(CType(cmbPosten.SelectedItem, String), 3)
+        ' The text before the first space is taken, since items read "ObjPoNr <->
+        ' ObjPoRollOrigPoNr"; so "1234 <-> 7" yields 1234.
+        Dim strRoll As String = CType(cmbPosten.SelectedItem, String)
+        RollPoNr = CInt(strRoll.Substring(0, strRoll.IndexOf(" ")))
 
         'Originalpostennummer herauslesen
         Dim strOrig As String
@@ -202,9 +203,11 @@ Public Class frmRollungLöschen
             OoData = OoCon.abfrageAusführen("SELECT ObjHvStatusDatum FROM ObjDaten " _
                              & "WHERE ObjNummer = " & CInt(selObjNr.Text))
 
-            ' For an unknown number, the previous RollDatum, RollObjNr and list entries stay in
-            ' place.
+            ' For an unknown number, the list entries and status date are emptied so nothing can
+            ' be deleted.
             If OoData.Rows.Count = 0 Then
+                cmbPosten.Items.Clear()
+                lblObjMonstat.Text = ""
                 MsgBox("Objektnummer nicht vorhanden")
                 Exit Sub
             End If
