@@ -168,7 +168,7 @@ Public Class frmSHprüfen
         Catch ex As Exception
             err.ProgrammName = "frmSHprüfen, in Verarbeitung_Ende"
             err.VbStandardFehler(ex)
-            Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Beim Erstellen der Angleichungsbuchung ist ein Fehler aufgetreten. Es wurde keine Buchung durchgeführt.", ToolTipIcon.Info)
+            Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Beim Erstellen der Angleichungsbuchung ist ein Fehler aufgetreten. Es wurde keine Buchung durchgeführt.", ToolTipIcon.Error)
         End Try
     End Sub
 
@@ -297,13 +297,14 @@ Public Class frmSHprüfen
                         Else
                             MsgBox("Warum NULL?")
                         End If
-                        If summeS - summeH <> 0 Then ok.Add(bhjRow("BhJournalNr"))
+                        If summeS - summeH <> 0 Then nok.Add(bhjRow("BhJournalNr"))
                     End If
                 End If
 
                 Application.DoEvents()
             Next
         End Using
+        con.Dispose()
 
     End Sub
 End Class
