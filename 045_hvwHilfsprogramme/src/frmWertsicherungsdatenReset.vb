@@ -76,11 +76,12 @@ Public Class frmWertsicherungsdatenReset
             ' Only No aborts. Yes goes on to the unconditional delete.
             Dim outp = MsgBox("Sind Sie sicher, dass Sie die Einstellungen zurücksetzen wollen?", MsgBoxStyle.YesNo, "Bestätigen")
             If outp = MsgBoxResult.No Then Exit Sub
-            Dim dbCon As New hvwDBConNET
-            dbCon.pfad = Info.HvDbPfadMand
+            Using dbCon As New hvwDBConNET
+                dbCon.pfad = Info.HvDbPfadMand
 
-            ' Removes every row of BeWertsDaten in the mandant database, with no filter.
-            dbCon.abfrageAusführen("DELETE * FROM BeWertsDaten")
+                ' Removes every row of BeWertsDaten in the mandant database, with no filter.
+                dbCon.abfrageAusführen("DELETE * FROM BeWertsDaten")
+            End Using
         End If
     End Sub
 
