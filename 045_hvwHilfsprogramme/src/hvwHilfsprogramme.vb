@@ -60,6 +60,7 @@ Public Module DbHandler
         Catch ex As Exception
             Info.AllgError.ProgrammName = "DbHandler, in GetObjHvStatusBeiLöschung"
             Info.AllgError.VbStandardFehler(ex)
+            Return CDate("30.12.1899")
         End Try
     End Function
     ''' <summary>
