@@ -365,6 +365,7 @@ Partial Public Class frmHKParameterStamm
             For Each oControl As Control In grpHkSatzArt.Controls
                 If (oControl.Name.Contains("inp")) And (TypeOf oControl Is TextBox) Then
                     oControl.DataBindings.Add("Text", HKSatzArtData, oControl.Name.Substring(3))
+                    RemoveHandler oControl.Leave, AddressOf inpHkSatzArt_Leave
                     AddHandler oControl.Leave, AddressOf inpHkSatzArt_Leave
                 End If
             Next
@@ -426,6 +427,7 @@ Partial Public Class frmHKParameterStamm
             For Each oControl As Control In grpHKSatzAufbau.Controls
                 If (oControl.Name.Contains("inp")) And (TypeOf oControl Is TextBox) Or (TypeOf oControl Is RichTextBox) Then
                     oControl.DataBindings.Add("Text", HkSatzAufbauData, oControl.Name.Substring(3))
+                    RemoveHandler oControl.Leave, AddressOf inpHkSatzaufbau_Leave
                     AddHandler oControl.Leave, AddressOf inpHkSatzaufbau_Leave
                 End If
             Next
