@@ -140,7 +140,18 @@ Partial Class frmHKParameterStamm
 
     Private Sub btnDeleteHkSatzArt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDeleteHkSatzArt.Click
         If MsgBox("Wollen Sie die Satzart inklusive Felddefinitionen wirklich löschen?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, "Löschen?") = MsgBoxResult.No Then Exit Sub
-        DeleteSatzartMitDessenFelder()
+        Try
+            ' Only the selected record type and its field rows are removed.
+            Dim curIndex As Integer = BindingContext(HKSatzArtData).Position
+            HKSatzAufbauCon.abfrageAusführen("DELETE * FROM HKSatzaufbau WHERE HKSHKSAID = " & CLng(HKSatzArtData.Rows(curIndex)("HKSANr")))
+            HKSatzArtData.Rows(curIndex).Delete()
+            DatenSpeichernHkSatzArt()
+            FillHkSatzArtCombo()
+            FillHkSatzArtAllData()
+        Catch ex As Exception
+            err.ProgrammName = "frmHKParameterStamm, in btnDeleteHkSatzArt_Click"
+            Call err.VbStandardFehler(ex)
+        End Try
     End Sub
 
     Private Sub DeleteSatzartMitDessenFelder()
@@ -334,13 +345,13 @@ Partial Class frmHKParameterStamm
 
     Private Sub inpHKSLen_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles inpHKSLen.Validating
         Dim tempValue As Int32
-        ' Non-numeric input and 0 both become 1, so every field takes at least one character.
-        ' Negative numbers pass unchanged, and the event is never cancelled.
+        ' Non-numeric input, 0 and negative numbers become 1, so every field takes at least one
+        ' character. The event is never cancelled.
         If Not Integer.TryParse(inpHKSLen.Text, tempValue) Then
             inpHKSLen.Text = "1"
             Exit Sub
         End If
-        If tempValue = 0 Then
+        If tempValue <= 0 Then
             inpHKSLen.Text = "1"
             Exit Sub
         End If
@@ -407,7 +418,7 @@ Partial Class frmHKParameterStamm
             chkUmschluesselTabelle.Checked = False
         End If
         chkUmschluesselTabelle.Enabled = IstAktiv
-        cmbUmschluesselung.Enabled = IstAktiv
+        cmbUmschluesselung.Enabled = IstAktiv AndAlso chkUmschluesselTabelle.Checked
         If Not IstAktiv Then
             chkIstSchluesselFeld.Checked = False
         End If
