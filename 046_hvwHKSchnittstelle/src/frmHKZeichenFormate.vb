@@ -165,7 +165,7 @@ Public Class frmHKZeichenFormate
 
     Public Overrides Sub tscmdLoeschen_Click(sender As Object, e As EventArgs)
         If Me.lstDatentypen.SelectedItems.Count > 0 Then
-            If MsgBox("Wollen Sie das Zeichenformat " & Me.lstDatentypen.SelectedItem.ToString & " wirklich löschen?", _
+            If MsgBox("Wollen Sie das Zeichenformat " & Me.inpFormatName.Text & " wirklich löschen?", _
                       MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, _
                       "Löschen?") = MsgBoxResult.No Then Exit Sub
             FormatLoeschen()
@@ -182,12 +182,12 @@ Public Class frmHKZeichenFormate
         Dim formatID As Integer
 
         'Vorigen
-        If Me.BindingContext(HkFormatData).Position > 0 Then
-            formatID = CInt(HkFormatData.Rows(Me.BindingContext(HkFormatData).Position - 1).Item("FormatID"))
+        If Me.cmbZFormate.SelectedIndex > 0 Then
+            formatID = lstFormatIDs(Me.cmbZFormate.SelectedIndex - 1)
 
             'Nächsten
-        ElseIf Me.BindingContext(HkFormatData).Position < HkFormatData.Rows.Count - 1 Then
-            formatID = CInt(HkFormatData.Rows(Me.BindingContext(HkFormatData).Position + 1).Item("FormatID"))
+        ElseIf Me.cmbZFormate.SelectedIndex < lstFormatIDs.Count - 1 Then
+            formatID = lstFormatIDs(Me.cmbZFormate.SelectedIndex + 1)
 
         End If
 
@@ -196,7 +196,10 @@ Public Class frmHKZeichenFormate
         DatenSpeichern()
 
         'letzter Satz wurde gelöscht
-        If HkFormatData.Rows.Count = 0 Then Exit Sub
+        If HkFormatData.Rows.Count = 0 Then
+            FillFormatCombo(0)
+            Exit Sub
+        End If
 
         FillFormatCombo(formatID)
     End Sub
