@@ -181,15 +181,16 @@ Public Class clsPermissionFactory
                 keys(0) = UserRechteData.Rows(i).Item("UserProgrammName")
                 keys(1) = UserRechteData.Rows(i).Item("UserProgrammGruppe")
 
-                ' Find returns -1 when the name/group pair is not in the default list.
-                ' GridView(-1) then throws, and the outer Catch shows the error before any right
-                ' below is assigned.
+                ' Find returns -1 when the name/group pair is not in the default list. Such a
+                ' user row matches no right and is skipped.
                 foundRows = GridView.Find(keys)
 
                 ' This changes only the in-memory GridData row, and nothing here writes it back.
                 ' UserBerechtigung is not a sort column, so the sorted view does not reorder while
                 ' the loop runs.
-                GridView(foundRows).Item("UserBerechtigung") = UserRechteData.Rows(i).Item("UserBerechtigung")
+                If foundRows >= 0 Then
+                    GridView(foundRows).Item("UserBerechtigung") = UserRechteData.Rows(i).Item("UserBerechtigung")
+                End If
 
             Next
 
@@ -336,8 +337,8 @@ Public Class clsPermissionFactory
 
         Catch ex As Exception
 
-            ' Covers database errors, a missing column, an unmatched user row and a default list
-            ' shorter than 104 rows. info comes back with only the assignments that finished
+            ' Covers database errors, a missing column and a default list shorter than 104
+            ' rows. info comes back with only the assignments that finished
             ' before the failure. Every right after that point keeps the value it had on entry.
             MsgBox("Fehler beim Setzen der Benutzerrechte: " & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Fehler")
             Return info
