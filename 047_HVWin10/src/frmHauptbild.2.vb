@@ -95,7 +95,7 @@ Partial Public Class frmHauptbild
             Else
                 ' Reuses the path stored by an earlier call; DatabaseType is read again, so a
                 ' changed setting takes effect.
-                pfad = Info.HvDbPfadAllg
+                pfad = Path.GetDirectoryName(Info.HvDbPfadAllg)
                 'Testen in welchem Modus man der hvw starten soll:
                 If (regReader.RegRead("HKCU\Software\VB and VBA Program Settings\hvwin10\HvDbDriveBuchstPfadName\DatabaseType") = "1") Then
                     Info.HvDbPfadAllg = pfad & "\" & "hv00"
