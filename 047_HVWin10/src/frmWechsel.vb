@@ -166,7 +166,7 @@ Public Class frmWechsel
             If Not passwVerschlüsseln() Then
                 Exit Sub
             Else
-                If Not verschlPassw.Equals(ChkData.Rows(0).Item("UserPass").ToString) Then
+                If Not String.Equals(verschlPassw, ChkData.Rows(0).Item("UserPass").ToString) Then
                     MsgBox("Passwort nicht gefunden.", MsgBoxStyle.Critical, "Ungültiges Passwort")
                     Exit Sub
                 End If
@@ -174,8 +174,9 @@ Public Class frmWechsel
 
             Dim Datum As Date
 
-            Datum = ChkData.Rows(0).Item("UserGueltigBis")
-            If IsDate(Datum) Then
+            Dim oDatum As Object = ChkData.Rows(0).Item("UserGueltigBis")
+            If IsDate(oDatum) Then
+                Datum = CDate(oDatum)
                 Select Case Datum
                     Case Is < Now
                         MsgBox("Das eingegebene Passwort hat per " & Datum & " seine Gültigkeit verloren!" & vbNewLine & "Bitte wenden Sie sich an einen Administrator!", MsgBoxStyle.Critical, "Fehler")
@@ -445,6 +446,7 @@ Public Class frmWechsel
         dbz.ShowDialog()
         If Not dbz.Ergebnis.Equals("Erfolg") Then
             MsgBox(dbz.Ergebnis, MsgBoxStyle.Information, "Ergebnis der DB-Reparatur")
+            dbz.Dispose()
         Else
             If dbz IsNot Nothing Then dbz.Dispose()
             Me.Activate()
