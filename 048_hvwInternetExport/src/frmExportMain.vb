@@ -211,6 +211,7 @@ Public Class frmExportMain
         If inDruckVerarbeitung Then
             Exit Sub
         End If
+        Dim com As New Odbc.OdbcConnection
         Try
             inDruckVerarbeitung = True
             lblProgress.Text = "Beginne Verarbeitung..."
@@ -237,7 +238,6 @@ Public Class frmExportMain
                 Exit Sub
             End If
 
-            Dim com As New Odbc.OdbcConnection
             com = New Odbc.OdbcConnection(ConnString)
             Try
                 com.Open()
@@ -246,6 +246,7 @@ Public Class frmExportMain
                 MsgBox("Fehler bei der Verbindung zum Datenbank-Server:" & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Fehler")
                 lblProgress.Text = "Fehler bei der Verbindung zum Datenbank-Server..."
                 Application.DoEvents()
+                Exit Sub
             End Try
 
             lblProgress.Text = "Vorlöschen von Benutzerdaten..."
@@ -681,6 +682,7 @@ Public Class frmExportMain
             lblProgress.Text = "Fehler während Verarbeitung..."
             Application.DoEvents()
         Finally
+            com.Dispose()
             inDruckVerarbeitung = False
         End Try
     End Sub
