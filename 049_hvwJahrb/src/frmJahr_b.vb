@@ -119,8 +119,8 @@ Public Class frmJahrÜb
         Dim KontenVorlöschen As Boolean = SindKontenVorzuLöschen()
 
         If KontenVorlöschen Then
-            LöscheKontenVor(NeuesBuJahr)
             If WurdenAlleKontenEntfernt() = False Then Return False
+            LöscheKontenVor(NeuesBuJahr)
         End If
         ' Both posting tables for the new year are created before any account is copied. The
         ' second call produces the SubObjKanzleiBuchungen table.
@@ -367,7 +367,7 @@ Public Class frmJahrÜb
             If Not IsDBNull(.Item("KontoVstKuerz")) Then
                 newRow("KontoVstKuerz") = .Item("KontoVstKuerz")
             Else
-                .Item("KontoVstKuerz") = 0
+                newRow("KontoVstKuerz") = 0
             End If
         End With
         KkNeuData.Rows.Add(newRow)
