@@ -109,9 +109,10 @@ Public Class BnKontenDruck : Inherits KontenDruckVorlage
                     druckIndex += 1
                 End If
             Next
-            _druckVorschau.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            If _druckVorschau IsNot Nothing Then _druckVorschau.Dispose()
         End Try
     End Sub
 
@@ -277,7 +278,7 @@ Public Class BnKontenDruck : Inherits KontenDruckVorlage
         AddDruckVoZwischenRow(bnKontenSatz, "EURO-Stand per 1.1.2002", 1)
 
         ' The third row is written only when the account has Schilling detail rows.
-        If _llVoTabelleATS.Rows.Count = 0 Then Exit Sub
+        If _llVoTabelleATS.Select("DruckIndex = '" & bnKontenSatz.DruckIndex.ToString & "'").Length = 0 Then Exit Sub
 
         AddDruckVoZwischenRow(bnKontenSatz, "Saldovotrag ATS", 1)
     End Sub
