@@ -210,13 +210,13 @@ Partial Public Class frmBnKonten
                         If (Me.chkMahnVorlaufTxt.Checked) Then
                             newRow.Item("UntererTeil") += vbCrLf & Me.objTexteMahnFix.DruckText(objNr, Art = AufrufArt.SubBestandnehmer)
                         Else
-                            newRow.Item("ObjektText") = ""
+                            newRow.Item("UntererTeil") = ""
                         End If
                         ' Mahntext in den oberen Teil übernehmen
                         If (Me.chkMahnNachlaufTxt.Checked) Then
                             newRow.Item("ObjektText") = mahnText
                         Else
-                            newRow.Item("UntererTeil") = ""
+                            newRow.Item("ObjektText") = ""
                         End If
                     Else
                         ' Aufteilung des Auszugstext in oberen Teil (ObjektText) und unteren Teil (UntererTeil)
@@ -274,10 +274,9 @@ Partial Public Class frmBnKonten
                         End If
 
                         Dim mahnText As String
-                        ' Here only level 1 gets the stage-1 text; level 0 falls to Case Else and
-                        ' gets the stage-3 text.
+                        ' Levels 0 and 1 share the stage-1 text, as for main tenants.
                         Select Case mah
-                            Case 1
+                            Case 0, 1
                                 mahnText = Me.objTexteMahnSt1.DruckText(objNr, Art = AufrufArt.SubBestandnehmer)
                             Case 2
                                 mahnText = Me.objTexteMahnSt2.DruckText(objNr, Art = AufrufArt.SubBestandnehmer)
@@ -295,13 +294,13 @@ Partial Public Class frmBnKonten
                         If (Me.chkMahnVorlaufTxt.Checked) Then
                             newRow.Item("UntererTeil") += vbCrLf & Me.objTexteMahnFix.DruckText(objNr, Art = AufrufArt.SubBestandnehmer)
                         Else
-                            newRow.Item("ObjektText") = ""
+                            newRow.Item("UntererTeil") = ""
                         End If
                         ' Mahntext in den oberen Teil übernehmen
                         If (Me.chkMahnNachlaufTxt.Checked) Then
                             newRow.Item("ObjektText") = mahnText
                         Else
-                            newRow.Item("UntererTeil") = ""
+                            newRow.Item("ObjektText") = ""
                         End If
                     Else
                         ' Aufteilung des Auszugstext in oberen Teil (ObjektText) und unteren Teil (UntererTeil)
@@ -326,7 +325,7 @@ Partial Public Class frmBnKonten
                 ' use the start date read before the loop.
                 If (Me.chkAbNullsaldo.Checked) Then
                     dDatumAb = CType(inpDatumAb.Text, DateTime)
-                    dDatumAb = getNullsaldoDatum(objNr, beNr, bnNr)
+                    dDatumAb = getNullsaldoDatum(objNr, beNr, If(Art = AufrufArt.Bestandnehmer, bnNr, subVs))
                 End If
 
                 ' Buchungen durchlaufen
@@ -416,9 +415,8 @@ Partial Public Class frmBnKonten
                                 voRow.Item("Saldo") = Format(curSaldo, "##0.00")
                                 voRow.Item("ATSKZ") = 1
 
-                                ' Rows.Count covers the ATS rows of every account processed so
-                                ' far, not only rows with this druckIndex.
-                                If (Me.ÜbergabeVoTabelleATS.Rows.Count <> 0) Then
+                                ' Only ATS rows with this druckIndex count here.
+                                If (Me.ÜbergabeVoTabelleATS.Select("DruckIndex = " & druckIndex).Length <> 0) Then
                                     ÜbergabeVoTabelle.Rows.Add(voRow)
                                 End If
                             End If
@@ -549,7 +547,7 @@ Partial Public Class frmBnKonten
                             ' When every booking lies before the start date, no carry-forward row
                             ' has been written yet, so one is written after the last booking. If
                             ' BbData is empty this step never runs. The sub-tenant loop below has
-                            ' no such step. IndexOf scans the rows, so this check costs time
+                            ' the same step. IndexOf scans the rows, so this check costs time
                             ' proportional to the row count for each booking.
                             If (BbData.Rows.IndexOf(bbRow) = BbData.Rows.Count - 1) Then
                                 If (blSaldoZeile) Then
@@ -624,7 +622,7 @@ Partial Public Class frmBnKonten
                                 voRow.Item("Saldo") = Format(curSaldo, "##0.00")
                                 voRow.Item("ATSKZ") = 1
 
-                                If (Me.ÜbergabeVoTabelleATS.Rows.Count <> 0) Then
+                                If (Me.ÜbergabeVoTabelleATS.Select("DruckIndex = " & druckIndex).Length <> 0) Then
                                     ÜbergabeVoTabelle.Rows.Add(voRow)
                                 End If
                             End If
@@ -730,6 +728,12 @@ Partial Public Class frmBnKonten
                                     ÜbergabeVoTabelle.Rows.Add(voRow)
                                 End If
                             End If
+                            If (SubBbData.Rows.IndexOf(bbRow) = SubBbData.Rows.Count - 1) Then
+                                If (blSaldoZeile) Then
+                                    SchreibeSaldoVortragsZeile(curSaldoGesamt, curATSAbSummeVo, curATSAbSummeZa, druckIndex, curSaldo, curSumVo, curSumZa)
+                                    blSaldoZeile = False
+                                End If
+                            End If
                         End With
                     Next
                 End If
@@ -762,7 +766,7 @@ Partial Public Class frmBnKonten
                 newRow.Item("Zahlungsref") = ""
                 newRow.Item("QrBildPfad") = ""
                 If (Me.chkIbanDrucken.Checked And Me.chkAlsMahnung.Checked) Then
-                    newRow.Item("Zahlungsref") = Me.CreateZahlungsreferenz(funktionen.FormatierteObjNr(objNr), Format(beNr, "0000"), Format(bnNr, "00"))
+                    newRow.Item("Zahlungsref") = Me.CreateZahlungsreferenz(funktionen.FormatierteObjNr(objNr), Format(beNr, "0000"), Format(If(Art = AufrufArt.Bestandnehmer, bnNr, subVs), "00"))
                     Dim zahlungsref As String = ""
                     Try
                         zahlungsref = newRow.Item("Zahlungsref").ToString()
@@ -777,10 +781,9 @@ Partial Public Class frmBnKonten
                     End Try
                     Dim mahnsaldo As Decimal = 0
                     Try
-                        ' voRow is the most recently built posting row, and its Saldo text is the
-                        ' running balance after it. If the text cannot be converted, mahnsaldo
-                        ' stays 0 and no QR code is made.
-                        mahnsaldo = CDec(voRow.Item("Saldo"))
+                        ' curSaldo is this account's final balance, rounded to cents as it is
+                        ' printed.
+                        mahnsaldo = Math.Round(curSaldo, 2, MidpointRounding.AwayFromZero)
                     Catch ex As Exception
 
                     End Try
@@ -858,11 +861,12 @@ Partial Public Class frmBnKonten
                 druckIndex += 1
                 Application.DoEvents()
             Next
-            hvwPrinter.Dispose()
         Catch ex As Exception
             ' The location text identifies this method in the standard error report.
             err.ProgrammName = "frmBnKonten, in TabelleFüllen"
             err.VbStandardFehler(ex)
+        Finally
+            If Not (hvwPrinter Is Nothing) Then hvwPrinter.Dispose()
         End Try
     End Sub
 
