@@ -12,8 +12,8 @@ Partial Public Class frmBnKonten
                                             ByVal summeVorjahreH As Decimal,
                                             ByVal druckIndex As Integer,
                                             ByVal monatsSaldo As Decimal,
-                                            ByVal summeVorschrAktuellesJahr As Decimal,
-                                           ByVal summeZahlungAktuellesJahr As Decimal)
+                                            ByRef summeVorschrAktuellesJahr As Decimal,
+                                           ByRef summeZahlungAktuellesJahr As Decimal)
         Try
 
             ' The carried-forward row is written only when at least one of the three prior-year
