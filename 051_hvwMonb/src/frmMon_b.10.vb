@@ -314,7 +314,7 @@ Partial Public Class frmMonÜb
                 ' The last value has no trailing comma, so this column must stay last.
                 retStr = retStr + "0" 'SubBbUeberleitungKZ
             Else
-                retStr = retStr + newRow("SubBbUeberleitungKZ") 'SubBbUeberleitungKZ
+                retStr = retStr + newRow("SubBbUeberleitungKZ").ToString 'SubBbUeberleitungKZ
             End If
 
             Return retStr
