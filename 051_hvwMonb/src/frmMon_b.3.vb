@@ -160,7 +160,7 @@ Partial Public Class frmMonÜb
                             BnSammelkontoSub = funktionen.getAdrSubBnSammelkontonr(ObjNrAdrNrInhalt, Info)
 
                             ' The message does not stop the collective-account posting below.
-                            If Trim(BnSammelKonto).Length = 0 Then
+                            If Trim(BnSammelkontoSub).Length = 0 Then
                                 MsgBox("KANN NICHT OHNE SAMMELKONTO VERBUCHT WERDEN ")
                             End If
 
