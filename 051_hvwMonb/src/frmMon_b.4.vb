@@ -29,7 +29,7 @@ Partial Public Class frmMonÜb
                 Else
                     BnMwstProz = .Item("BnMwstProzent")
                 End If
-                Pr_MwstProz = Format(.Item("BnMwstProzent"), "00")
+                Pr_MwstProz = Format(BnMwstProz, "00")
 
                 If EchtVerarbeitung Then
                     lblProgress.Text = "Verarbeite Objekt... " & Pr_ObjNr & " Be... " & Pr_BeNr & " Bn... " & Pr_BnNr
@@ -353,7 +353,7 @@ Partial Public Class frmMonÜb
                             With row
                                 ' The selection must match the counting above. A row booked here
                                 ' but not counted, or the reverse, makes the control sum differ.
-                                If .Item("PoVorschreibKennz") = "1" Or fremdwae Then      ' also nur die Vorschreibung absetzen
+                                If (Not IsDBNull(.Item("PoVorschreibKennz")) AndAlso .Item("PoVorschreibKennz") = "1") Or fremdwae Then      ' also nur die Vorschreibung absetzen
                                     Dim Betrag As Decimal = 0
                                     If Not IsDBNull(.Item("VoPoBetrag")) Then
                                         Betrag = .Item("VoPoBetrag")
