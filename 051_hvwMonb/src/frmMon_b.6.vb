@@ -180,12 +180,11 @@ Partial Public Class frmMonÜb
                     Dim PoleerTarget As New PostenBetrag With {.PoNtto = PoNttoBetrag, .PoMwst = PoMwstBetrag, .PoBtto = PoBttoBetrag}
                     ' Object sums are only collected in the check run, so the real run does not
                     ' add them a second time.
-                    If Not EchtVerarbeitung Then AktualisiereObjSumme(CInt(Pr_ObjNr), CInt(.Item("ObjPoPlazierungNr")), CInt(MwstProze),
+                    If Not EchtVerarbeitung And Not Leerstehung Then AktualisiereObjSumme(CInt(Pr_ObjNr), CInt(.Item("ObjPoPlazierungNr")), CInt(MwstProze),
                                                                       PoleerTarget, SubBnSammelkonto_AdrNr)
-                    ' A vacant unit leaves the method at its first nonzero row. It gets no credit
-                    ' adjustment and no bookings, and its object sums are updated only for that
-                    ' one row.
-                    If Leerstehung Then Exit Sub
+                    ' Rows of a vacant unit go to the vacancy sums below instead of the object
+                    ' sums. The unit leaves the method after the loop, so it gets no credit
+                    ' adjustment and no bookings.
 
                     If Leerstehung Then
                         PoNttoBetrag = 0
@@ -194,6 +193,7 @@ Partial Public Class frmMonÜb
                         PoleerTarget = New PostenBetrag With {.PoNtto_Leerst = PoNttoBetrag, .PoMwst_Leerst = PoMwstBetrag, .PoBtto_Leerst = PoBttoBetrag}
                         If Not EchtVerarbeitung Then AktualisiereObjSumme(SubBnSammelkonto_AdrNr, CInt(.Item("ObjPoPlazierungNr")), CInt(MwstProze),
                                                                           PoleerTarget, -1)
+                        Continue For
                     End If
 
                     Dim SubVoSollbetrag As Decimal
@@ -243,6 +243,7 @@ Partial Public Class frmMonÜb
                     Application.DoEvents()
                 End With
             Next
+            If Leerstehung Then Exit Sub
 #End Region
 
             ' Set for every processed unit, before the real-run branch.
@@ -296,7 +297,7 @@ Partial Public Class frmMonÜb
                         With BeSubBnVorschrRow
                             ' Same condition as the foreign-currency sum above, so every row
                             ' counted there is booked here.
-                            If .Item("PoVorschreibKennz") = "1" Or fremdwae Then
+                            If (Not IsDBNull(.Item("PoVorschreibKennz")) AndAlso .Item("PoVorschreibKennz") = "1") Or fremdwae Then
                                 '--- für alle Vorschreibungskonti
                                 Dim PoBetrag_Fremdw As Decimal
                                 If Not IsDBNull(.Item("SubVoPoBetrag")) Then
