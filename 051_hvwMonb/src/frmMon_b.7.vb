@@ -169,8 +169,10 @@ Partial Public Class frmMonÜb
 
         Catch ex As Exception
 
-            ' Returns Nothing both when no rows are found and on any error. Errors are not
-            ' reported, so callers must handle Nothing.
+            ' Returns Nothing both when no rows are found and on any error. Errors are
+            ' reported, and callers must handle Nothing.
+            err.ProgrammName = "frmMonÜb, in ErstelleBnAdrSubBnEdvNummern"
+            err.VbStandardFehler(ex)
             Return Nothing
 
         End Try
@@ -184,12 +186,11 @@ Partial Public Class frmMonÜb
                                                                            " WHERE HEHObjNr = " & objNr &
                                                                            " AND HEHBkAbDatum <= DATEVALUE('01." & lblAktuellMonStat.Text & "') " &
                                                                            " ORDER BY HEHObjNr, HEHBkAbDatum DESC")
-            ' An object without operating-cost rows leaves the sub here, so its heating fee is not
-            ' processed either.
-            If honorarDaten.Rows.Count = 0 Then Exit Sub
+            ' An object without operating-cost rows skips this section, and its heating fee is
+            ' still processed below.
             ' Row 0 is the newest fee row starting on or before the first of the displayed month.
             ' It is only used if it also starts on or before AuswMonStatus.
-            If honorarDaten.Rows(0).Item("HEHBkAbDatum") <= AuswMonStatus Then
+            If honorarDaten.Rows.Count > 0 AndAlso honorarDaten.Rows(0).Item("HEHBkAbDatum") <= AuswMonStatus Then
 
                 Dim honorarBetrag = 0.0000@
                 If honorarDaten.Rows(0).Item("HEHBkHonorarArt") > 0 Then
@@ -215,7 +216,7 @@ Partial Public Class frmMonÜb
                                                            " WHERE HEHObjNr = " & objNr &
                                                            " AND HEHHEAbDatum <= DATEVALUE('01." & lblAktuellMonStat.Text & "') " &
                                                            " ORDER BY HEHObjNr, HEHHEAbDatum DESC")
-            If honorarDaten.Rows(0).Item("HEHHEAbDatum") <= AuswMonStatus Then
+            If honorarDaten.Rows.Count > 0 AndAlso honorarDaten.Rows(0).Item("HEHHEAbDatum") <= AuswMonStatus Then
                 Dim honorarBetrag = 0.0000@
                 If honorarDaten.Rows(0).Item("HEHHeHonorarArt") > 0 Then
                     honorarBetrag = HonorarHeBerechnungNachdrucke(honorarDaten.Rows(0))
