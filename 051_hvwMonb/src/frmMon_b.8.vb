@@ -219,6 +219,7 @@ Partial Public Class frmMonÜb
         Dim paramAktBuchNrInt As Integer
         Dim paramRollAbDate As Date
         Dim paramRollBisDatum As Date
+        Dim gruppeHatDaten As Boolean = False
         Try
             paramAktBuchNrInt = 0
             Dim vorschrTbl As DataTable
@@ -237,6 +238,7 @@ Partial Public Class frmMonÜb
                 ' from its last non-zero row. The first row never triggers this, because
                 ' paramAktBuchNrInt was seeded with its VoPoNr.
                 If paramAktBuchNrInt <> CInt(vorschrTbl.Rows(nrDs).Item("VoPoNr")) Then
+                    If gruppeHatDaten Then
                     With dbMandant
                         .ChangeDaten(
                                 "UPDATE ObjEntgPoDaten " &
@@ -248,8 +250,10 @@ Partial Public Class frmMonÜb
                                 Nothing
                                 )
                     End With
+                    End If
                     Application.DoEvents()
                     paramAktBuchNrInt = vorschrTbl.Rows(nrDs).Item("VoPoNr")
+                    gruppeHatDaten = False
                 End If
                 ' DateDiff counts month boundaries, so the +1 makes the range inclusive. For
                 ' example, rolling January to March gives 3 months, and a VoPoBetrag of 300 turns
@@ -260,6 +264,7 @@ Partial Public Class frmMonÜb
                 If monatsAnteil = 0 Then Continue For
                 paramRollAbDate = vorschrTbl.Rows(nrDs).Item("VoPoRollungAb")
                 paramRollBisDatum = vorschrTbl.Rows(nrDs).Item("VoPoRollungBis")
+                gruppeHatDaten = True
                 With dbMandant
                     .ChangeDaten(
                             "UPDATE Vorschreibungen " &
@@ -280,6 +285,7 @@ Partial Public Class frmMonÜb
             Next
             ' This flushes the last VoPoNr group, which the loop never closes itself.
             Application.DoEvents()
+            If gruppeHatDaten Then
             dbMandant.ChangeDaten(
                     "UPDATE ObjEntgPoDaten " &
                     "SET ObjPoAbDatum = " & FormatDatumForQueryString(paramRollAbDate) &
@@ -289,6 +295,7 @@ Partial Public Class frmMonÜb
                     " AND ObjPoAbDatum = DATEVALUE('" & AuswMonStatus & "')",
                     Nothing
                     )
+            End If
             Application.DoEvents()
         Catch ex As Exception
             err.ProgrammName = "fromMonÜb, in MrgHonErrechnen"
