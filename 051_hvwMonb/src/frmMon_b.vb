@@ -281,7 +281,7 @@ Partial Public Class frmMonÜb
                         BnSammelkontoSub = ""
                         BnSammelkontoSub = funktionen.getAdrSubBnSammelkontonr(subnr, Info)
 
-                        If Trim(BnSammelKonto).Length = 0 Then
+                        If Trim(BnSammelkontoSub).Length = 0 Then
                             MsgBox("KANN NICHT OHNE SAMMELKONTO VERBUCHT WERDEN ")
                             Return False
                         End If
@@ -338,16 +338,13 @@ Dublette:
 
             If shCheckTable.Rows.Count > 0 Then
 
-                ' The rows are read by position: row 0 is taken as the 'H' total and row 1 as
-                ' the 'S' total, which relies on the grouped result listing H before S. A null
+                ' Each row is assigned by its BuSH value to the 'H' or the 'S' total. A null
                 ' sum stays 0.
-                If Not shCheckTable.Rows(0).IsNull(1) Then
-                    SummeHAb5364 = shCheckTable.Rows(0).Item(1)
-                End If
-
-                If Not shCheckTable.Rows(1).IsNull(1) Then
-                    SummeSAb5364 = shCheckTable.Rows(1).Item(1)
-                End If
+                For Each shRow As DataRow In shCheckTable.Rows
+                    If shRow.IsNull(1) Then Continue For
+                    If UCase(CStr(shRow.Item(0))) = "H" Then SummeHAb5364 = shRow.Item(1)
+                    If UCase(CStr(shRow.Item(0))) = "S" Then SummeSAb5364 = shRow.Item(1)
+                Next
 
             End If
 
@@ -398,6 +395,7 @@ Dublette:
                 Return ShCheckTable
 
             Catch ex As Exception
+                dbMandant.isShCheck = False
                 Dim msgtxt As String = ex.Message
                 ' A missing year table is recognised by the German message text of the Jet
                 ' engine, so this branch depends on the language of the database engine.
