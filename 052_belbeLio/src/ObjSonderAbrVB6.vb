@@ -21,6 +21,7 @@ Public Class ObjSonderAbrVB6
     Dim ObjNr As Integer
     Dim HzNachvJahresPosten As Integer
     Dim HzJahresSchlPosition As Integer
+    Dim datumAbbruch As Boolean
 #End Region 'lokale Variablen
 
 #Region "init -> Form_Load, cmbSOPosten_Validate, cmbSOPosten_LostFocus"
@@ -109,6 +110,7 @@ Public Class ObjSonderAbrVB6
             MsgBox("Alle Daten in die Vorschreibung übernommen", MsgBoxStyle.Information, "Erfolg")
 
         Catch ex As Exception
+            MsgBox("Während der Verarbeitung ist ein Fehler aufgetreten: " & ex.Message, MsgBoxStyle.Exclamation, "Fehler")
         End Try
 
     End Sub
@@ -159,6 +161,7 @@ Public Class ObjSonderAbrVB6
                 Next tmpRow
             End Using
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Fehler")
         End Try
     End Sub
 
@@ -194,6 +197,7 @@ Public Class ObjSonderAbrVB6
     Private Sub VOPostenSummeHolen()
         ' Datumcheck moves HAuswPeriodeBis to the last day of its month.
         Datumcheck()
+        If datumAbbruch Then Exit Sub
         ' AkoSumme accumulates across all schedule rows, so it starts from zero on every run.
         AkoSumme = 0
         SOKalkWorktabVorloeschen()
@@ -229,9 +233,10 @@ Public Class ObjSonderAbrVB6
                 End If
 
                 If tmpRow("VoPoBisDatum") < HAuswPeriodeVon Then
-                    dat2 = HAuswPeriodeVon
+                    GoTo SchnellWeiter
                 Else
                     dat2 = tmpRow("VoPoBisDatum")
+                    If dat2 > HAuswPeriodeBis Then dat2 = HAuswPeriodeBis
                 End If
 
                 ' DateDiff with "m" counts month boundaries crossed, so +1 makes both months
@@ -250,18 +255,19 @@ Public Class ObjSonderAbrVB6
                         .Item("WrkSOObjNr") = ObjNr
                         .Item("WrkSOBeNr") = tmpRow("VoPoBeNr")
                         .Item("WrkSOSchl") = 0
-                        .Item("WrkSOAkonto") = 0
+                        .Item("WrkSOAkonto") = tmpRow("VoPoBetrag") * anzmonate
                         .Item("WrkSOVorBetr") = 0
                         .Item("WrkSOAnteilBetr") = 0
                     End With
                     WrkSOKalk.Rows.Add(nRow)
+                    AkoSumme += tmpRow("VoPoBetrag") * anzmonate
                 Else
                     ' Example: 50 per month over 3 months adds 150 to the unit's advances.
                     rows(0).Item("WrkSOAkonto") += tmpRow("VoPoBetrag") * anzmonate
                     AkoSumme += tmpRow("VoPoBetrag") * anzmonate
                     If Not SORechnungsbetrag = 0 Then
                         ' Share = invoice / key sum * unit key, e.g. 1200 / 400 * 100 = 300.
-                        rows(0).Item("WrkSOAnteilBetr") += (SORechnungsbetrag / ObjPoSchlSumme) * rows(0).Item("WrkSOSchl")
+                        rows(0).Item("WrkSOAnteilBetr") = (SORechnungsbetrag / ObjPoSchlSumme) * rows(0).Item("WrkSOSchl")
                     End If
                 End If
 SchnellWeiter:
@@ -388,9 +394,11 @@ SchnellWeiter:
     End Sub
 
     Private Sub Datumcheck()
+        datumAbbruch = False
         ' In this case HAuswPeriodeBis is not moved to month end.
         If HAuswPeriodeBis < HAuswPeriodeVon Then
             MsgBox("""Bis-MM.JJ:"" darf nicht kleiner ""Von-MM.JJ:"" sein.", MsgBoxStyle.Exclamation, "Abbruch")
+            datumAbbruch = True
             Exit Sub
         End If
         If HAuswPeriodeBis > ObjMonStatus Then
@@ -401,6 +409,7 @@ SchnellWeiter:
                       & "Abbrechen ... ""JA"" klicken" & vbCrLf _
                       & "Nicht Abbrechen ... ""NEIN"" klicken", _
                     MsgBoxStyle.YesNo + MsgBoxStyle.Information, "Hinweis") = MsgBoxResult.Yes Then
+                datumAbbruch = True
                 Exit Sub
             End If
         End If
