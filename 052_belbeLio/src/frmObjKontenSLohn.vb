@@ -129,7 +129,10 @@ Public Class frmObjKontenSLohn
         frmAuswahlHilfe = New frmKonten(Info.Buchungsjahr)
         frmAuswahlHilfe.init(Info, True, 1, 0)
         frmAuswahlHilfe.ShowDialog()
-        If frmAuswahlHilfe.ausgewählteNummer = "" Then Return
+        If frmAuswahlHilfe.ausgewählteNummer = "" Then
+            frmAuswahlHilfe.Dispose()
+            Return
+        End If
         If aktuellesInputfeld IsNot Nothing Then
             ' Setting Text raises TextChanged, so the account name label refreshes at once.
             aktuellesInputfeld.Text = frmAuswahlHilfe.ausgewählteNummer
