@@ -24,7 +24,7 @@ Public Class frmObjNeu
 
     Private Sub frmObjNeu_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
         inpObjNr.MaxWert = GlobaleProperties.HvwProperties.hvwProperties.MaxObjNrLength
-        If GültigAb = CDate("30.12.1899") Then
+        If GültigAb = CDate("30.12.1899") OrElse GültigAb = Date.MinValue Then
             inpGültigAb.Text = Format(Now, "MM.yyyy")
         Else : inpGültigAb.Text = Format(GültigAb, "MM.yyyy")
         End If
