@@ -100,6 +100,7 @@ Public Class frmObjSchlüsselListe
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         'Sub bei Bestätigung mit OK. Setzt Rückgabepropertie ausgewählteNummer
         ' aktuelle Zeile ermitteln und selectieren
+        If grdObjSchlDaten.CurrentRow Is Nothing Then Exit Sub
         Dim rowidx As Integer = CInt(grdObjSchlDaten.CurrentRow.Index)
         grdObjSchlDaten.Rows(rowidx).Selected = True
 
