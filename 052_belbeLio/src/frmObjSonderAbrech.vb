@@ -99,7 +99,7 @@ Public Class frmObjSonderAbrech
             End Using
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden der Posten: " & ex.Message, MsgBoxStyle.Exclamation, "Fehler")
         End Try
 
     End Sub
@@ -137,18 +137,18 @@ Public Class frmObjSonderAbrech
         cmdInVoÜbernehmen.Enabled = False
         cmdKalkulieren.Enabled = False
 
+        If IsNumeric(inpSORechnungsbetrag.Text) Then
+            SORechnungsbetrag = CDec(inpSORechnungsbetrag.Text)
+        Else
+            SORechnungsbetrag = 0.0
+        End If
+
         If cmbSOPosten.SelectedIndex >= 0 Then
             AkontoPosten = Mid(cmbSOPosten.Text, 1, InStrRev(cmbSOPosten.Text, " / ") - 1)
             VOPostenSummeHolen()
         End If
 
         lblRechnungsbetrag.Text = inpSORechnungsbetrag.Text
-
-        If IsNumeric(inpSORechnungsbetrag.Text) Then
-            SORechnungsbetrag = CDec(inpSORechnungsbetrag.Text)
-        Else
-            SORechnungsbetrag = 0.0
-        End If
 
         If cmbSOPosten.SelectedIndex >= 0 And IsNumeric(inpSORechnungsbetrag.Text) Then
             If CDec(inpSORechnungsbetrag.Text) <> 0 Then
@@ -273,11 +273,12 @@ Public Class frmObjSonderAbrech
                             !WrkSOObjNr = ObjNr
                             !WrkSOBeNr = z("VoPoBeNr")
                             !WrkSOSchl = 0
-                            !WrkSOAkonto = 0
+                            !WrkSOAkonto = z("VoPoBetrag") * moDiff
                             !WrkSOVorBetr = 0
                             !WrkSOAnteilBetr = 0
                         End With
                         WrkSOKalk.Rows.Add(newRow)
+                        AkoSumme += z("VoPoBetrag") * moDiff
                     Else
                         brow(0)!WrkSOAkonto += z("VoPoBetrag") * moDiff
                         AkoSumme += z("VoPoBetrag") * moDiff
@@ -387,7 +388,7 @@ Public Class frmObjSonderAbrech
             MsgBox("Alle Daten in die Vorschreibung übernommen", MsgBoxStyle.Information, "Erfolg")
 
         Catch ex As Exception
-
+            MsgBox("Fehler bei der Übernahme in die Vorschreibung: " & ex.Message, MsgBoxStyle.Exclamation, "Fehler")
         End Try
 
     End Sub
@@ -407,7 +408,12 @@ Public Class frmObjSonderAbrech
             inpAuswPeriodeVon.Focus()
             Return False
         End If
-        If inpAuswPeriodeBis.Text = Nothing Or inpAuswPeriodeBis.Text = 0 Then
+        If Not IsDate(inpAuswPeriodeVon.Text) Then
+            MsgBox("""Von-MM.JJ:"" ist kein gültiger Datumswert", MsgBoxStyle.Exclamation, "")
+            inpAuswPeriodeVon.Focus()
+            Return False
+        End If
+        If inpAuswPeriodeBis.Text = Nothing Or inpAuswPeriodeBis.Text = "0" Then
             MsgBox("""Bis-MM.JJ:"" hat unzulässige Periode Null", MsgBoxStyle.Exclamation, "Auswahl Periode Bis-Datum")
             inpAuswPeriodeBis.Focus()
             Return False
@@ -501,7 +507,7 @@ Public Class frmObjSonderAbrech
             End Using
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden der Schlüsselsumme: " & ex.Message, MsgBoxStyle.Exclamation, "Fehler")
         End Try
 
     End Sub
