@@ -532,9 +532,9 @@ Partial Public Class frmObjStamm
                 Return "01.01.1900"
             Else
 
-                ' Reached only with an item start at or before the cutoff, so that date is
-                ' returned unchanged.
-                Return minAbdatum.ToShortDateString
+                ' Reached only with an item start at or before the cutoff, so the object's own
+                ' start date is returned.
+                Return CDate(OoData.Rows(DataPosition)("ObjGueltigAbDatum")).ToShortDateString
             End If
 
         Catch er As Exception
