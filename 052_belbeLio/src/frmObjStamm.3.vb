@@ -379,7 +379,9 @@ Partial Public Class frmObjStamm
             viewJobMonate.Sort = "ObjschlPos"
             Dim index As Integer
             index = viewJobMonate.Find(CInt(grdObjSchlDaten.Item(colVonSchl.Index, rowIndex).Value))
-            Faktor = ObjSchlData.Rows(index)("SchlSummeBerechnet")
+            If index >= 0 Then
+                Faktor = viewJobMonate(index)("SchlSummeBerechnet")
+            End If
             Dim Betrag As Double = 0.0
             Dim Anteil As Double = 0.0
 
