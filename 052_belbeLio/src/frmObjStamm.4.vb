@@ -334,6 +334,10 @@ Partial Public Class frmObjStamm
                 End If
             Next
 
+            ' A stop before any key was calculated keeps the grid with its entries; the Finally
+            ' block still runs and keeps recalculation mode open.
+            If bStopSlNeuKalk AndAlso udData.Rows.Count = 0 AndAlso Not aeKalk Then Exit Sub
+
             ' Keys that are no longer needed are saved here once after the loop.
             If aeKalk Then SchlüsselDatenSpeichern()
 
@@ -386,7 +390,7 @@ Partial Public Class frmObjStamm
             End If
 
 
-            EditGridAnsichtSchl(False)
+            EditGridAnsichtSchl(bStopSlNeuKalk)
             ' Any change reloads with True, otherwise a plain reload is done.
             If udData.Rows.Count > 0 Or aeKalk Then
                 ObjSchlDatenSelect(True)
