@@ -258,6 +258,8 @@ Partial Public Class frmObjStamm
 			frmAuswahlHilfeObj.init(Info, True, 0, 0)
 			frmAuswahlHilfeObj.ShowDialog()
 			Dim intAuswahlObjNr As Integer = frmAuswahlHilfeObj.ausgewählteNummer
+			frmAuswahlHilfeObj.Dispose()
+			frmAuswahlHilfeObj = Nothing
 			
 			If intAuswahlObjNr > 0 Then
 				' Wenn das gleiche Objekt ausgewählt wurde, abbrechen:
@@ -323,6 +325,7 @@ Partial Public Class frmObjStamm
 			
 			If OkData.Rows.Count = 0 Then
 				grdBkKonten.DataSource = objGridTable
+				bInGridAufbau = False
 				Return
 			End If
 			
@@ -434,11 +437,11 @@ Partial Public Class frmObjStamm
 			
 			
 			Dim intNummer As Integer
-			' TryParse rejects empty text and numbers beyond the Integer range, and the edit is
-			' then cancelled.
+			' TryParse rejects empty text and numbers beyond the Integer range, and the cell then
+			' gets its stored number back.
 			If Not Integer.TryParse(KtoNummer, intNummer) Then
 				Info.NotifyService.ShowBalloonTip(5000, "Eingabefehler", "Kontonummern können ausschließlich Zahlen beinhalten.", ToolTipIcon.Error)
-				grdBkKonten.CancelEdit()
+				Call BkKontoZelleZurücksetzen(e.RowIndex, e.ColumnIndex)
 				Exit Sub
 			End If
 			
@@ -460,12 +463,22 @@ Partial Public Class frmObjStamm
 					strSoll = """" & "KontoS" & """" & "-"
 				End If
 				MsgBox(strSoll & "Konto-Nr.: " & KtoNummer & vbCrLf & " Die eingegebene Kontnummer in Zeile " & (e.RowIndex + 1).ToString & " ist nicht im Kontenstamm " & Info.Buchungsjahr & " existent", MsgBoxStyle.OKOnly Or MsgBoxStyle.Exclamation, "Ungültige Kontonummer")
-				grdBkKonten.CancelEdit()
+				Call BkKontoZelleZurücksetzen(e.RowIndex, e.ColumnIndex)
 			End If
 		Catch excw1 As Exception
 			err.ProgrammName = "frmObjStamm, in grdBkKonten_CellEndEdit"
 			err.VbStandardFehler(excw1)
 		End Try
+	End Sub
+	
+	Private Sub BkKontoZelleZurücksetzen(ByVal intZeile As Integer, ByVal intSpalte As Integer)
+		Dim strFeld As String = "OkKontoNr00s"
+		If intSpalte = 2 Then strFeld = "OkKontoNr00v"
+		If OkData.Rows(0).IsNull(strFeld) Then
+			grdBkKonten.Rows(intZeile).Cells(intSpalte).Value = ""
+		Else
+			grdBkKonten.Rows(intZeile).Cells(intSpalte).Value = Trim(OkData.Rows(0).Item(strFeld).ToString)
+		End If
 	End Sub
 	Private Sub grdBkKonten_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdBkKonten.CellEnter
 		If Info.Zugriffsrecht.ObjStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff Then Exit Sub
@@ -482,10 +495,13 @@ Partial Public Class frmObjStamm
 			
 			If TypeOf e.Control Is ComboBox Then
 				cmb = CType(e.Control, ComboBox)
+				RemoveHandler cmb.SelectedIndexChanged, AddressOf GridComboBkKonten_SelectedIndexChanged
 				AddHandler cmb.SelectedIndexChanged, AddressOf GridComboBkKonten_SelectedIndexChanged
 				
 			ElseIf (grdBkKonten.CurrentCell.ColumnIndex = 2 Or grdBkKonten.CurrentCell.ColumnIndex = 3) And TypeOf e.Control Is TextBox Then
 				aTextBox = CType(e.Control, TextBox)
+				RemoveHandler aTextBox.KeyPress, AddressOf GridTextBoxBkKonten_KeyPress
+				RemoveHandler aTextBox.KeyDown, AddressOf GridTextBoxBkKonten_KeyDown
 				AddHandler aTextBox.KeyPress, AddressOf GridTextBoxBkKonten_KeyPress
 				AddHandler aTextBox.KeyDown, AddressOf GridTextBoxBkKonten_KeyDown
 			End If
