@@ -166,6 +166,7 @@ Partial Public Class frmObjStamm
             frmAuswahlHilfeObj.ShowDialog()
 
             FromObjNr = frmAuswahlHilfeObj.ausgewählteNummer
+            frmAuswahlHilfeObj.Dispose()
 
             If FromObjNr = 0 Then Exit Sub
 
@@ -223,6 +224,7 @@ Partial Public Class frmObjStamm
             Info.ObjektNummer = CInt(SelObjNr.Text)
             frmFreieVerwendung.init(Info)
             frmFreieVerwendung.ShowDialog()
+            frmFreieVerwendung.Dispose()
             Info.ObjektNummer = 0
 
         Catch ex As Exception
@@ -239,6 +241,7 @@ Partial Public Class frmObjStamm
             frmReAnschrift = New frmReAnschrift
             frmReAnschrift.init(Info)
             frmReAnschrift.ShowDialog()
+            frmReAnschrift.Dispose()
             Info.ObjektNummer = 0
 
         Catch ex As Exception
@@ -295,17 +298,22 @@ Partial Public Class frmObjStamm
     'Bankleitzahl BLZ
     Private Sub inpObjMikoBankltz_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles inpObjMikoBankltz.Leave
 
-        Call BlzSelect()
-        ' BaBankleitz is compared as a number, so the text is put into the filter without quotes.
-        BlzView.RowFilter = "BaBankleitz = " & inpObjMikoBankltz.Text
-        If BlzView.Count = 0 Then
-            errProvider.SetError(inpObjMikoBankltz, "Bankleitzahl nicht gefunden")
-            lblBankBez.Text = ""
-            inpObjMikoBankltz.Text = "0"
-            inpObjMiBIC.Text = ""
-        Else
-            lblBankBez.Text = "= " & BlzView.Item(0).Item("BaKurzBezeich")
-        End If
+        Try
+            Call BlzSelect()
+            ' BaBankleitz is compared as a number, so the text is put into the filter without quotes.
+            BlzView.RowFilter = "BaBankleitz = " & inpObjMikoBankltz.Text
+            If BlzView.Count = 0 Then
+                errProvider.SetError(inpObjMikoBankltz, "Bankleitzahl nicht gefunden")
+                lblBankBez.Text = ""
+                inpObjMikoBankltz.Text = "0"
+                inpObjMiBIC.Text = ""
+            Else
+                lblBankBez.Text = "= " & BlzView.Item(0).Item("BaKurzBezeich")
+            End If
+        Catch ex As Exception
+            err.ProgrammName = "frmObjStamm, in inpObjMikoBankltz_Leave"
+            err.VbStandardFehler(ex)
+        End Try
     End Sub
 
     Private Sub inpObjMikoBankltz_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles inpObjMikoBankltz.TextChanged
