@@ -279,7 +279,7 @@ Partial Public Class frmObjStamm
             If grdObjSchlDaten.Columns(e.ColumnIndex).Name = Me.colKalkArtSchl.Name Then
                 Dim currentValueCBox As DataGridViewComboBoxCell, txtChangedValue As String
                 currentValueCBox = CType(grdObjSchlDaten.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewComboBoxCell)
-                txtChangedValue = grdObjSchlDaten.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+                txtChangedValue = Convert.ToString(grdObjSchlDaten.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
                 'Überprüfen ob der Shlüssel via ÜKund nicht via AEzum Übertrag gekommen ist
                 'In diesem Fall darf keine AE als Kalkulationsart erlaubt werden. Es muss eine ÜK sein.
                 If txtChangedValue.StartsWith("AE") Then
