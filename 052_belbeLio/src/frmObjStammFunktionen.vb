@@ -413,7 +413,7 @@ Partial Public Class frmObjStamm
       OoCopyCon.schließen()
       OoFreiCon.schließen()
       ObjHZLiefCon.schließen()
-      ObjHZLiefCon.schließen()
+      HZFirmenCon.schließen()
       WrkErstellen.schließen()
       ObjUpdateSchlCon.schließen()
       OoRefreshCon.schließen()
