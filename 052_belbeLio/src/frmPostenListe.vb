@@ -59,6 +59,10 @@ Public Class frmPostenListe
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         ' aktuelle Zeile ermitteln und selectieren
+        If grdBlkPos.CurrentRow Is Nothing Then
+            Me.Close()
+            Exit Sub
+        End If
         Dim rowidx As Integer = grdBlkPos.CurrentRow.Index
         ' Selecting the current row makes SelectedRows(0) the row under the cursor.
         grdBlkPos.Rows(rowidx).Selected = True
