@@ -50,6 +50,10 @@ Public Class frmSchlüsselListe
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         ' Selects the current row so SelectedRows(0) is that row; with no rows CurrentRow is
         ' Nothing.
+        If grdBlkPos.CurrentRow Is Nothing Then
+            Me.Close()
+            Return
+        End If
         Dim iIndex As Integer = grdBlkPos.CurrentRow.Index
         grdBlkPos.Rows(iIndex).Selected = True
 
