@@ -48,6 +48,8 @@ Public Class frmÜbBeginn
     Private ObjMonStatNeu As Date
 
     Private TryAgain As Boolean = False
+    Private OhneÜbernahme As Boolean = False
+    Private ÜbernahmeOk As Boolean = False
     Public Sub New()
 
         ' Dieser Aufruf ist für den Designer erforderlich.
@@ -148,7 +150,11 @@ Public Class frmÜbBeginn
         ' dialog open and is cleared for the next OK.
         If TryAgain = True Then
             TryAgain = False
-        Else
+        ElseIf OhneÜbernahme = True Then
+            OhneÜbernahme = False
+            Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Objekt wurde angelegt, es wurden keine Daten übernommen.", ToolTipIcon.Info)
+            Me.Close()
+        ElseIf ÜbernahmeOk = True Then
             Info.NotifyService.ShowBalloonTip(5000, "Erfolg", "Objekt wurde angelegt und die Daten übernommen.", ToolTipIcon.Info)
             Me.Close()
         End If
@@ -158,6 +164,7 @@ Public Class frmÜbBeginn
         Me.Close()
     End Sub
     Private Sub ÜbernimmObjektDaten()
+        ÜbernahmeOk = False
         Try
             ' Empty or non-numeric text fails TryParse. Yes returns without copying anything, and
             ' No asks for a new number.
@@ -166,7 +173,7 @@ Public Class frmÜbBeginn
                           "Bestätigen Sie diese Meldung mit JA um OHNE ein Objekt zu übernehmen zu dem Objekt-Stamm " +
                           "zurückzukehren" + vbCrLf + "Klicken Sie auf NEIN um erneut eine gültige Objektnummer " +
                           "auszuwählen.",
-                          MsgBoxStyle.Information Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then TryAgain = True
+                          MsgBoxStyle.Information Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then TryAgain = True Else OhneÜbernahme = True
                 Exit Sub
             End If
             ' This reloads OoData for the typed number, even if the lookup help already loaded
@@ -242,6 +249,7 @@ Public Class frmÜbBeginn
                 End If
             End If
 
+            ÜbernahmeOk = True
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
