@@ -108,8 +108,8 @@ Partial Public Class frmAuftrag
                     Dim rowAfChk As DataRow = .Rows(0)
                     rowAfChk("AfStornoAuftrNr") = AfAllData.Rows(AfAllDataPosition)("AfAuftrNr")
                     rowAfChk = Nothing
-                    Me.BindingContext(Me.AfAllData).EndCurrentEdit()
-                    Me.AfAllCon.update()
+                    Me.BindingContext(Me.AfChkData).EndCurrentEdit()
+                    Me.AfChkCon.update()
                 End If
             End With
             LadenAllerFelder()
