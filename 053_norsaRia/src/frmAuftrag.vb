@@ -25,6 +25,7 @@ Partial Public Class frmAuftrag
             neueARListe.ShowDialog()
             Dim AuswahlArKey As String
             AuswahlArKey = neueARListe.AuswahlArtikelCode
+            neueARListe.Dispose()
             Select Case AuswahlArKey
                 ' An empty code means the list was closed without a choice. The article fields
                 ' stay untouched and ArSelect is not run.
