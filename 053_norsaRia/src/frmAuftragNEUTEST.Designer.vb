@@ -168,7 +168,7 @@ Partial Class frmAuftragNEUTEST
         '
         'inpAbRabatt
         '
-        Me.inpAbRabatt.AnzDezimalzahlen = 0
+        Me.inpAbRabatt.AnzDezimalzahlen = 2
         Me.inpAbRabatt.BearbNummer = 0
         Me.inpAbRabatt.Fehlermeldungen = False
         Me.inpAbRabatt.FeldType = InputFeld.InputField.EFeldType.Betrag
