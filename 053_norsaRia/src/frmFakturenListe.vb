@@ -158,6 +158,9 @@ Public Class frmFakturenListe
             Dim FaktNetto As Decimal
             Dim FaktMwst As Decimal
 
+            cmdOk.Enabled = False
+            Designer.Enabled = False
+
             ' The bar maximum equals the invoice count and the designer sets Step to 1, so each
             ' processed row advances it by one.
             progBar.Maximum = AfData.Rows.Count
@@ -270,6 +273,10 @@ Public Class frmFakturenListe
         Catch ex As Exception
             err.ProgrammName = "frmFakturenListe, in TabelleFüllen"
             err.VbStandardFehler(ex)
+            ÜbergabeTabelle.Rows.Clear()
+        Finally
+            cmdOk.Enabled = True
+            Designer.Enabled = True
         End Try
     End Sub
 
