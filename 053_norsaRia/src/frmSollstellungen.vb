@@ -369,7 +369,7 @@ Public Class frmSollstellungen
             progBar.Maximum = AfData.Rows.Count
 
             ' AfVerarbeitung reassigns AfData, but For Each keeps enumerating the collection it
-            ' started with. The number of iterations therefore matches progBar.Maximum.
+            ' started with. AfVerarbeitung posts all rows in one call, so the loop ends after it.
             For Each AfRow As DataRow In AfData.Rows
                 lblProgress.Text = "Verarbeite Faktura vom " & AfRow!AfFakturenDatum
 
@@ -380,6 +380,7 @@ Public Class frmSollstellungen
                 progBar.PerformStep()
                 Application.DoEvents()
                 If VerarbAbgebrochen Then Exit For
+                Exit For
             Next
 
             If VerarbAbgebrochen = False Then
@@ -396,6 +397,7 @@ Public Class frmSollstellungen
 
             ' Restores the span used at load, so the label again counts every unposted invoice,
             ' not just those of the processed months.
+            InternExternKz = 0
             AuswVonDatum = DateValue("1.1.2000")
             AuswBisDatum = DateValue("31.12.2099")
             If VerarbVariante = 1 Then
@@ -425,8 +427,8 @@ Public Class frmSollstellungen
 
     End Sub
     ''' <summary>
-    ''' Asks for confirmation on each call. Cancel skips the posting and leaves VerarbAbgebrochen
-    ''' unchanged, so the loop in cmdOk_Click goes on.
+    ''' Asks for confirmation once per run. Cancel skips the posting and leaves VerarbAbgebrochen
+    ''' unchanged.
     ''' </summary>
     Private Sub AfVerarbeitung()
         '**************************************************************************************************************************************
@@ -521,6 +523,7 @@ Public Class frmSollstellungen
             ' There are three passes, one each for AfBuchungsArt 0, 1 and 2. Once InternExternKz
             ' is 1, AfSelectDebitoren filters on BuchartNr, and AfJournalNrUpdateDebitoren marks
             ' only that art.
+            BuchartNr = 0
             Do Until BuchartNr = 3
                 AfSelectDebitoren()         'AfData einlesen
                 If AfData.Rows.Count > 0 Then
@@ -591,7 +594,7 @@ Public Class frmSollstellungen
 
             DruckForm.init(Info)
             ' The journal printed is the one just filled, identified by BuchJournalNr.
-            Dim PrintJournal As New BuchungsJournal(BuchJournalNr, Info.Buchungsjahr)
+            Dim PrintJournal As New BuchungsJournal(BuchJournalNr, AuswahlBuchjahr)
             ÜbergabeTabelle = DruckForm.ErstelleBuchungsJournalTable(PrintJournal)
 
             'Variablen für Überschrift initialisieren
@@ -1575,7 +1578,7 @@ Public Class frmSollstellungen
             Dim JbRows() As DataRow
             With JbData
                 SQLString = "JBuArt = '" & BuRow!BuArt & "'" & _
-                            " AND datepart('yyyy', JBuDatum) = " & AuswahlBuchjahr & _
+                            " AND JBuDatum >= #1/1/" & AuswahlBuchjahr & "# AND JBuDatum < #1/1/" & (AuswahlBuchjahr + 1) & "#" & _
                             " AND JBuObjNr = " & BuRow!BuObjNr & _
                             " AND JBuKontoNr = '" & BuRow!BuKontoNr & "'"
                 JbRows = .Select(SQLString)
@@ -1749,6 +1752,7 @@ Public Class frmSollstellungen
                     ' the marker DIVKTN instead of a single account.
                     With .Rows(0)
                         !BuBetrag = !BuBetrag + (Betrag - UstBetr)
+                        !BuUstbetrag = !BuUstbetrag + UstBetr
                         !BuGegKontoNr = "DIVKTN"
                     End With        'Zeile
                     BindingContext(BuData).EndCurrentEdit()
@@ -1783,7 +1787,8 @@ Public Class frmSollstellungen
             Dim SQLString As String
             SQLString = "JBuArt = '" & BuRow!BuArt & "'" & _
                         " AND datepart('yyyy', JBuDatum) = " & AuswahlBuchjahr & " AND JBuSH = '" & DbSH & "'" & _
-                        " AND JBuObjNr = " & BuRow!BuObjNr & " AND JBuKontoNr = '" & BuRow!BuKontoNr & "'"
+                        " AND JBuObjNr = " & BuRow!BuObjNr & " AND JBuKontoNr = '" & BuRow!BuKontoNr & "'" & _
+                        " AND JBuJournalNr = " & BuRow!BuJournalNr & " AND MONTH(JBuDatum) = " & Month(BuRow!BuDatum)
             JbData = JbCon.abfrageAusführen("SELECT * FROM JournalBuchungen WHERE " & SQLString)
             With JbData
                 If .Rows.Count = 0 Then
