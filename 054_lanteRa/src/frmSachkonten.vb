@@ -402,7 +402,7 @@ Public Class frmSachkonten
             'Verarbeitungstabelle erstellen (für verteilte Objekte)
             Dim PrintDialogGeoeffnet As Boolean = funktionen.SaveToDokuVerw(Info)
             ' hvwPrinter must exist before the loop, because ExportObjektToPDF uses it; it is
-            ' disposed after the loop.
+            ' disposed when the run ends.
             InitializePrintDialog(PrintDialogGeoeffnet)
 
             Dim SaldenObjekt As New SaldenObjekt
@@ -622,10 +622,11 @@ Public Class frmSachkonten
             If Me.SaldenlistenTyp = lanteRa.SaldenlistenTyp.SaldenlistenVariante.SachkontenObjKto Then
                 Call ExportObjektToPDF(ZwISum, PrintDialogGeoeffnet)
             End If
-            hvwPrinter.Dispose()
         Catch ex As Exception
             err.ProgrammName = "frmSachkonten, in TabelleFüllen"
             err.VbStandardFehler(ex)
+        Finally
+            If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
         End Try
     End Sub
 
@@ -1325,6 +1326,7 @@ Public Class frmSachkonten
 
 
     Private Sub DruckStarten_Click(sender As Object, e As EventArgs) Handles DruckStarten.Click
+        If inDruckVerarbeitung Then Exit Sub
         Try
             Dim Info2VorlageName As String = ""
             If rdHochformat.Checked Then
@@ -1521,7 +1523,7 @@ Public Class frmSachkonten
 
             If Not IsDate("01." & inpPeriodeAb.Text) Then
                 If inpPeriodeAb.Text = "0" Then
-                    inpPeriodeAb.Text = "01.01." & Info.Buchungsjahr
+                    inpPeriodeAb.Text = "01." & Info.Buchungsjahr
                 Else
                     Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Das eingegebene Ab-Datum '" & inpPeriodeAb.Text & _
                     "' ist ungültig.", ToolTipIcon.Error)
@@ -1530,7 +1532,7 @@ Public Class frmSachkonten
             End If
             If Not IsDate("01." & inpPeriodeBis.Text) Then
                 If inpPeriodeBis.Text = "0" Then
-                    inpPeriodeBis.Text = "31.12." & Info.Buchungsjahr
+                    inpPeriodeBis.Text = "12." & Info.Buchungsjahr
                 Else
                     Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Das eingegebene Bis-Datum '" & inpPeriodeBis.Text & _
                    "' ist ungültig.", ToolTipIcon.Error)
@@ -1650,6 +1652,7 @@ Public Class frmSachkonten
 
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
