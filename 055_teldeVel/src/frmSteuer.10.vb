@@ -165,7 +165,7 @@ Partial Public Class frmSteuer
             ' Since UStSumme1 already had UstFreiGesamt subtracted, UStSumme2 equals
             ' UStSumme3UebBas.
             UStSumme2 = UStSumme1 + UstFreiGesamt
-            UStSumme4Stfrei = UstTab(70) + UstTab(71)
+            UStSumme4Stfrei = UstTab(70)
 
             UStSumme5VST = UstTab(60) + UstTab(61) + UstTab(83) + UstTab(65) + UstTab(66) + UstTab(82) + UstTab(87) + UstTab(89) + UstTab(64) - UstTab(62) + UstTab(63) + UstTab(67)
             ' The result is tax due minus input tax. A negative value is a surplus.
