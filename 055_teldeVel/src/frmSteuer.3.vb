@@ -85,7 +85,7 @@ Partial Public Class frmSteuer
      <ANBRINGEN>U1</ANBRINGEN>
      <ZR>" & Year(VoranmVonDatum) & "</ZR>
    <FASTNR>" & xmlfastnr & "</FASTNR>
-     <KUNDENINFO>" & xmlkundeninfo & "</KUNDENINFO>
+     <KUNDENINFO>" & System.Security.SecurityElement.Escape(xmlkundeninfo) & "</KUNDENINFO>
  </ALLGEMEINE_DATEN>"
 
 								Else
@@ -96,7 +96,7 @@ Partial Public Class frmSteuer
      <ZRVON type=""jahrmonat"">" & Year(VoranmVonDatum) & "-" & Format(Month(VoranmVonDatum), "00") & "</ZRVON>
      <ZRBIS type=""jahrmonat"">" & Year(VoranmBisDatum) & "-" & Format(Month(VoranmBisDatum), "00") & "</ZRBIS>
    <FASTNR>" & xmlfastnr & "</FASTNR>
-     <KUNDENINFO>" & xmlkundeninfo & "</KUNDENINFO>
+     <KUNDENINFO>" & System.Security.SecurityElement.Escape(xmlkundeninfo) & "</KUNDENINFO>
  </ALLGEMEINE_DATEN>"
 
 								End If
@@ -136,7 +136,6 @@ Partial Public Class frmSteuer
 			Next
 
 
-			hvwPrinter.Dispose()
 
 
 			' Locked properties skip PerformStep, so the bar is set to full here.
@@ -145,6 +144,8 @@ Partial Public Class frmSteuer
 			err.ProgrammName = "frmSteuer, in TabelleFüllen"
 			err.VbStandardFehler(ex)
 
+		Finally
+			If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
 		End Try
 	End Sub
 
