@@ -195,7 +195,7 @@ Partial Public Class frmSteuer
                             ' In this branch, a positive ObjFaNr takes precedence over the HE
                             ' data. Otherwise the first HE row supplies FaNr, Referat and
                             ' Steuernummer.
-                            If FindRowIndex <= 0 Then                               ' keine HE-Dat. gefunden -> Abfrage: falls Objekt-FaNr definiert wird diese sonst ObjFaNr = 0
+                            If FindRowIndex < 0 Then                               ' keine HE-Dat. gefunden -> Abfrage: falls Objekt-FaNr definiert wird diese sonst ObjFaNr = 0
                                 ' Access differenziert nicht Groß- und Kleinschreibung
                                 If ObjRow.Item("ObjFaNr") > 0 Then      ' ObjektFaNr = 0 als Bedingung und Zuweisung erneut abfragen
                                     With ObjRow
@@ -215,14 +215,14 @@ Partial Public Class frmSteuer
                                     ZeileSteuerNr = HeData.Rows(0).Item("HeSteuerNr")
                                 End If
                             Else
-                                With HeData.Rows(SelFilter.Find(New String() {.Item("ObjHeObjNr"), .Item("ObjHeHeNr")}))
+                                With SelFilter(FindRowIndex).Row
                                     ' The same precedence applies when the HE row is found: a
                                     ' positive ObjFaNr overrides the HE tax office data.
                                     If ObjRow.Item("ObjFaNr") > 0 Then    ' ObjektFaNr = 0 als Bedingung und Zuweisung
                                         With ObjRow
                                             FaNr = .Item("ObjFaNr")
                                             ZeileReferat = .Item("ObjReferat")
-                                            ZeileSteuerNr = .Item("ObjSteuerNr")
+                                            ZeileSteuerNr = IIf(IsDBNull(.Item("ObjSteuerNr")), "", .Item("ObjSteuerNr"))
                                         End With
                                     Else
                                         FaNr = .Item("HeFinanzamtsKz")
