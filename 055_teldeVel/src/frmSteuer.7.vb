@@ -66,7 +66,7 @@ Partial Public Class frmSteuer
                     ' taken as the house number. For example, "Hauptstraße 12" gives house number
                     ' "12" and street "Hauptstraße".
                     ZeileAdr = StrReverse(MaData.Rows(0)("MandAnschrift"))
-                    ZeileZHausnummer = StrReverse(Mid(ZeileAdr, 1, InStr(ZeileAdr, " ") - 1))
+                    ZeileZHausnummer = StrReverse(Mid(ZeileAdr, 1, IIf(InStr(ZeileAdr, " ") <> 0, InStr(ZeileAdr, " ") - 1, 1)))
                     ZeileAdr = Mid(ZeileAdr, InStr(ZeileAdr, " ") + 1)
                     ZeileAdr = StrReverse(ZeileAdr)
                     'Mandant Adresse
