@@ -193,7 +193,7 @@ Partial Public Class frmSteuer
             '-01 03
             UStSumme2 = UStSumme1 + UstFreiGesamt
 
-            UStSumme4Stfrei = UstTab(70) + UstTab(71)
+            UStSumme4Stfrei = UstTab(70)
             'Gesamt Vorsteuer
             UStSumme5VST = UstTab(60) + UstTab(61) + UstTab(83) + UstTab(65) + UstTab(66) + UstTab(82) + UstTab(87) + UstTab(89) + UstTab(64) - _
                             UstTab(62) + UstTab(63) + UstTab(67)
