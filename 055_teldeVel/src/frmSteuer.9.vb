@@ -153,11 +153,11 @@ Partial Public Class frmSteuer
             UstTab1(29) = UstTab1(29) - UstTab1(98)
 
 
-            ' The tax is computed on the signed base. Base and tax are made positive afterwards.
-            UstTab1(72) = Int(((UstTab(72) * mwst20 / 100) + 0.0051) * 100) / 100
-            UstTab1(73) = Int(((UstTab(73) * mwst10 / 100) + 0.0051) * 100) / 100
-            UstTab1(8) = Int(((UstTab(8) * mwst13 / 100) + 0.0051) * 100) / 100
-            UstTab1(88) = Int(((UstTab(88) * mwst19 / 100) + 0.0051) * 100) / 100
+            ' The tax is computed on the absolute base. Base and tax are made positive afterwards.
+            UstTab1(72) = Int(((Math.Abs(UstTab(72)) * mwst20 / 100) + 0.0051) * 100) / 100
+            UstTab1(73) = Int(((Math.Abs(UstTab(73)) * mwst10 / 100) + 0.0051) * 100) / 100
+            UstTab1(8) = Int(((Math.Abs(UstTab(8)) * mwst13 / 100) + 0.0051) * 100) / 100
+            UstTab1(88) = Int(((Math.Abs(UstTab(88)) * mwst19 / 100) + 0.0051) * 100) / 100
 
 
             If UstTab(72) < 0 Then
