@@ -271,7 +271,7 @@ Partial Public Class frmSubBnStamm
         ' kind differs from the values stored by WertsicherungGridSelect. Needs a current cell,
         ' and cells 6 and 9 must hold numeric text for CDbl.
         If AltIndexBetrag.ToString = iWsBetrag And _
-            AltIndexDatum.ToString = iIndexDatum And _
+            CStr(IIf(AltIndexDatum <= DateValue("30.12.1899"), "", Format(AltIndexDatum, "MM.yyyy"))) = iIndexDatum And _
             CDbl(AltTolProz) = CDbl(iWsZins) And _
             AltPrfMon = CDbl(iPrfMon) And _
             colWsIndArt.Items(indexVPI) = iIndexArt Then
@@ -340,15 +340,16 @@ Partial Public Class frmSubBnStamm
             progBarVoTeilen.Maximum = HilfsData.Rows.Count
 
             Dim Hilfsdic As Dictionary(Of Integer, Decimal) = New Dictionary(Of Integer, Decimal)
+            Dim HilfsRows As Dictionary(Of Integer, DataRow) = New Dictionary(Of Integer, DataRow)
 
             'VorschreibungTeilung
             For Each dataRow As DataRow In HilfsData.Rows
                 If Hilfsdic.ContainsKey(CInt(dataRow("SubVoPoNr"))) Then
                     ' Rows are taken in query order, and the query has no ORDER BY. The first row
                     ' of each charge item is deleted and its amount kept. Each later row of that
-                    ' item gets the running sum and a whole-month period. For example, rows of 100
-                    ' and 50 leave one row of 150; rows of 100, 50 and 25 leave rows of 150 and
-                    ' 175.
+                    ' item gets the running sum and a whole-month period, and the row holding the
+                    ' previous sum is deleted. For example, rows of 100 and 50 leave one row of
+                    ' 150; rows of 100, 50 and 25 leave one row of 175.
                     Dim SumBetrag As Decimal = dataRow("SubVoPoBetrag") + Hilfsdic(CInt(dataRow("SubVoPoNr")))
                     Hilfsdic(CInt(dataRow("SubVoPoNr"))) = SumBetrag
                     dataRow("SubVoPoBetrag") = SumBetrag
@@ -356,6 +357,10 @@ Partial Public Class frmSubBnStamm
                     dataRow("SubVoPoBisDatum") = VoBisDtm
                     dataRow("SubVoPoÄndArt") = 33
                     dataRow("SubVoPoLogDatum") = time
+                    If HilfsRows.ContainsKey(CInt(dataRow("SubVoPoNr"))) Then
+                        HilfsRows(CInt(dataRow("SubVoPoNr"))).Delete()
+                    End If
+                    HilfsRows(CInt(dataRow("SubVoPoNr"))) = dataRow
                 Else
                     Hilfsdic.Add(CInt(dataRow("SubVoPoNr")), CDec(dataRow("SubVoPoBetrag")))
                     dataRow.Delete()
