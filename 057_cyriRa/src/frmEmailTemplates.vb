@@ -374,7 +374,7 @@ Public Class frmEmailTemplates
             If Not bFocusOnBetreff Then
                 rtbMailText.Paste()
             Else
-                If inpBetreff.TextLength + sender.text.Length > 255 Then Return 'Visum-Betreff kann nur maximal 255 Zeichen haben
+                If inpBetreff.TextLength + sender.text.Length + 2 > 255 Then Return 'Visum-Betreff kann nur maximal 255 Zeichen haben
                 inpBetreff.Paste()
             End If
         Catch ex As Exception
@@ -412,15 +412,17 @@ Public Class frmEmailTemplates
 
             Dim psCompleteHtmlText As String = ""
             Dim PicIndex As Integer = 0
+            Dim PlainLength As Integer = 0
             For Each sLine As String In rtbMailSignatur.Lines
                 psCompleteHtmlText = psCompleteHtmlText + sLine + HTMLZeilenumbruch + vbCrLf
+                PlainLength += sLine.Length + 1
                 If PicturePositions.Count > PicIndex Then
-                    ' Picture keys are plain text lengths, but they are compared with the growing
-                    ' HTML, which adds "<br />" plus CRLF per line. Example: a picture added after
-                    ' "Hallo" has key 6. After the first line the HTML "Hallo<br />"+CRLF is 13
-                    ' long, so the image goes right after that line. At most one image is placed
-                    ' per line.
-                    If psCompleteHtmlText.Length > PicturePositions.Keys(PicIndex) Then
+                    ' Picture keys are plain text lengths, so they are compared with the plain
+                    ' text length read so far, each line counted with its line break. Example: a
+                    ' picture added after "Hallo" has key 6. After the first line the plain
+                    ' length is 6, so the image goes right after that line. At most one image is
+                    ' placed per line.
+                    If PlainLength >= PicturePositions.Keys(PicIndex) Then
                         psCompleteHtmlText += "<br /><img src=""" + PicturePositions(PicturePositions.Keys(PicIndex)) + """><br />"
                         PicIndex += 1
                     End If
@@ -558,7 +560,9 @@ Public Class frmEmailTemplates
                 PicturePositions.Add(rtbMailSignatur.Text.Length + 1, dialog.FileName)
 
                 Clipboard.Clear()
-                Clipboard.SetImage(System.Drawing.Image.FromFile(dialog.FileName))
+                Using img As System.Drawing.Image = System.Drawing.Image.FromFile(dialog.FileName)
+                    Clipboard.SetImage(img)
+                End Using
                 rtbMailSignatur.Paste()
             End If
         Catch ex As Exception
@@ -978,7 +982,7 @@ Public Class frmEmailTemplates
 
     Public Overrides Sub tscmdSpeichern_Click(sender As Object, e As EventArgs)
         Try
-            If MsgBox("Wollen Sie die aktuellen Änderungen übernehmen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "Änderungen speichern?") = MsgBoxResult.No Then Return
+            If MsgBox("Wollen Sie die aktuellen Änderungen übernehmen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Änderungen speichern?") = MsgBoxResult.No Then Return
 
             ' Tab 1 saves the signature. Any other tab saves the body and subject of the selected
             ' form and variant.
