@@ -173,6 +173,7 @@ Public Class frmZusatzTexte
             End If
             zusatzTxtDaten.Rows(BindingContext(zusatzTxtDaten).Position).Delete()
             Datenspeichern()
+            LadeComboTxtNummer()
 
             If zusatzTxtDaten.Rows.Count = 0 Then
                 EnableControls(False)
