@@ -217,7 +217,7 @@ Partial Public Class frmVerständigung
                 Dim strAus As String = Me.inpTextDauerrech.Text
                 'umwandeln von ABDATUM im Text mit echten Infos
 
-                strAus = strAus.Replace("<ABDATUM>", IIf(Me.chkIndMonStat.Checked, CDate(Me.inpMonStatInd.Text).Month.ToString("D2") + "." + CDate(Me.inpMonStatInd.Text).Year.ToString("D4"), Info.Monatsstatus.Month.ToString("D2") + "." + Info.Monatsstatus.Year.ToString("D4")))
+                strAus = strAus.Replace("<ABDATUM>", If(Me.chkIndMonStat.Checked, CDate(Me.inpMonStatInd.Text).Month.ToString("D2") + "." + CDate(Me.inpMonStatInd.Text).Year.ToString("D4"), Info.Monatsstatus.Month.ToString("D2") + "." + Info.Monatsstatus.Year.ToString("D4")))
 
                 'Input der Anzahl Vorschreibunghen  definieren
                 'wenn Anzahl Eingabe, dann von Monatsstatus plus Input, 2 Y minus und rundungen unterdrücken, wenn Input nach Y plaziert
@@ -350,7 +350,7 @@ Partial Public Class frmVerständigung
                     Case 1 'Dauer 
                         VorschreibArtText = " AND (SubVersandstrasse IS NULL) AND SubBnVorschreibArtSymbol = 4"
                     Case 2 'Monat  oder Quartal 
-                        VorschreibArtText = " AND (SubVersandstrasse IS NULL) AND SubBnVorschreibArtSymbol <> 1"
+                        VorschreibArtText = " AND (SubVersandstrasse IS NULL) AND SubBnVorschreibArtSymbol = 1"
                     Case 3 'Quartal 
                         VorschreibArtText = " AND  (SubVersandstrasse IS NULL) AND SubBnVorschreibArtSymbol = 2"
                 End Select
