@@ -196,6 +196,7 @@ Public Class frmEmailProtokollDruck
         If inDruckVerarbeitung Then Exit Sub
         Try
             inDruckVerarbeitung = True
+            ÜbergabeTabelle = Nothing
             Call DruckVorbereiten()
             If IsNothing(ÜbergabeTabelle) Then Exit Sub
             If ÜbergabeTabelle.Rows.Count = 0 Then Exit Sub
