@@ -75,16 +75,6 @@ Partial Public Class frmVerständigung
 				BeNr = rowDrBnTemp("BeBeNr")
 				BnNr = rowDrBnTemp("BnBnNr")
 
-				' BnNrVorher holds the last loaded ObjNr. The object is reloaded only when ObjNr
-				' differs from the previous row's, so consecutive rows of one object share one
-				' load.
-				If Not BnNrVorher = ObjNr Then
-					ObjSelect(ObjNr, Datum)
-					BnNrVorher = ObjNr
-				End If
-				' Units whose object returns no data get no letter.
-				If ObjData.Rows.Count = 0 Then Continue For
-
 				' Datum and StaMonatEndDatum are reset for every unit. The move-in/move-out branch
 				' below overwrites them, and without this reset the next unit would inherit that
 				' period.
@@ -95,6 +85,16 @@ Partial Public Class frmVerständigung
 					Datum = DateValue(Monatsstatus)
 					StaMonatEndDatum = funktionen.dhLastDayinMonth(Monatsstatus)
 				End If
+
+				' BnNrVorher holds the last loaded ObjNr. The object is reloaded only when ObjNr
+				' differs from the previous row's, so consecutive rows of one object share one
+				' load.
+				If Not BnNrVorher = ObjNr Then
+					ObjSelect(ObjNr, Datum)
+					BnNrVorher = ObjNr
+				End If
+				' Units whose object returns no data get no letter.
+				If ObjData.Rows.Count = 0 Then Continue For
 
 				chkDate = funktionen.chkDate(CType(rowDrBnTemp("BnBezugsdatum"), Date), CType(rowDrBnTemp("BnAuszugsdatum"), Date), Datum, StaMonatEndDatum)
 
@@ -184,7 +184,7 @@ Partial Public Class frmVerständigung
 							strj = CDbl(strj) - 6
 
 							Dim strm As String
-							strm = Format(Datum, "mm")
+							strm = Format(Datum, "MM")
 
 							Dim zahlenwert As Double = (CDbl(strj) * 12 + CDbl(strm)) - 1058
 							' Values above 89 are first reduced by 70. Only if the result is still
