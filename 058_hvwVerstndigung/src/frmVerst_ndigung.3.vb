@@ -32,9 +32,9 @@ Partial Public Class frmVerständigung
     ''' </summary>
     Private Sub SetDauerrechnungsVariableLL()
         Dim dauerReText As String = inpTextDauerrech.Text
-        ' IIf evaluates both branches, so inpMonStatInd.Text must parse as a date even when
-        ' chkIndMonStat is unchecked. The result has the form "MM.yyyy".
-        Dim periodeAbdText As String = IIf(chkIndMonStat.Checked, CDate(inpMonStatInd.Text).Month.ToString("D2") & "." &
+        ' If evaluates only the chosen branch, so inpMonStatInd.Text is parsed only when
+        ' chkIndMonStat is checked. The result has the form "MM.yyyy".
+        Dim periodeAbdText As String = If(chkIndMonStat.Checked, CDate(inpMonStatInd.Text).Month.ToString("D2") & "." &
                                       CDate(inpMonStatInd.Text).Year.ToString("D4"),
                                       Info.Monatsstatus.Month.ToString("D2") & "." & Info.Monatsstatus.Year.ToString("D4"))
         dauerReText = dauerReText.Replace("<ABDATUM>", periodeAbdText)
