@@ -116,7 +116,7 @@ Partial Public Class frmVerständigung
             Case 1
                 Select Case cmbVerstAuswVorschrArt.SelectedIndex
                     Case 0
-                        adresseParam = " AND not (Versandstrasse IS NULL)"
+                        adresseParam = " AND not (Versandstrasse IS NULL) AND BnVorschreibArtSymbol <> 0"
                     Case 1
                         adresseParam = " AND not (Versandstrasse IS NULL) AND BnVorschreibArtSymbol = 4"
                     Case 2
@@ -221,7 +221,7 @@ Partial Public Class frmVerständigung
             ' -1 is passed when there is no letterhead entry. Otherwise key 0 of briefKopfDict
             ' must hold a whole number.
             Dim hochdiff As Integer = -1
-            If Not briefKopfDict Is Nothing And briefKopfDict.Count > 0 Then
+            If Not briefKopfDict Is Nothing AndAlso briefKopfDict.Count > 0 Then
                 hochdiff = CInt(briefKopfDict.Item(0))
             End If
 
