@@ -210,7 +210,7 @@ Partial Public Class frmVerständigung
                     If BeLines.Count > 2 Then
                         Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es wurden zu viele Rautezeichen im Verständigungstext angegeben." & vbNewLine &
                                                                             "Erlaubte Anzahl: 1" & vbNewLine &
-                                                                            "Gefundene Rautezeichen: " & (BeLines.Count - 2), ToolTipIcon.Error)
+                                                                            "Gefundene Rautezeichen: " & (BeLines.Count - 1), ToolTipIcon.Error)
                         Exit Sub
                     Else
                         BeBkText = BeLines(0)
@@ -245,7 +245,7 @@ Partial Public Class frmVerständigung
                         ' 124, and minus 6 gives 118.
                         If BezugsMonat < 31 Then BezugsMonat += 100
                         BezugsMonat -= 6
-                        iMonth = Format(RelevantStart, "mm")
+                        iMonth = Format(RelevantStart, "MM")
 
                         ' Example with BezugsMonat 118 and iMonth 3: 1416 + 3 - 1058 = 361, minus
                         ' 70 gives 291, Mod 100 gives 91, plus 10 gives 101.
