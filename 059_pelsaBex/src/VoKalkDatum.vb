@@ -169,10 +169,8 @@ Public Class VoKalkDatum
     End Function
 
     ''' <summary>
-    ''' Returns the later of vonDatum and the object, BeNr and position start dates. The BeNr and
-    ''' position dates are only consulted when ObjGueltigAbDatum is later than vonDatum; otherwise
-    ''' vonDatum comes back unchanged. Example: vonDatum 01.01.2020, object from 01.03.2020 and BeNr
-    ''' from 01.05.2020 gives 01.05.2020.
+    ''' Returns the later of vonDatum and the object, BeNr and position start dates. Example:
+    ''' vonDatum 01.01.2020, object from 01.03.2020 and BeNr from 01.05.2020 gives 01.05.2020.
     ''' </summary>
     Public Function SetVonDatumObj(ByVal objNr As Integer,
                                        ByVal beNr As Integer,
@@ -208,11 +206,11 @@ Public Class VoKalkDatum
                 Return vonDatum
             Else
                 If objData.Rows(0)("ObjGueltigAbDatum") <= vonDatum Then
-                    Return vonDatum
+                    vonDatumObj = vonDatum
+                Else
+                    vonDatumObj = CDate(objData.Rows(0)("ObjGueltigAbDatum"))
                 End If
             End If
-
-            vonDatumObj = CDate(objData.Rows(0)("ObjGueltigAbDatum"))
 
             If beNr > 0 Then
                 tmpDatum = Me.SetVonDatumBe(objNr, beNr, vonDatumObj)
@@ -295,7 +293,7 @@ Public Class VoKalkDatum
                 Return CDate("30.12.1899")
             End If
 
-            If filteredListe(0)("ObjPoAbDatum") >= vonDatum Then
+            If filteredListe(0)("ObjPoAbDatum") <= vonDatum Then
                 Return vonDatum
             End If
 
@@ -429,7 +427,7 @@ Public Class VoKalkDatum
 
 
     ''' <summary>
-    ''' A failed query only shows the message and leaves objData unchanged.
+    ''' A failed query only shows the message and clears objData.
     ''' </summary>
     Private Sub ObjSelect(ByVal objNr As Integer)
         Dim sql As String
@@ -439,6 +437,7 @@ Public Class VoKalkDatum
                 "WHERE ObjNummer = " & objNr
             objData = _dbMandant.GetDatenAsDataTable(sql)
         Catch ex As Exception
+            objData = Nothing
             MsgBox(ex.Message)
         End Try
     End Sub
@@ -467,6 +466,7 @@ Public Class VoKalkDatum
 
 
         Catch ex As Exception
+            objEntgPoData = Nothing
             MsgBox(ex.Message)
         End Try
     End Sub
