@@ -97,14 +97,14 @@ Partial Public Class frmVerständigung
                         ÜbergabeTabelleWertsich.Rows.Add(newRow)
                     End If
                     If IsDBNull(Iv2Row("SubIv2PoBetragNeu")) Then
-                        gesamtSummeNEU = CDec(0)
+                        gesamtSummeNEU += CDec(0)
                     Else
                         gesamtSummeNEU += Iv2Row("SubIv2PoBetragNeu")
                     End If
 
 
                     If IsDBNull(Iv2Row("SubIv2PoBetragAlt")) Then
-                        gesamtSummeALT = CDec(0)
+                        gesamtSummeALT += CDec(0)
                     Else
                         gesamtSummeALT += Iv2Row("SubIv2PoBetragAlt")
                     End If
@@ -323,6 +323,7 @@ Partial Public Class frmVerständigung
                 ' Spezialblock EVB:
 
                 Dim EVBtext As String = NeuberechnungEVBSubBn(Iv1Row)
+                blocktext = blocktext & vbNewLine & vbNewLine & EVBtext
             Else
                 ' 3 Teil:
                 ' 21.02.2013 Zeilenrechnen
@@ -450,7 +451,7 @@ Partial Public Class frmVerständigung
                 blockText = blockText & vbNewLine & "Die für die Wertsicherung der Richtwerte maßgebende Erhöhung " &
                             "basierend auf dem Index " &
                             DatePart("yyyy", .Item("SubIvNeuIndexDatum"))
-                blockText = blockText & "beträgt " & proz & " %."
+                blockText = blockText & " beträgt " & proz & " %."
                 blockText = blockText & vbNewLine & " Dementsprechend erhöht sich der vereinbarte monatliche Hauptmietzins "
                 blockText = blockText & "um " & proz & " %"
             End With
