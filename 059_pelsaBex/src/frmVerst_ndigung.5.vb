@@ -87,6 +87,8 @@ Partial Public Class frmVerständigung
             Return result.Rows(0)("BnVorschreibArtSymbol") <> 4
 
         Catch ex As Exception
+            err.ProgrammName = "frmVerständigung, in BnIstKeinEinzug"
+            err.VbStandardFehler(ex)
             Return False
         End Try
     End Function
