@@ -230,6 +230,7 @@ Partial Public Class frmVerständigung
             progBar.PerformStep()
             Application.DoEvents()
             lblProgress.Text = "Starte Druckvorgang..."
+            If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.bNurSammelPDF = False
             ' Type 3 is used for normal tenants and type 4 when bSubBn is set.
