@@ -577,9 +577,9 @@ Partial Public Class frmWertsicherung
     End Sub
 
     Private Sub inpGueltigAbDatum_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles inpGueltigAbDatum.Leave
-        ' An invalid entry falls back to the month status date.
+        ' An invalid entry falls back to the month and year of the month status date.
         If GültigAbDatumIsValid() = False Then
-            inpGueltigAbDatum.Text = Info.Monatsstatus.ToShortDateString
+            inpGueltigAbDatum.Text = Info.Monatsstatus.ToString("MM.yyyy")
         End If
     End Sub
 
