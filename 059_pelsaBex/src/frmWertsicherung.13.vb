@@ -98,7 +98,7 @@ Partial Public Class frmWertsicherung
             anderMonStatusObjekte = GetObjekteMitAnderemMonatsstatus(objNr)
 
             ' An empty result means there is nothing to report for this object.
-            If anderMonStatusObjekte IsNot Nothing AndAlso anderMonStatusObjekte.Rows.Count = 0 Then
+            If anderMonStatusObjekte Is Nothing OrElse anderMonStatusObjekte.Rows.Count = 0 Then
                 Exit Sub
             End If
 
