@@ -29,6 +29,7 @@ Partial Public Class frmWertsicherung
 
 
             Dim Zähler As Integer = 0
+            EvbHauptzins = 0
 
             For Each Row As DataRow In VoData.Rows
                 With Row
@@ -106,10 +107,10 @@ Partial Public Class frmWertsicherung
                             Betrag = Format(alvoBetrag * NeuerIndex / LtztIndex, "0.00")
                     End Select
 
-                    ' On the first row a matching amount overwrites EvbHauptzins, so a value left
-                    ' over from an earlier call never counts toward the staggered subtraction
-                    ' below.
-                    If Betrag = alvoBetrag And Zähler = 1 Then
+                    ' EvbHauptzins is cleared before the loop, so a value left over from an earlier
+                    ' call never counts toward the staggered subtraction. On the first row a matching
+                    ' amount overwrites it, except a staggered row that is not of kind 46.
+                    If Betrag = alvoBetrag And Zähler = 1 And (WsVariante <> 4 OrElse .Item("PoArtKennz") = 46) Then
                         EvbHauptzins = Betrag
                     End If
                     ' The first mismatch ends the check with False and clears EvbHauptzins;
