@@ -118,9 +118,10 @@ Partial Public Class frmWertsicherung
                         drMieterPo1 = VoData.Select("VoPoObjNr = " & BeRow("BeObjNr") & " AND VoPoBeNr = " & BeRow("BeBeNr") & " AND PoArtKennz = 1 AND VoPoBetrag <> 0", "")
                         ' When the relationship has a non-zero main rent item and this item is not
                         ' that main rent, its amount is only buffered as the EVB together with its
-                        ' object and relationship numbers. PostenBetragNeu is not assigned in this
-                        ' branch.
+                        ' object and relationship numbers. In this branch the item keeps its old
+                        ' amount.
                         If drMieterPo1.Length > 0 And .Item("PoArtKennz") <> 1 Then
+                            PostenBetragNeu = PostenBetragAlt
                             ' Zwischenspeicher für den EVB des Hauptmieters
                             zwEvbObjNr = BeRow("BeObjNr")
                             zwEvbBeNr = BeRow("BeBeNr")
@@ -491,9 +492,6 @@ Partial Public Class frmWertsicherung
                             ' An unchanged amount, or a zero new amount with a zero sum, leaves
                             ' before the row is added and before any database update.
                             KeineWsVerarb = True
-                            If BeRow.Item("BeObjNr") = 226 And BeRow.Item("BeBeNr") = 36 Then
-                                MsgBox("NOW")
-                            End If
                             Exit Sub
                         End If
 
