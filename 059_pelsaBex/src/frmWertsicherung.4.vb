@@ -97,8 +97,8 @@ Partial Public Class frmWertsicherung
 
     ''' <summary>
     ''' Returns the address number of the unit's current tenant, found through BeAktuellBnNr.
-    ''' Returns -1 when there is no such tenant or AdrNr is null. After an exception the function
-    ''' ends with Integer's default of 0.
+    ''' Returns -1 when there is no such tenant or AdrNr is null. After an exception, which is
+    ''' reported, the function also returns -1.
     ''' </summary>
     Private Function GetAdressNummer(ByVal objNr As Integer, ByVal beNr As Integer) As Integer
         Dim dt As DataTable
@@ -120,6 +120,9 @@ Partial Public Class frmWertsicherung
 
             Return CInt(dt.Rows(0).Item("AdrNr"))
         Catch ex As Exception
+            err.ProgrammName = "frmWertsicherung, in GetAdressNummer"
+            err.VbStandardFehler(ex)
+            Return -1
         End Try
 
     End Function
