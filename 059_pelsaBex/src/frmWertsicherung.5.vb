@@ -161,7 +161,7 @@ NoOldEntry:
                                         End If
 
                                         wgsumme = wgsumme + mwstBetrag
-                                        betrag = vorschreibRow.Item("VoPoBetrag")
+                                        betrag = If(IsDBNull(vorschreibRow.Item("VoPoBetrag")), 0D, vorschreibRow.Item("VoPoBetrag"))
 
                                         If IsDBNull(vorschreibRow.Item("VoPoMwstProzent")) Then
                                             prozent = 0
