@@ -115,31 +115,31 @@ Partial Public Class frmWertsicherung
             Select Case PoVarKz
                 Case 2
                     ' Only the month number is compared and the year is ignored. The count is 1
-                    ' when the start month is at or after this month and the end month is at or
-                    ' before it.
-                    If IxPoStart >= 1 And IxPoEnde <= 1 Then AnzahlQuartalPosten = 1
+                    ' when the start month is at or before this month and the end month is at or
+                    ' after it.
+                    If IxPoStart <= 1 And IxPoEnde >= 1 Then AnzahlQuartalPosten = 1
                 Case 3
-                    If IxPoStart >= 2 And IxPoEnde <= 2 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 2 And IxPoEnde >= 2 Then AnzahlQuartalPosten = 1
                 Case 4
-                    If IxPoStart >= 3 And IxPoEnde <= 3 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 3 And IxPoEnde >= 3 Then AnzahlQuartalPosten = 1
                 Case 5
-                    If IxPoStart >= 4 And IxPoEnde <= 4 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 4 And IxPoEnde >= 4 Then AnzahlQuartalPosten = 1
                 Case 6
-                    If IxPoStart >= 5 And IxPoEnde <= 5 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 5 And IxPoEnde >= 5 Then AnzahlQuartalPosten = 1
                 Case 7
-                    If IxPoStart >= 6 And IxPoEnde <= 6 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 6 And IxPoEnde >= 6 Then AnzahlQuartalPosten = 1
                 Case 8
-                    If IxPoStart >= 7 And IxPoEnde <= 7 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 7 And IxPoEnde >= 7 Then AnzahlQuartalPosten = 1
                 Case 9
-                    If IxPoStart >= 8 And IxPoEnde <= 8 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 8 And IxPoEnde >= 8 Then AnzahlQuartalPosten = 1
                 Case 10
-                    If IxPoStart >= 9 And IxPoEnde <= 9 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 9 And IxPoEnde >= 9 Then AnzahlQuartalPosten = 1
                 Case 11
-                    If IxPoStart >= 10 And IxPoEnde <= 10 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 10 And IxPoEnde >= 10 Then AnzahlQuartalPosten = 1
                 Case 12
-                    If IxPoStart >= 11 And IxPoEnde <= 11 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 11 And IxPoEnde >= 11 Then AnzahlQuartalPosten = 1
                 Case 13
-                    If IxPoStart >= 12 And IxPoEnde <= 12 Then AnzahlQuartalPosten = 1
+                    If IxPoStart <= 12 And IxPoEnde >= 12 Then AnzahlQuartalPosten = 1
                 Case 14
                     'Die über 3 Monate gehenden Perioden
                     If IxPoStart <= 1 And IxPoEnde >= 1 Then AnzahlQuartalPosten = 1
@@ -205,8 +205,8 @@ Partial Public Class frmWertsicherung
                     If IsDate("01." & inpGueltigAbDatum.Text) And chkMitGueltigAbDatum.Checked Then LtztIndexDatum = CDate("01." & inpGueltigAbDatum.Text)
                     LtztIndexMon = LtztIndexDatum.Month
                     ' A review month of 0 lets every month pass. Otherwise it must equal the month
-                    ' of ObjHvStatusDatum. ObjData must hold at least one row.
-                    If WsPrüfMon = CDate(ObjData.Rows(0)("ObjHvStatusDatum")).Month Or WsPrüfMon = 0 Then
+                    ' of LtztIndexDatum. ObjData must hold at least one row.
+                    If WsPrüfMon = LtztIndexMon Or WsPrüfMon = 0 Then
                         FixmonCheck = True
                     End If
                 End If
