@@ -181,6 +181,10 @@ Partial Public Class frmWertsicherung
             Dim ErhBeitrVorhanden As Decimal
             ErhBeitrVorhanden = ErhBeitrVorhandenCheck(BeRow, 2)
 
+            If FehlerEingetreten Then
+                FehlerEingetreten = False
+                Exit Sub
+            End If
             ' Any nonzero sum blocks the unit, including a negative one. Contributions that net to
             ' zero pass.
             If ErhBeitrVorhanden <> 0 Then
@@ -261,8 +265,8 @@ Partial Public Class frmWertsicherung
 
     ''' <summary>
     ''' Sums the amounts of one unit's items with the given PoartKennz that are valid in the status
-    ''' month. It returns 0 when there are no rows or the sum is NULL. If the handler returns after
-    ''' an exception, the result is also 0, so an error reads as no contribution.
+    ''' month. It returns 0 when there are no rows or the sum is NULL. After an exception it also
+    ''' returns 0 but sets FehlerEingetreten, which the caller checks before using the result.
     ''' </summary>
     Private Function ErhBeitrVorhandenCheck(BeRow As DataRow, SelPoArtKennz As Integer) As Decimal
 
@@ -308,6 +312,8 @@ Partial Public Class frmWertsicherung
         Catch ex As Exception
             err.ProgrammName = "frmWertsicherung, in ErhBeitrVorhandenCheck"
             err.VbStandardFehler(ex)
+            FehlerEingetreten = True
+            Return 0
         End Try
     End Function
 
@@ -344,8 +350,8 @@ Partial Public Class frmWertsicherung
             Dim BeWertsBriefeRow As DataRow = GetBeWertsBriefeObjBePo(objNr, beNr, WsPoNr)
             ' Every variant other than 9 stores 30.12.1899, day zero of the OLE Automation date,
             ' together with zero amounts in the retro-billing fields.
-            Dim IvNichtUpdateTeil As String = ",  IvNachvVonDatum = #" & DateValue("30.12.1899") & "#,  IvNachvBisDatum = #" &
-                  DateValue("30.12.1899") & "#,  IvNachvBetr00 = 0 ,  IvNachvBetr10 = 0 ,  IvNachvBetr20 = 0 "
+            Dim IvNichtUpdateTeil As String = ",  IvNachvVonDatum = " & FormatDatumForQueryString(#12/30/1899#) & ",  IvNachvBisDatum = " &
+                  FormatDatumForQueryString(#12/30/1899#) & ",  IvNachvBetr00 = 0 ,  IvNachvBetr10 = 0 ,  IvNachvBetr20 = 0 "
 
             If WsVariante = 9 Then      ' Nachverrechnungs- 
                 Dim NachverrBisDatum As Date
