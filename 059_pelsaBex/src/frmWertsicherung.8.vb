@@ -294,7 +294,7 @@ Partial Public Class frmWertsicherung
 
             ' This is the tax share held in a gross amount. For example, 1100 at 10% gives
             ' 1100/110*10 = 100. The sign is flipped so the line is a negative charge.
-            curUstBetrMieteNeu = (curMieteNeu / 110 * BNMwstProz) * -1
+            curUstBetrMieteNeu = (curMieteNeu / (100 + BNMwstProz) * BNMwstProz) * -1
             '----------------------------------------
 
 
@@ -310,7 +310,7 @@ Partial Public Class frmWertsicherung
 
             'USt vom Abschlag ermitteln (aus Netto Brutto rechnen)
 
-            curMax30ProzAbschlagUstBetr = (curAbschlag / 110 * BNMwstProz)
+            curMax30ProzAbschlagUstBetr = (curAbschlag / (100 + BNMwstProz) * BNMwstProz)
 
             ' Only category "A" skips the 30% discount. Zeroing curAbschlag as well keeps it out
             ' of curMietAbschlg, curAbschlag1 and curUberfSumme.
@@ -343,7 +343,7 @@ Partial Public Class frmWertsicherung
             curAbschlag1 = (curMieteNeu + curUbergTrennungNeg + curAbschlag) / 100 * AbschlagPro
             curAbschlag1 = curAbschlag1 * -1
 
-            curUStBetrag1 = (curAbschlag1 / 110 * BNMwstProz)
+            curUStBetrag1 = (curAbschlag1 / (100 + BNMwstProz) * BNMwstProz)
 
 
             'ABSCHLAG ERMITTELN: ENDE
@@ -390,10 +390,10 @@ Partial Public Class frmWertsicherung
             ElseIf BNMwstProz = 20 Then
                 If curWSsumme < curUbergTrennungPos Then
                     curEinreihung = curUberfSumme - curUbergTrennungPos
-                    curEinreihung = curEinreihung / 1.1 'ust 10%
+                    curEinreihung = curEinreihung / 1.2 'ust 20%
                 Else
                     curEinreihung = curUberfSumme * (BnKuerzProz / 100)
-                    curEinreihung = curEinreihung / 1.1 'ust 10%
+                    curEinreihung = curEinreihung / 1.2 'ust 20%
                 End If
             End If
 
