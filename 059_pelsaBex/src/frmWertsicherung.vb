@@ -117,11 +117,11 @@ Partial Public Class frmWertsicherung
 
             Dim StichtagObjStatusdatum As Date = ObjData.Rows(0).Item("ObjHvStatusDatum")
             If IsDate("01." & inpGueltigAbDatum.Text) And chkMitGueltigAbDatum.Checked Then StichtagObjStatusdatum = CDate("01." & inpGueltigAbDatum.Text)
-            ' Months between the new index date and the object status date, minus one, are filled
+            ' Months between the new index date and the cut-off date, minus one, are filled
             ' with the last monthly amounts. Example: a new index date in March and a status date
             ' in July give DateDiff 4 and 3 extra months. If the result is zero or negative, the
             ' loop does not run.
-            Dim MonAnzahl As Object = DateDiff("M", NeuIndexDatum, ObjData.Rows(0).Item("ObjHvStatusDatum"))
+            Dim MonAnzahl As Object = DateDiff("M", NeuIndexDatum, StichtagObjStatusdatum)
             MonAnzahl = MonAnzahl - 1
             For I As Object = 1 To MonAnzahl
                 NachverrGesamtAddieren()
@@ -456,6 +456,7 @@ Partial Public Class frmWertsicherung
             NachverrGesamt_Gesamt = 0
 
             StufenAnz = 0
+            vorigeStufenAnz = 0
             MonAnz = 0
             NachverrÜbSch = False
 
