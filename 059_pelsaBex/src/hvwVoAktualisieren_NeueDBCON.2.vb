@@ -51,7 +51,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
             Else
                 If VerarbeitungsEnde <> funktionen.dhLastDayinMonth(VerarbeitungsEnde) Then
                     If Not IstVoBereitsGeteilt(VerarbeitungsEnde, "VoPoBisDatum") Then
-                        VerarbeitungsEnde = funktionen.dhLastDayinMonth(VerarbeitungsStart)
+                        VerarbeitungsEnde = funktionen.dhLastDayinMonth(VerarbeitungsEnde)
                     End If
                 End If
             End If
@@ -164,8 +164,9 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
             ObjData = dbMandant.GetDatenAsDataTable("SELECT ObjNummer, ObjHvStatusDatum FROM ObjDaten ORDER BY ObjNummer;")
 
             For iObj = 0 To ObjData.Rows.Count - 1
-                ' Each property uses its own status date as the effective date. A null here throws
-                ' and ends the run for all remaining properties.
+                ' Each property uses its own status date as the effective date. A property without
+                ' a status date is skipped.
+                If IsDBNull(ObjData.Rows(iObj)("ObjHvStatusDatum")) Then Continue For
                 VerarbeitungsStart = ObjData.Rows(iObj)("ObjHvStatusDatum")
                 objNr = ObjData.Rows(iObj)("ObjNummer")
                 ' These calls replace the VoData and SubVoData fields that the following change
@@ -206,6 +207,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                                                " OR (VoPoAbDatum BETWEEN DATEVALUE('" & VerarbeitungsStart & "') AND DATEVALUE('" & VerarbeitungsEnde & "')))" &
                                                 " ORDER BY VoPoObjNr, VoPoBeNr, VoPoAbDatum;")
         Catch ex As Exception
+            VoData = New DataTable
 
             err.ProgrammName = "hvwVoAktualisieren, in GetVoProObjPosten"
             err.VbStandardFehler(ex)
@@ -262,7 +264,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                             ' end date; the update matches on the stored end date, so it runs
                             ' before the in-memory value changes.
                             Dim oldBisDatum As Date = VoData.Rows(i)("VoPoBisDatum")
-                            Dim neuerBisDatum As Date = funktionen.dhLastDayinMonth(DateAdd(DateInterval.Month, -1, VerarbeitungsStart))
+                            Dim neuerBisDatum As Date = DateAdd(DateInterval.Day, -1, VerarbeitungsStart)
 
                             Updatestring = "UPDATE Vorschreibungen  SET VoPoBisDatum = " & FormatDatumForQueryString(neuerBisDatum, False) &
                                    " WHERE VoPoObjNr = " & VoData.Rows(i)("VoPoObjNr") &
