@@ -121,9 +121,6 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                                 ' Reached for a record starting on VerarbeitungsStart but ending
                                 ' after VerarbeitungsEnde; it gets VerarbeitungsEnde and change
                                 ' code 52.
-                                VoData.Rows(poCounter).Item("VoPoBisDatum") = VerarbeitungsEnde
-                                VoData.Rows(poCounter).Item("VoPoÄndArt") = 52
-                                VoData.Rows(poCounter).Item("VoPoLogDatum") = AenderungsDatum.ToString(dateFormat)
                                 SQLcmd = "UPDATE Vorschreibungen " & _
                                 " SET VoPoBisDatum = " & FormatDatumForQueryString(VerarbeitungsEnde, False) & _
                                         ", VoPoÄndArt = 52" & _
@@ -134,6 +131,9 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                                 " AND VoPoAbDatum = " & FormatDatumForQueryString(VoData.Rows(poCounter).Item("VoPoAbDatum"), False) & _
                                 " AND VoPoBisDatum = " & FormatDatumForQueryString(VoData.Rows(poCounter).Item("VoPoBisDatum"), False)
                                 dbMandant.ChangeDaten(SQLcmd, Nothing)
+                                VoData.Rows(poCounter).Item("VoPoBisDatum") = VerarbeitungsEnde
+                                VoData.Rows(poCounter).Item("VoPoÄndArt") = 52
+                                VoData.Rows(poCounter).Item("VoPoLogDatum") = AenderungsDatum.ToString(dateFormat)
                             Else
                                 ' Records starting after VerarbeitungsStart, or starting on it and
                                 ' ending before VerarbeitungsEnde, are removed without a log
@@ -230,7 +230,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                             ' Reset so that only one combined copy is made per split month.
                             voChange = False 'Damit danach keine Kopie des Datensatzes gemacht wird, da dies bereits geschehen ist.
                             betrag = 0
-                        ElseIf VoData.Rows(poCounter).Item("VoPoAbDatum").Month = VerarbeitungsStart.Month Then
+                        ElseIf VoData.Rows(poCounter).Item("VoPoAbDatum").Month = VerarbeitungsStart.Month And VoData.Rows(poCounter).Item("VoPoAbDatum").Year = VerarbeitungsStart.Year Then
                             ' Walking backwards, a record starting within the month of
                             ' VerarbeitungsStart is met before the one starting on it. Its amount
                             ' is kept here and added to that earlier record's amount in the branch
