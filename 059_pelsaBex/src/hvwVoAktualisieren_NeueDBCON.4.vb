@@ -277,7 +277,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                     End If
                     ' If BackupDatum was never set it is Date.MinValue, so this holds whenever
                     ' there is more than one row.
-                    If BackupDatum < VerarbeitungsEnde And VoData.Rows.Count > 1 Then TeilLoeschFlag = True
+                    If BackupDatum < VerarbeitungsEnde And VoRows.Length > 1 Then TeilLoeschFlag = True
                 Else
                     'alle anderen eigenen Datensätze
                     'geht um die jetztige "eigene VO"
@@ -305,7 +305,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
 
                 If TeilLoeschFlag = True And DeleteEigenerDatensatz = False Then
                     'Diese VoRows(0) löschen und restlichen Posten ausser 1 löschen
-                    Dim VoPoSatz As DataRow() = VoData.Select("VoPoBeNr = " & VoBeNr & " AND VoPoNr = " & VoPoNr, "VoPoBisDatum DESC")
+                    Dim VoPoSatz As DataRow() = VoData.Select("VoPoObjNr = " & VoObjNr & " AND VoPoBeNr = " & VoBeNr & " AND VoPoNr = " & VoPoNr, "VoPoBisDatum DESC")
                     'den jetzt bestehenden selektieren und dessen Daten in die Backupsvariblen speichern
                     If VoPoSatz.Length > 0 Then
                         If IstVarEinmalPosten(einVoSatz.VoPoNr) And VoPoSatz(0)("VoPoBisDatum") = CDate("31.12.2099") Then
@@ -405,7 +405,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
             ' at 100.
             If BackupDatum > VerarbeitungsEnde Then
                 If fixeMwst < 0 Then
-                    einVoSatz.VoMwst = SetVoPoMwst(CInt(BnRows(BnRows.Length - 1)("BnMwstProzent")), VoPoNr, -1)
+                    einVoSatz.VoMwst = aktMwst
                 Else
                     einVoSatz.VoMwst = fixeMwst
                 End If
