@@ -33,7 +33,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                 ' If a split record was written, the whole-month span ends on the last day of the
                 ' month before the move-out. Otherwise it runs to the end of the move-out month.
                 If Not bnAuszug.Day = funktionen.dhLastDayinMonth(bnAuszug).Day Then auszugsDatum = BnAuszugGeteiltInnerhalbPeriode(bnAuszug)
-                If bnAuszug.Month > VerarbeitungsStart.Month Or bnAuszug.Day = funktionen.dhLastDayinMonth(bnAuszug).Day Then
+                If (bnAuszug.Year * 12 + bnAuszug.Month) > (VerarbeitungsStart.Year * 12 + VerarbeitungsStart.Month) Or bnAuszug.Day = funktionen.dhLastDayinMonth(bnAuszug).Day Then
                     BnAuszugInnerhalbPeriodeKeineTeilung(einzugsDatum, auszugsDatum)
                 Else
                     ' For a move-out mid-month in the start month, the whole-month record is
@@ -473,7 +473,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                 Case 20, 21, 22
                     vobezeichnung &= "Obj/Po: " & objNr.ToString & "/" & poNr.ToString
                 Case 32, 33, 34, 36, 42, 43, 46
-                    vobezeichnung &= "Obj/Be/Bn: " & objNr.ToString & "/" & beNr.ToString & "/" & poNr.ToString
+                    vobezeichnung &= "Obj/Be/Bn: " & objNr.ToString & "/" & beNr.ToString & "/" & bnNr.ToString
                 Case 50, 51, 52
                     vobezeichnung &= "bei Posten: " & poNr
             End Select
