@@ -184,9 +184,9 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                 End If
 
 
-                ' SubVoData.Rows.Count counts the whole loaded table, which in object mode holds
-                ' all units of the object, not just this position.
-                If subBisDatumZkft < VerarbeitungsEnde And SubVoData.Rows.Count > 1 Then
+                ' subVoRows holds only the overlapping entries of this position, not the other
+                ' units of the object held in the loaded table.
+                If subBisDatumZkft < VerarbeitungsEnde And subVoRows.Length > 1 Then
                     bSubVoEndzustandneuGeteilt = True
                 End If
 
