@@ -29,7 +29,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                 ElseIf Not VerarbeitungsEnde = funktionen.dhLastDayinMonth(VerarbeitungsEnde) Then
                     Dim boTeilung As Boolean = IstVoBereitsGeteilt(VerarbeitungsEnde, "VoPoBisDatum")
                     If boTeilung = False Then
-                        VerarbeitungsEnde = funktionen.dhLastDayinMonth(VerarbeitungsStart)
+                        VerarbeitungsEnde = funktionen.dhLastDayinMonth(VerarbeitungsEnde)
                     End If
                 End If
 
