@@ -22,6 +22,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                                                 " OR (SubVoPoAbDatum BETWEEN DATEVALUE('" & VerarbeitungsStart & "') AND DATEVALUE('" & CDate("31.12.2099") & "'))) " &
                                                  "ORDER BY SubVoPoObjNr, SubVoPoBeNr, SubVoPoAbDatum;") 'und SubVoAbDatum= #12.31.2099# und alle, bei denen Vertragsende abgelaufen ist und VoEnde weitergeht).
             Dim beNr As Integer = 0
+            Dim letzteObjNr As Integer = 0
             ' Walks backwards, so each group is seen latest AbDatum first. Rows added inside the
             ' loop lie past the start index and are never visited.
             For row = SubVoData.Rows.Count - 1 To 0 Step -1
@@ -29,9 +30,10 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
 
                 'test, ob SubVoDatensatz kleiner als _VoErstelldatum ist. Dann prüfen, ob es eine Betrag-Versions-Änderung gab
                 'und hier entsprechend aufteilen/abschließen
-                If beNr <> SubVoData.Rows(row)("SubVoPoBeNr") Or objNr <> SubVoData.Rows(row)("SubVoPoObjNr") Then
+                If beNr <> SubVoData.Rows(row)("SubVoPoBeNr") Or letzteObjNr <> objNr Then
                     'alle SubVos, die ein Änderungsdatum zwischen Subvo2 und 1 haben mit subVo sen checken, ob reinpassen:
                     beNr = SubVoData.Rows(row)("SubVoPoBeNr")
+                    letzteObjNr = objNr
                     ' Reloads SubBnCheckData for a new unit/tenant group. The sort keeps each
                     ' group contiguous, so this happens once per group.
                     SubBnsImVoZeitraum(objNr, beNr, start, ende)
@@ -150,18 +152,22 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                                                 " OR (SubVoPoAbDatum BETWEEN DATEVALUE('" & VerarbeitungsStart & "') AND DATEVALUE('" & CDate("31.12.2099") & "'))) " &
                                                  "ORDER BY SubVoPoObjNr, SubVoPoBeNr, SubVoPoAbDatum;") 'und SubVoAbDatum= #12.31.2099# und alle, bei denen Vertragsende abgelaufen ist und VoEnde weitergeht).
             ' loeschFlag and newSubVoBetrag carry over from one visited row to the next. They are
-            ' reset only after a new line has been written.
+            ' reset after a new line has been written and at each group change.
             Dim loeschFlag As Boolean = False
             Dim beNr As Integer = 0
+            Dim letzteObjNr As Integer = 0
             Dim newSubVoBetrag As Decimal
             For row = SubVoData.Rows.Count - 1 To 0 Step -1
                 Dim objNr As Integer = SubVoData.Rows(row)("SubVoPoObjNr")
 
                 'test, ob SubVoDatensatz kleiner als _VoErstelldatum ist. Dann prüfen, ob es eine Betrag-Versions-Änderung gab
                 'und hier entsprechend aufteilen/abschließen aber erst, wenn der nächste Satz anderer Vorschreibungsart ist
-                If beNr <> SubVoData.Rows(row)("SubVoPoBeNr") Or objNr <> SubVoData.Rows(row)("SubVoPoObjNr") Then
+                If beNr <> SubVoData.Rows(row)("SubVoPoBeNr") Or letzteObjNr <> objNr Then
                     'alle SubVos, die ein Änderungsdatum zwischen Subvo2 und 1 haben mit subVo sen checken, ob reinpassen:
                     beNr = SubVoData.Rows(row)("SubVoPoBeNr")
+                    letzteObjNr = objNr
+                    loeschFlag = False
+                    newSubVoBetrag = 0
                     ' The SubBn check period runs from GetMonatsErsten of this row's AbDatum to
                     ' its BisDatum. Because of the reverse walk, this row is the group's latest
                     ' line.
@@ -194,7 +200,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                         If sqlNewRow.Length > 0 Then InsertIntoTest("SubVorschreibungen", sqlNewRow)
                         loeschFlag = False
                         newSubVoBetrag = 0
-                    ElseIf CDate(SubVoData.Rows(row)("SubVoPoAbDatum")).Month = VerarbeitungsStart.Month Then
+                    ElseIf CDate(SubVoData.Rows(row)("SubVoPoAbDatum")).Month = VerarbeitungsStart.Month AndAlso CDate(SubVoData.Rows(row)("SubVoPoAbDatum")).Year = VerarbeitungsStart.Year Then
                         loeschFlag = True
                         newSubVoBetrag = SubVoData.Rows(row)("SubVoPoBetrag")
                     Else
