@@ -220,13 +220,13 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
     End Sub
 
     ''' <summary>
-    ''' Queries on every call and stores the one-column result in PoData, the field IstBkPosten uses
-    ''' as its cache. PoArtKennz 11 marks such an item.
+    ''' Queries on every call and keeps the one-column result in a local table, apart from PoData,
+    ''' the field IstBkPosten uses as its cache. PoArtKennz 11 marks such an item.
     ''' </summary>
     Function IstBkPostenVonExtern(ByVal PoNr As Integer) As Boolean
-        PoData = dbMandant.GetDatenAsDataTable("SELECT PoArtKennz FROM AllgPostenDaten WHERE PoNr  = " & PoNr)
-        If PoData.Rows.Count > 0 Then
-            If PoData.Rows(0)!PoArtKennz = 11 Then
+        Dim extPoData As DataTable = dbMandant.GetDatenAsDataTable("SELECT PoArtKennz FROM AllgPostenDaten WHERE PoNr  = " & PoNr)
+        If extPoData.Rows.Count > 0 Then
+            If extPoData.Rows(0)!PoArtKennz = 11 Then
                 Return True
             End If
         End If
