@@ -9,6 +9,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
 
 
     Private Const nullerDatum As Date = #12/30/1899#
+    Private insertFehlgeschlagen As Boolean = False
 
     Private Class VoSatz
 
@@ -71,8 +72,8 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                       "BnBeNr = " & CStr(beNr) & " AND " & _
                       "BnBnNr = " & letzterBestandnehmer
 
-                dbMandant.ChangeDaten(sql, Nothing)
-                ' Keeps the local copy in step with the row just updated in the database.
+                If Not createDummy Then dbMandant.ChangeDaten(sql, Nothing)
+                ' Sets the same date in the local copy.
                 tmpBnDaten.Rows(0).Item("BnAuszugsDatum") = DateValue("30.12.1899")
                 Exit Sub
             Else
@@ -132,6 +133,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                 ' BestandnehmerDaten column layout (indices 0 to 58).
                 Dim values As String = ConvertBnDatenFieldsIntoString(addNewRow)
                 InsertIntoTest("BestandnehmerDaten", values)
+                If insertFehlgeschlagen Then Exit Sub
             End If
 
             ' update Current in Bestandseinheitsdaten
@@ -162,6 +164,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
 
     End Sub
     Private Sub InsertIntoTest(tabellenName As String, values As String)
+        insertFehlgeschlagen = False
         Try
 
             ' There is no column list, so the values must match the table's column count and
@@ -174,8 +177,9 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                 listOfInsertIntoCommands = New List(Of String)
             End If
             listOfInsertIntoCommands.Add(command)
-            dbMandant.ChangeDaten(command, Nothing)
+            If Not dbMandant.ChangeDaten(command, Nothing) Then insertFehlgeschlagen = True
         Catch ex As Exception
+            insertFehlgeschlagen = True
             err.ProgrammName = "frmMonÜb, in InsertIntoTest"
             err.VbStandardFehler(ex)
         End Try
