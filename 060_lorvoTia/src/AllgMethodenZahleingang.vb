@@ -395,11 +395,11 @@ Public Module AllgMethodenZahleingang
                         End If
                     End If
 
-                    ' These values feed the status lookup below: layout A when a match was found,
-                    ' layout B otherwise.
+                    ' These values feed the status lookup below: layout B whether or not a match
+                    ' was found.
                     If wrkZeile.Item("ZiObjNr") <> 0 And wrkZeile.Item("ZiBeNr") <> 0 Then
-                        True_Obj = Mid(mehrzweck12, 2, 5)
-                        True_Be = Mid(mehrzweck12, 7, 4)
+                        True_Obj = Mid(mehrzweck12, 3, 5)
+                        True_Be = Mid(mehrzweck12, 8, 3)
                         True_Bn = Mid(mehrzweck12, 11, 2)
                     End If
 
