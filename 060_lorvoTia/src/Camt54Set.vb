@@ -24,7 +24,8 @@ Public Class Camt54Set
     Dim neueZeile As DataRow = wrkTabelle.NewRow()
 
     ' Ermittle das Buchungsdatum
-    Dim buchDatum As Date = CDate(BuchungsDatum)
+    Dim buchDatum As Date = Nothing
+    If IsDate(BuchungsDatum) Then buchDatum = CDate(BuchungsDatum)
     ' A parsable value date takes precedence over the booking date.
     If IsDate(ValutaDatum) Then buchDatum = CDate(ValutaDatum)
 
