@@ -233,15 +233,15 @@ Partial Public Class frmZahlscheine
                             End If
 
                             If .Item("ZiObjNr") <> 0 And .Item("ZiBeNr") <> 0 Then
-                                Obj = CLng(Mid(InputSatz, 92, 5))
-                                Be = CLng(Mid(InputSatz, 97, 4))
+                                Obj = CLng(Mid(InputSatz, 93, 5))
+                                Be = CLng(Mid(InputSatz, 98, 3))
                                 Bn = CLng(Mid(InputSatz, 101, 2))
                             End If
 
                             PerMonat = Format(PerMonat, "00")
                             PerJahr = Format(PerJahr, "00")
-                            ' Obj here comes from positions 92-96 when ObjNr and BeNr were stored
-                            ' as non-zero, and otherwise from 93-97.
+                            ' Obj here comes from positions 93-97, the same number that is stored
+                            ' as ObjNr.
                             ObjStatus = GetObjektMonatsstatus(Obj)
                             .Item("ZiPerDat") = SetZiPerDatum(PerMonat, PerJahr, ObjStatus)
                         End If
