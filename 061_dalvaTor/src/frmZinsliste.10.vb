@@ -101,8 +101,8 @@ Partial Public Class frmZinsliste
                         Dim brutto As Decimal = 0
                         If BeRow("SubBnMwstAusweis") = 1 Then brutto = netto + mwst Else brutto = netto
 
-                        ' VAT is added at the unrounded rate, e.g. 100 at 20 % adds 120.
-                        Dim bruttoSumme As Decimal = CDec(opRow("SubVoPoBetrag") + opRow("SubVoPoBetrag") * opRow("SubVoPoMwstProzent") / 100)
+                        ' VAT is added only when the unit shows VAT, e.g. 100 at 20 % adds 120.
+                        Dim bruttoSumme As Decimal = brutto
                         BttoLeerstehungsSum += bruttoSumme
                         letztePoNr = CInt(opRow("ObjPoNr"))
                     End If
@@ -183,7 +183,7 @@ Partial Public Class frmZinsliste
 
                     If Not IsDBNull(wsRow("SubBeWsVariante")) Then wsText &= BeKzToTxtTranslator.GetBeWertsText(CInt(wsRow("SubBeWsVariante"))) Else wsText &= "Werts. Variante: keine Wertsicherung"
 
-                    If Not IsDBNull(wsRow("SubBeWsIndexArt")) And wsRow("SubBeWsIndexArt") <> 0 Then
+                    If Not IsDBNull(wsRow("SubBeWsIndexArt")) AndAlso wsRow("SubBeWsIndexArt") <> 0 Then
                         Try
                             ' Index names sit in consecutive columns starting at MandIndBezLang1:
                             ' index type 1 is that column, 3 is two columns further; an index
