@@ -184,15 +184,14 @@ Partial Public Class frmZinsliste
                 End If
             Next
 
-            ' Dispose is reached only when the loop completes; an abort or an exception leaves
-            ' this line out.
-            hvwPrinter.Dispose()
-
         Catch ex As Exception
             With err
                 .ProgrammName = "frmZinsliste, in TabelleFüllen"
                 .VbStandardFehler(ex)
             End With
+        Finally
+            ' Dispose is reached on completion, on an abort and after an exception.
+            If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
         End Try
     End Sub
 
@@ -279,9 +278,9 @@ Partial Public Class frmZinsliste
 
                 Dim aktObjNr As String = funktionen.FormatierteObjNr(ObjNr)
 
-                ' Only the month numbers are compared. If they match, the name carries the start
+                ' Month and year are compared. If they match, the name carries the start
                 ' month alone, e.g. Zinsliste_<ObjNr>_MM_yyyy.pdf.
-                If AbDatum.Month = BisDatum.Month Then
+                If AbDatum.Month = BisDatum.Month AndAlso AbDatum.Year = BisDatum.Year Then
                     PDFDokument = "Zinsliste_" & aktObjNr & "_" & Format(AbDatum, "MM_yyyy") & ".pdf"
                 Else
                     PDFDokument = "Zinsliste_" & aktObjNr & "_" & Format(AbDatum, "MM_yyyy") & "-" & Format(BisDatum, "MM_yyyy") & ".pdf"
@@ -424,10 +423,7 @@ Partial Public Class frmZinsliste
                                  " AND (ObjEntgPoDaten.ObjPoObjNr = Vorschreibungen.VoPoObjNr))" & " " &
                                  " INNER JOIN AllgPostenDaten ON ObjEntgPoDaten.ObjPoNr = AllgPostenDaten.PoNr " & " " &
                            "WHERE " & " " &
-                              "ObjPoObjNr = " & ObjNr & " AND (((PoVarKz > 1 AND PoVarKz < 14)" & " " &
-                                 " OR (PoVarKz < 2)) OR ((PoVarKz > 13 AND PoVarKz < 17 AND 16 = PoVarKz)" & " " &
-                                 " OR (PoVarKz < 2)) OR ((PoVarKz > 16 AND PoVarKz < 23 AND 19 = PoVarKz)" & " " &
-                                 " OR (PoVarKz < 2)))" & " " &
+                              "ObjPoObjNr = " & ObjNr & " AND PoVarKz < 23" & " " &
                                  " AND VoPoBnNr = 0 AND" & " " &
                                  " VoPoBisDatum >= datevalue('" & PeriodeVon & "')" & " " &
                                  " AND VoPoAbDatum <= datevalue('" & PeriodeBis & "')" & " " &
