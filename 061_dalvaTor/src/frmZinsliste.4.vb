@@ -189,7 +189,7 @@ Partial Public Class frmZinsliste
                 BezugsZeitRaumBisDat = funktionen.dhLastDayinMonth(BezugsZeitRaumAbDat)
                 ' The last slice ends on the move-out date instead of the month end when the
                 ' tenant leaves before the last day of that month.
-                If BezugsZeitRaumAbDat.Month = BezugsZeitRaumEnd.Month And Not BezugsZeitRaumEnd.Day = BezugsZeitRaumBisDat.Day Then BezugsZeitRaumBisDat = BezugsZeitRaumEnd
+                If BezugsZeitRaumAbDat.Year = BezugsZeitRaumEnd.Year And BezugsZeitRaumAbDat.Month = BezugsZeitRaumEnd.Month And Not BezugsZeitRaumEnd.Day = BezugsZeitRaumBisDat.Day Then BezugsZeitRaumBisDat = BezugsZeitRaumEnd
                 ' A charge counts for a slice only if both the object item and the charge line are
                 ' valid for the whole slice, from its first to its last day.
                 Dim DViewVo As DataRow() = OpData.Select("VoPoBeNr = " & BeNr & _
@@ -254,7 +254,7 @@ Partial Public Class frmZinsliste
                             If SchlRows.Length > 0 Then
                                 ' Amounts with 2 or 3 decimals use the matching entry of Maske,
                                 ' and all other decimal counts use Maske(1).
-                                ZinsListeBetrag = CDec(Format(SchlRows(0).Item("BeSchlBetrag"), IIf(SchlRows(0).Item("SchlAnzDezimalen") > 1 And SchlRows(0).Item("SchlAnzDezimalen") < 4, Maske(SchlRows(0).Item("SchlAnzDezimalen")), Maske(1))))
+                                ZinsListeBetrag = CDec(Format(SchlRows(0).Item("BeSchlBetrag"), If(SchlRows(0).Item("SchlAnzDezimalen") > 1 And SchlRows(0).Item("SchlAnzDezimalen") < 4, Maske(SchlRows(0).Item("SchlAnzDezimalen")), Maske(1))))
                                 SchlName = SchlRows(0).Item("SchlKurzBezeich")
                             Else
                                 SchlName = Nothing
