@@ -477,7 +477,7 @@ Partial Public Class frmZinsliste
             ObjRow("ObjReOrt") = BeRow("ObjReOrt")
             ObjRow("ObjUID") = BeRow("ObjUID")
             ' prüfen, ob es sich um einen RECHNUNGSDUPLIKAT handelt
-            ObjRow("Listenart") = SetListenBezeichnung(BeRow) & " " & IIf(PeriodeVon.Month = PeriodeBis.Month,
+            ObjRow("Listenart") = SetListenBezeichnung(BeRow) & " " & IIf(PeriodeVon.Month = PeriodeBis.Month AndAlso PeriodeVon.Year = PeriodeBis.Year,
                                                                  Format(PeriodeVon, "MM.yy"),
                                                                  Format(PeriodeVon, "MM.yy") & " - " & Format(PeriodeBis, "MM.yy"))
 
