@@ -370,13 +370,13 @@ Partial Public Class frmZinsliste
 
                 ' This selects tenants who moved in on or before the start and leave after the
                 ' start or have no move-out date. It also selects tenants who moved in after the
-                ' start and leave after the end or have no move-out date.
+                ' start but no later than the end, and leave after the end or have no move-out date.
                 bnMwstDaten = .abfrageAusführen(" SELECT BnObjNr, BnBeNr, BnBnNr, BnMwstProzent, BnBezugsDatum, BnAuszugsDatum FROM BestandnehmerDaten " & _
                " WHERE BnObjNr = " & objNr & " AND ( " & _
                " (BnBezugsDatum <= DATEVALUE('" & datBnEinz & "') " & _
                " AND (BnAuszugsDatum > DATEVALUE('" & datBnEinz & "') OR BnAuszugsDatum = DATEVALUE('00:00:00'))) " & _
                " OR  " & _
-               " (BnBezugsDatum > DATEVALUE('" & datBnEinz & "') " & _
+               " (BnBezugsDatum > DATEVALUE('" & datBnEinz & "') AND BnBezugsDatum <= DATEVALUE('" & datBnAusz & "') " & _
                " AND (BnAuszugsDatum > DATEVALUE('" & datBnAusz & "') OR BnAuszugsDatum = DATEVALUE('00:00:00'))) " & _
                 " ) " & _
                 " ORDER BY BnBezugsDatum DESC;")
@@ -463,7 +463,7 @@ Partial Public Class frmZinsliste
             ' We need the result of the following query to have the sum ov netto mwst are
             For Each PoArtRow As DataRow In PoArtKz.Rows
 
-                If chkNurPostenAuswahl.Checked And PoArtRow("PoNr") <> CInt(cmbPostenNr.Text) Then Continue For
+                If chkNurPostenAuswahl.Checked AndAlso PoArtRow("PoNr") <> CInt(cmbPostenNr.Text) Then Continue For
 
                 Dim PoTotalRows() As DataRow = ÜbergabeTabelleObjSummeVo.Select("ObjNr = " & ObjNr & " AND PoNr = " & PoArtRow("PoNr") & " AND Mwst = " & PoArtRow("PoMwst"), "")
                 If PoTotalRows.Length = 0 Then Continue For
@@ -475,7 +475,7 @@ Partial Public Class frmZinsliste
 
             For Each PoArtView As DataRowView In PoArtKz.DefaultView
 
-                If chkNurPostenAuswahl.Checked And PoArtView("PoNr") <> CInt(cmbPostenNr.Text) Then Continue For
+                If chkNurPostenAuswahl.Checked AndAlso PoArtView("PoNr") <> CInt(cmbPostenNr.Text) Then Continue For
 
                 Dim AnteilObjNfl As Decimal = PostenNutzFl(PoArtView("PoNr"), ObjNr)
                 Dim GesNettoWarmMietPoNr As Decimal = 0
