@@ -54,8 +54,8 @@ Partial Public Class frmZinsliste
                 If OpRow.Item("PoVarKz") > 1 Then
                     Dim monate As New List(Of Integer)
                     'von bis DateTimeMonat
-                    For monat = PeriodeVon.Month To PeriodeBis.Month
-                        monate.Add(monat)
+                    For monat As Integer = 0 To CInt(DateDiff("m", PeriodeVon, PeriodeBis))
+                        monate.Add(PeriodeVon.AddMonths(monat).Month)
                     Next
                     RechnungsMonate = BerechneAnzahlMmQuHjPosten(monate, OpRow("PoVarKz"))
                     If RechnungsMonate = 0 Then
