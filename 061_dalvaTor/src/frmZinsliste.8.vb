@@ -179,9 +179,9 @@ Partial Public Class frmZinsliste
             tmpRow("ObjRePlz") = BeRow("ObjRePost")
             tmpRow("ObjReOrt") = BeRow("ObjReOrt")
             tmpRow("ObjUID") = BeRow("ObjUID")
-            ' Only the months are compared. For example, 03.24 to 03.24 prints "03.24", and 01.24
+            ' Month and year are compared. For example, 03.24 to 03.24 prints "03.24", and 01.24
             ' to 12.24 prints "01.24 - 12.24".
-            tmpRow("Listenart") = SetListenBezeichnung(BeRow) & " " & IIf(PeriodeVon.Month = PeriodeBis.Month, Format(PeriodeVon, "MM.yy"), Format(PeriodeVon, "MM.yy") & " - " & Format(PeriodeBis, "MM.yy"))
+            tmpRow("Listenart") = SetListenBezeichnung(BeRow) & " " & IIf(PeriodeVon.Month = PeriodeBis.Month AndAlso PeriodeVon.Year = PeriodeBis.Year, Format(PeriodeVon, "MM.yy"), Format(PeriodeVon, "MM.yy") & " - " & Format(PeriodeBis, "MM.yy"))
             ÜbergabeTabelleObj.Rows.Add(tmpRow)
         Catch ex As Exception
             err.ProgrammName = "frmZinsliste, in ObjAdrInfosSammeln"
