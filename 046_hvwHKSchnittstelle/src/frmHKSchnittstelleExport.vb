@@ -227,6 +227,9 @@ Public Class frmHKSchnittstelleExport
                 ' Only the date-range fields set varValue. Clearing it per field keeps the second
                 ' date from leaking into the next field.
                 varValue = ""
+                ' A field without its own Case branch is written as pure fill characters.
+                curFeldValue = ""
+                bErlaubtLeerFeld = True
                 With HkSatzArt.varSatzArtFelder(i)
 
                     ' Fixed text takes precedence over the reserve flag. Both skip the
@@ -595,6 +598,7 @@ Public Class frmHKSchnittstelleExport
                                     bErlaubtLeerFeld = False
                                 Case 16
                                     curFeldValue = "0" ' Unterschied-Betrag
+                                    bErlaubtLeerFeld = False
                                 Case 19
                                     curFeldValue = GetNutzflaeche()
                                     bErlaubtLeerFeld = False
@@ -853,11 +857,11 @@ Public Class frmHKSchnittstelleExport
 
     Private Function GetAkontoBetrag(ByVal PoNr As Integer) As String
         Try
-            ' There is no date filter here. The prescription with the latest end date counts,
-            ' whatever the export period.
+            ' There is no date filter here. An open-ended prescription counts first, otherwise the
+            ' one with the latest end date, whatever the export period.
             VoData = VoCon.abfrageAusführen("SELECT VoPoObjNr, VoPoBeNr, VoPoAbDatum, VoPoBisDatum, VoPoMwstProzent, VoPoBetrag, VoPoNr " _
                                             & " FROM Vorschreibungen " _
-                                            & " WHERE VoPoNr = " & PoNr & " AND VoPoObjNr = " & curObjNr & " AND VoPoBeNr = " & curBeNr & " ORDER BY VoPoBisDatum DESC")
+                                            & " WHERE VoPoNr = " & PoNr & " AND VoPoObjNr = " & curObjNr & " AND VoPoBeNr = " & curBeNr & " ORDER BY IIF(VoPoBisDatum=#12/30/1899#, 0, 1), VoPoBisDatum DESC")
 
             For n = 0 To VoData.Rows.Count - 1
                 ' Only the first row is ever read. The loop returns on its first pass.
@@ -1126,9 +1130,10 @@ Public Class frmHKSchnittstelleExport
             ' Without a saved layout, the designer opens a fresh List & Label instance bound
             ' directly to the journal table, and the run stops there.
             If bDesignerMode And Not IO.File.Exists(Info.HvDbPfadTemplate & "\Templates\HeizkostenExport.lst") Then
-                Dim LL As New ListLabel
-                LL.DataSource = ÜbergabeTabelle
-                LL.Design()
+                Using LL As New ListLabel
+                    LL.DataSource = ÜbergabeTabelle
+                    LL.Design()
+                End Using
                 Exit Sub
             End If
 
@@ -1321,10 +1326,9 @@ Public Class frmHKSchnittstelleExport
 
     Private Sub WriteToExportFile(ByVal strText As String)
         Try
-            ' The file is reopened in append mode for every record. This StreamWriter constructor
-            ' writes UTF-8 without a byte order mark, so an umlaut takes two bytes even though the
-            ' field lengths count characters.
-            Using writer As IO.StreamWriter = New IO.StreamWriter(strExportDatei, True)
+            ' The file is reopened in append mode for every record. The writer uses the system's
+            ' ANSI code page, one byte per character, so byte positions match the field lengths.
+            Using writer As IO.StreamWriter = New IO.StreamWriter(strExportDatei, True, System.Text.Encoding.Default)
                 ' WriteLine ends each record with the writer's line terminator. The records
                 ' themselves contain no separators.
                 writer.WriteLine(strText)
