@@ -139,10 +139,9 @@ Public Class frmHKSchnittstelleImport
     Private Sub cmbHzLieferanten_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbHzLieferanten.SelectedIndexChanged
         Try
             If cmbHzLieferanten.SelectedIndex < 0 Then Exit Sub
-            ' The provider ID is derived from the list position: the third entry gives 3. This
-            ' equals HKFFAHvNr only while those numbers run 1, 2, 3 without gaps, since
-            ' HzLieferSelect fills the list in HKFFAHvNr order.
-            HzLieferantenID = cmbHzLieferanten.SelectedIndex + 1
+            ' The provider ID is the HKFFAHvNr of the HzLieferData row at the list position,
+            ' since HzLieferSelect fills the list from HzLieferData in the same order.
+            HzLieferantenID = CInt(HzLieferData.Rows(cmbHzLieferanten.SelectedIndex)("HKFFAHvNr"))
             SatzartSelect()
         Catch ex As Exception
             err.ProgrammName = "frmHkSchnittstelleImport, in cmbHzLieferanten.SelectedIndexChanged"
@@ -339,6 +338,7 @@ Public Class frmHKSchnittstelleImport
         Dim varVerbuchungsanzahl As Int32 = 1 'Normal ist jede Zeile 1x zu verbuchen, bei Techem aber spezielle Korrektur, d.h. 2x
 
         Try
+            bIstGuthaben = False
             For Each line As String In System.IO.File.ReadLines(strImportDatei)
                 '****************************************************************************************
                 '*************** Jetzt wird nach den Kundennummer-Feldnamen vom Text-Import in das HVW10-DB-Feld wechseln
@@ -364,8 +364,7 @@ Public Class frmHKSchnittstelleImport
                 If cmbHzLieferanten.SelectedItem.ToString.ToLower = "ista" Then
                     ' ista lines carry a credit flag in field 2: G marks a credit, N a normal
                     ' amount. Any other single character, or a blank field, leaves bIstGuthaben as
-                    ' an earlier line set it. The flag is a form field, so it even carries over
-                    ' into the next run.
+                    ' an earlier line set it. The flag starts each run as False.
                     txtHeizungWarmwasserKz = GetTextFromPosition(line, HkSatzArt.varSatzArtFelder(2).PosBeginn - 1, HkSatzArt.varSatzArtFelder(2).Laenge)
 
                     If Trim(txtHeizungWarmwasserKz).Length = 1 Then
@@ -442,7 +441,7 @@ Public Class frmHKSchnittstelleImport
                 For i = 1 To varVerbuchungsanzahl
                     '*************** Anzahl der zu verbuchenden Positionen, in diesem Fall 2x für Techem
                     '############# Dies ist der Zweite Verbuchungsfall, d.h. die WW-Position ist relevant
-                    If varVerbuchungsanzahl = 2 Then
+                    If i = 2 Then
                         intPoNr = 52
                         '******* In strPoNrText stehen jetzt die Worte "Heizung" oder "Warmwasser" und dann wird der Abnehmername gesetzt
                         strPoNrText = "WARMWASSER "
@@ -684,8 +683,8 @@ Public Class frmHKSchnittstelleImport
     ''' The last character of the amount may be a letter from the provider's conversion table
     ''' instead of a digit. Its index in the list becomes the last digit, and the list it was found
     ''' in decides the sign. With "0012C" and C at index 3 of the minus list, the text becomes
-    ''' "00123", then "001,23", and 1.23 is returned; if C is found in the plus list, the result is
-    ''' -1.23. A letter found in neither list becomes digit 0. A letter found in both counts as
+    ''' "00123", then "001,23", and -1.23 is returned; if C is found in the plus list, the result is
+    ''' 1.23. A letter found in neither list becomes digit 0. A letter found in both counts as
     ''' plus, since that loop runs last.
     ''' </summary>
     Private Function BetragUmsetzen(ByVal txtBetrag As String) As Decimal
@@ -719,8 +718,8 @@ Public Class frmHKSchnittstelleImport
                 txtBetrag = txtBetrag.Substring(0, txtBetrag.Length - 1) & Umschluesselung.ToString()
                 If Not Decimal.TryParse(FormatiereZahl(txtBetrag, 2), decBetrag) Then Return 0
 
-                If bGuthaben Then Return decBetrag
-                Return decBetrag * -1
+                If bGuthaben Then Return decBetrag * -1
+                Return decBetrag
             End If
 
             ' The last two digits are cents: "12345" becomes "123,45". TryParse uses the current
@@ -802,7 +801,7 @@ Public Class frmHKSchnittstelleImport
 
     Private Sub HzLieferSelect()
         Try
-            HzLieferData = HzLieferCon.abfrageAusführen("SELECT HKFFAHvName FROM HKFirmenstamm ORDER BY HKFFAHvNr")
+            HzLieferData = HzLieferCon.abfrageAusführen("SELECT HKFFAHvNr, HKFFAHvName FROM HKFirmenstamm ORDER BY HKFFAHvNr")
 
             For i = 0 To HzLieferData.Rows.Count - 1
                 cmbHzLieferanten.Items.Add(HzLieferData.Rows(i)("HKFFAHvName"))
@@ -869,8 +868,10 @@ Public Class frmHKSchnittstelleImport
         Try
             HkUmschluesselData = HkUmschluesselCon.abfrageAusführen("SELECT * FROM HKFUmschluesselung WHERE HKCID = " & HzLieferantenID & " ORDER BY HKCID, HKCFortlNr;")
 
-            ' The lists are only replaced when the provider has rows. Otherwise the lists of a
-            ' previously chosen provider stay in place.
+            ' The lists are only filled when the provider has rows. Otherwise both lists stay
+            ' Nothing.
+            lstUmschlusselPlus = Nothing
+            lstUmschlusselMinus = Nothing
             If HkUmschluesselData.Rows.Count > 0 Then
                 ' Rows come in HKCFortlNr order, and within each list the position of a letter is
                 ' the digit it stands for.
