@@ -546,10 +546,11 @@ Public Class frmSachkonten
             hvwPrinter.AuswertAbDatum = inpDatumAb.Text
         End If
         If Date.TryParse(inpDatumBis.Text, datum) Then
-            hvwPrinter.AuswertAbDatum = inpDatumBis.Text
+            hvwPrinter.AuswertBisDatum = inpDatumBis.Text
         End If
         hvwPrinter.init(Info, "Kontoauszug Sachkonten Excel.lst", "1", "0", "1", "1", "1", "1")
         hvwPrinter.ShowDialog()
+        hvwPrinter.Dispose()
     End Sub
 
     ''' <summary>
