@@ -141,6 +141,7 @@ Public Class FakturaLieferschDruck
         Dim ProzRabatt As String
         Dim CopyMark As String
         Dim DruckerTitel As String
+        Dim BelegDatum As Date
 
         Try
 
@@ -164,6 +165,7 @@ Public Class FakturaLieferschDruck
                 NettoBetrag = 0
                 MwStEur_10 = 0
                 MwStEur_20 = 0
+                BelegDatum = RechnungsDatum
                 AbRow = ÜbergabeTabelleBasis.NewRow
 
                 With AbRow
@@ -238,10 +240,9 @@ Public Class FakturaLieferschDruck
                         Else
                             ' es wurde schon einmal gedruckt, die Nummer darf sich nicht ändern
                             NachDruckNummer = AfRow.Item("AfLieferschNr")
-                            ' The stored date replaces the RechnungsDatum field. Later new numbers
-                            ' created by this object then get this date, not the one passed to
-                            ' init.
-                            RechnungsDatum = AfRow.Item("AfLieferDatum")
+                            ' The stored date is printed for this document. The RechnungsDatum
+                            ' field keeps the date passed to init.
+                            BelegDatum = AfRow.Item("AfLieferDatum")
                         End If
                         .Item("RechnungsNr") = NachDruckNummer
                         .Item("RechnungsText") = "LIEFERSCHEIN-NR:"
@@ -254,7 +255,7 @@ Public Class FakturaLieferschDruck
                         Else
                             ' es wurde schon einmal gedruckt, die Nummer darf sich nicht ändern
                             NachDruckNummer = AfRow.Item("AfRechNr")
-                            RechnungsDatum = AfRow.Item("AfFakturenDatum")
+                            BelegDatum = AfRow.Item("AfFakturenDatum")
                         End If
                         .Item("RechnungsNr") = NachDruckNummer
                         .Item("RechnungsText") = "RECHNUNG-NR:"
@@ -272,7 +273,7 @@ Public Class FakturaLieferschDruck
                     .Item("UnserZeichen") = "XX/YY"
                     '----- Das Datum füllen  ----
                     '------------------------------
-                    .Item("Datum") = RechnungsDatum
+                    .Item("Datum") = BelegDatum
                     '----- die Kundenadresse füllen  ----
                     '--------------------------------------
                     .Item("NameAnschrift") = KundenAnschrift
@@ -292,12 +293,6 @@ Public Class FakturaLieferschDruck
                         ' 100 or more keep all their digits.
                         AbRow.Item("Pn") = Format(.Item("Abfortlnr"), "00")
                         AbRow.Item("Menge") = .Item("AbLieferArtikelMenge")
-                        If IsDBNull(.Item("ArEinhCode")) Then
-                            MsgBox("NULL")
-                        Else
-                            MsgBox(.Item("ArEinhCode").ToString)
-                        End If
-
                         If IsDBNull(.Item("ArEinhCode")) Then
                             AbRow.Item("Einh") = Nothing
                         Else
@@ -348,8 +343,8 @@ Public Class FakturaLieferschDruck
                                 ' Only rates 10 and 20 are added up. Any other rate, a missing
                                 ' account or a null ArKontoNr adds no VAT.
                                 If UstProz = "20" Then
-                                    ' VAT is taken from the line amount before the order discount,
-                                    ' for example 15.00 × 20 / 100 = 3.00. It is not rounded here.
+                                    ' VAT is taken from the line amount, for example
+                                    ' 15.00 × 20 / 100 = 3.00. It is not rounded here.
                                     MwStEur_20 += (ZeilenBetrag / 100) * 20
                                 ElseIf UstProz = "10" Then
                                     MwStEur_10 += (ZeilenBetrag / 100) * 10
@@ -365,6 +360,11 @@ Public Class FakturaLieferschDruck
                                         If .Item("AbRabattKz") = "R" Then
                                             ProzRabatt = Format(AfRow.Item("AfRabatt"), "#0.00")
                                             NettoBetrag += ZeilenBetrag
+                                            If UstProz = "20" Then
+                                                MwStEur_20 -= (ZeilenBetrag / 100) * 20 * AfRow.Item("AfRabatt") / 100
+                                            ElseIf UstProz = "10" Then
+                                                MwStEur_10 -= (ZeilenBetrag / 100) * 10 * AfRow.Item("AfRabatt") / 100
+                                            End If
                                         End If
                                     End If
                                 Else
@@ -591,7 +591,7 @@ Public Class FakturaLieferschDruck
         '***********************
         Try
             ' The designer lets the user pick list projects, including creating a new file.
-            Info.ListLabel.AutoShowSelectFile = LlProject.List Or LlProject.FileAlsoNew
+            Info.ListLabel.AutoProjectType = LlProject.List Or LlProject.FileAlsoNew
             ' in CheckForm alle Druck-Tab's aktivieren
             Try
                 Info.ListLabel.Design()
