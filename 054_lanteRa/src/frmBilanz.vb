@@ -329,7 +329,7 @@ Public Class frmBilanz
         Try
             With BiRow
                 '---- konsolidierte Bilanz--------------------------
-                If chckKonsolBilanz.Checked = 1 Then
+                If chckKonsolBilanz.Checked = True Then
                     ' In consolidated mode the booking filter is BuObjNr = 0 in both branches,
                     ' whatever Pr_ObjNr holds.
                     Dim temp As String = "0"
@@ -386,10 +386,10 @@ Public Class frmBilanz
             End With
 
         Catch ex As Exception
-            ' A missing year table warns once per position and leaves KkData unchanged by this
-            ' call.
+            ' A missing year table warns once per position and leaves KkData empty.
             If ex.Message.Contains("Eingangstabelle") Then
                 MsgBox("Keine Obj-/Kanzlei-Buchungsdatei für Periodenauswahl-Jahr: " & ÜbergabeObjekt.PerDatumBuchjahr & " existent.", MsgBoxStyle.Exclamation, "Warnung")
+                KkData = New DataTable
                 Exit Sub
             Else
                 err.ProgrammName = "frmBilanz, in ObjVerarbeitung"
@@ -843,15 +843,16 @@ Public Class frmBilanz
         ' In jedem Falle eine Abfrage
         Dim str As String = "Hinweis: das Jahr in ""Periodenauswahl MM.JJJJ: """ & j & " ist ungleich dem VerarbeitungsJahr: " & Info.Buchungsjahr & " ." & vbNewLine & vbNewLine
         Dim strm As String = str & "Wollen Sie weiterverarbeiten ?"
-        ' OkCancel (1) Or AbortRetryIgnore (2) gives 3, the Yes/No/Cancel button set. Only No
-        ' returns True and cancels; Yes and Cancel both continue.
-        If MsgBox(strm, MsgBoxStyle.Information Or MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore, "abweichendes Jahr in Periodenauswahl") = MsgBoxResult.No Then
+        ' OkCancel (1) Or AbortRetryIgnore (2) gives 3, the Yes/No/Cancel button set. Only Yes
+        ' continues; No, Cancel or closing the box returns True and cancels.
+        If MsgBox(strm, MsgBoxStyle.Information Or MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore, "abweichendes Jahr in Periodenauswahl") <> MsgBoxResult.Yes Then
             res = True
         End If
         Return res
     End Function
 
     Private Sub Designer_Click(sender As Object, e As System.EventArgs) Handles Designer.Click
+        If inDruckVerarbeitung Then Exit Sub
         Try
             ' This runs the complete data build, including the per-property PDF exports, before
             ' the designer opens.
@@ -890,6 +891,7 @@ Public Class frmBilanz
     End Sub
 
     Private Sub DruckenStarten_Click(sender As System.Object, e As System.EventArgs) Handles DruckenStarten.Click
+        If inDruckVerarbeitung Then Exit Sub
         Try
             ' An outdated client stops here, before any data is read.
             If funktionen.ClientUpdateIstAlt(Info.ProgrammVersionClient, _
@@ -1095,10 +1097,12 @@ Public Class frmBilanz
 
             'Interaktion zur Fristverhinderung..
             Windows.Forms.Application.DoEvents()
-            ' CDbl requires numeric text. The firm's 0 sets intArt to 6, and nothing here sets it
-            ' back.
+            ' CDbl requires numeric text. The firm's 0 sets intArt to 6, and every property sets
+            ' it to 1.
             If CDbl(ObjNr) = 0 Then
                 hvwPrinter.intArt = 6
+            Else
+                hvwPrinter.intArt = 1
             End If
 
             hvwPrinter.ObjNr = ObjNr
