@@ -106,8 +106,8 @@ Public Class frmDebKred
             If KtoAuswahlFrm.ausgewählteNr > 0 Then
                 inpKontoNrVon.Text = KtoAuswahlFrm.ausgewählteNr
                 inpKontoNrBis.Text = KtoAuswahlFrm.ausgewählteNr
-                KtoAuswahlFrm.Dispose()
             End If
+            KtoAuswahlFrm.Dispose()
         Catch ex As Exception
             err.ProgrammName = "frmDebKred, in KontenAuswahl"
             err.VbStandardFehler(ex)
