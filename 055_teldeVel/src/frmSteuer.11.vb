@@ -290,23 +290,22 @@ Partial Public Class frmSteuer
                     Dim asci As Object = pfadma & "fa\t.tmp"
                     ' The archive folder only counts as present when it holds t.tmp.
                     If Dir(asci) = "" Then
-                        MkDir(pfadma & "fa")
-                        pfadma = pfadma & "fa"
+                        Directory.CreateDirectory(CStr(pfadma & "fa"))
+                        File.Create(CStr(asci)).Close()
+                    End If
+                    pfadma = pfadma & "fa\"
+                    If Dir(pfadma & nomehr) = "" Then
+                        FileCopy(XmlSavePfad, pfadma & nomehr)
                     Else
-                        pfadma = pfadma & "fa\"
-                        If Dir(pfadma & nomehr) = "" Then
-                            FileCopy(XmlSavePfad, pfadma & nomehr)
-                        Else
-                            ' vi is raised until the name is free, so earlier archive copies are
-                            ' never overwritten.
+                        ' vi is raised until the name is free, so earlier archive copies are
+                        ' never overwritten.
+                        vi += 1
+                        nomehr = Year(VoranmVonDatum) & Month(VoranmVonDatum) & Year(dDatum) & Month(dDatum) & vi & ".dat"
+                        While Dir(pfadma & nomehr) <> ""
                             vi += 1
                             nomehr = Year(VoranmVonDatum) & Month(VoranmVonDatum) & Year(dDatum) & Month(dDatum) & vi & ".dat"
-                            While Dir(pfadma & nomehr) <> ""
-                                vi += 1
-                                nomehr = Year(VoranmVonDatum) & Month(VoranmVonDatum) & Year(dDatum) & Month(dDatum) & vi & ".dat"
-                            End While
-                            FileCopy(XmlSavePfad, pfadma & nomehr)
-                        End If
+                        End While
+                        FileCopy(XmlSavePfad, pfadma & nomehr)
                     End If
                 Else
                     MsgBox("Keine Daten zur Online Übermitlung gefunden!")
