@@ -55,7 +55,7 @@ Partial Public Class frmSteuer
 
             ' The text is expected as month and year. Prefixing "01." gives the first day of that
             ' month, which is then moved to the month's last day.
-            Dim Vormonats_Stichtag As Date = "01." & inpPerDatum.Text  'wird als Trigger für den Monat verwendet
+            Dim Vormonats_Stichtag As Date  'wird als Trigger für den Monat verwendet
             Dim Monat As Integer
 
             Select Case ListenArt
@@ -78,6 +78,7 @@ Partial Public Class frmSteuer
                         Vormonats_Stichtag = "01." & inpBisDatum.Text
                     End If
             End Select
+            If Not (ListenArt = Art.JahreserklListendruck Or ListenArt = Art.JahreserklKontendetailListe) Then Vormonats_Stichtag = "01." & inpPerDatum.Text
 
             ' From here on, UVAJahr and Monat come from the last day of the selected month. For
             ' the annual declaration they come from inpBisDatum.
@@ -245,7 +246,7 @@ Partial Public Class frmSteuer
                 Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Unter dieser Auswahl wurden keine Objekte zum Drucken gefunden.", ToolTipIcon.Error)
                 Exit Sub
             End If
-            If ObjData.Rows.Count = 0 And Not bKanzleiVerarb Then
+            If Not bKanzleiVerarb AndAlso ObjData.Rows.Count = 0 Then
                 Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Unter dieser Auswahl wurden keine Objekte zum Drucken gefunden.", ToolTipIcon.Error)
                 Exit Sub
             End If
