@@ -143,6 +143,7 @@ Public Class frmRatenbriefTexte
             If SavePosition > 0 Then SavePosition -= 1
             ratenzTexte.Rows(BindingContext.Item(ratenzTexte).Position).Delete()
             Datenspeichern()
+            LadeComboTxtNummer()
             If ratenzTexte.Rows.Count = 0 Then
                 EnableControls(False)
                 Exit Sub
