@@ -41,7 +41,7 @@ Partial Public Class frmZinsliste
             ' the two apart, so every exit after the switch below must restore "Verarbeitung
             ' starten".
             If DruckStarten.Text = "Verarbeitung abbrechen" Then
-                If MsgBox("Wollen Sie die Verarbeitung wirklick abbrechen?", MsgBoxStyle.Question + MsgBoxStyle.Critical + MsgBoxStyle.YesNo, "Abbrechen?") = MsgBoxResult.Yes Then
+                If MsgBox("Wollen Sie die Verarbeitung wirklick abbrechen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Abbrechen?") = MsgBoxResult.Yes Then
                     DruckStarten.Text = "Verarbeitung starten"
                     bDruckAbbrechen = True
                 End If
@@ -256,13 +256,14 @@ Partial Public Class frmZinsliste
             hvwPrinter.SubBn = chkSubBn.Checked
 
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
             progBar.PerformStep()
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
-        Catch listLabelException As ListLabelException
+        Catch ex As Exception
             lblProgress.Text = "Verarbeitung vorzeitig abgebrochen..."
             err.ProgrammName = "frmZinsliste, in Druck_Starten"
-            err.VbStandardFehler(listLabelException)
+            err.VbStandardFehler(ex)
         Finally
         End Try
         DruckStarten.Text = "Verarbeitung starten"
