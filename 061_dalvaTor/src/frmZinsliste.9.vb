@@ -282,7 +282,7 @@ Partial Public Class frmZinsliste
 
                 ' The last month is cut at TeilPeriodeBis. Example: TeilPeriodeBis 15.03. gives
                 ' pBis 15.03. instead of 31.03.
-                If _monatInPeriode.Month = TeilPeriodeBis.Month And Not TeilPeriodeBis.Day = pBis.Day Then
+                If _monatInPeriode.Year = TeilPeriodeBis.Year And _monatInPeriode.Month = TeilPeriodeBis.Month And Not TeilPeriodeBis.Day = pBis.Day Then
                     pBis = TeilPeriodeBis
                 End If
 
