@@ -307,6 +307,24 @@ Public Class HilfsprogrammeTests
         Assert.Equal("1", Wert("SELECT COUNT(*) FROM Vorschreibungen"))
         Assert.Equal({"Achtung!"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
+    ' A four-digit rolled posting is the one that goes; after an unknown object number nothing of the object chosen before goes.
+    <Fact>
+    Public Sub Rollung_Zuruecksetzen_VierstelligerPosten_NichtNachUnbekanntemObjekt()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjHvStatusDatum) VALUES (1, #3/1/2024#)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoRollOrigPoNr) VALUES (1, 1234, #3/1/2024#, 7)")
+        Using frm = Öffnen(New frmRollungLöschen)
+            Feld(frm, "selObjNr").Text = "1"
+            Auslösen(Feld(frm, "selObjNr"), "Validated")
+            Feld(frm, "selObjNr").Text = "9"
+            Auslösen(Feld(frm, "selObjNr"), "Validated")
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+            Assert.Equal("1", Wert("SELECT COUNT(*) FROM ObjEntgPoDaten"))
+            Feld(frm, "selObjNr").Text = "1"
+            Auslösen(Feld(frm, "selObjNr"), "Validated")
+            CType(Feld(frm, "cmdStart"), Button).PerformClick()
+        End Using
+        Assert.Equal("0", Wert("SELECT COUNT(*) FROM ObjEntgPoDaten"))
+    End Sub
     ' Tenants whose unit is missing are listed and deleted; the others stay, also one whose unit has no street.
     <Fact>
     Public Sub EinzelneBestandnehmer_PruefenUndLoeschen()
