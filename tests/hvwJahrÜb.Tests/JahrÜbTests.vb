@@ -60,6 +60,20 @@ Public Class JahrÜbTests
         Assert.Equal(2, mand.abfrageAusführen("SELECT name FROM sqlite_master WHERE name IN ('ObjKanzleiBuchungen2025', 'SubObjKanzleiBuchungen2025')").Rows.Count)
     End Sub
 
+    ' Accounts the new year already has stay when the user cancels their deletion, and the year does not move on.
+    <Fact>
+    Public Sub NeuesBuchungsjahr_AbbruchLässtDieKontenDesNeuenJahres()
+        Sql("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoBezeichnung) VALUES (2025, '5000', 'Aufwand')")
+        Using frm As New frmJahrÜb
+            Öffnen(frm)
+            Dialoge.Beantworten("MessageBoxForm", "Yes")
+            Dialoge.Beantworten("MessageBoxForm", "Cancel")
+            Starten(frm)
+        End Using
+        Assert.Equal(1, CInt(mand.abfrageAusführen("SELECT COUNT(*) FROM ObjKanzleiKontenstamm WHERE KontoJJ = 2025").Rows(0)(0)))
+        Assert.Equal(2024, CInt(mand.abfrageAusführen("SELECT MandBuchJahr FROM AllgMandDaten").Rows(0)(0)))
+    End Sub
+
     ' Expense/revenue accounts are closed against GuV, balance accounts against SBK and opened again from EBK, one
     ' collective booking an object and counter account; a second run replaces the first one's bookings.
     <Fact>
