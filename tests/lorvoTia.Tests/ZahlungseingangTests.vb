@@ -75,6 +75,24 @@ Public Class ZahlungseingangTests
         Assert.Contains("000301", File.ReadAllText(Path.Combine(ordner, "BuJournal.txt")))
     End Sub
 
+    ' A period key (61: March 2024) names the month in the booking text, checked against the month status of the object
+    ' the payment is booked to, from the data carrier and from a PVA CSV file.
+    <Fact>
+    Public Sub Periodenschlüssel_MonatImBuchungstext()
+        Dim datei = Path.Combine(ordner, "zahlungen.txt"), pva = Path.Combine(ordner, "pva.csv")
+        File.WriteAllLines(datei, {Umsatz("49", 12345, "610000100301", "240315", "", "01")})
+        File.WriteAllText(pva, "1;20240316;20240316;AT611904300234573201;BKAUATWW;Huber;100,00;610000100301;R1;Miete;MZH;0" & vbNewLine)
+        Dim frm = Öffnen(Of frmZahlscheine)("Buchung Zahlungseingang Zahlscheine")
+        Eingeben(frm, "inpDateiName=" & datei, "inpDatumVon=01.03.2024", "inpDatumBis=31.03.2024", "inpBuDatum=31.03.2024")
+        Beantworten("hvwPrintDialog", "cmdDrucken")
+        CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+        CType(frm.Controls.Find("rdPva", True)(0), RadioButton).Checked = True
+        Eingeben(frm, "inpDateiName=" & pva)
+        Beantworten("hvwPrintDialog", "cmdDrucken")
+        CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+        Assert.Equal({"123,45|Zahlung 03.24", "100|Zahlung 03.24 Huber"}, Zeilen("SELECT BbBetrag, BbText1 FROM BestandnehmerBuchungen ORDER BY BbDatum"))
+    End Sub
+
     ' A PVA CSV line once booked is marked processed in the file, so the next run does not book it again.
     <Fact>
     Public Sub PvaCsv_VerbuchteZeileWirdMarkiert_UndNichtNochmalsVerbucht()
