@@ -293,7 +293,7 @@ Public Class frmWechsel
             SearchList(0) = InputData.Rows(i).Item("UserProgrammName")
             SearchList(1) = InputData.Rows(i).Item("UserProgrammGruppe")
             index = SrtView.Find(SearchList)
-            SrtView(index).Item("UserBerechtigung") = InputData.Rows(i).Item("UserBerechtigung")
+            If index >= 0 Then SrtView(index).Item("UserBerechtigung") = InputData.Rows(i).Item("UserBerechtigung")
         Next
 
         SrtView.Sort = ""
