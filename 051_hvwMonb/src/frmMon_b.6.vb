@@ -39,7 +39,7 @@ Partial Public Class frmMonÜb
                     BnMwstProz = CDec(.Item("SubBnMwstProzent"))
                 End If
 
-                Pr_MwstProz = Format(.Item("SubBnMwstProzent"), "00")
+                Pr_MwstProz = Format(BnMwstProz, "00")
 
                 If EchtVerarbeitung Then
                     lblProgress.Text = "Verarbeite Objekt... " & Pr_ObjNr & " Be... " & Pr_BeNr & " SubBn... " & Pr_BnNr
