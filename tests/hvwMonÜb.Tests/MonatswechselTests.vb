@@ -122,4 +122,25 @@ Public Class MonatswechselTests
         Assert.Equal({"1|3|1|330|S|2310"}, Zeilen("SELECT SubBbObjNr, SubBbBeNr, SubBbSubBnNr, SubBbBetrag, SubBbSH, SubBbGegKontoNr FROM SubBestandnehmerBuchungen"))
         Assert.Equal({"7|4000|300|H", "7|3510|30|H", "7|2310|330|S"}, Zeilen("SELECT BuObjNr, BuKontoNr, BuBetrag, BuSH FROM SubObjKanzleiBuchungen2024 ORDER BY BuJournalPlazierungNr"))
     End Sub
+
+    ' An item without a prescription flag goes into the single booking of tenant and sub-tenant, beside the flagged item
+    ' booked on its own after it.
+    <Fact>
+    Public Sub Monatswechsel_PostenOhneVorschreibKennz_GehtInDieEinzelbuchung()
+        For Each befehl In {"UPDATE AllgPostenDaten SET PoVorschreibKennz = '1'",
+                            "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoÜbEmpfKonto10) VALUES (2, 'Lift', 99, 0, '4000')",
+                            "UPDATE ObjEntgPoDaten SET ObjPoPlazierungNr = 2",
+                            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoPlazierungNr) VALUES (1, 2, #1/1/2020#, #12/31/2099#, 1)",
+                            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum, VoPoBnNr) VALUES (1, 3, 2, 100, 10, #1/1/2024#, #12/31/2099#, 0)",
+                            "UPDATE AdressStamm SET AdrSubBnSammelkonto = '2310' WHERE ADRNummer = 7",
+                            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubBnName2, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubAdrNr) VALUES (1, 3, 1, 'Klein', '', #1/1/2020#, #12/30/1899#, 10, 8)",
+                            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoMwstProzent, SubVoPoAbDatum, SubVoPoBisDatum) VALUES (1, 3, 1, 300, 10, #1/1/2024#, #12/31/2099#), (1, 3, 2, 50, 10, #1/1/2024#, #12/31/2099#)"}
+            mand.abfrageAusführen(befehl)
+        Next
+        Konto("2310", "Sub-Bestandnehmer-Sammelkonto")
+        Dialoge.Beantworten("MessageBoxForm", "Yes")
+        Starten()
+        Assert.Equal({"110|*Vorschreibung 03.24", "550|*Miete"}, Zeilen("SELECT BbBetrag, BbText1 FROM BestandnehmerBuchungen ORDER BY BbBetrag"))
+        Assert.Equal({"55|*Vorschreibung 03.24", "330|*Miete"}, Zeilen("SELECT SubBbBetrag, SubBbText1 FROM SubBestandnehmerBuchungen ORDER BY SubBbBetrag"))
+    End Sub
 End Class
