@@ -143,4 +143,19 @@ Public Class MonatswechselTests
         Assert.Equal({"110|*Vorschreibung 03.24", "550|*Miete"}, Zeilen("SELECT BbBetrag, BbText1 FROM BestandnehmerBuchungen ORDER BY BbBetrag"))
         Assert.Equal({"55|*Vorschreibung 03.24", "330|*Miete"}, Zeilen("SELECT SubBbBetrag, SubBbText1 FROM SubBestandnehmerBuchungen ORDER BY SubBbBetrag"))
     End Sub
+
+    ' A vacant sub-unit (sub-tenant without address) gets no bookings, and its items no revenue in the sub-administration.
+    <Fact>
+    Public Sub Monatswechsel_SubLeerstehung_BuchtKeineErlöse()
+        For Each befehl In {"UPDATE AdressStamm SET AdrSubBnSammelkonto = '2310' WHERE ADRNummer = 7",
+                            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubBnName2, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubAdrNr) VALUES (1, 3, 1, 'Klein', '', #1/1/2020#, #12/30/1899#, 10, 0)",
+                            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoMwstProzent, SubVoPoAbDatum, SubVoPoBisDatum) VALUES (1, 3, 1, 300, 10, #1/1/2024#, #12/31/2099#)"}
+            mand.abfrageAusführen(befehl)
+        Next
+        Konto("2310", "Sub-Bestandnehmer-Sammelkonto")
+        Dialoge.Beantworten("MessageBoxForm", "Yes")
+        Starten()
+        Assert.Empty(Zeilen("SELECT * FROM SubBestandnehmerBuchungen"))
+        Assert.Empty(Zeilen("SELECT BuKontoNr FROM SubObjKanzleiBuchungen2024 WHERE BuBetrag <> 0"))
+    End Sub
 End Class
