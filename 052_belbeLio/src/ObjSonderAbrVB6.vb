@@ -302,6 +302,7 @@ SchnellWeiter:
                 End If
             End Using
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Fehler")
         End Try
 
     End Sub
