@@ -549,6 +549,7 @@ Partial Public Class frmObjStamm
         Try
             Dim dlgNeu As New frmObjNeu With {.ScaleFaktor = Info.ScaleFaktor, .GültigAb = If(AllgMonatsstatus = Date.MinValue, CDate("30.12.1899"), AllgMonatsstatus)}
             dlgNeu.ShowDialog()
+            dlgNeu.Dispose()
             If dlgNeu.NeuNummer <= 0 Then Exit Sub
             If Abfragen(OoCopyCon, "SELECT ObjNummer FROM ObjDaten WHERE ObjNummer = ?", dlgNeu.NeuNummer).Rows.Count > 0 Then
                 MsgBox("Die Objektnummer " & dlgNeu.NeuNummer & " ist bereits vorhanden.", MsgBoxStyle.Exclamation, "Objekt vorhanden")
