@@ -45,6 +45,14 @@ Partial Public Class ObjStammTests
             Dim grd = Grid(frm, "grdObjSchlDaten")
             Assert.Equal(50D, CDec(grd.Rows(0).Cells("colSchlSumme").Value))
             Knopf(frm, "tsSchlüssel", "tsSlNeubilden").PerformClick()
+            ' Taking over from a key the object lacks stops the run; the entries stay for the correction.
+            grd.Rows(0).Cells("colKalkArtSchl").Value = "Ü      Schlüssel übernehmen"
+            grd.Rows(0).Cells("colVonSchl").Value = "9"
+            Knopf(frm, "tsSchlüssel", "tsSlNeukalk").PerformClick()
+            Assert.Equal({"Übernahme von nicht vorhandenem Schlüssel"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
+            Assert.Equal("9", grd.Rows(0).Cells("colVonSchl").Value)
+            meldungen.Clear()
+            grd.Rows(0).Cells("colVonSchl").Value = ""
             grd.Rows(0).Cells("colKalkArtSchl").Value = "K      Schlüssel neukalkulieren auf 100%-Summen"
             Knopf(frm, "tsSchlüssel", "tsSlNeukalk").PerformClick()
             Assert.True(meldungen.Count = 0, String.Join(vbLf, meldungen))
@@ -148,11 +156,13 @@ Partial Public Class ObjStammTests
         dialoge("frmObjSonderAbrech") = Sub(f)
                                             Eingeben(f, "inpAuswPeriodeVon", "01.2024")
                                             Eingeben(f, "inpAuswPeriodeBis", "02.2024")
-                                            Eingeben(f, "inpSORechnungsbetrag", "200")
+                                            Eingeben(f, "inpSORechnungsbetrag", "100")
                                             Dim posten = CType(Feld(f, "cmbSOPosten"), ComboBox)
                                             posten.SelectedIndex = 0
                                             ' Mono raises no TextChanged when a drop-down list changes its item.
                                             GetType(Control).GetMethod("OnTextChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(posten, {EventArgs.Empty})
+                                            ' An amount changed after the item is chosen is the one shared.
+                                            Eingeben(f, "inpSORechnungsbetrag", "200")
                                             CType(Feld(f, "cmdKalkulieren"), Button).PerformClick()
                                             CType(Feld(f, "cmdInVoÜbernehmen"), Button).PerformClick()
                                         End Sub
