@@ -205,7 +205,7 @@ Partial Public Class frmSteuer
             End If
             UStSumme1 = UstTab(0) + UstTab(1) - UstTab(21)
             UStSumme2 = UStSumme1 + UstFreiGesamt
-            UStSumme4Stfrei = UstTab(70) + UstTab(71)
+            UStSumme4Stfrei = UstTab(70)
             UStSumme5VST = UstTab(60) + UstTab(61) + UstTab(83) + UstTab(65) +
             UstTab(66) + UstTab(82) + UstTab(87) + UstTab(89) + UstTab(64) -
             UstTab(62) + UstTab(63) + UstTab(67)
