@@ -126,13 +126,13 @@ Partial Public Class frmSteuer
             UstTab(29) = UstTab(29) - UstTab(98)        'Minus korrigieren
             UstTab1(29) = UstTab1(29) - UstTab1(98)     'Minus korrigieren
 
-            ' The tax is taken on the signed base. Only afterwards are bases and taxes turned into
-            ' absolute values.
-            UstTab1(72) = Int((UstTab(72) * Ust20 / 100 + 0.0051) * 100) / 100
-            UstTab1(73) = Int((UstTab(73) * Ust10 / 100 + 0.0051) * 100) / 100
-            UstTab1(8) = Int((UstTab(8) * Ust13 / 100 + 0.0051) * 100) / 100
-            UstTab1(88) = Int((UstTab(88) * Ust19 / 100 + 0.0051) * 100) / 100
-            UstTab1(10) = Int((UstTab(10) * Ust5 / 100 + 0.0051) * 100) / 100
+            ' The tax is taken on the absolute base. Bases and taxes are then turned into absolute
+            ' values.
+            UstTab1(72) = Int((Math.Abs(UstTab(72)) * Ust20 / 100 + 0.0051) * 100) / 100
+            UstTab1(73) = Int((Math.Abs(UstTab(73)) * Ust10 / 100 + 0.0051) * 100) / 100
+            UstTab1(8) = Int((Math.Abs(UstTab(8)) * Ust13 / 100 + 0.0051) * 100) / 100
+            UstTab1(88) = Int((Math.Abs(UstTab(88)) * Ust19 / 100 + 0.0051) * 100) / 100
+            UstTab1(10) = Int((Math.Abs(UstTab(10)) * Ust5 / 100 + 0.0051) * 100) / 100
 
             If UstTab(72) < Decimal.Zero Then UstTab(72) = UstTab(72) * -1
             If UstTab(73) < Decimal.Zero Then UstTab(73) = UstTab(73) * -1
