@@ -163,9 +163,9 @@ Partial Public Class frmSteuer
                 UstTab(66) = UstTab(57)
             End If
 
-            UstTab1(72) = CDec(Int(((UstTab(72) * MwSt16 / 100) + 0.0051) * 100) / 100)
-            UstTab1(73) = CDec(Int(((UstTab(73) * MwSt7 / 100) + 0.0051) * 100) / 100)
-            UstTab1(88) = CDec(Int(((UstTab(88) * MwSt15 / 100) + 0.0051) * 100) / 100)
+            UstTab1(72) = CDec(Int(((Math.Abs(UstTab(72)) * MwSt16 / 100) + 0.0051) * 100) / 100)
+            UstTab1(73) = CDec(Int(((Math.Abs(UstTab(73)) * MwSt7 / 100) + 0.0051) * 100) / 100)
+            UstTab1(88) = CDec(Int(((Math.Abs(UstTab(88)) * MwSt15 / 100) + 0.0051) * 100) / 100)
 
             ' Reverse-charge bases and taxes are forced positive whatever the sign of the
             ' account balance.
