@@ -135,7 +135,7 @@ Public Class frmRatenbriefTexte
 
     Private Sub LöscheZusatzText()
         If ratenzTexte.Rows.Count = 0 Then Exit Sub
-        If MsgBox("Wollen Sie die Zeile : " & vbCrLf & vbCrLf & inpTxtRzTitel.Text & vbCrLf & vbCrLf & "endgültig löschen, dann bestätigen Sie bitte mit 'JA' .", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "Löschen?") = MsgBoxResult.No Then Exit Sub
+        If MsgBox("Wollen Sie die Zeile : " & vbCrLf & vbCrLf & inpTxtRzTitel.Text & vbCrLf & vbCrLf & "endgültig löschen, dann bestätigen Sie bitte mit 'JA' .", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Löschen?") = MsgBoxResult.No Then Exit Sub
         Try
             ' The position is read before the delete and then stepped back one, so the previous
             ' entry is shown. At the first row it stays 0.
@@ -299,9 +299,9 @@ Public Class frmRatenbriefTexte
             ' Paste inserts at the caret or replaces the selection. The spaces keep the
             ' placeholder apart from neighbouring words, so "<ZINSSATZ>" goes in as 12 characters.
             Clipboard.SetText(" " & sender.Text & " ")
-            ' The check counts only the placeholder, not the two added spaces. Either way, the
-            ' clipboard has already been replaced when the insert is refused.
-            If inpTxtRzText.TextLength + sender.text.length > 315 Then Exit Sub
+            ' The check counts the placeholder with its two spaces. The clipboard has already
+            ' been replaced when the insert is refused.
+            If inpTxtRzText.TextLength + sender.text.length + 2 > 315 Then Exit Sub
             inpTxtRzText.Paste()
         Catch ex As Exception
             err.ProgrammName = "frmRatenbriefTexte, in AddFixText_Click"
