@@ -86,6 +86,24 @@ Public Class TexteTests
         Assert.Equal("Neuer Zusatztext 6", frm.Controls.Find("inpTxtZusVOArt", True)(0).Text)
     End Sub
 
+    ' Deleting an additional text, confirmed with Yes, takes its number out of the choice.
+    <Fact>
+    Public Sub ZusatzTexte_GelöschteNummerVerlässtDieAuswahl()
+        mand.abfrageAusführen("INSERT INTO TexteSysZusatztexte VALUES (1, 'Heizung', 0, 'Heizkosten')")
+        mand.abfrageAusführen("INSERT INTO TexteSysZusatztexte VALUES (5, 'Lift', 0, 'Liftkosten')")
+        Dim frm = Öffnen(New Global.cyriRa.frmZusatzTexte)
+        frm.tscmdLastDS_Click(Nothing, Nothing)
+        Dim ja As EventHandler = Sub()
+                                     Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "MessageBoxForm")
+                                     If f IsNot Nothing Then f.DialogResult = DialogResult.Yes
+                                 End Sub
+        AddHandler Application.Idle, ja
+        frm.tscmdLoeschen.PerformClick()
+        RemoveHandler Application.Idle, ja
+        Assert.Equal({"1|Heizung"}, Werte("SELECT TxtZusVoNr, TxtZusVoArt FROM TexteSysZusatztexte"))
+        Assert.Equal({1}, CType(frm.Controls.Find("SelTxtZusVONr", True)(0), ComboBox).Items.Cast(Of Integer))
+    End Sub
+
     <Fact>
     Public Sub RatenbriefTexte_NeuerTextNachDerHöchstenNummer()
         mand.abfrageAusführen("DELETE FROM TexteSysRatenvereinbarung")
