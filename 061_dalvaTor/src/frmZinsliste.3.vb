@@ -489,7 +489,7 @@ Partial Public Class frmZinsliste
                                       "SubVoPoMwstProzent, SubVoPoBetrag, SubVoPoAbdatum, SubVoPoBisDatum, SubVoPoBeNr " &
                                       "FROM (ObjEntgPoDaten INNER JOIN SubVorschreibungen ON (ObjEntgPoDaten.ObjPoNr = SubVorschreibungen.SubVoPoNr) AND (ObjEntgPoDaten.ObjPoObjNr = SubVorschreibungen.SubVoPoObjNr)) " &
                                       "INNER JOIN AllgPostenDaten ON ObjEntgPoDaten.ObjPoNr = AllgPostenDaten.PoNr " &
-                                      "WHERE ObjPoObjNr = ? AND (PoVarKz < 14 OR PoVarKz = 16 OR PoVarKz = 19) AND SubVoPoBisDatum >= ? AND SubVoPoAbDatum <= ? " &
+                                      "WHERE ObjPoObjNr = ? AND PoVarKz < 23 AND SubVoPoBisDatum >= ? AND SubVoPoAbDatum <= ? " &
                                       "AND ((ObjPoBisDatum >= ? AND ObjPoAbDatum <= ?) OR ObjPoAbDatum IS NULL) ORDER BY ObjPoPlazierungNr",
                                       ObjNr, PeriodeVon, PeriodeBis, PeriodeVon, PeriodeBis)
         Catch ex As Exception
