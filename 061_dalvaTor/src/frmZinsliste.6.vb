@@ -91,8 +91,8 @@ Partial Public Class frmZinsliste
                 ' written or changed.
                 If OpRow.Item("PoVarKz") > 1 Then
                     Dim months As New List(Of Integer)
-                    For m As Integer = poZeitraumVon.Month To poZeitraumBis.Month
-                        months.Add(m)
+                    For m As Integer = 0 To CInt(DateDiff("m", poZeitraumVon, poZeitraumBis))
+                        months.Add(poZeitraumVon.AddMonths(m).Month)
                     Next
 
                     Anzahl = BerechneAnzahlMmQuHjPosten(months, OpRow.Item("PoVarKz"))
@@ -396,7 +396,7 @@ Partial Public Class frmZinsliste
                " (SubBnBezugsDatum <= DATEVALUE('" & datBnEinz & "') " & _
                " AND (SubBnAuszugsDatum > DATEVALUE('" & datBnEinz & "') OR SubBnAuszugsDatum = DATEVALUE('00:00:00'))) " & _
                " OR  " & _
-               " (SubBnBezugsDatum > DATEVALUE('" & datBnEinz & "') " & _
+               " (SubBnBezugsDatum > DATEVALUE('" & datBnEinz & "') AND SubBnBezugsDatum <= DATEVALUE('" & datBnAusz & "') " & _
                " AND (SubBnAuszugsDatum > DATEVALUE('" & datBnAusz & "') OR SubBnAuszugsDatum = DATEVALUE('00:00:00'))) " & _
                 " ) " & _
                 " ORDER BY SubBnBezugsDatum DESC;")
