@@ -79,7 +79,7 @@ Partial Public Class frmZinsliste
                 Dim monatBis As DateTime = funktionen.dhLastDayinMonth(_monatInPeriode)
                 ' In the final month the span ends on dtTeilBis unless that is the month's last
                 ' day, e.g. 15.03 gives 01.03–15.03.
-                If _monatInPeriode.Month = dtTeilBis.Month And Not dtTeilBis.Day = monatBis.Day Then monatBis = dtTeilBis
+                If _monatInPeriode.Year = dtTeilBis.Year And _monatInPeriode.Month = dtTeilBis.Month And Not dtTeilBis.Day = monatBis.Day Then monatBis = dtTeilBis
 
                 ' An item counts only if both the object item and the sub-contract item cover the
                 ' whole span; sorting by placement number puts duplicate ObjPoNr rows together.
