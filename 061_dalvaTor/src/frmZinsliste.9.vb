@@ -323,9 +323,7 @@ Partial Public Class frmZinsliste
                         NettoBrutto = Betrag
                     End If
 
-                    ' Gross is unrounded. Example: 33.33 at 20 % adds 39.996.
-                    Dim mountBetrag As Decimal = Vorschreibung("VoPoBetrag") + (Vorschreibung("VoPoBetrag") * Vorschreibung("VoPoMwstProzent") / 100)
-                    BttoLeerstehungsSum += mountBetrag
+                    BttoLeerstehungsSum += NettoBrutto
 
                     letzterPoNr = CInt(Vorschreibung("ObjPoNr"))
 
