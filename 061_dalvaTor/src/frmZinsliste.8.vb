@@ -42,10 +42,7 @@ Partial Public Class frmZinsliste
                 " AND (Vorschreibungen.VoPoBeNr = BestandnehmerDaten.BnBeNr)) " & _
                 " INNER JOIN AllgPostenDaten ON Vorschreibungen.VoPoNr = AllgPostenDaten.PoNr " & _
                 " WHERE " & _
-                " AdrNr = " & AdrNr & " AND (((PoVarKz > 1 AND PoVarKz < 14 AND 10 = PoVarKz) " & _
-                " OR (PoVarKz < 2)) OR ((PoVarKz > 13 AND PoVarKz < 17 AND 16 = PoVarKz) " & _
-                " OR (PoVarKz < 2)) OR ((PoVarKz > 16 AND PoVarKz < 23 AND 19 = PoVarKz) " & _
-                " OR (PoVarKz < 2))) " & _
+                " AdrNr = " & AdrNr & WhereParamPostenKennzeichen(PeriodeVon.Month) & _
                 " AND VoPoBnNr = 0 AND VoPoBetrag <> 0  " & _
                 " AND VoPoBisDatum >= DATEVALUE('" & PeriodeVon & "') " & _
                 " AND VoPoAbDatum <= DATEVALUE('" & PeriodeBis & "') " & _
@@ -64,10 +61,7 @@ Partial Public Class frmZinsliste
                     " (SubVorschreibungen.SubVoPoObjNr = SubBestandnehmerDaten.SubBnObjNr) " & _
                     " AND (SubVorschreibungen.SubVoPoBeNr = SubBestandnehmerDaten.SubBnBeNr)) " & _
                     " INNER JOIN AllgPostenDaten ON SubVorschreibungen.SubVoPoNr = AllgPostenDaten.PoNr " & _
-                    " WHERE SubAdrNr = " & AdrNr & " AND (((PoVarKz > 1 AND PoVarKz < 14 AND 10 = PoVarKz) " & _
-                    " OR (PoVarKz < 2)) OR ((PoVarKz > 13 AND PoVarKz < 17 AND 16 = PoVarKz) " & _
-                    " OR (PoVarKz < 2)) OR ((PoVarKz > 16 AND PoVarKz < 23 AND 19 = PoVarKz) " & _
-                    " OR (PoVarKz < 2))) " & _
+                    " WHERE SubAdrNr = " & AdrNr & WhereParamPostenKennzeichen(PeriodeVon.Month) & _
                     " AND SubVoPoBetrag <> 0  " & _
                     " AND SubVoPoBisDatum >= DATEVALUE('" & PeriodeVon & "') " & _
                     " AND SubVoPoAbDatum <= DATEVALUE('" & PeriodeBis & "') " & _
