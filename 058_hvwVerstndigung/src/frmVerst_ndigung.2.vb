@@ -149,12 +149,12 @@ Partial Public Class frmVerständigung
 							TextTeilExtern = objTexteMieter.DruckText(ObjNr, chkSubBn.Checked).Split("#")
 						End If
 
-						' More than one "#" gives more than two parts, and Count - 2 is the number
-						' of surplus "#". Exit For stops the whole run, not just this unit.
+						' More than one "#" gives more than two parts, and Count - 1 is the number
+						' of "#". Exit For stops the whole run, not just this unit.
 						If TextTeilExtern.Count > 2 Then
 							Info.NotifyService.ShowBalloonTip(5000, "Fehler", "Es wurden zu viele Rautezeichen im Verständigungstext angegeben." & vbNewLine &
 																			  "Erlaubte Anzahl: 1" & vbNewLine &
-																			  "Gefundene Rautezeichen: " & TextTeilExtern.Count - 2,
+																			  "Gefundene Rautezeichen: " & TextTeilExtern.Count - 1,
 											  ToolTipIcon.Error)
 							Exit For
 						Else
