@@ -98,6 +98,16 @@ Partial Public Class frmVerständigung
                 iBe = Be.Item("BeBeNr")
                 iSubBn = Be.Item("SubBnSubBnNr")
 
+                ' This must be reset for every row, because the move-in and move-out branch below
+                ' overwrites RelevantStart and RelevantEnd for the previous row.
+                If chkIndMonStat.Checked = True Then
+                    RelevantStart = tDateWork
+                    RelevantEnd = funktionen.dhLastDayinMonth(tDateWork)
+                Else
+                    RelevantStart = DateValue(MonatsstatusDatum)
+                    RelevantEnd = funktionen.dhLastDayinMonth(MonatsstatusDatum)
+                End If
+
                 ' Object data is only reloaded when the object number changes, so sorting BeData
                 ' by object avoids repeated loads.
                 If iOb <> lastiOb Then
@@ -107,16 +117,6 @@ Partial Public Class frmVerständigung
 
                 If ObjData.Rows.Count = 0 Then
                     Continue For
-                End If
-
-                ' This must be reset for every row, because the move-in and move-out branch below
-                ' overwrites RelevantStart and RelevantEnd for the previous row.
-                If chkIndMonStat.Checked = True Then
-                    RelevantStart = tDateWork
-                    RelevantEnd = funktionen.dhLastDayinMonth(tDateWork)
-                Else
-                    RelevantStart = DateValue(MonatsstatusDatum)
-                    RelevantEnd = funktionen.dhLastDayinMonth(MonatsstatusDatum)
                 End If
 
                 bRe = funktionen.chkDate(CDate(Be("SubBnBezugsdatum")), CDate(Be("SubBnAuszugsdatum")), RelevantStart, RelevantEnd)
