@@ -74,10 +74,11 @@ Public Class VerstaendigungTests
         Return File.ReadAllText(Path.Combine(ordner, "Vorschau", vorlage & ".txt"))
     End Function
 
-    ' The tenant's notice for 03.2024: rent 500 with 10 % VAT, the payment reference from the object's account, one PDF for the
-    ' tenant who wants it by e-mail, and the collected print.
+    ' The tenant's notice for 03.2024: rent 500 with 10 % VAT, the payment reference from the object's account, the customer data
+    ' field (101 for 03.2024 before object 1, unit 3), one PDF for the tenant who wants it by e-mail, and the collected print.
     <Fact>
     Public Sub VorschreibungenHoch_DrucktDieVerstaendigung()
+        Sql("INSERT INTO TexteSys (TxtNr, TxtArt, TxtObjNr, TxtText) VALUES (10, 'VerstA4Mieter', 0, 'Kundendaten <KUNDENDATENFELD>')")
         Using frm = Öffnen(New hvwVerständigung.frmVerständigung With {.druckSupportsBriefkopf = True}, "Vorschreibungen Hoch")
             Feld(frm, "txtVon0").Text = "1"
             Feld(frm, "txtBis0").Text = "1"
@@ -88,6 +89,7 @@ Public Class VerstaendigungTests
             Assert.Contains("0;Miete;500;10;50,00;550,00;", druck)
             Assert.Contains("Zahlungsreferenz: 000000100301    IBAN: AT611904300234573201    BIC: BKAUATWW", druck)
             Assert.Contains("Vorschreibung-Verständigung 03.2024;für Maier", druck)
+            Assert.Contains("Kundendaten 10100001003", druck)
             ' The tenant's PDF is logged for the e-mail dispatch that the print dialog offers.
             Assert.Equal("Verst_0001-0003-01_03_2024.pdf", druckDialog.dtDruckProtokoll.Rows(0)("HVWCreatedPrintPDF").ToString)
         End Using
@@ -109,11 +111,12 @@ Public Class VerstaendigungTests
         End Using
     End Sub
 
-    ' A sub-tenant's notice: code 98 gives 20 % for a sub-tenant with VAT, the stored 10 % is corrected, and without VAT display
-    ' the gross stays the net amount.
+    ' A sub-tenant's notice, chosen as one without a shipping address who pays monthly: code 98 gives 20 % for a sub-tenant with
+    ' VAT, the stored 10 % is corrected, without VAT display the gross stays the net amount, and the customer data field is built.
     <Fact>
     Public Sub VorschreibungenHoch_SubBestandnehmer()
-        Sql("UPDATE BestandseinheitsDaten SET BeAktuellBnNr = 1",
+        Sql("INSERT INTO TexteSys (TxtNr, TxtArt, TxtObjNr, TxtText) VALUES (10, 'VerstA4Mieter', 0, 'Kundendaten <KUNDENDATENFELD>')",
+            "UPDATE BestandseinheitsDaten SET BeAktuellBnNr = 1",
             "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubAdrNr, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubBnMwstAusweis, SubBnVorschreibArtSymbol, SubBnEmailVersandJN) VALUES (1, 3, 1, 'Maier', 7, #1/1/2020#, #12/31/2999#, 20, 0, 1, 0)",
             "INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoArtKennz) VALUES (2, 'Untermiete', 98, 0, 1)",
             "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoPlazierungNr, ObjPoSchlPos) VALUES (1, 2, #1/1/2000#, #12/31/2999#, 2, 0)",
@@ -122,9 +125,12 @@ Public Class VerstaendigungTests
             Feld(frm, "txtVon0").Text = "1"
             Feld(frm, "txtBis0").Text = "1"
             CType(Feld(frm, "chkSubBn"), CheckBox).Checked = True
+            CType(Feld(frm, "cmbAuswVersAdresse"), ComboBox).SelectedIndex = 2
+            CType(Feld(frm, "cmbVerstAuswVorschrArt"), ComboBox).SelectedIndex = 2
             CType(Feld(frm, "DruckStarten"), Button).PerformClick()
             Assert.True(meldungen.Count = 0, String.Join(vbLf, meldungen))
             Assert.Contains("0;Untermiete;300;20;60,00;300;", Gedruckt("Verständigung Hoch"))
+            Assert.Contains("Kundendaten 10100001003", Gedruckt("Verständigung Hoch"))
             Assert.Equal("20", mand.abfrageAusführen("SELECT SubVoPoMwstProzent FROM SubVorschreibungen").Rows(0)(0).ToString)
         End Using
     End Sub
