@@ -95,6 +95,23 @@ Public Class ZinslisteTests
         End Using
     End Sub
 
+    ' A period over the turn of the year (12.2023 - 02.2024) takes a quarterly item (code 15: February, May …) once, at the unit and
+    ' in the object's totals.
+    <Fact>
+    Public Sub Periode_UeberJahreswechsel_ZaehltQuartalsposten()
+        Sql("INSERT INTO AllgPostenDaten (PoNr, PoKurzBezeich, PoMwstProz, PoVarKz, PoArtKennz) VALUES (2, 'Garage', 99, 15, 1)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoPlazierungNr, ObjPoSchlPos) VALUES (1, 2, #1/1/2000#, #12/31/2999#, 2, 1)",
+            "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBnNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (1, 3, 2, 0, 100, 10, #1/1/2023#, #12/31/2999#)")
+        Using frm = Öffnen()
+            CType(Feld(frm, "rdPeriode"), RadioButton).Checked = True
+            Eintippen(frm, "inpPeriodeVon=12.2023", "inpPeriodeBis=02.2024")
+            Drucken(frm, "1", "1")
+            Dim druck = Gedruckt()
+            Assert.Contains(vbLf & "3;002;Garage;10;Nutzfläche;;2;100;10,00;110,00;80,00", druck)
+            Assert.Contains(vbLf & "1;-1;002;Garage;10;Nutzfläche;2;100;10,00;110,00;80", druck)
+        End Using
+    End Sub
+
     ' The rent statistics option is kept in the settings; the statistics give each item's share of the rent and its rent per m².
     <Fact>
     Public Sub Mietstatistik_BleibtEingestelltUndRechnetProQuadratmeter()
