@@ -349,12 +349,12 @@ Weiter:
                         ÜbergabeTabelleWertsich.Rows.Add(newRow)
                     End If
                     If IsDBNull(Iv2Row("Iv2PoBetragNeu")) Then
-                        gesamtSummeNEU = CDec(0)
+                        gesamtSummeNEU += CDec(0)
                     Else
                         gesamtSummeNEU += Iv2Row("Iv2PoBetragNeu")
                     End If
                     If IsDBNull(Iv2Row("Iv2PoBetragAlt")) Then
-                        gesamtSummeALT = CDec(0)
+                        gesamtSummeALT += CDec(0)
                     Else
                         gesamtSummeALT += Iv2Row("Iv2PoBetragAlt")
                     End If
@@ -500,6 +500,7 @@ Weiter:
             End With
             If Iv1Row.Item("IvMrgTypus") = 4 Then
                 Dim EVBtext As String = NeuberechnungEVB(Iv1Row)
+                blocktext = blocktext & vbNewLine & vbNewLine & EVBtext
             Else
                 Dim NeuberechnungText As String = NeuberechnungHaupzinsposten(Iv1Row)
                 blocktext = blocktext & vbNewLine & vbNewLine & NeuberechnungText
@@ -579,7 +580,7 @@ Weiter:
                 blockText = blockText & vbNewLine & "Die für die Wertsicherung der Richtwerte maßgebende Erhöhung " &
                             "basierend auf dem Index " &
                             DatePart("yyyy", .Item("IvNeuIndexDatum"))
-                blockText = blockText & "beträgt " & proz & " %."
+                blockText = blockText & " beträgt " & proz & " %."
                 blockText = blockText & vbNewLine & " Dementsprechend erhöht sich der vereinbarte monatliche Hauptmietzins "
                 blockText = blockText & "um " & proz & " %"
             End With
