@@ -199,6 +199,8 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                 If (oldBeNr <> VoData.Rows(poCounter).Item("VoPoBeNr") Or OldObjNr <> objNr) Then
                     oldBeNr = VoData.Rows(poCounter).Item("VoPoBeNr")
                     OldObjNr = objNr
+                    voChange = False
+                    betrag = 0
                     '>Checken ob im Verarbeitungszeitraum mindestens 1 Bestandnehmerwechsel statt fand.
                     BnsImVoZeitraum(objNr, oldBeNr, GetMonatsErsten(VoData.Rows(poCounter).Item("VoPoAbDatum")), VoData.Rows(poCounter).Item("VoPoBisDatum"))
                 End If
