@@ -184,6 +184,28 @@ Public Class WertsicherungTests
         Assert.Contains("Davon 150 % ergibt einen Hauptmietzins von 405,00.", text)
     End Sub
 
+    ' Beim 2/3-Kat-Mietzins (Typus 4) rechnet der Brief den EVB vor, und ein zweiter Posten ohne neuen Betrag lässt die
+    ' Bruttosumme des ersten stehen (400,- + 10 %); der Richtwert-Brief (Typus 7) trennt das Indexjahr von "beträgt".
+    <Fact>
+    Public Sub Verstaendigung_EvbUndRichtwertBrief()
+        Dim neu = monatsstatus.AddMonths(-1)
+        Sql("UPDATE BeWertsDaten SET BeWsVariante = 4", "UPDATE BestandseinheitsDaten SET BeLetzteWs = '" & monatsstatus.ToString("yyyy-MM-dd") & " 00:00:00'",
+            "INSERT INTO BeWertsBriefe1 (IvObjNr, IvBeNr, IvMrgTypus, IvIndexArt, IvKategorie, IvNeuIndexDatum, IvNeuProz, IvNutzfl, IvNichtWertgEntg00, IvNichtWertgEntg10, IvNichtWertgEntg20, IvPoNr) VALUES (1, 1, 4, 2, 'A', '" & neu.ToString("yyyy-MM-dd") & " 00:00:00', 5, 60, 0, 0, 0, 1)",
+            "INSERT INTO BeWertsBriefe2 (Iv2ObjNr, Iv2BeNr, Iv2PoNr, Iv2PoAbDatum, Iv2PoBetragAlt, Iv2PoBetragNeu, Iv2PoMwstProzent, Iv2PoIndexKennz, Iv2PoArtKennz, Iv2PoInfoKennz) VALUES (1, 1, 1, '2020-01-01 00:00:00', 380, 400, 10, 1, '1', 0)",
+            "INSERT INTO BeWertsBriefe2 (Iv2ObjNr, Iv2BeNr, Iv2PoNr, Iv2PoAbDatum, Iv2PoBetragAlt, Iv2PoMwstProzent, Iv2PoIndexKennz, Iv2PoArtKennz, Iv2PoInfoKennz) VALUES (1, 1, 2, '2020-01-01 00:00:00', 20, 10, 0, '2', 0)")
+        Dim verst = Öffnen(New frmVerständigung)
+        Feld(Of TextBox)(verst, "txtVon0").Text = "1"
+        Drucken(verst, "DruckStarten")
+        Assert.Null(Info.AllgError.ErrorReport)
+        Assert.Contains("Neuberechnung:" & vbNewLine & "Kategorie A 4,50 mal m2-Nutzfl. 60,00", Gedruckt("BnDaten", "HauptText")(0))
+        Assert.Contains("auf Brutto 440,00", Gedruckt("Textblock", "text")(0))
+        Sql("UPDATE BeWertsBriefe1 SET IvMrgTypus = 7", "UPDATE BeWertsDaten SET BeWsVariante = 7", "DELETE FROM BeWertsBriefe2 WHERE Iv2PoNr = 2")
+        verst = Öffnen(New frmVerständigung)
+        Feld(Of TextBox)(verst, "txtVon0").Text = "1"
+        Drucken(verst, "DruckStarten")
+        Assert.Contains("basierend auf dem Index " & neu.Year & " beträgt 5,00 %.", Gedruckt("BnDaten", "HauptText")(0))
+    End Sub
+
     ' Aus der Verständigung: Zahlscheine für die wertgesicherten Einheiten, mit dem neuen Betrag (550,- netto, 605,- brutto).
     <Fact>
     Public Sub Verstaendigung_ZahlscheineMitNeuemBetrag()
