@@ -1688,8 +1688,7 @@ Public Class hvwVoAktualisieren
                 If bnAuszug.Day <> funktionen.dhLastDayinMonth(bnAuszug).Day Then
                     bnAuszugNeu = (BnAuszugGeteiltInnerhalbPeriode(bnAuszug))
                 End If
-                ' Compares month numbers only, not years.
-                If (bnAuszug.Month > VerarbeitungsStart.Month) Or bnAuszug.Day = funktionen.dhLastDayinMonth(bnAuszug).Day Then
+                If (bnAuszug.Year * 12 + bnAuszug.Month) > (VerarbeitungsStart.Year * 12 + VerarbeitungsStart.Month) Or bnAuszug.Day = funktionen.dhLastDayinMonth(bnAuszug).Day Then
                     BnAuszugInnerhalbPeriodeKeineTeilung(aktAbdatum, bnAuszugNeu)
                 ElseIf Not IstVoBereitsGeteilt(bnAuszug, "VoPoBisDatum") And VerarbeitungsEnde.Month = bnAuszug.Month And Not bVoTeilung Then
                     BnAuszugInnerhalbPeriodeKeineTeilung(aktAbdatum, bnAuszugNeu)
