@@ -76,6 +76,23 @@ Public Class BeStammTests
         Assert.Equal("1", Feld(Stamm(), "SelBnNr").Text)
     End Sub
 
+    ' A charge changed in the grid runs from the month status to the tenant's move-out; a move-out mid-month next year,
+    ' in an earlier month than the month status's, is charged to the end of that month.
+    <Fact>
+    Public Sub Vorschreibung_GeändertBisAuszugImFolgejahr()
+        Sql("UPDATE BestandnehmerDaten SET BnAuszugsDatum = '2025-02-15 00:00:00' WHERE BnBeNr = 3")
+        Dim frm = Stamm()
+        Tab(frm, 1)
+        Dim grid = CType(Feld(frm, "grdVorschr"), DataGridView)
+        grid.CurrentCell = grid.Rows(0).Cells("colPoBetrag")
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = "600"
+        grid.EndEdit()
+        Application.DoEvents()
+        Assert.Equal("500,01.01.2023 00:00:00,29.02.2024 00:00:00 / 600,01.03.2024 00:00:00,28.02.2025 00:00:00",
+                     Werte("SELECT VoPoBetrag, VoPoAbDatum, VoPoBisDatum FROM Vorschreibungen WHERE VoPoBeNr = 3 ORDER BY VoPoAbDatum"))
+    End Sub
+
     ' Paging moves to the next unit; a unit number that does not exist restores the last valid one.
     <Fact>
     Public Sub Blättern_UndSuche_UngültigeNummerStelltZurück()
