@@ -1056,7 +1056,7 @@ Public Class hvwVoAktualisieren
                         overlapping = False
                         aktuellerBetrag = 0
                         Continue For
-                    ElseIf CDate(VoData.Rows(z)("VoPoAbDatum")).Month = VerarbeitungsStart.Month Then
+                    ElseIf CDate(VoData.Rows(z)("VoPoAbDatum")).Month = VerarbeitungsStart.Month AndAlso CDate(VoData.Rows(z)("VoPoAbDatum")).Year = VerarbeitungsStart.Year Then
                         overlapping = True
                         aktuellerBetrag = VoData.Rows(z)("VoPoBetrag")
                         Continue For
@@ -2813,7 +2813,7 @@ Public Class hvwVoAktualisieren
                         overlapping = False
                         aktuellerBetrag = 0
                         Continue For
-                    ElseIf CDate(SubVoData.Rows(z)("SubVoPoAbDatum")).Month = VerarbeitungsStart.Month Then
+                    ElseIf CDate(SubVoData.Rows(z)("SubVoPoAbDatum")).Month = VerarbeitungsStart.Month AndAlso CDate(SubVoData.Rows(z)("SubVoPoAbDatum")).Year = VerarbeitungsStart.Year Then
                         overlapping = True
                         aktuellerBetrag = SubVoData.Rows(z)("SubVoPoBetrag")
                         Continue For
