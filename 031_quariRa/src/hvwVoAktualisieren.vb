@@ -810,6 +810,7 @@ Public Class hvwVoAktualisieren
             ObjData = cn.abfrageAusführen("SELECT ObjNummer, ObjHvStatusDatum FROM ObjDaten ORDER BY ObjNummer;")
 
             For z As Integer = 0 To ObjData.Rows.Count - 1
+                If IsDBNull(ObjData.Rows(z)("ObjHvStatusDatum")) Then Continue For
                 VerarbeitungsStart = ObjData.Rows(z)("ObjHvStatusDatum")
 
                 GetVoProObjPosten(ObjData.Rows(z)("ObjNummer"), _poNr)
