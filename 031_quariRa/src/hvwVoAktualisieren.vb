@@ -2097,7 +2097,7 @@ Public Class hvwVoAktualisieren
                     voArtString &= "Obj/Po: " & objNr.ToString() & "/" & poNr.ToString()
 
                 Case 32, 33, 34, 36, 42, 43, 46
-                    voArtString &= "Obj/Be/Bn: " & objNr.ToString() & "/" & beNr.ToString() & "/" & poNr.ToString()
+                    voArtString &= "Obj/Be/Bn: " & objNr.ToString() & "/" & beNr.ToString() & "/" & bnNr.ToString()
 
                 Case 50, 51, 52
                     voArtString &= "bei Posten: " & poNr
