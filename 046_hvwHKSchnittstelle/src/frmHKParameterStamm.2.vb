@@ -310,6 +310,7 @@ Partial Public Class frmHKParameterStamm
                     ' example, "inpHKFFAHvNr" binds to "HKFFAHvNr", so a text box must be named
                     ' "inp" followed by the exact column name.
                     oControl.DataBindings.Add("Text", HKFaData, oControl.Name.Substring(3))
+                    RemoveHandler oControl.Leave, AddressOf inpHkFirma_Leave
                     AddHandler oControl.Leave, AddressOf inpHkFirma_Leave
                 End If
 
