@@ -205,7 +205,8 @@ Public Class frmHKUmschluesselTabellen
             For Each item As Control In grpNeueUmschluesselFelder.Controls
                 If item.Name.Contains("inp") And TypeOf (item) Is TextBox Then
                     item.DataBindings.Add("Text", UmschlData, item.Name.Substring(3))
-                    AddHandler item.Leave, Sub() DatenSpeichernUmschlFelder()
+                    RemoveHandler item.Leave, AddressOf inpUmschlFeld_Leave
+                    AddHandler item.Leave, AddressOf inpUmschlFeld_Leave
                 End If
             Next
             lblHKCFortlNr.DataBindings.Clear()
@@ -219,6 +220,10 @@ Public Class frmHKUmschluesselTabellen
             err.ProgrammName = "frmHKUmschluesselTabellen, in DatabindingUmschlFelder"
             err.VbStandardFehler(ex)
         End Try
+    End Sub
+
+    Private Sub inpUmschlFeld_Leave(sender As Object, e As EventArgs)
+        DatenSpeichernUmschlFelder()
     End Sub
 
     Private Sub DatenSpeichernUmschlFelder()
