@@ -174,9 +174,8 @@ Public Class frmHKSchnittstelleExport
     Private Sub cmbHzLieferanten_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbHzLieferanten.SelectedIndexChanged
         Try
             If cmbHzLieferanten.SelectedIndex < 0 Then Exit Sub
-            ' The provider ID is the list position plus one. The list is loaded in HKFFAHvNr
-            ' order, so this holds only while those numbers run 1, 2, 3 without gaps.
-            HzLieferantenID = cmbHzLieferanten.SelectedIndex + 1
+            ' The provider ID is the HKFFAHvNr of the HzLieferData row at the list position.
+            HzLieferantenID = CInt(HzLieferData.Rows(cmbHzLieferanten.SelectedIndex)("HKFFAHvNr"))
             SatzartSelect()
 
         Catch ex As Exception
@@ -978,11 +977,10 @@ Public Class frmHKSchnittstelleExport
 
         Try
 
-            HzLieferData = HzLieferCon.abfrageAusführen("SELECT HKFFAHvName FROM HKFirmenstamm ORDER BY HKFFAHvNr")
+            HzLieferData = HzLieferCon.abfrageAusführen("SELECT HKFFAHvNr, HKFFAHvName FROM HKFirmenstamm ORDER BY HKFFAHvNr")
 
             For n = 0 To HzLieferData.Rows.Count - 1
-                ' Only the names are loaded. The position in this list is what becomes the
-                ' provider ID.
+                ' The list keeps the order of HzLieferData, which holds each provider's ID.
                 cmbHzLieferanten.Items.Add(HzLieferData.Rows(n)("HKFFAHvName"))
             Next
 
@@ -1064,8 +1062,10 @@ Public Class frmHKSchnittstelleExport
             HkUmschluesselData = HkUmschluesselCon.abfrageAusführen("SELECT * FROM HKFUmschluesselung WHERE HKCID = " & HzLieferantenID _
                                                                     & " ORDER BY HKCID, HKCFortlNr;")
 
-            ' The lists are only replaced when the provider has rows. Otherwise the lists from an
-            ' earlier run stay in place, or stay Nothing.
+            ' The lists are only filled when the provider has rows. Otherwise both lists stay
+            ' Nothing.
+            lstUmschlusselPlus = Nothing
+            lstUmschlusselMinus = Nothing
             If HkUmschluesselData.Rows.Count > 0 Then
                 lstUmschlusselPlus = New List(Of String)
                 lstUmschlusselMinus = New List(Of String)
