@@ -224,7 +224,7 @@ Public Class frmHKSchnittstelleImport
 
         Try
             '*************** Jetzt die "Ausgaben"-Datei öffnen
-            For Each line As String In System.IO.File.ReadLines(strImportDatei)
+            For Each line As String In System.IO.File.ReadLines(strImportDatei, System.Text.Encoding.Default)
                 ' These positions are zero-based Substring offsets, not the one-based PosBeginn
                 ' values used in TextVerarbeitung: (1, 7) reads characters 2 to 8 of the line.
                 KundenNr = GetTextFromPosition(line, 1, 7)
@@ -282,7 +282,7 @@ Public Class frmHKSchnittstelleImport
         Dim lngZeile As Integer = -1
 
         Try
-            For Each line As String In System.IO.File.ReadLines(strImportDatei)
+            For Each line As String In System.IO.File.ReadLines(strImportDatei, System.Text.Encoding.Default)
                 KundenNr = GetTextFromPosition(line, 1, 7)
                 AnlageNr = GetTextFromPosition(line, 11, 13)
                 AbnehmerNr = GetTextFromPosition(line, 24, 20)
@@ -339,7 +339,7 @@ Public Class frmHKSchnittstelleImport
 
         Try
             bIstGuthaben = False
-            For Each line As String In System.IO.File.ReadLines(strImportDatei)
+            For Each line As String In System.IO.File.ReadLines(strImportDatei, System.Text.Encoding.Default)
                 '****************************************************************************************
                 '*************** Jetzt wird nach den Kundennummer-Feldnamen vom Text-Import in das HVW10-DB-Feld wechseln
                 '****************************************************************************************
