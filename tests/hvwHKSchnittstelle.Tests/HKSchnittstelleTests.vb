@@ -72,9 +72,13 @@ Public Class HKSchnittstelleTests
 
     ' The consumer record for ista: one fixed-width line per let unit of an object that the provider serves, in the
     ' provider's folder (fields in the order of the record layout, numbers padded with 0 on the left, texts with blanks on
-    ' the right), and the journal; the object's assignment is marked as sent.
+    ' the right), and the journal; the object's assignment is marked as sent. A provider before ista is gone (the numbers
+    ' have a gap), and the open-ended prescription counts, not an older closed one.
     <Fact>
     Public Sub Export_AbnehmerdatenFürIsta()
+        Info.AllgError.autoMail = True
+        Sql(allg, "DELETE FROM HKFirmenstamm WHERE HKFFAHvNr = 1")
+        Sql(mand, "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 1, 17, 50, 20, '2010-01-01 00:00:00', '2015-12-31 00:00:00')")
         Using frm = Öffnen(New frmHKSchnittstelleExport)
             Wählen(frm, "cmbHzLieferanten", "ista")
             Wählen(frm, "cmbHKSatzart", "Abnehmer-Daten")
@@ -127,11 +131,15 @@ Public Class HKSchnittstelleTests
         Assert.Equal(123.45D, Heizung())
     End Sub
 
-    ' A line marked G is a credit: its amount is taken negative.
+    ' A line marked G is a credit: its amount is taken negative. So is an amount whose last digit is a letter of the
+    ' provider's minus list (J stands for 0).
     <Fact>
     Public Sub Import_GutschriftWirdNegativ()
         Importieren("G", "00002000")
         Assert.Equal(-20D, Heizung())
+        Sql(allg, "INSERT INTO HKFUmschluesselung VALUES(2, 1, #12/31/2016#, 'J', '', '0', -1)")
+        Importieren("N", "0000150J")
+        Assert.Equal(-15D, Heizung())
     End Sub
 
     ' The TECHEM mapping table (rows 1 and 2 from update 69) as "…" of a field of the S-Satz in edit opens it; the steps

@@ -41,4 +41,24 @@ Partial Public Class HKSchnittstelleTests
         Assert.Null(Info.AllgError.ErrorReport)
         Assert.Equal("1;6;16;20", String.Join(";", allg.abfrageAusführen("SELECT HKSZeichenposBeginn FROM HKSatzaufbau WHERE HKSHKSAID = 5 AND HKSFeldId <= 4 ORDER BY HKSFeldId").Rows.Cast(Of DataRow).Select(Function(r) r(0))))
     End Sub
+
+    ' "Satzart löschen", answered with Yes, removes the chosen record type and its fields; the provider's other record
+    ' types and their fields stay.
+    <Fact>
+    Public Sub ParameterStamm_SatzartLoeschen()
+        Dim ja As EventHandler = Sub()
+                                     For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm").ToArray
+                                         f.Controls.OfType(Of Button).First(Function(b) b.Text = "Yes").PerformClick()
+                                     Next
+                                 End Sub
+        AddHandler Application.Idle, ja
+        Using frm = Öffnen(New frmHKParameterStamm)
+            Wählen(frm, "cmbHkFirmen", "ista")
+            Wählen(frm, "cmbHKSatzart", "Abnehmer-Daten")
+            Klicken(frm, "btnDeleteHkSatzArt")
+        End Using
+        RemoveHandler Application.Idle, ja
+        Assert.Equal({6, 7}, allg.abfrageAusführen("SELECT HKSANr FROM HKSatzArt WHERE HKSAHKCFaNr = 2 ORDER BY HKSANr").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
+        Assert.Equal({6, 7}, allg.abfrageAusführen("SELECT DISTINCT HKSHKSAID FROM HKSatzaufbau WHERE HKSHKSAID IN (5, 6, 7) ORDER BY HKSHKSAID").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
+    End Sub
 End Class
