@@ -142,6 +142,23 @@ Public Class KontenDruckTests
         Assert.DoesNotContain(zeilen, Function(z) z.Contains("Untermiete alt"))
     End Sub
 
+    ' A sub-tenant whose bookings all lie before the period still gets the carried-forward row, and the header totals
+    ' include it.
+    <Fact>
+    Public Sub SubBestandnehmerKontoauszug_NurSaldovortrag()
+        Sql("INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubAdrNr) VALUES (12, 1, 1, 'Maier', 7)")
+        Buchung("SubBestandnehmerBuchungen", "12, 1, 1", "2023-12-01", "S", 120, "Untermiete")
+        Using frm As New frmBnKonten With {.Art = frmBnKonten.AufrufArt.SubBestandnehmer}
+            Öffnen(frm)
+            Feld(frm, "inpDatumAb", "01.01.2024")
+            Feld(frm, "inpDatumBis", "31.03.2024")
+            Drucken(frm)
+        End Using
+        Dim zeilen = Gedruckt("Kontoauszug BN")
+        Assert.Contains("0;;;;Saldovortrag;120,00;0,00;-120,00;1", zeilen)
+        Assert.Contains(";0012 0001 01;;;;;120;0;;", String.Join(vbCrLf, zeilen))
+    End Sub
+
     ' A creditor's statement lists his bookings of every object; earlier ones make the carried-forward balance.
     <Fact>
     Public Sub KreditorenKontoauszug_MitSaldovortrag()
