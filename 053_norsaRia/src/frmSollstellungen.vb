@@ -965,7 +965,8 @@ Public Class frmSollstellungen
                         " AND datepart('yyyy', JBuDatum) = " & AuswahlBuchjahr & _
                         " AND JBuSH = 'H'" & _
                         " AND JBuObjNr = " & BuRow!BuObjNr & _
-                        " AND JBuKontoNr = '" & BuRow!BuKontoNr & "'"
+                        " AND JBuKontoNr = '" & BuRow!BuKontoNr & "'" & _
+                        " AND JBuJournalNr = " & BuRow!BuJournalNr & " AND MONTH(JBuDatum) = " & Month(BuRow!BuDatum)
             JbData = JbCon.abfrageAusführen("SELECT * FROM JournalBuchungen WHERE " & SQLString)
             With JbData
                 If .Rows.Count = 0 Then
@@ -1290,7 +1291,8 @@ Public Class frmSollstellungen
             End If
             JbData = JbCon.abfrageAusführen("SELECT * FROM Journalbuchungen WHERE JBuArt = '" & BuRow!BuArt & "'" & _
                                            " AND datepart('yyyy', JBuDatum) = " & AuswahlBuchjahr & " AND JBuSH = '" & HbSHSaldo & "'" & _
-                                           " AND JBuObjNr = " & BuRow!BuObjNr & " AND JBuKontoNr = '" & BuRow!BuKontoNr & "'")
+                                           " AND JBuObjNr = " & BuRow!BuObjNr & " AND JBuKontoNr = '" & BuRow!BuKontoNr & "'" & _
+                                           " AND JBuJournalNr = " & BuRow!BuJournalNr & " AND MONTH(JBuDatum) = " & Month(BuRow!BuDatum))
             With JbData
                 If .Rows.Count = 0 Then
                     MsgBox("HB-JournalUstSammelbuchung nicht gefunden")
