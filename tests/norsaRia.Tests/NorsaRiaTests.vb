@@ -209,11 +209,7 @@ Public Class NorsaRiaTests
     <Fact>
     Public Sub Sollstellung_BuchtFakturen()
         Auftrag(17)
-        ' Der Jahreswechsel (hvwJahrÜb) legt die Buchungstabelle des Jahres an.
-        Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
-            " BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer," &
-            " BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long," &
-            " Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
+        Buchungstabelle2024()
         ' Eine zweite Faktura an den Bestandnehmer 13/1/1: 1 Stück Wartung zu 100,00.
         Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjPlz, ObjOrt, ObjHvStatusDatum, ObjBuKonto1) VALUES (13, 'Nebengasse 13', '1020', 'Wien', '2024-12-01 00:00:00', '2000')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr) VALUES (13, 1, 1)",
@@ -233,6 +229,39 @@ Public Class NorsaRiaTests
         Assert.Equal({"12/2000/240/H", "12/3500/60/H", "12/8000/300/S", "13/2000/80/H", "13/3500/20/H", "13/8000/100/S"}, Zeilen("SELECT BuObjNr, BuKontoNr, BuBetrag, BuSH FROM ObjKanzleiBuchungen2024 ORDER BY BuObjNr, BuKontoNr"))
         ' Das Journal hält jede Buchung einmal, auch wo sich Buchungsnummern über die Konten eines Objekts wiederholen.
         Assert.Equal({"12/000101/300", "12/2000/300", "12/3500/60", "12/8000/300", "13/000101/100", "13/2000/100", "13/3500/20", "13/8000/100"}, Zeilen("SELECT JBuObjNr, JBuKontoNr, JBuBetrag FROM JournalBuchungen ORDER BY JBuObjNr, JBuKontoNr"))
+    End Sub
+
+    ' Der Jahreswechsel (hvwJahrÜb) legt die Buchungstabelle des Jahres an.
+    Private Sub Buchungstabelle2024()
+        Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
+            " BuText1 text(80), BuText2 text(80), BuGegKontoNr text(10), BuJournalNr long, BuJournalPlazierungNr long, BuSHVorzeichen integer," &
+            " BuArt text(4), BuHerkunft integer, BuAusgabeNr long, BuBetr1 currency, BuKorrKz text(1), BuKreisNr long, BuLoeschPos long," &
+            " Zeitstempel Date, CONSTRAINT PrimaerSchluessel  PRIMARY KEY (BuObjNr, BuKontoNr, BuDatum, BuBelegNr, BuNr));")
+    End Sub
+
+    ' Zwei Läufe in einem Bild: März, dann April mit zwei Fakturen an denselben Bestandnehmer. Jeder Lauf fragt einmal und bucht;
+    ' die Gegenbuchung und die Bestandnehmer-Sammelbuchung des zweiten Journals sammeln beide Fakturen, das Märzjournal bleibt.
+    <Fact>
+    Public Sub Sollstellung_ZweiterLaufSammeltImEigenenJournal()
+        Auftrag(17)
+        Buchungstabelle2024()
+        For Each nr In {2, 3}
+            Sql("INSERT INTO AfDaten (AfBelegArtCode, AfAuftrNr, AfRechNr, AfAdKeyNr, AfLieferschNr, AfPaketpreis, AfVersandartText1, AfVersandartText2, AfLieferDatum, AfFakturenDatum, AfStornoAuftrNr, AfStornoKz, AfAbSummenpreis, AfRabatt, AfBuchungsArt, AfAdrNr)" &
+                " VALUES (1, " & nr & ", " & (16 + nr) & ", '00012000101', 0, 0, '', '', '2024-04-0" & nr & " 00:00:00', '2024-04-0" & nr & " 00:00:00', 0, 0, 100, 0, 2, 1)",
+                "INSERT INTO AbDaten VALUES (1, " & nr & ", 1, 1, 'W1', 1, 1, 100, 60, '', '', 0)")
+        Next
+        Using frm = Öffnen(New frmSollstellungen)
+            Feld(frm, "inpBelegNr").Text = "5"
+            For Each monat In {"03.2024", "04.2024"}
+                Feld(frm, "inpVonMMJJJJ").Text = monat
+                Feld(frm, "inpBisMMJJJJ").Text = monat
+                Drucken(Sub() CType(Feld(frm, "cmdOk"), Button).PerformClick(), "BuJournal")
+            Next
+            Assert.Equal("0", Feld(frm, "lblNichtSollgestellte").Text)
+        End Using
+        Assert.Equal(2, meldungen.Count)
+        Assert.Equal({"1", "2", "2"}, Zeilen("SELECT AfBuchungsNr FROM AfDaten ORDER BY AfAuftrNr"))
+        Assert.Equal({"1/2000/300", "1/8000/300", "2/2000/200", "2/8000/200"}, Zeilen("SELECT JBuJournalNr, JBuKontoNr, JBuBetrag FROM JournalBuchungen WHERE JBuKontoNr IN ('2000', '8000') ORDER BY JBuJournalNr, JBuKontoNr"))
     End Sub
 
     ' Im Artikelstamm wird ein neuer Artikel angelegt und gespeichert.
