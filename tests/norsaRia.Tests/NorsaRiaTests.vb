@@ -182,6 +182,21 @@ Public Class NorsaRiaTests
         Assert.Equal({"17/10.03.2024 00:00:00"}, Zeilen("SELECT AfRechNr, AfFakturenDatum FROM AfDaten"))
     End Sub
 
+    ' Nach einem Nachdruck bekommt eine neue Faktura im selben Lauf das gewählte Datum; ihre Mwst folgt dem Rabatt (300,00 - 10 % = 270,00, davon 20 %).
+    <Fact>
+    Public Sub Fakturendruck_NeueFakturaNachNachdruck()
+        Auftrag(17)
+        Sql("INSERT INTO AfDaten (AfBelegArtCode, AfAuftrNr, AfRechNr, AfAdKeyNr, AfLieferschNr, AfPaketpreis, AfVersandartText1, AfVersandartText2, AfLieferDatum, AfFakturenDatum, AfStornoAuftrNr, AfStornoKz, AfAbSummenpreis, AfRabatt, AfBuchungsArt, AfAdrNr)" &
+            " VALUES (1, 2, 0, '00012000101', 0, 0, '', '', '2024-04-06 00:00:00', '1899-12-30 00:00:00', 0, 0, 300, 10, 2, 1)",
+            "INSERT INTO AbDaten VALUES (1, 2, 1, 1, 'W1', 3, 3, 100, 60, '', 'R', 0)")
+        Using frm = Öffnen(New frmFakturenDruck)
+            Feld(frm, "inpRechLieferDatum").Text = "20.04.2024"
+            Dim druck = Drucken(Sub() CType(Feld(frm, "cmdOk"), Button).PerformClick(), "Fakturendruck")
+            Assert.Contains("3;Mwst 20%;54,00;", druck)
+        End Using
+        Assert.Equal({"17/10.03.2024 00:00:00", "18/20.04.2024 00:00:00"}, Zeilen("SELECT AfRechNr, AfFakturenDatum FROM AfDaten ORDER BY AfAuftrNr"))
+    End Sub
+
     ' Stornieren legt einen Gegenauftrag mit umgekehrter Summe und Menge an; beide verweisen aufeinander.
     <Fact>
     Public Sub AuftragStornieren_GegenauftragMitUmgekehrtenBeträgen()
