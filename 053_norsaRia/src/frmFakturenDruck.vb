@@ -810,7 +810,7 @@ Public Class frmFakturenDruck
                 End If
                 ' The file dialog lists list projects and also accepts a name that does not exist
                 ' yet, so a new layout can be created.
-                .AutoShowSelectFile = LlProject.List Or LlProject.FileAlsoNew
+                .AutoProjectType = LlProject.List Or LlProject.FileAlsoNew
                 Try
                     .Design()
                 Catch ObjectDisposedException As ObjectDisposedException
