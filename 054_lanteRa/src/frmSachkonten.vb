@@ -1666,7 +1666,7 @@ Public Class frmSachkonten
 
     Private Sub DruckToDesigner()
         Try
-            Info.ListLabel.AutoShowSelectFile = combit.ListLabel24.LlProject.List Or combit.ListLabel24.LlProject.FileAlsoNew
+            Info.ListLabel.AutoProjectType = combit.ListLabel24.LlProject.List Or combit.ListLabel24.LlProject.FileAlsoNew
             Try
                 ' An ObjectDisposedException from Design is ignored; other errors are shown as
                 ' information.
