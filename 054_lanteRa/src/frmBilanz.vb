@@ -871,7 +871,7 @@ Public Class frmBilanz
     Private Sub DruckToDesigner()
         Try
             '---------------------------------------------------------------------
-            Info.ListLabel.AutoShowSelectFile = LlProject.List Or LlProject.FileAlsoNew
+            Info.ListLabel.AutoProjectType = LlProject.List Or LlProject.FileAlsoNew
             Try
                 ' An ObjectDisposedException from Design is swallowed; other exceptions reach the
                 ' message box below.
