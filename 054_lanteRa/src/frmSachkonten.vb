@@ -807,10 +807,11 @@ Public Class frmSachkonten
             If Me.SaldenlistenTyp = lanteRa.SaldenlistenTyp.SaldenlistenVariante.SachkontenObjKto Then
                 Call ExportObjektToPDF(ZwISum, PrintDialogGeoeffnet)
             End If
-            hvwPrinter.Dispose()
         Catch ex As Exception
             err.ProgrammName = "frmSachkonten, in TabelleFüllenSubVerwaltung"
             err.VbStandardFehler(ex)
+        Finally
+            If hvwPrinter IsNot Nothing Then hvwPrinter.Dispose()
         End Try
     End Sub
 
@@ -1351,6 +1352,7 @@ Public Class frmSachkonten
     End Sub
 
     Private Sub Designer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Designer.Click
+        If inDruckVerarbeitung Then Exit Sub
         Try
             ' Design skips the version check that printing does.
             If Not DruckVorbereitet() Then Exit Sub
