@@ -575,6 +575,7 @@ Public Class FakturaLieferschDruck
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
         Catch ex As Exception
             err.ProgrammName = "FakuraLieferschDruck, in Druck_Starten"
