@@ -959,6 +959,7 @@ Public Class frmFakturenDruck
                 hvwPrinter = New quariRa.hvwPrintDialog
                 hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
                 hvwPrinter.ShowDialog()
+                hvwPrinter.Dispose()
 
 
                 progBar.PerformStep()
