@@ -697,6 +697,7 @@ Public Class frmFakturenListe
             hvwPrinter = New hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
             ' Progressbar auf 100%
             progBar.PerformStep()
