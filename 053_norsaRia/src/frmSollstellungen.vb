@@ -639,6 +639,7 @@ Public Class frmSollstellungen
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
         Catch ex As Exception
             err.ProgrammName = "frmSollstellungen, in JournalDruck"
             err.VbStandardFehler(ex)
