@@ -1008,6 +1008,7 @@ Public Class frmBilanz
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
 
             progBar.PerformStep()
 
