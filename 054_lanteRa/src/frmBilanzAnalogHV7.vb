@@ -40,6 +40,7 @@ Public Class frmBilanzAnalogHV7
             hvwPrinter = New quariRa.hvwPrintDialog
             hvwPrinter.init(Info, Nothing, "1", "1", "1", "1", "1", "1")
             hvwPrinter.ShowDialog()
+            hvwPrinter.Dispose()
             lblProgress.Text = "Verarbeitung abgeschlossen!"
         Catch ex As Exception
             err.ProgrammName = "frmBilanzAnalogHV7, in DruckStarten"
