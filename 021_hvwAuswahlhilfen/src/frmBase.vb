@@ -1687,7 +1687,7 @@ Public Class frmBase
 
     End Sub
 
-    Private Function EscapeLikeWert(wert As String) As String
+    Public Shared Function EscapeLikeWert(wert As String) As String
         Dim sb As New System.Text.StringBuilder
         For Each c As Char In wert
             Select Case c

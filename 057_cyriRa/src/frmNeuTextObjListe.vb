@@ -74,11 +74,11 @@ Public Class frmNeuTextObjListe
         Try
             Dim filterstring As String
             If rdAnschrift.Checked Then
-                ' Doubled single quotes keep typed text inside the RowFilter literal; the leading
+                ' EscapeLikeWert keeps typed text literal inside the RowFilter pattern; the leading
                 ' and trailing * match the text anywhere in the field.
-                filterstring = "Anschrift LIKE '*" & LikeText(inpKriterium.Text) & "*'"
+                filterstring = "Anschrift LIKE '*" & hvwAuswahlhilfen.frmBase.EscapeLikeWert(inpKriterium.Text) & "*'"
             ElseIf rdOrt.Checked Then
-                filterstring = "Ort LIKE '*" & LikeText(inpKriterium.Text) & "*'"
+                filterstring = "Ort LIKE '*" & hvwAuswahlhilfen.frmBase.EscapeLikeWert(inpKriterium.Text) & "*'"
             Else
                 If inpKriterium.Text = "" Then
                     filterstring = ""
@@ -108,9 +108,9 @@ Public Class frmNeuTextObjListe
         Try
             Dim filterstring As String
             If rdAnschrift.Checked Then
-                filterstring = "Anschrift LIKE '*" & LikeText(inpKriterium.Text) & "*'"
+                filterstring = "Anschrift LIKE '*" & hvwAuswahlhilfen.frmBase.EscapeLikeWert(inpKriterium.Text) & "*'"
             ElseIf rdOrt.Checked Then
-                filterstring = "Ort LIKE '*" & LikeText(inpKriterium.Text) & "*'"
+                filterstring = "Ort LIKE '*" & hvwAuswahlhilfen.frmBase.EscapeLikeWert(inpKriterium.Text) & "*'"
             Else
                 If inpKriterium.Text = "" Then
                     filterstring = ""
@@ -129,22 +129,4 @@ Public Class frmNeuTextObjListe
             err.VbStandardFehler(ex)
         End Try
     End Sub
-
-    ''' <summary>
-    ''' Makes typed text literal inside a RowFilter LIKE pattern: quotes are doubled and
-    ''' wildcard and bracket characters are enclosed in brackets.
-    ''' </summary>
-    Private Function LikeText(ByVal s As String) As String
-        Dim sb As New System.Text.StringBuilder()
-        For Each c As Char In s
-            If c = "*"c OrElse c = "%"c OrElse c = "["c OrElse c = "]"c Then
-                sb.Append("[").Append(c).Append("]")
-            ElseIf c = "'"c Then
-                sb.Append("''")
-            Else
-                sb.Append(c)
-            End If
-        Next
-        Return sb.ToString()
-    End Function
 End Class
