@@ -529,8 +529,8 @@ Partial Public Class frmBeStamm
             Dim Unterteilt As Boolean
             Unterteilt = False
             Dim vonDatum0, bisDatum0, vonDatum1, bisDatum1 As Date
-            vonDatum0 = CDate(VerglMonStatus)
-            bisDatum0 = funktionen.dhLastDayinMonth(CDate(VerglMonStatus))
+            vonDatum0 = VerglMonStatus
+            bisDatum0 = funktionen.dhLastDayinMonth(VerglMonStatus)
             vonDatum1 = vonDatum0
             bisDatum1 = bisDatum0
             ' These are the schedule lines with VoPoBnNr=0 covering the month's first or last day.
@@ -559,17 +559,17 @@ Partial Public Class frmBeStamm
                 ' part. Only the first such pair is used.
                 If Voponr = VoData.Rows(Counter).Item("VoPoNr") _
                     And poAbDatum1 <> poAbDatum2 _
-                    And poAbDatum2 <= funktionen.dhLastDayinMonth(CDate(VerglMonStatus)) Then
+                    And poAbDatum2 <= funktionen.dhLastDayinMonth(VerglMonStatus) Then
                     Unterteilt = True
                     If poAbDatum1 < poAbDatum2 Then
-                        vonDatum0 = CDate(VerglMonStatus)
+                        vonDatum0 = VerglMonStatus
                         bisDatum0 = poBisDatum1
                         vonDatum1 = poAbDatum2
                         bisDatum1 = poBisDatum2
                     Else
                         vonDatum1 = poAbDatum1
                         bisDatum1 = poBisDatum1
-                        vonDatum0 = CDate(VerglMonStatus)
+                        vonDatum0 = VerglMonStatus
                         bisDatum0 = poBisDatum2
                     End If
                     Exit For
