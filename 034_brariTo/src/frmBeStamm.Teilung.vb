@@ -312,7 +312,7 @@ Partial Public Class frmBeStamm
                                       Microsoft.VisualBasic.MsgBoxStyle.YesNo + _
                                       Microsoft.VisualBasic.MsgBoxStyle.Question, "Üngültige Betragsangabe") = MsgBoxResult.No Then
                                 grdWertsicherung.Rows(grdRowIndex).Cells(7).Value = _
-                                    FormatNumber(CDec(AltIndexBetrag), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+                                    FormatNumber(AltIndexBetrag, 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
                                 ' The flag is reset here as well, since this exit skips the reset
                                 ' at the end.
                                 InWertsichGridSelect = False
@@ -324,7 +324,7 @@ Partial Public Class frmBeStamm
                     End If
                     WsData.Rows(0).Item("BeWsLtztIndex") = grdWsBetrag
                     grdWertsicherung.Rows(grdRowIndex).Cells(7).Value = _
-                            FormatNumber(CDec(grdWsBetrag), _
+                            FormatNumber(grdWsBetrag, _
                             2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 
                 ' A new index kind reads its value from its own AllgIndex column. If there is no
