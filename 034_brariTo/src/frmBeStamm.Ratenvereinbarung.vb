@@ -136,7 +136,7 @@ Partial Public Class frmBeStamm
             ' Built as day.month.year without zero padding, so it needs a day-first date culture.
             ' If the latest agreement starts in or after the shown month, the start moves to the
             ' first of the month after it. DateAdd rolls December into January of the next year.
-            Dim défaultBeginnDatum = "01." & CDate(RVMonat).Month.ToString() & "." & CDate(RVMonat).Year.ToString()
+            Dim défaultBeginnDatum = "01." & RVMonat.Month.ToString() & "." & RVMonat.Year.ToString()
             If bnRatenzDaten.Rows.Count > 0 Then
                 'Bereits am Vormonat vorhanden? Ansonsten neu !
                 If Not RVMonat > CDate(bnRatenzDaten.Rows(0)("RzdAbDatum")) Then
