@@ -434,7 +434,7 @@ End_With_ErinnerungDate:
         If OpenFileDialog.FileName = "" Or OpenFileDialog.FileName Is Nothing Then Exit Sub
 
         For Each dat In OpenFileDialog.FileNames
-            DocListe.Add(CStr(dat))
+            DocListe.Add(dat)
         Next
 
         LoadListView()
@@ -521,7 +521,7 @@ End_With_ErinnerungDate:
                     appt.ReminderMinutesBeforeStart = 60
                 ElseIf NeuTermin.ErinnerungDate.Date < NeuTermin.StartDate.Date Then
                     Dim tage As Integer = DateDiff(DateInterval.Day, NeuTermin.ErinnerungDate, NeuTermin.StartDate)
-                    Dim minuten As Integer = CInt(tage) * 24 * 60
+                    Dim minuten As Integer = tage * 24 * 60
                     appt.ReminderMinutesBeforeStart = minuten
                 End If
             End If
