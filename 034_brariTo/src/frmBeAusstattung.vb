@@ -454,7 +454,7 @@ Public Class frmBeAusstattung
                 End Try
             End If
 
-            Info.ListLabel.AutoDestination = CType(256, combit.ListLabel24.LlPrintMode)  'Vorschau immer über die Vorschau wählen
+            Info.ListLabel.AutoDestination = combit.ListLabel24.LlPrintMode.Normal  'Vorschau immer über die Vorschau wählen
             Info.ListLabel.AutoShowPrintOptions = False
 
             hvwPrinter = New quariRa.hvwPrintDialog
