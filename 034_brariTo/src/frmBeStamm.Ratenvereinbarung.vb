@@ -136,12 +136,12 @@ Partial Public Class frmBeStamm
             ' Built as day.month.year without zero padding, so it needs a day-first date culture.
             ' If the latest agreement starts in or after the shown month, the start moves to the
             ' first of the month after it. DateAdd rolls December into January of the next year.
-            Dim défaultBeginnDatum = "01." & RVMonat.Month.ToString() & "." & RVMonat.Year.ToString()
+            Dim defaultBeginnDatum = "01." & RVMonat.Month.ToString() & "." & RVMonat.Year.ToString()
             If bnRatenzDaten.Rows.Count > 0 Then
                 'Bereits am Vormonat vorhanden? Ansonsten neu !
                 If Not RVMonat > CDate(bnRatenzDaten.Rows(0)("RzdAbDatum")) Then
                     'Nehme Definiertes Datum
-                    défaultBeginnDatum = CStr(DateAdd(DateInterval.Month, 1, CDate("01." & CDate(bnRatenzDaten.Rows(0)("RzdAbDatum")).Month & "." & CDate(bnRatenzDaten.Rows(0)("RzdAbDatum")).Year)))
+                    defaultBeginnDatum = CStr(DateAdd(DateInterval.Month, 1, CDate("01." & CDate(bnRatenzDaten.Rows(0)("RzdAbDatum")).Month & "." & CDate(bnRatenzDaten.Rows(0)("RzdAbDatum")).Year)))
                 End If
             End If
 
@@ -152,7 +152,7 @@ Partial Public Class frmBeStamm
                 .BnNr = CInt(SelBnNr.Text),
                 .GesamtKapitalbetrag = bnRückstand,
                 .LaufzeitInMonate = 0,
-                .RatenbeginnDatum = défaultBeginnDatum,
+                .RatenbeginnDatum = defaultBeginnDatum,
                 .ZinsSatz = 0.0,
                 .RatenIntervall = BnRatenzahlung.RatenIntervalle.monatlich,
                 .BnRückstand = bnRückstand
