@@ -1,6 +1,6 @@
 Imports JetOleDb
 
-' Start, tables and print of the account statements; TabelleFüllen (frmBnKonten.2.vb) fills the tables.
+' Start, tables and print of the account statements; TabelleFüllen (frmBnKonten.Tabelle.vb) fills the tables.
 Partial Public Class frmBnKonten
 
     Private druckDaten, pdfDaten As DataSet
