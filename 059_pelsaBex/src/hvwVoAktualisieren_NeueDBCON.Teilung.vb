@@ -11,7 +11,7 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
         Try
             ' A move-out on or after period end, or the 12/30/1899 value, is handled as an open
             ' tenancy that runs to VerarbeitungsEnde.
-            If bnAuszug >= VerarbeitungsEnde Or bnAuszug = #12/30/1899# Then
+            If bnAuszug >= VerarbeitungsEnde Or bnAuszug = nullerDatum Then
                 Dim einzugsDatum As Date = bnEinzug
                 ' A move-in mid-month gets its own part-month record, and the whole-month record
                 ' then starts on the first of the following month. Example: move-in 15.03. gives
