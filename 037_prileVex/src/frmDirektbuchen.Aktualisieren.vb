@@ -47,7 +47,7 @@ Partial Public Class frmDirektbuchen
 
 
 	Private Sub inpVermieterBnBeNr_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles inpVermieterBnBnNr.KeyDown, inpVermieterBnBeNr.KeyDown, inpVermieterBnObjNr.KeyDown
-		If cmbBuchArt.SelectedIndex = 5 And e.KeyCode = Keys.F2 Then
+		If cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel And e.KeyCode = Keys.F2 Then
 			Dim form As New frmBeBn(True)
 			form.init(Info, True, 0, 0)
 
