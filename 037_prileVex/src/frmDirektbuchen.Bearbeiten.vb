@@ -205,17 +205,17 @@ Partial Public Class frmDirektbuchen
                 Select Case Trim(CStr(grdRow.Cells(colBuArt.Index).Value))  'Trim weil evtl. ein Blank mit ausgegeben wird in SaldenBildenAnzeigen
                     ' Combo positions are O=0, K=1, D=2, H=3, B=4, S=5.
                     Case "O"
-                        cmbBuchArt.SelectedIndex = 0
+                        cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SachkontoEinzel
                     Case "B"
-                        cmbBuchArt.SelectedIndex = 4
+                        cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.BestandnehmerEinzel
                     Case "K"
-                        cmbBuchArt.SelectedIndex = 1
+                        cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.KreditorenEinzel
                     Case "D"
-                        cmbBuchArt.SelectedIndex = 2
+                        cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.DebitorenEinzel
                     Case "H"
-                        cmbBuchArt.SelectedIndex = 3
+                        cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.HauseigentümerEinzel
                     Case "S"
-                        cmbBuchArt.SelectedIndex = 5
+                        cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel
                     Case Else
                         ' Any other type leaves the form out of edit mode. TempBuID has already
                         ' been set at this point.
@@ -225,21 +225,21 @@ Partial Public Class frmDirektbuchen
                 Me.inpObjNr.Text = CStr(!JBuObjNr)
 
                 ' Only tenant and sub-tenant bookings split the account into BeNr and BnNr.
-                If Me.cmbBuchArt.SelectedIndex = 4 Or Me.cmbBuchArt.SelectedIndex = 5 Then
+                If Me.cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.BestandnehmerEinzel Or Me.cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel Then
                     Me.inpBeNr.Text = Mid(CStr(!JBuKontoNr), 1, 4)
                     ' This reads from the fifth character on.
                     Me.inpBnNr.Text = Mid(CStr(!JBuKontoNr), 5)
 
-                    If Me.cmbBuchArt.SelectedIndex = 4 Then
+                    If Me.cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.BestandnehmerEinzel Then
                         BeBnNrPrüfung()
-                    ElseIf (Me.cmbBuchArt.SelectedIndex = 5) Then
+                    ElseIf (Me.cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel) Then
                         SubBnNrPrüfung()
                     End If
 
                     SaldenBildenAnzeigen()
-                    If Me.cmbBuchArt.SelectedIndex = 4 Then
+                    If Me.cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.BestandnehmerEinzel Then
                         BnZahlungVorschlagBilden()
-                    ElseIf Me.cmbBuchArt.SelectedIndex = 5 Then
+                    ElseIf Me.cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel Then
                         SubBnZahlungVorschlagBilden()
                     End If
 
