@@ -26,7 +26,7 @@ Partial Public Class frmDirektbuchen
             ' Balancing mode only: the entry goes to the BNAlsVermieter party instead of the
             ' entered one, and the Abfrage fields are switched too. This must happen before
             ' BS_SaldensatzLesen, which reads the balance record through them.
-            If cmbGegBuchArt.SelectedIndex = 4 And cmbBuchArt.SelectedIndex = 5 And gegenKontoErmitteln = False _
+            If cmbGegBuchArt.SelectedIndex = 4 And cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel And gegenKontoErmitteln = False _
             And BNAlsVermieter IsNot Nothing Then
                 BbObjNr = BNAlsVermieter.ObjNr
                 BbBeNr = BNAlsVermieter.BeNr
@@ -393,7 +393,7 @@ Partial Public Class frmDirektbuchen
             End If
             ObjDatenzeile = Nothing
             ' entspr. Buchungssätze laden
-            BbSaldData = dbMandant.GetDatenAsDataTable("SELECT BbBetrag, BbFremdWae, BbFremdWaeKZ, BbText1 FROM " & IIf(cmbBuchArt.SelectedIndex = 5, "Sub", "") &
+            BbSaldData = dbMandant.GetDatenAsDataTable("SELECT BbBetrag, BbFremdWae, BbFremdWaeKZ, BbText1 FROM " & IIf(cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel, "Sub", "") &
                                       "BestandnehmerBuchungen WHERE BBObjNr = " & CInt(inpObjNr.Text) &
                                       " AND BBBeNr = " & CInt(inpBeNr.Text) &
                                       " AND BBBnNr = " & CInt(inpBnNr.Text) &
