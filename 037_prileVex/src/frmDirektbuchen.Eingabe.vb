@@ -19,7 +19,7 @@ Partial Public Class frmDirektbuchen
         ElseIf Not KontoVorhanden(cmbGegBuchArt.SelectedIndex Mod 4, inpGegKontoNr, lblKontoBezeichnung) Then
             Fehler(inpGegKontoNr, "Das Gegenkonto ist nicht vorhanden.")
         ElseIf Not KontoVorhanden(cmbBuchArt.SelectedIndex, inpKontoNr, lblEinzelKontoBezeichnung) Then
-            Fehler(If(cmbBuchArt.SelectedIndex >= 4, inpBnNr, inpKontoNr), "Das Konto der Einzelbuchung ist nicht vorhanden.")
+            Fehler(If(cmbBuchArt.SelectedIndex >= EinzelBuchungsArtInComboBox.BestandnehmerEinzel, inpBnNr, inpKontoNr), "Das Konto der Einzelbuchung ist nicht vorhanden.")
         ElseIf Not Decimal.TryParse(inpBetrag.Text, betrag) OrElse betrag = 0 Then
             Fehler(inpBetrag, "Bitte einen Betrag eingeben.")
         ElseIf inpSH.Text <> "S" And inpSH.Text <> "H" Or inpGegSH.Text <> "S" And inpGegSH.Text <> "H" Then
@@ -125,8 +125,8 @@ Partial Public Class frmDirektbuchen
         Try
             Dim einzel As IKonto
             Select Case cmbBuchArt.SelectedIndex
-                Case 4 : einzel = New BestandnehmerKonto(Val(inpObjNr.Text), Val(inpBeNr.Text), Val(inpBnNr.Text))
-                Case 5 : einzel = New SubBestandnehmerKonto(Val(inpObjNr.Text), Val(inpBeNr.Text), Val(inpBnNr.Text)) With {.IsValid = True}
+                Case EinzelBuchungsArtInComboBox.BestandnehmerEinzel : einzel = New BestandnehmerKonto(Val(inpObjNr.Text), Val(inpBeNr.Text), Val(inpBnNr.Text))
+                Case EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel : einzel = New SubBestandnehmerKonto(Val(inpObjNr.Text), Val(inpBeNr.Text), Val(inpBnNr.Text)) With {.IsValid = True}
                 Case Else : einzel = Konto(cmbBuchArt.SelectedIndex, Val(inpObjNr.Text), inpKontoNr.Text)
             End Select
             lblKtoSaldo.Text = Format(einzel.GetSaldo(Info.HvDbPfadMand), "#,##0.00")
@@ -394,7 +394,7 @@ Partial Public Class frmDirektbuchen
     Private Sub GegKontoNrErmitteln(ByVal GegBuchungVerarb As Boolean)
         If Not GegBuchungVerarb Then
             ErmitteltesGegKonto = RTrim(inpGegKontoNr.Text)
-        ElseIf cmbBuchArt.SelectedIndex >= 4 Then
+        ElseIf cmbBuchArt.SelectedIndex >= EinzelBuchungsArtInComboBox.BestandnehmerEinzel Then
             ErmitteltesGegKonto = Format(CInt(Val(inpBeNr.Text)), "0000") & Format(CInt(Val(inpBnNr.Text)), "00")
         Else
             ErmitteltesGegKonto = RTrim(inpKontoNr.Text)
@@ -519,15 +519,15 @@ Partial Public Class frmDirektbuchen
 
     Private Sub inpBnNr_Leave(sender As Object, e As EventArgs) Handles inpBeNr.Leave, inpBnNr.Leave
         If Val(inpBeNr.Text) = 0 Or Val(inpBnNr.Text) = 0 Then Exit Sub
-        If cmbBuchArt.SelectedIndex = 5 Then SubBnNrPrüfung() Else BeBnNrPrüfung()
+        If cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel Then SubBnNrPrüfung() Else BeBnNrPrüfung()
         If FehlerEingetreten Then Exit Sub
         SaldenBildenAnzeigen()
-        If cmbBuchArt.SelectedIndex = 5 Then SubBnZahlungVorschlagBilden() Else BnZahlungVorschlagBilden()
+        If cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel Then SubBnZahlungVorschlagBilden() Else BnZahlungVorschlagBilden()
     End Sub
 
     Private Sub inpBetrag_Leave(sender As Object, e As EventArgs) Handles inpBetrag.Leave, inpUstProz.Leave
         BuchUstProz = Val(inpUstProz.Text)
-        If cmbBuchArt.SelectedIndex = 0 Then UstBerechnen()
+        If cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SachkontoEinzel Then UstBerechnen()
         inpUstBetrag_Leave(sender, e)
     End Sub
 
@@ -568,22 +568,22 @@ Partial Public Class frmDirektbuchen
     End Sub
 
     Private Sub cmbBuchArt_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbBuchArt.SelectedIndexChanged
-        If (cmbBuchArt.SelectedIndex = 1 And Kred_Deakt) Or (cmbBuchArt.SelectedIndex = 2 And Deb_Deakt) Then
+        If (cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.KreditorenEinzel And Kred_Deakt) Or (cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.DebitorenEinzel And Deb_Deakt) Then
             Info.NotifyService.ShowBalloonTip(5000, "Buchungsart", "Es sind keine " & cmbBuchArt.Text & "en möglich, der Adressstamm enthält keine solchen Konten.", ToolTipIcon.Info)
-            cmbBuchArt.SelectedIndex = 0
+            cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SachkontoEinzel
             Exit Sub
         End If
-        Dim bn As Boolean = cmbBuchArt.SelectedIndex >= 4
+        Dim bn As Boolean = cmbBuchArt.SelectedIndex >= EinzelBuchungsArtInComboBox.BestandnehmerEinzel
         inpBeNr.Visible = bn
         inpBnNr.Visible = bn
         cmbZahlungsVorschlagBn.Visible = bn
         lblVorschr.Visible = bn
         inpKontoNr.Visible = Not bn
         For Each c As Control In {inpUstProz, inpUstBetrag, lblUst, lblUstBetr}
-            c.Visible = cmbBuchArt.SelectedIndex = 0
+            c.Visible = cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SachkontoEinzel
         Next
         For Each c As Control In {inpRechNr, inpAusglCode, lblRechNr, lblAusglCode}
-            c.Visible = cmbBuchArt.SelectedIndex = 1 Or cmbBuchArt.SelectedIndex = 2
+            c.Visible = cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.KreditorenEinzel Or cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.DebitorenEinzel
         Next
         lblEinzelKontoBezeichnung.Text = ""
     End Sub
