@@ -166,7 +166,7 @@ Partial Public Class frmDirektbuchen
 
             Select Case cmbBuchArt.SelectedIndex
 
-                Case 0 'Obj EinzelBuchung
+                Case EinzelBuchungsArtInComboBox.SachkontoEinzel 'Obj EinzelBuchung
                     SaveInpKontoNr = inpKontoNr.Text
                     OO_EinzelBuchungAusgeben(False)
                     If inpUstBetrag.Text <> 0 Then
@@ -177,18 +177,18 @@ Partial Public Class frmDirektbuchen
                         UeSatzAusgeben()
                     End If
 
-                Case 3 'Haus EinzelBuchung
+                Case EinzelBuchungsArtInComboBox.HauseigentümerEinzel 'Haus EinzelBuchung
                     HB_EinzelBuchungAusgeben(False)
                     HB_SammelBuchungAusgeben(False)
                     GegenbuchungAnteiligAusgeben_Obj2()
 
-                Case 4 'BestandnehmerBuchung
+                Case EinzelBuchungsArtInComboBox.BestandnehmerEinzel 'BestandnehmerBuchung
 
                     BB_EinzelBuchungAusgeben(False, True)
                     BB_SammelBuchungAusgeben(False)
                     GegenbuchungAnteiligAusgeben_Obj2()
 
-                Case 5 'SubBestandnehmerBuchung
+                Case EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel 'SubBestandnehmerBuchung
 
                     Sub_BB_EinzelBuchungAusgeben(False)
                     Sub_BB_SammelBuchungAusgeben(False)
@@ -214,7 +214,7 @@ Partial Public Class frmDirektbuchen
                     End If
                     GegenbuchungAnteiligAusgeben_Obj2()
 
-                Case 1 'KredBuchung
+                Case EinzelBuchungsArtInComboBox.KreditorenEinzel 'KredBuchung
 
                     KB_EinzelBuchungAusgeben(False)
                     KB_SammelBuchungAusgeben(False)
@@ -281,7 +281,7 @@ Partial Public Class frmDirektbuchen
                         inSkontoErtragsbuchung = False
                     End If
 
-                Case 2 'DebBuchung
+                Case EinzelBuchungsArtInComboBox.DebitorenEinzel 'DebBuchung
                     DB_EinzelBuchungAusgeben(False)
                     DB_SammelBuchungAusgeben(False)
                     GegenbuchungAnteiligAusgeben_Obj2()
@@ -301,26 +301,26 @@ Partial Public Class frmDirektbuchen
 
             'KontoNr-Neuaufbau mit Sortierstring erst nach dem die Prozedur durchlaufen ist, welche den Sort-String ergänzt
             Select Case cmbBuchArt.SelectedIndex
-                Case 0 'Objekteinzelbuchung
+                Case EinzelBuchungsArtInComboBox.SachkontoEinzel 'Objekteinzelbuchung
                     SaveInpKontoNr = inpKontoNr.Text
 
-                Case 1 'KreditorBuchung
+                Case EinzelBuchungsArtInComboBox.KreditorenEinzel 'KreditorBuchung
                     SaveInpKontoNr = inpKontoNr.Text
                     inpKontoNr.Text = 0
                     '13.07.2011  'Inhalt des Feldes 'inpBruttozahlung' zurücksetzen
                     inpBruttoZahlung.Text = 0
-                Case 2 'DebitorenBuchung
+                Case EinzelBuchungsArtInComboBox.DebitorenEinzel 'DebitorenBuchung
                     SaveInpKontoNr = inpKontoNr.Text
                     inpKontoNr.Text = 0
-                Case 3 'Hausbuchung
+                Case EinzelBuchungsArtInComboBox.HauseigentümerEinzel 'Hausbuchung
                     SaveInpKontoNr = inpKontoNr.Text
                     inpKontoNr.Text = 0
-                Case 4 'BestandnehmerBuchung
+                Case EinzelBuchungsArtInComboBox.BestandnehmerEinzel 'BestandnehmerBuchung
                     'Zur Kontonummernkonvertierung
                     SaveInpKontoNr = Format$(inpBeNr.Text, "0000") & Format$(inpBnNr.Text, "00")
                     inpBeNr.Text = 0
                     inpBnNr.Text = 0
-                Case 5 'SubBnBuchung
+                Case EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel 'SubBnBuchung
                     'Zur Kontonummernkonvertierung
                     SaveInpKontoNr = Format$(inpBeNr.Text, "0000") & Format$(inpBnNr.Text, "00")
                     inpBeNr.Text = 0
@@ -373,7 +373,7 @@ Partial Public Class frmDirektbuchen
                 ShowEditMode()
             End If
 
-            If cmbBuchArt.SelectedIndex = 4 Or cmbBuchArt.SelectedIndex = 5 Then
+            If cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.BestandnehmerEinzel Or cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel Then
                 cmbZahlungsVorschlagBn.Items.Clear()
                 cmbZahlungsVorschlagBn.Text = String.Empty
             End If
