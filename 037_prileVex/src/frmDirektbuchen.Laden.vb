@@ -82,7 +82,7 @@ Partial Public Class frmDirektbuchen
 
             Adresse = New hvwAdressStamm.hvwAdressObjekt(Info)
 
-            cmbBuchArt.SelectedIndex = 0
+            cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SachkontoEinzel
             cmbGegBuchArt.SelectedIndex = 0
 
             If Info.Buchungsjahr = Today.Year Then
