@@ -70,7 +70,7 @@ Partial Public Class frmDirektbuchen
             ' Keeps the text before the first double space. An entry without two spaces makes Mid
             ' throw; the handler below catches it, and no amount is suggested.
             TeilText4Objekt = Mid(TeilText4Objekt, 1, InStr(TeilText4Objekt, "  ") - 1)
-            If cmbBuchArt.SelectedIndex = 4 Then
+            If cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.BestandnehmerEinzel Then
                 BbSaldData = dbMandant.GetDatenAsDataTable(
                     "SELECT BbBetrag, BbFremdWae, BbFremdWaeKZ, BbText1 FROM BestandnehmerBuchungen" &
             " WHERE BBObjNr = " & CLng(inpObjNr.Text) &
@@ -116,7 +116,7 @@ Partial Public Class frmDirektbuchen
                         Exit For
                     End With
                 Next
-            ElseIf cmbBuchArt.SelectedIndex = 5 Then
+            ElseIf cmbBuchArt.SelectedIndex = EinzelBuchungsArtInComboBox.SubBestandnehmerEinzel Then
                 BbSaldData = dbMandant.GetDatenAsDataTable(
             "SELECT SubBbBetrag, SubBbFremdWae, SubBbFremdWaeKZ, SUbBbText1 FROM SubBestandnehmerBuchungen" &
             " WHERE SubBBObjNr = " & CLng(inpObjNr.Text) &
