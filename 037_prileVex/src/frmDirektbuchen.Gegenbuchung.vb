@@ -86,7 +86,7 @@ Partial Public Class frmDirektbuchen
     End Sub
 
     Private Sub SubBnZahlungVorschlagBilden()
-        Dim WnatWithDate As Date
+        Dim BewDatumAls1tagVorHvStatus As Date
         Dim vart As String
         Dim VorschlBetragSave As Decimal
         Dim ksl As DataRow
@@ -98,9 +98,9 @@ Partial Public Class frmDirektbuchen
             VorschlBetrag = 0
             ksl = ObjData.Rows(0)
             If Month(ksl!ObjHvStatusDatum) - 1 = 0 Then
-                WnatWithDate = DateValue("1.12." & Year(ksl!ObjHvStatusDatum) - 1)
+                BewDatumAls1tagVorHvStatus = DateValue("1.12." & Year(ksl!ObjHvStatusDatum) - 1)
             Else
-                WnatWithDate = DateValue("1." & Month(ksl!ObjHvStatusDatum) - 1 _
+                BewDatumAls1tagVorHvStatus = DateValue("1." & Month(ksl!ObjHvStatusDatum) - 1 _
                                                             & "." & Year(ksl!ObjHvStatusDatum))
             End If
             ksl = Nothing
@@ -109,7 +109,7 @@ Partial Public Class frmDirektbuchen
                                         & "WHERE SubBBObjNr = " & Val(inpObjNr.Text) _
                                         & " AND SubBBBeNr = " & Val(inpBeNr.Text) _
                                         & " AND SubBBSubBnNr = " & Val(inpBnNr.Text) _
-                                        & " AND SubBbDatum = datevalue('" & WnatWithDate & "')" _
+                                        & " AND SubBbDatum = datevalue('" & BewDatumAls1tagVorHvStatus & "')" _
                                         & " AND SubBbSH = 'S' AND mid(SubBbText1,1,1) = '*'")
             If BbSaldData.Rows.Count > 0 Then
                 wb = BbSaldData.Rows(0)
