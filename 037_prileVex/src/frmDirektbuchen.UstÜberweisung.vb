@@ -239,8 +239,8 @@ Partial Public Class frmDirektbuchen
                     BankKontonummerErmitteln()
                 Loop
                 ErrString = vbCrLf & "in .AddNew  BkData.Recordset" & vbCrLf
-                Dim NewroBk As DataRow = rstBk.NewRow
-                With NewroBk
+                Dim NewRowBk As DataRow = rstBk.NewRow
+                With NewRowBk
                     ErrString = ""
                     !BkNr = lblAdBankkto.Text
                     !BkBezeich = lblAdBankktoBezeich.Text
@@ -250,8 +250,8 @@ Partial Public Class frmDirektbuchen
                     !BkObNr = inpGegObjNr.Text
                     ErrString = vbCrLf & "in .Update  BkData.Recordset" & vbCrLf
                 End With
-                rstBk.Rows.Add(NewroBk)
-                Call DbHandler.NeuerÜberwBankdatenSatz(NewroBk)
+                rstBk.Rows.Add(NewRowBk)
+                Call DbHandler.NeuerÜberwBankdatenSatz(NewRowBk)
                 ErrString = ""
             Else
                 ZahlGegKontoNr = rstBk.Rows(0)("BkKonr")
