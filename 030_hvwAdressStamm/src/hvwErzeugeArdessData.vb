@@ -246,14 +246,14 @@ Public Class hvwErzeugeArdessData
 
                 Else
                     Select Case StammKz
-                        Case 0
+                        Case hvwAdressObjekt.StammArt.BN
                             If bBearbeiten Then bVersanAdr = True
                             EditBnStammDaten(AdrNr, bVersanAdr, bNeuAnlegen, versAdrNr)
-                        Case 1
+                        Case hvwAdressObjekt.StammArt.Deb
                             EditDebKredStammDaten(1, AdrNr)
-                        Case 2
+                        Case hvwAdressObjekt.StammArt.Kred
                             EditDebKredStammDaten(2, AdrNr)
-                        Case 3
+                        Case hvwAdressObjekt.StammArt.HE
                             EditHeStammDaten(AdrNr)
                     End Select
                 End If
