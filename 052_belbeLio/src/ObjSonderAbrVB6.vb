@@ -88,7 +88,7 @@ Public Class ObjSonderAbrVB6
 
             countPos = CInt(100 / WrkSOKalk.Rows.Count)
 
-            Dim hvwAkt As New quariRa.hvwVoAktualisieren(CType(Info, hvwZwInfo.hvwZwInfo), True, False, False)
+            Dim hvwAkt As New quariRa.hvwVoAktualisieren(Info, True, False, False)
 
             ' Each unit gets a new schedule period starting at the status month and ending
             ' 31.12.2099, carrying its net amount.
