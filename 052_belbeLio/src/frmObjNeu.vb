@@ -29,7 +29,7 @@ Public Class frmObjNeu
         Else : inpGültigAb.Text = Format(GültigAb, "MM.yyyy")
         End If
         ' Set ScaleFaktor before Load; 1.5 turns 8 pt into 12 pt.
-        Me.Font = New System.Drawing.Font(Me.Font.FontFamily, CType(Me.Font.Size * Convert.ToSingle(ScaleFaktor), Single))
+        Me.Font = New System.Drawing.Font(Me.Font.FontFamily, Me.Font.Size * Convert.ToSingle(ScaleFaktor))
         Me.AutoScaleMode = Windows.Forms.AutoScaleMode.Font
     End Sub
 End Class
