@@ -101,7 +101,7 @@ Public Class frmObjSchlüsselListe
         'Sub bei Bestätigung mit OK. Setzt Rückgabepropertie ausgewählteNummer
         ' aktuelle Zeile ermitteln und selectieren
         If grdObjSchlDaten.CurrentRow Is Nothing Then Exit Sub
-        Dim rowidx As Integer = CInt(grdObjSchlDaten.CurrentRow.Index)
+        Dim rowidx As Integer = grdObjSchlDaten.CurrentRow.Index
         grdObjSchlDaten.Rows(rowidx).Selected = True
 
         'an Form Schlüssel und Bezeichnung auslesen
