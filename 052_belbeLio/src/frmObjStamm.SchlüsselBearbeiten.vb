@@ -222,9 +222,9 @@ Partial Public Class frmObjStamm
         If grdObjSchlDaten.Rows.Count > 0 Then
             ' Only the first row's combo is used to size the drop-down column and is then
             ' cleared.
-            Dim xy As DataGridViewComboBoxCell = grdObjSchlDaten.Rows(0).Cells(colKalkArtSchl.Name)
-            SetGridDropDownColumnWidth(xy, Nothing, grdObjSchlDaten.Name)
-            xy.Value = ""
+            Dim kalkArtZelle As DataGridViewComboBoxCell = grdObjSchlDaten.Rows(0).Cells(colKalkArtSchl.Name)
+            SetGridDropDownColumnWidth(kalkArtZelle, Nothing, grdObjSchlDaten.Name)
+            kalkArtZelle.Value = ""
         End If
 
         ' Adding and deleting are locked while rows are being recalculated by index.
