@@ -592,11 +592,11 @@ Partial Public Class frmBkAbr
     ''' objNr is converted from the padded string, so "00012" filters as 12.
     ''' </summary>
     Private Function BkBlockPosAuslassen(ByVal objNr As Integer, ByVal blockPos As Integer) As Boolean
-        Dim vctrs As DataRow() = rsZuOrd.Select("OkObjNr = " & objNr & " And OkPos = " & blockPos)
+        Dim zuordZeilen As DataRow() = rsZuOrd.Select("OkObjNr = " & objNr & " And OkPos = " & blockPos)
 
-        If vctrs IsNot Nothing AndAlso vctrs.Length <> 0 Then
-            If Not vctrs(0).IsNull("OkPosAuslassen") Then
-                If vctrs(0).Item("OkPosAuslassen") = 1 Then
+        If zuordZeilen IsNot Nothing AndAlso zuordZeilen.Length <> 0 Then
+            If Not zuordZeilen(0).IsNull("OkPosAuslassen") Then
+                If zuordZeilen(0).Item("OkPosAuslassen") = 1 Then
                     Return True
                 End If
             End If
