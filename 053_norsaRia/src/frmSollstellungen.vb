@@ -517,7 +517,7 @@ Public Class frmSollstellungen
         '************************************************************************************************************************************************************************************************************************************
         Try
             Dim SollstEOF As Boolean = False
-            Dim dh As Long = 0
+            Dim vorigeAuftrNr As Long = 0
             Dim NeuerKopftext As Boolean = False
 
             ' There are three passes, one each for AfBuchungsArt 0, 1 and 2. Once InternExternKz
@@ -537,13 +537,13 @@ Public Class frmSollstellungen
 
                     Dim i As Long = 0
                     For Each AfRow As DataRow In AfData.Rows
-                        ' dh starts at 0, so the first row opens a new order. Rows of one order
+                        ' vorigeAuftrNr starts at 0, so the first row opens a new order. Rows of one order
                         ' are adjacent only because the select sorts by AfFakturendatum, then
                         ' AfAuftrNr. The counterbooking is fed once per run of equal order
                         ' numbers, not once per row.
-                        If dh <> AfRow!AfAuftrNr Then
+                        If vorigeAuftrNr <> AfRow!AfAuftrNr Then
                             NeuerKopftext = True
-                            dh = AfRow!AfAuftrNr
+                            vorigeAuftrNr = AfRow!AfAuftrNr
                         Else
                             NeuerKopftext = False
                         End If
