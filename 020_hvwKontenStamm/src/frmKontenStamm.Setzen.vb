@@ -256,7 +256,7 @@ Partial Public Class frmKontenStamm
                     Exit Sub
                 Else
                     picPflichtfeldBkEinnAusgDef.Visible = False
-                    KntoData.Rows(BindingContext(KntoData).Position).Item("KontoBkEinnAusgPos") = CInt(cmbBkEinnAusgPos.SelectedIndex)
+                    KntoData.Rows(BindingContext(KntoData).Position).Item("KontoBkEinnAusgPos") = cmbBkEinnAusgPos.SelectedIndex
                 End If
             End If
         Catch ex As Exception
