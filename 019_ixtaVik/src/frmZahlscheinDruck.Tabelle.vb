@@ -664,7 +664,7 @@ Private Sub TabelleFüllen()
 
                         ' Salutation, object address and subject lines are added only for slip
                         ' kinds whose Art value isn't 0.
-                        If CInt(Art) <> 0 Then
+                        If Art <> ZahlscheinArt.Standard Then
                             Summenkopf.Item("Anrede") = funktionen.AnredeBildenAdrNr(Info, CInt(drZS.Item("AdressNummer")), True)
                             Summenkopf.Item("KeinNameNachAnrede") = funktionen.KeinNameNachAnrede
 
