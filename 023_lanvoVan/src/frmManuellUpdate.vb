@@ -42,11 +42,11 @@ Public Class frmManuellUpdate
 
     Private Sub cmdUpdateRemove_Click(sender As Object, e As EventArgs) Handles cmdUpdateRemove.Click
         Try
-            Dim bla As String = lstUpdatesAuswahl.SelectedItem
-            DummyBoxAuswahl.Items.Remove(bla)
-            lstUpdatesAuswahl.Items.Remove(bla)
+            Dim ausgewähltesUpdate As String = lstUpdatesAuswahl.SelectedItem
+            DummyBoxAuswahl.Items.Remove(ausgewähltesUpdate)
+            lstUpdatesAuswahl.Items.Remove(ausgewähltesUpdate)
             ' A removed item goes back to the top of the list, not to its former place.
-            lstUpdates.Items.Insert(0, bla)
+            lstUpdates.Items.Insert(0, ausgewähltesUpdate)
         Catch ex As Exception
             err.ProgrammName = "frmManuellUpdate, in cmdRemoveUpdate_Click"
             err.VbStandardFehler(ex)
