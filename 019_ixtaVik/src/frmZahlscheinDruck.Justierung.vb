@@ -42,10 +42,10 @@ Partial Public Class frmZahlscheinDruck
 
             ' A fresh PrintDocument starts with default settings, so this reads the Windows
             ' default printer, not a printer picked elsewhere on this form.
-            Dim oldLL As New Drawing.Printing.PrintDocument
+            Dim druckDokument As New Drawing.Printing.PrintDocument
 
-            Dim printer As String = oldLL.PrinterSettings.PrinterName
-            oldLL.Dispose()
+            Dim printer As String = druckDokument.PrinterSettings.PrinterName
+            druckDokument.Dispose()
             frm.Printer = printer
             frm.ShowDialog()
             frm.Dispose()
