@@ -168,8 +168,7 @@ Public Class Update58
             For i As Integer = 0 To schemaColumns.Rows.Count - 1
                 ' The first schema row whose name matches exactly gives the width.
                 If schemaColumns.Rows(i)("COLUMN_NAME").ToString = dtColumnName Then
-                    Dim retname As Integer = CType(schemaColumns.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), Integer)
-                    Return retname
+                    Return CType(schemaColumns.Rows(i)("CHARACTER_MAXIMUM_LENGTH"), Integer)
                 End If
             Next
         Catch ex As Exception
