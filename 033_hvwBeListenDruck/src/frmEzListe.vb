@@ -681,7 +681,7 @@ Public Class frmEzListe
             ' Format. For example, 33.33 at 19 gives 6.3327, stored as 6.33, and 100.00 at 20
             ' gives 20.00.
             MwStBetrag = CType(BasisVoPoBetrag * FiBuMwSt / 100, Decimal)
-            MwStBetrag = Format(CType(MwStBetrag, Decimal), "0.00")
+            MwStBetrag = Format(MwStBetrag, "0.00")
 
 
             Dim Verschreibung As Decimal
@@ -1461,7 +1461,7 @@ Public Class frmEzListe
 
             BasisVoPoBetrag = OpRow("SubVoPoBetrag")
             MwStBetrag = CType(BasisVoPoBetrag * FiBuMwSt / 100, Decimal)
-            MwStBetrag = Format(CType(MwStBetrag, Decimal), "0.00")
+            MwStBetrag = Format(MwStBetrag, "0.00")
 
 
             Dim Verschreibung As Decimal
