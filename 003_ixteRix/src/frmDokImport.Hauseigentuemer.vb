@@ -198,8 +198,7 @@ Partial Public Class frmDokImport
                 datenbank.pfad = Info.HvDbPfadMand
                 ' The DataTable holds its rows in memory, so it remains usable after the
                 ' connection is disposed.
-                Dim resHETable As DataTable = datenbank.abfrageAusführen("SELECT * FROM ObjDaten ORDER BY ObjNummer; ")
-                Return resHETable
+                Return datenbank.abfrageAusführen("SELECT * FROM ObjDaten ORDER BY ObjNummer; ")
             End Using
         Catch ex As Exception
             err.ProgrammName = "frmDokImport, in GetObjektTable"
