@@ -317,8 +317,7 @@ Public Class frmIndexDaten
         Try
             Using tmphvwDBCon As New hvwDBCon.hvwDBConNET
                 tmphvwDBCon.pfad = Info.HvDbPfadMand
-                Dim Data As DataTable = tmphvwDBCon.abfrageAusführen("SELECT * FROM Vorschreibungen  WHERE VoPoObjNr = " + CStr(tmpObjNr) + " ORDER BY VoPoObjNr, VoPoBeNr, VoPoNr, VoPoAbDatum, VoPoBisDatum")
-                Return Data
+                Return tmphvwDBCon.abfrageAusführen("SELECT * FROM Vorschreibungen  WHERE VoPoObjNr = " + CStr(tmpObjNr) + " ORDER BY VoPoObjNr, VoPoBeNr, VoPoNr, VoPoAbDatum, VoPoBisDatum")
             End Using
         Catch ex As Exception
             err.ProgrammName = "frmIndexDaten, in ObjektVoSelect"
