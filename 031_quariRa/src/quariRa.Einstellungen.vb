@@ -91,7 +91,7 @@ Partial Public Class quariRa
             If ubergDatum = #12/31/9999# Then ubergDatum = #12/31/2099#
             ubergDatum = DateAdd(DateInterval.Month, 1, ubergDatum)
             Dim Tag As Byte = CByte(DatePart(DateInterval.Day, ubergDatum))
-            Return CDate(DateAdd(DateInterval.Day, -Tag, ubergDatum))
+            Return DateAdd(DateInterval.Day, -Tag, ubergDatum)
 
         Catch ex As Exception
             err.ProgrammName = "quariRa, in dhLastDayinMonth"
