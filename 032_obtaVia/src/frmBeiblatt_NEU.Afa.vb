@@ -65,7 +65,7 @@ Partial Public Class frmBeiblatt_NEU
                             afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
                             ' AdrNr is filled only when printing per address (AuswahlArt 5);
                             ' otherwise the column keeps its default.
-                            If Auswahl.AuswahlArt = 5 Then
+                            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                 afaReihe.Item("AdrNr") = DruckAdrNr
                             End If
                             ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -97,7 +97,7 @@ Partial Public Class frmBeiblatt_NEU
                                 ' negated.
                                 afaReihe.Item("AnteilBetrag") = -HeSummen.HeAfaBetr
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -110,7 +110,7 @@ Partial Public Class frmBeiblatt_NEU
                                 afaReihe.Item("Anteile") = ""
                                 afaReihe.Item("AnteilBetrag") = ""
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -123,7 +123,7 @@ Partial Public Class frmBeiblatt_NEU
                                 afaReihe.Item("Anteile") = Format(HeRow.Item("HeAnteile"), "#0.0000")
                                 afaReihe.Item("AnteilBetrag") = -HeSummen.HeAfaBetr
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -148,7 +148,7 @@ Partial Public Class frmBeiblatt_NEU
                             afaReihe.Item("Anteile") = ""
                             afaReihe.Item("AnteilBetrag") = ""
                             afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                            If Auswahl.AuswahlArt = 5 Then
+                            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                 afaReihe.Item("AdrNr") = DruckAdrNr
                             End If
                             ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -165,7 +165,7 @@ Partial Public Class frmBeiblatt_NEU
                             afaReihe.Item("Anteile") = ""
                             afaReihe.Item("AnteilBetrag") = ""
                             afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                            If Auswahl.AuswahlArt = 5 Then
+                            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                 afaReihe.Item("AdrNr") = DruckAdrNr
                             End If
                             ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -179,7 +179,7 @@ Partial Public Class frmBeiblatt_NEU
                             afaReihe.Item("Anteile") = ""
                             afaReihe.Item("AnteilBetrag") = ""
                             afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                            If Auswahl.AuswahlArt = 5 Then
+                            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                 afaReihe.Item("AdrNr") = DruckAdrNr
                             End If
                             ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -199,7 +199,7 @@ Partial Public Class frmBeiblatt_NEU
                             afaReihe.Item("Anteile") = ""
                             afaReihe.Item("AnteilBetrag") = ""
                             afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                            If Auswahl.AuswahlArt = 5 Then
+                            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                 afaReihe.Item("AdrNr") = DruckAdrNr
                             End If
                             ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -217,7 +217,7 @@ Partial Public Class frmBeiblatt_NEU
                                 afaReihe.Item("Anteile") = ""
                                 afaReihe.Item("AnteilBetrag") = -HeSummen.HeAfaBetr
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -231,7 +231,7 @@ Partial Public Class frmBeiblatt_NEU
                                 afaReihe.Item("Anteile") = ""
                                 afaReihe.Item("AnteilBetrag") = ""
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -248,7 +248,7 @@ Partial Public Class frmBeiblatt_NEU
                                 afaReihe.Item("Anteile") = ""
                                 afaReihe.Item("AnteilBetrag") = -HeSummen.HeAfaBetr
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -280,7 +280,7 @@ Partial Public Class frmBeiblatt_NEU
                                 afaReihe.Item("Anteile") = ""
                                 afaReihe.Item("AnteilBetrag") = -HeSummen.HeAfaBetr
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -295,7 +295,7 @@ Partial Public Class frmBeiblatt_NEU
                                 afaReihe.Item("Anteile") = ""
                                 afaReihe.Item("AnteilBetrag") = ""
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -309,7 +309,7 @@ Partial Public Class frmBeiblatt_NEU
                                 afaReihe.Item("Anteile") = ""
                                 afaReihe.Item("AnteilBetrag") = -HeSummen.HeAfaBetr
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Afa
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe)
@@ -331,8 +331,8 @@ Partial Public Class frmBeiblatt_NEU
             ' AndAlso binds tighter than OrElse, so this reads (AuswahlArt = 5 AndAlso address
             ' matches) OrElse AuswahlArt <> 5. AdrNr is converted only when AuswahlArt is 5. A
             ' DBNull AdrNr in that case lands in the catch, which returns False.
-            IstAdresseValid = Auswahl.AuswahlArt = 5 AndAlso CInt(heRow.Item("AdrNr")) = DruckAdrNr OrElse
-                    Auswahl.AuswahlArt <> 5
+            IstAdresseValid = Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr AndAlso CInt(heRow.Item("AdrNr")) = DruckAdrNr OrElse
+                    Auswahl.AuswahlArt <> AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr
         Catch ex As Exception
             ProgrammName = "frmBeiblatt, in IstAdresseValid"
             VbStandardFehler(ex)
@@ -418,7 +418,7 @@ Partial Public Class frmBeiblatt_NEU
                             afaReihe.Item("Anteile") = ""
                             afaReihe.Item("AnteilBetrag") = HeBeiblBetragAuflösen
                             afaReihe.Item("ZeileKZ") = ZeileKZ.Rücklagen
-                            If Auswahl.AuswahlArt = 5 Then
+                            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                 afaReihe.Item("AdrNr") = DruckAdrNr
                             End If
                             ÜbergabeTabelleHe.Rows.Add(afaReihe) 'Erste Zeile im Prokopf
@@ -446,7 +446,7 @@ Partial Public Class frmBeiblatt_NEU
                                 afaReihe.Item("Anteile") = ""
                                 afaReihe.Item("AnteilBetrag") = HeBeiblBetragAuflösen
                                 afaReihe.Item("ZeileKZ") = ZeileKZ.Rücklagen
-                                If Auswahl.AuswahlArt = 5 Then
+                                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                                     afaReihe.Item("AdrNr") = DruckAdrNr
                                 End If
                                 ÜbergabeTabelleHe.Rows.Add(afaReihe) 'Erste Zeile im Prokopf
