@@ -28,7 +28,7 @@ Partial Public Class frmBeiblatt_NEU
             ' SindDatumsAngabenValide has already ensured both dates lie in this year.
             AbrechnungsEndeJahr = CDate(inpAbrBisDatum.Text).Year
 
-            If Auswahl.AuswahlArt = 5 Then
+            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                 lstOfObjekte = GetAdrNrListe()
                 ' Only Nothing stops the run here; an empty list, which GetAdrNrListe also returns
                 ' after an exception, lets processing go on.
@@ -218,7 +218,7 @@ Partial Public Class frmBeiblatt_NEU
             Labeldaten.Tables.Add(ÜbergabeTabelleHeRücklage)
             Labeldaten.Tables.Add(ÜbergabeTabelleObjAntrag)
 
-            If Not Auswahl.AuswahlArt = 5 Then
+            If Not Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                 ' createConstraints is False, so no unique constraint is put on the parent column
                 ' and repeated ObjNr values in ÜbergabeTabelle do not throw.
                 Labeldaten.Relations.Add("Verbindung1", ÜbergabeTabelle.Columns("ObjNr"), ÜbergabeTabelleObj.Columns("ObjNr"), False)
