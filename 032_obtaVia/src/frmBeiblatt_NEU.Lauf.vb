@@ -134,7 +134,7 @@ Partial Public Class frmBeiblatt_NEU
                 ÜbergabeTabelleHeRücklage.Columns.Add(spalte)
             Next
             ' The AdrNr column exists only for AuswahlArt 5; every place that writes AdrNr checks the same condition.
-            If Auswahl.AuswahlArt = 5 Then
+            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then
                 For Each tabelle In {ÜbergabeTabelle, ÜbergabeTabelleObj, ÜbergabeTabelleObjAntrag, ÜbergabeTabelleHeBasis, ÜbergabeTabelleHe, ÜbergabeTabelleHeRücklage}
                     tabelle.Columns.Add("AdrNr")
                 Next
@@ -558,7 +558,7 @@ Partial Public Class frmBeiblatt_NEU
         Zeile("Anteile") = Anteile
         Zeile("AnteilBetrag") = AnteilBetrag
         Zeile("ZeileKZ") = Kz
-        If Auswahl.AuswahlArt = 5 Then Zeile("AdrNr") = DruckAdrNr
+        If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then Zeile("AdrNr") = DruckAdrNr
         ÜbergabeTabelleHe.Rows.Add(Zeile)
     End Sub
 
@@ -575,7 +575,7 @@ Partial Public Class frmBeiblatt_NEU
             Kopf("FaNummer") = Text("HeFinanzamtsKz", "Finanzamtsnummer: ")
             Kopf("Anteile") = Format(HeRow("HeAnteile"), "#0.0000")
             Kopf("AnteileGesamt") = ObjSummen.ObjSummeHeAnteile
-            If Auswahl.AuswahlArt = 5 Then Kopf("AdrNr") = DruckAdrNr
+            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then Kopf("AdrNr") = DruckAdrNr
             ÜbergabeTabelleHeBasis.Rows.Add(Kopf)
         Catch ex As Exception
             err.ProgrammName = "frmBeiblatt, in HeÜberschriftFüllen"
@@ -613,7 +613,7 @@ Partial Public Class frmBeiblatt_NEU
             Basis("Adresse") = ObjRow("ObjAnschrift") & ", " & ObjRow("ObjPLZ") & " " & ObjRow("ObjOrt")
             Basis("AbrVon") = CDate(inpAbrVonDatum.Text)
             Basis("AbrBis") = funktionen.dhLastDayinMonth(CDate(inpAbrBisDatum.Text))
-            If Auswahl.AuswahlArt = 5 Then Basis("AdrNr") = DruckAdrNr
+            If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then Basis("AdrNr") = DruckAdrNr
             ÜbergabeTabelle.Rows.Add(Basis)
 
             Dim Zeilen As New List(Of BuchungsZeile)
@@ -664,7 +664,7 @@ Partial Public Class frmBeiblatt_NEU
                     VerglBeiblPos = Val(Zeile.FormatiertePosition)
                     ObjZeile("EinAusPos") = Zeile.FormatiertePosition
                 End If
-                If Auswahl.AuswahlArt = 5 Then ObjZeile("AdrNr") = DruckAdrNr
+                If Auswahl.AuswahlArt = AuswahlObjBeBn.Auswahl.EAuswahlArt.eAdrNr Then ObjZeile("AdrNr") = DruckAdrNr
                 ÜbergabeTabelleObj.Rows.Add(ObjZeile)
             Next
         Catch ex As Exception
