@@ -451,12 +451,12 @@ Partial Public Class quariRa
         Osterdatum = OsterVoll + OsterAdd - 1
 
         Dim DatumOsterAlsDouble As Double
-        Dim sajlj As String
+        Dim ersterMärzText As String
 
         ' Parsed in the current culture, so this relies on day.month.year date order.
-        sajlj = "01.03." & x
-        sajlj = CType(CType(sajlj, Date), String)
-        DatumOsterAlsDouble = CType(sajlj, Date).ToOADate()
+        ersterMärzText = "01.03." & x
+        ersterMärzText = CType(CType(ersterMärzText, Date), String)
+        DatumOsterAlsDouble = CType(ersterMärzText, Date).ToOADate()
         DatumOsterAlsDouble = CDbl(DatumOsterAlsDouble)
         DatumOsterAlsDouble = DatumOsterAlsDouble + Osterdatum
         DatumOsterAlsDouble = DateTime.FromOADate(CType(DatumOsterAlsDouble, Double)).ToOADate()
