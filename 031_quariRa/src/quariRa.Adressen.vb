@@ -459,7 +459,7 @@ Partial Public Class quariRa
         DatumOsterAlsDouble = CType(ersterMärzText, Date).ToOADate()
         DatumOsterAlsDouble = CDbl(DatumOsterAlsDouble)
         DatumOsterAlsDouble = DatumOsterAlsDouble + Osterdatum
-        DatumOsterAlsDouble = DateTime.FromOADate(CType(DatumOsterAlsDouble, Double)).ToOADate()
+        DatumOsterAlsDouble = DateTime.FromOADate(DatumOsterAlsDouble).ToOADate()
         Ostern = DateTime.FromOADate(DatumOsterAlsDouble)
 
     End Function
