@@ -407,7 +407,7 @@ Partial Public Class frmZinsliste
     End Function
 
     Private Function GetBnName(ByVal adrNr As Integer) As String
-        Dim Bn As String = CStr("" & funktionen.getAdressName(adrNr, Info, False, False, False))
+        Dim Bn As String = "" & funktionen.getAdressName(adrNr, Info, False, False, False)
         ' Line breaks are removed so a multi-line name is searched as one line.
         Return Bn.Replace(vbCr, "").Replace(vbLf, "")
     End Function
