@@ -599,7 +599,7 @@ ende:       cmbBefüllen()
             ' clsStanbu is created before any early exit, so its databases are closed on every
             ' path, including cancellations before posting.
             If Not clsStanbu Is Nothing Then _
-                TryCast(clsStanbu, quariRa.clsStanBu).DatenbankenSchließen()
+                clsStanbu.DatenbankenSchließen()
         End Try
 
     End Sub
