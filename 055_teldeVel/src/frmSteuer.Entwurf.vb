@@ -383,7 +383,7 @@ Partial Public Class frmSteuer
 
             ' ***************************************************************************
             Info.ListLabel.SetDataBinding(ds)
-            Info.ListLabel.AutoProjectType = CType(32770, LlProject)
+            Info.ListLabel.AutoProjectType = LlProject.List Or LlProject.FileAlsoNew
             Application.DoEvents()
             ' An ObjectDisposedException from the designer is caught and ends the run without a
             ' message.
