@@ -79,7 +79,7 @@ Partial Public Class frmSteuer
 
                 ' Sets up the same fields as the form-return branch below: the filing date is
                 ' shown and defaults to now, and the difference box is hidden.
-                Case 2
+                Case Art.VoranmeldFormularOhneDruck
 
                     lblVoranmDatum.Visible = True
                     inpVoranmDatum.Visible = True
