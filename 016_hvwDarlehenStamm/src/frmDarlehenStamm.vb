@@ -364,7 +364,7 @@ Public Class frmDarlehenStamm
             Dim Objnr As Integer
             Dim DarlNr As Integer
             Dim neueZeile As DataRow
-            Dim dummy1 As String
+            Dim DarlNrEingabe As String
 
             Call _frmNeuDarlObjListe.init(Info)
             Call _frmNeuDarlObjListe.ShowDialog()
@@ -380,13 +380,13 @@ Public Class frmDarlehenStamm
 
             End If
 
-            dummy1 = hvwInputBox.inputMessage("Bitte geben Sie die Nummer für das Darlehen ein:", 0, 4, "Neues Darlehen...", "", True, True, "")
+            DarlNrEingabe = hvwInputBox.inputMessage("Bitte geben Sie die Nummer für das Darlehen ein:", 0, 4, "Neues Darlehen...", "", True, True, "")
 
             ' Non-numeric input and 0 are both treated as no number, and no row is created.
-            If IsNumeric(dummy1) = False Then
+            If IsNumeric(DarlNrEingabe) = False Then
                 DarlNr = 0
             Else
-                DarlNr = CInt(dummy1)
+                DarlNr = CInt(DarlNrEingabe)
             End If
 
             If (DarlNr = 0) Then
