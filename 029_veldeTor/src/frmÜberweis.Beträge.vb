@@ -125,7 +125,7 @@ Partial Public Class frmÜberweis
             End If
 
             ' Rejects results such as invoice 100 with -150, or a percentage of 100 or more.
-            If CDec(SktoBetrag) <= 0 Then
+            If SktoBetrag <= 0 Then
                 ' ( von 999 max.1 Stelle abschneiden) und als Fehler-MsgBox ausgeben und Verzweigung beenden
                 MsgBox("Betrag kleiner gleich 0 kann nicht als Überweisung freigegeben werden!",
                                 vbExclamation, "Ungültiger Überweis-Betrag")
@@ -177,7 +177,7 @@ Partial Public Class frmÜberweis
                 SktoBetrag = Format((CDec(inpUeRechnugsBetr.Text) * CDec(inpUeSktoProz.Text)) / 100, "0.00")
                 SktoBetrag = CDec(inpUeRechnugsBetr.Text) - SktoBetrag     'in sktoneutralen Mediensatz: Feldinhalt = %-Satz, neuer Betrag - %Satz
             End If
-            If CDec(SktoBetrag) <= 0 Then
+            If SktoBetrag <= 0 Then
                 ' ( von 999 max.1 Stelle abschneiden) und als Fehler-MsgBox ausgeben und Verzweigung beenden
                 MsgBox("Ein Überweisungs-Betrag kleiner gleich 0 kann nicht als Überweisung freigegeben werden!",
                                 vbExclamation, "Ungültiger Überweis-Betrag")
