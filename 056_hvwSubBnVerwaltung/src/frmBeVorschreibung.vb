@@ -42,9 +42,9 @@ Public Class frmBeVorschreibung
             Me.Font = New System.Drawing.Font(Me.Font.FontFamily, (Me.Font.Size) * Convert.ToSingle(Info.ScaleFaktor))
             Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 
-            ObjNr = CType(Info.ObjektNummer, Integer)
-            BeNr = CType(Info.BeNummer, Integer)
-            SubBnNr = CType(Info.SubBnNummer, Integer)
+            ObjNr = Info.ObjektNummer
+            BeNr = Info.BeNummer
+            SubBnNr = Info.SubBnNummer
 
             VoCon.pfad = Info.HvDbPfadMand
             SubBnCon.pfad = Info.HvDbPfadMand
@@ -64,8 +64,8 @@ Public Class frmBeVorschreibung
                 inpVorVonDatum2.Text = CType(.Item("SubBnBezugsDatum"), String)
                 ' A move-out date on or before 01.01.1900 counts as no move-out, so the end field
                 ' gets an open month far ahead instead.
-                If .Item("SubBnAuszugsDatum") <= CDate(DateValue("01.01.1900")) Then
-                    inpVorBisDatum2.Text = CStr("12.2099")
+                If .Item("SubBnAuszugsDatum") <= DateValue("01.01.1900") Then
+                    inpVorBisDatum2.Text = "12.2099"
                 Else
                     inpVorBisDatum2.Text = CType(.Item("SubBnAuszugsDatum"), String)
                 End If
