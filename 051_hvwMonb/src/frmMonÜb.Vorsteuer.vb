@@ -416,7 +416,7 @@ Partial Public Class frmMonÜb
             ' Example: 190.00 VAT, 1000 property units and 250 units of qualifying tenants give a
             ' cut of 47.50, and the function returns 142.50. Property units of 0 make the division
             ' throw, so the Catch reports it and 0 is returned.
-            vstKuerzungsBetrag = Format(ustGesamtBetrag.ToString("N2") / CDec(objAnteile) * CDec(beAnteile), "#.00")
+            vstKuerzungsBetrag = Format(ustGesamtBetrag.ToString("N2") / objAnteile * beAnteile, "#.00")
 
             Vorsteuerteilen = Format(ustGesamtBetrag.ToString("N2") - vstKuerzungsBetrag,
                                         "#.00")
