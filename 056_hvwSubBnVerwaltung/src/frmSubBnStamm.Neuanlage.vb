@@ -119,7 +119,7 @@ Partial Public Class frmSubBnStamm
                 If IsDate(selSubBn(selSubBn.Count - 1)("SubBnAuszugsDatum")) Then
 
                     vorSubBnAbzgDa = CDate(selSubBn(selSubBn.Count - 1)("SubBnAuszugsDatum"))
-                    vorSubBnAuszDa = CDate(CDate(selSubBn(selSubBn.Count - 1)("SubBnAuszugsDatum")).AddDays(1))
+                    vorSubBnAuszDa = CDate(selSubBn(selSubBn.Count - 1)("SubBnAuszugsDatum")).AddDays(1)
                     If vorSubBnAuszDa.Month >= GetObjektMonStatus(objNr).Month Then
 
                         BnNr = Convert.ToInt32(selSubBn(selSubBn.Count - 1)("SubBnSubBnNr").ToString)
