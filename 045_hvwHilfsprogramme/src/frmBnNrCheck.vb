@@ -285,8 +285,7 @@ Public Class frmBnNrCheck
     Private Function GetBuTabelle(dbPfad As String, tabellenName As String) As DataTable
         Using dbCon As New hvwDBCon.hvwDBConNET()
             dbCon.pfad = dbPfad
-            Dim dt As DataTable = dbCon.abfrageAusführen("SELECT * FROM " & tabellenName)
-            Return dt
+            Return dbCon.abfrageAusführen("SELECT * FROM " & tabellenName)
         End Using
     End Function
 
