@@ -165,8 +165,7 @@ Bestandnehmer, Bestandnehmerbuchungen und Objektbuchungen."
             Using hb As New hvwDBConNET
 
                 hb.pfad = Info.HvDbPfadMand
-                Dim tab As DataTable = hb.abfrageAusführen("SELECT * FROM ObjDaten ORDER BY ObjNummer;")
-                Return tab
+                Return hb.abfrageAusführen("SELECT * FROM ObjDaten ORDER BY ObjNummer;")
 
             End Using
 
