@@ -43,8 +43,7 @@ Partial Public Class frmMonÜb
     End Function
 
     Private Function GetBnSaldo(beRow As DataRow, restguthaben As Decimal) As Decimal
-        Dim saldo As Decimal = funktionen.LadeRückstandBn(beRow("BeObjNr"), beRow("BeBeNr"), beRow("BnBnNr"), Info.HvDbPfadMand)
-        Return saldo
+        Return funktionen.LadeRückstandBn(beRow("BeObjNr"), beRow("BeBeNr"), beRow("BnBnNr"), Info.HvDbPfadMand)
     End Function
 
     Private Sub InsertIntoTest(tabellenName As String, values As String)
