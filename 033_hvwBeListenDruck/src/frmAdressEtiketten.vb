@@ -1025,9 +1025,9 @@ Public Class frmAdressEtiketten
             End If
             If rdAlleBn.Checked Then
             ElseIf rdNurEigentümer.Checked Then
-                WhereParams += " AND BeTypus <> 1"
-            ElseIf rdNurMieter.Checked Then
                 WhereParams += " AND BeTypus = 1"
+            ElseIf rdNurMieter.Checked Then
+                WhereParams += " AND BeTypus = 0"
             End If
 
             lblProgress.Text = "Dateien werden eingelesen"

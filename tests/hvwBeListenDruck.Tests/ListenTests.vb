@@ -1,5 +1,6 @@
 Imports System.Globalization
 Imports System.IO
+Imports System.Reflection
 Imports System.Threading
 Imports hvwBeListenDruck
 Imports hvwDBCon
@@ -51,7 +52,7 @@ Public Class ListenTests
     End Sub
 
     ' Presses the form's button; the print dialog it shows is answered with "Drucken" once it is on screen.
-    Private Sub Drucken(frm As Form, Optional knopf As String = "DruckStarten")
+    Private Sub Drucken(frm As Form, Optional knopf As String = "DruckStarten", Optional start As Action = Nothing)
         Dim antworten As EventHandler = Nothing
         antworten = Sub()
                         Dim dlg = Application.OpenForms.OfType(Of hvwPrintDialog).FirstOrDefault(Function(f) f.Visible)
@@ -60,7 +61,7 @@ Public Class ListenTests
                         CType(dlg.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
                     End Sub
         AddHandler Application.Idle, antworten
-        CType(frm.Controls.Find(knopf, True)(0), Button).PerformClick()
+        If start IsNot Nothing Then start() Else CType(frm.Controls.Find(knopf, True)(0), Button).PerformClick()
         RemoveHandler Application.Idle, antworten
     End Sub
 
@@ -178,6 +179,23 @@ Public Class ListenTests
         Dim etiketten = File.ReadAllText(Path.Combine(ordner, "BeEtiketten.txt"))
         Assert.Contains("Maier Post", etiketten)
         Assert.DoesNotContain("Anna", etiketten)
+    End Sub
+
+    ' The label export to Excel (a handler that no button starts) takes only the owners' units when "nur Eigentümer" is chosen, as the print does.
+    <Fact>
+    Public Sub AdressEtiketten_ExcelexportNurEigentümer()
+        Sql("UPDATE BestandseinheitsDaten SET BeTypus = 0",
+            "INSERT INTO AdressStamm (ADRNummer, ADRName) VALUES (9, 'Eigner')",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeTuerNr, BeArt, BeTypus, BeFreiesFeld) VALUES (12, 2, 1, '4', 0, 1, '')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr, BnAnredeSymbol) VALUES (12, 2, 1, 'Eigner', 9, 0)")
+        Using frm As New frmAdressEtiketten
+            Öffnen(frm)
+            CType(frm.Controls.Find("rdNurEigentümer", True)(0), RadioButton).Checked = True
+            Drucken(frm, start:=Sub() GetType(frmAdressEtiketten).GetMethod("Excelexport_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty}))
+        End Using
+        Dim etiketten = File.ReadAllText(Path.Combine(ordner, "BeEtiketten.txt"))
+        Assert.Contains("Eigner", etiketten)
+        Assert.DoesNotContain("Maier", etiketten)
     End Sub
 
     ' The unit's master sheet: tenant, payment, floor space and the prescribed items with VAT.
