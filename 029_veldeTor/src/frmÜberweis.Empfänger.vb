@@ -14,7 +14,7 @@ Partial Public Class frmÜberweis
         Try
 
             ' Keeps the TextChanged handlers from reacting while fields are filled from code. It
-            ' is reset at the end of the Try and in the Catch.
+            ' is reset on every way out: the early exit, the end of the Try and the Catch.
             bNoTextChangedEvent = True
             If bShowLabelsOnly Then
                 Dim AdrNr = funktionen.getAdrNr(Info.HvDbPfadMand, ObjNr, BeNr, BnNr, -1)
@@ -32,6 +32,7 @@ Partial Public Class frmÜberweis
                 If Not BnBankSelect(ObjNr, BeNr, BnNr) Then
                     ' The key is shown zero-padded, e.g. 42, 7, 3 gives "00042/0007/03".
                     MsgBox("Bestandnehmer: " + ObjNr.ToString("D5") + "/" + BeNr.ToString("D4") + "/" + BnNr.ToString("D2") + " konnte nicht gefunden werden.", MsgBoxStyle.Exclamation, "BN nicht vorhanden")
+                    bNoTextChangedEvent = False
                     Exit Sub
                 End If
                 inpUeEmpfObjNr.Text = BnData.Rows(0)("BnObjNr")
@@ -183,6 +184,7 @@ Partial Public Class frmÜberweis
                 If Not HeSelect(ObjNr, HeNr) Then
                     ' E.g. 42, 7 is shown as "00042/0007".
                     MsgBox("Hauseigentümer: " + ObjNr.ToString("D5") + "/" + HeNr.ToString("D4") + " konnte nicht gefunden werden.", MsgBoxStyle.Exclamation, "HE nicht vorhanden")
+                    bNoTextChangedEvent = False
                     Exit Sub
                 End If
                 inpUeEmpfObjNr.Text = HeData.Rows(0)("HeObjNr")

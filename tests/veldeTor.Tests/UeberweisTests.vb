@@ -201,6 +201,17 @@ Public Class UeberweisTests
                         File.ReadAllLines(Path.Combine(ordner, "ÜberweisBelege.txt")))
     End Sub
 
+    ' A tenant without a bank connection, filled in as receiver (no booking type of the combo leads there yet), is
+    ' reported; a receiver's name typed next is still taken.
+    <Fact>
+    Public Sub Erfassen_MieterOhneBankverbindungDannNameGetippt()
+        Dim frm = Oeffnen(New frmÜberweis With {.bBeginnMitNeuer = False})
+        GetType(frmÜberweis).GetMethod("FillEmpfangDatenBestandnehmer", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {12, 1, 1, False})
+        Eintippen(frm, "inpUeEmpfName=Berger")
+        Assert.Contains(Meldungen, Function(m) m.Contains("00012/0001/01 konnte nicht gefunden werden"))
+        Assert.Equal("Berger", Feld(frm, "lblEmpfName").Text)
+    End Sub
+
     <Fact>
     Public Sub VorratAbrufen_LegtUeberweisungenMitTextenAn()
         Ueberweisung(1)
