@@ -480,7 +480,9 @@ Public Class frmKontoDatenStamm
         inpBkBankBlz.Text = iAusgewählteBankltz
     End Sub
     Private Sub inpBkBIC_KeyDown(sender As Object, e As KeyEventArgs) Handles inpBkBIC.KeyDown
-        BicAuswahlHilfe()
+        If e.KeyCode = ConsoleKey.F2 Then
+            BicAuswahlHilfe()
+        End If
     End Sub
 
     Private Sub SachKontenAuswahlHilfe()

@@ -119,6 +119,25 @@ Public Class BaStammTests
         End Using
     End Sub
 
+    ' Im BIC-Feld wird getippt; nur F2 öffnet die BIC-Auswahl.
+    <Fact>
+    Public Sub Bankkonto_BicTippenOeffnetKeineAuswahl()
+        mand.abfrageAusführen("INSERT INTO ÜberwBankdaten (BkNr, BkBankBlz, BkKonr, BkObnr) VALUES (1, 0, '', 0)")
+        Using frm = Öffnen(New frmKontoDatenStamm)
+            Dim dialoge As Integer = 0
+            Dim h As EventHandler = Sub()
+                                        For Each f As Form In Application.OpenForms
+                                            If f.Modal Then dialoge += 1 : f.Close() : Exit For
+                                        Next
+                                    End Sub
+            AddHandler Application.Idle, h
+            Feld(frm, "inpBkBIC").Focus()
+            Tippen(frm, "GIBA")
+            RemoveHandler Application.Idle, h
+            Assert.Equal({"0", "GIBA"}, {dialoge.ToString, Feld(frm, "inpBkBIC").Text})
+        End Using
+    End Sub
+
     ' Mit zwei Konten öffnet der Stamm ohne Fehler und zeigt die Bank des ersten.
     <Fact>
     Public Sub Bankkonto_ZweiKontenOeffnenMitDerBankDesErsten()
