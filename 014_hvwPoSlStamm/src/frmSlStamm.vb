@@ -236,6 +236,7 @@ Public Class frmSlStamm
             Else
                 ' Datensatz gefunden
                 DataPosition = Index
+                inRepos = True
                 ' The caller decides whether the combo is moved too. Callers that arrive from
                 ' outside the combo pass True so it follows the found record.
                 If bSetSchlCombox Then SelSlNr.SelectedIndex = DataPosition   ' wird einmal intern aufgerufen und unterdrückt Event von Schlüsselnummer
@@ -243,6 +244,7 @@ Public Class frmSlStamm
                 ' SelectedIndex doubles as the decimal count, because ComboBefuellen adds "0" to
                 ' "4" in that order. A stored value outside 0..4 cannot be shown here.
                 cmbSchlAnzDezimalen.SelectedIndex = CInt(SlData.Rows(DataPosition).Item("SchlAnzDezimalen"))
+                inRepos = False
             End If
         Catch ex As Exception
             err.ProgrammName = "frmSlStamm, in DatenSatzSuchen"

@@ -107,6 +107,22 @@ Public Class PoSlStammTests
         End Using
     End Sub
 
+    ' Jumping to a key by its number shows its decimals without recording them as changed.
+    <Fact>
+    Public Sub Schluessel_SprungZeichnetKeineDezimalenAenderungAuf()
+        Schluessel(1, "NFL")
+        Schluessel(2, "WE")
+        mand.abfrageAusführen("UPDATE AllgSchluesselDaten SET SchlAnzDezimalen = 3 WHERE SchlNummer = 2")
+        Using frm = Öffnen(Of frmSlStamm)()
+            Dim nr = frm.Controls.Find("SelSlNr", True)(0)
+            nr.Focus()
+            nr.Text = ""
+            Tippen(frm, "2" & vbCr)
+            Assert.Equal({"2", "3"}, {Text(frm, "SelSlNr"), Text(frm, "cmbSchlAnzDezimalen")})
+        End Using
+        Assert.Equal({"1|2|", "2|3|"}, Zeilen("SELECT SchlNummer, SchlAnzDezimalen, SchlAnzDezimalenVorher FROM AllgSchluesselDaten ORDER BY SchlNummer"))
+    End Sub
+
     ' A key that units of an object are allotted by is not deleted.
     <Fact>
     Public Sub Schluessel_LoeschenNurOhneBeSchluessel()
