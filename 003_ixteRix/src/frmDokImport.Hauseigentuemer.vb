@@ -218,6 +218,7 @@ Partial Public Class frmDokImport
         _tenantNumberInput.Text = ""
         If curAdrNr <= 0 Then curAdrNr = adressNr
         lblBnName.Text = AdressLabelAnzeige(False)
+        UnterbindeNavigation = False
     End Sub
 
     Private Sub ObjektEinesHEsAnzeigen(adressNr As Int32, objNr As Int32)
