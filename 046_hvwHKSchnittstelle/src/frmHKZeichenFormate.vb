@@ -176,7 +176,7 @@ Public Class frmHKZeichenFormate
     Private Sub FormatLoeschen()
 
         'nichts zu löschen vorhanden
-        If HkFormatData.Rows.Count = 0 Then Exit Sub
+        If Me.cmbZFormate.SelectedIndex < 0 Then Exit Sub
 
         'Nach dem Löschen entweder selektierten nächsten oder vorigen FormatID Wert ermitteln:
         Dim formatID As Integer
@@ -232,8 +232,9 @@ Public Class frmHKZeichenFormate
             err.DllName = ""
         End Try
 
-        ' With no formats for the data type, the combo is disabled.
+        ' With no formats for the data type, the combo is disabled and the fields are bound to no row.
         cmbZFormate.Enabled = cmbZFormate.Items.Count > 0
+        If cmbZFormate.Items.Count = 0 Then Me.BindingContext(HkFormatData).SuspendBinding()
     End Sub
 
     ''' <summary>
@@ -244,6 +245,7 @@ Public Class frmHKZeichenFormate
     Private Sub NavigateBinding(ByVal listIndex As Integer)
 
         If HkFormatData.Rows.Count = 0 Then Exit Sub
+        Me.BindingContext(HkFormatData).ResumeBinding()
         Me.BindingContext(HkFormatData).Position = GetFormatDataRowIndex(listIndex)
 
     End Sub

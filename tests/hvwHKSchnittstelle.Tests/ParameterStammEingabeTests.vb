@@ -61,4 +61,36 @@ Partial Public Class HKSchnittstelleTests
         Assert.Equal({6, 7}, allg.abfrageAusführen("SELECT HKSANr FROM HKSatzArt WHERE HKSAHKCFaNr = 2 ORDER BY HKSANr").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
         Assert.Equal({6, 7}, allg.abfrageAusführen("SELECT DISTINCT HKSHKSAID FROM HKSatzaufbau WHERE HKSHKSAID IN (5, 6, 7) ORDER BY HKSHKSAID").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
     End Sub
+
+    ' "Formate Bearbeiten": once Zahl's only format is deleted (answered with Yes), Zahl chosen again shows no format; a
+    ' name typed there and a second delete change none of the other data types' formats.
+    <Fact>
+    Public Sub Zeichenformate_DatentypOhneFormat()
+        Dim dialog As EventHandler = Sub()
+                                         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToArray
+                                             If f.GetType.Name = "MessageBoxForm" Then
+                                                 f.Controls.OfType(Of Button).First(Function(b) b.Text = "Yes").PerformClick()
+                                             ElseIf TypeOf f Is frmHKZeichenFormate AndAlso f.Tag Is Nothing Then
+                                                 f.Tag = "gespielt"
+                                                 Dim typen = CType(f.Controls.Find("lstDatentypen", True)(0), ListBox)
+                                                 typen.SelectedIndex = 1
+                                                 CType(f, frmHKZeichenFormate).tscmdLoeschen_Click(Nothing, Nothing)
+                                                 typen.SelectedIndex = 0
+                                                 typen.SelectedIndex = 1
+                                                 Eintippen(f, "inpFormatName=Neu")
+                                                 Drücken(f, Keys.Tab)
+                                                 CType(f, frmHKZeichenFormate).tscmdLoeschen_Click(Nothing, Nothing)
+                                                 f.Close()
+                                             End If
+                                         Next
+                                     End Sub
+        AddHandler Application.Idle, dialog
+        Using frm = Öffnen(New frmHKParameterStamm)
+            Klicken(frm, "btnEditHkFeld")
+            Klicken(frm, "btnEditFormate")
+        End Using
+        RemoveHandler Application.Idle, dialog
+        Assert.Equal({"1;A (Alphanumerische Zeichen)", "3;gezonte Felder (Betragsfelder TECHEM)", "4;ista Datumsformat", "5;TECHEM Datumsformat", "6;TECHEM Datumsformat", "7;Jahr 2stellig"},
+                     allg.abfrageAusführen("SELECT FormatID, FormatName FROM HKZeichenFormate ORDER BY FormatID").Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r.ItemArray)))
+    End Sub
 End Class
