@@ -229,20 +229,20 @@ Public Class frmFakturenDruck
                     'Adressen-Record zum Auftrag lesen.
                     With afRow
                         Select Case .Item("AfBuchungsArt")
-                            Case 2
+                            Case 0
                                 AdData = AdCon.abfrageAusführen("SELECT * FROM AdDaten  WHERE AdNr = " & .Item("AfAdKeyNr")) 'Nr. muss = AdKeyNr. sein
-                            ' Case 3 splits AfAdKeyNr by position: characters 1-5 become HeObjNr
-                            ' and characters 6-9 become HeHeNr. Case 4 uses the same split for
+                            ' Case 1 splits AfAdKeyNr by position: characters 1-5 become HeObjNr
+                            ' and characters 6-9 become HeHeNr. Case 2 uses the same split for
                             ' BnObjNr and BnBeNr and takes characters 10-11 for BnBnNr. CLng drops
                             ' leading zeros, so "000120003" gives 12 and 3. A key too short for a
                             ' Mid call yields an empty string, which CLng rejects with an
                             ' exception.
-                            Case 3
+                            Case 1
                                 'AdKeyNr = 5 + 4 + 2 + 4. Stellen
                                 AdData = AdCon.abfrageAusführen("SELECT * FROM HauseigentümerDaten " & _
                                                                 " WHERE HeObjNr = " & CLng(Strings.Left(.Item("AfAdKeyNr"), 5)) &
                                                                 " AND HeHeNr = " & CLng(Mid(.Item("AfAdKeyNr"), 6, 4)))
-                            Case 4
+                            Case 2
                                 AdData = AdCon.abfrageAusführen("SELECT * FROM BestandnehmerDaten" &
                                                                 " INNER JOIN BestandseinheitsDaten ON (BestandnehmerDaten.BnBeNr = BestandseinheitsDaten.BeBeNr) AND (BestandnehmerDaten.BnObjNr = BestandseinheitsDaten.BeObjNr) " &
                                                                 " WHERE BnObjNr = " & CLng(Strings.Left(.Item("AfAdKeyNr"), 5)) &

@@ -170,6 +170,17 @@ Public Class NorsaRiaTests
         End Using
     End Sub
 
+    ' Der Listenentwurf (nur Benutzer 0) bekommt die Daten des Drucks, darin die Anschrift des Bestandnehmers des Auftrags.
+    <Fact>
+    Public Sub Fakturendruck_EntwurfMitAnschrift()
+        Auftrag()
+        Info.UserNr = 0
+        Using frm = Öffnen(New frmFakturenDruck)
+            CType(Feld(frm, "Designer"), Button).PerformClick()
+        End Using
+        Assert.Contains("Maier", CType(Info.ListLabel.DataSource, DataSet).Tables(0).Rows(0)("NameAnschrift").ToString)
+    End Sub
+
     ' Eine schon vergebene Rechnungsnummer bleibt beim Nachdruck samt Rechnungsdatum.
     <Fact>
     Public Sub Fakturendruck_NachdruckBehältNummer()
