@@ -274,7 +274,6 @@ Partial Public Class frmAuftrag
                         'Kurztext vorbesetzen etc.
                         inpAbKurztext.Text = ""
                         'Preis in Kopie übernehmen.
-                        inpAbArtikelPreis.Text = "0,00"
                         If NeuenPreisVerwenden = True Then
                             'Variantenweise Preis verwenden
                             If VerarbVariante = 1 Then
