@@ -87,12 +87,15 @@ Public Class hvwFirmenStamm
     End Sub
 
     Private Sub ErstelleRichtwertMenüSteuerung()
-        ' The handlers of the other tab are removed before this tab's handlers are added.
+        ' The handlers of both tabs are removed before this tab's handlers are added.
         ' RemoveHandler on a handler that is not attached does nothing, so switching tabs
         ' repeatedly does not stack Richtwert handlers.
         RemoveHandler ToolBar.Items(0).Click, AddressOf KatNeu
         RemoveHandler ToolBar.Items(4).Click, AddressOf KatPrev
         RemoveHandler ToolBar.Items(5).Click, AddressOf KatNext
+        RemoveHandler ToolBar.Items(0).Click, AddressOf RichtwNeu
+        RemoveHandler ToolBar.Items(4).Click, AddressOf RichtPrev
+        RemoveHandler ToolBar.Items(5).Click, AddressOf RichtNext
 
         AddHandler ToolBar.Items(0).Click, AddressOf RichtwNeu
         AddHandler ToolBar.Items(4).Click, AddressOf RichtPrev
@@ -104,6 +107,9 @@ Public Class hvwFirmenStamm
         RemoveHandler ToolBar.Items(0).Click, AddressOf RichtwNeu
         RemoveHandler ToolBar.Items(4).Click, AddressOf RichtPrev
         RemoveHandler ToolBar.Items(5).Click, AddressOf RichtNext
+        RemoveHandler ToolBar.Items(0).Click, AddressOf KatNeu
+        RemoveHandler ToolBar.Items(4).Click, AddressOf KatPrev
+        RemoveHandler ToolBar.Items(5).Click, AddressOf KatNext
 
         AddHandler ToolBar.Items(0).Click, AddressOf KatNeu
         AddHandler ToolBar.Items(4).Click, AddressOf KatPrev

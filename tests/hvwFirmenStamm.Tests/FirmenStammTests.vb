@@ -108,4 +108,19 @@ Public Class FirmenStammTests
             Assert.Equal({"5,5|10|6"}, Werte("SELECT RichtwBetragWien, RichtwProzentWien, RichtwBetragNOe FROM Richtwerte WHERE RichtwDatum = #4/1/2023#"))
         End Using
     End Sub
+
+    ' Zurück zur Anschrift und wieder zu den Richtwerten: ein Klick auf "voriger Satz" geht einen Satz zurück, nicht zwei.
+    <Fact>
+    Public Sub Richtwert_NachSeitenwechselGehtVorigerSatzEinenSchritt()
+        For Each jahr In {2021, 2022, 2023}
+            allg.abfrageAusführen("INSERT INTO Richtwerte (RichtwDatum, RichtwBetragWien) VALUES (#4/1/" & jahr & "#, " & jahr - 2016 & ")")
+        Next
+        Using frm = Öffnen()
+            Seite(frm, 2)
+            Seite(frm, 0)
+            Seite(frm, 2)
+            frm.tsMovePrevDS.PerformClick()
+            Assert.Equal(6D, CDec(Feld(frm, "inpRichtwBetragWien").Text))
+        End Using
+    End Sub
 End Class
