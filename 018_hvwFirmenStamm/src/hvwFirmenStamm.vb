@@ -661,6 +661,8 @@ Public Class hvwFirmenStamm
             ' deleted. Outside this tab it is always disabled.
             If Richtw_Data.Rows.Count <= 1 Then Return False
             If tabStammdaten.SelectedIndex <> 2 Then Return False
+            ' Read-only users never get the delete button enabled for Richtwert rows.
+            If Info.Zugriffsrecht.FirmenStamm = Zugriffsrechte.Berechtigung.Lesezugriff Then Return False
 
             Dim aktuellePosition As Integer = BindingContext(Richtw_Data).Position
 

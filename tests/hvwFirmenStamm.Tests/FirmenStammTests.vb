@@ -123,4 +123,16 @@ Public Class FirmenStammTests
             Assert.Equal(6D, CDec(Feld(frm, "inpRichtwBetragWien").Text))
         End Using
     End Sub
+
+    ' Wer den Firmenstamm nur lesen darf, kann auch einen leeren Richtwert nicht löschen.
+    <Fact>
+    Public Sub Richtwert_NurLesenLaesstNichtLoeschen()
+        Info.Zugriffsrecht.FirmenStamm = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff
+        allg.abfrageAusführen("INSERT INTO Richtwerte (RichtwDatum, RichtwBetragWien) VALUES (#4/1/2022#, 5)")
+        allg.abfrageAusführen("INSERT INTO Richtwerte (RichtwDatum) VALUES (#4/1/2023#)")
+        Using frm = Öffnen()
+            Seite(frm, 2)
+            Assert.False(frm.tscmdLoeschen.Enabled)
+        End Using
+    End Sub
 End Class
