@@ -18,7 +18,7 @@ Public Class Update106
             DBAllg.abfrageAusführen("INSERT INTO UserPermissions VALUES(0, 'allgemeine Programm-Einstellungen', 'admin', 'Vollzugriff', 111)")
             DBAllg.abfrageAusführen("INSERT INTO UserPermissions VALUES(0, 'Heizkosten', 'stamm', 'Vollzugriff', 112)")
             DBAllg.abfrageAusführen("INSERT INTO UserPermissions VALUES(0, 'Mailversand (BN / HE Massenmail)', 'admin', 'Vollzugriff', 113)")
-            DBAllg.abfrageAusführen("INSERT INTO UserPermissions VALUES(0, 'Ratenzahlung', 'be/bn', 'Vollzugriff', 111)")
+            DBAllg.abfrageAusführen("INSERT INTO UserPermissions VALUES(0, 'Ratenzahlung', 'be/bn', 'Vollzugriff', 114)")
         Catch e As Exception 'ist schon da, also Error ausgeben
             If ErrorValid(e.Message) Then Report &= (vbCrLf & "Fehler: " & e.Message & vbCrLf & vbCrLf)
         End Try

@@ -137,4 +137,15 @@ Public Class UpdateTests
         Assert.Equal("00:00:00", Wert(Info.HvDbPfadMand, "SELECT ObjLtztMonÜbVerarbDurchfZeit FROM ObjDaten WHERE ObjNummer = 1"))
         Assert.Equal("00:00:00", Wert(Info.HvDbPfadMand, "SELECT BhJournalZeit FROM BhJahresDaten WHERE BhJournalNr = 1"))
     End Sub
+
+    ' The login reads each right by its place in the list ordered by UserListenIndex: Einstellungen, Heizkosten,
+    ' Mailversand, Ratenzahlung and NORVAREL at places 110 to 114.
+    <Fact>
+    Public Sub Update106_ReihtDieRatenzahlungNachDemMailversandEin()
+        Dim aktuell As New hvwZwInfo.hvwZwInfo With {.HvDbPfadAllg = Datenordner.Anlegen() & "\hv00.mdb"}
+        Dim db As New hvwDBCon.hvwDBConNET With {.pfad = aktuell.HvDbPfadAllg}
+        Dim erwartet = {"allgemeine Programm-Einstellungen", "Heizkosten", "Mailversand (BN / HE Massenmail)", "Ratenzahlung", "NORVAREL-Diagramme erstellen"}
+        Dim liste = Function() db.abfrageAusführen("SELECT UserProgrammName FROM UserPermissions WHERE UserNr = 0 ORDER BY UserListenIndex").Rows.Cast(Of DataRow).Skip(110).Select(Function(r) CStr(r(0))).ToArray()
+        Assert.Equal(erwartet, liste())
+    End Sub
 End Class
