@@ -142,6 +142,18 @@ Public Class HauptbildTests
         Assert.Equal(ordner & "\hv02.mdb", info.HvDbPfadMand)
     End Sub
 
+    ' A user switch sets the rights again: each right from its own row of the list.
+    <Fact>
+    Public Sub Benutzerwechsel_SetztTerminUndDokumentenverwaltungAusIhrenZeilen()
+        Dim info = Starten()
+        Dim allg As New hvwDBCon.hvwDBConNET With {.pfad = info.HvDbPfadAllg}
+        allg.abfrageAusführen("DELETE FROM UserPermissions WHERE UserNr = 1001 AND UserProgrammName = 'Terminverwaltung'")
+        allg.abfrageAusführen("INSERT INTO UserPermissions VALUES(1001, 'Terminverwaltung', 'system', 'Kein Zugriff', 108)")
+        Call New HVWin10.frmWechsel().berechtigungenSetzen(1001, info)
+        Assert.Equal(hvwZwInfo.Zugriffsrechte.Berechtigung.KeinZugriff, info.Zugriffsrecht.TerminVerwaltung)
+        Assert.Equal(hvwZwInfo.Zugriffsrechte.Berechtigung.Vollzugriff, info.Zugriffsrecht.DokuVerwaltung)
+    End Sub
+
     Private Shared Function Wechseln(info As hvwZwInfo.hvwZwInfo, mandant As String) As Integer
         Using w As New HVWin10.frmWechsel With {.Art = HVWin10.frmWechsel.WechselArt.Mandant}
             w.init(info)
