@@ -322,6 +322,16 @@ Partial Public Class frmBeStamm
         Dim fltVwZuschlagProz As Single
 
         Try
+            ' The yearly deduction falls from 75 % in 2009 to 25 % in 2011 and is 0 after that.
+            Select Case Year(VerglMonStatus)
+                Case 2009
+                    intKuerzProz = 75
+                Case 2010
+                    intKuerzProz = 50
+                Case 2011
+                    intKuerzProz = 25
+            End Select
+
             curGBAltRichtwDiff = curRWAltUberg * uberQuMetre * (-1)
             curMieteAlt = curRWAltUberg * uberQuMetre
             curMieteNeu = uberQuMetre * uberRWBetrag

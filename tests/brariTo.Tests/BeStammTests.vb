@@ -289,4 +289,23 @@ Public Class BeStammTests
         CType(Feld(frm, "lblVersAdressenObjekt"), AdressLabel.AdressLabel).tsNeueAdrAnlegen.PerformClick()
         Assert.Equal("4,12,Versand Drei,Postgasse 3", Werte("SELECT BnBeNr, VersAdrNr, VersandName, VersandStrasse FROM BestandnehmerDaten INNER JOIN VersandAdressen ON BnBeNr = VersandBeNr"))
     End Sub
+
+    ' A recalculation by the reference rate in 2010, for a tenant who moved in before 2009, gives item 43 the yearly
+    ' deduction of 50 %: of 60 m² at 6,00 less 30 % and less the old 2,18 a m², half, net of its 10 % VAT.
+    <Fact>
+    Public Sub PvaAbschläge_2010_JahresabschlagDesAltmieters()
+        Using allg As New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
+            allg.abfrageAusführen("INSERT INTO Richtwerte (RichtwDatum, RichtwBetragWien) VALUES ('2010-01-01 00:00:00', 6)")
+        End Using
+        Sql("UPDATE ObjDaten SET ObjHvStatusDatum = '2010-03-01 00:00:00', ObjNutzflSchlNr = 1",
+            "UPDATE BestandnehmerDaten SET BnBezugsDatum = '2005-01-01 00:00:00', BnKuerzungsproz = 35",
+            "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, 3, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 60)",
+            "INSERT INTO BeWertsDaten (BeWsObjNr, BeWsBeNr, BeWsPoNr, BeWsBlKz, BeWsIndexArt) VALUES (12, 3, 1, 1, 1)",
+            "INSERT INTO AllgPostenDaten (PoNr, PoBezeichnung, PoMwstProz, PoArtKennz, PoIndexKennz, PoVarKz) VALUES (4, 'Abschlag', 10, 43, 0, 0)",
+            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoPlazierungNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoSchlPos) VALUES (12, 4, 2, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 0)")
+        Dim frm = Stamm()
+        Tab(frm, 1)
+        Menü(frm, "mnuPVAAbschläge").PerformClick()
+        Assert.Equal("-55,09,01.03.2010 00:00:00", Werte("SELECT VoPoBetrag, VoPoAbDatum FROM Vorschreibungen WHERE VoPoNr = 4"))
+    End Sub
 End Class
