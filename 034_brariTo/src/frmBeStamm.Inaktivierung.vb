@@ -258,7 +258,9 @@ Partial Public Class frmBeStamm
 
                     ' ObjSchlSumme receives the total of all units for this key position in the
                     ' object, as read from the database on VerglMonStatus.
-                    ObjSchlData.Rows(i).Item("ObjSchlSumme") = UKEigeneTemp.Rows(0).Item("Summe")
+                    For Each ObjSchlRow As DataRow In ObjSchlData.Select("ObjSchlPos = " & lngSchlPos)
+                        ObjSchlRow.Item("ObjSchlSumme") = UKEigeneTemp.Rows(0).Item("Summe")
+                    Next
 
                     Me.BindingContext(ObjSchlData).EndCurrentEdit()
                     ObjSchlCon.update()

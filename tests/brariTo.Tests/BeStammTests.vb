@@ -308,4 +308,18 @@ Public Class BeStammTests
         Menü(frm, "mnuPVAAbschläge").PerformClick()
         Assert.Equal("-55,09,01.03.2010 00:00:00", Werte("SELECT VoPoBetrag, VoPoAbDatum FROM Vorschreibungen WHERE VoPoNr = 4"))
     End Sub
+
+    ' Inactivating a unit sets its keys to 0 from the month status; the object's total of each key is then that of
+    ' the other units, also where the unit keeps a key that the object has ended.
+    <Fact>
+    Public Sub Inaktivierung_SchlüsselsummeJePosition()
+        Sql("UPDATE BestandnehmerDaten SET BnAuszugsDatum = '2024-03-31 00:00:00' WHERE BnBeNr = 3",
+            "INSERT INTO ObjSchlDaten (ObjSchlObjNr, ObjSchlPos, ObjSchlSchlNr, ObjSchlAbDatum, ObjSchlBisDatum, ObjSchlSumme) VALUES (12, 1, 1, '2000-01-01 00:00:00', '2023-12-31 00:00:00', 10), (12, 2, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 100)",
+            "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag, BeSchlAutoNeuKalk) VALUES (12, 3, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 10, 0), (12, 3, 2, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 60, 0), (12, 4, 2, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 40, 0)")
+        Dim frm = Stamm()
+        CType(Feld(frm, "cmbBeArt"), ComboBox).SelectedItem = "INAKTIVE BESTANDSEINHEIT"
+        Application.DoEvents()
+        Assert.Equal("99", Werte("SELECT BeArt FROM BestandseinheitsDaten WHERE BeBeNr = 3"))
+        Assert.Equal("1,10 / 2,40", Werte("SELECT ObjSchlPos, ObjSchlSumme FROM ObjSchlDaten ORDER BY ObjSchlPos"))
+    End Sub
 End Class
