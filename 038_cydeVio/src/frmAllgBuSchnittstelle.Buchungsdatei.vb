@@ -218,6 +218,8 @@ Partial Public Class frmAllgBuSchnittstelle
             progBar.PerformStep()
 
             lblProgress.Text = "Verarbeitung erfolgreich durchgeführt!"
+            lblExportNr.Text = iMaxBuAusgabeNr
+            lblAnzBuSätze = iMaxBuAusgabeNr
         Catch ex As Exception
             err.ProgrammName = "frmAllgBuSchnittstelle, in BuAusgabeWiederholen"
             err.VbStandardFehler(ex)

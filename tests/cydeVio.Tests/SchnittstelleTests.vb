@@ -92,6 +92,27 @@ Public Class SchnittstelleTests
         Assert.Contains("1200;1200;;", File.ReadAllLines(Path.Combine(ordner, "Exportprotokoll.txt")))
     End Sub
 
+    ' Once run 1 is repeated (its number typed into the prompt), the next export is a new run: it takes the open booking
+    ' and gives it number 2.
+    <Fact>
+    Public Sub Export_NachWiederholterAusgabe_NeuerLauf()
+        Buchung("500000", 1200, "S", "280000")
+        Dim frm As New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Export}
+        Starten(frm, "Buchungsdatei exportieren", "inpFileName")
+        Dim eingabe As EventHandler = Sub()
+                                          Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso x.GetType() Is GetType(Form))
+                                          If f Is Nothing Then Return
+                                          f.Controls.OfType(Of TextBox).First().Text = "1"
+                                          f.AcceptButton.PerformClick()
+                                      End Sub
+        AddHandler Application.Idle, eingabe
+        CType(frm.Controls.Find("cmdBuAusgabeWiederholen", True)(0), Button).PerformClick()
+        RemoveHandler Application.Idle, eingabe
+        Buchung("280000", 1200, "H", "500000")
+        CType(frm.Controls.Find("DruckStarten", True)(0), Button).PerformClick()
+        Assert.Equal({"280000|2", "500000|1"}, Zeilen("SELECT BuKontoNr, BuAusgabeNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+    End Sub
+
     ' The detail journal lists a booking that has no contra account stored, with an empty contra account.
     <Fact>
     Public Sub Export_DetailjournalOhneGegenkonto()
