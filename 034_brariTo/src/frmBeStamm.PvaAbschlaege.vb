@@ -335,13 +335,13 @@ Partial Public Class frmBeStamm
             curGBAltRichtwDiff = curRWAltUberg * uberQuMetre * (-1)
             curMieteAlt = curRWAltUberg * uberQuMetre
             curMieteNeu = uberQuMetre * uberRWBetrag
-            curUstBetrMieteNeu = ((curMieteNeu / 110) * BNMwstProz) * (-1)
+            curUstBetrMieteNeu = ((curMieteNeu / (100 + BNMwstProz)) * BNMwstProz) * (-1)
 
             ' The deduction is 30 % of the new rent, made negative. For 360.00 that is -108.00;
             ' taking out its VAT share (-9.82) leaves -98.18 for curAbschlag30.
             curAbschlag = (curMieteNeu / 100) * 30
             curAbschlag = curAbschlag * (-1)
-            curUstBetrAbschlag = (curAbschlag / 110) * BNMwstProz
+            curUstBetrAbschlag = (curAbschlag / (100 + BNMwstProz)) * BNMwstProz
             ' Category "A" gets neither the deduction nor its item, and the deduction also drops
             ' out of the totals below.
             If BeKat <> "A" Or BeKat = "" Then
@@ -357,7 +357,7 @@ Partial Public Class frmBeStamm
 
             curKuerzabschl50 = ((curMieteNeu + curGBAltRichtwDiff + curAbschlag) / 100) * intKuerzProz    'Abzugsbetrag
             curKuerzabschl50 = curKuerzabschl50 * (-1)
-            curUstBetrKuerzabschl50 = (curKuerzabschl50 / 110) * BNMwstProz
+            curUstBetrKuerzabschl50 = (curKuerzabschl50 / (100 + BNMwstProz)) * BNMwstProz
 
             ' Only move-ins before the cut-off date keep this deduction. Later ones get zero here
             ' and in the total.
@@ -375,7 +375,7 @@ Partial Public Class frmBeStamm
             curRueckvergEinreih = (curGesamtmiete / 100) * BnKuerzProz
             curGesamtmieteNachKuerzung = curGesamtmiete * ((100 - BnKuerzProz) / 100)
 
-            ' Only VAT rates 10 and 20 set curEinreihung here, and both divide by 1.1.
+            ' Only VAT rates 10 and 20 set curEinreihung here, each taking out its own VAT.
             If BNMwstProz = 10 Then
                 If curGesamtmieteNachKuerzung < curMieteAlt Then
                     curEinreihung = curGesamtmiete - curMieteAlt
@@ -387,10 +387,10 @@ Partial Public Class frmBeStamm
             ElseIf BNMwstProz = 20 Then
                 If curGesamtmieteNachKuerzung < curMieteAlt Then
                     curEinreihung = curGesamtmiete - curMieteAlt
-                    curEinreihung = curEinreihung / 1.1
+                    curEinreihung = curEinreihung / 1.2
                 Else
                     curEinreihung = curGesamtmiete * (BnKuerzProz / 100)
-                    curEinreihung = curEinreihung / 1.1
+                    curEinreihung = curEinreihung / 1.2
                 End If
             End If
 

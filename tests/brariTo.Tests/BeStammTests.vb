@@ -290,23 +290,39 @@ Public Class BeStammTests
         Assert.Equal("4,12,Versand Drei,Postgasse 3", Werte("SELECT BnBeNr, VersAdrNr, VersandName, VersandStrasse FROM BestandnehmerDaten INNER JOIN VersandAdressen ON BnBeNr = VersandBeNr"))
     End Sub
 
-    ' A recalculation by the reference rate in 2010, for a tenant who moved in before 2009, gives item 43 the yearly
-    ' deduction of 50 %: of 60 m² at 6,00 less 30 % and less the old 2,18 a m², half, net of its 10 % VAT.
-    <Fact>
-    Public Sub PvaAbschläge_2010_JahresabschlagDesAltmieters()
+    ' Unit 3 with 60 m² on key 1, the Vienna reference rate 6,00 and a reduction rate of 35 %, its tenant moved in on
+    ' einzug; each pair in posten (number, kind) is a further charge item of the object. The recalculation runs in monat.
+    Private Sub PvaBerechnen(monat As String, einzug As String, mwst As Integer, ParamArray posten() As Integer)
         Using allg As New hvwDBCon.hvwDBConNET With {.pfad = Info.HvDbPfadAllg}
-            allg.abfrageAusführen("INSERT INTO Richtwerte (RichtwDatum, RichtwBetragWien) VALUES ('2010-01-01 00:00:00', 6)")
+            allg.abfrageAusführen("INSERT INTO Richtwerte (RichtwDatum, RichtwBetragWien) VALUES ('2009-01-01 00:00:00', 6)")
         End Using
-        Sql("UPDATE ObjDaten SET ObjHvStatusDatum = '2010-03-01 00:00:00', ObjNutzflSchlNr = 1",
-            "UPDATE BestandnehmerDaten SET BnBezugsDatum = '2005-01-01 00:00:00', BnKuerzungsproz = 35",
+        Sql("UPDATE ObjDaten SET ObjHvStatusDatum = '" & monat & " 00:00:00', ObjNutzflSchlNr = 1",
+            "UPDATE BestandnehmerDaten SET BnBezugsDatum = '" & einzug & " 00:00:00', BnKuerzungsproz = 35, BnMwstProzent = " & mwst,
             "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, 3, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 60)",
-            "INSERT INTO BeWertsDaten (BeWsObjNr, BeWsBeNr, BeWsPoNr, BeWsBlKz, BeWsIndexArt) VALUES (12, 3, 1, 1, 1)",
-            "INSERT INTO AllgPostenDaten (PoNr, PoBezeichnung, PoMwstProz, PoArtKennz, PoIndexKennz, PoVarKz) VALUES (4, 'Abschlag', 10, 43, 0, 0)",
-            "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoPlazierungNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoSchlPos) VALUES (12, 4, 2, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 0)")
+            "INSERT INTO BeWertsDaten (BeWsObjNr, BeWsBeNr, BeWsPoNr, BeWsBlKz, BeWsIndexArt) VALUES (12, 3, 1, 1, 1)")
+        For i = 0 To posten.Length - 1 Step 2
+            Sql("INSERT INTO AllgPostenDaten (PoNr, PoBezeichnung, PoMwstProz, PoArtKennz, PoIndexKennz, PoVarKz) VALUES (" & posten(i) & ", 'Posten', " & mwst & ", " & posten(i + 1) & ", 0, 0)",
+                "INSERT INTO ObjEntgPoDaten (ObjPoObjNr, ObjPoNr, ObjPoPlazierungNr, ObjPoAbDatum, ObjPoBisDatum, ObjPoSchlPos) VALUES (12, " & posten(i) & ", " & posten(i) & ", '2000-01-01 00:00:00', '2099-12-31 00:00:00', 0)")
+        Next
         Dim frm = Stamm()
         Tab(frm, 1)
         Menü(frm, "mnuPVAAbschläge").PerformClick()
+    End Sub
+
+    ' In 2010 a tenant who moved in before 2009 gets the yearly deduction of 50 % on item 43: of 360,00 less 30 % and
+    ' less the old 2,18 a m², half, net of its 10 % VAT.
+    <Fact>
+    Public Sub PvaAbschläge_2010_JahresabschlagDesAltmieters()
+        PvaBerechnen("2010-03-01", "2005-01-01", 10, 4, 43)
         Assert.Equal("-55,09,01.03.2010 00:00:00", Werte("SELECT VoPoBetrag, VoPoAbDatum FROM Vorschreibungen WHERE VoPoNr = 4"))
+    End Sub
+
+    ' At 20 % VAT the VAT share of 360,00 is 60,00, and the classification item (kind 44 at a reduction rate of 35 %)
+    ' is 252,00 × 0,35 net of 20 %.
+    <Fact>
+    Public Sub PvaAbschläge_Mwst20_UstAnteilUndEinreihung()
+        PvaBerechnen("2024-03-01", "2020-01-01", 20, 2, 41, 5, 44)
+        Assert.Equal("-60 / -73,5", Werte("SELECT VoPoBetrag FROM Vorschreibungen WHERE VoPoNr IN (2, 5) ORDER BY VoPoNr"))
     End Sub
 
     ' Inactivating a unit sets its keys to 0 from the month status; the object's total of each key is then that of
