@@ -55,8 +55,7 @@ Public Class frmBeFaDaten
 
             FaCon.Pfad = Info.HvDbPfadAllg
 
-            ' BnFaNr stores the position in this list, not FaNummer, so changing the sort order or
-            ' adding an office shifts saved choices.
+            ' BnFaNr stores the office's FaNummer; the list position is looked up from it.
             FaData = FaCon.abfrageAusführen("SELECT * FROM AllgFaDaten ORDER BY FaNummer")
 
 
@@ -82,7 +81,7 @@ Public Class frmBeFaDaten
             If IsDBNull(BnData.Rows(0).Item(Sub_ & "BnFaNr")) Then
                 cmbFaNr.SelectedIndex = 0
             Else
-                cmbFaNr.SelectedIndex = CInt(BnData.Rows(0).Item(Sub_ & "BnFaNr"))
+                cmbFaNr.SelectedIndex = FaData.Rows.IndexOf(FaData.Select("FaNummer = " & CInt(BnData.Rows(0).Item(Sub_ & "BnFaNr"))).FirstOrDefault)
             End If
 
             ' Set last so its enable state wins; index 0 disables the tax fields.
@@ -145,7 +144,7 @@ Public Class frmBeFaDaten
 
     Private Sub cmbFaNr_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFaNr.SelectedIndexChanged
 
-        BnData.Rows(0).Item(Sub_ & "BnFaNr") = cmbFaNr.SelectedIndex
+        BnData.Rows(0).Item(Sub_ & "BnFaNr") = FaData.Rows(cmbFaNr.SelectedIndex).Item("FaNummer")
 
     End Sub
 

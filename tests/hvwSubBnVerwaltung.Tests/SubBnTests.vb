@@ -174,4 +174,21 @@ Public Class SubBnTests
         Assert.Equal("1|8|16.03.2024 00:00:00|20", Wert("SELECT SubBnSubBnNr, SubAdrNr, SubBnBezugsDatum, SubBnMwstProzent FROM SubBestandnehmerDaten WHERE SubBnBeNr = 4"))
         Assert.Equal({"1|0|16.03.2024 00:00:00", "2|80|16.03.2024 00:00:00"}, mand.abfrageAusführen("SELECT SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum FROM SubVorschreibungen WHERE SubVoPoBeNr = 4 ORDER BY SubVoPoNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
     End Sub
+
+    ' The tax office data of a sub-tenant show and keep the office by its number, not by its place in the office list.
+    <Fact>
+    Public Sub FaDaten_FinanzamtNachNummer()
+        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO AllgFaDaten (FaNummer, FaName) VALUES (3, 'Wien 3/6/7/11/15'), (8, 'Graz-Stadt')")
+        Sql("UPDATE SubBestandnehmerDaten SET SubBnFaNr = 8, SubBnVoranmPeriode = 1")
+        Info.ObjektNummer = 12 : Info.BeNummer = 3 : Info.SubBnNummer = 1
+        Using frm As New hvwSubBnVerwaltung.frmBeFaDaten
+            frm.init(Info)
+            frm.Show()
+            Dim fa = CType(frm.Controls.Find("cmbFaNr", True)(0), ComboBox)
+            Assert.Equal("Graz-Stadt", fa.Text)
+            fa.SelectedIndex = 1
+            CType(frm.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+        End Using
+        Assert.Equal("3", Wert("SELECT SubBnFaNr FROM SubBestandnehmerDaten"))
+    End Sub
 End Class
