@@ -120,7 +120,7 @@ Partial Public Class frmSubBnStamm
 
                     vorSubBnAbzgDa = CDate(selSubBn(selSubBn.Count - 1)("SubBnAuszugsDatum"))
                     vorSubBnAuszDa = CDate(selSubBn(selSubBn.Count - 1)("SubBnAuszugsDatum")).AddDays(1)
-                    If vorSubBnAuszDa.Month >= GetObjektMonStatus(objNr).Month Then
+                    If DateDiff(DateInterval.Month, GetObjektMonStatus(objNr), vorSubBnAuszDa) >= 0 Then
 
                         BnNr = Convert.ToInt32(selSubBn(selSubBn.Count - 1)("SubBnSubBnNr").ToString)
                         VoWerteUeberNehmenVon = 1

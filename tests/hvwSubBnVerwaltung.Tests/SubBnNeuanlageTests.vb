@@ -41,4 +41,15 @@ Partial Public Class SubBnTests
         Next
         Assert.Equal({"3|1|310", "3|2|35", "4|1|410", "4|2|45"}, mand.abfrageAusführen("SELECT SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag FROM SubVorschreibungen ORDER BY SubVoPoBeNr, SubVoPoNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
     End Sub
+
+    ' A sub-tenant who moved out in an earlier year hands nothing on: the next one starts in the object's month.
+    <Fact>
+    Public Sub SubBnNeuanlage_VorigerImFrüherenJahrAusgezogen()
+        Sql("UPDATE SubBestandnehmerDaten SET SubBnAuszugsDatum = '2023-05-31 00:00:00'")
+        Info.ObjektNummer = 12 : Info.BeNummer = 3 : Info.BnNummer = 1
+        VorhandeneAdresse(7)
+        Dim frm = Öffnen(New hvwSubBnVerwaltung.frmSubBnStamm With {.addNew = True}, "Subbestandnehmerstamm")
+        frm.tscmdNeu.PerformClick()
+        Assert.Equal("01.03.2024 00:00:00", Wert("SELECT SubBnBezugsDatum FROM SubBestandnehmerDaten WHERE SubBnSubBnNr = 2"))
+    End Sub
 End Class
