@@ -127,7 +127,7 @@ Partial Public Class frmSubBnStamm
                         If vorSubBnAuszDa.Month = CDate(selSubBn(selSubBn.Count - 1)("SubBnAuszugsDatum")).Month Then
                             isTeilausMonatsBn = True
                         End If
-                        If Not CDate(selSubBn(selSubBn.Count - 1)("SubBnBezugsDatum")).Day = 1 And CDate(selSubBn(selSubBn.Count - 1)("SubBnBezugsDatum")).Month = vorSubBnAuszDa.Month - 1 Then
+                        If Not CDate(selSubBn(selSubBn.Count - 1)("SubBnBezugsDatum")).Day = 1 And DateDiff(DateInterval.Month, CDate(selSubBn(selSubBn.Count - 1)("SubBnBezugsDatum")), vorSubBnAuszDa) = 1 Then
                             bIstGeteilt = True
                         End If
                     Else

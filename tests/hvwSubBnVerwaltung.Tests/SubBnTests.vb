@@ -105,11 +105,11 @@ Public Class SubBnTests
         Assert.Equal("ATU99999999|6", Wert("SELECT SubBNUID, SubBnKautionErlagKz FROM SubBestandnehmerDaten"))
     End Sub
 
-    ' A new sub-tenant of the unit follows the one who moved out: number 2 from the day after the move-out, with an
-    ' existing address, the previous VAT rate and the previous charges; the unit points at it.
+    ' A new sub-tenant of the unit follows the one who moved out (in on a 15 February a year before): number 2 from the
+    ' day after the move-out, with an existing address, the previous VAT rate and the previous charges; the unit points at it.
     <Fact>
     Public Sub SubBnNeuanlage_NachAuszugDesVorigen()
-        Sql("UPDATE SubBestandnehmerDaten SET SubBnAuszugsDatum = '2024-02-29 00:00:00'")
+        Sql("UPDATE SubBestandnehmerDaten SET SubBnBezugsDatum = '2023-02-15 00:00:00', SubBnAuszugsDatum = '2024-02-29 00:00:00'")
         Info.ObjektNummer = 12 : Info.BeNummer = 3 : Info.BnNummer = 1
         VorhandeneAdresse(7)
         Dim frm = Öffnen(New hvwSubBnVerwaltung.frmSubBnStamm With {.addNew = True}, "Subbestandnehmerstamm")
