@@ -167,7 +167,10 @@ Public MustInherit Class frmDatenobjektLöschen
             ' The object is set again from the current input, so the delete uses the number the
             ' user last entered.
             SetDatenObjekt()
+            ' Off while the deletion runs, as its progress lets clicks through.
+            cmdStart.Enabled = False
             EntferneDataOjbect()
+            cmdStart.Enabled = True
 
         Catch ex As Exception
             err.ProgrammName = "frmDatenobjektLöschen, in cmdStart_Click"

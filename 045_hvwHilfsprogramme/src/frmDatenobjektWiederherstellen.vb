@@ -98,7 +98,10 @@ Public MustInherit Class frmDatenobjektWiederherstellen
         Try
             _gelöschtesDatenobjekt.Dispose()
 
+            ' Off while the restore runs, as its progress lets clicks through.
+            Me.cmdStart.Enabled = False
             _datenObjekt.Restore(_dataExchanger)
+            Me.cmdStart.Enabled = True
 
             ' Reloads so the list shows the state after the restore.
             LadeGelöschtesDatenobjekt()

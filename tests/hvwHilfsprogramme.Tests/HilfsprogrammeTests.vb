@@ -95,7 +95,16 @@ Public Class HilfsprogrammeTests
         Auslösen(Feld(frm, name), "Leave")
     End Sub
 
-    ' The object with its units, tenants and owners goes into the restore database and comes back from there.
+    ' Whether the form's start button could be clicked again while the job showed its progress (the progress lets
+    ' clicks through).
+    Private Shared Function KlickbarWährendFortschritt(frm As Form) As Func(Of Boolean)
+        Dim klickbar = False
+        AddHandler Feld(frm, "lblProgress").TextChanged, Sub() klickbar = klickbar Or Feld(frm, "cmdStart").Enabled
+        Return Function() klickbar
+    End Function
+
+    ' The object with its units, tenants and owners goes into the restore database and comes back from there; the
+    ' button can't start either job a second time while it runs.
     <Fact>
     Public Sub Objekt_LoeschenUndWiederherstellen()
         Dim rest = Restore()
@@ -107,7 +116,9 @@ Public Class HilfsprogrammeTests
         Using frm = Öffnen(New frmObjLöschen)
             Eingeben(frm, "inpObjNr", "1")
             Assert.Equal("Haus 1", Feld(frm, "lblName").Text)
+            Dim klickbar = KlickbarWährendFortschritt(frm)
             CType(Feld(frm, "cmdStart"), Button).PerformClick()
+            Assert.False(klickbar())
         End Using
         Assert.Equal("0", Wert("SELECT COUNT(*) FROM ObjDaten WHERE ObjNummer = 1"))
         Assert.Equal("0", Wert("SELECT COUNT(*) FROM BestandnehmerDaten"))
@@ -120,7 +131,9 @@ Public Class HilfsprogrammeTests
             grid.ClearSelection()
             grid.Rows(0).Selected = True
             Assert.True(Feld(frm, "cmdStart").Enabled, String.Join(vbLf, meldungen))
+            Dim klickbar = KlickbarWährendFortschritt(frm)
             CType(Feld(frm, "cmdStart"), Button).PerformClick()
+            Assert.False(klickbar())
         End Using
         Assert.Equal("1|1|Huber", Wert("SELECT BnObjNr, BnBeNr, BnName FROM BestandnehmerDaten"))
         Assert.Equal("Haus 1", Wert("SELECT ObjBezeichnung FROM ObjDaten WHERE ObjNummer = 1"))
