@@ -198,9 +198,9 @@ ByVal TextFont As Font)
                                                           & " ORDER BY ADRNummer, AdrMergedWithAdrNr")
                 ' Without a result the list stays empty and no address is skipped as merged.
                 If dt IsNot Nothing Then
-                    ' The list holds column 1, AdrMergedWithAdrNr, of each row. CInt throws on
-                    ' DBNull, so a NULL there ends the whole run in the Catch.
-                    inaktiveAdressen = dt.AsEnumerable().Select(Function(r) CInt(r(1))).ToList
+                    ' The list holds column 0, ADRNummer: the addresses merged away, not the ones
+                    ' they were merged into.
+                    inaktiveAdressen = dt.AsEnumerable().Select(Function(r) CInt(r(0))).ToList
                 End If
             End Using
 

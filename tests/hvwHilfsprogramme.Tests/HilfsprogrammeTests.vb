@@ -430,13 +430,14 @@ Public Class HilfsprogrammeTests
         Assert.Equal({"Bestätigen"}, meldungen.Select(Function(m) m.Split(":"c)(0)))
     End Sub
 
-    ' A tenant without an address gets a new one in the register; a tenant's changed name goes into his address;
-    ' the changes are printed.
+    ' A tenant without an address gets a new one in the register; a tenant's changed name goes into his address, also
+    ' when another address was merged into it; the changes are printed.
     <Fact>
     Public Sub Adressen_Synchronisieren()
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Vorschau"))
         Adressstamm("5, 'Huber', 'Gasse 1', 1010, 'Wien'")
-        Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1010', 'Wien')",
+        Sql("INSERT INTO AdressStamm_InaktiveAdr (ADRNummer, ADRName, AdrMergedWithAdrNr) VALUES (7, 'Anna Huber', 5)",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1010', 'Wien')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 2, 'Gasse 1', '1010', 'Wien')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr) VALUES (1, 1, 1, 'Huber-Maier', 5)",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr) VALUES (1, 2, 1, 'Berger', 999999)")
