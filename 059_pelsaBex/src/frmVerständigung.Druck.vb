@@ -72,10 +72,18 @@ Partial Public Class frmVerständigung
 
                     If bSubBn = False Then
                         dbMandant.ChangeDaten("DELETE FROM BeWertsBriefe1 WHERE IvNeuIndexDatum < datevalue('" & LastVorPeriode & "')", Nothing)
-                        dbMandant.ChangeDaten("DELETE FROM BeWertsBriefe2 WHERE Iv2ObjNr = " & objnummer & " AND Iv2BeNr = " & benummer, Nothing)
+                        For Each BeWertsRow As DataRow In BeWertsTable.Rows
+                            objnummer = BeWertsRow("IvObjNr")
+                            benummer = BeWertsRow("IvBeNr")
+                            dbMandant.ChangeDaten("DELETE FROM BeWertsBriefe2 WHERE Iv2ObjNr = " & objnummer & " AND Iv2BeNr = " & benummer, Nothing)
+                        Next
                     Else
                         dbMandant.ChangeDaten("DELETE FROM SubBeWertsBriefe1 WHERE SubIvNeuIndexDatum < datevalue('" & LastVorPeriode & "')", Nothing)
-                        dbMandant.ChangeDaten("DELETE FROM SubBeWertsBriefe2 WHERE SubIv2ObjNr = " & objnummer & " AND SubIv2BeNr = " & benummer, Nothing)
+                        For Each BeWertsRow As DataRow In BeWertsTable.Rows
+                            objnummer = BeWertsRow("SubIvObjNr")
+                            benummer = BeWertsRow("SubIvBeNr")
+                            dbMandant.ChangeDaten("DELETE FROM SubBeWertsBriefe2 WHERE SubIv2ObjNr = " & objnummer & " AND SubIv2BeNr = " & benummer, Nothing)
+                        Next
                     End If
                 End If
             End If
@@ -113,7 +121,11 @@ Partial Public Class frmVerständigung
                         System.Windows.Forms.Application.DoEvents()
 
                         dbMandant.ChangeDaten("DELETE FROM SubBeWertsBriefe1 WHERE SubIvNeuIndexDatum < datevalue('" & LastVorPeriode & "')", Nothing)
-                        dbMandant.ChangeDaten("DELETE FROM SubBeWertsBriefe2 WHERE SubIv2ObjNr = " & objnummer & " AND SubIv2BeNr = " & benummer, Nothing)
+                        For Each BeWertsRow As DataRow In BeWertsTable.Rows
+                            objnummer = BeWertsRow("SubIvObjNr")
+                            benummer = BeWertsRow("SubIvBeNr")
+                            dbMandant.ChangeDaten("DELETE FROM SubBeWertsBriefe2 WHERE SubIv2ObjNr = " & objnummer & " AND SubIv2BeNr = " & benummer, Nothing)
+                        Next
                     End If
                 End If
 

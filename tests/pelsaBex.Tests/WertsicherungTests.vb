@@ -62,13 +62,18 @@ Public Class WertsicherungTests
         Return CType(frm.Controls.Find(name, True)(0), T)
     End Function
 
-    ' Klickt den Knopf und im Druckdialog, sobald er offen ist, auf Drucken; eine Meldung (MsgBox) schließt es und lässt den Test scheitern.
+    ' Klickt den Knopf und im Druckdialog, sobald er offen ist, auf Drucken; die Frage nach alten Briefen bejaht es, jede andere Meldung
+    ' (MsgBox) schließt es und lässt den Test scheitern.
     Private Sub Drucken(frm As Form, knopf As String)
         Dim meldungen As New List(Of String)
         Dim klick As EventHandler = Sub()
                                         For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToArray()
                                             If TypeOf f Is quariRa.hvwPrintDialog Then Feld(Of Button)(f, "cmdDrucken").PerformClick()
-                                            If f.GetType().Name.Contains("MessageBox") Then meldungen.Add(f.Text) : f.Close()
+                                            If f.Text = "Alte Briefe entfernen" Then
+                                                f.Controls.OfType(Of Button).First(Function(b) b.Text = "Yes").PerformClick()
+                                            ElseIf f.GetType().Name.Contains("MessageBox") Then
+                                                meldungen.Add(f.Text) : f.Close()
+                                            End If
                                         Next
                                     End Sub
         AddHandler Application.Idle, klick
@@ -165,6 +170,16 @@ Public Class WertsicherungTests
         Assert.Equal({"0;Hauptmietzins;500;550"}, Gedruckt("Wertsicherung", "ID", "Entgelt", "VorWertsich", "NachWertsich"))
         Assert.Contains("auf Brutto 605,00", Gedruckt("Textblock", "text")(0))
         Assert.Single(Directory.GetFiles(ordner, "Werts_0001-0001-01_*.pdf", SearchOption.AllDirectories))
+    End Sub
+
+    ' Briefe, die älter als ein Jahr sind, werden auf Wunsch mit ihren Posten gelöscht.
+    <Fact>
+    Public Sub Verstaendigung_AlteBriefeMitPostenGeloescht()
+        Sql("INSERT INTO BeWertsBriefe1 (IvObjNr, IvBeNr, IvMrgTypus, IvIndexArt, IvNeuIndexDatum, IvPoNr) VALUES (1, 1, 1, 2, '2020-01-01 00:00:00', 1)",
+            "INSERT INTO BeWertsBriefe2 (Iv2ObjNr, Iv2BeNr, Iv2PoNr, Iv2PoAbDatum, Iv2PoBetragAlt, Iv2PoBetragNeu) VALUES (1, 1, 1, '2020-01-01 00:00:00', 480, 500)")
+        Drucken(Öffnen(New frmVerständigung), "DruckStarten")
+        Assert.Empty(Tabelle("SELECT * FROM BeWertsBriefe1"))
+        Assert.Empty(Tabelle("SELECT * FROM BeWertsBriefe2"))
     End Sub
 
     ' Beim 150%-Kat-Mietzins (Typus 3) rechnet der Brief den fiktiven Kat-Zins aus Kategoriesatz und Nutzfläche vor und nennt
