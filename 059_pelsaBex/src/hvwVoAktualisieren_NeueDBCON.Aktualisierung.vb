@@ -253,8 +253,8 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                         End If
 
                     Else 'Update Vo Table in datatable:
-                        '<Wenn die ursprüngliche Vo an diesem Tag beginnt (Monatsvorschreibung)
-                        If VoData.Rows(poCounter).Item("VoPoAbDatum") = VerarbeitungsStart Then
+                        '<Wenn die ursprüngliche Vo an diesem Tag oder davor beginnt (Monatsvorschreibung)
+                        If VoData.Rows(poCounter).Item("VoPoAbDatum") <= VerarbeitungsStart Then
                             SQLcmd = "UPDATE Vorschreibungen " & _
                             " SET VoPoBisDatum = " & FormatDatumForQueryString(VerarbeitungsEnde, False) & _
                                     ", VoPoÄndArt = 51" & _
@@ -272,8 +272,8 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                             VoData.Rows(poCounter).Item("VoPoLogDatum") = AenderungsDatum.ToString(dateFormat)
 
                         Else 'Wenn die Vo im Monat der Ver-Wertsicherung angefangen ist:
-                            ' Every other record, whether it began before VerarbeitungsStart or
-                            ' later, is removed outright without a log entry.
+                            ' A record that began after VerarbeitungsStart is removed outright
+                            ' without a log entry.
                             SQLcmd = "DELETE FROM Vorschreibungen " &
                             " WHERE VoPoObjNr = " & VoData.Rows(poCounter).Item("VoPoObjNr") & _
                              " AND VoPoBeNr = " & VoData.Rows(poCounter).Item("VoPoBeNr") & _

@@ -215,9 +215,9 @@ Partial Public Class hvwVoAktualisieren_NeueDBCON
                         SubVoData.Rows(row).Delete()
                     End If
                 Else
-                    ' In a group that is not split, the line starting on the run start is
-                    ' stretched to the run end. All others are deleted.
-                    If SubVoData.Rows(row)("SubVoPoAbDatum") = VerarbeitungsStart Then
+                    ' In a group that is not split, the line starting on or before the run start
+                    ' is stretched to the run end. Later ones are deleted.
+                    If SubVoData.Rows(row)("SubVoPoAbDatum") <= VerarbeitungsStart Then
                         sql = "UPDATE SubVorschreibungen " &
                               " SET SubVoPoBisDatum = " & FormatDatumForQueryString(VerarbeitungsEnde, False) &
                               ", SubVoPoÄndArt = " & 51 &

@@ -116,6 +116,14 @@ Public Class WertsicherungTests
         Assert.Equal({"0000100011;Miete;500,00;550,00"}, Gedruckt("Wertsicherung", "ObjBe", "PoText", "BetragAlt", "BetragNeu"))
     End Sub
 
+    ' Ein Posten wird immer gültig: die Vorschreibung, die vor dem Monatsstatus begann und über ihn läuft, bleibt stehen.
+    <Fact>
+    Public Sub ImmerGueltigerPosten_LaufendeVorschreibungBleibt()
+        Dim vo As New hvwVoAktualisieren_NeueDBCON(Info, New hvwDbAccessor.DbAccessor(Info.HvDbPfadMand, False, Nothing))
+        vo.AktualisierungAufImmerGueltigenPosten(monatsstatus, #12/31/2099#, 1)
+        Assert.Equal({"500;01.01.2020 00:00:00;31.12.2099 00:00:00"}, Tabelle("SELECT VoPoBetrag, VoPoAbDatum, VoPoBisDatum FROM Vorschreibungen"))
+    End Sub
+
     ' Die Kontrollliste zeigt die Änderung, ändert aber nichts.
     <Fact>
     Public Sub Kontrollliste_AendertNichts()
