@@ -240,7 +240,7 @@ Partial Public Class frmSubBnStamm
 
                         If VoWerteUeberNehmenVon = 0 Then
                             ' FormatDateTime and CDate drop the time part of the new date.
-                            AddVoDatensatz(BnVoData, BnVoCon, ObjNr, BeNr, Convert.ToInt32(BnVoData.Rows(I).Item(2)), 0, CDate(FormatDateTime(NeuBezugsDatum, DateFormat.ShortDate)), CInt(IIf(IsDBNull(BnVoData.Rows(I).Item(4)) = True, 0, Convert.ToInt32(BnVoData.Rows(I).Item(4)))), CInt(IIf(IsDBNull(BnVoData.Rows(I).Item(5)) = True, 0, Convert.ToInt32(BnVoData.Rows(I).Item(5)))))
+                            AddVoDatensatz(BnVoData, BnVoCon, ObjNr, BeNr, Convert.ToInt32(BnVoData.Rows(I).Item(2)), 0, CDate(FormatDateTime(NeuBezugsDatum, DateFormat.ShortDate)), CInt(If(IsDBNull(BnVoData.Rows(I).Item(4)) = True, 0, Convert.ToInt32(BnVoData.Rows(I).Item(4)))), CInt(If(IsDBNull(BnVoData.Rows(I).Item(5)) = True, 0, Convert.ToInt32(BnVoData.Rows(I).Item(5)))))
                         End If
                     End If
 
