@@ -1068,9 +1068,9 @@ Public Class hvwVoAktualisieren
                         Continue For
                     End If
                 Else
-                    ' Without a split, the row starting exactly at the start is extended to ende
-                    ' and all others are deleted.
-                    If VoData.Rows(z)("VoPoAbDatum") = VerarbeitungsStart Then
+                    ' Without a split, the row starting at or before the start is extended to ende
+                    ' and later ones are deleted.
+                    If VoData.Rows(z)("VoPoAbDatum") <= VerarbeitungsStart Then
                         VoData.Rows(z)("VoPoBisDatum") = VerarbeitungsEnde
                         VoData.Rows(z)("VoPoÄndArt") = 51
                         VoData.Rows(z)("VoPoLogDatum") = AenderungsDatum.ToString(dateFormat)
@@ -2823,7 +2823,7 @@ Public Class hvwVoAktualisieren
                         Continue For
                     End If
                 Else
-                    If SubVoData.Rows(z)("SubVoPoAbDatum") = VerarbeitungsStart Then
+                    If SubVoData.Rows(z)("SubVoPoAbDatum") <= VerarbeitungsStart Then
                         SubVoData.Rows(z)("SubVoPoBisDatum") = VerarbeitungsEnde
                         SubVoData.Rows(z)("SubVoPoÄndArt") = 51
                         SubVoData.Rows(z)("SubVoPoLogDatum") = AenderungsDatum.ToString(dateFormat)

@@ -80,6 +80,21 @@ Public Class PoSlStammTests
         End Using
     End Sub
 
+    ' A one-month item made always valid: a charge that began before the month status and runs through it stays, now to 2099.
+    <Fact>
+    Public Sub Posten_ImmerGueltigBehaeltLaufendeVorschreibung()
+        Posten(1, "Hauptmiete")
+        mand.abfrageAusführen("UPDATE AllgPostenDaten SET PoVarKz = 1")
+        mand.abfrageAusführen("INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnBezugsDatum, BnAuszugsDatum) VALUES (1, 1, 1, '2020-01-01 00:00:00', '1899-12-30 00:00:00')")
+        mand.abfrageAusführen("INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum, VoPoBnNr) VALUES (1, 1, 1, 500, 10, '2024-01-01 00:00:00', '2024-03-31 00:00:00', 0)")
+        Info.Monatsstatus = #2/1/2024#
+        Using frm = Öffnen(Of frmPoStamm)()
+            Beantworten("MessageBoxForm", "OK")
+            CType(frm.Controls.Find("cmbPoVarKz", True)(0), ComboBox).SelectedIndex = 0
+        End Using
+        Assert.Equal({"500|01.01.2024 00:00:00|31.12.2099 00:00:00"}, Zeilen("SELECT VoPoBetrag, VoPoAbDatum, VoPoBisDatum FROM Vorschreibungen"))
+    End Sub
+
     ' Items 989 to 999 are the program's own (updates 67 and 99 make them): shown, but not to be edited.
     <Fact>
     Public Sub Posten_989Bis999NurLesen()
