@@ -368,7 +368,7 @@ Public Class frmStammblatt
                     ' status date, or equal to the default Date value. Otherwise the unit adds no
                     ' Basisdaten row.
                     If IsDBNull(ObjData.Rows(0).Item("ObjGueltigBisDatum")) _
-                       Or ObjData.Rows(0).Item("ObjGueltigBisDatum") >= DateValue(Info.Monatsstatus) Or
+                       OrElse ObjData.Rows(0).Item("ObjGueltigBisDatum") >= DateValue(Info.Monatsstatus) OrElse
                        ObjData.Rows(0).Item("ObjGueltigBisDatum") = DateValue(CDate(Nothing)) Then
 
                         ' ObjHvStatusDatum is the reference date for the tenant date check, the
@@ -838,7 +838,7 @@ Weiter:
                 'Bestandseinheitsschleife abarbeiten
                 If ObjData.Rows.Count > 0 Then
                     If IsDBNull(ObjData.Rows(0).Item("ObjGueltigBisDatum")) _
-                       Or ObjData.Rows(0).Item("ObjGueltigBisDatum") >= DateValue(Info.Monatsstatus) Or
+                       OrElse ObjData.Rows(0).Item("ObjGueltigBisDatum") >= DateValue(Info.Monatsstatus) OrElse
                        ObjData.Rows(0).Item("ObjGueltigBisDatum") = DateValue(CDate(Nothing)) Then
 
                         VorschreibDat = ObjData.Rows(0).Item("ObjHvStatusDatum") 'Vorschreibdatum von Objekt
@@ -1957,7 +1957,7 @@ Weiter:
                 'Bestandseinheitsschleife abarbeiten
                 If ObjData.Rows.Count > 0 Then
                     If IsDBNull(ObjData.Rows(0).Item("ObjGueltigBisDatum")) _
-                       Or ObjData.Rows(0).Item("ObjGueltigBisDatum") >= DateValue(Info.Monatsstatus) Or
+                       OrElse ObjData.Rows(0).Item("ObjGueltigBisDatum") >= DateValue(Info.Monatsstatus) OrElse
                        ObjData.Rows(0).Item("ObjGueltigBisDatum") = DateValue(CDate(Nothing)) Then
 
                         VorschreibDat = ObjData.Rows(0).Item("ObjHvStatusDatum") 'Vorschreibdatum von Objekt

@@ -198,13 +198,17 @@ Public Class ListenTests
         Assert.DoesNotContain("Maier", etiketten)
     End Sub
 
-    ' The unit's master sheet: tenant, payment, floor space and the prescribed items with VAT.
-    <Fact>
-    Public Sub Stammblatt_DrucktBestandnehmerUndPosten()
+    Private Sub StammblattDaten()
         Sql("UPDATE ObjDaten SET ObjTypus = 0, ObjNutzflSchlNr = 1",
             "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, 1, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 75.5)",
             "UPDATE BestandnehmerDaten SET BnBezugsDatum = '2020-01-01 00:00:00', BnAuszugsDatum = '1899-12-30 00:00:00', BnMwstProzent = 10, BnMwstAusweis = 1, BnVorschreibArtSymbol = 1, BnKautionBetrag = 0, BnKautionErlagKz = 0, BnKautionDatum = '1899-12-30 00:00:00'",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
+    End Sub
+
+    ' The unit's master sheet: tenant, payment, floor space and the prescribed items with VAT.
+    <Fact>
+    Public Sub Stammblatt_DrucktBestandnehmerUndPosten()
+        StammblattDaten()
         Using frm As New frmStammblatt
             Öffnen(frm)
             Drucken(frm)
@@ -212,5 +216,17 @@ Public Class ListenTests
         Dim blatt = File.ReadAllText(Path.Combine(ordner, "Stammblatt.txt"))
         Assert.Contains(";Zahlschein;Nutzfläche: 75,5;", blatt)
         Assert.Contains("1;12;1;1;01;001;HMZ;500;10;50,00;550,00;;", blatt)
+    End Sub
+
+    ' An object without a valid-until date counts as valid: its units get their sheet.
+    <Fact>
+    Public Sub Stammblatt_ObjektOhneGueltigBisDatum()
+        StammblattDaten()
+        Sql("UPDATE ObjDaten SET ObjGueltigBisDatum = NULL")
+        Using frm As New frmStammblatt
+            Öffnen(frm)
+            Drucken(frm)
+        End Using
+        Assert.Contains("1;12;1;1;01;001;HMZ;500;10;50,00;550,00;;", File.ReadAllText(Path.Combine(ordner, "Stammblatt.txt")))
     End Sub
 End Class
