@@ -605,12 +605,14 @@ Public Class frmNamensliste
                 ' The last object is never followed by an object change, so it is exported here
                 ' once CurrObj passes the BeData row count. CurrObj grows by one per added row,
                 ' and by the full row count of each object that was not found. Rows skipped for a
-                ' lock or a missing sub-tenant do not advance it.
+                ' lock or a missing sub-tenant do not advance it; then the last object is
+                ' exported after the loop.
                 If CurrObj > BeData.Rows.Count Then
                     ExportObjektToPDF(loopObj, bInDoku)
                 End If
 
             Next
+            If CurrObj <= BeData.Rows.Count Then ExportObjektToPDF(loopObj, bInDoku)
             hvwPrinter.Dispose()
         Catch ex As Exception
             ProgrammName = "frmNamensliste, in TabelleFüllen"

@@ -105,6 +105,20 @@ Public Class ListenTests
         Assert.Contains("Anna;;0664 1234567", Gedruckt("Bestandnehmer_Tel_Quer Liste"))
     End Sub
 
+    ' The sub-tenants' list leaves out a unit whose sub-tenant has moved out; when that unit comes last, the object's PDF is still filed.
+    <Fact>
+    Public Sub Unterschriftenliste_SubBns_LetzteEinheitOhneSubBn_PdfAbgelegt()
+        Sql("UPDATE BestandseinheitsDaten SET BeAktuellSubBnNr = 1",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeAktuellSubBnNr, BeTuerNr, BeArt, BeFreiesFeld) VALUES (12, 2, 1, 1, '4', 0, '')",
+            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubAdrNr, SubBnBezugsDatum, SubBnAuszugsDatum) VALUES (12, 1, 1, 'Maier', 7, '2020-01-01 00:00:00', '1899-12-30 00:00:00'), (12, 2, 1, 'Weg', 7, '2020-01-01 00:00:00', '2023-01-31 00:00:00')")
+        Using frm As New frmNamensliste With {.Art = frmNamensliste.FormArt.UnterschriftenListeHoch}
+            Öffnen(frm)
+            CType(frm.Controls.Find("chkSubBns", True)(0), CheckBox).Checked = True
+            Drucken(frm)
+        End Using
+        Assert.Contains(";3; Maier", File.ReadAllText(Directory.GetFiles(ordner, "*.pdf", SearchOption.AllDirectories).Single()))
+    End Sub
+
     Private Sub EinzugsDaten()
         Sql("UPDATE ObjDaten SET ObjMikoBankltz = 32000, ObjMiKontoNr = '1234567'",
             "UPDATE BestandnehmerDaten SET BnBezugsDatum = '2020-01-01 00:00:00', BnAuszugsDatum = '1899-12-30 00:00:00', BnMwstProzent = 10, BnMwstAusweis = 1",
