@@ -379,10 +379,9 @@ Public Class frmKautionsdatenListe
 
     Private Function GetKautionsDatenRow(subBn As DataRow) As DataRow
         Try
-            ' Matches on property and unit only, so with several subtenants in one unit the first
-            ' returned row stands for each of them. Zero deposits are left out.
+            ' Matches on property, unit and subtenant. Zero deposits are left out.
             Dim sqlstring As String = "SELECT * FROM SubBestandnehmerDaten " + _
-                                      " WHERE (SubBnObjNr = " & subBn.Item("SubBnObjNr") & " AND SubBnBeNr = " & subBn.Item("SubBnBeNr") & ") "
+                                      " WHERE (SubBnObjNr = " & subBn.Item("SubBnObjNr") & " AND SubBnBeNr = " & subBn.Item("SubBnBeNr") & " AND SubBnSubBnNr = " & subBn.Item("SubBnSubBnNr") & ") "
             Dim ifADZ As String = ""
             'objAuswahl einstellungen für die ergänzung des where -abfrageeinungs
             objAuswahl.BeBezeichner = "SubBnBeNr"
