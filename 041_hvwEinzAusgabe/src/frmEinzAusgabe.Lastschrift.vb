@@ -67,6 +67,7 @@ Partial Public Class frmEinzAusgabe
             Dim EGB_VarText As String
 
             Dim EGB_Arrays() As String
+            Dim EGB_FRST As String = ""
             Dim EGB_ArrayZähler As Long
             Dim EGB_SammelZähler As Long
             Dim SammelZähler As Long
@@ -327,10 +328,10 @@ Partial Public Class frmEinzAusgabe
                                 SeqTp = CollDate
                             End If
 
-                            ' PmtInfId has the form EinzHV<group number>-<yyMMdd>. SeqTp is the
-                            ' value set by the last transaction of this group, so the whole PmtInf
-                            ' carries that one type.
-                            EGB_Datensatz = "<PmtInf>" & vbCrLf & "<PmtInfId>EinzHV" & CStr(EGB_ArrayZähler) & "-" & SeqTp & "</PmtInfId>" & vbCrLf & "<PmtMtd>DD</PmtMtd>" & vbCrLf & "<PmtTpInf>" & vbCrLf & "<SvcLvl>" & vbCrLf & "<Cd>SEPA</Cd>" & vbCrLf & "</SvcLvl>" & vbCrLf & "<LclInstrm>" & vbCrLf & "<Cd>CORE</Cd>" & vbCrLf & "</LclInstrm>" & vbCrLf & "<SeqTp>" & EGB_SeqTp & "</SeqTp>" & vbCrLf & "</PmtTpInf>" & vbCrLf
+                            ' PmtInfId has the form EinzHV<group number>-<yyMMdd>. This PmtInf
+                            ' carries the group's recurring debits; its first debits get a PmtInf
+                            ' of their own below.
+                            EGB_Datensatz = "<PmtInf>" & vbCrLf & "<PmtInfId>EinzHV" & CStr(EGB_ArrayZähler) & "-" & SeqTp & "</PmtInfId>" & vbCrLf & "<PmtMtd>DD</PmtMtd>" & vbCrLf & "<PmtTpInf>" & vbCrLf & "<SvcLvl>" & vbCrLf & "<Cd>SEPA</Cd>" & vbCrLf & "</SvcLvl>" & vbCrLf & "<LclInstrm>" & vbCrLf & "<Cd>CORE</Cd>" & vbCrLf & "</LclInstrm>" & vbCrLf & "<SeqTp>RCUR</SeqTp>" & vbCrLf & "</PmtTpInf>" & vbCrLf
 
                             ' Any character outside this class is replaced by "?".
                             Dim pattern As String = "[^\-A-Za-z0-9\+/\?:\(\)\.,' äöüßÄÖÜ&><""\|€$§%!=#~;\*\{\}\[\]@\\_°\^]"
@@ -356,6 +357,7 @@ Partial Public Class frmEinzAusgabe
                             EGB_Datensatz = EGB_Datensatz & "<CdtrAgt>" & vbCrLf & "<FinInstnId>" & vbCrLf & "<BIC>" & CdtrBIC & "</BIC>" & vbCrLf & "</FinInstnId>" & vbCrLf & "</CdtrAgt>" & vbCrLf
 
                             ' Ausgabe der gepufferten Datenzeilen ab hier:
+                            Dim EGB_Kopf As String = EGB_Datensatz
 
                             For SammelZähler = 1 To EGB_SammelZähler
                                 EGB_Datensatz = EGB_Datensatz & EGB_Arrays(SammelZähler)
@@ -363,6 +365,17 @@ Partial Public Class frmEinzAusgabe
                             Next SammelZähler
 
                             EGB_Datensatz = EGB_Datensatz & "</PmtInf>" & vbCrLf
+                            ' The first debits follow in a PmtInf with SeqTp FRST, whose id ends in F
+                            ' when the group also has recurring debits; else it takes their place.
+                            If EGB_FRST <> "" Then
+                                EGB_Kopf = Replace(EGB_Kopf, "<SeqTp>RCUR</SeqTp>", "<SeqTp>FRST</SeqTp>")
+                                If EGB_Datensatz.Contains("<DrctDbtTxInf>") Then
+                                    EGB_Datensatz = EGB_Datensatz & Replace(EGB_Kopf, "</PmtInfId>", "F</PmtInfId>") & EGB_FRST & "</PmtInf>" & vbCrLf
+                                Else
+                                    EGB_Datensatz = EGB_Kopf & EGB_FRST & "</PmtInf>" & vbCrLf
+                                End If
+                                EGB_FRST = ""
+                            End If
                             ÜbergabeDateiLesenComma(EGB_ArrayZähler) = EGB_Datensatz
                             ÜbergabeDateiLesenComma(EGB_ArrayZähler) = Replace(ÜbergabeDateiLesenComma(EGB_ArrayZähler), "EINZIEHERIDERSETZEN", EGB_Kreditor)
 
@@ -731,6 +744,13 @@ Partial Public Class frmEinzAusgabe
                             & "<Ustrd>" & System.Security.SecurityElement.Escape(Text) & "</Ustrd>" & vbCrLf _
                             & "</RmtInf>" & vbCrLf _
                             & "</DrctDbtTxInf>" & vbCrLf
+
+                        ' A first debit moves from the block to the group's FRST transactions.
+                        If EGB_SeqTp = "FRST" Then
+                            Dim TxAnfang As Integer = EGB_Arrays(EGB_SammelZähler).LastIndexOf("<DrctDbtTxInf>")
+                            EGB_FRST = EGB_FRST & EGB_Arrays(EGB_SammelZähler).Substring(TxAnfang)
+                            EGB_Arrays(EGB_SammelZähler) = EGB_Arrays(EGB_SammelZähler).Remove(TxAnfang)
+                        End If
 
                         lfdNr += 1
                         Zählsätzeart01 += 1

@@ -104,6 +104,18 @@ Public Class EinzAusgabeTests
         Assert.Contains("12;2;1;Huber;AT02 1200 0000 0000 1234;1480,8;15.03.2024", File.ReadAllLines(Path.Combine(ordner, "EinzAusgabe.txt")))
     End Sub
 
+    ' A group with a first and a recurring debit: each goes in a PmtInf of its own kind.
+    <Fact>
+    Public Sub Einzuege_ErstUndFolgeEinzugInEigenenZahlungsbloecken()
+        Sql("UPDATE BnBankVerbind SET EzIBAN = 'AT02 1200 0000 0000 1234', EzBIC = 'BKAUATWWXXX', EzBankltz = 12000, EzBankKontoNr = '1234' WHERE EzBeNr = 2",
+            "UPDATE BnBankVerbind SET EzLetzterEinzug = '" & Format(Now.AddMonths(-1), "yyyy-MM-dd") & " 00:00:00' WHERE EzBeNr = 1")
+        Einziehen()
+        Dim blöcke = File.ReadAllText(Datei("xml")).Split({"<PmtInf>"}, StringSplitOptions.None).Skip(1).ToArray()
+        Assert.Equal(2, blöcke.Length)
+        Assert.Contains(blöcke, Function(b) b.Contains("<SeqTp>RCUR</SeqTp>") AndAlso b.Contains("<MndtId>00012000101</MndtId>") AndAlso Not b.Contains("00012000201"))
+        Assert.Contains(blöcke, Function(b) b.Contains("<SeqTp>FRST</SeqTp>") AndAlso b.Contains("<MndtId>00012000201</MndtId>") AndAlso Not b.Contains("00012000101"))
+    End Sub
+
     ' The first collection of a mandate is FRST, a later one RCUR; the carrier's record says which kinds it holds.
     <Fact>
     Public Sub Einzuege_ErstEinzugFRST_DanachRCUR()
