@@ -250,11 +250,13 @@ Partial Public Class frmBeStamm
                     ' Substring throw and ends the whole binding pass in the Catch.
                     Ctrl.DataBindings.Add("Text", AusData, Ctrl.Name.Substring(3))
                     ' Text boxes save when focus leaves, while check boxes save on every change.
+                    RemoveHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                     AddHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                 ElseIf TypeOf Ctrl Is CheckBox Then
                     Ctrl.DataBindings.Clear()
                     Ctrl.DataBindings.Add("Checked", AusData, Ctrl.Name.Substring(3))
 
+                    RemoveHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                     AddHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                 End If
 
@@ -267,10 +269,12 @@ Partial Public Class frmBeStamm
                 If TypeOf Ctrl Is TextBox Then
                     Ctrl.DataBindings.Clear()
                     Ctrl.DataBindings.Add("Text", AusData, Ctrl.Name.Substring(3))
+                    RemoveHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                     AddHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                 ElseIf TypeOf Ctrl Is CheckBox Then
                     Ctrl.DataBindings.Clear()
                     Ctrl.DataBindings.Add("Checked", AusData, Ctrl.Name.Substring(3))
+                    RemoveHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                     AddHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                 End If
 
@@ -283,10 +287,12 @@ Partial Public Class frmBeStamm
                 If TypeOf Ctrl Is TextBox Then
                     Ctrl.DataBindings.Clear()
                     Ctrl.DataBindings.Add("Text", AusData, Ctrl.Name.Substring(3))
+                    RemoveHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                     AddHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                 ElseIf TypeOf Ctrl Is CheckBox Then
                     Ctrl.DataBindings.Clear()
                     Ctrl.DataBindings.Add("Checked", AusData, Ctrl.Name.Substring(3))
+                    RemoveHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                     AddHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                 End If
 
@@ -299,10 +305,12 @@ Partial Public Class frmBeStamm
                 If TypeOf Ctrl Is TextBox Then
                     Ctrl.DataBindings.Clear()
                     Ctrl.DataBindings.Add("Text", AusData, Ctrl.Name.Substring(3))
+                    RemoveHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                     AddHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                 ElseIf TypeOf Ctrl Is CheckBox Then
                     Ctrl.DataBindings.Clear()
                     Ctrl.DataBindings.Add("Checked", AusData, Ctrl.Name.Substring(3))
+                    RemoveHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                     AddHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                 End If
 
@@ -315,10 +323,12 @@ Partial Public Class frmBeStamm
                 If TypeOf Ctrl Is TextBox Then
                     Ctrl.DataBindings.Clear()
                     Ctrl.DataBindings.Add("Text", AusData, Ctrl.Name.Substring(3))
+                    RemoveHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                     AddHandler Ctrl.Leave, AddressOf DatenSpeichernAusstattung
                 ElseIf TypeOf Ctrl Is CheckBox Then
                     Ctrl.DataBindings.Clear()
                     Ctrl.DataBindings.Add("Checked", AusData, Ctrl.Name.Substring(3))
+                    RemoveHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                     AddHandler CType(Ctrl, CheckBox).CheckedChanged, AddressOf DatenSpeichernAusstattung
                 End If
 
@@ -335,11 +345,13 @@ Partial Public Class frmBeStamm
             inpbildPfad.DataBindings.Clear()
             inpbildPfad.DataBindings.Add("Text", AusData, inpbildPfad.Name.Substring(3))
 
+            RemoveHandler inpbildPfad.Leave, AddressOf DatenSpeichernAusstattung
             AddHandler inpbildPfad.Leave, AddressOf DatenSpeichernAusstattung
 
             inpFreieVerwendung.DataBindings.Clear()
             inpFreieVerwendung.DataBindings.Add("Text", AusData, inpFreieVerwendung.Name.Substring(3))
 
+            RemoveHandler inpFreieVerwendung.Leave, AddressOf DatenSpeichernAusstattung
             AddHandler inpFreieVerwendung.Leave, AddressOf DatenSpeichernAusstattung
 
 
@@ -630,7 +642,7 @@ Partial Public Class frmBeStamm
     '---------------------------------------------------------------------------------------
     ' Speichert die eingegebenen Daten
     '---------------------------------------------------------------------------------------
-    Private Sub DatenSpeichernAusstattung()
+    Private Sub DatenSpeichernAusstattung(Optional sender As Object = Nothing, Optional e As EventArgs = Nothing)
 
         Try
             ' Pending edits of the bound controls are pushed into the current row first. Without
