@@ -598,7 +598,7 @@ Partial Public Class frmBeStamm
     ''' This handler runs on Leave and SelectedIndexChanged of bound controls. Nothing is saved
     ''' while loading or during period selection.
     ''' </summary>
-    Private Sub DatenSpeichern()
+    Private Sub DatenSpeichern(Optional sender As Object = Nothing, Optional e As EventArgs = Nothing)
         'Hinzugefügt wegen Enter-Taste
 
         If Not FormGeladen Then Exit Sub

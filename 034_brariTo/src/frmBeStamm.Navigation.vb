@@ -242,31 +242,37 @@ Partial Public Class frmBeStamm
             cmbBnAnredeSymbol.DataBindings.Clear()
             cmbBnAnredeSymbol.DataBindings.Add("SelectedIndex", BnData, "BnAnredeSymbol")
 
-            AddHandler cmbBnAnredeSymbol.SelectedIndexChanged, Sub() DatenSpeichern()
+            RemoveHandler cmbBnAnredeSymbol.SelectedIndexChanged, AddressOf DatenSpeichern
+            AddHandler cmbBnAnredeSymbol.SelectedIndexChanged, AddressOf DatenSpeichern
 
             cmbBnVersandAdressZS.DataBindings.Clear()
             cmbBnVersandAdressZS.DataBindings.Add("SelectedIndex", BnData, "BnVersandAdressZS")
 
+            RemoveHandler cmbBnVersandAdressZS.SelectedIndexChanged, AddressOf cmbBnVersandAdressZS_SelectedIndexChanged
             AddHandler cmbBnVersandAdressZS.SelectedIndexChanged, AddressOf cmbBnVersandAdressZS_SelectedIndexChanged
 
             cmbBnVorschreibArtSymbol.DataBindings.Clear()
             cmbBnVorschreibArtSymbol.DataBindings.Add("SelectedIndex", BnData, "BnVorschreibArtSymbol")
 
+            RemoveHandler cmbBnVorschreibArtSymbol.SelectedIndexChanged, AddressOf cmbBnVorschreibArtSymbol_SelectedIndexChanged
             AddHandler cmbBnVorschreibArtSymbol.SelectedIndexChanged, AddressOf cmbBnVorschreibArtSymbol_SelectedIndexChanged
 
             cmbBnMahnKz.DataBindings.Clear()
             cmbBnMahnKz.DataBindings.Add("SelectedIndex", BnData, "BnMahnKz")
 
+            RemoveHandler cmbBnMahnKz.SelectedIndexChanged, AddressOf cmbBnMahnKz_SelectedIndexChanged
             AddHandler cmbBnMahnKz.SelectedIndexChanged, AddressOf cmbBnMahnKz_SelectedIndexChanged
 
             cmbBnMahngebKz.DataBindings.Clear()
             cmbBnMahngebKz.DataBindings.Add("SelectedIndex", BnData, "BnMahnGebKz")
 
+            RemoveHandler cmbBnMahngebKz.SelectedIndexChanged, AddressOf cmbBnMahngebKz_SelectedIndexChanged
             AddHandler cmbBnMahngebKz.SelectedIndexChanged, AddressOf cmbBnMahngebKz_SelectedIndexChanged
 
             cmbBnMwstAusweis.DataBindings.Clear()
             cmbBnMwstAusweis.DataBindings.Add("SelectedIndex", BnData, "BnMwstAusweis")
 
+            RemoveHandler cmbBnMwstAusweis.SelectedIndexChanged, AddressOf cmbBnMwstAusweis_SelectedIndexChanged
             AddHandler cmbBnMwstAusweis.SelectedIndexChanged, AddressOf cmbBnMwstAusweis_SelectedIndexChanged
 
             cmbBnEmailVersandJN.DataBindings.Clear()
@@ -283,11 +289,13 @@ Partial Public Class frmBeStamm
             End If
             cmbBnEmailVersandJN.DataBindings.Add("SelectedIndex", BnData, "BnEmailVersandJN")
 
+            RemoveHandler cmbBnEmailVersandJN.SelectedIndexChanged, AddressOf cmbBnEmailVersandJN_SelectedIndexChanged
             AddHandler cmbBnEmailVersandJN.SelectedIndexChanged, AddressOf cmbBnEmailVersandJN_SelectedIndexChanged
 
             cmbBnKautionErlagKz.DataBindings.Clear()
             cmbBnKautionErlagKz.DataBindings.Add("SelectedIndex", BnData, "BnKautionErlagKz")
 
+            RemoveHandler cmbBnKautionErlagKz.SelectedIndexChanged, AddressOf cmbBnKautionErlagKz_SelectedIndexChanged
             AddHandler cmbBnKautionErlagKz.SelectedIndexChanged, AddressOf cmbBnKautionErlagKz_SelectedIndexChanged
 
             For Each ctl As Control In tabBnStamm.Controls
@@ -302,11 +310,13 @@ Partial Public Class frmBeStamm
                         ' ZEIT and TELEFON fields write to the row on every property change rather
                         ' than on validation. They pass "00:00:00" as the null value.
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3), False, DataSourceUpdateMode.OnPropertyChanged, "00:00:00")
+                        RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     Else
                         ' The column name is the control name without its three-character prefix.
                         ' For example, a control named inpBeStock binds to column BeStock.
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3))
+                        RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     End If
                 End If
@@ -317,9 +327,11 @@ Partial Public Class frmBeStamm
                     ctl.DataBindings.Clear()
                     If CType(ctl, InputFeld.InputField).FeldType.ToString = "ZEIT" Or CType(ctl, InputFeld.InputField).FeldType.ToString = "TELEFON" Then
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3), False, DataSourceUpdateMode.OnPropertyChanged, "00:00:00")
+                        RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     Else
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3))
+                        RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     End If
                 End If
@@ -331,6 +343,7 @@ Partial Public Class frmBeStamm
                 If TypeOf ctl Is TextBox Then
                     ctl.DataBindings.Clear()
                     ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3))
+                    RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                     AddHandler ctl.Leave, AddressOf DatenSpeichern
                 End If
             Next
@@ -340,9 +353,11 @@ Partial Public Class frmBeStamm
                     ctl.DataBindings.Clear()
                     If CType(ctl, InputFeld.InputField).FeldType.ToString = "ZEIT" Or CType(ctl, InputFeld.InputField).FeldType.ToString = "TELEFON" Then
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3), False, DataSourceUpdateMode.OnPropertyChanged, "00:00:00")
+                        RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     Else
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3))
+                        RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     End If
                 End If
@@ -352,6 +367,7 @@ Partial Public Class frmBeStamm
                 If TypeOf ctl Is TextBox Then
                     ctl.DataBindings.Clear()
                     ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3))
+                    RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                     AddHandler ctl.Leave, AddressOf DatenSpeichern
                 End If
             Next
@@ -360,6 +376,7 @@ Partial Public Class frmBeStamm
                 If TypeOf ctl Is TextBox Then
                     ctl.DataBindings.Clear()
                     ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3))
+                    RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                     AddHandler ctl.Leave, AddressOf DatenSpeichern
                 End If
             Next
@@ -369,9 +386,11 @@ Partial Public Class frmBeStamm
                     ctl.DataBindings.Clear()
                     If CType(ctl, InputFeld.InputField).FeldType.ToString = "ZEIT" Or CType(ctl, InputFeld.InputField).FeldType.ToString = "TELEFON" Then
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3), False, DataSourceUpdateMode.OnPropertyChanged, "00:00:00")
+                        RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     Else
                         ctl.DataBindings.Add("Text", BnData, ctl.Name.Substring(3))
+                        RemoveHandler ctl.Leave, AddressOf DatenSpeichern
                         AddHandler ctl.Leave, AddressOf DatenSpeichern
                     End If
                 End If

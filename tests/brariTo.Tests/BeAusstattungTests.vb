@@ -24,8 +24,8 @@ Partial Public Class BeStammTests
     End Sub
 
     ' Paging on the Ausstattung tab shows the unit paged to: unit 4, without a record, gets its own, Garten ticked
-    ' there is stored in its row only, and paging back shows unit 3's rooms; leaving a field then saves once, not
-    ' once for each unit shown before.
+    ' there is stored in its row only, and paging back shows unit 3's rooms; leaving a field there or on the tenant
+    ' tab then saves once, not once for each unit shown before.
     <Fact>
     Public Sub Ausstattung_BlätternZeigtUndÄndertDieAngezeigteEinheit()
         Dim frm = Stamm()
@@ -39,8 +39,10 @@ Partial Public Class BeStammTests
         Assert.Equal("3", Feld(frm, "inpanzZimmer").Text)
         Assert.Equal("3,3,False / 4,0,True", Werte("SELECT BeNr, anzZimmer, Garten FROM BeAusstattung ORDER BY BeNr"))
         Dim leave = GetType(Control).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).First(Function(f) f.Name = "LeaveEvent" Or f.Name = "EventLeave").GetValue(Nothing)
-        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Feld(frm, "inpanzZimmer")), ComponentModel.EventHandlerList)
-        Assert.Single(events(leave).GetInvocationList())
+        For Each name In {"inpanzZimmer", "inpBnKautionBetrag"}
+            Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Feld(frm, name)), ComponentModel.EventHandlerList)
+            Assert.Single(events(leave).GetInvocationList())
+        Next
     End Sub
 
     ' Keys: of two new ones, the first marked as handed out and the second deleted are stored so and shown so after
