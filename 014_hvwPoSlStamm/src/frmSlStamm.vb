@@ -129,6 +129,7 @@ Public Class frmSlStamm
         inRepos = True
         DataPosition = SelSlNr.SelectedIndex
         Me.BindingContext(SlData).Position = DataPosition
+        cmbSchlAnzDezimalen.SelectedIndex = CInt(SlData.Rows(DataPosition).Item("SchlAnzDezimalen"))
         inRepos = False
     End Sub
     Private Sub FillSchlNrCombo()

@@ -138,6 +138,18 @@ Public Class PoSlStammTests
         Assert.Equal({"1|2|", "2|3|"}, Zeilen("SELECT SchlNummer, SchlAnzDezimalen, SchlAnzDezimalenVorher FROM AllgSchluesselDaten ORDER BY SchlNummer"))
     End Sub
 
+    ' Picking a key from the list shows that key's decimals.
+    <Fact>
+    Public Sub Schluessel_AuswahlZeigtSeineDezimalen()
+        Schluessel(1, "NFL")
+        Schluessel(2, "WE")
+        mand.abfrageAusführen("UPDATE AllgSchluesselDaten SET SchlAnzDezimalen = 3 WHERE SchlNummer = 2")
+        Using frm = Öffnen(Of frmSlStamm)()
+            CType(frm.Controls.Find("SelSlNr", True)(0), ComboBox).SelectedIndex = 1
+            Assert.Equal({"2", "3"}, {Text(frm, "SelSlNr"), Text(frm, "cmbSchlAnzDezimalen")})
+        End Using
+    End Sub
+
     ' A key that units of an object are allotted by is not deleted.
     <Fact>
     Public Sub Schluessel_LoeschenNurOhneBeSchluessel()
