@@ -552,13 +552,14 @@ End_With_ErinnerungDate:
             appt.Display(False)
 
         Catch ex As Exception
-            ' On error the message is shown, the partly filled item is still displayed if it was
-            ' created, and the Outlook application object is quit.
+            ' On error the message is shown and the partly filled item is still displayed if it was
+            ' created; Outlook is quit only when there is no item to show.
             MsgBox(ex.Message)
             If Not appt Is Nothing Then
                 appt.Display(False)
+            Else
+                App.Quit()
             End If
-            App.Quit()
         End Try
 
     End Sub

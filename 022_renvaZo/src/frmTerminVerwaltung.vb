@@ -515,9 +515,9 @@ Public Class frmTerminVerwaltung
 
             If Not Termin Is Nothing Then
                 Termin.Display(False)
+            Else
+                Anwendung.Quit()
             End If
-
-            Anwendung.Quit()
         End Try
 
 
