@@ -35,8 +35,10 @@ Partial Public Class frmÜberweis
                 ' with the transfer amount.
                 SktoBetrag = CDec(inpUeSktoProz.text)
                 If SktoBetrag = 0 Then
-                    ' Only the percentage column is cleared; the amount fields stay as they are.
+                    ' No discount: the transfer equals the invoice again.
+                    inpUeBetrag.Text = inpUeRechnugsBetr.Text
                     UeData.Rows(DataPositionUe).Item("UeSktoProz") = 0 '01.04.2012
+                    UeData.Rows(DataPositionUe).Item("UeSktoBetrag") = 0
                     Exit Sub
                 End If
                 ' Zurückrechnung von Überw.-Betrag auf Sktobetrag und Bruttobetrag und Eintrag in Datenzeile

@@ -147,6 +147,19 @@ Public Class UeberweisTests
         Assert.Equal({"1200|4,17|-50|1"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
     End Sub
 
+    ' A discount set back to zero leaves no discount behind: the transfer is the whole invoice, also when shown again.
+    <Fact>
+    Public Sub Erfassen_SkontoZurueckAufNull()
+        Dim frm = NeueUeberweisung()
+        Eingeben(frm, "inpUeSktoProz", "-50")
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Eingeben(frm, "inpUeSktoProz", "0")
+        Assert.Equal(1200D, CDec(Feld(frm, "inpUeBetrag").Text))
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Dim wieder = Oeffnen(New frmÜberweis With {.bBeginnMitNeuer = False}, "Überweisungen erfassen, ändern (neu geöffnet)")
+        Assert.Equal({"0,00", "1.200,00"}, {Feld(wieder, "inpUeSktoProz").Text, Feld(wieder, "inpUeBetrag").Text})
+    End Sub
+
     ' UeBetrag is the invoice: the form, the views and the payment file take the discount off it once.
     <Fact>
     Public Sub Erfassen_SkontoWirdEinmalAbgezogen()
