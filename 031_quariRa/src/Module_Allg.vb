@@ -201,11 +201,12 @@ Public Module AllgMethoden
         Using ADB1 As New hvwDBConNET
             ADB1.pfad = dbPfad
 
-            ' Strings are quoted, with any apostrophe doubled. Other values go into the SQL
-            ' text in their default string form.
-            If TypeOf newValue Is String Then newValue = "'" & newValue.ToString.Replace("'", "''") & "'"
-
-            ADB1.abfrageAusführen("UPDATE AllgEinstellungen SET AllgEinstWert = " & newValue & "  WHERE AllgEinstNr = " & EinstNr)
+            ' The value goes to the database as a parameter, so numbers and dates keep their value
+            ' whatever the system's number and date format.
+            ADB1.verbinden()
+            Dim cmd As New JetOleDb.OleDbCommand("UPDATE AllgEinstellungen SET AllgEinstWert = ?  WHERE AllgEinstNr = " & EinstNr, ADB1.OLEconnection)
+            cmd.Parameters.Add(New JetOleDb.OleDbParameter("", newValue))
+            cmd.ExecuteNonQuery()
         End Using
     End Sub
 
