@@ -67,7 +67,7 @@ Partial Public Class frmÜberweis
                     UeData.Rows(DataPositionUe).Item("UeSktoBetrag") = 0
                     Exit Sub
                 End If
-                e.Cancel = CalculateUeBetrToSkto()
+                e.Cancel = CalculateSktoToUeBetr()
             End If
         Catch ex As Exception
             err.ProgrammName = "frmÜberweis, in inpUeBetrag_Validating"

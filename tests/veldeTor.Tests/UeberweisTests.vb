@@ -160,6 +160,17 @@ Public Class UeberweisTests
         Assert.Equal({"0,00", "1.200,00"}, {Feld(wieder, "inpUeSktoProz").Text, Feld(wieder, "inpUeBetrag").Text})
     End Sub
 
+    ' An invoice corrected after a discount amount was entered keeps that amount off: the stored percentage follows the new invoice.
+    <Fact>
+    Public Sub Erfassen_RechnungNachSkontobetragGeaendert()
+        Dim frm = NeueUeberweisung()
+        Eingeben(frm, "inpUeSktoProz", "-50")
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Eingeben(frm, "inpUeRechnugsBetr", "1000,00")
+        frm.tscmdSpeichern_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({"1000|5|-50|1"}, Zeilen("SELECT UeBetrag, UeSktoproz, UeSktoBetrag, UeSktoKz FROM Überweisungen"))
+    End Sub
+
     ' UeBetrag is the invoice: the form, the views and the payment file take the discount off it once.
     <Fact>
     Public Sub Erfassen_SkontoWirdEinmalAbgezogen()
