@@ -336,7 +336,8 @@ Partial Public Class frmZahlscheine
                     End If
 
                     ' Feld ist %Verarbeitet KZ%
-                    For Each field As String In fields
+                    For i As Integer = 0 To fields.Length - 1
+                        Dim field As String = fields(i)
 
                         ' fields(11) holds the processed flag, so every line needs at least 12
                         ' fields. A shorter line raises an error and the file is not written.
@@ -348,7 +349,7 @@ Partial Public Class frmZahlscheine
                             Exit For
                         Else
                             ' Keine Änderungen
-                            If (field.Length = 0) Then Exit For ' Leere Felder ignorieren
+                            If (field.Length = 0) And i >= 11 Then Exit For ' Leere Felder ab dem Kennzeichen ignorieren
                             updatedLine &= field & ";"
                         End If
                     Next
@@ -435,7 +436,8 @@ Partial Public Class frmZahlscheine
                         Exit While    ' No more lines
                     End If
 
-                    For Each field As String In fields
+                    For i As Integer = 0 To fields.Length - 1
+                        Dim field As String = fields(i)
                         ' Feld ist %Verarbeitet KZ%
                         If field.Equals(fields(11)) Then
 
@@ -451,7 +453,7 @@ Partial Public Class frmZahlscheine
                             End If
                             Exit For
                         Else
-                            If (field.Length = 0) Then Exit For ' Leere Felder ignorieren
+                            If (field.Length = 0) And i >= 11 Then Exit For ' Leere Felder ab dem Kennzeichen ignorieren
                             resetLine &= field & ";"
                         End If
                     Next

@@ -109,6 +109,19 @@ Public Class ZahlungseingangTests
         Assert.Equal({"1|3|1|123,45"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag FROM BestandnehmerBuchungen"))
     End Sub
 
+    ' An empty field before the flag (here the BIC) stays in the line when the line is marked processed.
+    <Fact>
+    Public Sub PvaCsv_LeeresFeld_BleibtBeimMarkierenErhalten()
+        Dim datei = Path.Combine(ordner, "pva.csv"), zeile = "1;20240315;20240315;AT611904300234573201;;Huber;123,45;000001000301;R1;Miete;MZH;"
+        File.WriteAllText(datei, zeile & "0" & vbNewLine)
+        Dim frm = Öffnen(Of frmZahlscheine)("Buchung Zahlungseingang Zahlscheine")
+        CType(frm.Controls.Find("rdPva", True)(0), RadioButton).Checked = True
+        Eingeben(frm, "inpDateiName=" & datei, "inpDatumVon=01.03.2024", "inpDatumBis=31.03.2024", "inpBuDatum=31.03.2024")
+        Beantworten("hvwPrintDialog", "cmdDrucken")
+        CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
+        Assert.Equal(zeile & "1;", File.ReadAllText(datei).Trim())
+    End Sub
+
     ' A PVA payment without reference goes to the tenant named in it whose monthly charge with VAT it matches:
     ' 1234 (a whole amount, stored as an integer) at 20 % is 1480,80, so 1474,00 is not hers.
     <Fact>
