@@ -339,11 +339,9 @@ Partial Public Class frmZahlscheine
                     For i As Integer = 0 To fields.Length - 1
                         Dim field As String = fields(i)
 
-                        ' fields(11) holds the processed flag, so every line needs at least 12
-                        ' fields. A shorter line raises an error and the file is not written.
-                        ' Quotes are not interpreted, so quote characters are written back as part
-                        ' of the field.
-                        If field.Equals(fields(11)) And VerarbeitetePvaCsvZeilen.Contains(lineCounter) Then
+                        ' The twelfth field (index 11) holds the processed flag. Quotes are not
+                        ' interpreted, so quote characters are written back as part of the field.
+                        If i = 11 And VerarbeitetePvaCsvZeilen.Contains(lineCounter) Then
                             ' Update mit 1 da korrekt verbuchbar und verarbeitet
                             updatedLine &= "1;"
                             Exit For
@@ -405,8 +403,7 @@ Partial Public Class frmZahlscheine
 
     ''' <summary>
     ''' Sets the processed flag back to 0 only on lines of the current Mandant's category, so marks
-    ''' of the other category survive a reset. Like UpdateCsvFile, it needs at least 12 fields per
-    ''' line.
+    ''' of the other category survive a reset.
     ''' </summary>
     Private Sub ResetBuchungenInCsvFile(ByVal csvFilePath As String)
         Try
@@ -439,7 +436,7 @@ Partial Public Class frmZahlscheine
                     For i As Integer = 0 To fields.Length - 1
                         Dim field As String = fields(i)
                         ' Feld ist %Verarbeitet KZ%
-                        If field.Equals(fields(11)) Then
+                        If i = 11 Then
 
                             ' Wenn Objektkategorie übereinstimmt, auf 0 setzen, ansonsten beibehalten
                             If objektKategorie.ToUpper.Equals(fields(10)) Then

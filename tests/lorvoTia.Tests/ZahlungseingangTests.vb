@@ -109,11 +109,12 @@ Public Class ZahlungseingangTests
         Assert.Equal({"1|3|1|123,45"}, Zeilen("SELECT BbObjNr, BbBeNr, BbBnNr, BbBetrag FROM BestandnehmerBuchungen"))
     End Sub
 
-    ' An empty field before the flag (here the BIC) stays in the line when the line is marked processed.
+    ' Empty fields before the flag (here the BIC) stay in the line when it is marked processed, and the mark goes to the
+    ' flag, also where the flag is empty as well.
     <Fact>
     Public Sub PvaCsv_LeeresFeld_BleibtBeimMarkierenErhalten()
         Dim datei = Path.Combine(ordner, "pva.csv"), zeile = "1;20240315;20240315;AT611904300234573201;;Huber;123,45;000001000301;R1;Miete;MZH;"
-        File.WriteAllText(datei, zeile & "0" & vbNewLine)
+        File.WriteAllText(datei, zeile & vbNewLine)
         Dim frm = Öffnen(Of frmZahlscheine)("Buchung Zahlungseingang Zahlscheine")
         CType(frm.Controls.Find("rdPva", True)(0), RadioButton).Checked = True
         Eingeben(frm, "inpDateiName=" & datei, "inpDatumVon=01.03.2024", "inpDatumBis=31.03.2024", "inpBuDatum=31.03.2024")
