@@ -122,8 +122,6 @@ Partial Public Class frmZinsliste
                 Dim zeilen As DataRow() = BeData.Select("AdressNummer = " & tmpAdrNr)
 
                 Dim anzahl As Integer = zeilen.Length
-                ' In landlord mode one of the matching units is not counted. A count of 0 stays 0.
-                If vermieterDruck And anzahl > 0 Then anzahl -= 1
                 tmpRow("AnzBe") = anzahl
                 tmpRow("SchlBez1") = ""
                 tmpRow("SchlBez2") = ""

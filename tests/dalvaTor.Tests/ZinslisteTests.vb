@@ -153,4 +153,19 @@ Public Class ZinslisteTests
             Assert.Contains(vbLf & "1;001;Miete;20;Nutzfläche;;1;300;60,00;360,00;80,00", druck)
         End Using
     End Sub
+
+    ' A tenant whose unit is sublet is a landlord: by address number he gets the list of his sub-tenants as a PDF, which
+    ' counts his one unit.
+    <Fact>
+    Public Sub Vermieter_SubBestandnehmerListe_ZaehltSeineEinheit()
+        Sql("INSERT INTO AdressStamm (ADRNummer, ADRName, ADRStrasse, ADRPLZ, ADROrt, AdrAnredeSymbol, AdrEndDatum) VALUES (8, 'Gruber', 'Gasse 2', 4020, 'Linz', 1, #12/31/2999#)",
+            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubAdrNr, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubBnMwstAusweis, SubBnVorschreibArtSymbol) VALUES (1, 3, 1, 'Gruber', 8, #1/1/2020#, #12/31/2999#, 20, 1, 1)")
+        Using frm = Öffnen()
+            CType(Feld(frm, "chkAdrNr"), CheckBox).Checked = True
+            Drucken(frm, "7", "7")
+            Dim druck = Gedruckt()
+            Assert.Contains(vbLf & "7;1;3;1;Gruber;Wohnung;", druck)
+            Assert.Contains(vbLf & "7;7;1;;;;;0;0;False", druck)
+        End Using
+    End Sub
 End Class
