@@ -203,9 +203,8 @@ namespace hvwDbAccessor
                 {
                     if (queryParams != null)
                         cmd.Parameters.AddRange(queryParams);
-                    // The reader is created for its side effect. Errors are recorded in _err when
-                    // it is set, and the call then returns false.
-                    cmd.ExecuteReader();
+                    // Errors are recorded in _err when it is set, and the call then returns false.
+                    cmd.ExecuteNonQuery();
                 }
 
                 return true;

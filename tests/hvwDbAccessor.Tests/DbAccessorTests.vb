@@ -35,4 +35,16 @@ Public Class DbAccessorTests
                                          New OleDbParameter("@BbDatum", CStr(#3/1/2024#)), New OleDbParameter("@BbJournalNr", 7)}))
         Assert.Equal(0, mandant.GetDatenAsDataTable("SELECT * FROM BestandnehmerBuchungen").Rows.Count)
     End Sub
+
+    ' A change leaves nothing open on the connection: once closed, the accessor no longer holds the database file.
+    <Fact>
+    Public Sub Aendern_UndSchliessen_GibtDieDateiFrei()
+        Dim datei = Datenordner.Anlegen() & "\hv01.mdb"
+        Dim db As New DbAccessor(datei, False, Nothing)
+        Assert.True(db.ChangeDaten("UPDATE AllgEinstellungen SET AllgEinstWert = '1' WHERE AllgEinstNr = 143"))
+        db.DbClose()
+        Using ls = Process.Start(New ProcessStartInfo("ls", "-l /proc/" & Process.GetCurrentProcess().Id & "/fd") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Assert.DoesNotContain(datei.Replace("\", "/"), ls.StandardOutput.ReadToEnd())
+        End Using
+    End Sub
 End Class
