@@ -34,8 +34,6 @@ Partial Public Class frmExport
                 ' In monthly mode the period defaults to the current status month, from its first
                 ' to its last day.
                 inpBisDatum.Text = funktionen.dhLastDayinMonth(CDate(inpVonDatum.Text)).ToString
-
-                FillTabellenCombo()
             End If
 
             Call WorktabelleErstellen()
@@ -60,6 +58,8 @@ Partial Public Class frmExport
 
             'AE holen für Berechtigter und Verfasser im  Deckblatt
             Call AESelect()
+            ' The yearly tables are probed over AeCon's connection, which AESelect has opened.
+            If bFenrivexKz Then FillTabellenCombo()
             'Mandantendaten holen
             MaData = funktionen.MandSelect(Info)
 

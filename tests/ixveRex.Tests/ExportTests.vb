@@ -97,6 +97,20 @@ Public Class ExportTests
         Assert.Equal({"000017000  0000100000+1000012März/01/2024", "000014000  0000025050-2000013Dezember/15/2024"}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.dat"))
     End Sub
 
+    ' Lizenz 2180 exportiert den Monat des Monatsstatus als Monatssummen der Konten mit Voranmeldungsposition.
+    <Fact>
+    Public Sub Lizenz2180_Monatssummen()
+        Info.LizenzNummer = 2180
+        Info.Monatsstatus = #3/1/2024#
+        Buchung("4000", "2024-03-10", 14, 200, "H", "Miete März")
+        Buchung("4100", "2024-03-20", 15, 30, "H", "Garage März")
+        mand.abfrageAusführen("UPDATE ObjDaten SET ObjBmdExport = 1")
+        mand.abfrageAusführen("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoVoranmPos) VALUES (2024, '4000', 5)")
+        mand.abfrageAusführen("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoVoranmPos) VALUES (2024, '4100', 5)")
+        Exportieren()
+        Assert.Equal({"4000", "4100"}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.dat").Select(Function(z) z.Substring(5, 4)))
+    End Sub
+
     ' Öffnet den BMD-Export, wählt Objekt 1 und den Exportsatz und startet den Export; im Druckdialog wird gedruckt.
     Private Sub Exportieren()
         Dim frm = Öffnen(New frmExport)
