@@ -479,7 +479,7 @@ Partial Public Class frmExport
             Next
 
             Me.BindingContext(Me.ExpData).EndCurrentEdit()
-            Me.ExpCon.update()
+            Me.ObjAuswahl.DbUpdate()
 
             If InStr(x$, "Obj") Then
                 If Me.bFenrivexKz = False Then

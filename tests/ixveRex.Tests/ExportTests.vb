@@ -67,7 +67,7 @@ Public Class ExportTests
 
     ' Das ganze Jahr 2024 für Objekt 1 mit dem Exportsatz BMD Sachbuchungen: die Datei heißt wie der Satz, jede Buchung
     ' ist eine Zeile fester Breite (Betrag ohne Komma, Haben mit Minus hinten, Soll/Haben als 1/2); die Buchungen gehen
-    ' auch in die Druckliste.
+    ' auch in die Druckliste und bekommen den Zeitstempel des Exports.
     <Fact>
     Public Sub BmdExport_SchreibtDieBuchungenInDieExportdatei()
         Exportieren()
@@ -76,6 +76,7 @@ Public Class ExportTests
         Assert.Equal({"O;01.03.24;00001;7000;S;1000", "O;15.12.24;00001;4000;H;250,5"},
                      CType(Info.ListLabel.DataSource, DataSet).Tables("ObjJournal").Rows.Cast(Of DataRow).Select(Function(r) String.Join(";", r("ID"), r("Datum"), r("ObjNr"), r("Konto"), r("SH"), r("Netto"))).OrderBy(Function(z) z.Substring(5, 2)))
         Assert.Equal(datei, mand.abfrageAusführen("SELECT AllgEinstWert FROM AllgEinstellungen WHERE AllgEinstNr = 402").Rows(0)(0).ToString)
+        Assert.Equal("0", mand.abfrageAusführen("SELECT COUNT(*) FROM ObjKanzleiBuchungen2024 WHERE Zeitstempel IS NULL").Rows(0)(0).ToString)
     End Sub
 
     ' Lizenz 2122 exportiert neu: eine CSV-Datei mit ; und Überschriften, ohne Auffüllzeichen.
