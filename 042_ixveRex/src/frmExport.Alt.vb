@@ -136,6 +136,7 @@ Partial Public Class frmExport
                         If UstCode > 0 Then
                             Me.lblProgress.Text = "Verabreite KontoNr: " & Trim(Me.ExpData.Rows(zeile)("BuKontoNr").ToString) & " / ObjNr: " & Me.ExpData.Rows(zeile)("BuObjNr").ToString
                             JbDataSchreibeDaten(UstCode, zeile)
+                            AktualisiereZeitstempel(Me.ExpData.Rows(zeile))
                         End If
                     End If
                 Next
@@ -143,6 +144,7 @@ Partial Public Class frmExport
             'in diesem Schleifendurchgang geht es um den UstCode zu den HB Buchungen - Ende
 
             zaehlBezZeile = 0
+            Me.bAbbruch = False
             For Each ExpRow As DataRow In Me.ExpData.Rows
                 If Me.bFenrivexKz = True Then
 
@@ -153,7 +155,6 @@ Partial Public Class frmExport
 
                     If zaehlBezZeile <= Me.JbData.Rows.Count - 1 Then
                         BMDExportVerarbFenrivex(s$, FelderArray$, Trennzeichen$, CInt(tmpKey), lngMaxFeldanzahl%, Me.JbData.Rows(zaehlBezZeile))
-                        AktualisiereZeitstempel(ExpRow)
                         lngZähler += 1
                         Me.lblProgress.Text = "Verarbeitete Sätze: " & lngZähler
                         Me.progBar.PerformStep()

@@ -98,7 +98,8 @@ Public Class ExportTests
         Assert.Equal({"000017000  0000100000+1000012März/01/2024", "000014000  0000025050-2000013Dezember/15/2024"}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.dat"))
     End Sub
 
-    ' Lizenz 2180 exportiert den Monat des Monatsstatus als Monatssummen der Konten mit Voranmeldungsposition.
+    ' Lizenz 2180 exportiert den Monat des Monatsstatus als Monatssummen der Konten mit Voranmeldungsposition; den
+    ' Zeitstempel bekommen die so exportierten Buchungen, und ein zweiter Export im selben Fenster schreibt wieder alle.
     <Fact>
     Public Sub Lizenz2180_Monatssummen()
         Info.LizenzNummer = 2180
@@ -108,12 +109,14 @@ Public Class ExportTests
         mand.abfrageAusführen("UPDATE ObjDaten SET ObjBmdExport = 1")
         mand.abfrageAusführen("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoVoranmPos) VALUES (2024, '4000', 5)")
         mand.abfrageAusführen("INSERT INTO ObjKanzleiKontenstamm (KontoJJ, KontoNr, KontoVoranmPos) VALUES (2024, '4100', 5)")
-        Exportieren()
-        Assert.Equal({"4000", "4100"}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.dat").Select(Function(z) z.Substring(5, 4)))
+        Exportieren(2)
+        Assert.Equal({"4000", "4100", "4000", "4100"}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.dat").Select(Function(z) z.Substring(5, 4)))
+        Assert.Equal({"4000", "4100"}, mand.abfrageAusführen("SELECT BuKontoNr FROM ObjKanzleiBuchungen2024 WHERE Zeitstempel IS NOT NULL ORDER BY BuKontoNr").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
     End Sub
 
-    ' Öffnet den BMD-Export, wählt Objekt 1 und den Exportsatz und startet den Export; im Druckdialog wird gedruckt.
-    Private Sub Exportieren()
+    ' Öffnet den BMD-Export, wählt Objekt 1 und den Exportsatz und startet den Export (läufe Mal); im Druckdialog wird
+    ' gedruckt.
+    Private Sub Exportieren(Optional läufe As Integer = 1)
         Dim frm = Öffnen(New frmExport)
         Feld(Of Control)(frm, "txtVon0").Text = "1"
         Feld(Of ListBox)(frm, "lstTabellenVorhanden").SelectedIndex = 0
@@ -125,7 +128,9 @@ Public Class ExportTests
                                         Next
                                     End Sub
         AddHandler Application.Idle, klick
-        Feld(Of Button)(frm, "DruckStarten").PerformClick()
+        For lauf = 1 To läufe
+            Feld(Of Button)(frm, "DruckStarten").PerformClick()
+        Next
         RemoveHandler Application.Idle, klick
         Assert.Empty(meldungen)
         Assert.Equal("", Fehler())
