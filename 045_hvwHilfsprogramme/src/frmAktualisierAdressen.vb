@@ -323,6 +323,7 @@ ByVal TextFont As Font)
                                 End If
                             End If
                             If bVerarbeitungAbbrechen = True Then
+                                BnCon.update()
                                 AbbruchMeldung()
                                 Exit Sub
                             Else
@@ -407,6 +408,7 @@ ByVal TextFont As Font)
                         End If
 
                         If bVerarbeitungAbbrechen = True Then
+                            AdCon.update()
                             AbbruchMeldung()
                             Exit Sub
                         Else
@@ -473,6 +475,7 @@ ByVal TextFont As Font)
                         End If
 
                         If bVerarbeitungAbbrechen = True Then
+                            HeCon.update()
                             AbbruchMeldung()
                             Exit Sub
                         Else

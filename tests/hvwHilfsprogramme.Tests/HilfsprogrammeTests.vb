@@ -455,6 +455,24 @@ Public Class HilfsprogrammeTests
         Assert.Empty(meldungen)
     End Sub
 
+    ' Cancelled by the user after the first tenant got a new address: the tenant keeps the new number.
+    <Fact>
+    Public Sub Adressen_Synchronisieren_Abbruch()
+        Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1010', 'Wien')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Berger')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Huber')")
+        Using frm = Öffnen(New frmAktualisierAdressen)
+            CType(Feld(frm, "chkListeDrucken"), CheckBox).Checked = False
+            Dim abbrechen = True
+            AddHandler Feld(frm, "lblProgress").TextChanged, Sub()
+                                                                 If abbrechen Then abbrechen = False : frm.tscmdAbbruch.PerformClick()
+                                                             End Sub
+            frm.tscmdOK.PerformClick()
+        End Using
+        Assert.Equal("Berger", Wert("SELECT ADRName FROM AdressStamm, BestandnehmerDaten WHERE ADRNummer = AdrNr AND BnBeNr = 1"))
+        Assert.Null(Wert("SELECT AdrNr FROM BestandnehmerDaten WHERE BnBeNr = 2 AND AdrNr IS NOT NULL"))
+    End Sub
+
     ' The user picks address 5, Huber, in the address selection that the merger opens.
     Private Shared Function HuberWählen() As EventHandler
         Return Sub()
