@@ -344,7 +344,6 @@ Partial Public Class frmZahlscheine
                         If i = 11 And VerarbeitetePvaCsvZeilen.Contains(lineCounter) Then
                             ' Update mit 1 da korrekt verbuchbar und verarbeitet
                             updatedLine &= "1;"
-                            Exit For
                         Else
                             ' Keine Änderungen
                             If (field.Length = 0) And i >= 11 Then Exit For ' Leere Felder ab dem Kennzeichen ignorieren
@@ -448,7 +447,6 @@ Partial Public Class frmZahlscheine
                                 ' Verarbeitungskz. nicht zurücksetzen wenn Objektkategorie nicht übereinstimmt
                                 resetLine &= field & ";"
                             End If
-                            Exit For
                         Else
                             If (field.Length = 0) And i >= 11 Then Exit For ' Leere Felder ab dem Kennzeichen ignorieren
                             resetLine &= field & ";"

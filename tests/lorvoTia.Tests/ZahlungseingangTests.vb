@@ -110,17 +110,17 @@ Public Class ZahlungseingangTests
     End Sub
 
     ' Empty fields before the flag (here the BIC) stay in the line when it is marked processed, and the mark goes to the
-    ' flag, also where the flag is empty as well.
+    ' flag, also where the flag is empty as well; a column after the flag stays too.
     <Fact>
     Public Sub PvaCsv_LeeresFeld_BleibtBeimMarkierenErhalten()
         Dim datei = Path.Combine(ordner, "pva.csv"), zeile = "1;20240315;20240315;AT611904300234573201;;Huber;123,45;000001000301;R1;Miete;MZH;"
-        File.WriteAllText(datei, zeile & vbNewLine)
+        File.WriteAllText(datei, zeile & vbNewLine & "1;20240315;20240315;AT611904300234573201;BKAUATWW;Huber;10,00;000001000301;R2;Miete;MZH;0;Notiz" & vbNewLine)
         Dim frm = Öffnen(Of frmZahlscheine)("Buchung Zahlungseingang Zahlscheine")
         CType(frm.Controls.Find("rdPva", True)(0), RadioButton).Checked = True
         Eingeben(frm, "inpDateiName=" & datei, "inpDatumVon=01.03.2024", "inpDatumBis=31.03.2024", "inpBuDatum=31.03.2024")
         Beantworten("hvwPrintDialog", "cmdDrucken")
         CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
-        Assert.Equal(zeile & "1;", File.ReadAllText(datei).Trim())
+        Assert.Equal(zeile & "1;" & vbNewLine & "1;20240315;20240315;AT611904300234573201;BKAUATWW;Huber;10,00;000001000301;R2;Miete;MZH;1;Notiz;", File.ReadAllText(datei).Trim())
     End Sub
 
     ' A PVA payment without reference goes to the tenant named in it whose monthly charge with VAT it matches:
