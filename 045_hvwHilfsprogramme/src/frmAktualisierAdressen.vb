@@ -322,13 +322,13 @@ ByVal TextFont As Font)
                                                   AdressenAktualisierer.AdressNummer, True)
                                 End If
                             End If
-                            If bVerarbeitungAbbrechen = True Then
-                                BnCon.update()
-                                AbbruchMeldung()
-                                Exit Sub
-                            Else
-                                Application.DoEvents()
-                            End If
+                        End If
+                        If bVerarbeitungAbbrechen = True Then
+                            BnCon.update()
+                            AbbruchMeldung()
+                            Exit Sub
+                        Else
+                            Application.DoEvents()
                         End If
                     Next
                 End If

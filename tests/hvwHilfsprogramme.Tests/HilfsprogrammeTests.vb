@@ -455,7 +455,8 @@ Public Class HilfsprogrammeTests
         Assert.Empty(meldungen)
     End Sub
 
-    ' Cancelled by the user after the first tenant got a new address: the tenant keeps the new number.
+    ' Cancelled by the user after the first tenant got a new address, with only the tenants' box of the first loop
+    ' checked: the tenant keeps the new number, the next one gets none.
     <Fact>
     Public Sub Adressen_Synchronisieren_Abbruch()
         Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1010', 'Wien')",
@@ -463,6 +464,7 @@ Public Class HilfsprogrammeTests
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 2, 1, 'Huber')")
         Using frm = Öffnen(New frmAktualisierAdressen)
             CType(Feld(frm, "chkListeDrucken"), CheckBox).Checked = False
+            CType(Feld(frm, "chkVersand"), CheckBox).Checked = False
             Dim abbrechen = True
             AddHandler Feld(frm, "lblProgress").TextChanged, Sub()
                                                                  If abbrechen Then abbrechen = False : frm.tscmdAbbruch.PerformClick()
