@@ -134,6 +134,9 @@ Public Class frmHKUmschluesselTabellen
             UmschlBezData.Rows.Add(NewRow)
             ' The header is saved before its mappings are added and saved.
             DatenSpeichernUmschlBez()
+            ' Its (empty) mapping table is loaded for the rows below, also when there was no header to load one for.
+            BindingContext(UmschlBezData).Position = UmschlBezData.Rows.Count - 1
+            FillUmschlData()
             Dim FortlNr As Int32 = 1
             ' A new table gets 20 mappings, a positive and a negative one for each digit 0 to 9.
             ' FortlNr 2d+1 is +d and 2d+2 is -d, e.g. digit 3 gives 7 (+) and 8 (-).
@@ -145,7 +148,6 @@ Public Class frmHKUmschluesselTabellen
             Next
             DatenSpeichernUmschlFelder()
             grpNeueUmschluesselFelder.Enabled = True
-            BindingContext(UmschlBezData).Position = UmschlBezData.Rows.Count - 1
             FillDataGrid()
             inpHKUTBezeichnung.Focus()
             inpHKUTBezeichnung.SelectAll()

@@ -183,6 +183,19 @@ Public Class HKSchnittstelleTests
                                                                     End Sub))
     End Sub
 
+    ' With no mapping table at all (the dialog reports the empty list as it opens), "Neu" makes table 1 with its 20
+    ' mappings: each digit positive, then negative.
+    <Fact>
+    Public Sub Umschluesselung_NeueTabelleOhneVorhandene()
+        Sql(allg, "DELETE FROM HKFUmschluesselung", "DELETE FROM HKFUmschluesselBezeichnungen")
+        Dim zeilen = Umschlüsseln(Sub(d)
+                                      Info.AllgError.ErrorReport = Nothing
+                                      CType(d, frmHKUmschluesselTabellen).tscmdNeu.PerformClick()
+                                  End Sub)
+        Assert.Equal(20, zeilen.Length)
+        Assert.Equal({"1;;0;1", "2;;0;-1", "20;;9;-1"}, {zeilen(0), zeilen(1), zeilen(19)})
+    End Sub
+
     ' A character typed into row 1 with "Feld Bearbeiten" is stored when the field is left.
     <Fact>
     Public Sub Umschluesselung_ZeichenEintippen()
