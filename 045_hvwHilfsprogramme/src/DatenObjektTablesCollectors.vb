@@ -169,7 +169,7 @@ Public Class SubBestandnehmerTablesCollector
     Public ReadOnly Property TablesAndFilters As Dictionary(Of String, String)
     Public ReadOnly Property SubBnNummer As Integer
         Get
-            Return CInt("SubBnNr")
+            Return _subBestandnehmer.SubBnNr
         End Get
     End Property
     Public Sub New(subBestandnehmer As SubBestandnehmer)
