@@ -327,7 +327,7 @@ Public NotInheritable Class EmailUtils
 
     ''' <summary>
     ''' Handles several refused recipients by retrying once with those whose status code allows it.
-    ''' If the retry fails, it returns PARTIALSTATE or PENDING.
+    ''' If the retry fails, it returns PARTIALSTATE or PENDING; a recipient not retried gives PENDING.
     ''' </summary>
     Private Shared Function HandleSmtpFailedRecipientsException(ByRef mail As MailMessage, ByRef client As SmtpClient, ByVal ex As SmtpFailedRecipientsException) As String
         MsgBox("SmtpFailedRecipientsException : " & ex.Message, MsgBoxStyle.Critical, "Email-Fehler")
@@ -347,7 +347,9 @@ Public NotInheritable Class EmailUtils
             Next
 
             ' One retry only, after a 5000 ms pause that blocks the calling thread. Anything other
-            ' than SmtpException thrown here leaves send and reaches the caller.
+            ' than SmtpException thrown here leaves send and reaches the caller. A recipient that is
+            ' not retried does not get the mail.
+            If mail.To.Count < ex.InnerExceptions.Length Then status = EmailNotificationStatus.PENDING.ToString()
             If mail.To.Count > 0 Then
                 Thread.Sleep(5000)
                 client.Send(mail)
@@ -379,6 +381,8 @@ Public NotInheritable Class EmailUtils
             If mail.To.Count > 0 Then
                 Thread.Sleep(5000)
                 client.Send(mail)
+            Else
+                status = EmailNotificationStatus.PENDING.ToString()
             End If
 
 

@@ -127,6 +127,16 @@ Public Class MailTests
         Assert.Equal({"Huber|huber@example.at|Kontoauszug_Huber.pdf|PENDING", "Maier|maier@example.at|Kontoauszug_Maier.pdf|PENDING"}, Protokoll())
     End Sub
 
+    ' A recipient that the server refuses with a code that is not retried (here: an address with an umlaut, 500) counts as
+    ' not sent.
+    <Fact>
+    Public Sub EMail_EmpfaengerAbgelehnt_ProtokolliertNichtVersendet()
+        dlg.dtDruckProtokoll.Select("EMail = 'maier@example.at'")(0)("EMail") = "mäier@example.at"
+        dlg.ShowDialog()
+        Assert.Contains(meldungen, Function(m) m.StartsWith("Nicht alle Mails konnten versendet werden!"))
+        Assert.Equal({"Huber|huber@example.at|Kontoauszug_Huber.pdf|SENT", "Maier|mäier@example.at|Kontoauszug_Maier.pdf|PENDING"}, Protokoll())
+    End Sub
+
     ' Without mail settings nothing is sent and no message follows: a balloon asks for them.
     <Fact>
     Public Sub EMail_OhneEinstellungen_FragtNachDenEinstellungen()
