@@ -114,9 +114,9 @@ Public Class frmTerminVerwaltung
             End If
 
             If nStartDate.Month = nEndDate.Month Then
-                lblKalenderWoche.Text = (DateAndTime.DatePart(DateInterval.WeekOfYear, DateTime.Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1) & " - " & Monatsname(nStartDate.Month) & " " & JahresBereich
+                lblKalenderWoche.Text = Val(funktionen.DateToWeek(nStartDate)) & " - " & Monatsname(nStartDate.Month) & " " & JahresBereich
             Else
-                lblKalenderWoche.Text = (DateAndTime.DatePart(DateInterval.WeekOfYear, DateTime.Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1) & " - " & Monatsname(nStartDate.Month) & "/" & Monatsname(nEndDate.Month) & " " & JahresBereich
+                lblKalenderWoche.Text = Val(funktionen.DateToWeek(nStartDate)) & " - " & Monatsname(nStartDate.Month) & "/" & Monatsname(nEndDate.Month) & " " & JahresBereich
             End If
 
             ' Each show starts with index 0, "Alle Termine".
@@ -354,9 +354,9 @@ Public Class frmTerminVerwaltung
         End If
 
         If nStartDate.Month = nEndDate.Month Then
-            lblKalenderWoche.Text = (DateAndTime.DatePart(DateInterval.WeekOfYear, nStartDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1) & " - " & Monatsname(nStartDate.Month) & " " & JahresBereich
+            lblKalenderWoche.Text = Val(funktionen.DateToWeek(nStartDate)) & " - " & Monatsname(nStartDate.Month) & " " & JahresBereich
         Else
-            lblKalenderWoche.Text = (DateAndTime.DatePart(DateInterval.WeekOfYear, nStartDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1) & " - " & Monatsname(nStartDate.Month) & "/" & Monatsname(nEndDate.Month) & " " & JahresBereich
+            lblKalenderWoche.Text = Val(funktionen.DateToWeek(nStartDate)) & " - " & Monatsname(nStartDate.Month) & "/" & Monatsname(nEndDate.Month) & " " & JahresBereich
         End If
     End Sub
 

@@ -127,11 +127,15 @@ Public Class TerminTests
     End Sub
 
     ' A reminder a week before the start goes to Outlook as whole days, also across a month's end.
+    ' The chosen week is headed by its calendar week (ISO, as in Austria).
     <Fact>
     Public Sub Einladung_ErinnertGanzeTageVorher()
         Termin(4, "Begehung", #12/1/2025#, 1001, "'2025-11-24 00:00:00'")
         Using frm = Öffnen()
+            CType(frm.Controls.Find("MonthCalendar", True)(0), MonthCalendar).SetDate(#12/31/2025#)
+            Assert.Equal("1 - Dezember/Januar 2025/2026", frm.Controls.Find("lblKalenderWoche", True)(0).Text)
             CType(frm.Controls.Find("MonthCalendar", True)(0), MonthCalendar).SetDate(#12/3/2025#)
+            Assert.Equal("49 - Dezember 2025", frm.Controls.Find("lblKalenderWoche", True)(0).Text)
             TerminAnklicken(frm)
             Knopf(frm, "tsSendMeetRequest").PerformClick()
         End Using
