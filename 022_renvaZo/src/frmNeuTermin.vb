@@ -491,7 +491,7 @@ End_With_ErinnerungDate:
 
         If NeuTermin Is Nothing Then Exit Sub
 
-        Dim App As New Outlook.Application
+        Dim App As Outlook.Application = Nothing
         Dim appt As AppointmentItem = Nothing
 
         ' When the form is opened from outside, NeuTermin is first filled from the form fields.
@@ -503,6 +503,7 @@ End_With_ErinnerungDate:
         Try
             Dim myInsp As Inspector
 
+            App = New Outlook.Application
             appt = TryCast(App.CreateItem(OlItemType.olAppointmentItem), AppointmentItem)
             myInsp = appt.GetInspector
 
@@ -553,11 +554,11 @@ End_With_ErinnerungDate:
 
         Catch ex As Exception
             ' On error the message is shown and the partly filled item is still displayed if it was
-            ' created; Outlook is quit only when there is no item to show.
+            ' created; Outlook, once started, is quit only when there is no item to show.
             MsgBox(ex.Message)
             If Not appt Is Nothing Then
                 appt.Display(False)
-            Else
+            ElseIf Not App Is Nothing Then
                 App.Quit()
             End If
         End Try

@@ -454,12 +454,11 @@ Public Class frmTerminVerwaltung
 
         If NeuTermin Is Nothing Then Exit Sub
 
-        ' Outlook is started outside the Try, so a failure to start it is not handled by the Catch
-        ' below.
-        Dim Anwendung As New Microsoft.Office.Interop.Outlook.Application
+        Dim Anwendung As Microsoft.Office.Interop.Outlook.Application = Nothing
         Dim Termin As Microsoft.Office.Interop.Outlook.AppointmentItem = Nothing
 
         Try
+            Anwendung = New Microsoft.Office.Interop.Outlook.Application
             Dim DocListe As New List(Of String)
 
             ' Both callers pass DayView.SelectedAppointment, so this query and NeuTermin refer to
@@ -515,7 +514,7 @@ Public Class frmTerminVerwaltung
 
             If Not Termin Is Nothing Then
                 Termin.Display(False)
-            Else
+            ElseIf Not Anwendung Is Nothing Then
                 Anwendung.Quit()
             End If
         End Try
