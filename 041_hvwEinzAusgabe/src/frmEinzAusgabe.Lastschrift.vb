@@ -8,7 +8,8 @@ Partial Public Class frmEinzAusgabe
     ''' <summary>
     ''' Converts the fixed-width debit file at lblPfadAusgabe into a pain.008 document at
     ''' lblXMLFile. It returns True only after the XML file has been written; a failed check or an
-    ''' exception returns False. Mandate data in BnBankVerbind is updated as each record is read.
+    ''' exception returns False. Mandate data in BnBankVerbind is updated as each record is read,
+    ''' the collection dates only once the XML file is written.
     ''' The FRST tables and AnzFirst/AnzNext are refilled on every call. AnzSätze must equal the
     ''' number of transactions, because it sets NbOfTxs, the array sizes and the progress range.
     ''' </summary>
@@ -80,6 +81,7 @@ Partial Public Class frmEinzAusgabe
             Dim Wds As String
 
             Dim Status_BnGesamt As Boolean = False
+            Dim Eingezogen As New List(Of DataRow)
 
             ' A creditor ID in the client master is required up front. It is the fallback for
             ' every object that has no creditor ID of its own.
@@ -516,21 +518,21 @@ Partial Public Class frmEinzAusgabe
                                     AnzNext += 1
                                 End If
 
-                                ' This date is saved as the record is read, before the XML file
-                                ' exists. A later abort does not undo it, so a repeated run
-                                ' classifies this debtor as RCUR.
+                                ' This date and the first collection below stay in the row until
+                                ' the XML file is written, so a run that stops earlier leaves the
+                                ' debtor as he was and a repeated run still finds his FRST.
                                 .Item("EzLetzterEinzug") = CDate(Format(Now, "dd.MM.yyyy"))
-                                EzCon.update()
+                                Eingezogen.Add(EzData.Rows(0))
 
                                 ' Datum des ersten Einzugs eintragen.
 
                                 If IsDBNull(.Item("EzErstEinzug")) Then
                                     ' inpMonstat must hold a month and year that parse after
                                     ' "01.".
-                                    .Item("EzErstEinzug") = CDate(Format(Now, "dd.MM.yyyy")) : .Item("EzLetzterEinzug") = CDate(Format(Now, "dd.MM.yyyy")) : .Item("EzErsteinzugMonstat") = CDate("01." & inpMonstat.Text) : EzCon.update()
+                                    .Item("EzErstEinzug") = CDate(Format(Now, "dd.MM.yyyy")) : .Item("EzLetzterEinzug") = CDate(Format(Now, "dd.MM.yyyy")) : .Item("EzErsteinzugMonstat") = CDate("01." & inpMonstat.Text)
                                 Else
                                     If .Item("EzErstEinzug") <= DateValue("01.01.1900") Then
-                                        .Item("EzErstEinzug") = CDate(Format(Now, "dd.MM.yyyy")) : .Item("EzLetzterEinzug") = CDate(Format(Now, "dd.MM.yyyy")) : .Item("EzErsteinzugMonstat") = CDate("01." & inpMonstat.Text) : EzCon.update()
+                                        .Item("EzErstEinzug") = CDate(Format(Now, "dd.MM.yyyy")) : .Item("EzLetzterEinzug") = CDate(Format(Now, "dd.MM.yyyy")) : .Item("EzErsteinzugMonstat") = CDate("01." & inpMonstat.Text)
                                     End If
                                 End If
 
@@ -547,7 +549,7 @@ Partial Public Class frmEinzAusgabe
                                 End If
 
                                 ' A tenant without an IBAN stops the whole run. Rows already
-                                ' updated stay updated.
+                                ' updated keep their mandate data.
                                 If IsDBNull(.Item("EzIBAN")) Then
                                     MsgBox("Die Einzugsdaten des Bestandnehmers " & funktionen.FormatObjBeBn(CInt(Obj), CInt(BeNummer), CInt(BnNummer), "-", 0) & " enthalten keinen gültigen IBAN." & vbNewLine & _
                                            "Erstellung des Datenträgers fehlgeschlagen!", MsgBoxStyle.Exclamation, "Achtung")
@@ -796,6 +798,14 @@ Partial Public Class frmEinzAusgabe
 
             ' The file is written as UTF-8, matching the encoding in the XML declaration.
             IO.File.WriteAllText(ÜbergabeDateiXML, XMLString, New System.Text.UTF8Encoding(False))
+            EzCon.verbinden()
+            For Each ez As DataRow In Eingezogen
+                Dim cmd As New JetOleDb.OleDbCommand("UPDATE BnBankVerbind SET EzLetzterEinzug = ?, EzErstEinzug = ?, EzErsteinzugMonstat = ? WHERE EzObjNr = ? AND EzBeNr = ? AND EzBnNr = ?", EzCon.OLEconnection)
+                For Each wert As Object In {ez("EzLetzterEinzug"), ez("EzErstEinzug"), ez("EzErsteinzugMonstat"), ez("EzObjNr"), ez("EzBeNr"), ez("EzBnNr")}
+                    cmd.Parameters.Add(New JetOleDb.OleDbParameter("", wert))
+                Next
+                cmd.ExecuteNonQuery()
+            Next
 
             progBar.PerformStep()
 

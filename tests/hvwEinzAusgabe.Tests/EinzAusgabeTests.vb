@@ -57,6 +57,8 @@ Public Class EinzAusgabeTests
             Dim antworten As EventHandler = Sub()
                                                 Dim dlg = Application.OpenForms.OfType(Of hvwPrintDialog).FirstOrDefault(Function(f) f.Visible)
                                                 If dlg IsNot Nothing Then CType(dlg.Controls.Find("cmdDrucken", True)(0), Button).PerformClick()
+                                                Dim meldung = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
+                                                If meldung IsNot Nothing Then meldung.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
                                             End Sub
             AddHandler Application.Idle, antworten
             frm.funktionen.FormÖffnen(Info, tabForms, frm, frm.Text)
@@ -116,9 +118,15 @@ Public Class EinzAusgabeTests
         Assert.Contains(blöcke, Function(b) b.Contains("<SeqTp>FRST</SeqTp>") AndAlso b.Contains("<MndtId>00012000201</MndtId>") AndAlso Not b.Contains("00012000101"))
     End Sub
 
-    ' The first collection of a mandate is FRST, a later one RCUR; the carrier's record says which kinds it holds.
+    ' The first collection of a mandate is FRST, a later one RCUR; the carrier's record says which kinds it holds. A run
+    ' that stops before the XML file is written (here the object has no BIC) collects nobody.
     <Fact>
     Public Sub Einzuege_ErstEinzugFRST_DanachRCUR()
+        Sql("UPDATE ObjDaten SET ObjMiBIC = NULL")
+        Einziehen()
+        Assert.False(File.Exists(Datei("xml")))
+        Sql("UPDATE ObjDaten SET ObjMiBIC = 'GIBAATWWXXX'")
+        File.Delete(Datei("dat"))
         Einziehen()
         Assert.Equal({"0", "-1"}, mand.abfrageAusführen("SELECT * FROM EinzugAusgabeVerbuchen WHERE EvDateiname = 'EZ20111_202403.dat'").Rows(0).ItemArray.Skip(1).Select(Function(w) w.ToString))
         File.Delete(Datei("dat"))
