@@ -78,8 +78,8 @@ Partial Public Class frmAllgBuSchnittstelle
 
                     ' The rate-specific search runs only when there is more than one mapping row
                     ' and the first row carries the VAT flag. 210/310 picks the first row with
-                    ' WEGKtoProz 10 and 220/320 the first with 20. In every other case row 0 is
-                    ' used.
+                    ' WEGKtoProz 10 and 220/320 the first with 20. In every other case, and when
+                    ' no row carries the rate, row 0 is used.
                     If UmBuObjData.Rows.Count > 1 And UmBuObjData.Rows(0)("WEGKtoMWSTJa") = 1 Then
                         If UstProz = 210 Or UstProz = 310 Then
                             For Each UMDRow As DataRow In UmBuObjData.Rows
@@ -100,6 +100,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                 drw1 = Nothing
                             Next
                         End If
+                        If StartZeile >= UmBuObjData.Rows.Count Then StartZeile = 0
                     End If
                     ' An empty string means there is no mapping, both when no row matches and when
                     ' the chosen row has no new number. Callers have to tell this apart from the
@@ -136,6 +137,7 @@ Partial Public Class frmAllgBuSchnittstelle
                                 drw1 = Nothing
                             Next
                         End If
+                        If StartZeile >= UmBuObjData.Rows.Count Then StartZeile = 0
                     End If
                     If IsDBNull(UmBuObjData.Rows(StartZeile)("MHKtoNeu")) = False Then
                         HoleNeuKontoNummer = UmBuObjData.Rows(StartZeile)("MHKtoNeu")
