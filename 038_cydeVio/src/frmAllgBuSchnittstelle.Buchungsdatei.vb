@@ -70,12 +70,12 @@ Partial Public Class frmAllgBuSchnittstelle
                 End If
             End If
             If SchnittstArt = ESchnittstArt.Export Then
-                SaveFileDialog.ShowDialog()
-                ' Only an empty name leaves inpFileName unchanged.
+                ' A cancelled dialog or an empty name leaves inpFileName unchanged.
+                If SaveFileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 If SaveFileDialog.FileName = "" Then Exit Sub
                 FileName = SaveFileDialog.FileName
             Else
-                OpenFileDialog.ShowDialog()
+                If OpenFileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 If OpenFileDialog.FileName = "" Then Exit Sub
                 FileName = OpenFileDialog.FileName
             End If
@@ -96,11 +96,11 @@ Partial Public Class frmAllgBuSchnittstelle
             End If
 
             If SchnittstArt = ESchnittstArt.Export Then
-                SaveFileDialog.ShowDialog()
+                If SaveFileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 If SaveFileDialog.FileName = "" Then Exit Sub
                 FileName = SaveFileDialog.FileName
             Else
-                OpenFileDialog.ShowDialog()
+                If OpenFileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 If OpenFileDialog.FileName = "" Then Exit Sub
                 FileName = OpenFileDialog.FileName
             End If

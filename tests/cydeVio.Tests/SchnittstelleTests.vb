@@ -113,6 +113,22 @@ Public Class SchnittstelleTests
         Assert.Equal({"280000|2", "500000|1"}, Zeilen("SELECT BuKontoNr, BuAusgabeNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
     End Sub
 
+    ' Cancelling the file choice keeps the path that stood in the field.
+    <Fact>
+    Public Sub Export_DateiauswahlAbgebrochen()
+        Dim frm As New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Export}
+        frm.funktionen.FormÖffnen(Info, tabForms, frm, "Buchungsdatei exportieren")
+        frm.Controls.Find("inpFileName", True)(0).Text = datei
+        Dim abbrechen As EventHandler = Sub()
+                                            Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso x.CancelButton IsNot Nothing)
+                                            If f IsNot Nothing Then f.CancelButton.PerformClick()
+                                        End Sub
+        AddHandler Application.Idle, abbrechen
+        CType(frm.Controls.Find("cmdBuchungsdatei", True)(0), Button).PerformClick()
+        RemoveHandler Application.Idle, abbrechen
+        Assert.Equal(datei, frm.Controls.Find("inpFileName", True)(0).Text)
+    End Sub
+
     ' The detail journal lists a booking that has no contra account stored, with an empty contra account.
     <Fact>
     Public Sub Export_DetailjournalOhneGegenkonto()
