@@ -452,7 +452,7 @@ Partial Public Class frmExport
                                     tmpString$ = tmpString$ & vbTab & s$(j%)
                                 End If
                             Else
-                                tmpString$ = tmpString$ & Trennzeichen$ & s$(j%)
+                                tmpString$ = tmpString$ & IIf(j% = 0, "", Trennzeichen$) & s$(j%)
                             End If
 
                         Next

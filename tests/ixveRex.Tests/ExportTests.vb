@@ -79,6 +79,13 @@ Public Class ExportTests
         Assert.Equal("0", mand.abfrageAusführen("SELECT COUNT(*) FROM ObjKanzleiBuchungen2024 WHERE Zeitstempel IS NULL").Rows(0)(0).ToString)
     End Sub
 
+    ' Mit Trennzeichen steht es zwischen den Feldern, nicht vor dem ersten.
+    <Fact>
+    Public Sub BmdExport_MitTrennzeichen()
+        Exportieren(trennzeichen:=";")
+        Assert.Equal({"00001;7000  ;0000100000+;1;000012", "00001;4000  ;0000025050-;2;000013"}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.dat"))
+    End Sub
+
     ' Lizenz 2122 exportiert neu: eine CSV-Datei mit ; und Überschriften, ohne Auffüllzeichen.
     <Fact>
     Public Sub Lizenz2122_CsvMitUeberschriften()
@@ -114,10 +121,11 @@ Public Class ExportTests
         Assert.Equal({"4000", "4100"}, mand.abfrageAusführen("SELECT BuKontoNr FROM ObjKanzleiBuchungen2024 WHERE Zeitstempel IS NOT NULL ORDER BY BuKontoNr").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
     End Sub
 
-    ' Öffnet den BMD-Export, wählt Objekt 1 und den Exportsatz und startet den Export (läufe Mal); im Druckdialog wird
-    ' gedruckt.
-    Private Sub Exportieren(Optional läufe As Integer = 1)
+    ' Öffnet den BMD-Export, wählt Objekt 1 und den Exportsatz (auf Wunsch mit Trennzeichen) und startet den Export
+    ' (läufe Mal); im Druckdialog wird gedruckt.
+    Private Sub Exportieren(Optional läufe As Integer = 1, Optional trennzeichen As String = Nothing)
         Dim frm = Öffnen(New frmExport)
+        If trennzeichen IsNot Nothing Then Feld(Of CheckBox)(frm, "chkTrennzeichen").Checked = True : Feld(Of Control)(frm, "inpTrennzeichen").Text = trennzeichen
         Feld(Of Control)(frm, "txtVon0").Text = "1"
         Feld(Of ListBox)(frm, "lstTabellenVorhanden").SelectedIndex = 0
         Dim meldungen As New List(Of String)
