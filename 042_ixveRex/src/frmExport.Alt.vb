@@ -332,7 +332,7 @@ Partial Public Class frmExport
                                     If InStr(s$(j%), "-") Then
                                         Select Case Me.FDData.Rows(zaehlBezZeile)("FVorzeichen")
                                             Case "v"
-                                                s$(j%) = "-" & s$(j%)
+                                                s$(j%) = "-" & Mid(s(j%), 2)
                                             Case "h"
                                                 s$(j%) = Mid(s(j%), 2) & "-"
                                         End Select
