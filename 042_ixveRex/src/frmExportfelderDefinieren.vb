@@ -446,7 +446,7 @@ Public Class frmExportfelderDefinieren
         ' The table name is the prefix followed by the entered year.
         Dim neuOja As String = "ObjKanzleiBuchungen" & buchungsJahr
 
-        If cmbBuchungsTabelle.Items.Contains(neuOja) Then
+        If cmbDefBezeichnung.Items.Contains("Export_" & neuOja) Then
             MsgBox("Gewünschte Buchungstabelle '" & neuOja & "' ist bereits angelegt. Vorgang wird abgebrochen ....", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Bereits vorhanden")
         Else
             ' The set is created first. A negative number means creating it failed.
@@ -458,7 +458,7 @@ Public Class frmExportfelderDefinieren
 
             If vorhandeneObjBuTbl.Length > 0 Then
                 If MsgBox("Wollen Sie die Felder aus Buchungstabelle " & vorhandeneObjBuTbl & " übernehmen? Dann bestätigen Sie mit 'JA'.", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Felder übernhemen") = MsgBoxResult.Yes Then
-                    KloneExportfelderZeilenVon(vorhandeneObjBuTbl, defNr, neuOja)
+                    KloneExportfelderZeilenVon("Export_" & vorhandeneObjBuTbl, defNr, neuOja)
                 End If
 
             End If
@@ -518,11 +518,11 @@ Public Class frmExportfelderDefinieren
 
     Private Function NeuanlageÜbernehmenVon() As String
 
-        If cmbBuchungsTabelle.Items.Count = 0 Then Return ""
+        If cmbDefBezeichnung.Items.Count = 0 Then Return ""
 
         Dim objKanzleiTabellen As New List(Of String)
-        For Each itm As String In cmbBuchungsTabelle.Items
-            If itm.StartsWith("ObjKanzlei") Then
+        For Each itm As String In cmbDefBezeichnung.Items
+            If itm.StartsWith("Export_ObjKanzlei") Then
                 objKanzleiTabellen.Add(itm)
             End If
         Next
@@ -531,7 +531,7 @@ Public Class frmExportfelderDefinieren
 
         Dim objKanzleiNum As New List(Of Integer)
         For Each buTblName As String In objKanzleiTabellen
-            ' Every name here starts with "ObjKanzlei", which is ten characters, so taking the
+            ' Every name here starts with "Export_ObjKanzlei", which is 17 characters, so taking the
             ' last four never goes out of range. Only numeric suffixes count.
             Dim btNrStr As String = buTblName.Substring(buTblName.Length - 4, 4)
 
