@@ -217,7 +217,7 @@ Partial Public Class frmExport
                             Else
                                 If j% = 1 And InStr(x$, "Best") Then
                                 ElseIf Not j% = 4 Then
-                                    s$(j%) = .Item(FelderArray$(j%))
+                                    s$(j%) = .Item(FelderArray$(j%)) & ""
                                 End If
                             End If
 

@@ -79,12 +79,14 @@ Public Class ExportTests
         Assert.Equal("0", mand.abfrageAusführen("SELECT COUNT(*) FROM ObjKanzleiBuchungen2024 WHERE Zeitstempel IS NULL").Rows(0)(0).ToString)
     End Sub
 
-    ' Mit Trennzeichen steht es zwischen den Feldern, nicht vor dem ersten; das Vorzeichen vorne steht einmal vor dem Betrag.
+    ' Mit Trennzeichen steht es zwischen den Feldern, nicht vor dem ersten; das Vorzeichen vorne steht einmal vor dem Betrag,
+    ' ein leerer zweiter Buchungstext wird aufgefüllt.
     <Fact>
     Public Sub BmdExport_MitTrennzeichen()
         allg.abfrageAusführen("UPDATE Exportfelder SET FVorzeichen = 'v' WHERE FNr = 3")
+        allg.abfrageAusführen("INSERT INTO Exportfelder (DefNr, FNr, FFeld, FTyp, FLen, FAusrichtung, FNachkomma, FVorzeichen, FKomma, FAuffuell, FTausenderpunkt, Dezimaltrennzeichen) VALUES (1, 6, 'BuText2', 'T', 3, 'li', 0, 'k', 0, ' ', 0, ',')")
         Exportieren(trennzeichen:=";")
-        Assert.Equal({"00001;7000  ;0000+100000;1;000012", "00001;4000  ;00000-25050;2;000013"}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.dat"))
+        Assert.Equal({"00001;7000  ;0000+100000;1;000012;   ", "00001;4000  ;00000-25050;2;000013;   "}, File.ReadAllLines(ordner & "\BMD Sachbuchungen.dat"))
     End Sub
 
     ' Lizenz 2122 exportiert neu: eine CSV-Datei mit ; und Überschriften, ohne Auffüllzeichen.
