@@ -356,8 +356,7 @@ Public Class frmBuchungÜberleiten
 
     ''' <summary>
     ''' Posts the counter entry to the sub-tenant's offset account, with the collective account as
-    ''' its offset. Errors are reported here but not passed on, so BuchungsVerarbeitung still
-    ''' returns True.
+    ''' its offset. Errors are reported here and passed on, so BuchungsVerarbeitung returns False.
     ''' </summary>
     Private Sub GegenbuchungAusgeben(ByVal BuRow As System.Data.DataRow)
         Try
@@ -413,12 +412,13 @@ Public Class frmBuchungÜberleiten
         Catch ex As Exception
             err.ProgrammName = "frmBuchungÜberleiten, in GegenbuchungAusgeben"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
     ''' <summary>
     ''' Posts the collective entry with the same debit/credit side as the sub-tenant entry. Errors
-    ''' are reported here but not passed on.
+    ''' are reported here and passed on.
     ''' </summary>
     Private Sub BN_SammelbuchungAusgeben(ByVal BuRow As System.Data.DataRow)
         Try
@@ -469,6 +469,7 @@ Public Class frmBuchungÜberleiten
         Catch ex As Exception
             err.ProgrammName = "frmBuchungÜberleiten, in BN_SammelbuchungAusgeben"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 
@@ -563,6 +564,7 @@ Public Class frmBuchungÜberleiten
         Catch ex As Exception
             err.ProgrammName = "frmBuchungÜberleiten, in BbAusgeben"
             err.VbStandardFehler(ex)
+            Throw
         End Try
     End Sub
 

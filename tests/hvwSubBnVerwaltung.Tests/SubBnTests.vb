@@ -122,7 +122,8 @@ Public Class SubBnTests
 
     ' Transfer: the open sub-tenant bookings of the date range go to the tenant valid on their date (Bn 2, who moved in
     ' on 1 March, not Bn 1 before him) with the next number of his balance row, each with the object's collective and
-    ' counter entry in one new journal, and are flagged. A booking already transferred or outside the range stays.
+    ' counter entry in one new journal, and are flagged. A booking already transferred or outside the range stays, and so does
+    ' one whose collective entry fails (its object has no master record).
     <Fact>
     Public Sub BuchungÜberleiten_OffeneBuchungenDesZeitraums()
         Sql("CREATE TABLE ObjKanzleiBuchungen2024 (BuObjNr long, BuKontoNr  text(10), BuDatum Date, BuBelegNr long, BuNr long, BuBetrag currency, BuSH text(1), BuUstBetrag currency," &
@@ -133,7 +134,8 @@ Public Class SubBnTests
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, AdrNr, BnBezugsDatum, BnAuszugsDatum) VALUES (12, 3, 2, 7, '2024-03-01 00:00:00', '1899-12-30 00:00:00')",
             "INSERT INTO SubBestandnehmerBuchungen (SubBbObjNr, SubBbBeNr, SubBbSubBnNr, SubBbDatum, SubBbBelegNr, SubBbNr, SubBbBetrag, SubBbSH, SubBbText1, SubBbText2, SubBbGegKontoNr, SubBbShVorzeichen, SubBbUeberleitungKZ) VALUES " &
             "(12, 3, 1, '2024-03-05 00:00:00', 71, 1, 550, 'H', 'Miete März', '', '280000', 1, 0), (12, 3, 1, '2024-02-05 00:00:00', 70, 1, 550, 'H', 'Miete Februar', '', '280000', 1, 1), " &
-            "(12, 3, 1, '2024-04-05 00:00:00', 72, 1, 550, 'H', 'Miete April', '', '280000', 1, 0)")
+            "(12, 3, 1, '2024-04-05 00:00:00', 72, 1, 550, 'H', 'Miete April', '', '280000', 1, 0), (13, 1, 1, '2024-03-06 00:00:00', 73, 1, 90, 'H', 'Miete März', '', '280000', 1, 0)",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, AdrNr, BnBezugsDatum, BnAuszugsDatum) VALUES (13, 1, 1, 7, '2020-01-01 00:00:00', '1899-12-30 00:00:00')")
         Dim frm = Öffnen(New hvwSubBnVerwaltung.frmBuchungÜberleiten, "Sub-Bestandnehmerbuchungen überleiten")
         frm.Controls.Find("inpDatumAb", True)(0).Text = "01.02.2024"
         frm.Controls.Find("inpDatumBis", True)(0).Text = "31.03.2024"
@@ -143,7 +145,7 @@ Public Class SubBnTests
         CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
         Assert.Equal("2|1|71|550|H|3|99|1", Wert("SELECT BbBnNr, BbNr, BbBelegNr, BbBetrag, BbSH, BbArt, BbHerkunft, BbJournalNr FROM BestandnehmerBuchungen"))
         Assert.Equal({"200000|H|280000|51", "280000|S|200000|2"}, mand.abfrageAusführen("SELECT BuKontoNr, BuSH, BuGegKontoNr, BuArt FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
-        Assert.Equal("1|1|0", Wert("SELECT SUM(SubBbBelegNr = 71 AND SubBbUeberleitungKZ = 1), SUM(SubBbBelegNr = 70 AND SubBbUeberleitungKZ = 1), SUM(SubBbBelegNr = 72 AND SubBbUeberleitungKZ = 1) FROM SubBestandnehmerBuchungen"))
+        Assert.Equal("1|1|0|0", Wert("SELECT SUM(SubBbBelegNr = 71 AND SubBbUeberleitungKZ = 1), SUM(SubBbBelegNr = 70 AND SubBbUeberleitungKZ = 1), SUM(SubBbBelegNr = 72 AND SubBbUeberleitungKZ = 1), SUM(SubBbBelegNr = 73 AND SubBbUeberleitungKZ = 1) FROM SubBestandnehmerBuchungen"))
         Assert.Equal("Sub-Bestandnehmerbuchungsüberleitung", Wert("SELECT BhJournalÜbSpezifikation FROM BhJahresDaten WHERE BhJournalNr = 1"))
         Assert.Contains("12;280000;15.03.2024 00:00:00;71;1;550;S;", IO.File.ReadAllText(IO.Path.Combine(ordner, "BuJournal.txt")))
     End Sub
