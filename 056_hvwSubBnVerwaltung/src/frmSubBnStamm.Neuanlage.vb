@@ -464,6 +464,7 @@ Partial Public Class frmSubBnStamm
                             Next sourceDataColumn
                         End If
                     Catch
+                        Throw
                     End Try
 
                 End With

@@ -147,7 +147,7 @@ Partial Public Class frmSubBnStamm
                             End If
 
                         Catch ex As Exception
-
+                            Throw
                         End Try
 
                     End With
