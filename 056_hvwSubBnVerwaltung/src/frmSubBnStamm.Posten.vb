@@ -180,9 +180,10 @@ Partial Public Class frmSubBnStamm
         Dim SummeSelbeBetrag As Decimal
 
         If Not bEinzieh Then
-            ' If TeilDatum falls on the last day of ObjMonStatus's month and bEinzieh is False,
-            ' this gives 0 and the decimal division below throws.
+            ' A move-out on the last day of ObjMonStatus's month leaves no day after it: the
+            ' month's amount stands as it is.
             GesMonatsTage = DateTime.DaysInMonth(ObjMonStatus.Year, ObjMonStatus.Month) - TeilDatum.Day
+            If GesMonatsTage = 0 Then Return MonatsBetrag
         Else
             GesMonatsTage = DateTime.DaysInMonth(ObjMonStatus.Year, ObjMonStatus.Month) - TeilDatum.Day + 1
         End If

@@ -176,7 +176,8 @@ Public Class SubBnTests
         Assert.Equal("1|8|16.03.2024 00:00:00|20", Wert("SELECT SubBnSubBnNr, SubAdrNr, SubBnBezugsDatum, SubBnMwstProzent FROM SubBestandnehmerDaten WHERE SubBnBeNr = 4"))
         Assert.Equal({"1|0|16.03.2024 00:00:00", "2|80|16.03.2024 00:00:00"}, mand.abfrageAusführen("SELECT SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum FROM SubVorschreibungen WHERE SubVoPoBeNr = 4 ORDER BY SubVoPoNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
         ' "Gesamte Monatsvorschreibung des ausziehenden Bestandnehmers", the outgoing tenant leaving on the month's last day:
-        ' the sub-tenant's rows run from the 1st to the month's end, none is stored half filled.
+        ' the sub-tenant's rows run from the 1st to the month's end, none is stored half filled, and operating costs keep
+        ' the month's amount.
         Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeArt, BeAktuellBnNr) VALUES (12, 5, 1, 2)",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, AdrNr, BnBezugsDatum, BnAuszugsDatum, BnMwstProzent) VALUES (12, 5, 1, 7, '2020-01-01 00:00:00', '2024-03-31 00:00:00', 10), (12, 5, 2, 7, '2024-03-16 00:00:00', '1899-12-30 00:00:00', 20)",
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES " &
@@ -188,7 +189,7 @@ Public Class SubBnTests
                                             End Sub
         VorhandeneAdresse(8)
         frm.tscmdNeu.PerformClick()
-        Assert.DoesNotContain(mand.abfrageAusführen("SELECT SubVoPoNr, SubVoPoAbDatum, SubVoPoBisDatum FROM SubVorschreibungen WHERE SubVoPoBeNr = 5").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)), Function(z) z <> "1|01.03.2024 00:00:00|31.03.2024 00:00:00" And z <> "2|01.03.2024 00:00:00|31.03.2024 00:00:00")
+        Assert.Equal({"1|0|01.03.2024 00:00:00|31.03.2024 00:00:00", "2|80|01.03.2024 00:00:00|31.03.2024 00:00:00"}, mand.abfrageAusführen("SELECT SubVoPoNr, SubVoPoBetrag, SubVoPoAbDatum, SubVoPoBisDatum FROM SubVorschreibungen WHERE SubVoPoBeNr = 5 ORDER BY SubVoPoNr").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
     End Sub
 
     ' The tax office data of a sub-tenant show and keep the office by its number, not by its place in the office list.
