@@ -284,8 +284,8 @@ Partial Public Class frmSubBnStamm
         Dim BezDatum As Date
         Dim AusDatum As Date
 
-        ' Only month numbers are compared; the year is ignored.
-        If NeuBezugsDatum.Month > GetObjektMonStatus(Convert.ToInt32(SelObjNr.Text)).Month Then
+        ' Whole months with their years are compared.
+        If DateDiff(DateInterval.Month, GetObjektMonStatus(Convert.ToInt32(SelObjNr.Text)), NeuBezugsDatum) > 0 Then
             BezDatum = VorherigerBezugsDatum
             AusDatum = VorherigerAuszugsDatum
         Else

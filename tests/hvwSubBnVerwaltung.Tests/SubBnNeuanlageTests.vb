@@ -52,4 +52,18 @@ Partial Public Class SubBnTests
         frm.tscmdNeu.PerformClick()
         Assert.Equal("01.03.2024 00:00:00", Wert("SELECT SubBnBezugsDatum FROM SubBestandnehmerDaten WHERE SubBnSubBnNr = 2"))
     End Sub
+
+    ' A sub-tenant who leaves at the end of January of the next year (the object's month is March) hands on the charge
+    ' valid at his move-out, raised on 1 January, not the one of the object's month.
+    <Fact>
+    Public Sub SubBnNeuanlage_VorigerZiehtImFolgejahrAus()
+        Sql("UPDATE SubBestandnehmerDaten SET SubBnAuszugsDatum = '2025-01-31 00:00:00'",
+            "UPDATE SubVorschreibungen SET SubVoPoBisDatum = '2024-12-31 00:00:00'",
+            "INSERT INTO SubVorschreibungen (SubVoPoObjNr, SubVoPoBeNr, SubVoPoNr, SubVoPoBetrag, SubVoPoMwstProzent, SubVoPoAbDatum, SubVoPoBisDatum) VALUES (12, 3, 1, 600, 10, '2025-01-01 00:00:00', '2099-12-31 00:00:00')")
+        Info.ObjektNummer = 12 : Info.BeNummer = 3 : Info.BnNummer = 1
+        VorhandeneAdresse(7)
+        Dim frm = Öffnen(New hvwSubBnVerwaltung.frmSubBnStamm With {.addNew = True}, "Subbestandnehmerstamm")
+        frm.tscmdNeu.PerformClick()
+        Assert.Equal({"600"}, mand.abfrageAusführen("SELECT SubVoPoBetrag FROM SubVorschreibungen WHERE SubVoPoAbDatum = '2025-02-01 00:00:00' AND SubVoPoBisDatum >= '2025-02-01 00:00:00'").Rows.Cast(Of DataRow).Select(Function(r) Convert.ToString(r(0))))
+    End Sub
 End Class
