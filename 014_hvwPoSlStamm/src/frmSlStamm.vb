@@ -112,7 +112,7 @@ Public Class frmSlStamm
     Private Sub SelSlNr_KeyPress(sender As Object, e As KeyPressEventArgs) Handles SelSlNr.KeyPress
         If e.KeyChar = ChrW(13) Then
             ' Zur eingegebenen Schlüsselnummer springen
-            DatenSatzSuchen(CInt(Val(SelSlNr.Text)))
+            DatenSatzSuchen(CInt(Val(SelSlNr.Text)), True)
             Exit Sub
         Else
             ' Only digits and Backspace reach the combo text; every other key is swallowed.
@@ -239,7 +239,7 @@ Public Class frmSlStamm
                 DataPosition = Index
                 inRepos = True
                 ' The caller decides whether the combo is moved too. Callers that arrive from
-                ' outside the combo pass True so it follows the found record.
+                ' outside the combo or from a number typed into it pass True so it follows the found record.
                 If bSetSchlCombox Then SelSlNr.SelectedIndex = DataPosition   ' wird einmal intern aufgerufen und unterdrückt Event von Schlüsselnummer
                 Me.BindingContext(SlData).Position = DataPosition
                 ' SelectedIndex doubles as the decimal count, because ComboBefuellen adds "0" to

@@ -122,18 +122,25 @@ Public Class PoSlStammTests
         End Using
     End Sub
 
-    ' Jumping to a key by its number shows its decimals without recording them as changed.
+    ' Jumping to a key by its number shows its decimals without recording them as changed; a delete then checks that
+    ' key, which units are allotted by, and keeps it.
     <Fact>
     Public Sub Schluessel_SprungZeichnetKeineDezimalenAenderungAuf()
         Schluessel(1, "NFL")
         Schluessel(2, "WE")
         mand.abfrageAusführen("UPDATE AllgSchluesselDaten SET SchlAnzDezimalen = 3 WHERE SchlNummer = 2")
+        mand.abfrageAusführen("INSERT INTO ObjSchlDaten (ObjSchlObjNr, ObjSchlPos, ObjSchlSchlNr) VALUES (12, 1, 2)")
+        mand.abfrageAusführen("INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlBetrag) VALUES (12, 3, 1, 80.5)")
         Using frm = Öffnen(Of frmSlStamm)()
             Dim nr = frm.Controls.Find("SelSlNr", True)(0)
             nr.Focus()
             nr.Text = ""
-            Tippen(frm, "2" & vbCr)
+            Tippen(frm, "2")
+            ' Mono's text box drops the combo's selection on each key it is handed, Enter too; Windows keeps it there.
+            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(nr, {New KeyPressEventArgs(ChrW(13))})
             Assert.Equal({"2", "3"}, {Text(frm, "SelSlNr"), Text(frm, "cmbSchlAnzDezimalen")})
+            Beantworten("MessageBoxForm", "Yes")
+            frm.tscmdLoeschen_Click(Nothing, Nothing)
         End Using
         Assert.Equal({"1|2|", "2|3|"}, Zeilen("SELECT SchlNummer, SchlAnzDezimalen, SchlAnzDezimalenVorher FROM AllgSchluesselDaten ORDER BY SchlNummer"))
     End Sub
