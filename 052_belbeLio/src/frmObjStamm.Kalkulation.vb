@@ -119,6 +119,7 @@ Partial Public Class frmObjStamm
 
                                 Else
                                     VorschrChkData.Rows(0).Item("VoPoBetrag") = VorschrRow.Item("VoPoBetrag")
+                                    VorschrChkCon.update()
                                 End If
 
                             Else
