@@ -1232,7 +1232,7 @@ Weiter:
     Private Function RechMwStProzErmitteln(ByVal BnMwstProz As Decimal, ByVal CheckPoMwstProz As Integer) As Integer
 
         Try
-            Dim PoMwstProz As VariantType = VariantType.Null
+            Dim PoMwstProz As Integer = 0
             Select Case CheckPoMwstProz
                 Case 98  ' niedriger Steuersatz
                     ' Code 98 sends any non-zero tenant rate to MWSTsatz(2), and code 88 below

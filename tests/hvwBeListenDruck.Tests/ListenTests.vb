@@ -243,4 +243,16 @@ Public Class ListenTests
         End Using
         Assert.Contains("1;12;1;1;01;001;HMZ;500;10;50,00;550,00;;", File.ReadAllText(Path.Combine(ordner, "Stammblatt.txt")))
     End Sub
+
+    ' A full-rate item (code 99) for a tenant rate the code has no entry for gets no rate, not 1 %.
+    <Fact>
+    Public Sub Stammblatt_VollerSatzUnbekannterBnSatz()
+        StammblattDaten()
+        Sql("UPDATE AllgPostenDaten SET PoMwstProz = 99", "UPDATE BestandnehmerDaten SET BnMwstProzent = 13", "UPDATE Vorschreibungen SET VoPoMwstProzent = NULL")
+        Using frm As New frmStammblatt
+            Öffnen(frm)
+            Drucken(frm)
+        End Using
+        Assert.Contains("1;12;1;1;01;001;;0;00;0;0;;", File.ReadAllText(Path.Combine(ordner, "Stammblatt.txt")))
+    End Sub
 End Class
