@@ -764,7 +764,8 @@ Public Class frmStammblatt
                     End If
                 End If
 ' Zeile starts at 1 and grows once for every row that reaches this label. After the Nth of N rows
-' it is N+1, and the current object is exported. Rows left through Continue For are not counted.
+' it is N+1, and the current object is exported. Rows left through Continue For are not counted;
+' then the last object is exported after the loop.
 Weiter:
                 Application.DoEvents()
                 Zeile += 1
@@ -774,6 +775,7 @@ Weiter:
                     Call ExportObjektToPDF(OBObjNr, InDoku)
                 End If
             Next
+            If Zeile <= BeData.Rows.Count And OBObjNr > 0 And Not bDesignLLMode Then Call ExportObjektToPDF(OBObjNr, InDoku)
 
             ' hvwPrinter was created by InitializePrintDialog before the loop and served every
             ' object export.
@@ -2296,6 +2298,7 @@ Weiter:
                     Call ExportObjektToPDF(OBObjNr, InDoku)
                 End If
             Next
+            If Zeile <= BeData.Rows.Count And OBObjNr > 0 And Not bDesignLLMode Then Call ExportObjektToPDF(OBObjNr, InDoku)
             hvwPrinter.Dispose()
 
         Catch ex As Exception

@@ -244,6 +244,40 @@ Public Class ListenTests
         Assert.Contains("1;12;1;1;01;001;HMZ;500;10;50,00;550,00;;", File.ReadAllText(Path.Combine(ordner, "Stammblatt.txt")))
     End Sub
 
+    ' A locked object that comes last is left out; the object before it still gets its PDF filed.
+    <Fact>
+    Public Sub Stammblatt_LetztesObjektGesperrt_PdfAbgelegt()
+        StammblattDaten()
+        Sql("INSERT INTO ObjDaten (ObjNummer, ObjAnschrift, ObjGueltigBisDatum, ObjHvStatusDatum, ObjTypus) VALUES (13, 'Gesperrt', '2099-12-31 00:00:00', '2024-03-01 00:00:00', 0)",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeTuerNr, BeArt) VALUES (13, 1, 1, '9', 0)")
+        Call New hvwDBConNET With {.pfad = Info.HvDbPfadAllg}.abfrageAusführen("INSERT INTO UserObjSperre VALUES (1001, 1, 13)")
+        GlobaleProperties.HvwProperties.hvwProperties.GesperrteObjekte = Nothing
+        Try
+            Using frm As New frmStammblatt
+                Öffnen(frm)
+                Drucken(frm)
+            End Using
+        Finally
+            GlobaleProperties.HvwProperties.hvwProperties.GesperrteObjekte = Nothing
+        End Try
+        Assert.Contains("1;12;1;1;01;001;HMZ;500;10;50,00;550,00;;", File.ReadAllText(Directory.GetFiles(ordner, "*.pdf", SearchOption.AllDirectories).Single()))
+    End Sub
+
+    ' The sub-tenants' sheets leave out a unit without sub-tenants; when that unit comes last, the object's PDF is still filed.
+    <Fact>
+    Public Sub Stammblatt_SubBns_LetzteEinheitOhneSubBn_PdfAbgelegt()
+        StammblattDaten()
+        Sql("UPDATE BestandseinheitsDaten SET BeAktuellSubBnNr = 1",
+            "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeAktuellSubBnNr, BeTuerNr, BeArt) VALUES (12, 2, 1, 1, '4', 0)",
+            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubAdrNr, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubBnMwstAusweis, SubBnVorschreibArtSymbol, SubBnKautionBetrag, SubBnKautionErlagKz, SubBnKautionDatum) VALUES (12, 1, 1, 'Untermieter', 7, '2020-01-01 00:00:00', '1899-12-30 00:00:00', 10, 1, 1, 0, 0, '1899-12-30 00:00:00')")
+        Using frm As New frmStammblatt
+            Öffnen(frm)
+            CType(frm.Controls.Find("chkSubBn", True)(0), CheckBox).Checked = True
+            Drucken(frm)
+        End Using
+        Assert.Contains("00012 / 0001;Maier", File.ReadAllText(Directory.GetFiles(ordner, "*.pdf", SearchOption.AllDirectories).Single()))
+    End Sub
+
     ' A full-rate item (code 99) for a tenant rate the code has no entry for gets no rate, not 1 %.
     <Fact>
     Public Sub Stammblatt_VollerSatzUnbekannterBnSatz()
