@@ -680,7 +680,7 @@ Public Class frmNamensliste
         Dim StatusDatum As Date = ObjData.Rows(0)("ObjHvStatusDatum")
 
         If ObjData.Rows(0)("ObjTypus") = 0 Then
-            If (ObjData.Rows(0)("ObjNutzflSchlNr") = 0) Or (IsDBNull(ObjData.Rows(0)("ObjNutzflSchlNr"))) Then
+            If IsDBNull(ObjData.Rows(0)("ObjNutzflSchlNr")) OrElse ObjData.Rows(0)("ObjNutzflSchlNr") = 0 Then
                 schlNr = 1
             Else
                 schlNr = ObjData.Rows(0)("ObjNutzflSchlNr")
@@ -688,7 +688,7 @@ Public Class frmNamensliste
         Else
 
 
-            If (ObjData.Rows(0)("ObjAnteileSchlNr") = 0 Or IsDBNull(ObjData.Rows(0)("ObjAnteileSchlNr"))) Then
+            If IsDBNull(ObjData.Rows(0)("ObjAnteileSchlNr")) OrElse ObjData.Rows(0)("ObjAnteileSchlNr") = 0 Then
                 schlNr = 2
             Else
                 schlNr = ObjData.Rows(0)("ObjAnteileSchlNr")

@@ -81,16 +81,20 @@ Public Class ListenTests
         Assert.Contains("00012;Hauptstraße 1, 1010 Wien;Versammlung Haus 12;3; Maier", File.ReadAllText(Path.Combine(ordner, "Unterschriften_Hoch Liste.txt")))
     End Sub
 
-    ' The attendance list carries the signature column but no Ja/Nein votes.
+    ' The attendance list carries the signature column but no Ja/Nein votes; the floor space comes from key 1 when the object names no key.
     <Fact>
     Public Sub Anwesenheitsliste_OhneAbstimmungsspalten()
+        Sql("UPDATE ObjDaten SET ObjTypus = 0",
+            "INSERT INTO BeSchlDaten (BeSchlObjNr, BeSchlBeNr, BeSchlSchlPos, BeSchlAbDatum, BeSchlBisDatum, BeSchlBetrag) VALUES (12, 1, 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00', 75.5)")
         Using frm As New frmNamensliste With {.Art = frmNamensliste.FormArt.AnwesenheitenListe}
             Öffnen(frm)
+            CType(frm.Controls.Find("chkNutzfl", True)(0), CheckBox).Checked = True
             Drucken(frm)
         End Using
         Dim liste = Gedruckt("Anwesenheit_Quer Liste")
         Assert.Contains("ObjNr;ObjName;ObjText;Tür;Bestandnehmer;Anmerkungen;Unterschrift", liste)
         Assert.Contains("00012;Hauptstraße 1, 1010 Wien;;3; Maier", liste)
+        Assert.Contains(liste, Function(z) z.StartsWith("Nutzfläche: 75,5;"))
     End Sub
 
     ' The tenant list with phone numbers uses its own template and takes the mobile number where there is no landline.
