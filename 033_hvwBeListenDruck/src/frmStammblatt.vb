@@ -1358,13 +1358,13 @@ Weiter:
             ObjMonStatus = ObjData.Rows(0).Item("ObjHvStatusDatum")
 
             If ObjData.Rows(0).Item("ObjTypus") = 0 Then
-                If ObjData.Rows(0).Item("ObjNutzflSchlNr") = 0 Or IsDBNull(ObjData.Rows(0).Item("ObjNutzflSchlNr")) Then
+                If IsDBNull(ObjData.Rows(0).Item("ObjNutzflSchlNr")) OrElse ObjData.Rows(0).Item("ObjNutzflSchlNr") = 0 Then
                     objAnteilNutzf = 1
                 Else
                     objAnteilNutzf = ObjData.Rows(0).Item("ObjNutzflSchlNr")
                 End If
             Else
-                If ObjData.Rows(0).Item("ObjAnteileSchlNr") = 0 Or IsDBNull(ObjData.Rows(0).Item("ObjAnteileSchlNr")) Then
+                If IsDBNull(ObjData.Rows(0).Item("ObjAnteileSchlNr")) OrElse ObjData.Rows(0).Item("ObjAnteileSchlNr") = 0 Then
                     objAnteilNutzf = 2
                 Else
                     objAnteilNutzf = ObjData.Rows(0).Item("ObjAnteileSchlNr")

@@ -236,16 +236,17 @@ Public Class ListenTests
         Assert.Contains("1;12;1;1;01;001;HMZ;500;10;50,00;550,00;;", blatt)
     End Sub
 
-    ' An object without a valid-until date counts as valid: its units get their sheet.
+    ' An object without a valid-until date counts as valid: its units get their sheet. Without a floor-space key, key 1 gives the floor space.
     <Fact>
     Public Sub Stammblatt_ObjektOhneGueltigBisDatum()
         StammblattDaten()
-        Sql("UPDATE ObjDaten SET ObjGueltigBisDatum = NULL")
+        Sql("UPDATE ObjDaten SET ObjGueltigBisDatum = NULL, ObjNutzflSchlNr = NULL")
         Using frm As New frmStammblatt
             Öffnen(frm)
             Drucken(frm)
         End Using
         Assert.Contains("1;12;1;1;01;001;HMZ;500;10;50,00;550,00;;", File.ReadAllText(Path.Combine(ordner, "Stammblatt.txt")))
+        Assert.Contains(";Zahlschein;Nutzfläche: 75,5;", File.ReadAllText(Path.Combine(ordner, "Stammblatt.txt")))
     End Sub
 
     ' A locked object that comes last is left out; the object before it still gets its PDF filed.
