@@ -409,11 +409,11 @@ Public Class frmNamensliste
                 row("ObjText") = getTextByObjekt(BeRow("BeObjNr"))
 
                 If chkSeperateInfo.Checked Then
-                    ' Two lines, "Block / Stiege" and "Stock / Tür". An empty value (an empty
+                    ' Two lines, "Block / Stiege" and "Stock / Tür". An empty or null value (an empty
                     ' string compares equal to Nothing) prints as "-". Example: Block empty,
                     ' Stiege 2, Stock 3, Tür 7 gives "- / 2" and "3 / 7".
-                    row("Tür") = IIf(BeRow("BeBlock") = Nothing, "-", Trim(BeRow("BeBlock"))) & " / " & IIf(BeRow("BeStiege") = Nothing, "-", Trim(BeRow("BeStiege"))) & vbNewLine &
-                    IIf(BeRow("BeStock") = Nothing, "-", Trim(BeRow("BeStock"))) & " / " & Trim(BeRow("BeTuerNr"))
+                    row("Tür") = IIf(BeRow("BeBlock").ToString = Nothing, "-", Trim(BeRow("BeBlock").ToString)) & " / " & IIf(BeRow("BeStiege").ToString = Nothing, "-", Trim(BeRow("BeStiege").ToString)) & vbNewLine &
+                    IIf(BeRow("BeStock").ToString = Nothing, "-", Trim(BeRow("BeStock").ToString)) & " / " & Trim(BeRow("BeTuerNr").ToString)
                 Else
                     row("Tür") = BeRow("BeTuerNr")
                 End If

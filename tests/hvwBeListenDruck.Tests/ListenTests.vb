@@ -98,15 +98,19 @@ Public Class ListenTests
     End Sub
 
     ' The tenant list with phone numbers uses its own template and takes the mobile number where there is no landline.
+    ' Block, stair and floor shown apart: an empty one prints as "-".
     <Fact>
     Public Sub Bestandnehmerliste_MitTelefonnummer()
-        Sql("UPDATE AdressStamm SET ADRMobilNr = '0664 1234567' WHERE ADRNummer = 7")
+        Sql("UPDATE AdressStamm SET ADRMobilNr = '0664 1234567' WHERE ADRNummer = 7", "UPDATE BestandseinheitsDaten SET BeStiege = '2'")
         Using frm As New frmNamensliste With {.Art = frmNamensliste.FormArt.BnListe}
             Öffnen(frm)
             CType(frm.Controls.Find("chkTelNr", True)(0), CheckBox).Checked = True
+            CType(frm.Controls.Find("chkSeperateInfo", True)(0), CheckBox).Checked = True
             Drucken(frm)
         End Using
-        Assert.Contains("Anna;;0664 1234567", Gedruckt("Bestandnehmer_Tel_Quer Liste"))
+        Dim liste = Gedruckt("Bestandnehmer_Tel_Quer Liste")
+        Assert.Contains("Anna;;0664 1234567", liste)
+        Assert.Contains("00012;Hauptstraße 1, 1010 Wien;;- / 2", liste)
     End Sub
 
     ' The sub-tenants' list leaves out a unit whose sub-tenant has moved out; when that unit comes last, the object's PDF is still filed.
