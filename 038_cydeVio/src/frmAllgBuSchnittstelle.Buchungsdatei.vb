@@ -155,7 +155,7 @@ Partial Public Class frmAllgBuSchnittstelle
             ' Non-numeric or cancelled input leaves the export number and the booking count as
             ' they were.
             If IsNumeric(InBuchungsart) Then
-                If InBuchungsart < lblExportNr.Text Then lblExportNr.Text = InBuchungsart
+                If CLng(InBuchungsart) < CLng(lblExportNr.Text) Then lblExportNr.Text = InBuchungsart
                 lblAnzBuSätze = InBuchungsart
             End If
             ' EchtDurchführen is True only while ExportVerarbeitung runs.

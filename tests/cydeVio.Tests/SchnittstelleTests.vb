@@ -92,17 +92,21 @@ Public Class SchnittstelleTests
         Assert.Contains("1200;1200;;", File.ReadAllLines(Path.Combine(ordner, "Exportprotokoll.txt")))
     End Sub
 
-    ' Once run 1 is repeated (its number typed into the prompt), the next export is a new run: it takes the open booking
-    ' and gives it number 2.
+    ' Once run 9 is repeated (its number typed into the prompt), the run shows export number 9, not 10, and the next export
+    ' is a new run: it takes the open booking and gives it number 10.
     <Fact>
     Public Sub Export_NachWiederholterAusgabe_NeuerLauf()
+        Buchung("2800", 1200, "S", "5000")
+        Sql("UPDATE ObjKanzleiBuchungen2024 SET BuAusgabeNr = 8")
         Buchung("500000", 1200, "S", "280000")
         Dim frm As New frmAllgBuSchnittstelle With {.SchnittstArt = frmAllgBuSchnittstelle.ESchnittstArt.Export}
         Starten(frm, "Buchungsdatei exportieren", "inpFileName")
+        Dim exportNr As New List(Of String)
+        AddHandler frm.Controls.Find("lblExportNr", True)(0).TextChanged, Sub(s, e) exportNr.Add(CType(s, Control).Text)
         Dim eingabe As EventHandler = Sub()
                                           Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso x.GetType() Is GetType(Form))
                                           If f Is Nothing Then Return
-                                          f.Controls.OfType(Of TextBox).First().Text = "1"
+                                          f.Controls.OfType(Of TextBox).First().Text = "9"
                                           f.AcceptButton.PerformClick()
                                       End Sub
         AddHandler Application.Idle, eingabe
@@ -110,7 +114,8 @@ Public Class SchnittstelleTests
         RemoveHandler Application.Idle, eingabe
         Buchung("280000", 1200, "H", "500000")
         CType(frm.Controls.Find("DruckStarten", True)(0), Button).PerformClick()
-        Assert.Equal({"280000|2", "500000|1"}, Zeilen("SELECT BuKontoNr, BuAusgabeNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
+        Assert.Contains("9", exportNr)
+        Assert.Equal({"2800|8", "280000|10", "500000|9"}, Zeilen("SELECT BuKontoNr, BuAusgabeNr FROM ObjKanzleiBuchungen2024 ORDER BY BuKontoNr"))
     End Sub
 
     ' Cancelling the file choice keeps the path that stood in the field.
