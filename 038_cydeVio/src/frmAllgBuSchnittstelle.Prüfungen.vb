@@ -397,7 +397,7 @@ Partial Public Class frmAllgBuSchnittstelle
                             .Item("BuDatum") = ubergDatum
                             .Item("BuBelegNr") = 0
                             .Item("BuNr") = UstBuNr
-                            .Item("BuBetrag") = ubergUstBetrag
+                            If ubergUstBetrag < 0 Then .Item("BuBetrag") = ubergUstBetrag * -1 Else .Item("BuBetrag") = ubergUstBetrag
                             .Item("BuUstBetrag") = 0
                             .Item("BuText1") = ubergBuText & "autom. Ust-Angleich"
                             .Item("BuGegKontoNr") = ubergGegKtoNr
@@ -406,7 +406,7 @@ Partial Public Class frmAllgBuSchnittstelle
                             ' correction is sorted directly after it in the journal.
                             .Item("BuJournalPlazierungNr") = ubergPltzNr + 1
                             ' The correction takes the debit/credit side from the main amount's
-                            ' sign, while BuBetrag holds ubergUstBetrag as passed in.
+                            ' sign, and BuBetrag holds ubergUstBetrag unsigned, like the main booking.
                             If ubergBetrag < 0 Then
                                 .Item("BuSHVorzeichen") = 1
                                 .Item("BuSH") = "H"
