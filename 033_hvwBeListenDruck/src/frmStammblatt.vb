@@ -510,9 +510,9 @@ Public Class frmStammblatt
                                 With row
 
                                     ' RTrim of a note made only of spaces equals Nothing, which VB
-                                    ' treats as the empty string, so such a note gives an empty
-                                    ' Anmerkungen.
-                                    If Not RTrim(.Item("BeFreiesFeld")) = Nothing Then
+                                    ' treats as the empty string, so such a note, like a null one,
+                                    ' gives an empty Anmerkungen.
+                                    If Not RTrim(.Item("BeFreiesFeld").ToString) = Nothing Then
                                         Koko.Item("Anmerkungen") = "Anmerkung:" & .Item("BeFreiesFeld")
                                     Else
                                         Koko.Item("Anmerkungen") = ""
@@ -2082,7 +2082,7 @@ Weiter:
                                 .Item("Telefonnummer") = "Kontaktdaten: " & vbCrLf & KontaktInfo
 
                                 With row
-                                    If Not RTrim(.Item("BeFreiesFeld")) = Nothing Then
+                                    If Not RTrim(.Item("BeFreiesFeld").ToString) = Nothing Then
                                         Koko.Item("Anmerkungen") = "Anmerkung:" & .Item("BeFreiesFeld")
                                     Else
                                         Koko.Item("Anmerkungen") = ""

@@ -227,10 +227,11 @@ Public Class ListenTests
             "INSERT INTO Vorschreibungen (VoPoObjNr, VoPoBeNr, VoPoBnNr, VoPoNr, VoPoBetrag, VoPoMwstProzent, VoPoAbDatum, VoPoBisDatum) VALUES (12, 1, 0, 1, 500, 10, '2020-01-01 00:00:00', '2099-12-31 00:00:00')")
     End Sub
 
-    ' The unit's master sheet: tenant, payment, floor space and the prescribed items with VAT.
+    ' The unit's master sheet: tenant, payment, floor space and the prescribed items with VAT; a unit without a note still gets its sheet.
     <Fact>
     Public Sub Stammblatt_DrucktBestandnehmerUndPosten()
         StammblattDaten()
+        Sql("UPDATE BestandseinheitsDaten SET BeFreiesFeld = NULL")
         Using frm As New frmStammblatt
             Öffnen(frm)
             Drucken(frm)
@@ -276,7 +277,7 @@ Public Class ListenTests
     <Fact>
     Public Sub Stammblatt_SubBns_LetzteEinheitOhneSubBn_PdfAbgelegt()
         StammblattDaten()
-        Sql("UPDATE BestandseinheitsDaten SET BeAktuellSubBnNr = 1",
+        Sql("UPDATE BestandseinheitsDaten SET BeAktuellSubBnNr = 1, BeFreiesFeld = NULL",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeAktuellSubBnNr, BeTuerNr, BeArt) VALUES (12, 2, 1, 1, '4', 0)",
             "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubAdrNr, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubBnMwstAusweis, SubBnVorschreibArtSymbol, SubBnKautionBetrag, SubBnKautionErlagKz, SubBnKautionDatum) VALUES (12, 1, 1, 'Untermieter', 7, '2020-01-01 00:00:00', '1899-12-30 00:00:00', 10, 1, 1, 0, 0, '1899-12-30 00:00:00')")
         Using frm As New frmStammblatt
