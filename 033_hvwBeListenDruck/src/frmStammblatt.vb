@@ -529,13 +529,12 @@ Public Class frmStammblatt
                                         If .Rows.Count > 0 Then
                                             'Bestandnehmerkaution
                                             With .Rows(0)
-                                                ' If any deposit field is set or not null, the
-                                                ' deposit text is built from the first row of
-                                                ' KautData.
-                                                If .Item("BnKautionBetrag") <> 0 _
-                                                   Or Not IsDBNull(.Item("BnKautionBetrag")) Or .Item("BnKautionErlagKz") <> 0 _
-                                                   Or Not IsDBNull(.Item("BnKautionErlagKz")) Or .Item("BnKautionDatum") <> DateValue("30.12.1899") _
-                                                   Or Not IsDBNull(.Item("BnKautionDatum")) Then
+                                                ' If any deposit field is set (not null and not 0
+                                                ' or 30.12.1899), the deposit text is built from
+                                                ' the first row of KautData.
+                                                If (Not IsDBNull(.Item("BnKautionBetrag")) AndAlso .Item("BnKautionBetrag") <> 0) _
+                                                   Or (Not IsDBNull(.Item("BnKautionErlagKz")) AndAlso .Item("BnKautionErlagKz") <> 0) _
+                                                   Or (Not IsDBNull(.Item("BnKautionDatum")) AndAlso .Item("BnKautionDatum") <> DateValue("30.12.1899")) Then
 
                                                     Dim Kaution As String = "Kautionsdaten: " 'Vorsatztext
                                                     ' The amount uses the current culture's separators,
@@ -974,10 +973,9 @@ Weiter:
                                             With .Rows(0)
                                                 ' Same deposit rule and texts as in TabelleFüllen,
                                                 ' read from the sub-tenant row.
-                                                If .Item("SubBnKautionBetrag") <> 0 _
-                                                   Or Not IsDBNull(.Item("SubBnKautionBetrag")) Or .Item("SubBnKautionErlagKz") <> 0 _
-                                                   Or Not IsDBNull(.Item("SubBnKautionErlagKz")) Or .Item("SubBnKautionDatum") <> DateValue("30.12.1899") _
-                                                   Or Not IsDBNull(.Item("SubBnKautionDatum")) Then
+                                                If (Not IsDBNull(.Item("SubBnKautionBetrag")) AndAlso .Item("SubBnKautionBetrag") <> 0) _
+                                                   Or (Not IsDBNull(.Item("SubBnKautionErlagKz")) AndAlso .Item("SubBnKautionErlagKz") <> 0) _
+                                                   Or (Not IsDBNull(.Item("SubBnKautionDatum")) AndAlso .Item("SubBnKautionDatum") <> DateValue("30.12.1899")) Then
 
                                                     Dim Kaution As String = "Kautionsdaten: " 'Vorsatztext
                                                     Kaution &= (Format(.Item("SubBnKautionBetrag"), "##,##0.00") & " ; ") 'Kaution Betrag
@@ -2099,10 +2097,9 @@ Weiter:
                                         If .Rows.Count > 0 Then
                                             'Bestandnehmerkaution
                                             With .Rows(0)
-                                                If .Item("SubBnKautionBetrag") <> 0 _
-                                                   Or Not IsDBNull(.Item("SubBnKautionBetrag")) Or .Item("SubBnKautionErlagKz") <> 0 _
-                                                   Or Not IsDBNull(.Item("SubBnKautionErlagKz")) Or .Item("SubBnKautionDatum") <> DateValue("30.12.1899") _
-                                                   Or Not IsDBNull(.Item("SubBnKautionDatum")) Then
+                                                If (Not IsDBNull(.Item("SubBnKautionBetrag")) AndAlso .Item("SubBnKautionBetrag") <> 0) _
+                                                   Or (Not IsDBNull(.Item("SubBnKautionErlagKz")) AndAlso .Item("SubBnKautionErlagKz") <> 0) _
+                                                   Or (Not IsDBNull(.Item("SubBnKautionDatum")) AndAlso .Item("SubBnKautionDatum") <> DateValue("30.12.1899")) Then
 
                                                     Dim Kaution As String = "Kautionsdaten: " 'Vorsatztext
                                                     Kaution &= (Format(.Item("SubBnKautionBetrag"), "##,##0.00") & " ; ") 'Kaution Betrag

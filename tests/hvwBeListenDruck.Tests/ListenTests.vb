@@ -228,16 +228,17 @@ Public Class ListenTests
     End Sub
 
     ' The unit's master sheet: tenant, payment, floor space and the prescribed items with VAT; a unit without a note still gets its sheet.
+    ' No deposit (no amount, kind 0, no date) prints no deposit text.
     <Fact>
     Public Sub Stammblatt_DrucktBestandnehmerUndPosten()
         StammblattDaten()
-        Sql("UPDATE BestandseinheitsDaten SET BeFreiesFeld = NULL")
+        Sql("UPDATE BestandseinheitsDaten SET BeFreiesFeld = NULL", "UPDATE BestandnehmerDaten SET BnKautionBetrag = NULL")
         Using frm As New frmStammblatt
             Öffnen(frm)
             Drucken(frm)
         End Using
         Dim blatt = File.ReadAllText(Path.Combine(ordner, "Stammblatt.txt"))
-        Assert.Contains(";Zahlschein;Nutzfläche: 75,5;", blatt)
+        Assert.Contains(";Zahlschein;Nutzfläche: 75,5;;", blatt)
         Assert.Contains("1;12;1;1;01;001;HMZ;500;10;50,00;550,00;;", blatt)
     End Sub
 
@@ -274,12 +275,13 @@ Public Class ListenTests
     End Sub
 
     ' The sub-tenants' sheets leave out a unit without sub-tenants; when that unit comes last, the object's PDF is still filed.
+    ' A unit without a note and a sub-tenant without a deposit amount still get their sheet.
     <Fact>
     Public Sub Stammblatt_SubBns_LetzteEinheitOhneSubBn_PdfAbgelegt()
         StammblattDaten()
         Sql("UPDATE BestandseinheitsDaten SET BeAktuellSubBnNr = 1, BeFreiesFeld = NULL",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeAktuellBnNr, BeAktuellSubBnNr, BeTuerNr, BeArt) VALUES (12, 2, 1, 1, '4', 0)",
-            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubAdrNr, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubBnMwstAusweis, SubBnVorschreibArtSymbol, SubBnKautionBetrag, SubBnKautionErlagKz, SubBnKautionDatum) VALUES (12, 1, 1, 'Untermieter', 7, '2020-01-01 00:00:00', '1899-12-30 00:00:00', 10, 1, 1, 0, 0, '1899-12-30 00:00:00')")
+            "INSERT INTO SubBestandnehmerDaten (SubBnObjNr, SubBnBeNr, SubBnSubBnNr, SubBnName, SubAdrNr, SubBnBezugsDatum, SubBnAuszugsDatum, SubBnMwstProzent, SubBnMwstAusweis, SubBnVorschreibArtSymbol, SubBnKautionBetrag, SubBnKautionErlagKz, SubBnKautionDatum) VALUES (12, 1, 1, 'Untermieter', 7, '2020-01-01 00:00:00', '1899-12-30 00:00:00', 10, 1, 1, NULL, 0, '1899-12-30 00:00:00')")
         Using frm As New frmStammblatt
             Öffnen(frm)
             CType(frm.Controls.Find("chkSubBn", True)(0), CheckBox).Checked = True
