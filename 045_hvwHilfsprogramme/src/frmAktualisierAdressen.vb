@@ -385,6 +385,10 @@ ByVal TextFont As Font)
                             End If
                         Else                                            '(es ist intern ein int.... 1 = Debitor ; 2 = Kreditor)
                             If IsDBNull(AdData.Rows(i)("AdrNr")) = False Then
+                                If inaktiveAdressen.Contains(CInt(AdData.Rows(i)("AdrNr"))) Then
+                                    Continue For
+                                End If
+
                                 AdressenAktualisierer.AktualStammDaten(AdData.Rows(i)("AdrNr"),
                                                                AdData.Rows(i), hvwAktualisiereStamm.AdressenTyp.Kred)
                                 If AdressenAktualisierer.bWasEdited = True Then

@@ -431,7 +431,7 @@ Public Class HilfsprogrammeTests
     End Sub
 
     ' A tenant without an address gets a new one in the register; a tenant's changed name goes into his address, also
-    ' when another address was merged into it; the changes are printed.
+    ' when another address was merged into it; a creditor at a merged address gets none; the changes are printed.
     <Fact>
     Public Sub Adressen_Synchronisieren()
         Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Vorschau"))
@@ -440,12 +440,14 @@ Public Class HilfsprogrammeTests
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1010', 'Wien')",
             "INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 2, 'Gasse 1', '1010', 'Wien')",
             "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr) VALUES (1, 1, 1, 'Huber-Maier', 5)",
-            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr) VALUES (1, 2, 1, 'Berger', 999999)")
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName, AdrNr) VALUES (1, 2, 1, 'Berger', 999999)",
+            "INSERT INTO AdDaten (AdNr, AdArtCode, AdName, AdrNr) VALUES (1, 2, 'Kraus', 7)")
         Using frm = Öffnen(New frmAktualisierAdressen)
             CType(Feld(frm, "chkBnStamm"), CheckBox).Checked = True
             frm.tscmdOK.PerformClick()
         End Using
         Assert.Equal("Huber-Maier", Wert("SELECT ADRName FROM AdressStamm WHERE ADRNummer = 5"))
+        Assert.Null(Wert("SELECT ADRNummer FROM AdressStamm WHERE ADRName = 'Kraus'"))
         Dim neu = Wert("SELECT AdrNr FROM BestandnehmerDaten WHERE BnBeNr = 2")
         Assert.NotEqual("999999", neu)
         Assert.Equal("Berger", Wert("SELECT ADRName FROM AdressStamm WHERE ADRNummer = " & neu))
