@@ -182,8 +182,8 @@ ByVal TextFont As Font)
 
     Private Sub AktualisiereAdressen()
         Try
-            ' A new instance for each run. It is closed and released at the end of the run or in
-            ' AbbruchMeldung.
+            ' A new instance for each run. It is closed and released at the end of the run, in
+            ' AbbruchMeldung or after an error.
             AdressenAktualisierer = New hvwAktualisiereStamm(Info)
             Dim iCounter As Integer = 0
             Dim dProduct As Double = 0.0
@@ -513,6 +513,8 @@ ByVal TextFont As Font)
             err.ProgrammName = err.DllName & ", in AktualisiereAdressen"
             err.VbStandardFehler(ex)
             AdressenAktualisierer.CloseDatabase()
+            AdressenAktualisierer = Nothing
+            ÜbergabeTabelle = Nothing
         End Try
     End Sub
 

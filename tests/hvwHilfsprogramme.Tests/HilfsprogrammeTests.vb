@@ -477,6 +477,21 @@ Public Class HilfsprogrammeTests
         Assert.Null(Wert("SELECT AdrNr FROM BestandnehmerDaten WHERE BnBeNr = 2 AND AdrNr IS NOT NULL"))
     End Sub
 
+    ' A run stopped by an error (a creditor without a name) leaves nothing of its report to the next run's printout.
+    <Fact>
+    Public Sub Adressen_Synchronisieren_NachFehler()
+        Info.ListLabel.Core.LlPreviewSetTempPath(Path.Combine(ordner, "Vorschau"))
+        Sql("INSERT INTO BestandseinheitsDaten (BeObjNr, BeBeNr, BeStrasse, BePlz, BeOrt) VALUES (1, 1, 'Gasse 1', '1010', 'Wien')",
+            "INSERT INTO BestandnehmerDaten (BnObjNr, BnBeNr, BnBnNr, BnName) VALUES (1, 1, 1, 'Berger')",
+            "INSERT INTO AdDaten (AdNr, AdArtCode) VALUES (1, 2)")
+        Using frm = Öffnen(New frmAktualisierAdressen)
+            frm.tscmdOK.PerformClick()
+            Sql("UPDATE BestandnehmerDaten SET BnName = 'Huber'", "DELETE FROM AdDaten")
+            frm.tscmdOK.PerformClick()
+        End Using
+        Assert.DoesNotContain("Berger", File.ReadAllText(Path.Combine(ordner, "Vorschau", "AdressenSync.txt")))
+    End Sub
+
     ' The user picks address 5, Huber, in the address selection that the merger opens.
     Private Shared Function HuberWählen() As EventHandler
         Return Sub()
