@@ -358,7 +358,7 @@ Partial Public Class frmSubBnStamm
                 Me.tscmdNeu.Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.Vollzugriff
             Else
                 ctr.Enabled = Enabled
-                If Enabled Then Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.Vollzugriff
+                If Enabled Then ctr.Enabled = Info.Zugriffsrecht.SubBestandnehmer = Zugriffsrechte.Berechtigung.Vollzugriff
             End If
         Next
     End Sub

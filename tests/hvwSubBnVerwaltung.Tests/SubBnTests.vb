@@ -120,6 +120,18 @@ Public Class SubBnTests
         Assert.Equal("2", frm.Controls.Find("SelSubBnNr", True)(0).Text)
     End Sub
 
+    ' A reader who opens a new sub-tenant from the master's own menu can still page and search the sub-tenants.
+    <Fact>
+    Public Sub SubBnNeuanlage_NurLesen_BlätternBleibt()
+        Sql("UPDATE SubBestandnehmerDaten SET SubBnAuszugsDatum = '2024-02-29 00:00:00'")
+        Info.Zugriffsrecht.SubBestandnehmer = hvwZwInfo.Zugriffsrechte.Berechtigung.Lesezugriff
+        VorhandeneAdresse(7)
+        Dim frm = Öffnen(New hvwSubBnVerwaltung.frmSubBnStamm, "Subbestandnehmerstamm")
+        CType(frm.Controls.Find("tsSubBnStamm", True)(0), ToolStrip).Items("mnuSubBnNeu").PerformClick()
+        Assert.Equal("2", frm.Controls.Find("SelSubBnNr", True)(0).Text)
+        Assert.True(frm.tsMoveNextDS.Enabled And frm.tsAuswahl.Enabled)
+    End Sub
+
     ' Transfer: the open sub-tenant bookings of the date range go to the tenant valid on their date (Bn 2, who moved in
     ' on 1 March, not Bn 1 before him) with the next number of his balance row, each with the object's collective and
     ' counter entry in one new journal, and are flagged. A booking already transferred or outside the range stays, and so does
