@@ -46,13 +46,13 @@ Partial Public Class frmZahlscheine
         Try
             Dim strBuchungsText As String
             Dim MsgRes As Integer
-            Dim sr As StreamReader
 
-            sr = New StreamReader(strfilename)
-            ' Only the first two characters of the first line decide the format. An empty file, or
-            ' a first line shorter than two characters, raises an error that the catch turns into
-            ' False, the same result as V2.
-            strBuchungsText = sr.ReadLine.Substring(0, 2)
+            Using sr As StreamReader = New StreamReader(strfilename)
+                ' Only the first two characters of the first line decide the format. An empty file, or
+                ' a first line shorter than two characters, raises an error that the catch turns into
+                ' False, the same result as V2.
+                strBuchungsText = sr.ReadLine.Substring(0, 2)
+            End Using
             ' Going by the warning text, "UN" means a V3 file and returns True, and "49" means V2.
             ' Any other prefix warns and is handled as V2.
             Select Case strBuchungsText

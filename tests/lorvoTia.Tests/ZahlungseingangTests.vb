@@ -99,8 +99,13 @@ Public Class ZahlungseingangTests
         Dim datei = Path.Combine(ordner, "pva.csv")
         File.WriteAllText(datei, "1;20240315;20240315;AT611904300234573201;BKAUATWW;Huber;123,45;000001000301;R1;Miete;MZH;0" & vbNewLine)
         Dim frm = Öffnen(Of frmZahlscheine)("Buchung Zahlungseingang Zahlscheine")
-        CType(frm.Controls.Find("rdPva", True)(0), RadioButton).Checked = True
         Eingeben(frm, "inpDateiName=" & datei, "inpDatumVon=01.03.2024", "inpDatumBis=31.03.2024", "inpBuDatum=31.03.2024")
+        ' Taken for CREMUL first by mistake: the format check warns and leaves the file free to be rewritten.
+        Beantworten("MessageBoxForm", "OK")
+        For Each art In {"rdPva", "rdCremul", "rdPva"}
+            CType(frm.Controls.Find(art, True)(0), RadioButton).Checked = True
+        Next
+        File.Open(datei, FileMode.Open, FileAccess.Write).Close()
         For Each lauf In {1, 2}
             Beantworten("hvwPrintDialog", "cmdDrucken")
             CType(frm.Controls.Find("cmdStart", True)(0), Button).PerformClick()
