@@ -123,7 +123,7 @@ Public Class frmFakturenDruck
         End Try
     End Sub
 
-    Private Sub BuildTabelle()
+    Private Sub BuildTabelle(ByVal bDesignMode As Boolean)
         Try
 
             ÜbergabeTabelleBasis = New DataTable("Basis")
@@ -164,7 +164,7 @@ Public Class frmFakturenDruck
             ' MaData.Rows(0), so at least one row is required.
             MaData = funktionen.MandSelect(Info)
 
-            TabelleFüllen()
+            TabelleFüllen(bDesignMode)
 
 
         Catch ex As Exception
@@ -172,7 +172,7 @@ Public Class frmFakturenDruck
             err.VbStandardFehler(ex)
         End Try
     End Sub
-    Private Sub TabelleFüllen()
+    Private Sub TabelleFüllen(ByVal bDesignMode As Boolean)
         Try
             Dim currAfAuftrNr As Long
             Dim faktNr As String
@@ -354,8 +354,12 @@ Public Class frmFakturenDruck
                                             ' AfRechNr from the database and an unsaved number
                                             ' would be handed out again. EndCurrentEdit commits
                                             ' the row edit first so that DbUpdate includes it.
-                                            BindingContext(AfData).EndCurrentEdit() 'Speichern des Arrays in Faktura-Datei
-                                            AuftragAuswahl.DbUpdate() 'Speichern des Arrays in Faktura-Datei
+                                            ' The layout designer (bDesignMode) saves nothing, so
+                                            ' there every unnumbered order shows the same number.
+                                            If Not bDesignMode Then
+                                                BindingContext(AfData).EndCurrentEdit() 'Speichern des Arrays in Faktura-Datei
+                                                AuftragAuswahl.DbUpdate() 'Speichern des Arrays in Faktura-Datei
+                                            End If
                                         Else
                                             faktNr = .Item("AfRechNr")
                                             faktDatum = .Item("AfFakturenDatum")
@@ -750,7 +754,7 @@ Public Class frmFakturenDruck
         Try
             lblProgress.Text = "Beginne Verarbeitung..."
             Application.DoEvents()
-            BuildTabelle() 'Erzeugen der übergabe-Tabelle
+            BuildTabelle(True) 'Erzeugen der übergabe-Tabelle
 
             ' Basis is empty when nothing was selected, when no selected order had line items, or
             ' when an error stopped the build before the first header row.
@@ -892,7 +896,7 @@ Public Class frmFakturenDruck
         Try
             lblProgress.Text = "Beginne Verarbeitung..."
             Application.DoEvents()
-            BuildTabelle() 'Erzeugen der übergabe-Tabelle
+            BuildTabelle(False) 'Erzeugen der übergabe-Tabelle
 
             If ÜbergabeTabelleBasis.Rows.Count = 0 Then
 

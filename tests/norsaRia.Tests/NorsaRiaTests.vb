@@ -170,7 +170,8 @@ Public Class NorsaRiaTests
         End Using
     End Sub
 
-    ' Der Listenentwurf (nur Benutzer 0) bekommt die Daten des Drucks, darin die Anschrift des Bestandnehmers des Auftrags.
+    ' Der Listenentwurf (nur Benutzer 0) bekommt die Daten des Drucks, darin die Anschrift des Bestandnehmers des Auftrags;
+    ' Rechnungsnummer und -datum speichert er nicht.
     <Fact>
     Public Sub Fakturendruck_EntwurfMitAnschrift()
         Auftrag()
@@ -179,6 +180,7 @@ Public Class NorsaRiaTests
             CType(Feld(frm, "Designer"), Button).PerformClick()
         End Using
         Assert.Contains("Maier", CType(Info.ListLabel.DataSource, DataSet).Tables(0).Rows(0)("NameAnschrift").ToString)
+        Assert.Equal({"0/30.12.1899 00:00:00"}, Zeilen("SELECT AfRechNr, AfFakturenDatum FROM AfDaten"))
     End Sub
 
     ' Eine schon vergebene Rechnungsnummer bleibt beim Nachdruck samt Rechnungsdatum.
