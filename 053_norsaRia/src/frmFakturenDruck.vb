@@ -193,6 +193,9 @@ Public Class frmFakturenDruck
             Dim anzahlVerarbeitet As Long
             Dim TabFehler As Long
 
+            cmdOk.Enabled = False
+            Designer.Enabled = False
+
             currentID = 0
             TabFehler = 0
             ' CDate uses the current culture. Text that is not a date throws here, before any
@@ -222,8 +225,8 @@ Public Class frmFakturenDruck
                     currAfAuftrNr = CLng(afRow("AfAuftrNr"))
                     anzahlVerarbeitet += 1
                     lblProgress.Text = "Verarbeite Auftrag-Nr.: " & currAfAuftrNr & "; insgesamt verarbeitet: " & anzahlVerarbeitet
-                    ' DoEvents repaints the label but also processes clicks, so the buttons can
-                    ' start another run while this one is still active.
+                    ' DoEvents repaints the label and processes clicks; the buttons stay disabled
+                    ' until the run ends, so no click starts a second run in the middle of it.
                     Application.DoEvents()
 
                     'Adressen-Record zum Auftrag lesen.
@@ -604,6 +607,9 @@ Public Class frmFakturenDruck
         Catch ex As Exception
             err.ProgrammName = "frmFakturenDruck, in TabelleFüllen"
             err.VbStandardFehler(ex)
+        Finally
+            cmdOk.Enabled = True
+            Designer.Enabled = True
         End Try
     End Sub
 
@@ -830,6 +836,8 @@ Public Class frmFakturenDruck
 
     Private Sub cmdOk_Click(sender As System.Object, e As System.EventArgs) Handles cmdOk.Click
         Try
+            cmdOk.Enabled = False
+            Designer.Enabled = False
             AuftragAuswahl.init(Info)
             AfData = AuftragAuswahl.getTable(Date.MinValue, Date.MinValue, Nothing)
 
@@ -889,6 +897,9 @@ Public Class frmFakturenDruck
 
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            cmdOk.Enabled = True
+            Designer.Enabled = True
         End Try
 
         ' Reached only when the block above threw, because that block otherwise ends with Exit

@@ -183,6 +183,28 @@ Public Class NorsaRiaTests
         Assert.Equal({"0/30.12.1899 00:00:00"}, Zeilen("SELECT AfRechNr, AfFakturenDatum FROM AfDaten"))
     End Sub
 
+    ' Ein Klick auf den Entwurf, während Entwurf bzw. Druck die Aufträge durchgehen, startet keinen zweiten Lauf:
+    ' der Entwurf hält beide Aufträge je zweimal, der Druck vergibt die Nummern 1 und 2.
+    <Fact>
+    Public Sub Fakturendruck_KlickImLauf()
+        Auftrag()
+        Sql("INSERT INTO AfDaten (AfBelegArtCode, AfAuftrNr, AfRechNr, AfAdKeyNr, AfLieferschNr, AfPaketpreis, AfVersandartText1, AfVersandartText2, AfLieferDatum, AfFakturenDatum, AfStornoAuftrNr, AfStornoKz, AfAbSummenpreis, AfRabatt, AfBuchungsArt, AfAdrNr)" &
+            " VALUES (1, 2, 0, '00012000101', 0, 0, '', '', '2024-04-06 00:00:00', '1899-12-30 00:00:00', 0, 0, 100, 0, 2, 1)",
+            "INSERT INTO AbDaten VALUES (1, 2, 1, 1, 'W1', 1, 1, 100, 60, '', '', 0)")
+        Info.UserNr = 0
+        Using frm = Öffnen(New frmFakturenDruck)
+            Dim entwurf = CType(Feld(frm, "Designer"), Button), knopf = entwurf
+            AddHandler Feld(frm, "lblProgress").TextChanged, Sub(s, e)
+                                                                  If knopf IsNot Nothing AndAlso CType(s, Label).Text.StartsWith("Verarbeite") Then frm.BeginInvoke(New Action(AddressOf knopf.PerformClick)) : knopf = Nothing
+                                                              End Sub
+            entwurf.PerformClick()
+            Assert.Equal(4, CType(Info.ListLabel.DataSource, DataSet).Tables(0).Rows.Count)
+            knopf = entwurf
+            Drucken(Sub() CType(Feld(frm, "cmdOk"), Button).PerformClick(), "Fakturendruck")
+        End Using
+        Assert.Equal({"1", "2"}, Zeilen("SELECT AfRechNr FROM AfDaten ORDER BY AfAuftrNr"))
+    End Sub
+
     ' Eine schon vergebene Rechnungsnummer bleibt beim Nachdruck samt Rechnungsdatum.
     <Fact>
     Public Sub Fakturendruck_NachdruckBehältNummer()
