@@ -323,8 +323,7 @@ Public Class FakturaLieferschDruck
 
                         Else
                             ' A nonzero AfPaketpreis prints no price, discount or line amount and
-                            ' adds no VAT. BruttoBetrag then stays 0 for the "Paketpreis" total
-                            ' row.
+                            ' adds no VAT. The "Paketpreis" total row then shows AfPaketpreis.
                             If AfRow.Item("AfPaketpreis") = 0 Then
                                 ProzRabatt = ""
                                 AbRow.Item("ppe") = .Item("AbArtikelPreis")
@@ -425,6 +424,7 @@ Public Class FakturaLieferschDruck
                             DruckerTitel = "Summe"
                         Else
                             DruckerTitel = "Paketpreis"
+                            BruttoBetrag = AfRow.Item("AfPaketpreis")
                         End If
                         .Item("summetext") = DruckerTitel
                         .Item("summe") = BruttoBetrag

@@ -531,11 +531,12 @@ Public Class frmFakturenDruck
                                         .Item("ID") = currentID 'Angabe der Zeilennummer
                                         ' For invoices the first sum row always exists. Its label
                                         ' switches to "Paketpreis" when the order has a package
-                                        ' price.
+                                        ' price, and it then shows that price.
                                         If afRow.Item("AfPaketpreis") = 0 Then
                                             summeText = "Summe"
                                         Else
                                             summeText = "Paketpreis"
+                                            ReNetto = afRow.Item("AfPaketpreis")
                                         End If
                                         .Item("summetext") = summeText
                                         .Item("summe") = ReNetto

@@ -205,6 +205,20 @@ Public Class NorsaRiaTests
         Assert.Equal({"1", "2"}, Zeilen("SELECT AfRechNr FROM AfDaten ORDER BY AfAuftrNr"))
     End Sub
 
+    ' Ein Auftrag mit Paketpreis: die Summenzeile "Paketpreis" zeigt ihn, im Entwurf wie im Druck.
+    <Fact>
+    Public Sub Fakturendruck_Paketpreis()
+        Auftrag()
+        Sql("UPDATE AfDaten SET AfPaketpreis = 250")
+        Info.UserNr = 0
+        Using frm = Öffnen(New frmFakturenDruck)
+            CType(Feld(frm, "Designer"), Button).PerformClick()
+            Assert.Equal("Paketpreis/250", String.Join("/", CType(Info.ListLabel.DataSource, DataSet).Tables(2).Rows(0).ItemArray.Skip(1).Take(2)))
+            Dim druck = Drucken(Sub() CType(Feld(frm, "cmdOk"), Button).PerformClick(), "Fakturendruck")
+            Assert.Contains("1;Paketpreis;250;", druck)
+        End Using
+    End Sub
+
     ' Eine schon vergebene Rechnungsnummer bleibt beim Nachdruck samt Rechnungsdatum.
     <Fact>
     Public Sub Fakturendruck_NachdruckBehältNummer()
